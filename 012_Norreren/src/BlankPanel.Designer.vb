@@ -1,0 +1,77 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class BlankPanel
+    Inherits BasePanel
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.ElementHost1 = New System.Windows.Forms.Integration.ElementHost
+        Me.BlankPanelWPF1 = New BlankPanelWPF
+        CType(Me.picFloat, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.picSelectPanel, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.picPreferences, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.pnlMain.SuspendLayout()
+        Me.pnlHeader.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'picFloat
+        '
+        Me.picFloat.Location = New System.Drawing.Point(57, 0)
+        Me.picFloat.Size = New System.Drawing.Size(19, 22)
+        '
+        'picPreferences
+        '
+        Me.picPreferences.Size = New System.Drawing.Size(19, 22)
+        '
+        'lblName
+        '
+        Me.lblName.Location = New System.Drawing.Point(76, 0)
+        Me.lblName.Size = New System.Drawing.Size(485, 22)
+        Me.lblName.Text = "Blank"
+        '
+        'pnlMain
+        '
+        Me.pnlMain.Controls.Add(Me.ElementHost1)
+        Me.pnlMain.Size = New System.Drawing.Size(594, 315)
+        '
+        'ElementHost1
+        '
+        Me.ElementHost1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ElementHost1.Location = New System.Drawing.Point(0, 0)
+        Me.ElementHost1.Name = "ElementHost1"
+        Me.ElementHost1.Size = New System.Drawing.Size(594, 315)
+        Me.ElementHost1.TabIndex = 3
+        Me.ElementHost1.Text = "ElementHost1"
+        Me.ElementHost1.Child = Me.BlankPanelWPF1
+        '
+        'BlankPanel
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.ComponentPreferencesButtonVisible = False
+        Me.Name = "BlankPanel"
+        CType(Me.picFloat, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.picSelectPanel, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.picPreferences, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pnlMain.ResumeLayout(False)
+        Me.pnlHeader.ResumeLayout(False)
+        Me.pnlHeader.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents ElementHost1 As System.Windows.Forms.Integration.ElementHost
+    Friend BlankPanelWPF1 As BlankPanelWPF
+End Class

@@ -1,0 +1,83 @@
+Imports Norreren.Logging.DiagnosticLevel
+
+''' <summary>
+''' Log messages to text files
+''' </summary>
+Public Class Logging
+    Private Shared TextTrace As TextWriterTraceListener
+
+    Public Shared Sub Init()
+        ' 8388608 bytes is 8 MiB; a larger log is deleted before the listener opens it, so logging
+        ' starts a new file.
+        If IO.File.Exists(AppDataFolder & "\Log.txt") AndAlso FileLen(AppDataFolder & "\Log.txt") > 8388608 Then
+            IO.File.Delete(AppDataFolder & "\Log.txt")
+        End If
+
+        TextTrace = New TextWriterTraceListener(AppDataFolder & "\Log.txt")
+
+        ' Each line is written to disk as it is traced.
+        Trace.AutoFlush = True
+        Trace.IndentSize = 4
+
+        ' Each call adds one more listener to Trace.Listeners.
+        Trace.Listeners.Add(TextTrace)
+    End Sub
+
+    ''' <summary>
+    ''' Each call shifts later lines right by IndentSize (4) spaces until a matching
+    ''' DecreaseLogIndent.
+    ''' </summary>
+    Public Shared Sub IncreaseLogIndent()
+        Trace.Indent()
+    End Sub
+
+    Public Shared Sub DecreaseLogIndent()
+        Trace.Unindent()
+    End Sub
+
+    'Diagnostic Log Level --
+    '0 - Error
+    '1 - Warning
+    '2 - Info
+    Public Shared Sub WriteToLog(ByVal Message As String, ByVal Level As DiagnosticLevel)
+        Call WriteToLog(Message, Level, Nothing)
+    End Sub
+    Public Shared Sub WriteToLog(ByVal Message As String, ByVal Level As DiagnosticLevel, ByVal ex As Exception)
+        ' Errors show a popup unless the caller passes ShowPopup as False.
+        Call WriteToLog(Message, Level, ex, True)
+    End Sub
+
+    Public Shared Sub WriteToLog(ByVal Message As String, ByVal Level As DiagnosticLevel, ByVal ex As Exception, ByVal ShowPopup As Boolean)
+        ' One line per entry: the quoted time, enum name and message, separated by commas.
+        Dim ANew As String = """" & Now.ToString & """,""" & Level.ToString & """,""" & Message & """"
+
+        If Level = DiagnosticLevel.ErrorLog Then
+            ' The dialog is modal, so the log line is written only after it is closed.
+            If ShowPopup AndAlso Now > SuppressErrorsUntilTime Then
+                Try
+                    Dim E As New ErrorWindow("There was an unexpected problem.", ANew, ex)
+                    E.StartPosition = FormStartPosition.CenterScreen
+                    E.TopMost = True
+                    E.ShowDialog()
+                Catch
+                End Try
+            End If
+        End If
+
+        Select Case Level
+            Case ErrorLog
+                Trace.WriteLine(ANew)
+            Case WarningLog
+                Trace.WriteLine(ANew)
+            Case InfoLog
+                Trace.WriteLine(ANew)
+        End Select
+    End Sub
+
+    Public Enum DiagnosticLevel
+        ErrorLog
+        WarningLog
+        InfoLog
+    End Enum
+
+End Class

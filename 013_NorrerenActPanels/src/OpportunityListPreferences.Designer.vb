@@ -1,0 +1,184 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class OpportunityListPreferences
+    Inherits Norreren.ActPanels.BaseComponentProperties
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents cboDateField As System.Windows.Forms.ComboBox
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents cboProcess As System.Windows.Forms.ComboBox
+    Friend WithEvents dfFrom As Norreren.ActPanels.DateField
+    Friend WithEvents dfTo As Norreren.ActPanels.DateField
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.cboProcess = New System.Windows.Forms.ComboBox()
+        Me.dfFrom = New Norreren.ActPanels.DateField()
+        Me.dfTo = New Norreren.ActPanels.DateField()
+        Me.lstStages = New Norreren.ActPanels.CheckBoxList()
+        Me.GroupBox2 = New System.Windows.Forms.GroupBox()
+        Me.chkLost = New System.Windows.Forms.CheckBox()
+        Me.chkWon = New System.Windows.Forms.CheckBox()
+        Me.chkOpen = New System.Windows.Forms.CheckBox()
+        Me.cboDateField = New System.Windows.Forms.ComboBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Panel2.SuspendLayout()
+        Me.pnlMain.SuspendLayout()
+        Me.GroupBox2.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Panel2
+        '
+        Me.Panel2.Location = New System.Drawing.Point(0, 281)
+        Me.Panel2.Size = New System.Drawing.Size(506, 32)
+        '
+        'btnOK
+        '
+        Me.btnOK.Location = New System.Drawing.Point(344, 8)
+        '
+        'btnCancel
+        '
+        Me.btnCancel.Location = New System.Drawing.Point(424, 8)
+        '
+        'pnlMain
+        '
+        Me.pnlMain.Controls.Add(Me.cboDateField)
+        Me.pnlMain.Controls.Add(Me.Label1)
+        Me.pnlMain.Controls.Add(Me.GroupBox2)
+        Me.pnlMain.Controls.Add(Me.cboProcess)
+        Me.pnlMain.Controls.Add(Me.lstStages)
+        Me.pnlMain.Controls.Add(Me.dfTo)
+        Me.pnlMain.Controls.Add(Me.dfFrom)
+        Me.pnlMain.Size = New System.Drawing.Size(506, 225)
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Size = New System.Drawing.Size(488, 1)
+        '
+        'cboProcess
+        '
+        Me.cboProcess.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboProcess.Location = New System.Drawing.Point(272, 8)
+        Me.cboProcess.Name = "cboProcess"
+        Me.cboProcess.Size = New System.Drawing.Size(226, 21)
+        Me.cboProcess.TabIndex = 34
+        '
+        'dfFrom
+        '
+        Me.dfFrom.Location = New System.Drawing.Point(8, 52)
+        Me.dfFrom.Name = "dfFrom"
+        Me.dfFrom.Size = New System.Drawing.Size(216, 24)
+        Me.dfFrom.TabIndex = 39
+        Me.dfFrom.Title = "From"
+        '
+        'dfTo
+        '
+        Me.dfTo.Location = New System.Drawing.Point(8, 76)
+        Me.dfTo.Name = "dfTo"
+        Me.dfTo.Size = New System.Drawing.Size(216, 24)
+        Me.dfTo.TabIndex = 40
+        Me.dfTo.Title = "To"
+        '
+        'lstStages
+        '
+        Me.lstStages.CheckOnClick = True
+        Me.lstStages.Location = New System.Drawing.Point(272, 16)
+        Me.lstStages.Name = "lstStages"
+        Me.lstStages.ShowBottomButtons = True
+        Me.lstStages.ShowTitle = True
+        Me.lstStages.Size = New System.Drawing.Size(224, 205)
+        Me.lstStages.Sort = False
+        Me.lstStages.TabIndex = 45
+        Me.lstStages.Title = "Stages"
+        Me.lstStages.TitleBorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.lstStages.TitleTextAlignment = System.Drawing.ContentAlignment.TopLeft
+        '
+        'GroupBox2
+        '
+        Me.GroupBox2.Controls.Add(Me.chkLost)
+        Me.GroupBox2.Controls.Add(Me.chkWon)
+        Me.GroupBox2.Controls.Add(Me.chkOpen)
+        Me.GroupBox2.Location = New System.Drawing.Point(9, 107)
+        Me.GroupBox2.Name = "GroupBox2"
+        Me.GroupBox2.Size = New System.Drawing.Size(110, 96)
+        Me.GroupBox2.TabIndex = 52
+        Me.GroupBox2.TabStop = False
+        Me.GroupBox2.Text = "Opportunity Status"
+        '
+        'chkLost
+        '
+        Me.chkLost.Location = New System.Drawing.Point(8, 64)
+        Me.chkLost.Name = "chkLost"
+        Me.chkLost.Size = New System.Drawing.Size(72, 24)
+        Me.chkLost.TabIndex = 2
+        Me.chkLost.Text = "Lost"
+        '
+        'chkWon
+        '
+        Me.chkWon.Location = New System.Drawing.Point(8, 40)
+        Me.chkWon.Name = "chkWon"
+        Me.chkWon.Size = New System.Drawing.Size(72, 24)
+        Me.chkWon.TabIndex = 1
+        Me.chkWon.Text = "Won"
+        '
+        'chkOpen
+        '
+        Me.chkOpen.Checked = True
+        Me.chkOpen.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.chkOpen.Location = New System.Drawing.Point(8, 16)
+        Me.chkOpen.Name = "chkOpen"
+        Me.chkOpen.Size = New System.Drawing.Size(72, 24)
+        Me.chkOpen.TabIndex = 0
+        Me.chkOpen.Text = "Open"
+        '
+        'cboDateField
+        '
+        Me.cboDateField.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboDateField.FormattingEnabled = True
+        Me.cboDateField.Location = New System.Drawing.Point(9, 27)
+        Me.cboDateField.Name = "cboDateField"
+        Me.cboDateField.Size = New System.Drawing.Size(215, 21)
+        Me.cboDateField.TabIndex = 53
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(6, 11)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(113, 13)
+        Me.Label1.TabIndex = 54
+        Me.Label1.Text = "Date Field To Filter On"
+        '
+        'OpportunityListPreferences
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.ClientSize = New System.Drawing.Size(506, 313)
+        Me.Name = "OpportunityListPreferences"
+        Me.Text = "Opportunity Preferences"
+        Me.Title = "Opportunity Preferences"
+        Me.TopMost = True
+        Me.Panel2.ResumeLayout(False)
+        Me.pnlMain.ResumeLayout(False)
+        Me.pnlMain.PerformLayout()
+        Me.GroupBox2.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents lstStages As Norreren.ActPanels.CheckBoxList
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkOpen As System.Windows.Forms.CheckBox
+    Friend WithEvents chkWon As System.Windows.Forms.CheckBox
+    Friend WithEvents chkLost As System.Windows.Forms.CheckBox
+End Class

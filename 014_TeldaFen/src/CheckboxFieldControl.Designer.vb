@@ -1,0 +1,62 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class CheckboxFieldControl
+    Inherits BaseFieldControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.lblLabel = New System.Windows.Forms.Label
+        Me.chkCheckbox = New TeldaFen.ContactCheckBox
+        Me.SuspendLayout()
+        '
+        'lblLabel
+        '
+        Me.lblLabel.Dock = System.Windows.Forms.DockStyle.Left
+        Me.lblLabel.Location = New System.Drawing.Point(0, 0)
+        Me.lblLabel.Name = "lblLabel"
+        Me.lblLabel.Size = New System.Drawing.Size(39, 27)
+        Me.lblLabel.TabIndex = 0
+        Me.lblLabel.Text = "Label1"
+        Me.lblLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'chkCheckbox
+        '
+        Me.chkCheckbox.AutoSize = True
+        Me.chkCheckbox.BackColor = System.Drawing.Color.Transparent
+        Me.chkCheckbox.CustomEntityList = Nothing
+        Me.chkCheckbox.Dock = System.Windows.Forms.DockStyle.Left
+        Me.chkCheckbox.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.chkCheckbox.Location = New System.Drawing.Point(39, 0)
+        Me.chkCheckbox.Name = "chkCheckbox"
+        Me.chkCheckbox.Size = New System.Drawing.Size(25, 27)
+        Me.chkCheckbox.TabIndex = 1
+        Me.chkCheckbox.UseVisualStyleBackColor = False
+        '
+        'CheckboxFieldControl
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.Controls.Add(Me.chkCheckbox)
+        Me.Controls.Add(Me.lblLabel)
+        Me.Name = "CheckboxFieldControl"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents lblLabel As System.Windows.Forms.Label
+    Friend WithEvents chkCheckbox As TeldaFen.ContactCheckBox
+
+End Class

@@ -1,0 +1,28 @@
+using System;
+using System.Dynamic;
+using System.Threading.Tasks;
+using AlnoTro.MAUI7.Utilities.Participant;
+using AlnoTro.SharedCore.Services;
+
+namespace AlnoTro.MAUI7
+{
+    public class MultiContactsSync : ActSyncServiceProgressItemPullerMulti<Contact>
+    {
+        protected override async Task OnStarted()
+        {
+            await base.OnStarted();
+
+            // Caching starts only after the base start step completes, so the links are cached
+            // only while the pull is actually running.
+            await Services.Get<GroupsContacts>().StartCaching();
+        }
+
+        protected override async Task OnFinished()
+        {
+            await base.OnFinished();
+
+            // Caching ends after the base finish step.
+            await Services.Get<GroupsContacts>().EndCaching();
+        }
+    }
+}

@@ -1,0 +1,7 @@
+namespace AlnoTro.MAUI7.PlatformServices
+{
+    public class UsageTracker
+    {
+        public int GmailReadCount => 0;
+    }
+}

@@ -1,0 +1,21 @@
+using AlnoTro.MAUI7;
+using AlnoTro.MAUI7.Data;
+using AlnoTro.MAUI7.Domain;
+using AlnoTro.MAUI7.Helpers;
+using AlnoTro.MAUI7.UX.Pages;
+
+namespace AlnoTro.MAUI7.Resources.Styles
+{
+    public partial class DataTemplates : ResourceDictionary
+    {
+        /// <summary>
+        /// Code-behind for the shared XAML data templates; the class must stay partial to merge
+        /// with generated XAML code.
+        /// </summary>
+        public DataTemplates()
+        {
+            // Loads the XAML resources; without this call the dictionary stays empty.
+            InitializeComponent();
+        }
+    }
+}

@@ -1,0 +1,6 @@
+namespace AlnoTro.MAUI7.Views
+{
+    public partial class ControlTemplates : ResourceDictionary
+    {
+    }
+}

@@ -1,0 +1,48 @@
+using CommunityToolkit.Mvvm.ComponentModel;
+using AlnoTro.MAUI7.BSL.Services;
+using AlnoTro.MAUI7.Resources.Data;
+using AlnoTro.MAUI7.Resources.Data.Tests;
+using AlnoTro.MAUI8.BSL.Woo.Rest;
+using Microsoft.Extensions.Logging;
+using Sentry;
+using System;
+
+
+#if IOS
+using AlnoTro.MAUI7.Platforms.iOS;
+#endif
+
+#if ANDROID
+using Microsoft.Extensions.DependencyInjection;
+using Valrilio.Base.Service.Interface;
+#endif
+
+namespace AlnoTro.MAUI7.Views;
+
+public partial class SplashPage : ContentPage
+{
+    #region PROPERTIES
+    private Dictionary<string, bool> _syncDownloads = new Dictionary<string, bool>();
+    #endregion
+
+    #region CONSTRUCTOR
+    public SplashPage()
+	{
+		InitializeComponent();
+
+		GlobalVar.Current.AppLogger?.LogInformation("[SplashPage] Constructor: Starting SplashPage initialization");
+		BindingContext = new SplashPageViewModel();
+		GlobalVar.Current.AppLogger?.LogInformation("[SplashPage] Constructor: BindingContext set");
+
+		GlobalVar.Current.AppLogger?.LogInformation("[SplashPage] Constructor: SplashPageViewModel initialized, starting initialization");
+	}
+    #endregion
+
+#if ANDROID
+	[Obsolete]
+	protected override async void OnAppearing()
+	{
+		base.OnAppearing();
+	}
+#endif
+}

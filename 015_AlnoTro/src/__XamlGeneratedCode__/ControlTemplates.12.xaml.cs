@@ -1,0 +1,138 @@
+using System.Linq;
+
+namespace __XamlGeneratedCode__
+{
+    public partial class __TypeF0CBCE1B5A3FF770 : global::Microsoft.Maui.Controls.ResourceDictionary
+    {
+        private sealed partial class 졛
+        {
+            /// <summary>
+            /// Builds and returns a new bordered card on every call, so each use of the template
+            /// gets its own control tree and name scope rather than sharing instances.
+            /// </summary>
+            internal object 졣()
+            {
+                var __nsursr = new global::Microsoft.Maui.Controls.Xaml.StaticResourceExtension();
+                var __mx = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
+                var __mcn = new global::Microsoft.Maui.Controls.Label();
+                var __mcn2 = new global::Microsoft.Maui.Controls.StackLayout();
+                var __mcn3 = new global::Microsoft.Maui.Controls.Grid();
+                var __mcn4 = new global::Microsoft.Maui.Controls.VerticalStackLayout();
+                var __mcn5 = new global::Telerik.Maui.Controls.RadBorder();
+                var __mcn7 = new global::Microsoft.Maui.Controls.Internals.NameScope();
+                // Attaching the scope to the border keeps names declared inside this card local to
+                // each instance, so two cards never clash.
+                global::Microsoft.Maui.Controls.Internals.NameScope.SetNameScope(__mcn5, __mcn7);
+                __mcn5.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 0);
+                __mcn5.SetValue(global::Telerik.Maui.Controls.RadBorder.BorderThicknessProperty, new global::Microsoft.Maui.Thickness(1));
+                __nsursr.Key = "lifecycle_info_color_deletehiddenonsave";
+                var __mcn8 =
+                    __nsursr
+                ;
+                var __sp = new global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider();
+                var __svpis = __sp;
+                var __ns = typeof(global::Microsoft.Maui.Controls.Xaml.IProvideValueTarget);
+                // The target chain starts with this border and then the enclosing objects, paired
+                // with their name scopes, so the static resource lookup searches outward from the
+                // card towards the application resources.
+                var __obj1 = new global::Microsoft.Maui.Controls.Xaml.Internals.SimpleValueTargetProvider
+                    (new object[] {__mcn5}.Concat(져젏).ToArray()
+                    , global::Telerik.Maui.Controls.RadBorder.BorderColorProperty
+                    , new global::Microsoft.Maui.Controls.Internals.NameScope[] {__mcn7, __mcn7, 져젻, 져젂}
+                    , false);
+                var __rsvpis = __obj1;
+                __svpis.Add(__ns, __obj1);
+                __sp.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IReferenceProvider), __rsvpis);
+                var __svptr = __sp;
+                var __ns2 = typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver);
+                var __nsmgr = new global::Microsoft.Maui.Controls.Xaml.Internals.XmlNamespaceResolver();
+                __nsmgr.Add("", "http://schemas.microsoft.com/dotnet/2021/maui");
+                __nsmgr.Add("telerikPrimitives", "clr-namespace:Telerik.Maui.Controls.Primitives;assembly=Telerik.Maui.Controls");
+                __nsmgr.Add("x", "http://schemas.microsoft.com/winfx/2009/xaml");
+                __nsmgr.Add("telerik", "http://schemas.telerik.com/2022/xaml/presentation");
+                __nsmgr.Add("r", "clr-namespace:AlnoTro.MAUI7.Resources");
+                __nsmgr.Add("telerikCore", "clr-namespace:Telerik.Maui.Controls;assembly=Telerik.Maui.Controls");
+                __nsmgr.Add("telerikInternal", "clr-namespace:Telerik.Maui.Controls.Compatibility;assembly=Telerik.Maui.Controls.Compatibility");
+                __nsmgr.Add("d", "http://schemas.microsoft.com/dotnet/2021/maui-toolkit");
+                __nsmgr.Add("local", "clr-namespace:AlnoTro.MAUI7");
+                __nsmgr.Add("toolkit", "http://schemas.microsoft.com/dotnet/2022/maui/toolkit");
+                __nsmgr.Add("telerikGraphicsAndLayout", "clr-namespace:Telerik.Maui;assembly=Telerik.Maui.Controls");
+                __svptr.Add(__ns2, new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver(__nsmgr
+                        , typeof(global::__XamlGeneratedCode__.__TypeF0CBCE1B5A3FF770.졛).Assembly));
+                __svpis.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXmlLineInfoProvider)
+                    , (new global::Microsoft.Maui.Controls.Xaml.Internals.XmlLineInfoProvider((global::System.Xml.IXmlLineInfo)new global::Microsoft.Maui.Controls.Xaml.XmlLineInfo(946, 61))));
+                var __valueProvider = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)__mcn8).ProvideValue(__svpis);
+                // The cast throws if the resource under this key is not a Color, and the lookup
+                // itself fails if no resource with that key is reachable from this border or its
+                // parents.
+                __mcn5.BorderColor = (global::Microsoft.Maui.Graphics.Color)__valueProvider;
+                __mcn5.SetValue(global::Telerik.Maui.Controls.RadBorder.CornerRadiusProperty, new global::Microsoft.Maui.Thickness(7));
+                // Padding of 15 on every side plus a margin of 7 means the inner grid sits 22
+                // units from the card's outer edge inside its parent.
+                __mcn5.SetValue(global::Microsoft.Maui.Controls.Compatibility.Layout.PaddingProperty, new global::Microsoft.Maui.Thickness(15));
+                __mcn5.SetValue(global::Microsoft.Maui.Controls.View.MarginProperty, new global::Microsoft.Maui.Thickness(7));
+                // The first column takes whatever width is left after the fixed 200-unit column;
+                // for example a 500-unit-wide grid gives 300 to the first column and 200 to the
+                // second.
+                __mcn3.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnDefinitionsProperty, new global::Microsoft.Maui.Controls.ColumnDefinitionCollection(new global::Microsoft.Maui.Controls.ColumnDefinition(global::Microsoft.Maui.GridLength.Star)
+                        , new global::Microsoft.Maui.Controls.ColumnDefinition(new global::Microsoft.Maui.GridLength(200))));
+                // A single Auto row sizes to its tallest child, so the card grows with the name
+                // text instead of stretching.
+                __mcn3.SetValue(global::Microsoft.Maui.Controls.Grid.RowDefinitionsProperty, new global::Microsoft.Maui.Controls.RowDefinitionCollection(new global::Microsoft.Maui.Controls.RowDefinition(global::Microsoft.Maui.GridLength.Auto)));
+                __mcn2.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 0);
+                __mcn2.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 0);
+                __mx.Path = "Item.name";
+                // Each handler pair names an object and the property to watch on it, so the label
+                // refreshes both when Item is replaced on the view model and when name changes on
+                // the current Item.
+                __mx.TypedBinding = new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.OpportunityDetailsViewModel, string>(global::__XamlGeneratedCode__.__TypeF0CBCE1B5A3FF770.졛.GetItemName, global::__XamlGeneratedCode__.__TypeF0CBCE1B5A3FF770.졛.SetItemName, new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.OpportunityDetailsViewModel, object>, string>[] {new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.OpportunityDetailsViewModel, object>, string>(global::__XamlGeneratedCode__.__TypeF0CBCE1B5A3FF770.졛.GetViewModel, "Item"), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.OpportunityDetailsViewModel, object>, string>(global::__XamlGeneratedCode__.__TypeF0CBCE1B5A3FF770.졛.GetItem, "name"), });
+                var __value = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)__mx).ProvideValue(null);
+                __mcn.SetBinding(global::Microsoft.Maui.Controls.Label.TextProperty, __value);
+                __mcn.SetValue(global::Microsoft.Maui.Controls.Label.FontSizeProperty, 20d);
+                __mcn.SetValue(global::Microsoft.Maui.Controls.Label.FontAttributesProperty, global::Microsoft.Maui.Controls.FontAttributes.Bold);
+                __mcn.SetValue(global::Microsoft.Maui.Controls.View.MarginProperty, new global::Microsoft.Maui.Thickness(0));
+                __mcn2.Children.Add(__mcn);
+                __mcn3.Children.Add(__mcn2);
+                __mcn4.Children.Add(__mcn3);
+                // The content is assigned only after the whole inner tree is assembled.
+                __mcn5.SetValue(global::Microsoft.Maui.Controls.ContentView.ContentProperty, __mcn4);
+                return __mcn5;
+            }
+            /// <summary>
+            /// Returns (null, false) when the view model or its Item is null, which tells the
+            /// binding the path did not resolve instead of handing the label a real value.
+            /// </summary>
+            private static global::System.ValueTuple<string, bool> GetItemName(global::AlnoTro.MAUI7.Views.OpportunityDetailsViewModel _)
+            {
+                if (_ is not null)
+                {
+                    if (_.Item is not null)
+                        return new System.ValueTuple<string, bool>(_.Item.name, true);
+                }
+
+                return default;
+            }
+            /// <summary>
+            /// Writes back from the label are dropped without error while there is no view model or
+            /// Item, so an edit made before Item is set is lost.
+            /// </summary>
+            private static void SetItemName(global::AlnoTro.MAUI7.Views.OpportunityDetailsViewModel _, string value)
+            {
+                if (_ is not null)
+                {
+                    if (_.Item is not null)
+                    {
+                        _.Item.name = value;
+                        return;
+                    }
+                }
+
+                return;
+            }
+            private static global::System.Object GetViewModel(global::AlnoTro.MAUI7.Views.OpportunityDetailsViewModel arg)
+            => (global::System.Object)arg;
+            private static global::System.Object GetItem(global::AlnoTro.MAUI7.Views.OpportunityDetailsViewModel arg)
+            => (global::System.Object)arg.Item;
+        }
+    }
+}

@@ -1,0 +1,463 @@
+namespace __XamlGeneratedCode__ {
+
+    public partial class __TypeF0CBCE1B5A3FF770 : global::Microsoft.Maui.Controls.ResourceDictionary {
+        private sealed partial class 졄 {
+
+            /// <summary>
+            /// Builds the preferences card and returns its root grid. Each call creates a new tree,
+            /// so every use of the template gets its own controls, bindings and name scope.
+            /// Controls are placed in row order, and each sits under the one root grid.
+            /// </summary>
+            internal object 졣() {
+                // These locals copy the enclosing name scopes. Only r22 and r0 are read below, as
+                // the outer end of the scope chains passed to the resource lookups.
+                global::Microsoft.Maui.Controls.Internals.NameScope r0 = 쟻젅;
+    global::Microsoft.Maui.Controls.Internals.NameScope r1 = 쟻졮;
+    global::Microsoft.Maui.Controls.Internals.NameScope r2 = 쟻쟾;
+    global::Microsoft.Maui.Controls.Internals.NameScope r3 = 쟻졋;
+    global::Microsoft.Maui.Controls.Internals.NameScope r4 = 쟻졃;
+    global::Microsoft.Maui.Controls.Internals.NameScope r5 = 쟻젖;
+    global::Microsoft.Maui.Controls.Internals.NameScope r6 = 쟻졩;
+    global::Microsoft.Maui.Controls.Internals.NameScope r7 = 쟻져;
+    global::Microsoft.Maui.Controls.Internals.NameScope r8 = 쟻젨;
+    global::Microsoft.Maui.Controls.Internals.NameScope r9 = 쟻졚;
+    global::Microsoft.Maui.Controls.Internals.NameScope r10 = 쟻졘;
+    global::Microsoft.Maui.Controls.Internals.NameScope r11 = 쟻젢;
+    global::Microsoft.Maui.Controls.Internals.NameScope r12 = 쟻졭;
+    global::Microsoft.Maui.Controls.Internals.NameScope r13 = 쟻졢;
+    global::Microsoft.Maui.Controls.Internals.NameScope r14 = 쟻젦;
+    global::Microsoft.Maui.Controls.Internals.NameScope r15 = 쟻족;
+    global::Microsoft.Maui.Controls.Internals.NameScope r16 = 쟻젺;
+    global::Microsoft.Maui.Controls.Internals.NameScope r17 = 쟻젇;
+    global::Microsoft.Maui.Controls.Internals.NameScope r18 = 쟻졗;
+    global::Microsoft.Maui.Controls.Internals.NameScope r19 = 쟻졨;
+    global::Microsoft.Maui.Controls.Internals.NameScope r20 = 쟻저;
+    global::Microsoft.Maui.Controls.Internals.NameScope r21 = 쟻젪;
+    global::Microsoft.Maui.Controls.Internals.NameScope r22 = 쟻쟲;
+    global::Microsoft.Maui.Controls.Internals.NameScope r23 = 쟻젭;
+    global::Microsoft.Maui.Controls.Internals.NameScope r24 = 쟻젔;
+    global::Microsoft.Maui.Controls.Internals.NameScope r25 = 쟻젎;
+    global::Microsoft.Maui.Controls.Internals.NameScope r26 = 쟻쟹;
+    global::Microsoft.Maui.Controls.Internals.NameScope r27 = 쟻쟴;
+    global::Microsoft.Maui.Controls.Internals.NameScope r28 = 쟻졆;
+    global::Microsoft.Maui.Controls.Internals.NameScope r29 = 쟻졦;
+    global::Microsoft.Maui.Controls.Internals.NameScope r30 = 쟻졝;
+    global::Microsoft.Maui.Controls.Internals.NameScope r31 = 쟻조;
+    global::Microsoft.Maui.Controls.Internals.NameScope r32 = 쟻전;
+    global::Microsoft.Maui.Controls.Internals.NameScope r33 = 쟻졁;
+    global::Microsoft.Maui.Controls.Internals.NameScope r34 = 쟻졅;
+    global::Microsoft.Maui.Controls.Internals.NameScope r35 = 쟻젣;
+    global::Microsoft.Maui.Controls.Internals.NameScope r36 = 쟻젬;
+    global::Microsoft.Maui.Controls.Internals.NameScope r37 = 쟻졙;
+    global::Microsoft.Maui.Controls.Internals.NameScope r38 = 쟻쟳;
+    global::Microsoft.Maui.Controls.Internals.NameScope r39 = 쟻졌;
+    global::Microsoft.Maui.Controls.Internals.NameScope r40 = 쟻젙;
+    global::Microsoft.Maui.Controls.Internals.NameScope r41 = 쟻젝;
+    global::Microsoft.Maui.Controls.Internals.NameScope r42 = 쟻젯;
+    global::Microsoft.Maui.Controls.Internals.NameScope r43 = 쟻졟;
+    global::Microsoft.Maui.Controls.Internals.NameScope r44 = 쟻쟽;
+    global::Microsoft.Maui.Controls.Internals.NameScope r45 = 쟻졕;
+    global::Microsoft.Maui.Controls.Internals.NameScope r46 = 쟻쟺;
+    global::Microsoft.Maui.Controls.Internals.NameScope r47 = 쟻젲;
+    global::Microsoft.Maui.Controls.Internals.NameScope r48 = 쟻젛;
+    global::Microsoft.Maui.Controls.Internals.NameScope r49 = 쟻젟;
+    global::Microsoft.Maui.Controls.Internals.NameScope r50 = 쟻젷;
+    global::Microsoft.Maui.Controls.Internals.NameScope r51 = 쟻졯;
+    global::Microsoft.Maui.Controls.Internals.NameScope r52 = 쟻젒;
+    global::Microsoft.Maui.Controls.Internals.NameScope r53 = 쟻접;
+    global::Microsoft.Maui.Controls.Internals.NameScope r54 = 쟻졊;
+    global::Microsoft.Maui.Controls.Internals.NameScope r55 = 쟻졐;
+    global::Microsoft.Maui.Controls.Internals.NameScope r56 = 쟻젰;
+    global::Microsoft.Maui.Controls.Internals.NameScope r57 = 쟻졖;
+    global::Microsoft.Maui.Controls.Internals.NameScope r58 = 쟻졈;
+    global::Microsoft.Maui.Controls.Internals.NameScope r59 = 쟻졥;
+    global::Microsoft.Maui.Controls.Internals.NameScope r60 = 쟻젧;
+    global::Microsoft.Maui.Controls.Internals.NameScope r61 = 쟻젤;
+    global::Microsoft.Maui.Controls.Internals.NameScope r62 = 쟻젮;
+    global::Microsoft.Maui.Controls.Internals.NameScope r63 = 쟻젶;
+    global::Microsoft.Maui.Controls.Internals.NameScope r64 = 쟻젻;
+    global::Microsoft.Maui.Controls.Internals.NameScope r65 = 쟻젊;
+    global::Microsoft.Maui.Controls.Internals.NameScope r66 = 쟻젱;
+    global::Microsoft.Maui.Controls.Internals.NameScope r67 = 쟻쟵;
+    global::Microsoft.Maui.Controls.Internals.NameScope r68 = 쟻젠;
+    global::Microsoft.Maui.Controls.Internals.NameScope r69 = 쟻젚;
+    global::Microsoft.Maui.Controls.Internals.NameScope r70 = 쟻젋;
+    global::Microsoft.Maui.Controls.Internals.NameScope r71 = 쟻정;
+    global::Microsoft.Maui.Controls.Internals.NameScope r72 = 쟻쟷;
+    global::Microsoft.Maui.Controls.Internals.NameScope r73 = 쟻젵;
+    global::Microsoft.Maui.Controls.Internals.NameScope r74 = 쟻젴;
+    global::Microsoft.Maui.Controls.Internals.NameScope r75 = 쟻적;
+    global::Microsoft.Maui.Controls.Internals.NameScope r76 = 쟻졔;
+    global::Microsoft.Maui.Controls.Internals.NameScope r77 = 쟻젾;
+    global::Microsoft.Maui.Controls.Internals.NameScope r78 = 쟻졞;
+    global::Microsoft.Maui.Controls.Internals.NameScope r79 = 쟻젞;
+    global::Microsoft.Maui.Controls.Internals.NameScope r80 = 쟻젫;
+    global::Microsoft.Maui.Controls.Internals.NameScope r81 = 쟻졀;
+    global::Microsoft.Maui.Controls.Internals.NameScope r82 = 쟻젳;
+    global::Microsoft.Maui.Controls.Internals.NameScope r83 = 쟻절;
+    global::Microsoft.Maui.Controls.Internals.NameScope r84 = 쟻젹;
+    global::Microsoft.Maui.Controls.Internals.NameScope r85 = 젘졣;
+    global::Microsoft.Maui.Controls.Internals.NameScope r86 = 젘젏;
+    global::Microsoft.Maui.Controls.Internals.NameScope r87 = 젘젿;
+    global::Microsoft.Maui.Controls.Internals.NameScope r88 = 젘젂;
+    global::Microsoft.Maui.Controls.Internals.NameScope r89 = 젘쟿;
+    global::Microsoft.Maui.Controls.Internals.NameScope r90 = 젘졪;
+    global::Microsoft.Maui.Controls.Internals.NameScope r91 = 젘졉;
+    global::Microsoft.Maui.Controls.Internals.NameScope r92 = 젘졄;
+    global::Microsoft.Maui.Controls.Internals.NameScope r93 = 젘젍;
+    global::Microsoft.Maui.Controls.Internals.NameScope r94 = 젘졎;
+    global::Microsoft.Maui.Controls.Internals.NameScope r95 = 젘쟼;
+    global::Microsoft.Maui.Controls.Internals.NameScope r96 = 젘젆;
+    global::Microsoft.Maui.Controls.Internals.NameScope r97 = 젘쟶;
+    global::Microsoft.Maui.Controls.Internals.NameScope r98 = 젘졇;
+    global::Microsoft.Maui.Controls.Internals.NameScope r99 = 젘졂;
+    global::Microsoft.Maui.Controls.Internals.NameScope r100 = 젘졤;
+    global::Microsoft.Maui.Controls.Internals.NameScope r101 = 젘쟻;
+    global::Microsoft.Maui.Controls.Internals.NameScope r102 = 젘젘;
+    global::Microsoft.Maui.Controls.Internals.NameScope r103 = 젘졧;
+    global::Microsoft.Maui.Controls.Internals.NameScope r104 = 젘졍;
+    global::Microsoft.Maui.Controls.Internals.NameScope r105 = 젘졑;
+    global::Microsoft.Maui.Controls.Internals.NameScope r106 = 젘젼;
+    global::Microsoft.Maui.Controls.Internals.NameScope r107 = 젘젽;
+    global::Microsoft.Maui.Controls.Internals.NameScope r108 = 젘점;
+    global::Microsoft.Maui.Controls.Internals.NameScope r109 = 젘졬;
+    global::Microsoft.Maui.Controls.Internals.NameScope r110 = 젘젩;
+    global::Microsoft.Maui.Controls.Internals.NameScope r111 = 젘젃;
+    global::Microsoft.Maui.Controls.Internals.NameScope r112 = 젘젥;
+    global::Microsoft.Maui.Controls.Internals.NameScope r113 = 젘젗;
+    global::Microsoft.Maui.Controls.Internals.NameScope r114 = 젘졡;
+    global::Microsoft.Maui.Controls.Internals.NameScope r115 = 젘젌;
+    global::Microsoft.Maui.Controls.Internals.NameScope r116 = 젘젉;
+    global::Microsoft.Maui.Controls.Internals.NameScope r117 = 젘졏;
+    global::Microsoft.Maui.Controls.Internals.NameScope r118 = 젘제;
+    global::Microsoft.Maui.Controls.Internals.NameScope r119 = 젘졫;
+    global::Microsoft.Maui.Controls.Internals.NameScope r120 = 젘졛;
+    global::Microsoft.Maui.Controls.Internals.NameScope r121 = 젘졓;
+    global::Microsoft.Maui.Controls.Internals.NameScope r122 = 젘젓;
+    global::Microsoft.Maui.Controls.Internals.NameScope r123 = 젘졒;
+    global::Microsoft.Maui.Controls.Internals.NameScope r124 = 젘졜;
+    global::Microsoft.Maui.Controls.Internals.NameScope r125 = 젘젡;
+    global::Microsoft.Maui.Controls.Internals.NameScope r126 = 젘졠;
+    global::Microsoft.Maui.Controls.Internals.NameScope r127 = 젘쟸;
+    global::Microsoft.Maui.Controls.Internals.NameScope r128 = 젘젅;
+    global::Microsoft.Maui.Controls.Internals.NameScope r129 = 젘졮;
+    global::Microsoft.Maui.Controls.Internals.NameScope r130 = 젘쟾;
+    global::Microsoft.Maui.Controls.Internals.NameScope r131 = 젘졋;
+    global::Microsoft.Maui.Controls.Internals.NameScope r132 = 젘졃;
+    global::Microsoft.Maui.Controls.Internals.NameScope r133 = 젘젖;
+    global::Microsoft.Maui.Controls.Internals.NameScope r134 = 젘졩;
+    global::Microsoft.Maui.Controls.Internals.NameScope r135 = 젘져;
+    global::Microsoft.Maui.Controls.Internals.NameScope r136 = 젘젨;
+    global::Microsoft.Maui.Controls.Internals.NameScope r137 = 젘졚;
+    global::Microsoft.Maui.Controls.Internals.NameScope r138 = 젘졘;
+    global::Microsoft.Maui.Controls.Internals.NameScope r139 = 젘젢;
+    global::Microsoft.Maui.Controls.Internals.NameScope r140 = 젘졭;
+    global::Microsoft.Maui.Controls.Internals.NameScope r141 = 젘졢;
+    global::Microsoft.Maui.Controls.Internals.NameScope r142 = 젘젦;
+    global::Microsoft.Maui.Controls.Internals.NameScope r143 = 젘족;
+    global::Microsoft.Maui.Controls.Internals.NameScope r144 = 젘젺;
+    global::Microsoft.Maui.Controls.Internals.NameScope r145 = 젘젇;
+    global::Microsoft.Maui.Controls.Internals.NameScope r146 = 젘졗;
+    global::Microsoft.Maui.Controls.Internals.NameScope r147 = 젘졨;
+    global::Microsoft.Maui.Controls.Internals.NameScope r148 = 젘저;
+    global::Microsoft.Maui.Controls.Internals.NameScope r149 = 젘젪;
+    global::Microsoft.Maui.Controls.Internals.NameScope r150 = 젘쟲;
+    global::Microsoft.Maui.Controls.Internals.NameScope r151 = 젘젭;
+    // Every element and markup extension is created first and configured afterwards. Later steps
+    // can refer to any of them, such as the ancestor lists built for the resource lookups.
+    global::Microsoft.Maui.Controls.Xaml.TemplateBindingExtension r152 = new global::Microsoft.Maui.Controls.Xaml.TemplateBindingExtension();
+    global::Microsoft.Maui.Controls.Xaml.BindingExtension r153 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
+    global::Microsoft.Maui.Controls.Switch r154 = new global::Microsoft.Maui.Controls.Switch();
+    global::Microsoft.Maui.Controls.Label r155 = new global::Microsoft.Maui.Controls.Label();
+    global::Microsoft.Maui.Controls.Xaml.BindingExtension r156 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
+    global::Microsoft.Maui.Controls.Xaml.StaticResourceExtension r157 = new global::Microsoft.Maui.Controls.Xaml.StaticResourceExtension();
+    global::Microsoft.Maui.Controls.Xaml.BindingExtension r158 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
+    global::Microsoft.Maui.Controls.Switch r159 = new global::Microsoft.Maui.Controls.Switch();
+    global::Microsoft.Maui.Controls.Xaml.BindingExtension r160 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
+    global::Microsoft.Maui.Controls.Label r161 = new global::Microsoft.Maui.Controls.Label();
+    global::Microsoft.Maui.Controls.Xaml.BindingExtension r162 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
+    global::Microsoft.Maui.Controls.Switch r163 = new global::Microsoft.Maui.Controls.Switch();
+    global::Microsoft.Maui.Controls.Label r164 = new global::Microsoft.Maui.Controls.Label();
+    global::Microsoft.Maui.Controls.Xaml.BindingExtension r165 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
+    global::Microsoft.Maui.Controls.Xaml.BindingExtension r166 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
+    // Keeps the string type next to the picker items. The three strings below become the picker's
+    // only choices, so selected indexes 0 to 2 are valid.
+    global::System.Type r167 = typeof(string);
+    string r168 = aa.aop.졜졞();
+    string r169 = aa.aop.졜젞();
+    string r170 = aa.aop.졜젫();
+    string[] r171 = new string[] { r168, r169, r170 };
+    global::Microsoft.Maui.Controls.Picker r172 = new global::Microsoft.Maui.Controls.Picker();
+    global::Microsoft.Maui.Controls.Xaml.BindingExtension r173 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
+    global::Microsoft.Maui.Controls.Switch r174 = new global::Microsoft.Maui.Controls.Switch();
+    global::Microsoft.Maui.Controls.Label r175 = new global::Microsoft.Maui.Controls.Label();
+    global::Microsoft.Maui.Controls.Xaml.BindingExtension r176 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
+    global::Microsoft.Maui.Controls.Xaml.BindingExtension r177 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
+    global::Microsoft.Maui.Controls.Switch r178 = new global::Microsoft.Maui.Controls.Switch();
+    global::Microsoft.Maui.Controls.Xaml.BindingExtension r179 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
+    global::Microsoft.Maui.Controls.Label r180 = new global::Microsoft.Maui.Controls.Label();
+    global::Microsoft.Maui.Controls.Xaml.BindingExtension r181 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
+    global::Microsoft.Maui.Controls.Xaml.StaticResourceExtension r182 = new global::Microsoft.Maui.Controls.Xaml.StaticResourceExtension();
+    global::Microsoft.Maui.Controls.Button r183 = new global::Microsoft.Maui.Controls.Button();
+    global::Microsoft.Maui.Controls.Grid r184 = new global::Microsoft.Maui.Controls.Grid();
+    global::Microsoft.Maui.Controls.Border r185 = new global::Microsoft.Maui.Controls.Border();
+    global::Microsoft.Maui.Controls.Grid r186 = new global::Microsoft.Maui.Controls.Grid();
+    // The root grid gets its own name scope. Names defined inside one instance of the template
+    // then can't clash with names in another instance or on the page.
+    global::Microsoft.Maui.Controls.Internals.NameScope r187 = new global::Microsoft.Maui.Controls.Internals.NameScope();
+    global::Microsoft.Maui.Controls.Internals.NameScope.SetNameScope(r186, r187);
+    // A single star cell makes the root grid hold just the card and fill the width it is given.
+    // The card itself is centred on line 208.
+    r186.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnDefinitionsProperty, new global::Microsoft.Maui.Controls.ColumnDefinitionCollection ((global::Microsoft.Maui.Controls.ColumnDefinition)new global::Microsoft.Maui.Controls.ColumnDefinition (global::Microsoft.Maui.GridLength.Star)));
+    r186.SetValue(global::Microsoft.Maui.Controls.Grid.RowDefinitionsProperty, new global::Microsoft.Maui.Controls.RowDefinitionCollection ((global::Microsoft.Maui.Controls.RowDefinition)new global::Microsoft.Maui.Controls.RowDefinition (global::Microsoft.Maui.GridLength.Star)));
+    r186.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
+    r186.SetValue(global::Microsoft.Maui.Controls.View.HorizontalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.FillAndExpand);
+    // A template binding gives the whole tree the templated control's value at this path as its
+    // BindingContext. Every typed binding below assumes that context is the preferences view
+    // model. Any other context type leaves the bindings unresolved.
+    r152.Path = aa.aop.젡젠();
+    // The template binding needs no service provider here, so null is passed.
+    global::Microsoft.Maui.Controls.BindingBase r188 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r152).ProvideValue((global::System.IServiceProvider)null);
+    r186.SetBinding(global::Microsoft.Maui.Controls.BindableObject.BindingContextProperty, r188);
+    // The card is fixed at 600 units wide. With the fixed columns of 40 + 40 + 100, that leaves
+    // 420 for the star label column.
+    r185.SetValue(global::Microsoft.Maui.Controls.VisualElement.WidthRequestProperty, 600d);
+    r185.SetValue(global::Microsoft.Maui.Controls.View.HorizontalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
+    // Columns are switch (40), label (star), second control (40) and trailing control (100). A
+    // control spanning columns 2 and 3 gets 140.
+    r184.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnDefinitionsProperty, new global::Microsoft.Maui.Controls.ColumnDefinitionCollection ((global::Microsoft.Maui.Controls.ColumnDefinition)new global::Microsoft.Maui.Controls.ColumnDefinition (new global::Microsoft.Maui.GridLength (40d)), (global::Microsoft.Maui.Controls.ColumnDefinition)new global::Microsoft.Maui.Controls.ColumnDefinition (global::Microsoft.Maui.GridLength.Star), (global::Microsoft.Maui.Controls.ColumnDefinition)new global::Microsoft.Maui.Controls.ColumnDefinition (new global::Microsoft.Maui.GridLength (40d)), (global::Microsoft.Maui.Controls.ColumnDefinition)new global::Microsoft.Maui.Controls.ColumnDefinition (new global::Microsoft.Maui.GridLength (100d))));
+    // Four 70-unit setting rows, then a 50-unit row for the button. A row whose controls are
+    // hidden still keeps its 70 units, so the card height does not change when items hide.
+    r184.SetValue(global::Microsoft.Maui.Controls.Grid.RowDefinitionsProperty, new global::Microsoft.Maui.Controls.RowDefinitionCollection ((global::Microsoft.Maui.Controls.RowDefinition)new global::Microsoft.Maui.Controls.RowDefinition (new global::Microsoft.Maui.GridLength (70d)), (global::Microsoft.Maui.Controls.RowDefinition)new global::Microsoft.Maui.Controls.RowDefinition (new global::Microsoft.Maui.GridLength (70d)), (global::Microsoft.Maui.Controls.RowDefinition)new global::Microsoft.Maui.Controls.RowDefinition (new global::Microsoft.Maui.GridLength (70d)), (global::Microsoft.Maui.Controls.RowDefinition)new global::Microsoft.Maui.Controls.RowDefinition (new global::Microsoft.Maui.GridLength (70d)), (global::Microsoft.Maui.Controls.RowDefinition)new global::Microsoft.Maui.Controls.RowDefinition (new global::Microsoft.Maui.GridLength (50d))));
+    r184.SetValue(global::Microsoft.Maui.Controls.View.HorizontalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.FillAndExpand);
+    r154.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 0);
+    r154.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 0);
+    // Two-way, so the switch writes back to the view model. The tuple array lists the property
+    // name whose change notifications refresh the switch.
+    r153.Mode = global::Microsoft.Maui.Controls.BindingMode.TwoWay;
+    r153.Path = aa.aop.졜젳();
+    // The getter returns the value together with a success flag. When the flag is false, the
+    // binding falls back instead of using the value.
+    r153.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> ((global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.ValueTuple<bool,bool>>)new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(__TypeF0CBCE1B5A3FF770.졄.졣), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool>)new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (__TypeF0CBCE1B5A3FF770.졄.졣), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (젏), aa.aop.졜젳()) });
+    global::Microsoft.Maui.Controls.BindingBase r189 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r153).ProvideValue((global::System.IServiceProvider)null);
+    r154.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, r189);
+    r154.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
+    r184.Children.Add(r154);
+    r155.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 1);
+    r155.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 0);
+    r155.SetValue(global::Microsoft.Maui.Controls.Label.TextProperty, aa.aop.졜절());
+    r155.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
+    r184.Children.Add(r155);
+    r159.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 2);
+    r159.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 0);
+    // Same path as the first switch, bound one-way. The second switch in this row shows only while
+    // the first one is on.
+    r156.Path = aa.aop.졜젳();
+    r156.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> ((global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.ValueTuple<bool,bool>>)new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(젿), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool>)new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (젏), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (젂), aa.aop.졜젳()) });
+    global::Microsoft.Maui.Controls.BindingBase r190 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r156).ProvideValue((global::System.IServiceProvider)null);
+    r159.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, r190);
+    // The converter comes from a static resource looked up by key at this point. A missing key
+    // fails while the template is being built, not when the page is first shown.
+    r157.Key = aa.aop.젻();
+    global::Microsoft.Maui.Controls.Xaml.StaticResourceExtension r191 = r157;
+    global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider r192 = new global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider();
+    global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider r193 = r192;
+    global::System.Type r194 = typeof(global::Microsoft.Maui.Controls.Xaml.IProvideValueTarget);
+    int r195;
+    // The ancestor list for the lookup starts with the binding extension itself, then the target
+    // switch, then each container outwards to the root. After those it holds the enclosing parents
+    // copied from 쟻졠. The five leading slots must match the five assignments below. Example: with
+    // three inherited parents the array holds 8 entries.
+    object[] r196 = new object[(r195 = 쟻졠.Length) + 5];
+    global::System.Array.Copy((global::System.Array)쟻졠, 0, (global::System.Array)r196, 5, r195);
+    r196[0] = r158;
+    r196[1] = r159;
+    r196[2] = r184;
+    r196[3] = r185;
+    r196[4] = r186;
+    // Each of the six innermost levels resolves names through the root grid's own scope. The outer
+    // scopes r22 and r0 follow.
+    global::Microsoft.Maui.Controls.Xaml.Internals.SimpleValueTargetProvider r197 = new global::Microsoft.Maui.Controls.Xaml.Internals.SimpleValueTargetProvider(r196, (object)global::System.Reflection.RuntimeReflectionExtensions.GetRuntimeProperty(typeof(global::Microsoft.Maui.Controls.Xaml.BindingExtension), aa.aop.제졪()), (global::Microsoft.Maui.Controls.Internals.INameScope[])new global::Microsoft.Maui.Controls.Internals.NameScope[] { r187, r187, r187, r187, r187, r187, r22, r0 }, false);
+    object r198 = r197;
+    r193.Add(r194, r197);
+    r192.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IReferenceProvider), r198);
+    global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider r199 = r192;
+    global::System.Type r200 = typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver);
+    global::Microsoft.Maui.Controls.Xaml.Internals.XmlNamespaceResolver r201 = new global::Microsoft.Maui.Controls.Xaml.Internals.XmlNamespaceResolver();
+    r201.Add(aa.aop.젃(), aa.aop.젥());
+    r201.Add(aa.aop.젗(), aa.aop.졡());
+    r201.Add(aa.aop.젡정(), aa.aop.젡쟷());
+    r201.Add(aa.aop.젩졉(), aa.aop.젩졄());
+    r201.Add(aa.aop.졫졈(), aa.aop.졫졥());
+    r201.Add(aa.aop.젡젵(), aa.aop.젡젴());
+    r201.Add(aa.aop.젫(), aa.aop.졀());
+    r201.Add(aa.aop.졫젫(), aa.aop.졫졀());
+    r201.Add(aa.aop.젡적(), aa.aop.젡졔());
+    r201.Add(aa.aop.졜졢(), aa.aop.졜젦());
+    r201.Add(aa.aop.젡젾(), aa.aop.젡졞());
+    r201.Add(aa.aop.젡젞(), aa.aop.젡젫());
+    r199.Add(r200, new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver((global::System.Xml.IXmlNamespaceResolver)r201, typeof(__TypeF0CBCE1B5A3FF770.졄).Assembly));
+    // The line and column position is used only to locate errors reported by the resource lookup.
+    r192.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXmlLineInfoProvider), (object)new global::Microsoft.Maui.Controls.Xaml.Internals.XmlLineInfoProvider ((global::System.Xml.IXmlLineInfo)new global::Microsoft.Maui.Controls.Xaml.XmlLineInfo(358, 98)));
+    object r202 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)r191).ProvideValue((global::System.IServiceProvider)r192);
+    // The converter must be set before ProvideValue on line 271, which is where the binding is
+    // created from the extension's current settings.
+    r158.Converter = (global::Microsoft.Maui.Controls.IValueConverter)r202;
+    // This two-way binding goes through the converter in both directions. The converter must
+    // therefore convert back as well as forward.
+    r158.Mode = global::Microsoft.Maui.Controls.BindingMode.TwoWay;
+    r158.Path = aa.aop.졜젹();
+    r158.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> ((global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.ValueTuple<bool,bool>>)new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(쟿), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool>)new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (젿), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (졪), aa.aop.졜젹()) });
+    global::Microsoft.Maui.Controls.BindingBase r203 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r158).ProvideValue((global::System.IServiceProvider)null);
+    r159.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, r203);
+    r159.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
+    r184.Children.Add(r159);
+    r161.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 3);
+    r161.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 0);
+    // This label shares the visibility path of the second switch, so the label and the switch
+    // appear and hide together.
+    r161.SetValue(global::Microsoft.Maui.Controls.Label.TextProperty, aa.aop.젡졣());
+    r160.Path = aa.aop.졜젳();
+    r160.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> ((global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.ValueTuple<bool,bool>>)new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(졉), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool>)new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (젂), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (ape), aa.aop.졜젳()) });
+    global::Microsoft.Maui.Controls.BindingBase r204 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r160).ProvideValue((global::System.IServiceProvider)null);
+    r161.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, r204);
+    r161.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
+    r184.Children.Add(r161);
+    r163.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 0);
+    r163.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 1);
+    // This switch controls whether the picker in the same row is shown.
+    r162.Mode = global::Microsoft.Maui.Controls.BindingMode.TwoWay;
+    r162.Path = aa.aop.젡젏();
+    r162.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> ((global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.ValueTuple<bool,bool>>)new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(젍), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool>)new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (쟿), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (졎), aa.aop.젡젏()) });
+    global::Microsoft.Maui.Controls.BindingBase r205 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r162).ProvideValue((global::System.IServiceProvider)null);
+    r163.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, r205);
+    r163.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
+    r184.Children.Add(r163);
+    r164.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 1);
+    r164.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 1);
+    r164.SetValue(global::Microsoft.Maui.Controls.Label.TextProperty, aa.aop.젡젿());
+    r164.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
+    r184.Children.Add(r164);
+    r172.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 2);
+    r172.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 1);
+    // The picker spans the 40 and 100 columns, giving it 140 units next to the label.
+    r172.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnSpanProperty, 2);
+    r165.Path = aa.aop.젡젏();
+    r165.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> ((global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.ValueTuple<bool,bool>>)new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(쟼), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool>)new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (졪), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (젆), aa.aop.젡젏()) });
+    global::Microsoft.Maui.Controls.BindingBase r206 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r165).ProvideValue((global::System.IServiceProvider)null);
+    r172.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, r206);
+    r172.SetValue(global::Microsoft.Maui.Controls.View.HorizontalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Fill);
+    // The selected index is bound two-way as an int. It is expected to stay within the three
+    // items; -1 means no selection.
+    r166.Mode = global::Microsoft.Maui.Controls.BindingMode.TwoWay;
+    r166.Path = aa.aop.젡젂();
+    r166.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,int> ((global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.ValueTuple<int,bool>>)new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<int,bool>>(쟶), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,int>)new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, int> (__TypeF0CBCE1B5A3FF770.졄.졣), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (졇), aa.aop.젡젂()) });
+    global::Microsoft.Maui.Controls.BindingBase r207 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r166).ProvideValue((global::System.IServiceProvider)null);
+    // The selected index is bound before the items are set.
+    r172.SetBinding(global::Microsoft.Maui.Controls.Picker.SelectedIndexProperty, r207);
+    // The same three-string array is always used. Changing it changes which index means which
+    // choice for the bound int.
+    r172.SetValue(global::Microsoft.Maui.Controls.Picker.ItemsSourceProperty, r171);
+    r184.Children.Add(r172);
+    r174.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 0);
+    r174.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 2);
+    r173.Mode = global::Microsoft.Maui.Controls.BindingMode.TwoWay;
+    r173.Path = aa.aop.젡쟿();
+    r173.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> ((global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.ValueTuple<bool,bool>>)new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(졂), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool>)new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (졉), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (졤), aa.aop.젡쟿()) });
+    global::Microsoft.Maui.Controls.BindingBase r208 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r173).ProvideValue((global::System.IServiceProvider)null);
+    r174.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, r208);
+    r174.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
+    r184.Children.Add(r174);
+    r175.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 1);
+    r175.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 2);
+    r175.SetValue(global::Microsoft.Maui.Controls.Label.TextProperty, aa.aop.젡졪());
+    r175.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
+    r184.Children.Add(r175);
+    r178.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 0);
+    r178.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 3);
+    // Two-way toggle for row 3. The whole row's visibility is governed by a separate path, set
+    // next.
+    r176.Mode = global::Microsoft.Maui.Controls.BindingMode.TwoWay;
+    r176.Path = aa.aop.졫졓();
+    r176.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> ((global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.ValueTuple<bool,bool>>)new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(쟻), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool>)new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (ape), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (젘), aa.aop.졫졓()) });
+    global::Microsoft.Maui.Controls.BindingBase r209 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r176).ProvideValue((global::System.IServiceProvider)null);
+    r178.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, r209);
+    r178.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
+    r177.Path = aa.aop.졠졙();
+    // A null setter makes this visibility binding read-only. Only the view model decides whether
+    // this row applies.
+    r177.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> ((global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.ValueTuple<bool,bool>>)new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(졧), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool>)null, new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (졍), aa.aop.졠졙()) });
+    global::Microsoft.Maui.Controls.BindingBase r210 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r177).ProvideValue((global::System.IServiceProvider)null);
+    r178.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, r210);
+    r184.Children.Add(r178);
+    r180.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 1);
+    r180.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 3);
+    r180.SetValue(global::Microsoft.Maui.Controls.Label.TextProperty, aa.aop.졠쟳());
+    r180.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
+    r179.Path = aa.aop.졠졙();
+    // The label uses the same read-only path as the switch, so both controls in row 3 hide
+    // together. Row 3 keeps its 70 units even while hidden.
+    r179.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> ((global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.ValueTuple<bool,bool>>)new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(졑), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool>)null, new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (젼), aa.aop.졠졙()) });
+    global::Microsoft.Maui.Controls.BindingBase r211 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r179).ProvideValue((global::System.IServiceProvider)null);
+    r180.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, r211);
+    r184.Children.Add(r180);
+    r183.SetValue(global::Microsoft.Maui.Controls.Button.TextProperty, aa.aop.졜졔());
+    r183.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 0);
+    // The button spans all four columns in the last, 50-unit row.
+    r183.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnSpanProperty, 4);
+    r183.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 4);
+    r181.Path = aa.aop.젡졉();
+    // The command is read only; no setter is passed. The button's enabled state follows the
+    // command's CanExecute.
+    r181.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.Windows.Input.ICommand> ((global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.ValueTuple<global::System.Windows.Input.ICommand,bool>>)new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<global::System.Windows.Input.ICommand,bool>>(젽), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.Windows.Input.ICommand>)null, new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (점), aa.aop.젡졉()) });
+    global::Microsoft.Maui.Controls.BindingBase r212 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r181).ProvideValue((global::System.IServiceProvider)null);
+    r183.SetBinding(global::Microsoft.Maui.Controls.Button.CommandProperty, r212);
+    r182.Key = aa.aop.젩젅();
+    global::Microsoft.Maui.Controls.Xaml.StaticResourceExtension r213 = r182;
+    global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider r214 = new global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider();
+    global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider r215 = r214;
+    global::System.Type r216 = typeof(global::Microsoft.Maui.Controls.Xaml.IProvideValueTarget);
+    int r217;
+    // Same ancestor layout as before, but with four leading slots: the button, then its containers
+    // outwards to the root.
+    object[] r218 = new object[(r217 = 쟻졠.Length) + 4];
+    global::System.Array.Copy((global::System.Array)쟻졠, 0, (global::System.Array)r218, 4, r217);
+    r218[0] = r183;
+    r218[1] = r184;
+    r218[2] = r185;
+    r218[3] = r186;
+    // Five levels use the root grid's scope, followed by the outer scopes r22 and r0.
+    global::Microsoft.Maui.Controls.Xaml.Internals.SimpleValueTargetProvider r219 = new global::Microsoft.Maui.Controls.Xaml.Internals.SimpleValueTargetProvider(r218, (object)global::Microsoft.Maui.Controls.VisualElement.StyleProperty, (global::Microsoft.Maui.Controls.Internals.INameScope[])new global::Microsoft.Maui.Controls.Internals.NameScope[] { r187, r187, r187, r187, r187, r22, r0 }, false);
+    object r220 = r219;
+    r215.Add(r216, r219);
+    r214.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IReferenceProvider), r220);
+    global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider r221 = r214;
+    global::System.Type r222 = typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver);
+    global::Microsoft.Maui.Controls.Xaml.Internals.XmlNamespaceResolver r223 = new global::Microsoft.Maui.Controls.Xaml.Internals.XmlNamespaceResolver();
+    r223.Add(aa.aop.젃(), aa.aop.젥());
+    r223.Add(aa.aop.젗(), aa.aop.졡());
+    r223.Add(aa.aop.젡정(), aa.aop.젡쟷());
+    r223.Add(aa.aop.젩졉(), aa.aop.젩졄());
+    r223.Add(aa.aop.졫졈(), aa.aop.졫졥());
+    r223.Add(aa.aop.젡젵(), aa.aop.젡젴());
+    r223.Add(aa.aop.젫(), aa.aop.졀());
+    r223.Add(aa.aop.졫젫(), aa.aop.졫졀());
+    r223.Add(aa.aop.젡적(), aa.aop.젡졔());
+    r223.Add(aa.aop.졜졢(), aa.aop.졜젦());
+    r223.Add(aa.aop.젡젾(), aa.aop.젡졞());
+    r223.Add(aa.aop.젡젞(), aa.aop.젡젫());
+    r221.Add(r222, new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver((global::System.Xml.IXmlNamespaceResolver)r223, typeof(__TypeF0CBCE1B5A3FF770.졄).Assembly));
+    r214.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXmlLineInfoProvider), (object)new global::Microsoft.Maui.Controls.Xaml.Internals.XmlLineInfoProvider ((global::System.Xml.IXmlLineInfo)new global::Microsoft.Maui.Controls.Xaml.XmlLineInfo(379, 136)));
+    object r224 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)r213).ProvideValue((global::System.IServiceProvider)r214);
+    // The style is looked up by key. If the key is missing, building the template fails.
+    r183.Style = (global::Microsoft.Maui.Controls.Style)r224;
+    r184.Children.Add(r183);
+    // The grid is placed in the card only after all its children are added. The card then goes
+    // into the root grid, which is returned to the caller.
+    r185.SetValue(global::Microsoft.Maui.Controls.Border.ContentProperty, r184);
+    r186.Children.Add(r185);
+    return r186;
+            }
+        }
+    }
+}

@@ -1,0 +1,410 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Data.OleDb;
+using System.Diagnostics;
+using System.IO;
+using System.Runtime.CompilerServices;
+using System.Windows.Forms;
+using Infragistics.Win.UltraWinGrid;
+using Microsoft.Data.ConnectionUI;
+
+namespace TeldaFen.Grid
+{
+
+	public partial class ImportData
+		: BaseDialog
+	{
+		// main function to begin the import
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void ImportRecords()
+		{
+			hlb.RecordImporting += new ImportHelper.RecordImportingEventHandler(helper_RecordImporting);
+			hlb.LogRecorded += new ImportHelper.LogRecordedEventHandler(helper_LogRecorded);
+			hlb.RecordImported += new ImportHelper.RecordImportedEventHandler(helper_RecordImported);
+			// Reset the cancel flag so a cancel from an earlier run does not stop this one.
+			hlb.Cancelled = false;
+			// These stay disabled for the whole import and are re-enabled once Import returns.
+			hnh.Enabled = false;
+			hll.Enabled = false;
+			hla = new ImportLog();
+			hla.iht.Visible = true;
+			hla.FormClosed += new FormClosedEventHandler(Log_FormClosed);
+			// When only the first records are wanted, the bar's maximum is the smaller of the
+			// requested count and the source row count, so asking for 500 from 120 rows gives 120.
+			// RecordImporting later sets the bar's value from the record number.
+			if (optImportFirstXXRecords.Checked)
+				hla.iht.Maximum = Convert.ToInt32(Math.Round(Math.Min(hnj.Value, (decimal)((DataSet)hlb.SourceEntity).Tables[0].Rows.Count)));
+			else
+				hla.iht.Maximum = ((DataSet)hlb.SourceEntity).Tables[0].Rows.Count;
+			hla.Show(this);
+
+			// num stays 0 when all records are chosen, and that 0 is the limit passed to Import.
+			long num = 0L;
+			if (optImportFirstXXRecords.Checked)
+				num = Convert.ToInt64(Math.Round(hnj.Value));
+
+			// The summary file on the desktop is overwritten on each run. It must be open before
+			// Import starts because helper_LogRecorded writes every log message into it.
+			hlc = new StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + hsc(67058), false);
+			hlb.Import(num, hnn.Checked);
+
+			// The totals are written after Import returns. They are added, updated, no fields
+			// changed and no main entity found, as counted by helper_RecordImported.
+			hlc.WriteLine(hsc(67106) + hld.ToString());
+			hlc.WriteLine(hsc(67136) + hle.ToString());
+			hlc.WriteLine(hsc(67174) + hlf.ToString());
+			hlc.WriteLine(hsc(67216) + hlg.ToString());
+			hlc.Flush();
+			hlc.Close();
+
+			hnh.Enabled = true;
+			hll.Enabled = true;
+			hla.iht.Visible = false;
+			hlb.RecordImporting -= new ImportHelper.RecordImportingEventHandler(helper_RecordImporting);
+			hlb.LogRecorded -= new ImportHelper.LogRecordedEventHandler(helper_LogRecorded);
+			Close();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void Log_FormClosed(object sender, FormClosedEventArgs e)
+		{
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void ImportData_Load(object sender, EventArgs e)
+		{
+			hoz((string)hsc(66152));
+			hmp.Groups[(string)hsc(60)].Visible = false;
+			hmp.Groups[(string)hsc(46)].Visible = false;
+			hmp.Groups[(string)hsc(78)].Visible = false;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void btnAddRelationshipMatch_Click(object sender, EventArgs e)
+		{
+			UltraGrid grid = (UltraGrid)((Button)sender).Tag;
+			// The button's Tag holds its grid, and the grid's Tag holds the Relationship whose ID
+			// selects the match list to extend.
+			List<ImportHelper.DataMapItem> matches = (List<ImportHelper.DataMapItem>)hlb.RelationshipMatches[((Relationship)grid.Tag).ID];
+			ImportHelper.DataMapItem item = new ImportHelper.DataMapItem();
+			item.RelationshipName = ((Relationship)grid.Tag).Name;
+			matches.Add(item);
+			// Rebind so the new empty row appears in the grid.
+			grid.DataBind();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void btnAddContactMatch_Click(object sender, EventArgs e)
+		{
+			hlb.ContactMatch.Add(new ImportHelper.DataMapItem());
+			GridContactMatch.DataBind();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void btnAddCompanyMatch_Click(object sender, EventArgs e)
+		{
+			hlb.CompanyMatch.Add(new ImportHelper.DataMapItem());
+			gridCompanyMatch.DataBind();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void btnAddGroupMatch_Click(object sender, EventArgs e)
+		{
+			hlb.GroupMatch.Add(new ImportHelper.DataMapItem());
+			gridGroupMatch.DataBind();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void btnAddOpportunityMatch_Click(object sender, EventArgs e)
+		{
+			hlb.OpportunityMatch.Add(new ImportHelper.DataMapItem());
+			gridOpportunityMatch.DataBind();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void btnCancel_Click(object sender, EventArgs e)
+		{
+			hlb.Cancel();
+		}
+
+		// pick from desktop for the csv file to process
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void btnBrowse_Click(object sender, EventArgs e)
+		{
+			// open a file dialog to select the file
+			OpenFileDialog temp = new OpenFileDialog();
+			temp.Filter = (string)hsc(67264);
+			if (temp.ShowDialog() == DialogResult.OK)
+			{
+				hlv.Text = (temp.FileName);
+			}
+			temp.Dispose();
+		}
+
+		// brings up a connection string dialog to create a connection string
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void btnChooseDataSource_Click(object sender, EventArgs e)
+		{
+			DataConnectionDialog dcd = new DataConnectionDialog();
+			DataSource.AddStandardDataSources(dcd);
+			if (DataConnectionDialog.Show(dcd) == DialogResult.OK)
+			{
+				hns.Text = (dcd.ConnectionString);
+			}
+			dcd.Dispose();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void optImportFirstXXRecords_CheckedChanged(object sender, EventArgs e)
+		{
+			// The record count box is usable only while the first-records option is chosen.
+			hnj.Enabled = true;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void optImportAllRecords_CheckedChanged(object sender, EventArgs e)
+		{
+			hnj.Enabled = false;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void optCSV_CheckedChanged(object sender, EventArgs e)
+		{
+			// For a CSV source only the file controls are active, and the connection and query
+			// controls are disabled.
+			btnBrowse.Enabled = true;
+			hlv.Enabled = true;
+			hns.Enabled = false;
+			hnx.Enabled = false;
+			btnChooseDataSource.Enabled = false;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void ODBC_Checked(object sender, EventArgs e)
+		{
+			btnBrowse.Enabled = false;
+			hlv.Enabled = false;
+			hns.Enabled = true;
+			hnx.Enabled = true;
+			btnChooseDataSource.Enabled = true;
+		}
+
+		// bring up the map file
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void btnBrowseDataMap_Click(object sender, EventArgs e)
+		{
+			// open a file dialog to select the file
+			OpenFileDialog temp2 = new OpenFileDialog();
+			temp2.Filter = (string)hsc(67294);
+			if (temp2.ShowDialog() == DialogResult.OK)
+			{
+				hoe.Text = temp2.FileName;
+			}
+			temp2.Dispose();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void NoMapFile_CheckedChanged(object sender, EventArgs e)
+		{
+			hoe.Enabled = false;
+			btnBrowseDataMap.Enabled = false;
+			hou.Visible = false;
+			// If the group lookup fails, the error is ignored and the rest of the state change
+			// still applies.
+			try
+			{
+				hmn.Groups[(string)hsc(67324)].Enabled = true;
+			}
+			catch { }
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void UseMapFile_CheckedChanged(object sender, EventArgs e)
+		{
+			hoe.Enabled = true;
+			btnBrowseDataMap.Enabled = true;
+			hmn.Groups[(string)hsc(67324)].Enabled = false;
+			hou.Visible = true;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void cboEntities_SelectedIndexChanged(object sender, EventArgs e)
+		{
+			hlb.CurrentTable = (CustomTable)cboEntities.SelectedItem;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void GridContactMatch_CellDataError(object sender, CellDataErrorEventArgs e)
+		{
+			// Suppress the grid's error and put the old value back, so a bad entry simply reverts.
+			e.RaiseErrorEvent = false;
+			e.RestoreOriginalValue = true;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void GridMappings_CellDataError(object sender, CellDataErrorEventArgs e)
+		{
+			e.RaiseErrorEvent = false;
+			e.RestoreOriginalValue = true;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void gridCompanyMatch_CellDataError(object sender, CellDataErrorEventArgs e)
+		{
+			e.RaiseErrorEvent = false;
+			e.RestoreOriginalValue = true;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void gridGroupMatch_CellDataError(object sender, CellDataErrorEventArgs e)
+		{
+			e.RaiseErrorEvent = false;
+			e.RestoreOriginalValue = true;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void GridOpportunityMatch_CellDataError(object sender, CellDataErrorEventArgs e)
+		{
+			e.RaiseErrorEvent = false;
+			e.RestoreOriginalValue = true;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void LoadSourceData(object sender, EventArgs e)
+		{
+			try
+			{
+				if (optCSV.Checked)
+				{
+					if (string.IsNullOrEmpty(hlv.Text.Trim()))
+						MessageBox.Show((string)hsc(66222));
+					else
+					{
+						hlb.SourceEntity = hlb.GetDataFromFile(hlv.Text);
+						this.Text = hsc(66282) + Path.GetFileName(hlv.Text);
+					}
+				}
+				else
+				{
+					OleDbConnection myConn;
+					OleDbDataAdapter myCommand;
+					try
+					{
+						myConn = new OleDbConnection(hns.Text);
+						myCommand = new OleDbDataAdapter(hnx.Text, myConn);
+						try
+						{
+							hlb.SourceEntity = new DataSet();
+							myCommand.Fill((DataSet)hlb.SourceEntity);
+						}
+						catch (Exception except)
+						{
+							MessageBox.Show(hsc(66302) + except.Message);
+							// Point NextTab at the tab already shown when the query cannot fill
+							// the data set.
+							NextTab = hli.SelectedTab;
+						}
+					}
+					catch (ArgumentException ae)
+					{
+						MessageBox.Show(ae.Message);
+					}
+					catch (Exception e1)
+					{
+						MessageBox.Show(hsc(66302) + e1.Message);
+					}
+				}
+
+				// The preview cannot be edited by the user, only from code.
+				hol.EditMode = DataGridViewEditMode.EditProgrammatically;
+				hol.ShowCellErrors = true;
+				// Only the first table of the source data set is previewed and imported.
+				hol.DataSource = ((DataSet)hlb.SourceEntity).Tables[0];
+				btnPreview.Text = hsc(8588) + ((DataSet)hlb.SourceEntity).Tables[0].Rows.Count.ToString() + hsc(130);
+			}
+			catch (Exception ex)
+			{
+				ShowError(hsc(67346) + ex.Message, ex, Log.DiagnosticLevel.ErrorLog);
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void btnClose_Click(object sender, EventArgs e)
+		{
+			Close();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void helper_LogRecorded(object sender, ImportHelper.LogRecordedEventArgs e)
+		{
+			// Drop the oldest line before adding a new one, so the list holds at most 10001
+			// entries during a long import.
+			if (hla.ihs.Items.Count > 10000)
+				hla.ihs.Items.RemoveAt(0);
+			hla.ihs.Items.Add(e.Message);
+			hla.ihs.TopIndex = hla.ihs.Items.Count - 1;
+			hlc.WriteLine(e.Message);
+			hlc.Flush();
+			// Import runs on this thread, so DoEvents lets the log window repaint and lets a
+			// Cancel click reach hlb.Cancel while records are being processed.
+			Application.DoEvents();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void helper_RecordImporting(object sender, ImportHelper.RecordImportingEventArgs e)
+		{
+			hla.iht.Value = (int)e.RecordNumber;
+		}
+
+		//  called with the record results of the import
+		// keep track of counts imported, updated, not added, etc..
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void helper_RecordImported(object sender, ImportHelper.RecordImportedEventArgs e)
+		{
+			// The text is rebuilt on every record: the result just counted comes first, then every
+			// total above zero.
+			hla.ihv.Text = "";
+			ImportHelper.RecordImportedEventArgs.ResultsList temp = e.Results;
+			switch (temp)
+			{
+				case ImportHelper.RecordImportedEventArgs.ResultsList.Added:
+					hld++;
+					break;
+				case ImportHelper.RecordImportedEventArgs.ResultsList.Updated:
+					hle++;
+					hla.ihv.Text = hsc(67576) + hle.ToString();
+					break;
+				case ImportHelper.RecordImportedEventArgs.ResultsList.NoFieldsChanged:
+					hlf++;
+					hla.ihv.Text = hsc(67598) + hlf.ToString();
+					break;
+				case ImportHelper.RecordImportedEventArgs.ResultsList.NoMainEntityFound:
+					hlg++;
+					hla.ihv.Text = hsc(67638) + hlg.ToString();
+					break;
+			}
+
+			if (hld > 0L)
+				hla.ihv.Text = hla.ihv.Text + hsc(67686) + hld.ToString() + hsc(67706);
+			if (hle > 0L)
+				hla.ihv.Text = hla.ihv.Text + hsc(67714) + hle.ToString() + hsc(67706);
+			if (hlf > 0L)
+				hla.ihv.Text = hla.ihv.Text + hsc(67742) + hlf.ToString() + hsc(67706);
+			if (hlg > 0L)
+				hla.ihv.Text = hla.ihv.Text + hsc(67788) + hlg.ToString();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		[DebuggerNonUserCode]
+		protected override void Dispose(bool disposing)
+		{
+			// hlh is disposed along with the form.
+			if (disposing && hlh != null)
+			{
+				hlh.Dispose();
+			}
+			base.Dispose(disposing);
+		}
+	}
+}

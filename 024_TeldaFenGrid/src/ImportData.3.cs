@@ -1,0 +1,9 @@
+using System.Windows.Forms;
+using Act.UI;
+
+namespace TeldaFen.Grid
+{
+    public partial class ImportData : BaseDialog
+    {
+    }
+}
