@@ -112,7 +112,7 @@ namespace Activation
             return false;
         }
         /// <summary>
-        /// Returns true on any failure, because the bare catch swallows every exception.
+        /// Returns true on any failure; a NoLicenseException goes on to LicenseError for its message.
         /// </summary>
         private bool LicenseCheck()
         {
@@ -134,6 +134,10 @@ namespace Activation
                 }
                 _IsTrial = _license.IsTrial;
                 return false;
+            }
+            catch (NoLicenseException)
+            {
+                throw;
             }
             catch
             {
