@@ -171,7 +171,7 @@ namespace Microsoft.Office.Interop.Excel
         public IEnumerator GetEnumerator() { return Items.GetEnumerator(); }
     }
 
-    internal sealed class CellData
+    internal sealed partial class CellData
     {
         public object Value;
         public string NumberFormat = "General";
@@ -364,7 +364,7 @@ namespace Microsoft.Office.Interop.Excel
     }
 
     /// <summary>Writes and reads workbooks as Excel XML Spreadsheets (SpreadsheetML 2003).</summary>
-    internal static class SpreadsheetXml
+    internal static partial class SpreadsheetXml
     {
         private const string Ns = "urn:schemas-microsoft-com:office:spreadsheet";
 
@@ -543,7 +543,7 @@ namespace Microsoft.Office.Interop.Excel
     }
 
     /// <summary>The window shown while Excel is visible: one grid per worksheet of each workbook.</summary>
-    internal static class WorkbookWindow
+    internal static partial class WorkbookWindow
     {
         public static Form Create(Application app)
         {

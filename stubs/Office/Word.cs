@@ -32,7 +32,7 @@ namespace Microsoft.Office.Interop.Word
     public delegate void ApplicationEvents4_MailMergeAfterMergeEventHandler(Document Doc, Document DocResult);
 
     /// <summary>The marks a document's text holds, as in Word's own text.</summary>
-    internal static class Marks
+    internal static partial class Marks
     {
         public const char FieldBegin = '\x13', FieldSeparator = '\x14', FieldEnd = '\x15';
         public const char TableBegin = '\x1D', TableEnd = '\x1C', RowEnd = '\x1E', CellEnd = '\a';
@@ -725,7 +725,7 @@ namespace Microsoft.Office.Interop.Word
     }
 
     /// <summary>A document's window: its text as a reader sees it; typing goes into the document.</summary>
-    internal sealed class DocumentWindow : Form
+    internal sealed partial class DocumentWindow : Form
     {
         private readonly Document _doc;
         private readonly TextBox _text = new TextBox { Multiline = true, ReadOnly = true, ScrollBars = ScrollBars.Both, Dock = DockStyle.Fill, BackColor = SystemColors.Window, Font = new System.Drawing.Font(FontFamily.GenericSerif, 11) };

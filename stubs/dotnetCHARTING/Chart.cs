@@ -272,7 +272,8 @@ namespace dotnetCHARTING.WinForms
             if (max == min) max = min + 1;
             max += (max - min) * 0.05;
 
-            int labelW = TextRenderer.MeasureText(max.ToString("#,##0"), font).Width + 4;
+            int labelW = 0;
+            for (int i = 0; i <= 5; i++) labelW = Math.Max(labelW, TextRenderer.MeasureText((min + (max - min) * i / 5).ToString("#,##0.##"), font).Width + 4);
             var area = new Rectangle(plot.Left + labelW, plot.Top, plot.Width - labelW, plot.Height - font.Height - 4);
             if (area.Width < 10 || area.Height < 10) return;
             using (var b = new SolidBrush(ChartArea.Background.Color.IsEmpty ? Color.White : ChartArea.Background.Color)) g.FillRectangle(b, area);
