@@ -31,11 +31,13 @@ namespace QWhale.Syntax
 
     public partial class CodeSnippets : List<QWhale.Common.CodeSnippet>
     {
-        /// <summary>Reads snippets in the Visual Studio .snippet format: CodeSnippet elements with a Header/Title and Snippet/Code.</summary>
+        /// <summary>Reads snippets in the Visual Studio .snippet format: CodeSnippet elements with a Header/Title and Snippet/Code. Text that is no XML holds no snippets.</summary>
         public void LoadStream(TextReader reader)
         {
+            string text = reader.ReadToEnd();
+            if (!text.TrimStart().StartsWith("<", StringComparison.Ordinal)) return; // no snippet XML: no snippets
             var doc = new XmlDocument();
-            doc.Load(reader);
+            doc.LoadXml(text);
             foreach (XmlNode node in doc.GetElementsByTagName("CodeSnippet"))
             {
                 var el = (XmlElement)node;
