@@ -1,0 +1,241 @@
+// Stand-in for the Act! field descriptors (Act.Framework.Database, .ComponentModel, .MutableEntities and the
+// per-entity descriptors): each describes one column of a record table of the stand-in's data file.
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Data;
+
+namespace Act.Framework.Database
+{
+    public enum FieldDataType
+    {
+        Character, Memo, Date, DateTime, Time, Boolean, Long, Double, Decimal, Money, Currency, Number, Percent,
+        Phone, Email, URL, Url, Initials, User, Annual, YesNo, Picture, TrackedDateTime, Guid, Uniqueidentifier,
+        Address, Contact, Company, Group, Opportunity, Byte, Short, Integer, Float, Character_Fixed
+    }
+
+    /// <summary>One column of a record table; a PropertyDescriptor so lists can bind to it. A descriptor made with
+    /// its constructor is a new field, held apart until the framework's Fields.Save adds its column.</summary>
+    public partial class FieldDescriptor : PropertyDescriptor
+    {
+        internal DataColumn Column;
+        private readonly string _newColumn, _newTable, _newAlias;
+        private readonly FieldDataType _newType;
+        private string _newDisplay;
+
+        internal FieldDescriptor(DataColumn column)
+            : base(column.Table.TableName + "." + column.ColumnName, null)
+        {
+            Column = column;
+        }
+
+        public FieldDescriptor(string fieldName, string fieldAlias, Act.Framework.CustomEntities.CustomEntityDescriptor entity, FieldDataType type)
+            : base(entity.Name + "." + fieldName, null)
+        {
+            foreach (char ch in fieldName)
+                if (!char.IsLetterOrDigit(ch) && ch != '_' && ch != ' ')
+                    throw new ArgumentException("The field name contains invalid characters.");
+            _newColumn = fieldName;
+            _newAlias = fieldAlias;
+            _newTable = entity.Name;
+            _newType = type;
+            _newDisplay = fieldName;
+        }
+
+        internal bool IsSaved { get { return Column != null; } }
+        internal string NewTable { get { return _newTable; } }
+        internal string NewAlias { get { return _newAlias; } }
+        internal FieldDataType NewType { get { return _newType; } }
+
+        /// <summary>The field's name as shown; settable on a new field before it is saved.</summary>
+        public new string Name
+        {
+            get { return DisplayName; }
+            set
+            {
+                if (Column != null) Column.ExtendedProperties["DisplayName"] = value;
+                else _newDisplay = value;
+            }
+        }
+
+        public string ColumnName { get { return Column != null ? Column.ColumnName : _newColumn; } }
+        public string TableName { get { return Column != null ? Column.Table.TableName : _newTable; } }
+        public string RealName { get { return ColumnName; } }
+        public string Alias { get { return Column != null ? (Column.ExtendedProperties["Alias"] as string) ?? ColumnName : _newAlias; } }
+
+        public override string DisplayName
+        {
+            get { return Column == null ? _newDisplay : (Column.ExtendedProperties["DisplayName"] as string) ?? Column.ColumnName; }
+        }
+
+        public FieldDataType ACTFieldType
+        {
+            get
+            {
+                if (Column == null) return _newType;
+                object t = Column.ExtendedProperties["FieldDataType"];
+                if (t is string s && Enum.TryParse(s, out FieldDataType ft)) return ft;
+                Type dt = Column.DataType;
+                if (dt == typeof(DateTime)) return FieldDataType.DateTime;
+                if (dt == typeof(bool)) return FieldDataType.YesNo;
+                if (dt == typeof(int) || dt == typeof(long) || dt == typeof(short)) return FieldDataType.Number;
+                if (dt == typeof(decimal)) return FieldDataType.Decimal;
+                if (dt == typeof(double) || dt == typeof(float)) return FieldDataType.Double;
+                if (dt == typeof(Guid)) return FieldDataType.Uniqueidentifier;
+                return FieldDataType.Character;
+            }
+        }
+
+        public FieldDataType FieldDataType { get { return ACTFieldType; } }
+
+        public int Length { get { return Column == null ? -1 : Column.MaxLength; } }
+        public bool IsCustomField { get { return Column == null || Column.ExtendedProperties["Custom"] as string == "true"; } }
+        public bool IsPrimaryField { get { return ColumnName == "ID"; } }
+        public string PickListName { get { return Column == null ? null : Column.ExtendedProperties["PickList"] as string; } }
+
+        public override bool IsReadOnly
+        {
+            get { return Column != null && (Column.ReadOnly || Array.IndexOf(Act.Framework.ActStore.CommonColumns, Column.ColumnName) >= 0); }
+        }
+
+        public override Type PropertyType
+        {
+            get { return Column != null ? Column.DataType : Act.Framework.ActStore.ClrType(_newType); }
+        }
+
+        public override Type ComponentType { get { return typeof(Act.Framework.MutableEntities.MutableEntity); } }
+        public override bool CanResetValue(object component) { return false; }
+        public override void ResetValue(object component) { }
+        public override bool ShouldSerializeValue(object component) { return false; }
+
+        public override object GetValue(object component)
+        {
+            var e = component as Act.Framework.MutableEntities.MutableEntity;
+            return e == null ? null : e.Fields[this];
+        }
+
+        public override void SetValue(object component, object value)
+        {
+            var e = component as Act.Framework.MutableEntities.MutableEntity;
+            if (e != null) e.Fields[this] = value;
+        }
+
+        public override string ToString() { return DisplayName; }
+
+        public override bool Equals(object obj)
+        {
+            var o = obj as FieldDescriptor;
+            return o != null && (Column != null ? o.Column == Column : ReferenceEquals(o, this));
+        }
+
+        public override int GetHashCode() { return Column != null ? Column.GetHashCode() : base.GetHashCode(); }
+    }
+
+    public partial class FieldDescriptorCollection : List<FieldDescriptor>
+    {
+        public FieldDescriptorCollection() { }
+        public FieldDescriptorCollection(IEnumerable<FieldDescriptor> items) : base(items) { }
+
+        public FieldDescriptor this[string name]
+        {
+            get { return Find(f => Act.Framework.MutableEntities.MutableEntityManager.Matches(f, name)); }
+        }
+    }
+}
+
+namespace Act.Framework.ComponentModel
+{
+    using Act.Framework.Database;
+
+    public partial class DBFieldDescriptor : FieldDescriptor
+    {
+        internal DBFieldDescriptor(DataColumn column) : base(column) { }
+    }
+}
+
+namespace Act.Framework.MutableEntities
+{
+    using Act.Framework.ComponentModel;
+
+    public partial class MutableEntityFieldDescriptor : DBFieldDescriptor
+    {
+        internal MutableEntityFieldDescriptor(DataColumn column) : base(column) { }
+    }
+}
+
+namespace Act.Framework.Contacts
+{
+    public partial class ContactFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
+    {
+        internal ContactFieldDescriptor(DataColumn c) : base(c) { }
+    }
+}
+
+namespace Act.Framework.Companies
+{
+    public partial class CompanyFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
+    {
+        internal CompanyFieldDescriptor(DataColumn c) : base(c) { }
+    }
+}
+
+namespace Act.Framework.Groups
+{
+    public partial class GroupFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
+    {
+        internal GroupFieldDescriptor(DataColumn c) : base(c) { }
+    }
+}
+
+namespace Act.Framework.Opportunities
+{
+    public partial class OpportunityFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
+    {
+        internal OpportunityFieldDescriptor(DataColumn c) : base(c) { }
+    }
+
+    public partial class ProductFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
+    {
+        internal ProductFieldDescriptor(DataColumn c) : base(c) { }
+    }
+}
+
+namespace Act.Framework.Histories
+{
+    public partial class HistoryFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
+    {
+        internal HistoryFieldDescriptor(DataColumn c) : base(c) { }
+    }
+}
+
+namespace Act.Framework.Notes
+{
+    public partial class NoteFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
+    {
+        internal NoteFieldDescriptor(DataColumn c) : base(c) { }
+    }
+}
+
+namespace Act.Framework.Activities
+{
+    public partial class ActivityFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
+    {
+        internal ActivityFieldDescriptor(DataColumn c) : base(c) { }
+    }
+}
+
+namespace Act.Framework.Users
+{
+    public partial class UserFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
+    {
+        internal UserFieldDescriptor(DataColumn c) : base(c) { }
+    }
+}
+
+namespace Act.Framework.CustomEntities
+{
+    public partial class CustomEntityFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
+    {
+        internal CustomEntityFieldDescriptor(DataColumn c) : base(c) { }
+    }
+}

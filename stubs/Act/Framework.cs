@@ -1,0 +1,244 @@
+// Stand-in for the Act! framework (Act.Framework.ActFramework and its managers): logs on to a data file of the
+// stand-in's own (an XML DataSet at the .pad path), keeps its records in memory and saves them back.
+using System;
+using System.Data;
+using System.IO;
+using System.Linq;
+using Act.Framework.Database;
+
+namespace Act.Framework
+{
+    public enum DatabaseLockReason { SynchronousOperation, SaveActDatabase, Backup, Restore, Maintenance, SchemaChange }
+
+    public partial class ActFramework : IDisposable
+    {
+        internal ActStore Store;
+        private Act.Framework.Users.User _currentUser;
+
+        public ActFramework() { }
+
+        public event EventHandler AfterLogon;
+        public event EventHandler BeforeLogoff;
+        public event EventHandler DatabaseLoggedOff;
+
+        /// <summary>Raised after a record is created, updated or deleted (the string says which).</summary>
+        internal event Action<Act.Framework.MutableEntities.MutableEntity, string> RecordChanged;
+
+        internal void RaiseRecordChanged(Act.Framework.MutableEntities.MutableEntity e, string how)
+        {
+            RecordChanged?.Invoke(e, how);
+        }
+
+        public bool IsLoggedOn { get { return Store != null; } }
+        public string DatabaseName { get { return Store == null ? null : Path.GetFileNameWithoutExtension(Store.FilePath); } }
+        public string DatabaseFile { get { return Store == null ? null : Store.FilePath; } }
+        public Act.Framework.Users.User CurrentUser { get { return _currentUser; } }
+        public string CurrentUserName { get { return _currentUser == null ? null : _currentUser.Name; } }
+
+        public Act.Framework.Contacts.ContactManager Contacts { get; private set; }
+        public Act.Framework.Companies.CompanyManager Companies { get; private set; }
+        public Act.Framework.Groups.GroupManager Groups { get; private set; }
+        public Act.Framework.Opportunities.OpportunityManager Opportunities { get; private set; }
+        public Act.Framework.Opportunities.StageManager StageManager { get; private set; }
+        public Act.Framework.Opportunities.ProductManager Products { get; private set; }
+        public Act.Framework.Histories.HistoryManager Histories { get; private set; }
+        public Act.Framework.Notes.NoteManager Notes { get; private set; }
+        public Act.Framework.Activities.ActivityManager Activities { get; private set; }
+        public Act.Framework.Users.UserManager Users { get; private set; }
+        public Act.Framework.CustomEntities.CustomEntityManager CustomEntities { get; private set; }
+        public DatabaseManager Database { get; private set; }
+        public ActDatabase ActDatabase { get; private set; }
+        public Act.Framework.Features.FeatureManager Features { get; private set; }
+        public Act.Framework.SupplementalFiles.SupplementalFileManager SupplementalFileManager { get; private set; }
+        public FieldManager Fields { get; private set; }
+
+        // Columns a data file's tables hold at least (more come from the file itself).
+        private static readonly string[][] Schema =
+        {
+            new[] { "Contact", "NAME:Contact", "FIRSTNAME:First Name", "LASTNAME:Last Name", "COMPANY:Company", "TITLE:Title", "PHONE:Phone", "EMAIL:Email 1", "CITY:City" },
+            new[] { "Company", "NAME:Name", "PHONE:Phone", "CITY:City", "WEBSITE:Web Site" },
+            new[] { "Group", "NAME:Name", "DESCRIPTION:Description" },
+            new[] { "Opportunity", "NAME:Name", "STAGEID:Stage#Guid", "STATUS:Status#Int32", "TOTAL:Total#Decimal", "PROBABILITY:Probability#Int32", "CLOSEDATE:Estimated Close Date#DateTime" },
+            new[] { "History", "Regarding:Regarding", "Details:Details", "StartTime:Date#DateTime", "OccurDate:Occur Date#DateTime", "Duration:Duration#Int32", "HistoryTypeID:Type#Int32" },
+            new[] { "Note", "NoteText:Note", "ManageDate:Date#DateTime" },
+            new[] { "Activity", "Regarding:Regarding", "StartTime:Start Time#DateTime", "EndTime:End Time#DateTime", "Duration:Duration#Int32", "ActivityType:Type", "Priority:Priority", "Cleared:Cleared#Boolean" },
+            new[] { "Product", "NAME:Name", "ITEMNUMBER:Item Number", "PRICE:Price#Decimal", "COST:Cost#Decimal" },
+            new[] { "User", "NAME:Name", "PASSWORD:Password", "ROLE:Role", "STATUS:Status", "CONTACTID:Contact#Guid" },
+        };
+
+        /// <summary>Opens the data file (made empty when missing) and logs the user on.</summary>
+        public void LogOn(string databaseFile, string userName, string password)
+        {
+            if (IsLoggedOn) LogOff();
+            ActStore store = ActStore.Open(databaseFile);
+            foreach (string[] table in Schema)
+            {
+                store.Table(table[0]);
+                foreach (string spec in table.Skip(1))
+                {
+                    string[] nameAndType = spec.Split('#');
+                    string[] names = nameAndType[0].Split(':');
+                    if (!store.Table(table[0]).Columns.Contains(names[0]))
+                        store.AddColumn(table[0], names[0], names[1], nameAndType.Length > 1 ? Type.GetType("System." + nameAndType[1]) : typeof(string));
+                }
+            }
+            Store = store;
+            Contacts = new Act.Framework.Contacts.ContactManager(this);
+            Companies = new Act.Framework.Companies.CompanyManager(this);
+            Groups = new Act.Framework.Groups.GroupManager(this);
+            Opportunities = new Act.Framework.Opportunities.OpportunityManager(this);
+            StageManager = new Act.Framework.Opportunities.StageManager(this);
+            Products = new Act.Framework.Opportunities.ProductManager(this);
+            Histories = new Act.Framework.Histories.HistoryManager(this);
+            Notes = new Act.Framework.Notes.NoteManager(this);
+            Activities = new Act.Framework.Activities.ActivityManager(this);
+            Users = new Act.Framework.Users.UserManager(this);
+            CustomEntities = new Act.Framework.CustomEntities.CustomEntityManager(this);
+            Database = new DatabaseManager(this);
+            ActDatabase = new ActDatabase(this);
+            Features = new Act.Framework.Features.FeatureManager(this);
+            SupplementalFileManager = new Act.Framework.SupplementalFiles.SupplementalFileManager(this);
+            Fields = new FieldManager(this);
+
+            Act.Framework.Users.User user = Users.GetUser(userName);
+            if (user == null && Users.GetAllUsers().Length == 0)
+            {
+                // A new data file gets its first user, an administrator.
+                user = Users.Create();
+                user.Fields["NAME"] = userName;
+                user.Fields["PASSWORD"] = password ?? "";
+                user.Fields["ROLE"] = "Administrator";
+                user.Update();
+            }
+            if (user == null || Convert.ToString(user.Fields["PASSWORD"]) != (password ?? ""))
+            {
+                Store = null;
+                throw new InvalidLogonException("The user name or password is not valid for " + databaseFile + ".");
+            }
+            _currentUser = user;
+            AfterLogon?.Invoke(this, EventArgs.Empty);
+        }
+
+        public void LogOff()
+        {
+            if (!IsLoggedOn) return;
+            BeforeLogoff?.Invoke(this, EventArgs.Empty);
+            Store.Save();
+            Store = null;
+            _currentUser = null;
+            DatabaseLoggedOff?.Invoke(this, EventArgs.Empty);
+        }
+
+        public void Dispose() { LogOff(); }
+    }
+
+    public partial class InvalidLogonException : Exception
+    {
+        public InvalidLogonException(string message) : base(message) { }
+    }
+
+    /// <summary>Locks the data file for one operation at a time.</summary>
+    public partial class DatabaseManager
+    {
+        private readonly ActFramework _fwk;
+        internal DatabaseManager(ActFramework fwk) { _fwk = fwk; }
+
+        public bool IsLocked { get; private set; }
+        public DatabaseLockReason LockReason { get; private set; }
+
+        public void LockDatabase(DatabaseLockReason reason)
+        {
+            if (IsLocked) throw new InvalidOperationException("The database is already locked (" + LockReason + ").");
+            IsLocked = true;
+            LockReason = reason;
+        }
+
+        public void UnlockDatabase()
+        {
+            if (IsLocked) _fwk.Store.Save();
+            IsLocked = false;
+        }
+    }
+
+    /// <summary>Facts about the open data file.</summary>
+    public partial class ActDatabase
+    {
+        private readonly ActFramework _fwk;
+        internal ActDatabase(ActFramework fwk) { _fwk = fwk; }
+
+        /// <summary>A remote (synchronised) copy; the stand-in's files are always the main copy.</summary>
+        public bool IsSubscriber { get { return false; } }
+        public string Name { get { return _fwk.DatabaseName; } }
+        public string FileName { get { return _fwk.DatabaseFile; } }
+    }
+
+    /// <summary>Saves new field descriptors as columns of their tables.</summary>
+    public partial class FieldManager
+    {
+        private readonly ActFramework _fwk;
+        internal FieldManager(ActFramework fwk) { _fwk = fwk; }
+
+        public void Save(FieldDescriptor descriptor)
+        {
+            if (descriptor.IsSaved) { _fwk.Store.Save(); return; }
+            DataTable t = _fwk.Store.Table(descriptor.NewTable);
+            if (t.Columns.Contains(descriptor.ColumnName)) throw new ArgumentException("The field " + descriptor.ColumnName + " already exists.");
+            DataColumn c = _fwk.Store.AddColumn(descriptor.NewTable, descriptor.ColumnName, descriptor.DisplayName, ActStore.ClrType(descriptor.NewType));
+            c.ExtendedProperties["Alias"] = descriptor.NewAlias ?? descriptor.ColumnName;
+            c.ExtendedProperties["FieldDataType"] = descriptor.NewType.ToString();
+            c.ExtendedProperties["Custom"] = "true";
+            descriptor.Column = c;
+            _fwk.Store.Save();
+        }
+
+        /// <summary>The schema is the DataSet itself, always current.</summary>
+        public void RefreshSchema(bool force) { }
+    }
+}
+
+namespace Act.Framework.Features
+{
+    /// <summary>What the current user's role may do: administrators and managers all, others not the database admin features.</summary>
+    public partial class FeatureManager
+    {
+        public const string Database_DefineFields = "Database_DefineFields";
+        public const string DataExchange_ExportToExcel_ListViewsOnly = "DataExchange_ExportToExcel_ListViewsOnly";
+        public const string Reports_Run = "Reports_Run";
+
+        private readonly ActFramework _fwk;
+        internal FeatureManager(ActFramework fwk) { _fwk = fwk; }
+
+        public bool IsAllowed(string feature)
+        {
+            string role = _fwk.CurrentUser == null ? "" : _fwk.CurrentUser.Role.Name;
+            if (role == "Administrator" || role == "Manager") return true;
+            return !feature.StartsWith("Database_", StringComparison.Ordinal);
+        }
+    }
+}
+
+namespace Act.Framework.SupplementalFiles
+{
+    public partial class SupplementalFileManager
+    {
+        private readonly ActFramework _fwk;
+        internal SupplementalFileManager(ActFramework fwk) { _fwk = fwk; }
+
+        /// <summary>The workgroup folder beside the data file ("&lt;name&gt;-database files\Workgroup").</summary>
+        public SupplementalFolder Workgroup
+        {
+            get
+            {
+                string dir = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(_fwk.DatabaseFile)), _fwk.DatabaseName + "-database files", "Workgroup");
+                Directory.CreateDirectory(dir);
+                return new SupplementalFolder(dir);
+            }
+        }
+    }
+
+    public partial class SupplementalFolder
+    {
+        public SupplementalFolder(string path) { Path = path; }
+        public string Path { get; }
+    }
+}

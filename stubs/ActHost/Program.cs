@@ -1,0 +1,58 @@
+// Example host doing the part of the Act! program: ActHost.exe <data file> [/u<user>] [/p<password>] <plug-in dll>...
+// It loads each plug-in assembly, creates its IPlugin classes, calls OnLoad, logs on to the data file,
+// raises AfterLogon and shows the main window.
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Act.UI;
+
+namespace ActHost
+{
+    internal static class Program
+    {
+        [STAThread]
+        private static int Main(string[] args)
+        {
+            if (args.Length == 0)
+            {
+                Console.Error.WriteLine("usage: ActHost.exe <data file> [/u<user>] [/p<password>] <plug-in dll>...");
+                return 2;
+            }
+            string dataFile = Path.GetFullPath(args[0]);
+            string user = "Admin", password = "";
+            var pluginFiles = new List<string>();
+            foreach (string a in args.Skip(1))
+            {
+                if (a.StartsWith("/u", StringComparison.OrdinalIgnoreCase)) user = a.Substring(2);
+                else if (a.StartsWith("/p", StringComparison.OrdinalIgnoreCase)) password = a.Substring(2);
+                else pluginFiles.Add(Path.GetFullPath(a));
+            }
+
+            Application.EnableVisualStyles();
+            var app = new ActApplication();
+            var plugins = new List<IPlugin>();
+            foreach (string file in pluginFiles)
+            {
+                Assembly asm = Assembly.LoadFrom(file);
+                Type[] types;
+                try { types = asm.GetTypes(); }
+                catch (ReflectionTypeLoadException e) { types = e.Types.Where(t => t != null).ToArray(); }
+                foreach (Type t in types.Where(t => typeof(IPlugin).IsAssignableFrom(t) && t.IsClass && !t.IsAbstract))
+                {
+                    var plugin = (IPlugin)Activator.CreateInstance(t);
+                    plugin.OnLoad(app);
+                    plugins.Add(plugin);
+                    Console.WriteLine("loaded plug-in " + t.FullName);
+                }
+            }
+
+            app.LogOn(dataFile, user, password);
+            Application.Run(app);
+            foreach (IPlugin p in plugins) p.OnUnLoad();
+            return 0;
+        }
+    }
+}
