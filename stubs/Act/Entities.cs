@@ -50,6 +50,7 @@ namespace Act.Framework.MutableEntities
 
         public bool IsNew { get { return Row == null || Row.RowState == DataRowState.Detached; } }
         public bool IsDirty { get { return _fields != null && _fields.Pending.Count > 0; } }
+        public bool HasChanges { get { return IsDirty; } }
 
         public DateTime Created { get { return Row["CREATEDATE"] is DateTime d ? d : DateTime.MinValue; } }
         public DateTime Edited { get { return Row["EDITDATE"] is DateTime d ? d : DateTime.MinValue; } }
