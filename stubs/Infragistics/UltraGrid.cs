@@ -1,0 +1,718 @@
+// Stands in for Infragistics.Win.UltraWinGrid.UltraGrid (NetAdvantage UltraWinGrid): a grid on the WinForms
+// DataGridView. It binds to a data source through the WinForms binding helpers, keeps its own rows (sorted,
+// grouped and filtered as the layout says) and shows them in the DataGridView, one row per shown grid row.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Globalization;
+using System.Windows.Forms;
+using Infragistics.Win;
+
+namespace Infragistics.Win.UltraWinGrid
+{
+    public enum UltraGridAction { FirstRowInGrid, LastRowInGrid, NextRow, PrevRow, ExitEditMode, EnterEditMode, CommitRow, UndoCell, UndoRow, DeleteRows, ToggleRowExpansion, ExpandRow, CollapseRow, ActivateCell, ToggleCheckbox }
+    public enum UpdateMode { OnRowChange, OnCellChange, OnUpdate, OnCellChangeOrLostFocus, OnRowChangeOrLostFocus }
+
+    public partial class UltraGrid : DataGridView
+    {
+        private readonly UltraGridLayout _layout;
+        private object _dataSource;
+        private string _dataMember = "";
+        private IBindingList _watched;
+        private readonly List<UltraGridRow> _dataRows = new List<UltraGridRow>();
+        private RowsCollection _root;
+        private bool _rowsDirty = true, _displayDirty, _displayPending, _filling;
+        private UltraGridRow _activeRow;
+        private UltraGridCell _activeCell;
+        private readonly Dictionary<string, bool> _expanded = new Dictionary<string, bool>();
+
+        public UltraGrid()
+        {
+            _layout = new UltraGridLayout(this);
+            Selected = new Selected(this);
+            AutoGenerateColumns = false;
+            AllowUserToAddRows = false;
+            AllowUserToDeleteRows = false;
+            AllowUserToOrderColumns = false;
+            RowHeadersVisible = false;
+            ReadOnly = true;
+            SelectionMode = DataGridViewSelectionMode.FullRowSelect;
+            BackgroundColor = SystemColors.Window;
+            _root = new RowsCollection(null, null);
+        }
+
+        public UltraGridLayout DisplayLayout { get { return _layout; } }
+        public Selected Selected { get; private set; }
+        public bool UseAppStyling { get; set; }
+        public bool UseOsThemes { get; set; }
+        public bool SyncWithCurrencyManager { get; set; } = true;
+        public UpdateMode UpdateMode { get; set; }
+        public bool UseFlatMode { get; set; }
+        public object ImageList { get; set; }
+
+        public new object DataSource
+        {
+            get { return _dataSource; }
+            set { _dataSource = value; Watch(); DataBind(); }
+        }
+
+        public new string DataMember
+        {
+            get { return _dataMember; }
+            set { _dataMember = value ?? ""; DataBind(); }
+        }
+
+        public void SetDataBinding(object dataSource, string dataMember) { _dataSource = dataSource; _dataMember = dataMember ?? ""; Watch(); DataBind(); }
+        public void SetDataBinding(object dataSource, string dataMember, bool hideNewColumns) { SetDataBinding(dataSource, dataMember); }
+
+        /// <summary>The rows at the top level, grouped and sorted as the layout says.</summary>
+        public new RowsCollection Rows
+        {
+            get { if (_rowsDirty) Regroup(); return _root; }
+        }
+
+        public UltraGridRow ActiveRow
+        {
+            get { return _activeRow; }
+            set
+            {
+                if (_activeRow == value) return;
+                _activeRow = value;
+                if (value != null && !_filling)
+                {
+                    foreach (DataGridViewRow r in base.Rows)
+                        if (r.Tag == value && r.Cells.Count > 0)
+                        {
+                            _filling = true;
+                            try { CurrentCell = FirstVisibleCell(r); } catch (InvalidOperationException) { } finally { _filling = false; }
+                        }
+                }
+                AfterRowActivate?.Invoke(this, EventArgs.Empty);
+            }
+        }
+
+        public UltraGridCell ActiveCell { get { return _activeCell; } set { _activeCell = value; if (value != null) ActiveRow = value.Row; } }
+
+        // ---- events ----
+        public event InitializeLayoutEventHandler InitializeLayout;
+        public event InitializeRowEventHandler InitializeRow;
+        public event BandEventHandler AfterSortChange;
+        public event BeforeSortChangeEventHandler BeforeSortChange;
+        public event AfterColPosChangedEventHandler AfterColPosChanged;
+        public event DoubleClickRowEventHandler DoubleClickRow;
+        public event DoubleClickCellEventHandler DoubleClickCell;
+        public event DoubleClickHeaderEventHandler DoubleClickHeader;
+        public event ClickCellEventHandler ClickCell;
+        public event CellEventHandler ClickCellButton;
+        public event AfterSelectChangeEventHandler AfterSelectChange;
+        public event BeforeSelectChangeEventHandler BeforeSelectChange;
+        public event CellDataErrorEventHandler CellDataError;
+        public event ErrorEventHandler Error;
+        public event AfterSummaryDialogEventHandler AfterSummaryDialog;
+        public event AfterRowFilterChangedEventHandler AfterRowFilterChanged;
+        public event CellEventHandler AfterCellUpdate;
+        public event CellEventHandler CellChange;
+        public event BeforeCellUpdateEventHandler BeforeCellUpdate;
+        public event CancelableCellEventHandler BeforeEnterEditMode;
+        public event EventHandler AfterExitEditMode;
+        public event EventHandler AfterRowActivate;
+        public event CancelableRowEventHandler BeforeRowActivate;
+        public event BeforeRowsDeletedEventHandler BeforeRowsDeleted;
+        public event EventHandler AfterRowsDeleted;
+        public event RowEventHandler AfterRowInsert;
+        public event RowEventHandler AfterRowUpdate;
+        public event CancelableRowEventHandler BeforeRowUpdate;
+
+        /// <summary>Raises AfterRowFilterChanged after code changed a column's filter conditions.</summary>
+        internal void OnAfterRowFilterChanged(UltraGridColumn column, ColumnFilter filter) { AfterRowFilterChanged?.Invoke(this, new AfterRowFilterChangedEventArgs(column, filter)); }
+        internal void OnAfterSummaryDialog(UltraGridColumn column, bool changed) { AfterSummaryDialog?.Invoke(this, new AfterSummaryDialogEventArgs(column, changed)); }
+
+        // ---- binding ----
+        private void Watch()
+        {
+            if (_watched != null) _watched.ListChanged -= OnListChanged;
+            _watched = ListBindingHelper.GetList(_dataSource, _dataMember) as IBindingList;
+            if (_watched != null) _watched.ListChanged += OnListChanged;
+        }
+
+        private void OnListChanged(object sender, ListChangedEventArgs e)
+        {
+            switch (e.ListChangedType)
+            {
+                case ListChangedType.ItemChanged: DisplayChanged(); break;
+                case ListChangedType.PropertyDescriptorAdded:
+                case ListChangedType.PropertyDescriptorChanged:
+                case ListChangedType.PropertyDescriptorDeleted: DataBind(); break;
+                default: LoadDataRows(); LayoutChanged(); break;
+            }
+        }
+
+        /// <summary>Reads the columns and rows of the data source again.</summary>
+        public void DataBind()
+        {
+            var band = _layout.Bands[0];
+            BuildColumns(band);
+            LoadDataRows();
+            _activeRow = null;
+            Selected.Rows._rows.Clear();
+            if (_dataSource != null) InitializeLayout?.Invoke(this, new InitializeLayoutEventArgs(_layout));
+            foreach (var r in _dataRows) InitializeRow?.Invoke(this, new InitializeRowEventArgs(r, false));
+            LayoutChanged();
+        }
+
+        private void BuildColumns(UltraGridBand band)
+        {
+            PropertyDescriptorCollection props = null;
+            if (_dataSource != null)
+            {
+                try { props = ListBindingHelper.GetListItemProperties(_dataSource, _dataMember, null); }
+                catch (ArgumentException) { props = null; }
+            }
+            var seen = new HashSet<string>();
+            if (props != null)
+            {
+                var tl = ListBindingHelper.GetList(_dataSource, _dataMember) as ITypedList;
+                if (tl != null && string.IsNullOrEmpty(band.Key)) band.Key = tl.GetListName(null);
+                foreach (PropertyDescriptor pd in props)
+                {
+                    if (typeof(IList).IsAssignableFrom(pd.PropertyType) && pd.PropertyType != typeof(byte[])) continue;
+                    seen.Add(pd.Name);
+                    var col = band.Columns.Find(pd.Name);
+                    if (col == null)
+                    {
+                        col = new UltraGridColumn(pd.Name);
+                        col.Header.Caption = string.IsNullOrEmpty(pd.DisplayName) ? pd.Name : pd.DisplayName;
+                        col.Header.VisiblePosition = band.Columns.Count;
+                        col.PropertyDescriptor = pd;
+                        band.Columns.Attach(col);
+                    }
+                    else col.PropertyDescriptor = pd;
+                }
+            }
+            foreach (var c in band.Columns.All)
+                if (c.PropertyDescriptor != null && !seen.Contains(c.PropertyDescriptor.Name)) band.Columns.Remove(c);
+        }
+
+        private void LoadDataRows()
+        {
+            _dataRows.Clear();
+            var band = _layout.Bands[0];
+            if (_dataSource == null) return;
+            IEnumerable list;
+            try { list = ListBindingHelper.GetList(_dataSource, _dataMember) as IEnumerable; }
+            catch (ArgumentException) { list = null; }
+            if (list == null || list is string) return;
+            int i = 0;
+            foreach (var item in list) _dataRows.Add(new UltraGridRow(this, band, item, i++));
+        }
+
+        /// <summary>Called when the layout changed: rows are grouped again and shown again.</summary>
+        internal void LayoutChanged() { _rowsDirty = true; DisplayChanged(); }
+
+        /// <summary>Called when what is shown changed: the DataGridView is filled again, once, when the UI is idle.</summary>
+        internal void DisplayChanged()
+        {
+            _displayDirty = true;
+            if (IsHandleCreated && !_displayPending && !IsDisposed)
+            {
+                _displayPending = true;
+                BeginInvoke(new MethodInvoker(RefreshDisplay));
+            }
+        }
+
+        protected override void OnHandleCreated(EventArgs e)
+        {
+            base.OnHandleCreated(e);
+            if (_displayDirty) RefreshDisplay();
+        }
+
+        public override void Refresh() { RefreshDisplay(); base.Refresh(); }
+
+        // ---- grouping, sorting, filtering ----
+        private void Regroup()
+        {
+            _rowsDirty = false;
+            var band = _layout.Bands[0];
+            foreach (var r in _dataRows) r.IsFilteredOut = !band.ColumnFilters.Passes(r);
+            var sorted = new List<UltraGridRow>(_dataRows);
+            var sortCols = band.SortedColumns.SortColumns;
+            if (sortCols.Count > 0)
+            {
+                var keyed = new List<KeyValuePair<int, UltraGridRow>>();
+                for (int i = 0; i < sorted.Count; i++) keyed.Add(new KeyValuePair<int, UltraGridRow>(i, sorted[i]));
+                keyed.Sort((a, b) =>
+                {
+                    foreach (var c in sortCols)
+                    {
+                        int r = CompareValues(a.Value.GetCellValue(c), b.Value.GetCellValue(c));
+                        if (r != 0) return c.SortIndicator == SortIndicator.Descending ? -r : r;
+                    }
+                    return a.Key.CompareTo(b.Key);
+                });
+                sorted = keyed.ConvertAll(k => k.Value);
+            }
+            _root = new RowsCollection(band, null);
+            var groupCols = band.SortedColumns.GroupByColumns;
+            if (_layout.ViewStyleBand == ViewStyleBand.OutlookGroupBy && groupCols.Count > 0) Group(_root, sorted, groupCols, 0, "");
+            else foreach (var r in sorted) _root.Add(r);
+        }
+
+        private void Group(RowsCollection into, List<UltraGridRow> rows, List<UltraGridColumn> groupCols, int level, string path)
+        {
+            var col = groupCols[level];
+            var groups = new List<KeyValuePair<object, List<UltraGridRow>>>();
+            foreach (var r in rows)
+            {
+                var v = r.GetCellValue(col);
+                var g = groups.Find(x => CompareValues(x.Key, v) == 0);
+                if (g.Value == null) { g = new KeyValuePair<object, List<UltraGridRow>>(v, new List<UltraGridRow>()); groups.Add(g); }
+                g.Value.Add(r);
+            }
+            groups.Sort((a, b) => col.SortIndicator == SortIndicator.Descending ? -CompareValues(a.Key, b.Key) : CompareValues(a.Key, b.Key));
+            foreach (var g in groups)
+            {
+                var gr = new UltraGridGroupByRow(this, into.Band, col, g.Key);
+                string key = path + "|" + col.Key + "=" + Convert.ToString(g.Key, CultureInfo.InvariantCulture);
+                bool exp; if (_expanded.TryGetValue(key, out exp)) gr.ExpandedQuiet = exp;
+                gr.PathKey = key;
+                int shown = g.Value.FindAll(x => !x.IsFilteredOut).Count;
+                gr.Description = (col.Header.Caption ?? col.Key) + ": " + col.FormatValue(g.Key) + " (" + shown + (shown == 1 ? " item)" : " items)");
+                gr.IsFilteredOut = shown == 0;
+                into.Add(gr);
+                if (level + 1 < groupCols.Count) Group(gr.Rows, g.Value, groupCols, level + 1, key);
+                else foreach (var r in g.Value) gr.Rows.Add(r);
+            }
+        }
+
+        internal void RememberExpanded(UltraGridGroupByRow g, bool value) { if (g.PathKey != null) _expanded[g.PathKey] = value; }
+
+        internal static int CompareValues(object a, object b)
+        {
+            bool an = a == null || a == DBNull.Value, bn = b == null || b == DBNull.Value;
+            if (an || bn) return an && bn ? 0 : (an ? -1 : 1);
+            if (a.GetType() == b.GetType() && a is IComparable) return ((IComparable)a).CompareTo(b);
+            if (SummarySettings.IsNumber(a) && SummarySettings.IsNumber(b)) return Convert.ToDecimal(a).CompareTo(Convert.ToDecimal(b));
+            return string.Compare(Convert.ToString(a, CultureInfo.CurrentCulture), Convert.ToString(b, CultureInfo.CurrentCulture), StringComparison.CurrentCultureIgnoreCase);
+        }
+
+        // ---- showing ----
+        private List<UltraGridColumn> _shown = new List<UltraGridColumn>();
+
+        private bool CanEdit(UltraGridColumn c)
+        {
+            var band = c.Band;
+            if (band.Setting(o => o.AllowUpdate, DefaultableBoolean.Default) == DefaultableBoolean.False) return false;
+            if (c.CellActivation == Activation.NoEdit || c.CellActivation == Activation.Disabled || c.CellActivation == Activation.ActivateOnly) return false;
+            var cca = c.CellClickAction != CellClickAction.Default ? c.CellClickAction : band.Setting(o => o.CellClickAction, CellClickAction.Default);
+            if (cca == CellClickAction.RowSelect || cca == CellClickAction.CellSelect || cca == CellClickAction.ActivateOnly) return false;
+            return c.PropertyDescriptor == null || !c.PropertyDescriptor.IsReadOnly;
+        }
+
+        /// <summary>Fills the DataGridView with the shown columns and rows.</summary>
+        public void RefreshDisplay()
+        {
+            _displayDirty = false; _displayPending = false;
+            if (IsDisposed) return;
+            var rows = Rows;
+            var band = _layout.Bands[0];
+            _filling = true;
+            try
+            {
+                base.Rows.Clear();
+                base.Columns.Clear();
+                _shown = band.Columns.InVisibleOrder().FindAll(c => !c.Hidden);
+                var ov = _layout.Override;
+                _layout.Appearance.ApplyTo(this);
+                if (!_layout.Appearance.BackColor.IsEmpty && _layout.Appearance.BackColor.A == 255) BackgroundColor = _layout.Appearance.BackColor;
+                ColumnHeadersVisible = band.ColHeadersVisible;
+                RowHeadersVisible = band.Setting(o => o.RowSelectors, DefaultableBoolean.Default) == DefaultableBoolean.True;
+                var srt = band.Setting(o => o.SelectTypeRow, SelectType.Default);
+                MultiSelect = srt != SelectType.Single && srt != SelectType.None;
+                bool anyEdit = false;
+                foreach (var c in _shown)
+                {
+                    DataGridViewColumn dc = (c.DataType == typeof(bool) || c.Style == ColumnStyle.CheckBox) ? (DataGridViewColumn)new DataGridViewCheckBoxColumn() : new DataGridViewTextBoxColumn();
+                    dc.Name = c.Key;
+                    dc.HeaderText = c.Header.Caption ?? c.Key;
+                    dc.Width = Math.Max(c.Width, 5);
+                    dc.SortMode = DataGridViewColumnSortMode.Programmatic;
+                    dc.Tag = c;
+                    dc.ReadOnly = !CanEdit(c);
+                    anyEdit |= !dc.ReadOnly;
+                    ov.HeaderAppearance.ApplyTo(dc.HeaderCell.Style, Font);
+                    c.Header.Appearance.ApplyTo(dc.HeaderCell.Style, Font);
+                    ov.CellAppearance.ApplyTo(dc.DefaultCellStyle, Font);
+                    c.CellAppearance.ApplyTo(dc.DefaultCellStyle, Font);
+                    if (c.CellMultiLine == DefaultableBoolean.True || ov.CellMultiLine == DefaultableBoolean.True) dc.DefaultCellStyle.WrapMode = DataGridViewTriState.True;
+                    if (!string.IsNullOrEmpty(c.Header.ToolTipText)) dc.ToolTipText = c.Header.ToolTipText;
+                    base.Columns.Add(dc);
+                    if (c.SortIndicator == SortIndicator.Ascending) dc.HeaderCell.SortGlyphDirection = SortOrder.Ascending;
+                    else if (c.SortIndicator == SortIndicator.Descending) dc.HeaderCell.SortGlyphDirection = SortOrder.Descending;
+                }
+                ReadOnly = !anyEdit;
+                if (_shown.Count == 0) return;
+                int visible = 0;
+                AddRows(rows, 0, ref visible);
+                if (band.Summaries.Count > 0) AddSummaryRow(rows, band);
+                foreach (DataGridViewRow r in base.Rows)
+                {
+                    var gr = r.Tag as UltraGridRow;
+                    r.Selected = gr != null && gr.SelectedFlag;
+                }
+                if (_activeRow != null)
+                    foreach (DataGridViewRow r in base.Rows)
+                        if (r.Tag == _activeRow) { try { CurrentCell = FirstVisibleCell(r); } catch (InvalidOperationException) { } break; }
+            }
+            finally { _filling = false; }
+        }
+
+        private static DataGridViewCell FirstVisibleCell(DataGridViewRow r)
+        {
+            foreach (DataGridViewCell c in r.Cells) if (c.Visible) return c;
+            return null;
+        }
+
+        private void AddRows(RowsCollection rows, int depth, ref int visible)
+        {
+            var ov = _layout.Override;
+            foreach (UltraGridRow r in rows)
+            {
+                if (r.IsFilteredOut || r.Hidden) continue;
+                int idx = base.Rows.Add();
+                var dr = base.Rows[idx];
+                dr.Tag = r;
+                r.VisibleIndex = visible++;
+                var g = r as UltraGridGroupByRow;
+                if (g != null)
+                {
+                    int textCol = _shown.FindIndex(c => !(base.Columns[_shown.IndexOf(c)] is DataGridViewCheckBoxColumn));
+                    if (textCol >= 0) dr.Cells[textCol].Value = new string(' ', depth * 4) + (g.Expanded ? "- " : "+ ") + g.Description;
+                    dr.ReadOnly = true;
+                    dr.DefaultCellStyle.Font = new Font(Font, FontStyle.Bold);
+                    ov.GroupByRowAppearance.ApplyTo(dr.DefaultCellStyle, Font);
+                    if (g.Expanded) AddRows(g.Rows, depth + 1, ref visible);
+                    continue;
+                }
+                for (int i = 0; i < _shown.Count; i++)
+                {
+                    var c = _shown[i];
+                    if (base.Columns[i] is DataGridViewCheckBoxColumn)
+                    {
+                        var v = r.GetCellValue(c);
+                        dr.Cells[i].Value = v is bool ? v : (object)false;
+                    }
+                    else dr.Cells[i].Value = r.GetCellText(c);
+                    var cell = r.Cells[c];
+                    cell.Appearance.ApplyTo(dr.Cells[i].Style, Font);
+                }
+                ov.RowAppearance.ApplyTo(dr.DefaultCellStyle, Font);
+                r.Appearance.ApplyTo(dr.DefaultCellStyle, Font);
+            }
+        }
+
+        private void AddSummaryRow(RowsCollection rows, UltraGridBand band)
+        {
+            var vals = rows.SummaryValues;
+            int idx = base.Rows.Add();
+            var dr = base.Rows[idx];
+            dr.ReadOnly = true;
+            dr.DefaultCellStyle.Font = new Font(Font, FontStyle.Bold);
+            _layout.Override.SummaryValueAppearance.ApplyTo(dr.DefaultCellStyle, Font);
+            bool captionPlaced = false;
+            for (int i = 0; i < _shown.Count; i++)
+            {
+                if (base.Columns[i] is DataGridViewCheckBoxColumn) continue;
+                var texts = new List<string>();
+                foreach (SummaryValue v in vals) if (v.SummarySettings.SourceColumn == _shown[i]) texts.Add(v.SummaryText);
+                if (texts.Count > 0) dr.Cells[i].Value = string.Join(Environment.NewLine, texts);
+                else if (!captionPlaced) { dr.Cells[i].Value = (band.SummaryFooterCaption ?? "").Replace("[GROUPBYROWVALUE]", ""); captionPlaced = true; }
+            }
+        }
+
+        // ---- user actions ----
+        protected override void OnColumnHeaderMouseClick(DataGridViewCellMouseEventArgs e)
+        {
+            base.OnColumnHeaderMouseClick(e);
+            if (e.Button != MouseButtons.Left || e.ColumnIndex < 0 || e.ColumnIndex >= _shown.Count) return;
+            var col = _shown[e.ColumnIndex];
+            var band = col.Band;
+            var action = band.Setting(o => o.HeaderClickAction, HeaderClickAction.Default);
+            if (action != HeaderClickAction.SortSingle && action != HeaderClickAction.SortMulti && action != HeaderClickAction.ExternalSortSingle && action != HeaderClickAction.ExternalSortMulti) return;
+            var before = new BeforeSortChangeEventArgs(band, band.SortedColumns);
+            BeforeSortChange?.Invoke(this, before);
+            if (before.Cancel) return;
+            bool descending = col.SortIndicator == SortIndicator.Ascending;
+            bool multi = (action == HeaderClickAction.SortMulti || action == HeaderClickAction.ExternalSortMulti) && (ModifierKeys & Keys.Control) == Keys.Control;
+            if (!multi) foreach (var c in band.SortedColumns.SortColumns) if (c != col) band.SortedColumns.Remove(c);
+            band.SortedColumns.Add(col, descending, col.IsGroupByColumn);
+            AfterSortChange?.Invoke(this, new BandEventArgs(band));
+        }
+
+        protected override void OnColumnWidthChanged(DataGridViewColumnEventArgs e)
+        {
+            base.OnColumnWidthChanged(e);
+            if (_filling) return;
+            var col = e.Column.Tag as UltraGridColumn;
+            if (col == null) return;
+            col.SetWidthQuiet(e.Column.Width);
+            AfterColPosChanged?.Invoke(this, new AfterColPosChangedEventArgs(PosChanged.Sized, new[] { col.Header }));
+        }
+
+        protected override void OnCellClick(DataGridViewCellEventArgs e)
+        {
+            base.OnCellClick(e);
+            var r = RowAt(e.RowIndex);
+            if (r == null || r.IsGroupByRow || e.ColumnIndex < 0 || e.ColumnIndex >= _shown.Count) return;
+            var cell = r.Cells[_shown[e.ColumnIndex]];
+            _activeCell = cell;
+            ClickCell?.Invoke(this, new ClickCellEventArgs(cell));
+        }
+
+        protected override void OnCellDoubleClick(DataGridViewCellEventArgs e)
+        {
+            base.OnCellDoubleClick(e);
+            if (e.RowIndex < 0)
+            {
+                if (e.ColumnIndex >= 0 && e.ColumnIndex < _shown.Count) DoubleClickHeader?.Invoke(this, new DoubleClickHeaderEventArgs(_shown[e.ColumnIndex].Header));
+                return;
+            }
+            var r = RowAt(e.RowIndex);
+            if (r == null) return;
+            var g = r as UltraGridGroupByRow;
+            if (g != null) { g.Expanded = !g.Expanded; DoubleClickRow?.Invoke(this, new DoubleClickRowEventArgs(g, RowArea.GroupByRow)); return; }
+            if (e.ColumnIndex >= 0 && e.ColumnIndex < _shown.Count) DoubleClickCell?.Invoke(this, new DoubleClickCellEventArgs(r.Cells[_shown[e.ColumnIndex]]));
+            DoubleClickRow?.Invoke(this, new DoubleClickRowEventArgs(r, e.ColumnIndex < 0 ? RowArea.RowSelector : RowArea.Cells));
+        }
+
+        protected override void OnCellContentClick(DataGridViewCellEventArgs e)
+        {
+            base.OnCellContentClick(e);
+            var r = RowAt(e.RowIndex);
+            if (r != null && !r.IsGroupByRow && e.ColumnIndex >= 0 && e.ColumnIndex < _shown.Count && _shown[e.ColumnIndex].Style == ColumnStyle.Button)
+                ClickCellButton?.Invoke(this, new CellEventArgs(r.Cells[_shown[e.ColumnIndex]]));
+        }
+
+        protected override void OnSelectionChanged(EventArgs e)
+        {
+            base.OnSelectionChanged(e);
+            if (_filling) return;
+            var sel = Selected.Rows._rows;
+            foreach (var r in sel) r.SelectedFlag = false;
+            sel.Clear();
+            foreach (DataGridViewRow dr in base.Rows)
+            {
+                var r = dr.Tag as UltraGridRow;
+                if (r != null && dr.Selected) { r.SelectedFlag = true; sel.Add(r); }
+            }
+            if (CurrentRow != null)
+            {
+                var cr = CurrentRow.Tag as UltraGridRow;
+                if (cr != null && cr != _activeRow)
+                {
+                    var b = new CancelableRowEventArgs(cr);
+                    BeforeRowActivate?.Invoke(this, b);
+                    _activeRow = cr;
+                    AfterRowActivate?.Invoke(this, EventArgs.Empty);
+                }
+            }
+            AfterSelectChange?.Invoke(this, new AfterSelectChangeEventArgs(typeof(UltraGridRow)));
+        }
+
+        protected override void OnCellBeginEdit(DataGridViewCellCancelEventArgs e)
+        {
+            base.OnCellBeginEdit(e);
+            var r = RowAt(e.RowIndex);
+            if (r == null || r.IsGroupByRow) { e.Cancel = true; return; }
+            var a = new CancelableCellEventArgs(r.Cells[_shown[e.ColumnIndex]]);
+            BeforeEnterEditMode?.Invoke(this, a);
+            e.Cancel = a.Cancel;
+        }
+
+        protected override void OnCellValueChanged(DataGridViewCellEventArgs e)
+        {
+            base.OnCellValueChanged(e);
+            if (_filling || e.RowIndex < 0 || e.ColumnIndex < 0 || e.ColumnIndex >= _shown.Count) return;
+            var r = RowAt(e.RowIndex);
+            if (r == null || r.IsGroupByRow) return;
+            var cell = r.Cells[_shown[e.ColumnIndex]];
+            object newValue = base.Rows[e.RowIndex].Cells[e.ColumnIndex].Value;
+            var vl = cell.Column.ValueList as ValueList;
+            if (vl != null) foreach (var item in vl.ValueListItems) if (item.DisplayText == Convert.ToString(newValue)) { newValue = item.DataValue; break; }
+            var before = new BeforeCellUpdateEventArgs(cell, newValue);
+            BeforeCellUpdate?.Invoke(this, before);
+            if (!before.Cancel)
+            {
+                try
+                {
+                    r.SetCellValue(cell.Column, newValue);
+                    CellChange?.Invoke(this, new CellEventArgs(cell));
+                    AfterCellUpdate?.Invoke(this, new CellEventArgs(cell));
+                    AfterRowUpdate?.Invoke(this, new RowEventArgs(r));
+                }
+                catch (Exception ex) when (ex is FormatException || ex is InvalidCastException || ex is ArgumentException || ex is OverflowException || ex is System.Data.DataException)
+                {
+                    var ce = new CellDataErrorEventArgs(false);
+                    CellDataError?.Invoke(this, ce);
+                    if (ce.RaiseErrorEvent) Error?.Invoke(this, new ErrorEventArgs(ex.Message, ex) { ErrorType = ErrorType.Data });
+                }
+            }
+            AfterExitEditMode?.Invoke(this, EventArgs.Empty);
+            DisplayChanged();
+        }
+
+        protected override void OnCurrentCellDirtyStateChanged(EventArgs e)
+        {
+            base.OnCurrentCellDirtyStateChanged(e);
+            if (IsCurrentCellDirty && CurrentCell is DataGridViewCheckBoxCell) CommitEdit(DataGridViewDataErrorContexts.Commit);
+        }
+
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e);
+            if (e.KeyCode == Keys.Delete && !IsCurrentCellInEditMode && _layout.Bands[0].Setting(o => o.AllowDelete, DefaultableBoolean.Default) == DefaultableBoolean.True)
+            {
+                DeleteSelectedRows(true);
+                e.Handled = true;
+            }
+        }
+
+        private UltraGridRow RowAt(int index) { return index >= 0 && index < base.Rows.Count ? base.Rows[index].Tag as UltraGridRow : null; }
+
+        internal void SetRowSelected(UltraGridRow row, bool value)
+        {
+            row.SelectedFlag = value;
+            var sel = Selected.Rows._rows;
+            if (value && !sel.Contains(row)) sel.Add(row);
+            if (!value) sel.Remove(row);
+            _filling = true;
+            try { foreach (DataGridViewRow dr in base.Rows) if (dr.Tag == row) dr.Selected = value; }
+            finally { _filling = false; }
+        }
+
+        public void DeleteSelectedRows() { DeleteSelectedRows(true); }
+        public void DeleteSelectedRows(bool displayPrompt) { DeleteRows(Selected.Rows.All, displayPrompt); }
+
+        /// <summary>Removes the rows' items from the data source, after BeforeRowsDeleted and the prompt.</summary>
+        internal bool DeleteRows(UltraGridRow[] rows, bool displayPrompt)
+        {
+            rows = Array.FindAll(rows, r => !r.IsGroupByRow);
+            if (rows.Length == 0) return false;
+            var before = new BeforeRowsDeletedEventArgs(rows, displayPrompt);
+            BeforeRowsDeleted?.Invoke(this, before);
+            if (before.Cancel) return false;
+            if (before.DisplayPromptMsg && MessageBox.Show(this, "You have selected " + rows.Length + " row(s) for deletion.\nChoose Yes to delete the row(s) or No to exit.", "Delete Rows", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) != DialogResult.Yes) return false;
+            var list = ListBindingHelper.GetList(_dataSource, _dataMember) as IList;
+            foreach (var r in rows)
+            {
+                var drv = r.ListObject as System.Data.DataRowView;
+                if (drv != null) drv.Delete();
+                else if (list != null && !list.IsFixedSize && !list.IsReadOnly) list.Remove(r.ListObject);
+                r.SelectedFlag = false;
+                Selected.Rows._rows.Remove(r);
+                if (_activeRow == r) _activeRow = null;
+            }
+            LoadDataRows();
+            LayoutChanged();
+            AfterRowsDeleted?.Invoke(this, EventArgs.Empty);
+            return true;
+        }
+
+        /// <summary>Adds a new item to the data source (a bindable list) and activates its row.</summary>
+        internal UltraGridRow AddNewRow()
+        {
+            var bl = ListBindingHelper.GetList(_dataSource, _dataMember) as IBindingList;
+            if (bl == null || !bl.AllowNew) return null;
+            var item = bl.AddNew();
+            var ce = item as IEditableObject; if (ce != null) ce.EndEdit();
+            LoadDataRows();
+            LayoutChanged();
+            var row = _dataRows.Find(r => ReferenceEquals(r.ListObject, item) || Equals(r.ListObject, item));
+            if (row != null) { InitializeRow?.Invoke(this, new InitializeRowEventArgs(row, false)); AfterRowInsert?.Invoke(this, new RowEventArgs(row)); ActiveRow = row; }
+            return row;
+        }
+
+        public void UpdateData() { if (IsCurrentCellInEditMode) EndEdit(); }
+
+        public bool PerformAction(UltraGridAction action)
+        {
+            switch (action)
+            {
+                case UltraGridAction.ExitEditMode: case UltraGridAction.CommitRow: UpdateData(); return true;
+                case UltraGridAction.EnterEditMode: return BeginEdit(true);
+                case UltraGridAction.DeleteRows: DeleteSelectedRows(true); return true;
+                case UltraGridAction.ToggleRowExpansion: if (_activeRow != null) _activeRow.Expanded = !_activeRow.Expanded; return true;
+                case UltraGridAction.ExpandRow: if (_activeRow != null) _activeRow.Expanded = true; return true;
+                case UltraGridAction.CollapseRow: if (_activeRow != null) _activeRow.Expanded = false; return true;
+                case UltraGridAction.FirstRowInGrid: { var rs = Rows.GetFilteredInNonGroupByRows(); if (rs.Length > 0) ActiveRow = rs[0]; return rs.Length > 0; }
+                case UltraGridAction.LastRowInGrid: { var rs = Rows.GetFilteredInNonGroupByRows(); if (rs.Length > 0) ActiveRow = rs[rs.Length - 1]; return rs.Length > 0; }
+                case UltraGridAction.NextRow:
+                case UltraGridAction.PrevRow:
+                    {
+                        var rs = new List<UltraGridRow>(Rows.GetFilteredInNonGroupByRows());
+                        int i = rs.IndexOf(_activeRow) + (action == UltraGridAction.NextRow ? 1 : -1);
+                        if (i < 0 || i >= rs.Count) return false;
+                        ActiveRow = rs[i]; return true;
+                    }
+                default: return false;
+            }
+        }
+
+        /// <summary>Sets a column as wide as its header and the texts of the rows shown.</summary>
+        internal void AutoResizeColumn(UltraGridColumn c)
+        {
+            int w = TextRenderer.MeasureText(c.Header.Caption ?? c.Key, Font).Width + 16;
+            foreach (var r in Rows.GetFilteredInNonGroupByRows()) w = Math.Max(w, TextRenderer.MeasureText(r.GetCellText(c), Font).Width + 8);
+            c.Width = w;
+        }
+        internal void AutoResizeAllColumns() { foreach (UltraGridColumn c in _layout.Bands[0].Columns) AutoResizeColumn(c); }
+
+        public void Print() { using (var pd = new GridPrinter(this)) pd.Print(); }
+        public void PrintPreview() { using (var pd = new GridPrinter(this)) using (var dlg = new PrintPreviewDialog { Document = pd }) dlg.ShowDialog(this); }
+    }
+
+    public partial class UltraGridColumn
+    {
+        internal void SetWidthQuiet(int w) { _width = w; }
+    }
+
+    public partial class UltraGridGroupByRow
+    {
+        internal string PathKey;
+        internal bool ExpandedQuiet { set { _expanded = value; } }
+    }
+
+    /// <summary>Prints the shown rows of a grid as a plain table, page after page.</summary>
+    internal class GridPrinter : System.Drawing.Printing.PrintDocument
+    {
+        private readonly UltraGrid _grid;
+        private UltraGridRow[] _rows;
+        private int _next;
+        internal GridPrinter(UltraGrid grid) { _grid = grid; }
+        protected override void OnBeginPrint(System.Drawing.Printing.PrintEventArgs e) { base.OnBeginPrint(e); _rows = _grid.Rows.GetFilteredInNonGroupByRows(); _next = 0; }
+        protected override void OnPrintPage(System.Drawing.Printing.PrintPageEventArgs e)
+        {
+            base.OnPrintPage(e);
+            var cols = _grid.DisplayLayout.Bands[0].Columns.InVisibleOrder().FindAll(c => !c.Hidden);
+            var m = e.MarginBounds;
+            float total = 0; foreach (var c in cols) total += c.Width;
+            float scale = total > 0 ? m.Width / total : 1, y = m.Top;
+            using (var bold = new Font(_grid.Font, FontStyle.Bold))
+            {
+                float x = m.Left, h = bold.GetHeight(e.Graphics) + 4;
+                foreach (var c in cols) { e.Graphics.DrawString(c.Header.Caption ?? c.Key, bold, Brushes.Black, new RectangleF(x, y, c.Width * scale, h)); x += c.Width * scale; }
+                y += h;
+                e.Graphics.DrawLine(Pens.Black, m.Left, y, m.Right, y);
+            }
+            float lh = _grid.Font.GetHeight(e.Graphics) + 4;
+            while (_next < _rows.Length && y + lh <= m.Bottom)
+            {
+                float x = m.Left;
+                foreach (var c in cols) { e.Graphics.DrawString(_rows[_next].GetCellText(c), _grid.Font, Brushes.Black, new RectangleF(x, y, c.Width * scale, lh)); x += c.Width * scale; }
+                y += lh; _next++;
+            }
+            e.HasMorePages = _next < _rows.Length;
+        }
+    }
+}
