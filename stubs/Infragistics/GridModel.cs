@@ -429,6 +429,8 @@ namespace Infragistics.Win.UltraWinGrid
         public Control EditorControl { get; set; }
         public Control EditorComponent { get { return EditorControl; } set { EditorControl = value; } }
         public object DefaultCellValue { get; set; }
+        /// <summary>Compares two cells of this column for sorting, in place of their values.</summary>
+        public IComparer SortComparer { get; set; }
         public object Tag { get; set; }
         public bool TabStop { get; set; } = true;
         public bool Selected { get; set; }
@@ -460,6 +462,8 @@ namespace Infragistics.Win.UltraWinGrid
             if (value == null || value == DBNull.Value) return NullText ?? "";
             var vl = ValueList as Infragistics.Win.ValueList;
             if (vl != null) { var t = vl.GetText(value); if (t != null) return t; }
+            var ed = EditorControl as Infragistics.Win.UltraWinEditors.UltraComboEditor;
+            if (ed != null) foreach (var i in ed.Items) if (Equals(i.DataValue, value)) return ed.TextOf(i);
             if (!string.IsNullOrEmpty(Format) && value is IFormattable f) return f.ToString(Format, FormatInfo ?? CultureInfo.CurrentCulture);
             if (value is DateTime d)
             {

@@ -37,6 +37,9 @@ namespace Infragistics.Win.UltraWinGrid
         public bool IsSummaryRow { get { return false; } }
         public bool IsFilteredOut { get; internal set; }
         public bool Hidden { get; set; }
+        public bool HiddenResolved { get { return Hidden || IsFilteredOut; } }
+        /// <summary>Drops the row's cell objects; they are made again when asked for.</summary>
+        public void DeallocateCells() { _cells = null; }
         public virtual bool Expanded { get; set; }
         public bool HasChild() { return IsGroupByRow; }
         public int Height { get; set; }

@@ -115,7 +115,7 @@ namespace Infragistics.Win.UltraWinGrid
         public event CellEventHandler AfterCellUpdate;
         public event CellEventHandler CellChange;
         public event BeforeCellUpdateEventHandler BeforeCellUpdate;
-        public event CancelableCellEventHandler BeforeEnterEditMode;
+        public event CancelEventHandler BeforeEnterEditMode;
         public event EventHandler AfterExitEditMode;
         public event EventHandler AfterRowActivate;
         public event CancelableRowEventHandler BeforeRowActivate;
@@ -246,7 +246,7 @@ namespace Infragistics.Win.UltraWinGrid
                 {
                     foreach (var c in sortCols)
                     {
-                        int r = CompareValues(a.Value.GetCellValue(c), b.Value.GetCellValue(c));
+                        int r = c.SortComparer != null ? c.SortComparer.Compare(a.Value.Cells[c], b.Value.Cells[c]) : CompareValues(a.Value.GetCellValue(c), b.Value.GetCellValue(c));
                         if (r != 0) return c.SortIndicator == SortIndicator.Descending ? -r : r;
                     }
                     return a.Key.CompareTo(b.Key);
@@ -354,7 +354,12 @@ namespace Infragistics.Win.UltraWinGrid
                 ReadOnly = !anyEdit;
                 if (_shown.Count == 0) return;
                 int visible = 0;
+                var allowAdd = band.Setting(o => o.AllowAddNew, AllowAddNew.Default);
+                bool addRow = allowAdd != AllowAddNew.Default && allowAdd != AllowAddNew.No && !ReadOnly && ListBindingHelper.GetList(_dataSource, _dataMember) is IBindingList bl && bl.AllowNew;
+                bool addOnTop = allowAdd == AllowAddNew.TemplateOnTop || allowAdd == AllowAddNew.FixedAddRowOnTop || allowAdd == AllowAddNew.TemplateOnTopWithTabRepeat;
+                if (addRow && addOnTop) AddTemplateRow();
                 AddRows(rows, 0, ref visible);
+                if (addRow && !addOnTop) AddTemplateRow();
                 if (band.Summaries.Count > 0) AddSummaryRow(rows, band);
                 foreach (DataGridViewRow r in base.Rows)
                 {
@@ -410,6 +415,13 @@ namespace Infragistics.Win.UltraWinGrid
                 ov.RowAppearance.ApplyTo(dr.DefaultCellStyle, Font);
                 r.Appearance.ApplyTo(dr.DefaultCellStyle, Font);
             }
+        }
+
+        private void AddTemplateRow()
+        {
+            int idx = base.Rows.Add();
+            base.Rows[idx].Tag = AddRowMarker;
+            _layout.Override.TemplateAddRowAppearance.ApplyTo(base.Rows[idx].DefaultCellStyle, Font);
         }
 
         private void AddSummaryRow(RowsCollection rows, UltraGridBand band)
@@ -523,23 +535,80 @@ namespace Infragistics.Win.UltraWinGrid
         protected override void OnCellBeginEdit(DataGridViewCellCancelEventArgs e)
         {
             base.OnCellBeginEdit(e);
+            if (e.RowIndex >= 0 && e.RowIndex < base.Rows.Count && base.Rows[e.RowIndex].Tag == AddRowMarker)
+            {
+                // Typing into the add row adds an item to the data source, then edits its row.
+                e.Cancel = true;
+                int col = e.ColumnIndex;
+                var added = AddNewRow();
+                if (added != null) BeginInvoke(new MethodInvoker(() => { RefreshDisplay(); EditCell(added, col); }));
+                return;
+            }
             var r = RowAt(e.RowIndex);
-            if (r == null || r.IsGroupByRow) { e.Cancel = true; return; }
-            var a = new CancelableCellEventArgs(r.Cells[_shown[e.ColumnIndex]]);
+            if (r == null || r.IsGroupByRow || e.ColumnIndex < 0 || e.ColumnIndex >= _shown.Count) { e.Cancel = true; return; }
+            var cell = r.Cells[_shown[e.ColumnIndex]];
+            _activeRow = r; _activeCell = cell;
+            var a = new CancelEventArgs();
             BeforeEnterEditMode?.Invoke(this, a);
-            e.Cancel = a.Cancel;
+            if (a.Cancel) { e.Cancel = true; return; }
+            var editor = cell.Column.EditorControl as Infragistics.Win.UltraWinEditors.UltraComboEditor;
+            if (editor != null) { e.Cancel = true; ShowDropDown(cell, e.RowIndex, e.ColumnIndex, editor); }
         }
 
-        protected override void OnCellValueChanged(DataGridViewCellEventArgs e)
+        internal static readonly object AddRowMarker = new object();
+        private ComboBox _dropDown;
+
+        private void EditCell(UltraGridRow row, int col)
         {
-            base.OnCellValueChanged(e);
-            if (_filling || e.RowIndex < 0 || e.ColumnIndex < 0 || e.ColumnIndex >= _shown.Count) return;
-            var r = RowAt(e.RowIndex);
-            if (r == null || r.IsGroupByRow) return;
-            var cell = r.Cells[_shown[e.ColumnIndex]];
-            object newValue = base.Rows[e.RowIndex].Cells[e.ColumnIndex].Value;
-            var vl = cell.Column.ValueList as ValueList;
-            if (vl != null) foreach (var item in vl.ValueListItems) if (item.DisplayText == Convert.ToString(newValue)) { newValue = item.DataValue; break; }
+            foreach (DataGridViewRow dr in base.Rows)
+                if (dr.Tag == row && col >= 0 && col < dr.Cells.Count) { CurrentCell = dr.Cells[col]; BeginEdit(true); return; }
+        }
+
+        /// <summary>Edits a cell through the column's combo editor: a list of its items over the cell.</summary>
+        private void ShowDropDown(UltraGridCell cell, int rowIndex, int colIndex, Infragistics.Win.UltraWinEditors.UltraComboEditor editor)
+        {
+            if (_dropDown == null)
+            {
+                _dropDown = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Visible = false };
+                _dropDown.SelectionChangeCommitted += (s, ev) => CommitDropDown();
+                _dropDown.Leave += (s, ev) => _dropDown.Visible = false;
+                Controls.Add(_dropDown);
+            }
+            _dropDown.Tag = cell;
+            _dropDown.Items.Clear();
+            var items = new List<ValueListItem>(editor.Items);
+            if (editor.SortStyle == ValueListSortStyle.Ascending) items.Sort((a, b) => string.Compare(editor.TextOf(a), editor.TextOf(b), StringComparison.CurrentCultureIgnoreCase));
+            foreach (var i in items) _dropDown.Items.Add(new DropDownEntry(editor, i));
+            var v = cell.Value;
+            for (int i = 0; i < _dropDown.Items.Count; i++) if (Equals(((DropDownEntry)_dropDown.Items[i]).Item.DataValue, v)) _dropDown.SelectedIndex = i;
+            var rect = GetCellDisplayRectangle(colIndex, rowIndex, false);
+            _dropDown.SetBounds(rect.X, rect.Y, Math.Max(rect.Width, 60), rect.Height);
+            _dropDown.Visible = true;
+            _dropDown.BringToFront();
+            _dropDown.Focus();
+            try { _dropDown.DroppedDown = true; } catch (InvalidOperationException) { }
+        }
+
+        private sealed class DropDownEntry
+        {
+            internal readonly Infragistics.Win.UltraWinEditors.UltraComboEditor Editor; internal readonly ValueListItem Item;
+            internal DropDownEntry(Infragistics.Win.UltraWinEditors.UltraComboEditor e, ValueListItem i) { Editor = e; Item = i; }
+            public override string ToString() { return Editor.TextOf(Item); }
+        }
+
+        private void CommitDropDown()
+        {
+            var cell = _dropDown.Tag as UltraGridCell;
+            var entry = _dropDown.SelectedItem as DropDownEntry;
+            _dropDown.Visible = false;
+            if (cell == null || entry == null) return;
+            UpdateCell(cell, entry.Item.DataValue);
+        }
+
+        /// <summary>Writes a value the user chose into a cell, with the update events around it.</summary>
+        private void UpdateCell(UltraGridCell cell, object newValue)
+        {
+            var r = cell.Row;
             var before = new BeforeCellUpdateEventArgs(cell, newValue);
             BeforeCellUpdate?.Invoke(this, before);
             if (!before.Cancel)
@@ -560,6 +629,19 @@ namespace Infragistics.Win.UltraWinGrid
             }
             AfterExitEditMode?.Invoke(this, EventArgs.Empty);
             DisplayChanged();
+        }
+
+        protected override void OnCellValueChanged(DataGridViewCellEventArgs e)
+        {
+            base.OnCellValueChanged(e);
+            if (_filling || e.RowIndex < 0 || e.ColumnIndex < 0 || e.ColumnIndex >= _shown.Count) return;
+            var r = RowAt(e.RowIndex);
+            if (r == null || r.IsGroupByRow) return;
+            var cell = r.Cells[_shown[e.ColumnIndex]];
+            object newValue = base.Rows[e.RowIndex].Cells[e.ColumnIndex].Value;
+            var vl = cell.Column.ValueList as ValueList;
+            if (vl != null) foreach (var item in vl.ValueListItems) if (item.DisplayText == Convert.ToString(newValue)) { newValue = item.DataValue; break; }
+            UpdateCell(cell, newValue);
         }
 
         protected override void OnCurrentCellDirtyStateChanged(EventArgs e)
@@ -684,7 +766,7 @@ namespace Infragistics.Win.UltraWinGrid
     }
 
     /// <summary>Prints the shown rows of a grid as a plain table, page after page.</summary>
-    internal class GridPrinter : System.Drawing.Printing.PrintDocument
+    internal partial class GridPrinter : System.Drawing.Printing.PrintDocument
     {
         private readonly UltraGrid _grid;
         private UltraGridRow[] _rows;

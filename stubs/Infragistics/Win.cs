@@ -47,6 +47,8 @@ namespace Infragistics.Win
         public HAlign ImageHAlign { get; set; }
         public VAlign ImageVAlign { get; set; }
         public TextTrimming TextTrimming { get; set; }
+        public string TextHAlignAsString { get { return TextHAlign.ToString(); } set { TextHAlign = (HAlign)Enum.Parse(typeof(HAlign), value, true); } }
+        public string TextVAlignAsString { get { return TextVAlign.ToString(); } set { TextVAlign = (VAlign)Enum.Parse(typeof(VAlign), value, true); } }
         public object Image { get; set; }
         public Image ImageBackground { get; set; }
         public ImageBackgroundStyle ImageBackgroundStyle { get; set; }
