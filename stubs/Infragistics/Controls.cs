@@ -89,6 +89,9 @@ namespace Infragistics.Win.FormattedLinkLabel
     public partial class LinkClickedEventArgs : EventArgs
     {
         public LinkClickedEventArgs(string linkText, string linkRef) { LinkText = linkText; LinkRef = linkRef; }
+        public LinkClickedEventArgs(string linkText, string linkRef, object context) : this(linkText, linkRef) { Context = context; }
+        /// <summary>What was clicked: the grid cell when the editor serves a grid column, else null.</summary>
+        public object Context { get; private set; }
         public string LinkText { get; private set; }
         public string LinkRef { get; private set; }
         public bool OpenLink { get; set; } = true;
@@ -132,6 +135,13 @@ namespace Infragistics.Win.FormattedLinkLabel
                 foreach (var l in links) Links.Add(l.Item1, l.Item2, l.Item3);
             }
         }
+        /// <summary>Raises LinkClicked for a link shown in a grid cell this editor serves.</summary>
+        internal void OnLinkClicked(string text, string href, object context)
+        {
+            var a = new LinkClickedEventArgs(text, href, context);
+            LinkClicked?.Invoke(this, a);
+        }
+
         protected override void OnLinkClicked(LinkLabelLinkClickedEventArgs e)
         {
             base.OnLinkClicked(e);

@@ -318,6 +318,7 @@ namespace Infragistics.Win.UltraWinGrid
         internal bool HasOverride { get { return _override != null; } }
         public bool Hidden { get; set; }
         public bool HeaderVisible { get; set; }
+        public bool HasSortedColumns { get { return SortedColumns.Count > 0; } }
         public bool ColHeadersVisible { get; set; } = true;
         public BandHeader Header { get; } = new BandHeader();
         public string SummaryFooterCaption { get; set; } = "Grand Summaries";

@@ -313,6 +313,14 @@ namespace Infragistics.Win.UltraWinGrid
         public IEnumerator GetEnumerator() { return _rows.ToArray().GetEnumerator(); }
     }
 
+    /// <summary>The scrolling area of the grid's rows.</summary>
+    public partial class RowScrollRegion
+    {
+        private readonly UltraGrid _grid;
+        internal RowScrollRegion(UltraGrid grid) { _grid = grid; }
+        public void ScrollRowIntoView(UltraGridRow row) { _grid.ScrollRowIntoView(row); }
+    }
+
     public partial class SelectedCellsCollection : List<UltraGridCell> { public UltraGridCell[] All { get { return ToArray(); } } }
     public partial class SelectedColsCollection : List<ColumnHeader> { public ColumnHeader[] All { get { return ToArray(); } } }
 

@@ -93,6 +93,35 @@ namespace Infragistics.Win.UltraWinGrid
             }
         }
 
+        /// <summary>The scroll region of the rows: brings a row into view.</summary>
+        public RowScrollRegion ActiveRowScrollRegion { get { return new RowScrollRegion(this); } }
+
+        public event CancelEventHandler SelectionDrag;
+        private Point _dragFrom = Point.Empty;
+
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            base.OnMouseDown(e);
+            var hit = HitTest(e.X, e.Y);
+            _dragFrom = e.Button == MouseButtons.Left && hit.RowIndex >= 0 && hit.RowIndex < base.Rows.Count && base.Rows[hit.RowIndex].Selected ? e.Location : Point.Empty;
+        }
+
+        protected override void OnMouseMove(MouseEventArgs e)
+        {
+            base.OnMouseMove(e);
+            if (_dragFrom.IsEmpty || e.Button != MouseButtons.Left) return;
+            var d = SystemInformation.DragSize;
+            if (Math.Abs(e.X - _dragFrom.X) < d.Width && Math.Abs(e.Y - _dragFrom.Y) < d.Height) return;
+            _dragFrom = Point.Empty;
+            SelectionDrag?.Invoke(this, new CancelEventArgs());
+        }
+
+        internal void ScrollRowIntoView(UltraGridRow row)
+        {
+            foreach (DataGridViewRow dr in base.Rows)
+                if (dr.Tag == row) { try { FirstDisplayedScrollingRowIndex = dr.Index; } catch (InvalidOperationException) { } return; }
+        }
+
         public UltraGridCell ActiveCell { get { return _activeCell; } set { _activeCell = value; if (value != null) ActiveRow = value.Row; } }
 
         // ---- events ----
@@ -480,6 +509,8 @@ namespace Infragistics.Win.UltraWinGrid
             var cell = r.Cells[_shown[e.ColumnIndex]];
             _activeCell = cell;
             ClickCell?.Invoke(this, new ClickCellEventArgs(cell));
+            var fte = cell.Column.EditorControl as Infragistics.Win.FormattedLinkLabel.UltraFormattedTextEditor;
+            if (fte != null && !string.IsNullOrEmpty(cell.Text)) fte.OnLinkClicked(cell.Text, cell.Text, cell);
         }
 
         protected override void OnCellDoubleClick(DataGridViewCellEventArgs e)
