@@ -162,7 +162,7 @@ namespace Infragistics.Win.UltraWinGrid
         private void Watch()
         {
             if (_watched != null) _watched.ListChanged -= OnListChanged;
-            _watched = ListBindingHelper.GetList(_dataSource, _dataMember) as IBindingList;
+            _watched = Binding.List(_dataSource, _dataMember) as IBindingList;
             if (_watched != null) _watched.ListChanged += OnListChanged;
         }
 
@@ -196,13 +196,13 @@ namespace Infragistics.Win.UltraWinGrid
             PropertyDescriptorCollection props = null;
             if (_dataSource != null)
             {
-                try { props = ListBindingHelper.GetListItemProperties(_dataSource, _dataMember, null); }
+                try { props = Binding.ItemProperties(Binding.List(_dataSource, _dataMember)); }
                 catch (ArgumentException) { props = null; }
             }
             var seen = new HashSet<string>();
             if (props != null)
             {
-                var tl = ListBindingHelper.GetList(_dataSource, _dataMember) as ITypedList;
+                var tl = Binding.List(_dataSource, _dataMember) as ITypedList;
                 if (tl != null && string.IsNullOrEmpty(band.Key)) band.Key = tl.GetListName(null);
                 foreach (PropertyDescriptor pd in props)
                 {
@@ -230,7 +230,7 @@ namespace Infragistics.Win.UltraWinGrid
             var band = _layout.Bands[0];
             if (_dataSource == null) return;
             IEnumerable list;
-            try { list = ListBindingHelper.GetList(_dataSource, _dataMember) as IEnumerable; }
+            try { list = Binding.List(_dataSource, _dataMember) as IEnumerable; }
             catch (ArgumentException) { list = null; }
             if (list == null || list is string) return;
             int i = 0;
@@ -384,7 +384,7 @@ namespace Infragistics.Win.UltraWinGrid
                 if (_shown.Count == 0) return;
                 int visible = 0;
                 var allowAdd = band.Setting(o => o.AllowAddNew, AllowAddNew.Default);
-                bool addRow = allowAdd != AllowAddNew.Default && allowAdd != AllowAddNew.No && !ReadOnly && ListBindingHelper.GetList(_dataSource, _dataMember) is IBindingList bl && bl.AllowNew;
+                bool addRow = allowAdd != AllowAddNew.Default && allowAdd != AllowAddNew.No && !ReadOnly && Binding.List(_dataSource, _dataMember) is IBindingList bl && bl.AllowNew;
                 bool addOnTop = allowAdd == AllowAddNew.TemplateOnTop || allowAdd == AllowAddNew.FixedAddRowOnTop || allowAdd == AllowAddNew.TemplateOnTopWithTabRepeat;
                 if (addRow && addOnTop) AddTemplateRow();
                 AddRows(rows, 0, ref visible);
@@ -716,7 +716,7 @@ namespace Infragistics.Win.UltraWinGrid
             BeforeRowsDeleted?.Invoke(this, before);
             if (before.Cancel) return false;
             if (before.DisplayPromptMsg && MessageBox.Show(this, "You have selected " + rows.Length + " row(s) for deletion.\nChoose Yes to delete the row(s) or No to exit.", "Delete Rows", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) != DialogResult.Yes) return false;
-            var list = ListBindingHelper.GetList(_dataSource, _dataMember) as IList;
+            var list = Binding.List(_dataSource, _dataMember) as IList;
             foreach (var r in rows)
             {
                 var drv = r.ListObject as System.Data.DataRowView;
@@ -735,7 +735,7 @@ namespace Infragistics.Win.UltraWinGrid
         /// <summary>Adds a new item to the data source (a bindable list) and activates its row.</summary>
         internal UltraGridRow AddNewRow()
         {
-            var bl = ListBindingHelper.GetList(_dataSource, _dataMember) as IBindingList;
+            var bl = Binding.List(_dataSource, _dataMember) as IBindingList;
             if (bl == null || !bl.AllowNew) return null;
             var item = bl.AddNew();
             var ce = item as IEditableObject; if (ce != null) ce.EndEdit();
@@ -783,6 +783,60 @@ namespace Infragistics.Win.UltraWinGrid
 
         public void Print() { using (var pd = new GridPrinter(this)) pd.Print(); }
         public void PrintPreview() { using (var pd = new GridPrinter(this)) using (var dlg = new PrintPreviewDialog { Document = pd }) dlg.ShowDialog(this); }
+    }
+
+    /// <summary>Finds the list and the item properties of a data source (the WinForms binding helper is not in Mono).</summary>
+    internal static class Binding
+    {
+        internal static object List(object dataSource, string dataMember)
+        {
+            if (dataSource == null) return null;
+            var ds = dataSource as System.Data.DataSet;
+            if (ds != null)
+            {
+                if (string.IsNullOrEmpty(dataMember)) return ds.Tables.Count > 0 ? ds.Tables[0].DefaultView : null;
+                var t = ds.Tables[dataMember.Split('.')[0]];
+                return t == null ? null : t.DefaultView;
+            }
+            object list = dataSource;
+            var src = list as IListSource;
+            if (src != null && !(list is IList)) list = src.GetList();
+            if (!string.IsNullOrEmpty(dataMember) && !(list is System.Data.DataView))
+            {
+                foreach (var part in dataMember.Split('.'))
+                {
+                    var pd = ItemProperties(list)?.Find(part, true);
+                    if (pd == null) break;
+                    var l = list as IList;
+                    object owner = l != null ? (l.Count > 0 ? l[0] : null) : list;
+                    list = owner == null ? null : pd.GetValue(owner);
+                    var s2 = list as IListSource; if (s2 != null && !(list is IList)) list = s2.GetList();
+                }
+            }
+            return list;
+        }
+
+        internal static PropertyDescriptorCollection ItemProperties(object list)
+        {
+            if (list == null) return null;
+            var tl = list as ITypedList;
+            if (tl != null) return tl.GetItemProperties(null);
+            var t = ItemType(list);
+            if (t != null && t != typeof(object)) return TypeDescriptor.GetProperties(t);
+            var l = list as IList;
+            if (l != null && l.Count > 0 && l[0] != null) return TypeDescriptor.GetProperties(l[0]);
+            return list is IEnumerable ? new PropertyDescriptorCollection(new PropertyDescriptor[0]) : TypeDescriptor.GetProperties(list);
+        }
+
+        private static Type ItemType(object list)
+        {
+            var type = list.GetType();
+            if (type.IsArray) return type.GetElementType();
+            foreach (var i in type.GetInterfaces())
+                if (i.IsGenericType && i.GetGenericTypeDefinition() == typeof(IList<>)) return i.GetGenericArguments()[0];
+            var idx = type.GetProperty("Item", new[] { typeof(int) });
+            return idx == null ? null : idx.PropertyType;
+        }
     }
 
     public partial class UltraGridColumn
