@@ -35,6 +35,16 @@ namespace Infragistics.Win
     }
 }
 
+namespace Infragistics.Win.Misc
+{
+    /// <summary>A panel whose controls sit in its client area.</summary>
+    public partial class UltraPanel : Panel
+    {
+        public Panel ClientArea { get { return this; } }
+        public Appearance Appearance { get; set; } = new Appearance();
+    }
+}
+
 namespace Infragistics.Win.Printing
 {
     /// <summary>A print preview dialog for a print document.</summary>

@@ -15,7 +15,15 @@ namespace Infragistics.Win.UltraWinGrid
     public enum UltraGridAction { FirstRowInGrid, LastRowInGrid, NextRow, PrevRow, ExitEditMode, EnterEditMode, CommitRow, UndoCell, UndoRow, DeleteRows, ToggleRowExpansion, ExpandRow, CollapseRow, ActivateCell, ToggleCheckbox }
     public enum UpdateMode { OnRowChange, OnCellChange, OnUpdate, OnCellChangeOrLostFocus, OnRowChangeOrLostFocus }
 
-    public partial class UltraGrid : DataGridView
+    /// <summary>What the grid controls share: a layout and a data source.</summary>
+    public abstract partial class UltraGridBase : DataGridView
+    {
+        public abstract UltraGridLayout DisplayLayout { get; }
+        public new abstract object DataSource { get; set; }
+        public abstract void DataBind();
+    }
+
+    public partial class UltraGrid : UltraGridBase
     {
         private readonly UltraGridLayout _layout;
         private object _dataSource;
@@ -43,7 +51,7 @@ namespace Infragistics.Win.UltraWinGrid
             _root = new RowsCollection(null, null);
         }
 
-        public UltraGridLayout DisplayLayout { get { return _layout; } }
+        public override UltraGridLayout DisplayLayout { get { return _layout; } }
         public Selected Selected { get; private set; }
         public bool UseAppStyling { get; set; }
         public bool UseOsThemes { get; set; }
@@ -52,7 +60,7 @@ namespace Infragistics.Win.UltraWinGrid
         public bool UseFlatMode { get; set; }
         public object ImageList { get; set; }
 
-        public new object DataSource
+        public override object DataSource
         {
             get { return _dataSource; }
             set { _dataSource = value; Watch(); DataBind(); }
@@ -179,7 +187,7 @@ namespace Infragistics.Win.UltraWinGrid
         }
 
         /// <summary>Reads the columns and rows of the data source again.</summary>
-        public void DataBind()
+        public override void DataBind()
         {
             var band = _layout.Bands[0];
             BuildColumns(band);
