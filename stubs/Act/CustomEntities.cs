@@ -32,7 +32,7 @@ namespace Act.Framework.CustomEntities
     public partial class CustomEntity : MutableEntity
     {
         public CustomEntity() { }
-        public CustomEntityDescriptor Descriptor { get { return ((ICustomEntityManager)Manager).Descriptor; } }
+        public CustomEntityDescriptor Descriptor { get { return ((ICustomEntityManager)Mgr).Descriptor; } }
     }
 
     /// <summary>A record of a custom sub-entity table; attached to the parent records set on it.</summary>
@@ -46,28 +46,28 @@ namespace Act.Framework.CustomEntities
         {
             List<Guid> ids = parents == null ? new List<Guid>() : parents.Select(p => p.ID).ToList();
             if (IsNew) { _newParents.Clear(); _newParents.AddRange(ids); return; }
-            foreach (Guid old in Manager.Framework.Store.Linked("SubEntityParent", ID)) Manager.Framework.Store.Unlink("SubEntityParent", ID, old);
-            foreach (Guid id in ids) Manager.Framework.Store.Link("SubEntityParent", ID, id);
-            Manager.Framework.Store.Save();
+            foreach (Guid old in Mgr.Framework.Store.Linked("SubEntityParent", ID)) Mgr.Framework.Store.Unlink("SubEntityParent", ID, old);
+            foreach (Guid id in ids) Mgr.Framework.Store.Link("SubEntityParent", ID, id);
+            Mgr.Framework.Store.Save();
         }
 
-        internal void AddParent(Guid id) { if (IsNew) _newParents.Add(id); else Manager.Framework.Store.Link("SubEntityParent", ID, id); }
+        internal void AddParent(Guid id) { if (IsNew) _newParents.Add(id); else Mgr.Framework.Store.Link("SubEntityParent", ID, id); }
 
         public void SetOpportunities(Act.Framework.Opportunities.OpportunityList list) { SetParents(list); }
         public void SetContacts(Act.Framework.Contacts.ContactList list) { SetParents(list); }
         public void SetCompanies(Act.Framework.Companies.CompanyList list) { SetParents(list); }
         public void SetGroups(Act.Framework.Groups.GroupList list) { SetParents(list); }
 
-        internal List<Guid> ParentIds { get { return IsNew ? _newParents : Manager.Framework.Store.Linked("SubEntityParent", ID); } }
+        internal List<Guid> ParentIds { get { return IsNew ? _newParents : Mgr.Framework.Store.Linked("SubEntityParent", ID); } }
 
-        public Act.Framework.Contacts.ContactList GetContacts(SortCriteria[] sorts) { var f = Manager.Framework; return new Act.Framework.Contacts.ContactList(f.Contacts, SortCriteria.Sort(f.Contacts.ByIds(ParentIds), sorts)); }
-        public Act.Framework.Companies.CompanyList GetCompanies(SortCriteria[] sorts) { var f = Manager.Framework; return new Act.Framework.Companies.CompanyList(f.Companies, SortCriteria.Sort(f.Companies.ByIds(ParentIds), sorts)); }
-        public Act.Framework.Groups.GroupList GetGroups(SortCriteria[] sorts) { var f = Manager.Framework; return new Act.Framework.Groups.GroupList(f.Groups, SortCriteria.Sort(f.Groups.ByIds(ParentIds), sorts)); }
-        public Act.Framework.Opportunities.OpportunityList GetOpportunities(SortCriteria[] sorts) { var f = Manager.Framework; return new Act.Framework.Opportunities.OpportunityList(f.Opportunities, SortCriteria.Sort(f.Opportunities.ByIds(ParentIds), sorts)); }
+        public Act.Framework.Contacts.ContactList GetContacts(SortCriteria[] sorts) { var f = Mgr.Framework; return new Act.Framework.Contacts.ContactList(f.Contacts, SortCriteria.Sort(f.Contacts.ByIds(ParentIds), sorts)); }
+        public Act.Framework.Companies.CompanyList GetCompanies(SortCriteria[] sorts) { var f = Mgr.Framework; return new Act.Framework.Companies.CompanyList(f.Companies, SortCriteria.Sort(f.Companies.ByIds(ParentIds), sorts)); }
+        public Act.Framework.Groups.GroupList GetGroups(SortCriteria[] sorts) { var f = Mgr.Framework; return new Act.Framework.Groups.GroupList(f.Groups, SortCriteria.Sort(f.Groups.ByIds(ParentIds), sorts)); }
+        public Act.Framework.Opportunities.OpportunityList GetOpportunities(SortCriteria[] sorts) { var f = Mgr.Framework; return new Act.Framework.Opportunities.OpportunityList(f.Opportunities, SortCriteria.Sort(f.Opportunities.ByIds(ParentIds), sorts)); }
 
         internal override void OnUpdated(bool isNew, Dictionary<string, object> changedFrom)
         {
-            foreach (Guid id in _newParents) Manager.Framework.Store.Link("SubEntityParent", ID, id);
+            foreach (Guid id in _newParents) Mgr.Framework.Store.Link("SubEntityParent", ID, id);
             _newParents.Clear();
         }
     }

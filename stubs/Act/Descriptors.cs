@@ -11,7 +11,8 @@ namespace Act.Framework.Database
     {
         Character, Memo, Date, DateTime, Time, Boolean, Long, Double, Decimal, Money, Currency, Number, Percent,
         Phone, Email, URL, Url, Initials, User, Annual, YesNo, Picture, TrackedDateTime, Guid, Uniqueidentifier,
-        Address, Contact, Company, Group, Opportunity, Byte, Short, Integer, Float, Character_Fixed
+        Address, Contact, Company, Group, Opportunity, Byte, Short, Integer, Float, Character_Fixed,
+        ACTURL, AutoLookup, Flag, Numeric, TrackedCharacter
     }
 
     /// <summary>One column of a record table; a PropertyDescriptor so lists can bind to it. A descriptor made with
@@ -40,6 +41,15 @@ namespace Act.Framework.Database
             _newTable = entity.Name;
             _newType = type;
             _newDisplay = fieldName;
+        }
+
+        /// <summary>A descriptor of a built-in field by table and column, bound to a record when used.</summary>
+        internal FieldDescriptor(string table, string column, string display)
+            : base(table + "." + column, null)
+        {
+            _newTable = table;
+            _newColumn = column;
+            _newDisplay = display ?? column;
         }
 
         internal bool IsSaved { get { return Column != null; } }
@@ -150,6 +160,7 @@ namespace Act.Framework.ComponentModel
     public partial class DBFieldDescriptor : FieldDescriptor
     {
         internal DBFieldDescriptor(DataColumn column) : base(column) { }
+        internal DBFieldDescriptor(string table, string column, string display) : base(table, column, display) { }
     }
 }
 
@@ -160,6 +171,7 @@ namespace Act.Framework.MutableEntities
     public partial class MutableEntityFieldDescriptor : DBFieldDescriptor
     {
         internal MutableEntityFieldDescriptor(DataColumn column) : base(column) { }
+        internal MutableEntityFieldDescriptor(string table, string column, string display) : base(table, column, display) { }
     }
 }
 
@@ -205,6 +217,7 @@ namespace Act.Framework.Histories
     public partial class HistoryFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
     {
         internal HistoryFieldDescriptor(DataColumn c) : base(c) { }
+        public HistoryFieldDescriptor(HistoryField field) : base("History", FieldNames.Column(field), null) { }
     }
 }
 
@@ -213,6 +226,7 @@ namespace Act.Framework.Notes
     public partial class NoteFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
     {
         internal NoteFieldDescriptor(DataColumn c) : base(c) { }
+        public NoteFieldDescriptor(NoteField field) : base("Note", FieldNames.Column(field), null) { }
     }
 }
 
@@ -221,6 +235,7 @@ namespace Act.Framework.Activities
     public partial class ActivityFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
     {
         internal ActivityFieldDescriptor(DataColumn c) : base(c) { }
+        public ActivityFieldDescriptor(ActivityField field) : base("Activity", FieldNames.Column(field), null) { }
     }
 }
 
@@ -237,5 +252,64 @@ namespace Act.Framework.CustomEntities
     public partial class CustomEntityFieldDescriptor : Act.Framework.MutableEntities.MutableEntityFieldDescriptor
     {
         internal CustomEntityFieldDescriptor(DataColumn c) : base(c) { }
+    }
+}
+
+namespace Act.Framework.Histories
+{
+    public enum HistoryField { ID, Regarding, Details, StartTime, EndTime, OccurDate, Duration, Type, ManageUserName, ManageUserID, CreateDate, EditDate }
+}
+
+namespace Act.Framework.Notes
+{
+    public enum NoteField { ID, NoteText, DisplayDate, ManageDate, CreateDate, ManageUserName, EditDate }
+}
+
+namespace Act.Framework.Activities
+{
+    public enum ActivityField { ID, Regarding, StartTime, StartDate, EndTime, Duration, ActivityType, Type, Priority, IsCleared, Timeless, ScheduledByID, ScheduledBy, Location, Details }
+}
+
+namespace Act.Framework
+{
+    /// <summary>The columns of the data file that the built-in field enums name.</summary>
+    internal static class FieldNames
+    {
+        public static string Column(Act.Framework.Histories.HistoryField f)
+        {
+            switch (f)
+            {
+                case Act.Framework.Histories.HistoryField.Type: return "HistoryTypeID";
+                case Act.Framework.Histories.HistoryField.ManageUserName: return "RECORDMANAGER";
+                case Act.Framework.Histories.HistoryField.CreateDate: return "CREATEDATE";
+                case Act.Framework.Histories.HistoryField.EditDate: return "EDITDATE";
+                default: return f.ToString();
+            }
+        }
+
+        public static string Column(Act.Framework.Notes.NoteField f)
+        {
+            switch (f)
+            {
+                case Act.Framework.Notes.NoteField.DisplayDate: return "ManageDate";
+                case Act.Framework.Notes.NoteField.ManageUserName: return "RECORDMANAGER";
+                case Act.Framework.Notes.NoteField.CreateDate: return "CREATEDATE";
+                case Act.Framework.Notes.NoteField.EditDate: return "EDITDATE";
+                default: return f.ToString();
+            }
+        }
+
+        public static string Column(Act.Framework.Activities.ActivityField f)
+        {
+            switch (f)
+            {
+                case Act.Framework.Activities.ActivityField.StartDate: return "StartTime";
+                case Act.Framework.Activities.ActivityField.Type: return "ActivityType";
+                case Act.Framework.Activities.ActivityField.IsCleared: return "Cleared";
+                case Act.Framework.Activities.ActivityField.ScheduledByID:
+                case Act.Framework.Activities.ActivityField.ScheduledBy: return "RECORDMANAGER";
+                default: return f.ToString();
+            }
+        }
     }
 }

@@ -41,18 +41,18 @@ namespace Act.Framework.Contacts
         /// <summary>The company the contact is linked to, or empty.</summary>
         public Guid CompanyID
         {
-            get { return Manager.Framework.Store.Linked("ContactCompany", ID).FirstOrDefault(); }
+            get { return Mgr.Framework.Store.Linked("ContactCompany", ID).FirstOrDefault(); }
         }
 
         public Act.Framework.Companies.CompanyList GetCompanies(SortCriteria[] sorts)
         {
-            var f = Manager.Framework;
+            var f = Mgr.Framework;
             return new Act.Framework.Companies.CompanyList(f.Companies, f.Companies.ByIds(f.Store.Linked("ContactCompany", ID)));
         }
 
         public Act.Framework.Groups.GroupList GetGroups(SortCriteria[] sorts)
         {
-            var f = Manager.Framework;
+            var f = Mgr.Framework;
             return new Act.Framework.Groups.GroupList(f.Groups, f.Groups.ByIds(f.Store.LinkedTo("GroupContact", ID)));
         }
     }
@@ -87,14 +87,14 @@ namespace Act.Framework.Companies
 
         public Act.Framework.Contacts.ContactList GetContacts(SortCriteria[] sorts)
         {
-            var f = Manager.Framework;
+            var f = Mgr.Framework;
             return new Act.Framework.Contacts.ContactList(f.Contacts, SortCriteria.Sort(f.Contacts.ByIds(f.Store.LinkedTo("ContactCompany", ID)), sorts));
         }
 
         public void AddContacts(Act.Framework.Contacts.ContactList contacts)
         {
-            foreach (var c in contacts) Manager.Framework.Store.Link("ContactCompany", c.ID, ID);
-            Manager.Framework.Store.Save();
+            foreach (var c in contacts) Mgr.Framework.Store.Link("ContactCompany", c.ID, ID);
+            Mgr.Framework.Store.Save();
         }
     }
 
@@ -127,20 +127,20 @@ namespace Act.Framework.Groups
 
         public Act.Framework.Contacts.ContactList GetContacts(SortCriteria[] sorts)
         {
-            var f = Manager.Framework;
+            var f = Mgr.Framework;
             return new Act.Framework.Contacts.ContactList(f.Contacts, SortCriteria.Sort(f.Contacts.ByIds(f.Store.Linked("GroupContact", ID)), sorts));
         }
 
         public void AddContacts(Act.Framework.Contacts.ContactList contacts)
         {
-            foreach (var c in contacts) Manager.Framework.Store.Link("GroupContact", ID, c.ID);
-            Manager.Framework.Store.Save();
+            foreach (var c in contacts) Mgr.Framework.Store.Link("GroupContact", ID, c.ID);
+            Mgr.Framework.Store.Save();
         }
 
         public void RemoveContacts(Act.Framework.Contacts.ContactList contacts)
         {
-            foreach (var c in contacts) Manager.Framework.Store.Unlink("GroupContact", ID, c.ID);
-            Manager.Framework.Store.Save();
+            foreach (var c in contacts) Mgr.Framework.Store.Unlink("GroupContact", ID, c.ID);
+            Mgr.Framework.Store.Save();
         }
     }
 
@@ -177,7 +177,7 @@ namespace Act.Framework.Opportunities
         /// <summary>The stage the opportunity is in (its STAGEID field); setting it moves the opportunity.</summary>
         public Stage Stage
         {
-            get { return Fields["STAGEID"] is Guid g ? Manager.Framework.StageManager.GetStage(g) : null; }
+            get { return Fields["STAGEID"] is Guid g ? Mgr.Framework.StageManager.GetStage(g) : null; }
             set { Fields["STAGEID"] = value == null ? (object)null : value.ID; }
         }
 
@@ -191,7 +191,7 @@ namespace Act.Framework.Opportunities
 
         public Act.Framework.Contacts.ContactList GetContacts(SortCriteria[] sorts)
         {
-            var f = Manager.Framework;
+            var f = Mgr.Framework;
             return new Act.Framework.Contacts.ContactList(f.Contacts, SortCriteria.Sort(f.Contacts.ByIds(f.Store.Linked("OpportunityContact", ID)), sorts));
         }
 
@@ -199,15 +199,15 @@ namespace Act.Framework.Opportunities
         internal override void OnUpdated(bool isNew, Dictionary<string, object> changedFrom)
         {
             if (isNew || !changedFrom.ContainsKey("STAGEID")) return;
-            var h = Manager.Framework.Histories.CreateHistory(this, "Stage changed", "Stage changed to " + Stage + ". ");
+            var h = Mgr.Framework.Histories.CreateHistory(this, "Stage changed", "Stage changed to " + Stage + ". ");
             h.Fields["HistoryTypeID"] = 61;
             h.Update();
         }
 
         public void AddContacts(Act.Framework.Contacts.ContactList contacts)
         {
-            foreach (var c in contacts) Manager.Framework.Store.Link("OpportunityContact", ID, c.ID);
-            Manager.Framework.Store.Save();
+            foreach (var c in contacts) Mgr.Framework.Store.Link("OpportunityContact", ID, c.ID);
+            Mgr.Framework.Store.Save();
         }
     }
 
@@ -239,13 +239,13 @@ namespace Act.Framework.Opportunities
     public partial class Process
     {
         internal DataRow Row;
-        internal StageManager Manager;
+        internal StageManager Mgr;
 
         public Guid ID { get { return (Guid)Row["ID"]; } }
         public string Name { get { return Convert.ToString(Row["NAME"]); } }
         public string Description { get { return Convert.ToString(Row["DESCRIPTION"]); } }
         public ProcessStatus Status { get { return Row["STATUS"] is int i ? (ProcessStatus)i : ProcessStatus.Active; } }
-        public Stage[] Stages { get { return Manager.StagesOf(ID); } }
+        public Stage[] Stages { get { return Mgr.StagesOf(ID); } }
         public override string ToString() { return Name; }
         public override bool Equals(object obj) { return obj is Process p && p.ID == ID; }
         public override int GetHashCode() { return ID.GetHashCode(); }
@@ -254,14 +254,14 @@ namespace Act.Framework.Opportunities
     public partial class Stage
     {
         internal DataRow Row;
-        internal StageManager Manager;
+        internal StageManager Mgr;
 
         public Guid ID { get { return (Guid)Row["ID"]; } }
         public string Name { get { return Convert.ToString(Row["NAME"]); } }
         public string Description { get { return Convert.ToString(Row["DESCRIPTION"]); } }
         public int Number { get { return Row["NUMBER"] is int i ? i : 0; } }
         public int Probability { get { return Row["PROBABILITY"] is int i ? i : 0; } }
-        public Process Process { get { return Row["PROCESSID"] is Guid g ? Manager.GetProcess(g) : null; } }
+        public Process Process { get { return Row["PROCESSID"] is Guid g ? Mgr.GetProcess(g) : null; } }
         public override string ToString() { return Name; }
         public override bool Equals(object obj) { return obj is Stage s && s.ID == ID; }
         public override int GetHashCode() { return ID.GetHashCode(); }
@@ -289,7 +289,7 @@ namespace Act.Framework.Opportunities
         {
             get
             {
-                return _fwk.Store.Table("Process").Rows.Cast<DataRow>().Select(r => new Process { Row = r, Manager = this })
+                return _fwk.Store.Table("Process").Rows.Cast<DataRow>().Select(r => new Process { Row = r, Mgr = this })
                     .OrderBy(p => p.Name).ToArray();
             }
         }
@@ -297,20 +297,20 @@ namespace Act.Framework.Opportunities
         public Process GetProcess(Guid id)
         {
             DataRow r = _fwk.Store.Find("Process", id);
-            return r == null ? null : new Process { Row = r, Manager = this };
+            return r == null ? null : new Process { Row = r, Mgr = this };
         }
 
         public Stage GetStage(Guid id)
         {
             DataRow r = _fwk.Store.Find("Stage", id);
-            return r == null ? null : new Stage { Row = r, Manager = this };
+            return r == null ? null : new Stage { Row = r, Mgr = this };
         }
 
         public Stage[] GetStages() { return AllStages().ToArray(); }
 
         internal IEnumerable<Stage> AllStages()
         {
-            return _fwk.Store.Table("Stage").Rows.Cast<DataRow>().Select(r => new Stage { Row = r, Manager = this }).OrderBy(s => s.Number);
+            return _fwk.Store.Table("Stage").Rows.Cast<DataRow>().Select(r => new Stage { Row = r, Mgr = this }).OrderBy(s => s.Number);
         }
 
         internal Stage[] StagesOf(Guid processId)
@@ -333,9 +333,9 @@ namespace Act.Framework.Histories
 
         internal override void OnUpdated(bool isNew, Dictionary<string, object> changedFrom)
         {
-            foreach (Guid id in NewRegarding) Manager.Framework.Store.Link("HistoryOf", ID, id);
+            foreach (Guid id in NewRegarding) Mgr.Framework.Store.Link("HistoryOf", ID, id);
             NewRegarding.Clear();
-            if (isNew) ((HistoryManager)Manager).RaiseCreated(this);
+            if (isNew) ((HistoryManager)Mgr).RaiseCreated(this);
         }
     }
 
@@ -495,7 +495,7 @@ namespace Act.Framework.Users
         /// <summary>The user's own contact record ("My Record").</summary>
         public Act.Framework.Contacts.Contact Contact
         {
-            get { return Fields["CONTACTID"] is Guid g ? Manager.Framework.Contacts.ById(g) : null; }
+            get { return Fields["CONTACTID"] is Guid g ? Mgr.Framework.Contacts.ById(g) : null; }
         }
     }
 

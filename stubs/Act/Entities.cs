@@ -14,7 +14,7 @@ namespace Act.Framework.Entities
     public abstract partial class Entity
     {
         internal DataRow Row;
-        internal MutableEntityManager Manager;
+        internal MutableEntityManager Mgr;
 
         public Guid ID
         {
@@ -23,7 +23,7 @@ namespace Act.Framework.Entities
 
         public override string ToString()
         {
-            return Convert.ToString(this is MutableEntity me ? me.Fields[me.Manager.NameColumn] : ID.ToString());
+            return Convert.ToString(this is MutableEntity me ? me.Fields[me.Mgr.NameColumn] : ID.ToString());
         }
     }
 }
@@ -58,7 +58,7 @@ namespace Act.Framework.MutableEntities
         /// <summary>Writes the pending field values to the record and saves the data file.</summary>
         public virtual void Update()
         {
-            ActFramework fwk = Manager.Framework;
+            ActFramework fwk = Mgr.Framework;
             bool isNew = IsNew;
             if (isNew)
             {
@@ -89,7 +89,7 @@ namespace Act.Framework.MutableEntities
         public virtual void Delete()
         {
             if (IsNew) return;
-            ActFramework fwk = Manager.Framework;
+            ActFramework fwk = Mgr.Framework;
             Guid id = ID;
             Row.Delete();
             Row.Table.AcceptChanges();
@@ -116,7 +116,7 @@ namespace Act.Framework.MutableEntities
 
             private DataColumn ColumnOf(string name)
             {
-                FieldDescriptor fd = _owner.Manager.FindDescriptor(name);
+                FieldDescriptor fd = _owner.Mgr.FindDescriptor(name);
                 if (fd == null) throw new ArgumentException("No field named " + name + " in " + _owner.Row.Table.TableName);
                 return fd.Column;
             }
@@ -143,7 +143,7 @@ namespace Act.Framework.MutableEntities
 
             private DataColumn ColumnFor(FieldDescriptor fd)
             {
-                if (fd.Column.Table == _owner.Row.Table) return fd.Column;
+                if (fd.Column != null && fd.Column.Table == _owner.Row.Table) return fd.Column;
                 return ColumnOf(fd.ColumnName);
             }
 
@@ -255,14 +255,14 @@ namespace Act.Framework.MutableEntities
         {
             MutableEntity e = NewEntity();
             e.Row = r;
-            e.Manager = this;
+            e.Mgr = this;
             return e;
         }
 
         internal MutableEntity CreateNew()
         {
             MutableEntity e = NewEntity();
-            e.Manager = this;
+            e.Mgr = this;
             e.Row = Table.NewRow();
             e.Row["ID"] = Guid.NewGuid();
             return e;
@@ -300,13 +300,13 @@ namespace Act.Framework.MutableEntities
     public partial class MutableEntityList<T> : BindingList<T>, ITypedList where T : MutableEntity
     {
         private readonly FieldDescriptorCollection _fieldDescriptors = new FieldDescriptorCollection();
-        internal MutableEntityManager Manager;
+        internal MutableEntityManager Mgr;
 
         public MutableEntityList() { }
 
         internal MutableEntityList(MutableEntityManager manager, IEnumerable<MutableEntity> items) : base(items.Cast<T>().ToList())
         {
-            Manager = manager;
+            Mgr = manager;
             AllowNew = true;
         }
 
@@ -316,8 +316,8 @@ namespace Act.Framework.MutableEntities
 
         protected override object AddNewCore()
         {
-            if (Manager == null) return base.AddNewCore();
-            T e = (T)Manager.CreateNew();
+            if (Mgr == null) return base.AddNewCore();
+            T e = (T)Mgr.CreateNew();
             InitNew(e);
             Add(e);
             return e;
@@ -327,9 +327,9 @@ namespace Act.Framework.MutableEntities
 
         public PropertyDescriptorCollection GetItemProperties(PropertyDescriptor[] listAccessors)
         {
-            IEnumerable<FieldDescriptor> fds = _fieldDescriptors.Count > 0 || Manager == null
+            IEnumerable<FieldDescriptor> fds = _fieldDescriptors.Count > 0 || Mgr == null
                 ? _fieldDescriptors
-                : Manager.AllDescriptors();
+                : Mgr.AllDescriptors();
             return new PropertyDescriptorCollection(fds.Cast<PropertyDescriptor>().ToArray());
         }
 

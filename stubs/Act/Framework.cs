@@ -51,6 +51,7 @@ namespace Act.Framework
         public Act.Framework.Features.FeatureManager Features { get; private set; }
         public Act.Framework.SupplementalFiles.SupplementalFileManager SupplementalFileManager { get; private set; }
         public FieldManager Fields { get; private set; }
+        public Act.Framework.Security.SessionManager SessionManager { get; private set; }
 
         // Columns a data file's tables hold at least (more come from the file itself).
         private static readonly string[][] Schema =
@@ -58,12 +59,18 @@ namespace Act.Framework
             new[] { "Contact", "NAME:Contact", "FIRSTNAME:First Name", "LASTNAME:Last Name", "COMPANY:Company", "TITLE:Title", "PHONE:Phone", "EMAIL:Email 1", "CITY:City" },
             new[] { "Company", "NAME:Name", "PHONE:Phone", "CITY:City", "WEBSITE:Web Site" },
             new[] { "Group", "NAME:Name", "DESCRIPTION:Description" },
-            new[] { "Opportunity", "NAME:Name", "STAGEID:Stage#Guid", "STATUS:Status#Int32", "TOTAL:Total#Decimal", "PROBABILITY:Probability#Int32", "CLOSEDATE:Estimated Close Date#DateTime" },
-            new[] { "History", "Regarding:Regarding", "Details:Details", "StartTime:Date#DateTime", "OccurDate:Occur Date#DateTime", "Duration:Duration#Int32", "HistoryTypeID:Type#Int32" },
+            new[] { "Opportunity", "NAME:Name", "STAGEID:Stage#Guid", "STATUS:Status#Int32", "TOTAL:Total#Decimal", "PROBABILITY:Probability#Int32", "CLOSEDATE:Estimated Close Date#DateTime", "OPENDATE:Open Date#DateTime", "ACTUALCLOSEDATE:Actual Close Date#DateTime", "USER5:User 5" },
+            new[] { "History", "Regarding:Regarding", "Details:Details", "StartTime:Date#DateTime", "EndTime:End Time#DateTime", "OccurDate:Occur Date#DateTime", "Duration:Duration#Int32", "HistoryTypeID:Type#Int32" },
             new[] { "Note", "NoteText:Note", "ManageDate:Date#DateTime" },
-            new[] { "Activity", "Regarding:Regarding", "StartTime:Start Time#DateTime", "EndTime:End Time#DateTime", "Duration:Duration#Int32", "ActivityType:Type", "Priority:Priority", "Cleared:Cleared#Boolean" },
+            new[] { "Activity", "Regarding:Regarding", "StartTime:Start Time#DateTime", "EndTime:End Time#DateTime", "Duration:Duration#Int32", "ActivityType:Type", "Priority:Priority", "Cleared:Cleared#Boolean", "Timeless:Timeless#Boolean", "Location:Location", "Details:Details" },
             new[] { "Product", "NAME:Name", "ITEMNUMBER:Item Number", "PRICE:Price#Decimal", "COST:Cost#Decimal" },
             new[] { "User", "NAME:Name", "PASSWORD:Password", "ROLE:Role", "STATUS:Status", "CONTACTID:Contact#Guid" },
+            new[] { "ActivityType", "NAME:Name", "NUMBER:Number#Int32" },
+            new[] { "ActivityPriority", "NAME:Name", "NUMBER:Number#Int32" },
+            new[] { "HistoryType", "NAME:Name", "NUMBER:Number#Int32" },
+            new[] { "PickList", "NAME:Name", "VALUE:Value", "DESCRIPTION:Description" },
+            new[] { "Preference", "NAME:Name", "VALUE:Value" },
+            new[] { "OpportunityProduct", "OPPORTUNITYID:Opportunity#Guid", "PRODUCTID:Product#Guid", "NAME:Name", "QUANTITY:Quantity#Decimal", "PRICE:Price#Decimal", "TOTAL:Total#Decimal" },
         };
 
         /// <summary>Opens the data file (made empty when missing) and logs the user on.</summary>
@@ -99,6 +106,7 @@ namespace Act.Framework
             Features = new Act.Framework.Features.FeatureManager(this);
             SupplementalFileManager = new Act.Framework.SupplementalFiles.SupplementalFileManager(this);
             Fields = new FieldManager(this);
+            SessionManager = new Act.Framework.Security.SessionManager(this);
 
             Act.Framework.Users.User user = Users.GetUser(userName);
             if (user == null && Users.GetAllUsers().Length == 0)

@@ -102,7 +102,7 @@ namespace Act.UI
             IList l = List;
             _position.Text = _shown == null ? "no records" : (l.IndexOf(_shown) + 1) + " of " + l.Count + ": " + _shown;
             if (_shown == null) return;
-            foreach (var fd in _shown.Manager.AllDescriptors())
+            foreach (var fd in _shown.Mgr.AllDescriptors())
             {
                 int i = _fields.Rows.Add(fd.DisplayName, _shown.Fields[fd]);
                 _fields.Rows[i].Tag = fd;
