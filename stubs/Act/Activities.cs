@@ -67,7 +67,11 @@ namespace Act.Framework.Activities
     public enum RecurrenceFrequency { RecurrenceNone, Daily, Weekly, Monthly, Yearly }
     public enum ActivityInvitationStatus { None, Accepted, Declined, Tentative, Pending }
 
-    public partial class ActivityType : Act.Framework.ReferenceItem { }
+    public partial class ActivityType : Act.Framework.ReferenceItem
+    {
+        public int ActivityTypeId { get { return ID; } }
+        public bool IsActive { get { return !(Row.Table.Columns.Contains("INACTIVE") && Row["INACTIVE"] is bool b && b); } }
+    }
     public partial class ActivityPriority : Act.Framework.ReferenceItem { }
 
     /// <summary>A contact an activity is with.</summary>

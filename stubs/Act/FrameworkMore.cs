@@ -34,10 +34,33 @@ namespace Act.Framework
     }
 }
 
+namespace Act.Framework.Synchronization.Utils
+{
+    public enum SyncDBStatus { Active, DeActivated }
+}
+
 namespace Act.Framework.Synchronization
 {
+    /// <summary>A remote database synchronising with this one (rows of the SyncDB table when present).</summary>
+    public partial class SyncDB
+    {
+        internal DataRow Row;
+        public Guid SyncDBID { get { return (Guid)Row["ID"]; } }
+        public string Name { get { return Convert.ToString(Row["NAME"]); } }
+        public string DBName { get { return Name; } }
+        public DateTime LastSuccessSyncDate { get { return Row.Table.Columns.Contains("LASTSYNC") && Row["LASTSYNC"] is DateTime d ? d : DateTime.MinValue; } }
+        public Act.Framework.Synchronization.Utils.SyncDBStatus SyncDBStatus { get { return Convert.ToString(Row["STATUS"]) == "DeActivated" ? Act.Framework.Synchronization.Utils.SyncDBStatus.DeActivated : Act.Framework.Synchronization.Utils.SyncDBStatus.Active; } }
+        public override string ToString() { return Name; }
+    }
+
     public partial class SynchronizationManager
     {
+        public SyncDB[] GetAllSubDBs()
+        {
+            if (!_fwk.Store.HasTable("SyncDB")) return new SyncDB[0];
+            return _fwk.Store.Table("SyncDB").Rows.Cast<DataRow>().Select(r => new SyncDB { Row = r }).ToArray();
+        }
+
         private readonly ActFramework _fwk;
         internal SynchronizationManager(ActFramework fwk) { _fwk = fwk; }
 
@@ -228,7 +251,7 @@ namespace Act.Framework.Opportunities
         public string Manager { get { return Convert.ToString(Fields["RECORDMANAGER"]); } }
 
         /// <summary>The opportunity's field values in column order.</summary>
-        public object[] OpportunityFields { get { return Row.Table.Columns.Cast<DataColumn>().Select(c => Fields[c.ColumnName] ?? "").ToArray(); } }
+        public System.Collections.ArrayList OpportunityFields { get { return new System.Collections.ArrayList(Row.Table.Columns.Cast<DataColumn>().Select(c => Fields[c.ColumnName] ?? "").ToArray()); } }
 
         public OpportunityProduct[] GetProducts(SortCriteria[] sorts)
         {

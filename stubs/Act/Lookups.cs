@@ -42,6 +42,7 @@ namespace Act.Framework.Lookups
     public partial class CriteriaColumn
     {
         internal CriteriaColumn(FieldDescriptor fd) { FieldDescriptor = fd; }
+        public Act.Framework.MetaData.Column Column { get { return new Act.Framework.MetaData.Column(FieldDescriptor); } }
         public FieldDescriptor FieldDescriptor { get; }
         public string TableName { get { return FieldDescriptor.TableName; } }
         public string ColumnName { get { return FieldDescriptor.ColumnName; } }
@@ -227,6 +228,35 @@ namespace Act.Framework.Lookups
             Validate(criteria);
             var m = _fwk.Groups;
             return new GroupLookup(s => new Act.Framework.Groups.GroupList(m, m.Query(e => Criteria.Matches(criteria, e), s, null)));
+        }
+
+        public void ValidateCriteria(Criteria[] criteria) { Validate(criteria); }
+
+        public Act.Framework.Companies.CompanyList LookupCompaniesReplace(Criteria[] criteria)
+        {
+            Validate(criteria);
+            var m = _fwk.Companies;
+            return new Act.Framework.Companies.CompanyList(m, m.Query(e => Criteria.Matches(criteria, e), null, null));
+        }
+
+        /// <summary>Reads criteria saved as XML (Criteria elements with the row's properties as attributes).</summary>
+        public Criteria[] LoadLookupCriteria(System.IO.Stream stream)
+        {
+            var doc = System.Xml.Linq.XDocument.Load(stream);
+            var rows = new List<Criteria>();
+            foreach (var x in doc.Descendants("Criteria"))
+            {
+                string field = (string)x.Attribute("Field");
+                FieldDescriptor fd = new[] { (MutableEntityManager)_fwk.Contacts, _fwk.Companies, _fwk.Groups, _fwk.Opportunities }
+                    .Select(m => m.FindDescriptor(field)).FirstOrDefault(f => f != null);
+                if (fd == null) throw new CriteriaValidationException("Unknown field " + field);
+                rows.Add(new Criteria(
+                    (LogicalOperator)Enum.Parse(typeof(LogicalOperator), (string)x.Attribute("LogicalOperator") ?? "And"),
+                    (byte)((int?)x.Attribute("LeftParentheses") ?? 0), (byte)((int?)x.Attribute("RightParentheses") ?? 0),
+                    new CriteriaColumn(fd), (OperatorEnum)Enum.Parse(typeof(OperatorEnum), (string)x.Attribute("Operator") ?? "EqualTo"),
+                    (string)x.Attribute("Value"), (string)x.Attribute("Value2")));
+            }
+            return rows.ToArray();
         }
 
         public OpportunityLookup LookupOpportunitiesReplace(Criteria[] criteria)
