@@ -86,6 +86,21 @@ namespace Act.Framework.Activities
 
     public partial interface IActivityFilterCriteria : IFilterCriteria { }
 
+    public partial interface IActivity
+    {
+        Guid ActivityId { get; }
+        string Regarding { get; set; }
+        DateTime StartTime { get; set; }
+    }
+
+    public partial class ActivityContactCollection : List<ActivityContact>
+    {
+        public void Add(Act.Framework.Contacts.Contact contact) { Add(new ActivityContact(contact)); }
+    }
+
+    /// <summary>A new activity made by CreateActivity; Update saves it.</summary>
+    public partial class ActivityTemplate : Activity { }
+
     public partial class ActivityInFilterCriteria : InFilterCriteria, IActivityFilterCriteria
     {
         public ActivityInFilterCriteria(ActivityFieldDescriptor fieldDescriptor, Array values) : base(fieldDescriptor, values) { }
@@ -139,7 +154,7 @@ namespace Act.Framework.Activities
         public ActivitySortCriteria(FieldDescriptor fieldDescriptor, ListSortDirection direction) : base(fieldDescriptor, direction) { }
     }
 
-    public partial class Activity
+    public partial class Activity : IActivity
     {
         public bool IsCleared { get { return Fields["Cleared"] is bool b && b; } set { Fields["Cleared"] = value; } }
         public bool Timeless { get { return Fields["Timeless"] is bool b && b; } }
@@ -157,14 +172,56 @@ namespace Act.Framework.Activities
             set { Fields["Priority"] = value == null ? null : value.Name; }
         }
 
-        public ActivityContact[] ActivityContacts
+        private ActivityContactCollection _contacts;
+
+        /// <summary>The contacts the activity is with; contacts added are linked when the activity is saved.</summary>
+        public ActivityContactCollection ActivityContacts
         {
-            get { return Mgr.Framework.Contacts.ByIds(Act.Framework.Regarding.Of(this, "ActivityContact")).Select(c => new ActivityContact((Act.Framework.Contacts.Contact)c)).ToArray(); }
+            get
+            {
+                if (_contacts == null)
+                {
+                    _contacts = new ActivityContactCollection();
+                    if (!IsNew)
+                        _contacts.AddRange(Mgr.Framework.Contacts.ByIds(Act.Framework.Regarding.Of(this, "ActivityContact")).Select(c => new ActivityContact((Act.Framework.Contacts.Contact)c)));
+                }
+                return _contacts;
+            }
+        }
+
+        public string Details { get { return Convert.ToString(Fields["Details"]); } set { Fields["Details"] = value; } }
+        public Guid ActivityId { get { return ID; } }
+
+        internal override void OnUpdated(bool isNew, Dictionary<string, object> changedFrom)
+        {
+            if (_contacts != null)
+                foreach (ActivityContact c in _contacts) Mgr.Framework.Store.Link("ActivityContact", ID, c.Key);
+            var m = (ActivityManager)Mgr;
+            if (isNew) m.RaiseCreated(this);
+            if (changedFrom.ContainsKey("Cleared") && IsCleared) m.RaiseCleared(this);
         }
     }
 
     public partial class ActivityManager
     {
+        public delegate void ActivityEventHandler(IActivity activity);
+        public event ActivityEventHandler CreateActivityComplete;
+        public event ActivityEventHandler ActivityCleared;
+
+        internal void RaiseCreated(Activity a) { CreateActivityComplete?.Invoke(a); }
+        internal void RaiseCleared(Activity a) { ActivityCleared?.Invoke(a); }
+
+        /// <summary>A new activity of the type, times and scheduling user; saved by its Update.</summary>
+        public ActivityTemplate CreateActivity(ActivityType type, DateTime start, DateTime end, Guid scheduledBy)
+        {
+            var a = new ActivityTemplate { Row = Table.NewRow(), Mgr = this };
+            a.Row["ID"] = Guid.NewGuid();
+            a.Type = type;
+            a.StartTime = start;
+            a.EndTime = end;
+            return a;
+        }
+
         public ActivityType[] GetActivityTypes() { return Act.Framework.ReferenceItem.All<ActivityType>(Framework, "ActivityType"); }
         public ActivityType GetActivityType(int id) { return GetActivityTypes().FirstOrDefault(t => t.ID == id); }
         public ActivityType GetActivityType(StandardActivityType type) { return GetActivityType((int)type); }
@@ -257,6 +314,25 @@ namespace Act.Framework.Histories
     public partial class History
     {
         public DateTime EndTime { get { return Fields["EndTime"] is DateTime d ? d : DateTime.MinValue; } set { Fields["EndTime"] = value; } }
+        public Guid ManageUserID { get; set; }
+        public Guid CreateUserID { get; set; }
+
+        /// <summary>A file attached to the history (its path kept in the ATTACHMENT column).</summary>
+        public Act.Framework.SupplementalFiles.Attachment Attachment
+        {
+            get { string p = Row.Table.Columns.Contains("ATTACHMENT") ? Convert.ToString(Fields["ATTACHMENT"]) : ""; return p.Length == 0 ? null : new Act.Framework.SupplementalFiles.Attachment(p); }
+            set
+            {
+                if (!Row.Table.Columns.Contains("ATTACHMENT")) Mgr.Framework.Store.AddColumn("History", "ATTACHMENT", "Attachment", typeof(string));
+                Fields["ATTACHMENT"] = value == null ? null : value.FilePath;
+            }
+        }
+
+        public override void Delete()
+        {
+            base.Delete();
+            ((HistoryManager)Mgr).RaiseDeleted(this);
+        }
 
         public HistoryType HistoryType
         {
@@ -272,6 +348,12 @@ namespace Act.Framework.Histories
 
     public partial class HistoryManager
     {
+        public event EventHandler HistoryDeleted;
+
+        public HistoryType GetHistoryType(string name) { return GetHistoryTypes().FirstOrDefault(t => string.Equals(t.Name, name, StringComparison.OrdinalIgnoreCase)); }
+        public HistoryType GetHistoryType(int id) { return GetHistoryTypes().FirstOrDefault(t => t.ID == id); }
+        internal void RaiseDeleted(History h) { HistoryDeleted?.Invoke(h, EventArgs.Empty); }
+
         public HistoryType[] GetHistoryTypes() { return Act.Framework.ReferenceItem.All<HistoryType>(Framework, "HistoryType"); }
         public void DeleteHistory(History history) { history.Delete(); }
         public void DeleteHistories(History[] histories) { foreach (History h in histories) h.Delete(); }

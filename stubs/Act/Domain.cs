@@ -195,9 +195,16 @@ namespace Act.Framework.Opportunities
             return new Act.Framework.Contacts.ContactList(f.Contacts, SortCriteria.Sort(f.Contacts.ByIds(f.Store.Linked("OpportunityContact", ID)), sorts));
         }
 
+        public override void Delete()
+        {
+            base.Delete();
+            ((OpportunityManager)Mgr).RaiseDeleted(this);
+        }
+
         /// <summary>A stage change is recorded as a history of the opportunity (type 61).</summary>
         internal override void OnUpdated(bool isNew, Dictionary<string, object> changedFrom)
         {
+            if (isNew) ((OpportunityManager)Mgr).RaiseAdded(this);
             if (isNew || !changedFrom.ContainsKey("STAGEID")) return;
             var h = Mgr.Framework.Histories.CreateHistory(this, "Stage changed", "Stage changed to " + Stage + ". ");
             h.Fields["HistoryTypeID"] = 61;

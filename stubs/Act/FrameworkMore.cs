@@ -114,7 +114,7 @@ namespace Act.Framework.PickLists
 
     public partial class PickListItem
     {
-        internal PickListItem(string value, string description) { Value = value; Description = description; }
+        public PickListItem(string value, string description) { Value = value; Description = description; }
         public string Value { get; }
         public string Description { get; }
         public override string ToString() { return Value; }
@@ -123,10 +123,10 @@ namespace Act.Framework.PickLists
     /// <summary>The values a field offers (rows of the PickList table with its name).</summary>
     public partial class PickList
     {
-        internal PickList(string name, PickListItem[] items) { Name = name; Items = items; }
+        internal PickList(string name, IEnumerable<PickListItem> items, PickListType type) { Name = name; Items = new List<PickListItem>(items); Type = type; }
         public string Name { get; }
-        public PickListItem[] Items { get; }
-        public PickListType Type { get { return PickListType.Character; } }
+        public List<PickListItem> Items { get; }
+        public PickListType Type { get; }
     }
 
     public partial class PickListManager
@@ -140,7 +140,24 @@ namespace Act.Framework.PickLists
             var items = _fwk.Store.Table("PickList").Rows.Cast<DataRow>()
                 .Where(r => string.Equals(Convert.ToString(r["NAME"]), name, StringComparison.OrdinalIgnoreCase))
                 .Select(r => new PickListItem(Convert.ToString(r["VALUE"]), Convert.ToString(r["DESCRIPTION"]))).ToArray();
-            return items.Length == 0 ? null : new PickList(name, items);
+            return items.Length == 0 ? null : new PickList(name, items, PickListType.Character);
+        }
+
+        /// <summary>A new empty pick list; UpdatePickList saves its items.</summary>
+        public PickList CreatePickList(PickListType type, string name) { return new PickList(name, new PickListItem[0], type); }
+
+        /// <summary>Replaces the stored items of the pick list with its current ones.</summary>
+        public void UpdatePickList(PickList pickList)
+        {
+            DataTable t = _fwk.Store.Table("PickList");
+            foreach (DataRow r in t.Rows.Cast<DataRow>().Where(r => string.Equals(Convert.ToString(r["NAME"]), pickList.Name, StringComparison.OrdinalIgnoreCase)).ToList()) t.Rows.Remove(r);
+            foreach (PickListItem i in pickList.Items)
+            {
+                DataRow r = t.NewRow();
+                r["ID"] = Guid.NewGuid(); r["NAME"] = pickList.Name; r["VALUE"] = i.Value; r["DESCRIPTION"] = i.Description; r["CREATEDATE"] = DateTime.Now;
+                t.Rows.Add(r);
+            }
+            _fwk.Store.Save();
         }
 
         /// <summary>The pick list of a field, or null when it has none.</summary>

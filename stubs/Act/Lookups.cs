@@ -232,11 +232,11 @@ namespace Act.Framework.Lookups
 
         public void ValidateCriteria(Criteria[] criteria) { Validate(criteria); }
 
-        public Act.Framework.Companies.CompanyList LookupCompaniesReplace(Criteria[] criteria)
+        public CompanyLookup LookupCompaniesReplace(Criteria[] criteria)
         {
             Validate(criteria);
             var m = _fwk.Companies;
-            return new Act.Framework.Companies.CompanyList(m, m.Query(e => Criteria.Matches(criteria, e), null, null));
+            return new CompanyLookup(s => new Act.Framework.Companies.CompanyList(m, m.Query(e => Criteria.Matches(criteria, e), s, null)));
         }
 
         /// <summary>Reads criteria saved as XML (Criteria elements with the row's properties as attributes).</summary>

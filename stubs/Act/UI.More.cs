@@ -202,6 +202,13 @@ namespace Act.UI
             return new[] { new LayoutFileInfo(kind, kind + " Layout") };
         }
 
+        /// <summary>The layout of the shown detail view when it is of the kind asked; otherwise the kind's layout.</summary>
+        public LayoutFileInfo GetCurrentLayout(LayoutType type)
+        {
+            LayoutFileInfo current = GetCurrentLayout();
+            return current != null && current.layoutType == type ? current : GetAvailableLayouts(type)[0];
+        }
+
         /// <summary>Loads the layout into the current detail view of its kind; false when no such view is shown.</summary>
         public bool SetCurrentLayout(LayoutFileInfo layout)
         {
@@ -261,6 +268,7 @@ namespace Act.UI.LayoutDesigner
     public partial class LayoutFileInfo
     {
         public string layoutName { get { return Name; } }
+        public string fileName { get { return Name + ".cly"; } }
     }
 }
 
@@ -269,6 +277,13 @@ namespace Act.UI.Core
     public partial class CommandBarButton
     {
         public Image LargeImage { get; set; }
+        public Image SmallImage { get { return Image; } set { Image = value; } }
+        public bool HasSeparator { get { return BeginGroup; } set { BeginGroup = value; } }
+    }
+
+    public partial class CommandBarControl
+    {
+        public bool ContainsSubItem(string command) { return SubItems.Any(c => string.Equals(c.Command ?? c.Name, command, StringComparison.OrdinalIgnoreCase)); }
     }
 
     public partial class CommandBar

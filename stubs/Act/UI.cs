@@ -385,7 +385,7 @@ namespace Act.UI
 
 namespace Act.UI.LayoutDesigner
 {
-    public enum LayoutType { Contact, Company, Group, Opportunity, ContactDetail, CompanyDetail, GroupDetail, OpportunityDetail, ContactDetails }
+    public enum LayoutType { Contact, Company, Group, Opportunity, ContactDetail, CompanyDetail, GroupDetail, OpportunityDetail, ContactDetails, ActLayout, ActWebAccess, ActGo, ActOnlineServices, GetPreviousCurrent }
 
     public partial class LayoutFileInfo
     {
