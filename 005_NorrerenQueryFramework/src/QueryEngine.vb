@@ -357,6 +357,8 @@ Public Class QueryEngine
             Dim BQSerializer As New XmlSerializer(GetType(BaseQuery))
             Dim BQsb As New StringBuilder
             Dim BQsw As StringWriter = New StringWriter(BQsb)
+            ' The XML is cut below at offsets that count a CR LF line end, on every platform.
+            BQsw.NewLine = vbCrLf
             BQSerializer.Serialize(BQsw, QueryItems.BaseQuery)
             BQsb.Replace("<?xml version=""1.0"" encoding=""utf-16""?>", "")
             BQsb.Remove(0, 2)
@@ -365,6 +367,7 @@ Public Class QueryEngine
             Dim qiSerializer As New XmlSerializer(GetType(QueryItemsList), New System.Type() {GetType(QueryItem), GetType(Table), GetType(Field), GetType(BaseQuery)})
             Dim sb As New StringBuilder
             Dim sw As StringWriter = New StringWriter(sb)
+            sw.NewLine = vbCrLf
             qiSerializer.Serialize(sw, QueryItems)
             sb.Remove(0, sb.ToString.IndexOf(">") + 3)
 

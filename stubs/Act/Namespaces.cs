@@ -5,7 +5,7 @@ namespace Act.ComponentModel { internal static partial class NamespaceMarker { }
 namespace Act.ComponentModel.Core { internal static partial class NamespaceMarker { } }
 namespace Act.Controls { internal static partial class NamespaceMarker { } }
 namespace Act.Data { internal static partial class NamespaceMarker { } }
-namespace Act.Data.ActDb { internal static partial class NamespaceMarker { } }
+// Act.Data.ActDb is left out: to VB it is the same name as the class Act.Data.ACTDB (005 calls it) and makes it ambiguous.
 namespace Act.Data.MetaData { internal static partial class NamespaceMarker { } }
 namespace Act.DatabaseScripting { internal static partial class NamespaceMarker { } }
 namespace Act.DesignManager { internal static partial class NamespaceMarker { } }
