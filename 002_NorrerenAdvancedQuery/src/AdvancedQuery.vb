@@ -276,6 +276,8 @@ Public Class AdvancedQuery
 	End Sub
 
 	Private Sub btnShowSQL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowSQL.Click
+		' The SQL pane sits beside the results and shows the SQL of the last preview.
+		Me.SplitContainer2.Panel2Collapsed = Not Me.btnShowSQL.Checked
 	End Sub
 
 	''' <summary>
