@@ -280,12 +280,18 @@ namespace Infragistics.Win.UltraWinGrid
         {
             get
             {
-                while (index >= _bands.Count && index == 0) Add(new UltraGridBand("Band 0", -1));
+                if (index == 0 && _bands.Count == 0) Add(new UltraGridBand("Band 0", -1) { AutoCreated = true });
                 return _bands[index];
             }
         }
         public UltraGridBand this[string key] { get { return _bands.Find(b => b.Key == key); } }
-        public UltraGridBand Add(UltraGridBand band) { band._layout = _layout; band.Index = _bands.Count; _bands.Add(band); return band; }
+        public UltraGridBand Add(UltraGridBand band)
+        {
+            band._layout = _layout;
+            // A band the designer code adds takes the place of the empty band made on first use.
+            if (_bands.Count == 1 && _bands[0].AutoCreated && _bands[0].Columns.Count == 0 && !band.AutoCreated) _bands.Clear();
+            band.Index = _bands.Count; _bands.Add(band); return band;
+        }
         public void AddRange(object[] bands) { foreach (UltraGridBand b in bands) Add(b); }
         public void Clear() { _bands.Clear(); }
         public UltraGridBand[] All { get { return _bands.ToArray(); } }
@@ -309,6 +315,7 @@ namespace Infragistics.Win.UltraWinGrid
         }
         public string Key { get; set; }
         public int Index { get; internal set; }
+        internal bool AutoCreated;
         public UltraGridLayout Layout { get { return _layout; } }
         public ColumnsCollection Columns { get; private set; }
         public SortedColumnsCollection SortedColumns { get; private set; }
@@ -535,7 +542,15 @@ namespace Infragistics.Win.UltraWinGrid
             if (c._sortIndicator == SortIndicator.Ascending || c._sortIndicator == SortIndicator.Descending) _band.SortedColumns.Mark(c);
             _band.Changed();
         }
-        public void Remove(UltraGridColumn c) { _cols.Remove(c); Reindex(); _band.Changed(); }
+        /// <summary>Removes a column with its sort, summaries and filter.</summary>
+        public void Remove(UltraGridColumn c)
+        {
+            _cols.Remove(c); Reindex();
+            _band.SortedColumns.Unmark(c);
+            foreach (var s in _band.Summaries.List.ToArray()) if (s.SourceColumn == c) _band.Summaries.List.Remove(s);
+            _band.ColumnFilters.Forget(c);
+            _band.Changed();
+        }
         public void Remove(string key) { var c = Find(key); if (c != null) Remove(c); }
         public void RemoveAt(int index) { Remove(_cols[index]); }
         public void ClearUnbound() { _cols.RemoveAll(c => !c.IsBound); Reindex(); _band.Changed(); }
@@ -654,6 +669,7 @@ namespace Infragistics.Win.UltraWinGrid
         public SummarySettings Add(string key, SummaryType type, UltraGridColumn source)
         {
             var s = new SummarySettings(key, type, source) { Band = _band };
+            _list.RemoveAll(x => x.Key == key);
             _list.Add(s); _band.Changed(); return s;
         }
         public SummarySettings Add(string key, SummaryType type, UltraGridColumn source, SummaryPosition position, UltraGridColumn positionColumn) { return Add(key, type, source); }
@@ -799,6 +815,7 @@ namespace Infragistics.Win.UltraWinGrid
         public ColumnFilter this[string key] { get { return this[_band.Columns[key]]; } }
         public ColumnFilter this[int index] { get { return this[_band.Columns[index]]; } }
         public int Count { get { return _band.Columns.Count; } }
+        internal void Forget(UltraGridColumn c) { _filters.Remove(c); }
         public void ClearAllFilters() { foreach (var f in _filters.Values) f.FilterConditions.Clear(); }
         public LogicalOperator LogicalOperator { get; set; }
         internal bool Passes(UltraGridRow row)

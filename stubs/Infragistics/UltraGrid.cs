@@ -403,6 +403,7 @@ namespace Infragistics.Win.UltraWinGrid
                     var gr = r.Tag as UltraGridRow;
                     r.Selected = gr != null && gr.SelectedFlag;
                 }
+                if (_activeRow == null) { try { CurrentCell = null; } catch (InvalidOperationException) { } ClearSelection(); }
                 if (_activeRow != null)
                     foreach (DataGridViewRow r in base.Rows)
                         if (r.Tag == _activeRow) { try { CurrentCell = FirstVisibleCell(r); } catch (InvalidOperationException) { } break; }
@@ -429,6 +430,7 @@ namespace Infragistics.Win.UltraWinGrid
                 var g = r as UltraGridGroupByRow;
                 if (g != null)
                 {
+                    PlainCells(dr);
                     int textCol = _shown.FindIndex(c => !(base.Columns[_shown.IndexOf(c)] is DataGridViewCheckBoxColumn));
                     if (textCol >= 0) dr.Cells[textCol].Value = new string(' ', depth * 4) + (g.Expanded ? "- " : "+ ") + g.Description;
                     dr.ReadOnly = true;
@@ -454,6 +456,14 @@ namespace Infragistics.Win.UltraWinGrid
             }
         }
 
+        /// <summary>Leaves the check boxes of a group or summary row empty.</summary>
+        private static void PlainCells(DataGridViewRow dr)
+        {
+            // (Replacing the cells would be plainer, but Mono's DataGridView loops on it.)
+            for (int i = 0; i < dr.Cells.Count; i++)
+                if (dr.Cells[i] is DataGridViewCheckBoxCell) { dr.Cells[i].Value = null; dr.Cells[i].ReadOnly = true; }
+        }
+
         private void AddTemplateRow()
         {
             int idx = base.Rows.Add();
@@ -466,6 +476,7 @@ namespace Infragistics.Win.UltraWinGrid
             var vals = rows.SummaryValues;
             int idx = base.Rows.Add();
             var dr = base.Rows[idx];
+            PlainCells(dr);
             dr.ReadOnly = true;
             dr.DefaultCellStyle.Font = new Font(Font, FontStyle.Bold);
             _layout.Override.SummaryValueAppearance.ApplyTo(dr.DefaultCellStyle, Font);
