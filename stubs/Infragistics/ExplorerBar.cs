@@ -228,6 +228,9 @@ namespace Infragistics.Win.UltraWinExplorerBar
             Groups = new UltraExplorerBarGroupsCollection(this);
             AutoScroll = true;
             BackColor = SystemColors.Window;
+            // Takes the focus when an item is clicked, so that its KeyPress handlers see the keys.
+            SetStyle(ControlStyles.Selectable, true);
+            TabStop = true;
         }
 
         public UltraExplorerBarGroupsCollection Groups { get; private set; }

@@ -398,15 +398,16 @@ namespace Infragistics.Win.UltraWinGrid
                 AddRows(rows, 0, ref visible);
                 if (addRow && !addOnTop) AddTemplateRow();
                 if (band.Summaries.Count > 0) AddSummaryRow(rows, band);
+                if (_activeRow == null) { try { CurrentCell = null; } catch (InvalidOperationException) { } }
+                else
+                    foreach (DataGridViewRow r in base.Rows)
+                        if (r.Tag == _activeRow) { try { CurrentCell = FirstVisibleCell(r); } catch (InvalidOperationException) { } break; }
+                ClearSelection();
                 foreach (DataGridViewRow r in base.Rows)
                 {
                     var gr = r.Tag as UltraGridRow;
-                    r.Selected = gr != null && gr.SelectedFlag;
+                    if (gr != null && gr.SelectedFlag) r.Selected = true;
                 }
-                if (_activeRow == null) { try { CurrentCell = null; } catch (InvalidOperationException) { } ClearSelection(); }
-                if (_activeRow != null)
-                    foreach (DataGridViewRow r in base.Rows)
-                        if (r.Tag == _activeRow) { try { CurrentCell = FirstVisibleCell(r); } catch (InvalidOperationException) { } break; }
             }
             finally { _filling = false; }
         }
