@@ -669,7 +669,6 @@ Partial Class AdvancedQuery
         'QueryLineBindingSource
         '
         Me.QueryLineBindingSource.DataSource = GetType(Global.Norreren.QueryFramework.QueryItemsList)
-        Me.QueryLineBindingSource.Sort = "Index"
         '
         'AdvancedQuery
         '

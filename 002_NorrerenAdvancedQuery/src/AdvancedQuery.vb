@@ -92,6 +92,8 @@ Public Class AdvancedQuery
 		' The grid is bound to this form's list instance, which the QueryItems setter keeps, so
 		' the binding survives loads.
 		Me.QueryLineBindingSource.DataSource = Me.QueryItems
+		' Sorted once bound to the list: the designer's type-only data source can't be sorted on Mono.
+		Me.QueryLineBindingSource.Sort = "Index"
 
 		' Initial plain text update
 		Me.UpdatePlainText()

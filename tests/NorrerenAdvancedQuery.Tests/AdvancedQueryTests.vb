@@ -1,0 +1,61 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Act.Framework
+Imports Norreren.QueryFramework
+Imports Xunit
+
+Public Class AdvancedQueryTests
+    Implements IDisposable
+
+    Private ReadOnly fwk As ActFramework = NewFramework()
+    Private ReadOnly engine As QueryEngine = NewEngine(fwk)
+    Private ReadOnly saved As String = Path.Combine(Path.GetTempPath(), "querytests-" & Guid.NewGuid().ToString("N") & ".tlq")
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dim file As String = fwk.DatabaseFile
+        fwk.LogOff()
+        IO.File.Delete(file)
+        IO.File.Delete(saved)
+    End Sub
+
+    Private Shared Function Ctl(Of T)(ByVal Dialog As Form, ByVal Name As String) As T
+        Return CType(Dialog.GetType().GetProperty(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Dialog), T)
+    End Function
+
+    <Fact>
+    Public Sub DialogSavesAndLoadsAQuery()
+        Using dialog As New Norreren.AdvancedQuery.AdvancedQuery(engine)
+            dialog.Show()
+            Ctl(Of ComboBox)(dialog, "cboQueries").SelectedItem = engine.BaseQueries(0)
+            Assert.Same(engine.BaseQueries(0), dialog.QueryItems.BaseQuery)
+            Assert.True(Ctl(Of ToolStripButton)(dialog, "btnSave").Enabled)
+
+            ' Add three rows, edit one, remove one, move the last up.
+            dialog.QueryItems.Add(NewItem(engine, "CONTACT", "First Name", "Equals", "Jo"))
+            dialog.QueryItems.Add(NewItem(engine, "CONTACT", "Age", "Greater Than", "30"))
+            dialog.QueryItems.Add(NewItem(engine, "CONTACT", "Last Name", "Contains", "Smi"))
+            dialog.QueryItems(0).NextOperation = "OR"
+            dialog.QueryItems.RemoveAt(1)
+            Dim last As QueryItem = dialog.QueryItems(1)
+            dialog.QueryItems.Swap(last, dialog.QueryItems.GetQueryItem(last.Index - 1))
+            dialog.QueryItems.ApplySort(Nothing, System.ComponentModel.ListSortDirection.Ascending)
+            Assert.Same(last, dialog.QueryItems(0))
+            Assert.Equal(2, Ctl(Of Infragistics.Win.UltraWinGrid.UltraGrid)(dialog, "grdQuery").Rows.Count)
+
+            ' What Save writes.
+            File.WriteAllText(saved, engine.SerializeQueryItems(dialog.QueryItems))
+        End Using
+
+        Using dialog As New Norreren.AdvancedQuery.AdvancedQuery(engine)
+            dialog.Show()
+            ' What Load reads, given to the dialog as a panel gives its saved query.
+            dialog.QueryItems = engine.LoadQueryItemsFromFile(saved)
+
+            Assert.Equal("Contacts", CType(Ctl(Of ComboBox)(dialog, "cboQueries").SelectedItem, BaseQuery).Name)
+            Assert.Equal(2, Ctl(Of Infragistics.Win.UltraWinGrid.UltraGrid)(dialog, "grdQuery").Rows.Count)
+            Assert.Equal(" WHERE (CONTACT.LASTNAME LIKE '%Smi%') AND (CONTACT.FIRSTNAME = 'Jo')", engine.BuildSQLFromQueryItems(dialog.QueryItems, True))
+        End Using
+    End Sub
+
+End Class
