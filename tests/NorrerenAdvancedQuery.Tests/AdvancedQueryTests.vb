@@ -58,4 +58,29 @@ Public Class AdvancedQueryTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub QueryDialogGivesItsLookupAsXmlAndReadsItBack()
+        Dim xml As String
+        Using dialog As New Norreren.AdvancedQuery.QueryDialog(fwk, Norreren.AdvancedQuery.QueryDialog.LookupComponents.Contact)
+            Dim grid As DataGridView = Ctl(Of DataGridView)(dialog, "grdCriteria")
+            grid.Rows.Add(Nothing, "(", "First Name", "StartsWith", "Jo", Nothing)
+            grid.Rows.Add("Or", Nothing, "City", "EqualTo", "Oslo", ")")
+            xml = dialog.SaveToXML()
+        End Using
+
+        Using dialog As New Norreren.AdvancedQuery.QueryDialog(fwk, Norreren.AdvancedQuery.QueryDialog.LookupComponents.Contact)
+            dialog.Show()
+            dialog.LoadFromXML(xml)
+            dialog.Close()
+            Dim rows As Act.Framework.Lookups.Criteria() = CType(dialog.Lookup.ToArray(GetType(Act.Framework.Lookups.Criteria)), Act.Framework.Lookups.Criteria())
+            Assert.Equal(2, rows.Length)
+            Assert.Equal("FIRSTNAME", rows(0).Column.ColumnName)
+            Assert.Equal(Act.Framework.Lookups.OperatorEnum.StartsWith, rows(0).Operator)
+            Assert.Equal(1, rows(0).LeftParentheses)
+            Assert.Equal(Act.Framework.Lookups.LogicalOperator.Or, rows(1).LogicalOperator)
+            Assert.Equal("Oslo", rows(1).Value)
+            Assert.Equal(1, rows(1).RightParentheses)
+        End Using
+    End Sub
+
 End Class
