@@ -14,9 +14,9 @@ Public Class OLEDB
 
     Public ReadOnly Property ConnectionString As String
         Get
-            Dim csb As New OleDbConnectionStringBuilder()
-            csb.Provider = Provider
-            csb.DataSource = Me.ActFwk.DatabaseFile
+            Dim csb As New System.Data.Common.DbConnectionStringBuilder()
+            csb("Provider") = Provider
+            csb("Data Source") = Me.ActFwk.DatabaseFile
             csb("User ID") = Me.ActFwk.CurrentUserName
             csb("Password") = ""
             Return csb.ConnectionString
@@ -28,11 +28,17 @@ Public Class OLEDB
     ''' UndefinedColumnNameException, SQL it cannot parse FailedToParseSQLException.
     ''' </summary>
     Public Function GetData(ByVal SQL As String) As DataTable
-        Dim Connection As New OleDbConnection(Me.ConnectionString)
+        ' Mono has no OLE DB: its OleDbConnection throws from the constructor, and the half-made
+        ' object then ends the process from its finalizer. Fail the same way without making one.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            Throw New NotImplementedException("OLE DB is not available on Mono.")
+        End If
         Try
             Dim dt As New DataTable
-            Using da As New OleDbDataAdapter(SQL, Connection)
-                da.Fill(dt)
+            Using Connection As New OleDbConnection(Me.ConnectionString)
+                Using da As New OleDbDataAdapter(SQL, Connection)
+                    da.Fill(dt)
+                End Using
             End Using
             Return dt
         Catch ex As OleDbException
@@ -42,14 +48,6 @@ Public Class OLEDB
                 Throw New FailedToParseSQLException(ex.Message, ex)
             End If
             Throw
-        Finally
-            Try
-                Connection.Dispose()
-            Catch ex As NotImplementedException
-                ' A runtime without OLE DB (Mono) cannot dispose the connection either; keep it
-                ' from its finalizer, where the same failure would end the process.
-                GC.SuppressFinalize(Connection)
-            End Try
         End Try
     End Function
 
