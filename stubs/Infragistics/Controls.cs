@@ -19,11 +19,6 @@ namespace Infragistics.Shared
         public int Count { get { return List.Count; } }
         public IEnumerator GetEnumerator() { return List.GetEnumerator(); }
     }
-    public abstract partial class KeyedSubObjectBase
-    {
-        public string Key { get; set; }
-        public object Tag { get; set; }
-    }
 }
 
 namespace Infragistics.Win
@@ -40,7 +35,6 @@ namespace Infragistics.Win.Misc
     /// <summary>A panel whose controls sit in its client area.</summary>
     public partial class UltraPanel : Panel
     {
-        public Panel ClientArea { get { return this; } }
         public Appearance Appearance { get; set; } = new Appearance();
     }
 }
@@ -81,9 +75,6 @@ namespace Infragistics.Win.UltraWinProgressBar
     public partial class UltraProgressBar : ProgressBar
     {
         public Appearance Appearance { get; set; } = new Appearance();
-        public Appearance FillAppearance { get; set; } = new Appearance();
-        public bool UseAppStyling { get; set; }
-        public bool UseOsThemes { get; set; }
         public override string Text { get { return base.Text; } set { base.Text = value; Invalidate(); } }
     }
 }
@@ -114,9 +105,8 @@ namespace Infragistics.Win.FormattedLinkLabel
         private object _value;
         public UltraFormattedTextEditor() { AutoSize = false; }
         public TreatValueAs TreatValueAs { get; set; }
-        public Infragistics.Win.UltraWinScrollBar.ScrollBarDisplayStyle ScrollBarDisplayStyle { get; set; }
         public bool ReadOnly { get; set; } = true;
-        public bool WrapText { get; set; } = true;
+        public Infragistics.Win.UltraWinScrollBar.ScrollBarDisplayStyle ScrollBarDisplayStyle { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
         public new event LinkClickedEventHandler LinkClicked;
         public object Value
@@ -182,9 +172,6 @@ namespace Infragistics.Win.UltraWinEditors
         public bool LimitToList { get; set; }
         public bool SyncWithCurrencyManager { get; set; }
         public bool AlwaysInEditMode { get; set; }
-        public bool UseAppStyling { get; set; }
-        public bool UseOsThemes { get; set; }
-        public string NullText { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
         public new Infragistics.Win.AutoCompleteMode AutoCompleteMode { get; set; }
         public new Infragistics.Win.DropDownStyle DropDownStyle
@@ -294,8 +281,6 @@ namespace Infragistics.Win.UltraWinTabControl
         private bool _visible = true;
         public bool Visible { get { return _visible; } set { _visible = value; TabControl?.Relayout(); } }
         public Appearance Appearance { get; set; } = new Appearance();
-        public Appearance ActiveAppearance { get; set; } = new Appearance();
-        public Appearance SelectedAppearance { get; set; } = new Appearance();
         public UltraTabControl TabControl { get; internal set; }
         public int Index { get { return TabControl == null ? -1 : TabControl.Tabs.IndexOf(this); } }
         public bool Selected { get { return TabControl != null && TabControl.SelectedTab == this; } set { if (value && TabControl != null) TabControl.SelectedTab = this; } }
@@ -338,21 +323,6 @@ namespace Infragistics.Win.UltraWinTabControl
         public IEnumerator GetEnumerator() { return _list.ToArray().GetEnumerator(); }
     }
 
-    public partial class SelectedTabChangedEventArgs : EventArgs
-    {
-        public SelectedTabChangedEventArgs(UltraTab previous, UltraTab tab) { PreviousSelectedTab = previous; Tab = tab; }
-        public UltraTab PreviousSelectedTab { get; private set; }
-        public UltraTab Tab { get; private set; }
-    }
-    public delegate void SelectedTabChangedEventHandler(object sender, SelectedTabChangedEventArgs e);
-    public partial class SelectedTabChangingEventArgs : CancelEventArgs
-    {
-        public SelectedTabChangingEventArgs(UltraTab tab) { Tab = tab; }
-        public UltraTab Tab { get; private set; }
-    }
-    public delegate void SelectedTabChangingEventHandler(object sender, SelectedTabChangingEventArgs e);
-    public partial class TabEventArgs : EventArgs { public TabEventArgs(UltraTab tab) { Tab = tab; } public UltraTab Tab { get; private set; } }
-    public delegate void TabEventHandler(object sender, TabEventArgs e);
 
     /// <summary>Tabs: a strip of header buttons (none in the Wizard style) over the page of the selected tab.</summary>
     public partial class UltraTabControl : Panel
@@ -371,14 +341,7 @@ namespace Infragistics.Win.UltraWinTabControl
         public UltraTabsCollection Tabs { get; private set; }
         public UltraTabControlStyle Style { get { return _style; } set { _style = value; Relayout(); } }
         public bool ShowTabListButton { get; set; }
-        public bool UseAppStyling { get; set; }
-        public bool UseOsThemes { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
-        public Appearance ClientAreaAppearance { get; set; } = new Appearance();
-        public Appearance ActiveTabAppearance { get; set; } = new Appearance();
-        public Appearance SelectedTabAppearance { get; set; } = new Appearance();
-        public object ImageList { get; set; }
-        public int TabPadding { get; set; }
         public UltraTabSharedControlsPage SharedControlsPage
         {
             get { return _shared; }
@@ -387,9 +350,6 @@ namespace Infragistics.Win.UltraWinTabControl
         /// <summary>Controls shown on every tab.</summary>
         public ControlCollection SharedControls { get { if (_shared == null) { _shared = new UltraTabSharedControlsPage(); Controls.Add(_shared); } return _shared.Controls; } }
 
-        public event SelectedTabChangedEventHandler SelectedTabChanged;
-        public event SelectedTabChangingEventHandler SelectedTabChanging;
-        public event TabEventHandler ActiveTabChanged;
 
         public UltraTab SelectedTab
         {
@@ -397,25 +357,9 @@ namespace Infragistics.Win.UltraWinTabControl
             set
             {
                 if (_selected == value) return;
-                if (value != null)
-                {
-                    var ing = new SelectedTabChangingEventArgs(value);
-                    SelectedTabChanging?.Invoke(this, ing);
-                    if (ing.Cancel) return;
-                }
-                var old = _selected;
                 _selected = value;
                 Relayout();
-                SelectedTabChanged?.Invoke(this, new SelectedTabChangedEventArgs(old, value));
-                if (value != null) ActiveTabChanged?.Invoke(this, new TabEventArgs(value));
             }
-        }
-        public UltraTab ActiveTab { get { return _selected; } set { SelectedTab = value; } }
-        public void PerformAction(UltraTabControlAction action)
-        {
-            int i = _selected == null ? -1 : Tabs.IndexOf(_selected);
-            if (action == UltraTabControlAction.SelectNextTab && i + 1 < Tabs.Count) SelectedTab = Tabs[i + 1];
-            if (action == UltraTabControlAction.SelectPreviousTab && i > 0) SelectedTab = Tabs[i - 1];
         }
 
         internal void Forget(UltraTab t)
@@ -465,7 +409,6 @@ namespace Infragistics.Win.UltraWinTabControl
         }
     }
 
-    public enum UltraTabControlAction { SelectNextTab, SelectPreviousTab, SelectFirstTab, SelectLastTab }
 }
 
 namespace Infragistics.Win.UltraWinTree
@@ -493,8 +436,6 @@ namespace Infragistics.Win.UltraWinTree
         public List<object> LeftImages { get; } = new List<object>();
         public List<object> RightImages { get; } = new List<object>();
         public Appearance Appearance { get; } = new Appearance();
-        public bool HasNodes { get { return base.Nodes.Count > 0; } }
-        public string FullPath2 { get { return FullPath; } }
         public new void ExpandAll() { base.ExpandAll(); }
     }
 
@@ -539,8 +480,6 @@ namespace Infragistics.Win.UltraWinTree
         public SelectedNodesCollection NewSelections { get; private set; }
     }
     public delegate void AfterNodeSelectEventHandler(object sender, SelectEventArgs e);
-    public partial class NodeEventArgs : EventArgs { public NodeEventArgs(UltraTreeNode node) { TreeNode = node; } public UltraTreeNode TreeNode { get; private set; } }
-    public delegate void AfterNodeChangedEventHandler(object sender, NodeEventArgs e);
 
     /// <summary>A tree of UltraTreeNodes on the WinForms TreeView.</summary>
     public partial class UltraTree : TreeView
@@ -556,14 +495,10 @@ namespace Infragistics.Win.UltraWinTree
         public Image ExpansionIndicatorImageCollapsed { get; set; }
         public Image ExpansionIndicatorImageExpandedHotTracked { get; set; }
         public Image ExpansionIndicatorImageCollapsedHotTracked { get; set; }
-        public bool UseAppStyling { get; set; }
-        public bool UseOsThemes { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
         public new UltraTreeNode SelectedNode { get { return base.SelectedNode as UltraTreeNode; } set { base.SelectedNode = value; } }
-        public UltraTreeNode ActiveNode { get { return SelectedNode; } set { SelectedNode = value; } }
         public UltraTreeNode GetNodeFromPoint(int x, int y) { return GetNodeAt(x, y) as UltraTreeNode; }
         public UltraTreeNode GetNodeFromPoint(Point p) { return GetNodeAt(p) as UltraTreeNode; }
-        public UltraTreeNode GetNodeByKey(string key) { var f = base.Nodes.Find(key, true); return f.Length > 0 ? f[0] as UltraTreeNode : null; }
         public new event AfterNodeSelectEventHandler AfterSelect;
 
         internal void ClearSelectionQuiet() { _quiet = true; try { base.SelectedNode = null; } finally { _quiet = false; } }

@@ -30,7 +30,6 @@ namespace Infragistics.Documents.Graphics
     public static partial class Fonts
     {
         public static Font Arial { get { return new Font("Arial", 10f); } }
-        public static Font ArialBold { get { return new Font(new SD.Font("Arial", 10f, SD.FontStyle.Bold, SD.GraphicsUnit.Point)); } }
     }
 
     public partial class Brush { public Brush(SD.Color c) { Color = c; } public SD.Color Color { get; private set; } }
@@ -38,7 +37,6 @@ namespace Infragistics.Documents.Graphics
     public static partial class Brushes
     {
         public static Brush Black { get { return new SolidColorBrush(SD.Color.Black); } }
-        public static Brush White { get { return new SolidColorBrush(SD.Color.White); } }
     }
 
     public partial class Image
@@ -84,7 +82,6 @@ namespace Infragistics.Documents.Report
         public float Width { get; set; }
         public float Height { get; set; }
         public static PageSize Letter { get { return new PageSize(612, 792); } }
-        public static PageSize A4 { get { return new PageSize(595, 842); } }
     }
 
     public partial class Margins
@@ -100,7 +97,6 @@ namespace Infragistics.Documents.Report
 
     public abstract partial class Width { }
     public partial class FixedWidth : Width { public FixedWidth(float value) { Value = value; } public float Value { get; set; } }
-    public partial class RelativeWidth : Width { public RelativeWidth(float value) { Value = value; } public float Value { get; set; } }
     public partial class SizeF { public SizeF(float w, float h) { Width = w; Height = h; } public float Width { get; private set; } public float Height { get; private set; } }
 
     public partial class ReportPreferences
@@ -114,7 +110,6 @@ namespace Infragistics.Documents.Report
         private readonly List<SectionImpl> _sections = new List<SectionImpl>();
         public ReportPreferences Preferences { get; } = new ReportPreferences();
         public ISection AddSection() { var s = new SectionImpl(this); _sections.Add(s); return s; }
-        public int SectionCount { get { return _sections.Count; } }
 
         /// <summary>Lays out every section into pages.</summary>
         public IProjectionPageCollection Generate()
@@ -258,7 +253,6 @@ namespace Infragistics.Documents.Report
         public Width Width { get; set; }
         public Margins Margins { get; set; } = new Margins(0);
         public void AddContent(string text) { _content.Append(text); }
-        public void AddLineBreak() { _content.Append('\n'); }
         internal string Content { get { return _content.ToString(); } }
         public SizeF Measure() { var s = MeasureIn(Width is FixedWidth ? ((FixedWidth)Width).Value : 0); return new SizeF(s.Width, s.Height); }
         internal SD.SizeF MeasureIn(float width)
@@ -461,7 +455,6 @@ namespace Infragistics.Documents.Report.Text
         Width Width { get; set; }
         Margins Margins { get; set; }
         void AddContent(string text);
-        void AddLineBreak();
         SizeF Measure();
     }
 }

@@ -23,12 +23,6 @@ namespace Infragistics.Win.UltraWinExplorerBar
         public Appearance ActiveAppearance { get; set; } = new Appearance();
         public Appearance CheckedAppearance { get; set; } = new Appearance();
         public Appearance HeaderAppearance { get; set; } = new Appearance();
-        public Appearance HeaderHotTrackAppearance { get; set; } = new Appearance();
-        public Appearance HotTrackAppearance { get; set; } = new Appearance();
-        public Appearance ItemAreaAppearance { get; set; } = new Appearance();
-        public Appearance ActiveHeaderAppearance { get; set; } = new Appearance();
-        public Appearance SelectedHeaderAppearance { get; set; } = new Appearance();
-        public Appearance EditAppearance { get; set; } = new Appearance();
     }
 
     public partial class UltraExplorerBarGroupSettings
@@ -36,32 +30,13 @@ namespace Infragistics.Win.UltraWinExplorerBar
         public GroupStyle Style { get; set; }
         public int ContainerHeight { get; set; } = -1;
         public ExplorerBarAppearances AppearancesSmall { get; } = new ExplorerBarAppearances();
-        public ExplorerBarAppearances AppearancesLarge { get; } = new ExplorerBarAppearances();
-        public DefaultableBoolean ShowExpansionIndicator { get; set; }
-        public DefaultableBoolean HeaderVisible { get; set; }
-        public DefaultableBoolean AllowEdit { get; set; }
-        public DefaultableBoolean AllowItemDrop { get; set; }
-        public DefaultableBoolean AllowItemUncheck { get; set; }
-        public DefaultableBoolean UseDefaultImage { get; set; }
-        public DefaultableBoolean ShowToolTips { get; set; }
-        public ItemSortType ItemSort { get; set; }
-        public int ItemAreaInnerMargins { get; set; }
-        public int ItemAreaOuterMargins { get; set; }
     }
-    public enum ItemSortType { None, Ascending, Descending }
 
     public partial class UltraExplorerBarItemSettings
     {
         public ItemStyle Style { get; set; }
         public DefaultableBoolean UseDefaultImage { get; set; }
-        public DefaultableBoolean AllowDragMove { get; set; }
-        public DefaultableBoolean AllowDragCopy { get; set; }
-        public DefaultableBoolean ShowToolTips { get; set; }
-        public DefaultableBoolean HotTracking { get; set; }
-        public DefaultableBoolean Indent { get; set; }
         public ExplorerBarAppearances AppearancesSmall { get; } = new ExplorerBarAppearances();
-        public ExplorerBarAppearances AppearancesLarge { get; } = new ExplorerBarAppearances();
-        public int Height { get; set; }
     }
 
     /// <summary>An item of a group: a line of text the user clicks, checks or double-clicks.</summary>
@@ -74,9 +49,9 @@ namespace Infragistics.Win.UltraWinExplorerBar
         public string Key { get; set; }
         public string Text { get; set; }
         public object Tag { get; set; }
-        public string ToolTipText { get; set; }
         public bool Visible { get; set; } = true;
         public bool Enabled { get; set; } = true;
+        public string ToolTipText { get; set; }
         public UltraExplorerBarGroup Group { get; internal set; }
         public int Index { get { return Group == null ? -1 : Group.Items.IndexOf(this); } }
         public UltraExplorerBarItemSettings Settings { get; } = new UltraExplorerBarItemSettings();
@@ -92,7 +67,6 @@ namespace Infragistics.Win.UltraWinExplorerBar
                 _checked = value;
                 var bar = ExplorerBar;
                 if (value && bar != null) bar.UncheckOthers(this);
-                bar?.OnItemCheckStateChanged(this);
                 bar?.RefreshItemLook(this);
             }
         }
@@ -143,8 +117,6 @@ namespace Infragistics.Win.UltraWinExplorerBar
         private string _text;
         public string Text { get { return _text; } set { _text = value; if (HeaderView != null) HeaderView.Text = value; } }
         public object Tag { get; set; }
-        public string ToolTipText { get; set; }
-        public bool Enabled { get; set; } = true;
         public UltraExplorerBarItemsCollection Items { get; private set; }
         public UltraExplorerBarGroupSettings Settings { get; } = new UltraExplorerBarGroupSettings();
         public UltraExplorerBar ExplorerBar { get; internal set; }
@@ -205,15 +177,10 @@ namespace Infragistics.Win.UltraWinExplorerBar
     public partial class ItemEventArgs : EventArgs { public ItemEventArgs(UltraExplorerBarItem item) { Item = item; } public UltraExplorerBarItem Item { get; private set; } }
     public delegate void ItemEventHandler(object sender, ItemEventArgs e);
     public delegate void ItemDoubleClickEventHandler(object sender, ItemEventArgs e);
-    public delegate void ItemClickEventHandler(object sender, ItemEventArgs e);
-    public delegate void ActiveItemChangedEventHandler(object sender, ItemEventArgs e);
     public partial class CancelableItemEventArgs : CancelEventArgs { public CancelableItemEventArgs(UltraExplorerBarItem item) { Item = item; } public UltraExplorerBarItem Item { get; private set; } }
     public delegate void CancelableItemEventHandler(object sender, CancelableItemEventArgs e);
     public partial class GroupEventArgs : EventArgs { public GroupEventArgs(UltraExplorerBarGroup group) { Group = group; } public UltraExplorerBarGroup Group { get; private set; } }
-    public delegate void GroupEventHandler(object sender, GroupEventArgs e);
     public delegate void GroupClickEventHandler(object sender, GroupEventArgs e);
-    public partial class CancelableGroupEventArgs : CancelEventArgs { public CancelableGroupEventArgs(UltraExplorerBarGroup group) { Group = group; } public UltraExplorerBarGroup Group { get; private set; } }
-    public delegate void CancelableGroupEventHandler(object sender, CancelableGroupEventArgs e);
 
     /// <summary>The bar: group headers stacked from the top; an expanded group shows its items or its container.</summary>
     public partial class UltraExplorerBar : Panel
@@ -242,25 +209,14 @@ namespace Infragistics.Win.UltraWinExplorerBar
         public UltraExplorerBarViewStyle ViewStyle { get; set; }
         public AutoScrollStyle AutoScrollStyle { get; set; }
         public bool UseOsThemes { get; set; }
-        public bool UseAppStyling { get; set; }
         public DefaultableBoolean UseLargeGroupHeaderImages { get; set; }
         public int GroupSpacing { get; set; } = 2;
         public bool NavigationAllowGroupReorder { get; set; }
-        public bool ShowDefaultContextMenu { get; set; }
-        public object ImageListSmall { get; set; }
-        public object ImageListLarge { get; set; }
 
-        public event ItemEventHandler ItemClick;
         public event ItemDoubleClickEventHandler ItemDoubleClick;
-        public event ActiveItemChangedEventHandler ActiveItemChanged;
-        public event ItemEventHandler ItemCheckStateChanged;
+        public event ItemEventHandler ActiveItemChanged;
         public event CancelableItemEventHandler ItemDragging;
         public event GroupClickEventHandler GroupClick;
-        public event GroupEventHandler GroupExpanded;
-        public event GroupEventHandler GroupCollapsed;
-        public event CancelableGroupEventHandler GroupExpanding;
-        public event CancelableGroupEventHandler GroupCollapsing;
-        public event GroupEventHandler SelectedGroupChanged;
 
         public UltraExplorerBarItem ActiveItem
         {
@@ -290,7 +246,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
         public UltraExplorerBarGroup SelectedGroup
         {
             get { return _selected ?? (Groups.Count > 0 ? Groups[0] : null); }
-            set { if (_selected != value) { _selected = value; if (value != null) SelectedGroupChanged?.Invoke(this, new GroupEventArgs(value)); } }
+            set { _selected = value; }
         }
 
         internal void UncheckOthers(UltraExplorerBarItem keep)
@@ -300,11 +256,9 @@ namespace Infragistics.Win.UltraWinExplorerBar
                     if (i != keep && i.Checked) { i.SetCheckedQuiet(false); RefreshItemLook(i); }
         }
 
-        internal void OnItemCheckStateChanged(UltraExplorerBarItem item) { ItemCheckStateChanged?.Invoke(this, new ItemEventArgs(item)); }
 
         internal void OnGroupExpandedChanged(UltraExplorerBarGroup g)
         {
-            if (g.Expanded) GroupExpanded?.Invoke(this, new GroupEventArgs(g)); else GroupCollapsed?.Invoke(this, new GroupEventArgs(g));
             Relayout();
         }
 
@@ -333,7 +287,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
                     {
                         var grp = g;
                         g.HeaderView = new Button { FlatStyle = FlatStyle.Flat, TextAlign = ContentAlignment.MiddleLeft, Font = new Font(Font, FontStyle.Bold), TabStop = false };
-                        g.HeaderView.Click += (s, e) => { SelectedGroup = grp; GroupClick?.Invoke(this, new GroupEventArgs(grp)); var ce = new CancelableGroupEventArgs(grp); if (grp.Expanded) GroupCollapsing?.Invoke(this, ce); else GroupExpanding?.Invoke(this, ce); if (!ce.Cancel) grp.Expanded = !grp.Expanded; };
+                        g.HeaderView.Click += (s, e) => { SelectedGroup = grp; GroupClick?.Invoke(this, new GroupEventArgs(grp)); grp.Expanded = !grp.Expanded; };
                         Controls.Add(g.HeaderView);
                     }
                     g.HeaderView.Text = g.Text ?? g.Key;
@@ -411,12 +365,9 @@ namespace Infragistics.Win.UltraWinExplorerBar
             ActiveItem = item;
             var style = item.Settings.Style != ItemStyle.Default ? item.Settings.Style : ItemSettings.Style;
             if (style != ItemStyle.Label) item.Checked = true;
-            ItemClick?.Invoke(this, new ItemEventArgs(item));
             Focus();
         }
 
         protected override void OnControlAdded(ControlEventArgs e) { base.OnControlAdded(e); if (e.Control is UltraExplorerBarContainerControl) Relayout(); }
-        public void BeginUpdate() { SuspendLayout(); }
-        public void EndUpdate() { ResumeLayout(); Relayout(); }
     }
 }

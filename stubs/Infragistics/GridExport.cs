@@ -35,8 +35,6 @@ namespace Infragistics.Win.UltraWinGrid.DocumentExport
     {
         internal DocumentExportInitializeRowEventArgs(UltraGridRow row) { Row = row; }
         public UltraGridRow Row { get; private set; }
-        public bool SkipRow { get; set; }
-        public bool SkipDescendants { get; set; }
     }
     public partial class BeginExportEventArgs : EventArgs
     {
@@ -108,7 +106,7 @@ namespace Infragistics.Win.UltraWinGrid.DocumentExport
                 var copy = r.CloneForExport();
                 var e = new DocumentExportInitializeRowEventArgs(copy);
                 InitializeRow?.Invoke(this, e);
-                if (e.SkipRow) continue;
+
                 var line = new GridLine { Back = copy.Appearance.BackColor, Border = copy.Appearance.BorderColor, Indent = indent };
                 var g = r as UltraGridGroupByRow;
                 if (g != null)
@@ -116,7 +114,7 @@ namespace Infragistics.Win.UltraWinGrid.DocumentExport
                     line.Span = true; line.Bold = true;
                     line.Cells.Add(g.Description);
                     t.Lines.Add(line);
-                    if (!e.SkipDescendants) AddRows(t, g.Rows, cols, indent + 10);
+                    AddRows(t, g.Rows, cols, indent + 10);
                     continue;
                 }
                 foreach (var c in cols) line.Cells.Add(r.GetCellText(c));
@@ -174,7 +172,6 @@ namespace Infragistics.Win.UltraWinGrid.ExcelExport
         public UltraGridExcelExporter(IContainer container) { container?.Add(this); }
         public event HeaderCellExportedEventHandler HeaderCellExported;
         public event CellExportedEventHandler CellExported;
-        public bool ExportFormulas { get; set; }
 
         public Workbook Export(UltraGrid grid, string fileName)
         {
@@ -209,8 +206,7 @@ namespace Infragistics.Win.UltraWinGrid.ExcelExport
                 for (int i = 0; i < cols.Count; i++)
                 {
                     var v = r.GetCellValue(cols[i]);
-                    var vl = cols[i].ValueList as ValueList;
-                    ws.Rows[row].Cells[startColumn + i].Value = v == DBNull.Value ? null : (vl != null ? (object)cols[i].FormatValue(v) : v);
+                    ws.Rows[row].Cells[startColumn + i].Value = v == DBNull.Value ? null : (cols[i].EditorControl != null ? (object)cols[i].FormatValue(v) : v);
                     CellExported?.Invoke(this, new CellExportedEventArgs(ws, row, startColumn + i, r, cols[i]));
                 }
                 row++;
@@ -223,7 +219,6 @@ namespace Infragistics.Win.UltraWinGrid.ExcelExport
 namespace Infragistics.Excel
 {
     public enum CellBorderLineStyle { Default, None, Thin, Medium, Dashed, Dotted, Thick, Double }
-    public enum FillPatternStyle { Default, None, Solid }
     public enum HorizontalCellAlignment { Default, General, Left, Center, Right }
     public enum WorkbookFormat { Excel97To2003, Excel2007 }
     public enum ExcelDefaultableBoolean { Default, True, False }
@@ -246,10 +241,8 @@ namespace Infragistics.Excel
         public CellBorderLineStyle RightBorderStyle { get; set; }
         public Color FillPatternForegroundColor { get; set; } = Color.Empty;
         public Color FillPatternBackgroundColor { get; set; } = Color.Empty;
-        public FillPatternStyle FillPattern { get; set; }
         public HorizontalCellAlignment Alignment { get; set; }
         public string FormatString { get; set; }
-        public ExcelDefaultableBoolean WrapText { get; set; }
         public WorkbookFont Font { get; } = new WorkbookFont();
     }
 

@@ -15,20 +15,19 @@ namespace Infragistics.Win.UltraWinGrid
     public enum AllowAddNew { Default, No, Yes, TemplateOnTop, TemplateOnBottom, FixedAddRowOnTop, FixedAddRowOnBottom, TemplateOnTopWithTabRepeat }
     public enum AllowColMoving { Default, NotAllowed, WithinBand, WithinGroup }
     public enum AllowColSwapping { Default, NotAllowed, WithinBand, WithinGroup }
-    public enum AllowColSizing { Default, None, Free, Synchronized }
     public enum AllowRowSummaries { Default, False, True, BasedOnDataType, SingleSummary, SingleSummaryBasedOnDataType }
     public enum CellClickAction { Default, Edit, RowSelect, CellSelect, EditAndSelectText, ActivateOnly }
     public enum ColumnAutoSizeMode { Default, None, VisibleRows, SiblingRowsOnly, AllRowsInBand }
     public enum ColumnStyle { Default, Edit, EditButton, CheckBox, DropDown, DropDownList, DropDownValidate, Button, DropDownCalendar, Date, DateTime, DateTimeWithoutDropDown, DateWithoutDropDown, Time, TimeWithSpin, Integer, IntegerNonNegative, IntegerPositive, Double, DoubleNonNegative, DoublePositive, Currency, CurrencyNonNegative, CurrencyPositive, URL, Color, Font, Image, FormattedText, TriStateCheckBox }
-    public enum ExcludeFromColumnChooser { Default, True, False }
     public enum GroupBySummaryDisplayStyle { Default, Text, SummaryCells, SummaryCellsAlwaysBelowDescription }
     public enum HeaderClickAction { Default, Select, SortSingle, SortMulti, ExternalSortSingle, ExternalSortMulti }
     public enum LoadStyle { PreloadRows, LoadOnDemand }
     public enum Nullable { Automatic, Null, EmptyString, Nothing, Disallow }
     public enum PosChanged { Moved, Sized, Swapped, HiddenStateChanged }
+    public enum ExcludeFromColumnChooser { Default, True, False }
+    public enum RowSelectorHeaderStyle { Default, None, ExtendFirstColumn, SeparateElement, ColumnChooserButton, ColumnChooserButtonFixedSize }
     public enum RowConnectorStyle { Default, None, Dotted, Dashed, Solid, Inset, Raised }
     public enum RowLayoutStyle { None, ColumnLayout, GroupLayout }
-    public enum RowSelectorHeaderStyle { Default, None, ExtendFirstColumn, SeparateElement, ColumnChooserButton, ColumnChooserButtonFixedSize }
     public enum RowSizing { Default, Fixed, Free, Sychronized, AutoFixed, AutoFree }
     public enum ScrollBounds { ScrollToLastItem, ScrollToFill }
     public enum ScrollStyle { Deferred, Immediate }
@@ -41,13 +40,7 @@ namespace Infragistics.Win.UltraWinGrid
     public enum FilterLogicalOperator { And, Or }
     public enum FilterComparisionOperator { Equals, NotEquals, LessThan, LessThanOrEqualTo, GreaterThan, GreaterThanOrEqualTo, Like, Match, NotLike, DoesNotMatch, StartsWith, DoesNotStartWith, EndsWith, DoesNotEndWith, Contains, DoesNotContain, Custom }
     public enum Activation { AllowEdit, ActivateOnly, NoEdit, Disabled }
-    public enum AutoFitStyle { None, ResizeAllColumns, ExtendLastColumn }
-    public enum ButtonDisplayStyle { Default, Always, OnMouseEnter, OnCellActivate, OnRowActivate }
-    public enum UIElementButtonStyle { Default, Button, Button3D, Flat, Popup, Borderless }
-    public enum FilterUIType { Default, HeaderIcons, FilterRow }
-    public enum DefaultableInteger { Default }
     public enum PropertyCategories { All = -1, AppearanceCollection = 1, Bands = 2, ColScrollRegions = 4, General = 8, Groups = 16, RowScrollRegions = 32, SortedColumns = 64, Summaries = 128, ValueLists = 256, UnboundColumns = 512, ColumnFilters = 1024 }
-    public enum ColumnChooserStyle { Default, AllColumnsAndChildBandsWithGroupHeaders }
 
     /// <summary>Settings that bands and the layout share; unset values fall back to the layout's.</summary>
     public partial class UltraGridOverride
@@ -55,7 +48,6 @@ namespace Infragistics.Win.UltraWinGrid
         public AllowAddNew AllowAddNew { get; set; }
         public AllowColMoving AllowColMoving { get; set; }
         public AllowColSwapping AllowColSwapping { get; set; }
-        public AllowColSizing AllowColSizing { get; set; }
         public DefaultableBoolean AllowDelete { get; set; }
         public DefaultableBoolean AllowGroupBy { get; set; }
         public DefaultableBoolean AllowRowFiltering { get; set; }
@@ -63,11 +55,9 @@ namespace Infragistics.Win.UltraWinGrid
         public DefaultableBoolean AllowUpdate { get; set; }
         public UIElementBorderStyle BorderStyleCell { get; set; }
         public UIElementBorderStyle BorderStyleRow { get; set; }
-        public UIElementBorderStyle BorderStyleHeader { get; set; }
         public CellClickAction CellClickAction { get; set; }
         public DefaultableBoolean CellMultiLine { get; set; }
         public int CellPadding { get; set; }
-        public int CellSpacing { get; set; }
         public ColumnAutoSizeMode ColumnAutoSizeMode { get; set; }
         public HeaderClickAction HeaderClickAction { get; set; }
         public HeaderStyle HeaderStyle { get; set; }
@@ -75,7 +65,6 @@ namespace Infragistics.Win.UltraWinGrid
         public RowSelectorHeaderStyle RowSelectorHeaderStyle { get; set; }
         public RowSizing RowSizing { get; set; }
         public int RowSizingAutoMaxLines { get; set; }
-        public int DefaultRowHeight { get; set; }
         public SelectType SelectTypeCell { get; set; }
         public SelectType SelectTypeCol { get; set; }
         public SelectType SelectTypeRow { get; set; }
@@ -85,7 +74,6 @@ namespace Infragistics.Win.UltraWinGrid
         public DefaultableBoolean WrapHeaderText { get; set; }
         public int MaxSelectedRows { get; set; }
         public int MaxSelectedCells { get; set; }
-        public FilterUIType FilterUIType { get; set; }
         public Appearance ActiveCellAppearance { get; set; } = new Appearance();
         public Appearance ActiveRowAppearance { get; set; } = new Appearance();
         public Appearance CardAreaAppearance { get; set; } = new Appearance();
@@ -94,15 +82,12 @@ namespace Infragistics.Win.UltraWinGrid
         public Appearance HeaderAppearance { get; set; } = new Appearance();
         public Appearance HotTrackCellAppearance { get; set; } = new Appearance();
         public Appearance HotTrackRowAppearance { get; set; } = new Appearance();
-        public Appearance RowAlternateAppearance { get; set; } = new Appearance();
         public Appearance RowAppearance { get; set; } = new Appearance();
         public Appearance RowSelectorAppearance { get; set; } = new Appearance();
         public Appearance SelectedRowAppearance { get; set; } = new Appearance();
-        public Appearance SelectedCellAppearance { get; set; } = new Appearance();
         public Appearance SummaryFooterCaptionAppearance { get; set; } = new Appearance();
         public Appearance SummaryValueAppearance { get; set; } = new Appearance();
         public Appearance TemplateAddRowAppearance { get; set; } = new Appearance();
-        public Appearance FilterRowAppearance { get; set; } = new Appearance();
     }
 
     /// <summary>The box above the grid where group-by columns are shown.</summary>
@@ -114,7 +99,6 @@ namespace Infragistics.Win.UltraWinGrid
         public Appearance Appearance { get; set; } = new Appearance();
         public Appearance BandLabelAppearance { get; set; } = new Appearance();
         public Appearance PromptAppearance { get; set; } = new Appearance();
-        public ButtonStyle ButtonBorderStyle { get; set; }
     }
 
     /// <summary>The whole layout of a grid: its bands, settings and appearances, which can be saved and loaded.</summary>
@@ -133,25 +117,16 @@ namespace Infragistics.Win.UltraWinGrid
         public BandsCollection BandsSerializer { get { return Bands; } }
         public UltraGridOverride Override { get { return _override; } set { _override = value ?? new UltraGridOverride(); } }
         public Appearance Appearance { get; set; } = new Appearance();
-        public Appearance CaptionAppearance { get; set; } = new Appearance();
-        public AppearancesCollection Appearances { get; } = new AppearancesCollection();
         public GroupByBox GroupByBox { get; } = new GroupByBox();
-        public ValueListsCollection ValueLists { get; } = new ValueListsCollection();
         public DefaultableBoolean CaptionVisible { get; set; }
         public UIElementBorderStyle BorderStyle { get; set; }
-        public UIElementBorderStyle BorderStyleCaption { get; set; }
         public int MaxColScrollRegions { get; set; }
         public int MaxRowScrollRegions { get; set; }
-        public int InterBandSpacing { get; set; }
         public ScrollBounds ScrollBounds { get; set; }
         public ScrollStyle ScrollStyle { get; set; }
         public LoadStyle LoadStyle { get; set; }
         public RowConnectorStyle RowConnectorStyle { get; set; }
         public ViewStyle ViewStyle { get; set; }
-        public AutoFitStyle AutoFitStyle { get; set; }
-        public bool AutoFitColumns { get { return AutoFitStyle != AutoFitStyle.None; } set { AutoFitStyle = value ? AutoFitStyle.ResizeAllColumns : AutoFitStyle.None; } }
-        public ColumnChooserStyle ColumnChooserEnabled { get; set; }
-        public bool UseFixedHeaders { get; set; }
         public object Tag { get; set; }
         public string Key { get; set; }
 
@@ -178,25 +153,14 @@ namespace Infragistics.Win.UltraWinGrid
         public void Save(System.IO.Stream stream, PropertyCategories categories) { GridLayoutStore.Save(this, stream); }
         public void Save(string filename) { using (var fs = System.IO.File.Create(filename)) Save(fs); }
         public void Save(string filename, PropertyCategories categories) { Save(filename); }
-        public void SaveAsXml(System.IO.Stream stream) { Save(stream); }
-        public void SaveAsXml(System.IO.Stream stream, PropertyCategories categories) { Save(stream); }
-        public void SaveAsXml(string filename) { Save(filename); }
-        public void SaveAsXml(string filename, PropertyCategories categories) { Save(filename); }
         /// <summary>Reads settings written by Save and applies them to the columns of the same keys.</summary>
         public void Load(System.IO.Stream stream) { Load(stream, PropertyCategories.All); }
         public void Load(System.IO.Stream stream, PropertyCategories categories) { GridLayoutStore.Load(this, stream); Changed(); }
         public void Load(string filename) { using (var fs = System.IO.File.OpenRead(filename)) Load(fs); }
         public void Load(string filename, PropertyCategories categories) { Load(filename); }
-        public void LoadFromXml(System.IO.Stream stream) { Load(stream); }
-        public void LoadFromXml(System.IO.Stream stream, PropertyCategories categories) { Load(stream); }
-        public void LoadFromXml(string filename) { Load(filename); }
-        public void LoadFromXml(string filename, PropertyCategories categories) { Load(filename); }
-        public void PerformAutoResizeColumns(bool sibling, PerformAutoSizeType type) { if (_grid != null) _grid.AutoResizeAllColumns(); }
         public void Reset() { }
-        public void ClearGroupByColumns() { foreach (UltraGridBand b in Bands) b.SortedColumns.ClearGroupBy(); Changed(); }
     }
 
-    public enum PerformAutoSizeType { None, VisibleRows, AllRowsInBand }
 
     /// <summary>Writes and reads the layout of a grid as XML.</summary>
     internal static class GridLayoutStore
@@ -326,18 +290,11 @@ namespace Infragistics.Win.UltraWinGrid
         public bool Hidden { get; set; }
         public bool HeaderVisible { get; set; }
         public bool HasSortedColumns { get { return SortedColumns.Count > 0; } }
-        public bool ColHeadersVisible { get; set; } = true;
         public BandHeader Header { get; } = new BandHeader();
         public string SummaryFooterCaption { get; set; } = "Grand Summaries";
-        public bool SummaryFooterCaptionVisible { get; set; } = true;
         public RowLayoutStyle RowLayoutStyle { get; set; }
-        public bool CardView { get; set; }
-        public int IndentationGroupByRow { get; set; }
-        public string AddButtonCaption { get; set; }
         public object Tag { get; set; }
-        public UltraGridBand ParentBand { get { return null; } }
         /// <summary>Hides every column but the ones named.</summary>
-        public void PerformAutoResizeColumns(bool sibling, PerformAutoSizeType type) { if (_layout != null && _layout._grid != null) _layout._grid.AutoResizeAllColumns(); }
         public void AddNew() { if (_layout != null && _layout._grid != null) _layout._grid.AddNewRow(); }
         internal void Changed() { if (_layout != null) _layout.Changed(); }
 
@@ -363,9 +320,6 @@ namespace Infragistics.Win.UltraWinGrid
         public int VisiblePosition { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
         public string ToolTipText { get; set; }
-        public bool Fixed { get; set; }
-        public bool Enabled { get; set; } = true;
-        public bool Selected { get; set; }
         public UltraGridColumn Column { get; internal set; }
         public UltraGridBand Band { get { return Column == null ? null : Column.Band; } }
     }
@@ -375,11 +329,6 @@ namespace Infragistics.Win.UltraWinGrid
     public partial class RowLayoutColumnInfo
     {
         public Size PreferredCellSize { get; set; }
-        public Size PreferredLabelSize { get; set; }
-        public int OriginX { get; set; }
-        public int OriginY { get; set; }
-        public int SpanX { get; set; }
-        public int SpanY { get; set; }
     }
 
     /// <summary>A column of a band: bound to a property of the data source's items, or unbound.</summary>
@@ -404,7 +353,6 @@ namespace Infragistics.Win.UltraWinGrid
         public UltraGridBand Band { get; internal set; }
         public ColumnHeader Header { get { return _header; } }
         public PropertyDescriptor PropertyDescriptor { get; internal set; }
-        public bool IsBound { get { return PropertyDescriptor != null; } }
         public Type DataType
         {
             get { return _dataType ?? (PropertyDescriptor != null ? PropertyDescriptor.PropertyType : typeof(string)); }
@@ -412,13 +360,8 @@ namespace Infragistics.Win.UltraWinGrid
         }
         private Type _dataType;
         public int Width { get { return _width; } set { _width = value; Band?.Changed(); } }
-        public int MinWidth { get; set; }
-        public int MaxWidth { get; set; }
         public bool Hidden { get { return _hidden; } set { if (_hidden != value) { _hidden = value; Band?.Changed(); } } }
         public string Format { get; set; }
-        public IFormatProvider FormatInfo { get; set; }
-        public string MaskInput { get; set; }
-        public string NullText { get; set; }
         public Nullable Nullable { get; set; }
         public ColumnStyle Style { get; set; }
         public Activation CellActivation { get; set; }
@@ -429,21 +372,14 @@ namespace Infragistics.Win.UltraWinGrid
         public DefaultableBoolean AllowRowSummaries { get; set; }
         public ExcludeFromColumnChooser ExcludeFromColumnChooser { get; set; }
         public AutoCompleteMode AutoCompleteMode { get; set; }
-        public ButtonDisplayStyle ButtonDisplayStyle { get; set; }
         public Appearance CellAppearance { get; set; } = new Appearance();
-        public Appearance CellButtonAppearance { get; set; } = new Appearance();
         public RowLayoutColumnInfo RowLayoutColumnInfo { get; } = new RowLayoutColumnInfo();
-        public object ValueList { get; set; }
         public Control EditorControl { get; set; }
         public Control EditorComponent { get { return EditorControl; } set { EditorControl = value; } }
-        public object DefaultCellValue { get; set; }
         /// <summary>Compares two cells of this column for sorting, in place of their values.</summary>
         public IComparer SortComparer { get; set; }
         public object Tag { get; set; }
-        public bool TabStop { get; set; } = true;
-        public bool Selected { get; set; }
         public bool IsGroupByColumn { get { return Band != null && Band.SortedColumns.IsGroupBy(this); } }
-        public bool IsVisibleInLayout { get { return !Hidden; } }
         public SortIndicator SortIndicator
         {
             get { return _sortIndicator; }
@@ -456,23 +392,14 @@ namespace Infragistics.Win.UltraWinGrid
                 Band.Changed();
             }
         }
-        public void PerformAutoResize() { PerformAutoResize(PerformAutoSizeType.VisibleRows); }
-        public void PerformAutoResize(PerformAutoSizeType type)
-        {
-            var grid = Band?.Layout?.Grid;
-            if (grid != null) grid.AutoResizeColumn(this);
-        }
-        public int CalculateAutoResizeWidth(PerformAutoSizeType type, bool includeHeader) { return Width; }
 
-        /// <summary>The text shown for a value: from the value list, else formatted with Format.</summary>
+        /// <summary>The text shown for a value: from the combo editor's items, else formatted with Format.</summary>
         internal string FormatValue(object value)
         {
-            if (value == null || value == DBNull.Value) return NullText ?? "";
-            var vl = ValueList as Infragistics.Win.ValueList;
-            if (vl != null) { var t = vl.GetText(value); if (t != null) return t; }
+            if (value == null || value == DBNull.Value) return "";
             var ed = EditorControl as Infragistics.Win.UltraWinEditors.UltraComboEditor;
             if (ed != null) foreach (var i in ed.Items) if (Equals(i.DataValue, value)) return ed.TextOf(i);
-            if (!string.IsNullOrEmpty(Format) && value is IFormattable f) return f.ToString(Format, FormatInfo ?? CultureInfo.CurrentCulture);
+            if (!string.IsNullOrEmpty(Format) && value is IFormattable f) return f.ToString(Format, CultureInfo.CurrentCulture);
             if (value is DateTime d)
             {
                 if (Style == ColumnStyle.Date) return d.ToShortDateString();
@@ -524,7 +451,6 @@ namespace Infragistics.Win.UltraWinGrid
         }
         public bool Exists(string key) { return Find(key) != null; }
         public int IndexOf(string key) { var c = Find(key); return c == null ? -1 : c.Index; }
-        public int IndexOf(UltraGridColumn c) { return _cols.IndexOf(c); }
         public UltraGridColumn Add() { return Add("Column" + _cols.Count); }
         public UltraGridColumn Add(string key) { return Add(key, key); }
         public UltraGridColumn Add(string key, string caption)
@@ -553,7 +479,6 @@ namespace Infragistics.Win.UltraWinGrid
         }
         public void Remove(string key) { var c = Find(key); if (c != null) Remove(c); }
         public void RemoveAt(int index) { Remove(_cols[index]); }
-        public void ClearUnbound() { _cols.RemoveAll(c => !c.IsBound); Reindex(); _band.Changed(); }
         internal void Clear() { _cols.Clear(); }
         internal List<UltraGridColumn> List { get { return _cols; } }
         private void Reindex() { for (int i = 0; i < _cols.Count; i++) _cols[i].Index = i; }
@@ -602,7 +527,6 @@ namespace Infragistics.Win.UltraWinGrid
         public void RemoveAt(int index) { Remove(_cols[index]); }
         public void Clear() { foreach (var c in _cols) c._sortIndicator = SortIndicator.None; _cols.Clear(); _groupBy.Clear(); _band.Changed(); }
         public bool Exists(string key) { return this[key] != null; }
-        public void RefreshSort(bool regroup) { _band.Changed(); }
         internal bool IsGroupBy(UltraGridColumn c) { return _groupBy.Contains(c); }
         internal void Mark(UltraGridColumn c) { if (!_cols.Contains(c)) _cols.Add(c); }
         internal void Unmark(UltraGridColumn c) { _cols.Remove(c); _groupBy.Remove(c); }
@@ -625,7 +549,6 @@ namespace Infragistics.Win.UltraWinGrid
         public bool Hidden { get; set; }
         public UltraGridBand Band { get; internal set; }
         public object Tag { get; set; }
-        public int SummaryPositionColumnIndex { get; set; }
 
         /// <summary>The summary of the rows given.</summary>
         internal object Calculate(IEnumerable<UltraGridRow> rows)
@@ -726,7 +649,7 @@ namespace Infragistics.Win.UltraWinGrid
         public UltraGridColumn Column { get; internal set; }
 
         /// <summary>Whether a cell value meets the condition.</summary>
-        public bool MeetsCriteria(object value)
+        internal bool MeetsCriteria(object value)
         {
             string s = value == null || value == DBNull.Value ? "" : Convert.ToString(value, CultureInfo.CurrentCulture);
             string c = CompareValue == null || CompareValue == DBNull.Value ? "" : Convert.ToString(CompareValue, CultureInfo.CurrentCulture);
@@ -791,7 +714,6 @@ namespace Infragistics.Win.UltraWinGrid
         public FilterConditionsCollection FilterConditions { get; private set; }
         private FilterLogicalOperator _op;
         public FilterLogicalOperator LogicalOperator { get { return _op; } set { _op = value; Changed(); } }
-        public void ClearFilterConditions() { FilterConditions.Clear(); }
         internal void Changed() { Column?.Band?.Changed(); }
         internal bool Passes(UltraGridRow row)
         {
@@ -817,7 +739,6 @@ namespace Infragistics.Win.UltraWinGrid
         public int Count { get { return _band.Columns.Count; } }
         internal void Forget(UltraGridColumn c) { _filters.Remove(c); }
         public void ClearAllFilters() { foreach (var f in _filters.Values) f.FilterConditions.Clear(); }
-        public LogicalOperator LogicalOperator { get; set; }
         internal bool Passes(UltraGridRow row)
         {
             foreach (var f in _filters.Values) if (!f.Passes(row)) return false;
@@ -831,5 +752,4 @@ namespace Infragistics.Win.UltraWinGrid
         }
     }
 
-    public enum LogicalOperator { And, Or }
 }

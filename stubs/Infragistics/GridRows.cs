@@ -27,30 +27,20 @@ namespace Infragistics.Win.UltraWinGrid
         public int ListIndex { get; internal set; }
         /// <summary>The position of the row in the rows collection that holds it.</summary>
         public int Index { get; internal set; }
-        public int VisibleIndex { get; internal set; }
-        public RowsCollection ParentCollection { get; internal set; }
-        public UltraGridRow ParentRow { get { return ParentCollection == null ? null : ParentCollection.ParentRow; } }
+        internal RowsCollection ParentCollection { get; set; }
         public virtual bool IsGroupByRow { get { return false; } }
-        public bool IsDataRow { get { return !IsGroupByRow; } }
-        public bool IsAddRow { get { return false; } }
-        public bool IsTemplateAddRow { get { return false; } }
-        public bool IsSummaryRow { get { return false; } }
         public bool IsFilteredOut { get; internal set; }
         public bool Hidden { get; set; }
+        internal int VisibleIndex { get; set; }
         public bool HiddenResolved { get { return Hidden || IsFilteredOut; } }
         /// <summary>Drops the row's cell objects; they are made again when asked for.</summary>
         public void DeallocateCells() { _cells = null; }
         public virtual bool Expanded { get; set; }
-        public bool HasChild() { return IsGroupByRow; }
         public int Height { get; set; }
         public object Tag { get; set; }
         public string Description { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
-        public Appearance CellAppearance { get; set; } = new Appearance();
-        public Appearance RowSelectorAppearance { get; set; } = new Appearance();
-        public Activation Activation { get; set; }
         public CellsCollection Cells { get { return _cells ?? (_cells = new CellsCollection(this)); } }
-        public bool IsActiveRow { get { return _grid != null && _grid.ActiveRow == this; } }
         public bool Selected
         {
             get { return _selected; }
@@ -68,9 +58,8 @@ namespace Infragistics.Win.UltraWinGrid
             }
             object v;
             if (_unbound != null && _unbound.TryGetValue(col, out v)) return v;
-            return col.DefaultCellValue;
+            return null;
         }
-        public object GetCellValue(string key) { return GetCellValue(Band.Columns[key]); }
         public string GetCellText(UltraGridColumn col) { return col.FormatValue(GetCellValue(col)); }
 
         internal void SetCellValue(UltraGridColumn col, object value)
@@ -99,19 +88,10 @@ namespace Infragistics.Win.UltraWinGrid
         /// <summary>Removes the row's item from the data source.</summary>
         public bool Delete() { return Delete(true); }
         public bool Delete(bool displayPrompt) { return _grid != null && _grid.DeleteRows(new[] { this }, displayPrompt); }
-        public bool Update() { return true; }
-        public void CancelUpdate() { }
         public void Refresh() { _grid?.Invalidate(); }
-        public void Refresh(RefreshRow action) { Refresh(); }
-        public void ExpandAll() { Expanded = true; }
-        public void CollapseAll() { Expanded = false; }
-        public UltraGridRow GetSibling(SiblingRow which) { return ParentCollection == null ? null : ParentCollection.Sibling(this, which); }
-        public bool IsStillValid { get { return ParentCollection != null; } }
         public override string ToString() { return ListObject == null ? base.ToString() : ListObject.ToString(); }
     }
 
-    public enum RefreshRow { FireInitializeRow, RefreshDisplay, ReloadData }
-    public enum SiblingRow { First, Last, Next, Previous }
 
     /// <summary>A row that heads the rows sharing one value of a group-by column.</summary>
     public partial class UltraGridGroupByRow : UltraGridRow
@@ -159,7 +139,7 @@ namespace Infragistics.Win.UltraWinGrid
             Collect(l, true);
             return l.ToArray();
         }
-        public UltraGridRow[] GetAllNonGroupByRows()
+        internal UltraGridRow[] GetAllNonGroupByRows()
         {
             var l = new List<UltraGridRow>();
             Collect(l, false);
@@ -175,7 +155,6 @@ namespace Infragistics.Win.UltraWinGrid
             }
         }
         public int FilteredInNonGroupByRowCount { get { return GetFilteredInNonGroupByRows().Length; } }
-        public int FilteredInRowCount { get { int n = 0; foreach (var r in _rows) if (!r.IsFilteredOut) n++; return n; } }
         /// <summary>The rows shown: rows not filtered out, children of expanded groups, and the summary footer.</summary>
         public int VisibleRowCount
         {
@@ -219,25 +198,6 @@ namespace Infragistics.Win.UltraWinGrid
                 if (recursive) g.Rows.SetExpanded(value, true);
             }
         }
-        public UltraGridRow GetRowWithListIndex(int listIndex)
-        {
-            foreach (var r in GetAllNonGroupByRows()) if (r.ListIndex == listIndex) return r;
-            return null;
-        }
-        public UltraGridRow GetRowAtVisibleIndex(int index) { return index >= 0 && index < _rows.Count ? _rows[index] : null; }
-        internal UltraGridRow Sibling(UltraGridRow r, SiblingRow which)
-        {
-            if (_rows.Count == 0) return null;
-            int i = _rows.IndexOf(r);
-            switch (which)
-            {
-                case SiblingRow.First: return _rows[0];
-                case SiblingRow.Last: return _rows[_rows.Count - 1];
-                case SiblingRow.Next: return i + 1 < _rows.Count ? _rows[i + 1] : null;
-                default: return i > 0 ? _rows[i - 1] : null;
-            }
-        }
-        public void Refresh(RefreshRow action) { Band?.Layout?.Grid?.DisplayChanged(); }
         public UltraGridRow[] All { get { return _rows.ToArray(); } }
         public RowEnumerator GetEnumerator() { return new RowEnumerator(_rows); }
         IEnumerator IEnumerable.GetEnumerator() { return GetEnumerator(); }
@@ -258,19 +218,9 @@ namespace Infragistics.Win.UltraWinGrid
         public string Text { get { return Column.FormatValue(Value); } }
         public object OriginalValue { get { return Value; } }
         public Appearance Appearance { get; set; } = new Appearance();
-        public Appearance ButtonAppearance { get; set; } = new Appearance();
-        public Activation Activation { get; set; }
-        public bool Hidden { get; set; }
-        public bool Selected { get; set; }
         public object Tag { get; set; }
-        public ColumnStyle Style { get { return Column.Style; } set { } }
-        public object ValueList { get { return Column.ValueList; } set { } }
-        public string ToolTipText { get; set; }
-        public bool IsInEditMode { get { return false; } }
-        public bool DataChanged { get { return false; } }
         public void Activate() { if (Row._grid != null) { Row._grid.ActiveRow = Row; Row._grid.ActiveCell = this; } }
         public void Refresh() { Row._grid?.DisplayChanged(); }
-        public void SetValue(object value, bool storeInUndo) { Value = value; }
         public override string ToString() { return Text; }
     }
 
@@ -287,7 +237,6 @@ namespace Infragistics.Win.UltraWinGrid
         }
         public UltraGridCell this[int index] { get { return this[_row.Band.Columns[index]]; } }
         public UltraGridCell this[string key] { get { return this[_row.Band.Columns[key]]; } }
-        public bool Exists(string key) { return _row.Band.Columns.Exists(key); }
         public IEnumerator GetEnumerator()
         {
             var l = new List<UltraGridCell>();
@@ -307,9 +256,8 @@ namespace Infragistics.Win.UltraWinGrid
         public void AddRange(UltraGridRow[] rows) { foreach (var r in rows) r.Selected = true; }
         public void Remove(UltraGridRow r) { r.Selected = false; }
         public void Clear() { foreach (var r in _rows.ToArray()) r.Selected = false; }
-        public bool Contains(UltraGridRow r) { return _rows.Contains(r); }
         public UltraGridRow[] All { get { return _rows.ToArray(); } }
-        public void Sort() { _rows.Sort((a, b) => a.VisibleIndex.CompareTo(b.VisibleIndex)); }
+        public bool Contains(UltraGridRow r) { return _rows.Contains(r); }
         public IEnumerator GetEnumerator() { return _rows.ToArray().GetEnumerator(); }
     }
 
@@ -321,16 +269,12 @@ namespace Infragistics.Win.UltraWinGrid
         public void ScrollRowIntoView(UltraGridRow row) { _grid.ScrollRowIntoView(row); }
     }
 
-    public partial class SelectedCellsCollection : List<UltraGridCell> { public UltraGridCell[] All { get { return ToArray(); } } }
-    public partial class SelectedColsCollection : List<ColumnHeader> { public ColumnHeader[] All { get { return ToArray(); } } }
 
     /// <summary>What is selected in the grid.</summary>
     public partial class Selected
     {
         internal Selected(UltraGrid grid) { Rows = new SelectedRowsCollection(grid); }
         public SelectedRowsCollection Rows { get; private set; }
-        public SelectedCellsCollection Cells { get; } = new SelectedCellsCollection();
-        public SelectedColsCollection Columns { get; } = new SelectedColsCollection();
     }
 
     // ---- event arguments and handlers ----
@@ -338,19 +282,6 @@ namespace Infragistics.Win.UltraWinGrid
     public delegate void BandEventHandler(object sender, BandEventArgs e);
     public partial class RowEventArgs : EventArgs { public RowEventArgs(UltraGridRow row) { Row = row; } public UltraGridRow Row { get; private set; } }
     public delegate void RowEventHandler(object sender, RowEventArgs e);
-    public partial class CancelableRowEventArgs : CancelEventArgs { public CancelableRowEventArgs(UltraGridRow row) { Row = row; } public UltraGridRow Row { get; private set; } }
-    public delegate void CancelableRowEventHandler(object sender, CancelableRowEventArgs e);
-    public partial class CellEventArgs : EventArgs { public CellEventArgs(UltraGridCell cell) { Cell = cell; } public UltraGridCell Cell { get; private set; } }
-    public delegate void CellEventHandler(object sender, CellEventArgs e);
-    public partial class CancelableCellEventArgs : CancelEventArgs { public CancelableCellEventArgs(UltraGridCell cell) { Cell = cell; } public UltraGridCell Cell { get; private set; } }
-    public delegate void CancelableCellEventHandler(object sender, CancelableCellEventArgs e);
-    public partial class BeforeCellUpdateEventArgs : CancelEventArgs
-    {
-        public BeforeCellUpdateEventArgs(UltraGridCell cell, object newValue) { Cell = cell; NewValue = newValue; }
-        public UltraGridCell Cell { get; private set; }
-        public object NewValue { get; private set; }
-    }
-    public delegate void BeforeCellUpdateEventHandler(object sender, BeforeCellUpdateEventArgs e);
     public enum RowArea { Cells, RowSelector, GroupByRow }
     public partial class DoubleClickRowEventArgs : EventArgs
     {
@@ -361,14 +292,10 @@ namespace Infragistics.Win.UltraWinGrid
     public delegate void DoubleClickRowEventHandler(object sender, DoubleClickRowEventArgs e);
     public partial class DoubleClickCellEventArgs : EventArgs { public DoubleClickCellEventArgs(UltraGridCell cell) { Cell = cell; } public UltraGridCell Cell { get; private set; } }
     public delegate void DoubleClickCellEventHandler(object sender, DoubleClickCellEventArgs e);
-    public partial class ClickCellEventArgs : EventArgs { public ClickCellEventArgs(UltraGridCell cell) { Cell = cell; } public UltraGridCell Cell { get; private set; } }
-    public delegate void ClickCellEventHandler(object sender, ClickCellEventArgs e);
     public partial class DoubleClickHeaderEventArgs : EventArgs { public DoubleClickHeaderEventArgs(HeaderBase header) { Header = header; } public HeaderBase Header { get; private set; } }
     public delegate void DoubleClickHeaderEventHandler(object sender, DoubleClickHeaderEventArgs e);
     public partial class AfterSelectChangeEventArgs : EventArgs { public AfterSelectChangeEventArgs(Type type) { Type = type; } public Type Type { get; private set; } }
     public delegate void AfterSelectChangeEventHandler(object sender, AfterSelectChangeEventArgs e);
-    public partial class BeforeSelectChangeEventArgs : CancelEventArgs { public BeforeSelectChangeEventArgs(Type type) { Type = type; } public Type Type { get; private set; } }
-    public delegate void BeforeSelectChangeEventHandler(object sender, BeforeSelectChangeEventArgs e);
     public partial class AfterColPosChangedEventArgs : EventArgs
     {
         public AfterColPosChangedEventArgs(PosChanged posChanged, ColumnHeader[] headers) { PosChanged = posChanged; ColumnHeaders = headers; }
@@ -383,8 +310,6 @@ namespace Infragistics.Win.UltraWinGrid
         public bool ReInitialize { get; private set; }
     }
     public delegate void InitializeRowEventHandler(object sender, InitializeRowEventArgs e);
-    public partial class InitializeLayoutEventArgs : EventArgs { public InitializeLayoutEventArgs(UltraGridLayout layout) { Layout = layout; } public UltraGridLayout Layout { get; private set; } }
-    public delegate void InitializeLayoutEventHandler(object sender, InitializeLayoutEventArgs e);
     public partial class CellDataErrorEventArgs : EventArgs
     {
         public CellDataErrorEventArgs(bool forceExit) { ForceExit = forceExit; }
@@ -418,18 +343,4 @@ namespace Infragistics.Win.UltraWinGrid
         public ColumnFilter NewColumnFilter { get; private set; }
     }
     public delegate void AfterRowFilterChangedEventHandler(object sender, AfterRowFilterChangedEventArgs e);
-    public partial class BeforeRowsDeletedEventArgs : CancelEventArgs
-    {
-        public BeforeRowsDeletedEventArgs(UltraGridRow[] rows, bool prompt) { Rows = rows; DisplayPromptMsg = prompt; }
-        public UltraGridRow[] Rows { get; private set; }
-        public bool DisplayPromptMsg { get; set; }
-    }
-    public delegate void BeforeRowsDeletedEventHandler(object sender, BeforeRowsDeletedEventArgs e);
-    public partial class BeforeSortChangeEventArgs : CancelEventArgs
-    {
-        public BeforeSortChangeEventArgs(UltraGridBand band, SortedColumnsCollection cols) { Band = band; SortedColumns = cols; }
-        public UltraGridBand Band { get; private set; }
-        public SortedColumnsCollection SortedColumns { get; private set; }
-    }
-    public delegate void BeforeSortChangeEventHandler(object sender, BeforeSortChangeEventArgs e);
 }

@@ -12,8 +12,6 @@ using Infragistics.Win;
 
 namespace Infragistics.Win.UltraWinGrid
 {
-    public enum UltraGridAction { FirstRowInGrid, LastRowInGrid, NextRow, PrevRow, ExitEditMode, EnterEditMode, CommitRow, UndoCell, UndoRow, DeleteRows, ToggleRowExpansion, ExpandRow, CollapseRow, ActivateCell, ToggleCheckbox }
-    public enum UpdateMode { OnRowChange, OnCellChange, OnUpdate, OnCellChangeOrLostFocus, OnRowChangeOrLostFocus }
 
     /// <summary>What the grid controls share: a layout and a data source.</summary>
     public abstract partial class UltraGridBase : DataGridView
@@ -53,12 +51,7 @@ namespace Infragistics.Win.UltraWinGrid
 
         public override UltraGridLayout DisplayLayout { get { return _layout; } }
         public Selected Selected { get; private set; }
-        public bool UseAppStyling { get; set; }
-        public bool UseOsThemes { get; set; }
         public bool SyncWithCurrencyManager { get; set; } = true;
-        public UpdateMode UpdateMode { get; set; }
-        public bool UseFlatMode { get; set; }
-        public object ImageList { get; set; }
 
         public override object DataSource
         {
@@ -72,8 +65,6 @@ namespace Infragistics.Win.UltraWinGrid
             set { _dataMember = value ?? ""; DataBind(); }
         }
 
-        public void SetDataBinding(object dataSource, string dataMember) { _dataSource = dataSource; _dataMember = dataMember ?? ""; Watch(); DataBind(); }
-        public void SetDataBinding(object dataSource, string dataMember, bool hideNewColumns) { SetDataBinding(dataSource, dataMember); }
 
         /// <summary>The rows at the top level, grouped and sorted as the layout says.</summary>
         public new RowsCollection Rows
@@ -97,7 +88,6 @@ namespace Infragistics.Win.UltraWinGrid
                             try { CurrentCell = FirstVisibleCell(r); } catch (InvalidOperationException) { } finally { _filling = false; }
                         }
                 }
-                AfterRowActivate?.Invoke(this, EventArgs.Empty);
             }
         }
 
@@ -133,34 +123,20 @@ namespace Infragistics.Win.UltraWinGrid
         public UltraGridCell ActiveCell { get { return _activeCell; } set { _activeCell = value; if (value != null) ActiveRow = value.Row; } }
 
         // ---- events ----
-        public event InitializeLayoutEventHandler InitializeLayout;
         public event InitializeRowEventHandler InitializeRow;
         public event BandEventHandler AfterSortChange;
-        public event BeforeSortChangeEventHandler BeforeSortChange;
         public event AfterColPosChangedEventHandler AfterColPosChanged;
         public event DoubleClickRowEventHandler DoubleClickRow;
         public event DoubleClickCellEventHandler DoubleClickCell;
         public event DoubleClickHeaderEventHandler DoubleClickHeader;
-        public event ClickCellEventHandler ClickCell;
-        public event CellEventHandler ClickCellButton;
         public event AfterSelectChangeEventHandler AfterSelectChange;
-        public event BeforeSelectChangeEventHandler BeforeSelectChange;
         public event CellDataErrorEventHandler CellDataError;
         public event ErrorEventHandler Error;
         public event AfterSummaryDialogEventHandler AfterSummaryDialog;
         public event AfterRowFilterChangedEventHandler AfterRowFilterChanged;
-        public event CellEventHandler AfterCellUpdate;
-        public event CellEventHandler CellChange;
-        public event BeforeCellUpdateEventHandler BeforeCellUpdate;
         public event CancelEventHandler BeforeEnterEditMode;
-        public event EventHandler AfterExitEditMode;
-        public event EventHandler AfterRowActivate;
-        public event CancelableRowEventHandler BeforeRowActivate;
-        public event BeforeRowsDeletedEventHandler BeforeRowsDeleted;
         public event EventHandler AfterRowsDeleted;
-        public event RowEventHandler AfterRowInsert;
         public event RowEventHandler AfterRowUpdate;
-        public event CancelableRowEventHandler BeforeRowUpdate;
 
         /// <summary>Raises AfterRowFilterChanged after code changed a column's filter conditions.</summary>
         internal void OnAfterRowFilterChanged(UltraGridColumn column, ColumnFilter filter) { AfterRowFilterChanged?.Invoke(this, new AfterRowFilterChangedEventArgs(column, filter)); }
@@ -194,7 +170,6 @@ namespace Infragistics.Win.UltraWinGrid
             LoadDataRows();
             _activeRow = null;
             Selected.Rows._rows.Clear();
-            if (_dataSource != null) InitializeLayout?.Invoke(this, new InitializeLayoutEventArgs(_layout));
             foreach (var r in _dataRows) InitializeRow?.Invoke(this, new InitializeRowEventArgs(r, false));
             LayoutChanged();
         }
@@ -363,7 +338,6 @@ namespace Infragistics.Win.UltraWinGrid
                 var ov = _layout.Override;
                 _layout.Appearance.ApplyTo(this);
                 if (!_layout.Appearance.BackColor.IsEmpty && _layout.Appearance.BackColor.A == 255) BackgroundColor = _layout.Appearance.BackColor;
-                ColumnHeadersVisible = band.ColHeadersVisible;
                 RowHeadersVisible = band.Setting(o => o.RowSelectors, DefaultableBoolean.Default) == DefaultableBoolean.True;
                 var srt = band.Setting(o => o.SelectTypeRow, SelectType.Default);
                 MultiSelect = srt != SelectType.Single && srt != SelectType.None;
@@ -501,9 +475,6 @@ namespace Infragistics.Win.UltraWinGrid
             var band = col.Band;
             var action = band.Setting(o => o.HeaderClickAction, HeaderClickAction.Default);
             if (action != HeaderClickAction.SortSingle && action != HeaderClickAction.SortMulti && action != HeaderClickAction.ExternalSortSingle && action != HeaderClickAction.ExternalSortMulti) return;
-            var before = new BeforeSortChangeEventArgs(band, band.SortedColumns);
-            BeforeSortChange?.Invoke(this, before);
-            if (before.Cancel) return;
             bool descending = col.SortIndicator == SortIndicator.Ascending;
             bool multi = (action == HeaderClickAction.SortMulti || action == HeaderClickAction.ExternalSortMulti) && (ModifierKeys & Keys.Control) == Keys.Control;
             if (!multi) foreach (var c in band.SortedColumns.SortColumns) if (c != col) band.SortedColumns.Remove(c);
@@ -528,7 +499,6 @@ namespace Infragistics.Win.UltraWinGrid
             if (r == null || r.IsGroupByRow || e.ColumnIndex < 0 || e.ColumnIndex >= _shown.Count) return;
             var cell = r.Cells[_shown[e.ColumnIndex]];
             _activeCell = cell;
-            ClickCell?.Invoke(this, new ClickCellEventArgs(cell));
             var fte = cell.Column.EditorControl as Infragistics.Win.FormattedLinkLabel.UltraFormattedTextEditor;
             if (fte != null && !string.IsNullOrEmpty(cell.Text)) fte.OnLinkClicked(cell.Text, cell.Text, cell);
         }
@@ -549,14 +519,6 @@ namespace Infragistics.Win.UltraWinGrid
             DoubleClickRow?.Invoke(this, new DoubleClickRowEventArgs(r, e.ColumnIndex < 0 ? RowArea.RowSelector : RowArea.Cells));
         }
 
-        protected override void OnCellContentClick(DataGridViewCellEventArgs e)
-        {
-            base.OnCellContentClick(e);
-            var r = RowAt(e.RowIndex);
-            if (r != null && !r.IsGroupByRow && e.ColumnIndex >= 0 && e.ColumnIndex < _shown.Count && _shown[e.ColumnIndex].Style == ColumnStyle.Button)
-                ClickCellButton?.Invoke(this, new CellEventArgs(r.Cells[_shown[e.ColumnIndex]]));
-        }
-
         protected override void OnSelectionChanged(EventArgs e)
         {
             base.OnSelectionChanged(e);
@@ -574,10 +536,7 @@ namespace Infragistics.Win.UltraWinGrid
                 var cr = CurrentRow.Tag as UltraGridRow;
                 if (cr != null && cr != _activeRow)
                 {
-                    var b = new CancelableRowEventArgs(cr);
-                    BeforeRowActivate?.Invoke(this, b);
                     _activeRow = cr;
-                    AfterRowActivate?.Invoke(this, EventArgs.Empty);
                 }
             }
             AfterSelectChange?.Invoke(this, new AfterSelectChangeEventArgs(typeof(UltraGridRow)));
@@ -660,15 +619,10 @@ namespace Infragistics.Win.UltraWinGrid
         private void UpdateCell(UltraGridCell cell, object newValue)
         {
             var r = cell.Row;
-            var before = new BeforeCellUpdateEventArgs(cell, newValue);
-            BeforeCellUpdate?.Invoke(this, before);
-            if (!before.Cancel)
             {
                 try
                 {
                     r.SetCellValue(cell.Column, newValue);
-                    CellChange?.Invoke(this, new CellEventArgs(cell));
-                    AfterCellUpdate?.Invoke(this, new CellEventArgs(cell));
                     AfterRowUpdate?.Invoke(this, new RowEventArgs(r));
                 }
                 catch (Exception ex) when (ex is FormatException || ex is InvalidCastException || ex is ArgumentException || ex is OverflowException || ex is System.Data.DataException)
@@ -678,7 +632,6 @@ namespace Infragistics.Win.UltraWinGrid
                     if (ce.RaiseErrorEvent) Error?.Invoke(this, new ErrorEventArgs(ex.Message, ex) { ErrorType = ErrorType.Data });
                 }
             }
-            AfterExitEditMode?.Invoke(this, EventArgs.Empty);
             DisplayChanged();
         }
 
@@ -690,8 +643,6 @@ namespace Infragistics.Win.UltraWinGrid
             if (r == null || r.IsGroupByRow) return;
             var cell = r.Cells[_shown[e.ColumnIndex]];
             object newValue = base.Rows[e.RowIndex].Cells[e.ColumnIndex].Value;
-            var vl = cell.Column.ValueList as ValueList;
-            if (vl != null) foreach (var item in vl.ValueListItems) if (item.DisplayText == Convert.ToString(newValue)) { newValue = item.DataValue; break; }
             UpdateCell(cell, newValue);
         }
 
@@ -732,10 +683,7 @@ namespace Infragistics.Win.UltraWinGrid
         {
             rows = Array.FindAll(rows, r => !r.IsGroupByRow);
             if (rows.Length == 0) return false;
-            var before = new BeforeRowsDeletedEventArgs(rows, displayPrompt);
-            BeforeRowsDeleted?.Invoke(this, before);
-            if (before.Cancel) return false;
-            if (before.DisplayPromptMsg && MessageBox.Show(this, "You have selected " + rows.Length + " row(s) for deletion.\nChoose Yes to delete the row(s) or No to exit.", "Delete Rows", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) != DialogResult.Yes) return false;
+            if (displayPrompt && MessageBox.Show(this, "You have selected " + rows.Length + " row(s) for deletion.\nChoose Yes to delete the row(s) or No to exit.", "Delete Rows", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) != DialogResult.Yes) return false;
             var list = Binding.List(_dataSource, _dataMember) as IList;
             foreach (var r in rows)
             {
@@ -762,35 +710,12 @@ namespace Infragistics.Win.UltraWinGrid
             LoadDataRows();
             LayoutChanged();
             var row = _dataRows.Find(r => ReferenceEquals(r.ListObject, item) || Equals(r.ListObject, item));
-            if (row != null) { InitializeRow?.Invoke(this, new InitializeRowEventArgs(row, false)); AfterRowInsert?.Invoke(this, new RowEventArgs(row)); ActiveRow = row; }
+            if (row != null) { InitializeRow?.Invoke(this, new InitializeRowEventArgs(row, false)); ActiveRow = row; }
             return row;
         }
 
         public void UpdateData() { if (IsCurrentCellInEditMode) EndEdit(); }
 
-        public bool PerformAction(UltraGridAction action)
-        {
-            switch (action)
-            {
-                case UltraGridAction.ExitEditMode: case UltraGridAction.CommitRow: UpdateData(); return true;
-                case UltraGridAction.EnterEditMode: return BeginEdit(true);
-                case UltraGridAction.DeleteRows: DeleteSelectedRows(true); return true;
-                case UltraGridAction.ToggleRowExpansion: if (_activeRow != null) _activeRow.Expanded = !_activeRow.Expanded; return true;
-                case UltraGridAction.ExpandRow: if (_activeRow != null) _activeRow.Expanded = true; return true;
-                case UltraGridAction.CollapseRow: if (_activeRow != null) _activeRow.Expanded = false; return true;
-                case UltraGridAction.FirstRowInGrid: { var rs = Rows.GetFilteredInNonGroupByRows(); if (rs.Length > 0) ActiveRow = rs[0]; return rs.Length > 0; }
-                case UltraGridAction.LastRowInGrid: { var rs = Rows.GetFilteredInNonGroupByRows(); if (rs.Length > 0) ActiveRow = rs[rs.Length - 1]; return rs.Length > 0; }
-                case UltraGridAction.NextRow:
-                case UltraGridAction.PrevRow:
-                    {
-                        var rs = new List<UltraGridRow>(Rows.GetFilteredInNonGroupByRows());
-                        int i = rs.IndexOf(_activeRow) + (action == UltraGridAction.NextRow ? 1 : -1);
-                        if (i < 0 || i >= rs.Count) return false;
-                        ActiveRow = rs[i]; return true;
-                    }
-                default: return false;
-            }
-        }
 
         /// <summary>Sets a column as wide as its header and the texts of the rows shown.</summary>
         internal void AutoResizeColumn(UltraGridColumn c)
@@ -802,7 +727,6 @@ namespace Infragistics.Win.UltraWinGrid
         internal void AutoResizeAllColumns() { foreach (UltraGridColumn c in _layout.Bands[0].Columns) AutoResizeColumn(c); }
 
         public void Print() { using (var pd = new GridPrinter(this)) pd.Print(); }
-        public void PrintPreview() { using (var pd = new GridPrinter(this)) using (var dlg = new PrintPreviewDialog { Document = pd }) dlg.ShowDialog(this); }
     }
 
     /// <summary>Finds the list and the item properties of a data source (the WinForms binding helper is not in Mono).</summary>
