@@ -11,7 +11,13 @@ namespace Infragistics.Documents.Graphics
     /// <summary>Draws report pages on a System.Drawing surface, in points.</summary>
     public partial class Graphics
     {
-        public Graphics(SD.Graphics g) { Native = g; g.PageUnit = SD.GraphicsUnit.Point; }
+        /// <summary>Draws in points: the surface is set to device pixels and scaled by its resolution.</summary>
+        public Graphics(SD.Graphics g)
+        {
+            Native = g;
+            g.PageUnit = SD.GraphicsUnit.Pixel;
+            g.ScaleTransform(g.DpiX / 72f, g.DpiY / 72f);
+        }
         public SD.Graphics Native { get; private set; }
         public void Scale(float sx, float sy) { Native.ScaleTransform(sx, sy); }
         public void Translate(float dx, float dy) { Native.TranslateTransform(dx, dy); }
@@ -144,7 +150,7 @@ namespace Infragistics.Documents.Report
         {
             get
             {
-                if (_g == null) { _bmp = new SD.Bitmap(1, 1); _g = SD.Graphics.FromImage(_bmp); _g.PageUnit = SD.GraphicsUnit.Point; }
+                if (_g == null) { _bmp = new SD.Bitmap(1, 1); _g = SD.Graphics.FromImage(_bmp); _g.PageUnit = SD.GraphicsUnit.Pixel; }
                 return _g;
             }
         }
@@ -153,8 +159,12 @@ namespace Infragistics.Documents.Report
             lock (typeof(TextMeasure))
             {
                 if (string.IsNullOrEmpty(s)) return new SD.SizeF(0, f.SizeInPoints * 1.2f);
-                var sz = width > 0 ? G.MeasureString(s, f, new SD.SizeF(width, 100000f)) : G.MeasureString(s, f);
-                return new SD.SizeF(sz.Width, Math.Max(sz.Height, f.SizeInPoints * 1.2f));
+                // A font sized in pixels, measured in pixels, gives sizes in points whatever the resolution.
+                using (var pf = new SD.Font(f.FontFamily, f.SizeInPoints, f.Style, SD.GraphicsUnit.Pixel))
+                {
+                    var sz = width > 0 ? G.MeasureString(s, pf, new SD.SizeF(width, 100000f)) : G.MeasureString(s, pf);
+                    return new SD.SizeF(sz.Width, Math.Max(sz.Height, f.SizeInPoints * 1.2f));
+                }
             }
         }
     }
@@ -336,6 +346,7 @@ namespace Infragistics.Documents.Report
                 for (int i = 0; i < cells.Count && i < ws.Count; i++) h = Math.Max(h, TextMeasure.Text(cells[i], f, Math.Max(1, ws[i] - 2 * pad)).Height);
                 return h + 2 * pad;
             };
+            Func<GridLine, float> lineH = l => l.Span ? TextMeasure.Text(l.Cells.Count > 0 ? l.Cells[0] : "", l.Bold ? HeaderFont : Font, Math.Max(1, Sum(ws) - 2 * pad - l.Indent)).Height + 2 * pad : rowH(l.Cells, l.Bold ? HeaderFont : Font);
             float hh = rowH(Headers, HeaderFont);
             Action<ProjectionPage> header = null;
             float yy = y;
@@ -351,7 +362,7 @@ namespace Infragistics.Documents.Report
             header(page);
             foreach (var line in Lines)
             {
-                float h = rowH(line.Cells, line.Bold ? HeaderFont : Font);
+                float h = lineH(line);
                 if (yy + h > bottom)
                 {
                     newPage();

@@ -29,7 +29,6 @@ namespace Infragistics.Win.UltraWinGrid.DocumentExport
     using Infragistics.Documents.Report.Section;
 
     public enum AutoSize { None, SizeColumnsToContent, SizeColumnsAndRowsToContent }
-    public enum GridExportFileFormat { PDF, XPS }
 
     public partial class DocumentExportInitializeRowEventArgs : EventArgs
     {
@@ -91,12 +90,6 @@ namespace Infragistics.Win.UltraWinGrid.DocumentExport
             EndExport?.Invoke(this, new EndExportEventArgs(false));
         }
 
-        public void Export(UltraGrid grid, string fileName, GridExportFileFormat format)
-        {
-            var report = new Report();
-            Export(grid, report.AddSection());
-            report.Publish(fileName, format == GridExportFileFormat.PDF ? FileFormat.PDF : FileFormat.XPS);
-        }
 
         private void AddRows(GridTable t, RowsCollection rows, List<UltraGridColumn> cols, float indent)
         {
@@ -220,7 +213,6 @@ namespace Infragistics.Excel
 {
     public enum CellBorderLineStyle { Default, None, Thin, Medium, Dashed, Dotted, Thick, Double }
     public enum HorizontalCellAlignment { Default, General, Left, Center, Right }
-    public enum WorkbookFormat { Excel97To2003, Excel2007 }
     public enum ExcelDefaultableBoolean { Default, True, False }
 
     public partial class WorkbookFont
@@ -305,7 +297,6 @@ namespace Infragistics.Excel
     public partial class Workbook
     {
         public Workbook() { Worksheets = new WorksheetCollection(this); }
-        public Workbook(WorkbookFormat format) : this() { }
         public WorksheetCollection Worksheets { get; private set; }
         public void Save(string fileName) { using (var fs = System.IO.File.Create(fileName)) Save(fs); }
         public void Save(System.IO.Stream stream)

@@ -40,7 +40,6 @@ namespace Infragistics.Win.UltraWinGrid
     public enum FilterLogicalOperator { And, Or }
     public enum FilterComparisionOperator { Equals, NotEquals, LessThan, LessThanOrEqualTo, GreaterThan, GreaterThanOrEqualTo, Like, Match, NotLike, DoesNotMatch, StartsWith, DoesNotStartWith, EndsWith, DoesNotEndWith, Contains, DoesNotContain, Custom }
     public enum Activation { AllowEdit, ActivateOnly, NoEdit, Disabled }
-    public enum PropertyCategories { All = -1, AppearanceCollection = 1, Bands = 2, ColScrollRegions = 4, General = 8, Groups = 16, RowScrollRegions = 32, SortedColumns = 64, Summaries = 128, ValueLists = 256, UnboundColumns = 512, ColumnFilters = 1024 }
 
     /// <summary>Settings that bands and the layout share; unset values fall back to the layout's.</summary>
     public partial class UltraGridOverride
@@ -101,7 +100,7 @@ namespace Infragistics.Win.UltraWinGrid
         public Appearance PromptAppearance { get; set; } = new Appearance();
     }
 
-    /// <summary>The whole layout of a grid: its bands, settings and appearances, which can be saved and loaded.</summary>
+    /// <summary>The whole layout of a grid: its bands, settings and appearances.</summary>
     public partial class UltraGridLayout
     {
         private UltraGridOverride _override = new UltraGridOverride();
@@ -148,90 +147,9 @@ namespace Infragistics.Win.UltraWinGrid
 
         internal void Changed() { if (_grid != null) _grid.LayoutChanged(); }
 
-        /// <summary>Writes the column settings of every band (widths, positions, hidden, sort, group-by) as XML.</summary>
-        public void Save(System.IO.Stream stream) { Save(stream, PropertyCategories.All); }
-        public void Save(System.IO.Stream stream, PropertyCategories categories) { GridLayoutStore.Save(this, stream); }
-        public void Save(string filename) { using (var fs = System.IO.File.Create(filename)) Save(fs); }
-        public void Save(string filename, PropertyCategories categories) { Save(filename); }
-        /// <summary>Reads settings written by Save and applies them to the columns of the same keys.</summary>
-        public void Load(System.IO.Stream stream) { Load(stream, PropertyCategories.All); }
-        public void Load(System.IO.Stream stream, PropertyCategories categories) { GridLayoutStore.Load(this, stream); Changed(); }
-        public void Load(string filename) { using (var fs = System.IO.File.OpenRead(filename)) Load(fs); }
-        public void Load(string filename, PropertyCategories categories) { Load(filename); }
         public void Reset() { }
     }
 
-
-    /// <summary>Writes and reads the layout of a grid as XML.</summary>
-    internal static class GridLayoutStore
-    {
-        internal static void Save(UltraGridLayout layout, System.IO.Stream stream)
-        {
-            var doc = new System.Xml.XmlDocument();
-            var root = doc.CreateElement("GridLayout");
-            root.SetAttribute("ViewStyleBand", layout.ViewStyleBand.ToString());
-            doc.AppendChild(root);
-            foreach (UltraGridBand band in layout.Bands)
-            {
-                var be = doc.CreateElement("Band");
-                be.SetAttribute("Key", band.Key ?? "");
-                root.AppendChild(be);
-                foreach (UltraGridColumn c in band.Columns)
-                {
-                    var ce = doc.CreateElement("Column");
-                    ce.SetAttribute("Key", c.Key ?? "");
-                    ce.SetAttribute("Caption", c.Header.Caption ?? "");
-                    ce.SetAttribute("Width", c.Width.ToString(CultureInfo.InvariantCulture));
-                    ce.SetAttribute("Hidden", c.Hidden.ToString());
-                    ce.SetAttribute("VisiblePosition", c.Header.VisiblePosition.ToString(CultureInfo.InvariantCulture));
-                    be.AppendChild(ce);
-                }
-                foreach (UltraGridColumn c in band.SortedColumns)
-                {
-                    var se = doc.CreateElement("Sort");
-                    se.SetAttribute("Key", c.Key ?? "");
-                    se.SetAttribute("Descending", (c.SortIndicator == SortIndicator.Descending).ToString());
-                    se.SetAttribute("GroupBy", c.IsGroupByColumn.ToString());
-                    be.AppendChild(se);
-                }
-            }
-            doc.Save(stream);
-        }
-
-        internal static void Load(UltraGridLayout layout, System.IO.Stream stream)
-        {
-            var doc = new System.Xml.XmlDocument();
-            doc.Load(stream);
-            var root = doc.DocumentElement;
-            if (root == null || root.Name != "GridLayout") throw new InvalidOperationException("The stream holds no grid layout.");
-            ViewStyleBand vsb;
-            if (Enum.TryParse(root.GetAttribute("ViewStyleBand"), out vsb)) layout.ViewStyleBand = vsb;
-            int i = 0;
-            foreach (System.Xml.XmlElement be in root.SelectNodes("Band"))
-            {
-                UltraGridBand band = null;
-                foreach (UltraGridBand b in layout.Bands) if (b.Key == be.GetAttribute("Key")) band = b;
-                if (band == null && i < layout.Bands.Count) band = layout.Bands[i];
-                if (band == null) band = layout.Bands.Add(new UltraGridBand(be.GetAttribute("Key"), -1));
-                i++;
-                foreach (System.Xml.XmlElement ce in be.SelectNodes("Column"))
-                {
-                    string key = ce.GetAttribute("Key");
-                    var col = band.Columns.Exists(key) ? band.Columns[key] : band.Columns.Add(key);
-                    col.Header.Caption = ce.GetAttribute("Caption");
-                    col.Width = int.Parse(ce.GetAttribute("Width"), CultureInfo.InvariantCulture);
-                    col.Hidden = bool.Parse(ce.GetAttribute("Hidden"));
-                    col.Header.VisiblePosition = int.Parse(ce.GetAttribute("VisiblePosition"), CultureInfo.InvariantCulture);
-                }
-                band.SortedColumns.Clear();
-                foreach (System.Xml.XmlElement se in be.SelectNodes("Sort"))
-                {
-                    string key = se.GetAttribute("Key");
-                    if (band.Columns.Exists(key)) band.SortedColumns.Add(band.Columns[key], bool.Parse(se.GetAttribute("Descending")), bool.Parse(se.GetAttribute("GroupBy")));
-                }
-            }
-        }
-    }
 
     /// <summary>The bands of a layout.</summary>
     public partial class BandsCollection : IEnumerable
@@ -595,9 +513,7 @@ namespace Infragistics.Win.UltraWinGrid
             _list.RemoveAll(x => x.Key == key);
             _list.Add(s); _band.Changed(); return s;
         }
-        public SummarySettings Add(string key, SummaryType type, UltraGridColumn source, SummaryPosition position, UltraGridColumn positionColumn) { return Add(key, type, source); }
         public SummarySettings Add(SummaryType type, UltraGridColumn source) { return Add(source.Key + type, type, source); }
-        public SummarySettings Add(SummaryType type, UltraGridColumn source, SummaryPosition position) { return Add(source.Key + type, type, source); }
         public void Remove(SummarySettings s) { _list.Remove(s); _band.Changed(); }
         public void Remove(string key) { var s = this[key]; if (s != null) Remove(s); }
         public void Clear() { _list.Clear(); _band.Changed(); }
@@ -606,7 +522,6 @@ namespace Infragistics.Win.UltraWinGrid
         public IEnumerator GetEnumerator() { return _list.ToArray().GetEnumerator(); }
     }
 
-    public enum SummaryPosition { Left, Center, Right, UseSummaryPositionColumn }
 
     /// <summary>A computed summary of a set of rows.</summary>
     public partial class SummaryValue

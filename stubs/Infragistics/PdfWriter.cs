@@ -28,7 +28,9 @@ namespace Infragistics.Documents.Report
             {
                 f.Alignment = Align == Alignment.Right ? SD.StringAlignment.Far : Align == Alignment.Center ? SD.StringAlignment.Center : SD.StringAlignment.Near;
                 f.Trimming = SD.StringTrimming.EllipsisCharacter;
-                g.DrawString(Text, Font, b, new SD.RectangleF(X, Y, W, Math.Max(H, Font.SizeInPoints * 1.2f)), f);
+                // The surface is scaled to points, so the font is sized in world units (points) too.
+                using (var wf = new SD.Font(Font.FontFamily, Font.SizeInPoints, Font.Style, SD.GraphicsUnit.World))
+                    g.DrawString(Text, wf, b, new SD.RectangleF(X, Y, W, Math.Max(H, Font.SizeInPoints * 1.2f)), f);
             }
         }
         internal override void Pdf(PdfPage p)

@@ -20,10 +20,6 @@ namespace Infragistics.Win
     public enum AutoCompleteMode { Default, None, Append, Suggest, SuggestAppend }
     public enum DropDownStyle { Default, DropDown, DropDownList }
     public enum ValueListSortStyle { None, Ascending, Descending, AscendingByValue, DescendingByValue }
-    public enum ButtonStyle { Default, Standard, Flat, Office2007RibbonButton, WindowsVistaButton, Button3D, Borderless, Popup }
-    public enum UIElementButtonStyle { Default, Button, Button3D, Flat, Popup, Borderless, Office2007RibbonButton, WindowsVistaButton }
-    public enum EmbeddableElementDisplayStyle { Default, Standard, Office2007, WindowsVista }
-    public enum DisplayStyle { Default, Standard, Office2007, WindowsVista }
 
     /// <summary>How an Infragistics element looks: colours, gradient, alignment and font.</summary>
     public partial class Appearance : ICloneable
