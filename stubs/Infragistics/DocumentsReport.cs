@@ -238,7 +238,7 @@ namespace Infragistics.Documents.Report
                 if (Header != null) Header.Draw(p, left, m.Top, width);
                 if (Footer != null && (Footer.Repeat || i == pages.Count - 1)) Footer.Draw(p, left, ph - m.Bottom - footerH, width);
                 if (PageNumbering != null && !string.IsNullOrEmpty(PageNumbering.Template) && !(PageNumbering.SkipFirst && i == first))
-                    p.Numbering = new PendingNumber(PageNumbering, i + 1, left, m.Top, width, ph - m.Top - m.Bottom);
+                    p.Numbering = new PendingNumber(PageNumbering, i + 1, left, width, ph);
             }
         }
     }
@@ -312,15 +312,16 @@ namespace Infragistics.Documents.Report
 
     internal sealed class PendingNumber
     {
-        private readonly PageNumbering _n; private readonly int _page; private readonly float _l, _t, _w, _h;
-        internal PendingNumber(PageNumbering n, int page, float l, float t, float w, float h) { _n = n; _page = page; _l = l; _t = t; _w = w; _h = h; }
+        private readonly PageNumbering _n; private readonly int _page; private readonly float _l, _w, _h;
+        /// <summary>A page number placed across the page's width between the margins, and vertically on the whole page, then moved by the offsets.</summary>
+        internal PendingNumber(PageNumbering n, int page, float l, float w, float pageHeight) { _n = n; _page = page; _l = l; _w = w; _h = pageHeight; }
         internal DrawText Make(int total)
         {
             string s = _n.Template.Replace("[Page #]", _page.ToString()).Replace("[TotalPages]", total.ToString());
             var f = _n.Style.Font.Native;
             var sz = TextMeasure.Text(s, f, 0);
-            float y = _n.Alignment.Vertical == Alignment.Bottom ? _t + _h - sz.Height : _n.Alignment.Vertical == Alignment.Middle ? _t + (_h - sz.Height) / 2 : _t;
-            return new DrawText(_l + _n.OffsetX, y + _n.OffsetY + 36, _w, sz.Height, s, f, _n.Style.Brush.Color, _n.Alignment.Horizontal, false);
+            float y = _n.Alignment.Vertical == Alignment.Bottom ? _h - sz.Height : _n.Alignment.Vertical == Alignment.Middle ? (_h - sz.Height) / 2 : 0;
+            return new DrawText(_l + _n.OffsetX, y + _n.OffsetY, _w, sz.Height, s, f, _n.Style.Brush.Color, _n.Alignment.Horizontal, false);
         }
     }
 
