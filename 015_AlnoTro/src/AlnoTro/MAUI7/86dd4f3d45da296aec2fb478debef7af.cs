@@ -10,7 +10,7 @@ namespace AlnoTro.MAUI7
 
     public class NorrerenRestService : RestService
     {
-        private static readonly Lazy<NorrerenRestService> instance = new(Services.Get<NorrerenRestService>, LazyExtensions.Mode);
+        private static readonly Lazy<NorrerenRestService> instance = new(Champ.Core.Services.Get<NorrerenRestService>, LazyExtensions.Mode);
 
         private HttpClient httpClient;
 

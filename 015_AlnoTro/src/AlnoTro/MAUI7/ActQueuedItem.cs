@@ -2,7 +2,7 @@ using SQLiteNetExtensions.Attributes;
 
 namespace AlnoTro.MAUI7
 {
-    public abstract class ActQueuedItem<T> : Item where T : ActItem, new()
+    public abstract partial class ActQueuedItem<T> : Item where T : ActItem, new()
     {
         [SQLite.Indexed]
         public int ItemId { get; set; }

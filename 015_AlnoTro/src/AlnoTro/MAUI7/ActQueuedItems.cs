@@ -32,7 +32,7 @@ public class ActQueuedItems<T> : ActItemsCategory<T>
    /// </summary>
    public async Task<bool> IsLoggingEnabled()
    {
-      Preferences pref = await Settings.Instance().Value.Preferences();
+      Preferences pref = await Settings.Instance.Value.Preferences();
       return pref.IsDeveloperModeEnabled;
    }
 

@@ -13,7 +13,7 @@ namespace AlnoTro.MAUI7
         /// Built through Services on first use and shared by both static creator pages.
         /// </summary>
         static readonly Lazy<CreatableActivities> instance =
-            new(Services.Get<CreatableActivities>, LazyExtensions.Mode);
+            new(Champ.Core.Services.Get<CreatableActivities>, LazyExtensions.Mode);
 
         internal static Lazy<CreatableActivities> Instance() => instance;
 
@@ -28,7 +28,7 @@ namespace AlnoTro.MAUI7
         public static async Task<ContentViewModel> GetGlolbalCreatorPage(Activity item)
         {
             var newItem = await Instance().Value.GetCreatorItem();
-            var pref = await Settings.졣().Value.Preferences();
+            var pref = await Settings.Instance.Value.Preferences();
             await pref.ApplyDefaultsTo(newItem);
             // Runs after the preference defaults, so fields copied from item replace them.
             newItem.CopyFrom(item);
@@ -43,7 +43,7 @@ namespace AlnoTro.MAUI7
 
         public override async Task<CreatableActivity> GetCreatorItem()
         {
-            var settings = await Settings.졣().Value.ActServer();
+            var settings = await Settings.Instance.Value.ActServer();
             // Called at 9:00, this starts at 10:00 and ends at 10:10. Each DateTime.Now is read
             // separately, so the times may differ by a few ticks.
             var newItem = new CreatableActivity
@@ -58,7 +58,7 @@ namespace AlnoTro.MAUI7
                 }.PopulateDefaults(),
             };
             // Applied last so user preferences override the built-in defaults above.
-            var pref = await Settings.졣().Value.Preferences();
+            var pref = await Settings.Instance.Value.Preferences();
             await pref.ApplyDefaultsTo(newItem);
             return newItem;
         }

@@ -8,7 +8,6 @@ using Microsoft.Maui.Storage;
 using Telerik.Maui.Controls;
 using CommunityToolkit.Maui.Alerts;
 using CommunityToolkit.Maui.Markup;
-using Telerik.Data.Core;
 using Champ.Core;
 using Localization;
 using Button = Microsoft.Maui.Controls.Button;

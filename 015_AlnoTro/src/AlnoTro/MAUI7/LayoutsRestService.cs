@@ -1,5 +1,4 @@
 using Champ.Core;
-using Champ.Core.ArtGallery;
 using Norreren.ContactManager.ObjectModel;
 using Norreren.ContactManager.ObjectModel.Requests;
 
@@ -71,5 +70,5 @@ public class LayoutsRestService(NorrerenRestService norrerenRestService)
     /// <summary>
     /// Resolved from Services on first access, not when the type loads.
     /// </summary>
-    internal static Lazy<LayoutsRestService> Inner { get; } = new(Services.Get<LayoutsRestService>, LazyExtensions.Mode);
+    internal static Lazy<LayoutsRestService> Inner { get; } = new(Champ.Core.Services.Get<LayoutsRestService>, LazyExtensions.Mode);
 }

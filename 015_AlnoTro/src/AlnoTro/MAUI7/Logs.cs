@@ -15,7 +15,7 @@ namespace AlnoTro.MAUI7
         private int BufferCount = 0;
         private bool IsBuffering = false;
 
-        private static readonly Lazy<Logs> _Instance = new Lazy<Logs>(Services.Get<Logs>, LazyExtensions.Mode);
+        private static readonly Lazy<Logs> _Instance = new Lazy<Logs>(Champ.Core.Services.Get<Logs>, LazyExtensions.Mode);
 
         private static Lazy<Logs> INSTANCE => _Instance;
 

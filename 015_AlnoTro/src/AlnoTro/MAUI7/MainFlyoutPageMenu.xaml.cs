@@ -25,7 +25,7 @@ public class ViewModelFlyoutPageItem<T>(string title, string icon) : MainFlyoutP
             if (navigationPage == null)
                 return Task.CompletedTask;
 
-            var viewModel = Services.Get<T>();
+            var viewModel = Champ.Core.Services.Get<T>();
             return this.RunOnUIThreadAsync(() =>
             {
                 if (navigationPage == null)
@@ -70,7 +70,7 @@ public class MainFlyoutPageItem<T> : MainFlyoutPageItem where T : ContentPage
         else
             await this.RunOnUIThreadAsync(() =>
             {
-                var page = Services.Get<T>();
+                var page = Champ.Core.Services.Get<T>();
                 if (navigationPage == null)
                     return this.NavigateTo(page);
 

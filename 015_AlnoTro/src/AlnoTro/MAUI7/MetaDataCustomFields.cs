@@ -23,7 +23,7 @@ namespace AlnoTro.MAUI7
         /// One pick-list service per closed generic type, resolved on first use and shared by all
         /// instances.
         /// </summary>
-        private static readonly Lazy<TPickLists> _pickListsLazy = new Lazy<TPickLists>(Services.Get<TPickLists>, LazyExtensions.Mode);
+        private static readonly Lazy<TPickLists> _pickListsLazy = new Lazy<TPickLists>(Champ.Core.Services.Get<TPickLists>, LazyExtensions.Mode);
 
         protected static Lazy<TPickLists> _PickLists => _pickListsLazy;
 

@@ -47,7 +47,7 @@ public abstract class MetaDataFieldsCategoryByIsCustom<T> : MetaDataFieldsCatego
 
     protected override async Task<AsyncResult<MetaDataField[]>> FetchItemsFromAPI(SyncContext syncContext)
     {
-        IActAPIRestService service = ActAPIRestService.졣().Value;
+        IActAPIRestService service = ActAPIRestService.Instance.Value;
         ActAPIRequest request = new ActAPIRequest(aop.젉젙(),syncContext);
 
         // The filter carries IsCustom as lower-case true or false and the record type, so only

@@ -12,7 +12,7 @@ namespace AlnoTro.MAUI7
         /// One shared instance, resolved from the service container on first use and created with
         /// the thread-safety mode from LazyExtensions.Mode.
         /// </summary>
-        private static readonly Lazy<ModelSettingsAll> lazyInstance = new Lazy<ModelSettingsAll>(Services.Get<ModelSettingsAll>, LazyExtensions.Mode);
+        private static readonly Lazy<ModelSettingsAll> lazyInstance = new Lazy<ModelSettingsAll>(Champ.Core.Services.Get<ModelSettingsAll>, LazyExtensions.Mode);
 
         internal static Lazy<ModelSettingsAll> Instance => lazyInstance;
 

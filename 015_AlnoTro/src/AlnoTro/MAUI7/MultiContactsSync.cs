@@ -1,8 +1,6 @@
 using System;
 using System.Dynamic;
 using System.Threading.Tasks;
-using AlnoTro.MAUI7.Utilities.Participant;
-using AlnoTro.SharedCore.Services;
 
 namespace AlnoTro.MAUI7
 {
@@ -14,7 +12,7 @@ namespace AlnoTro.MAUI7
 
             // Caching starts only after the base start step completes, so the links are cached
             // only while the pull is actually running.
-            await Services.Get<GroupsContacts>().StartCaching();
+            await Champ.Core.Services.Get<GroupsContacts>().StartCaching();
         }
 
         protected override async Task OnFinished()
@@ -22,7 +20,7 @@ namespace AlnoTro.MAUI7
             await base.OnFinished();
 
             // Caching ends after the base finish step.
-            await Services.Get<GroupsContacts>().EndCaching();
+            await Champ.Core.Services.Get<GroupsContacts>().EndCaching();
         }
     }
 }

@@ -9,7 +9,7 @@ namespace AlnoTro.MAUI7
         public SetupWizardPageMenu()
         {
             InitializeComponent();
-            viewModel = Services.Get<SetupWizardViewModel>();
+            viewModel = Champ.Core.Services.Get<SetupWizardViewModel>();
             // The XAML's compiled bindings, such as MenuItems, expect a SetupWizardViewModel
             // context.
             BindingContext = ViewModel;

@@ -40,7 +40,7 @@ namespace AlnoTro.MAUI7.MergeAdmin
 
             // Only the first page is requested, starting at 0 with up to 50 items, so candidates
             // beyond 50 are never seen.
-            var provider = await ActAPIRestService.졣().Value.GetEndPointAsync<T>(ImportedRecord.Definition.EndPoint, 0, 50, query, ImportedRecord.Definition.MatchingOrderBy);
+            var provider = await ActAPIRestService.Instance.Value.GetEndPointAsync<T>(ImportedRecord.Definition.EndPoint, 0, 50, query, ImportedRecord.Definition.MatchingOrderBy);
 
             if (!provider)
             {

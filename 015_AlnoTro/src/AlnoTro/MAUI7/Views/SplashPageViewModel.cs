@@ -1,7 +1,5 @@
 using CommunityToolkit.Mvvm.ComponentModel;
 using CommunityToolkit.Mvvm.Input;
-using AlnoTro.MAUI7.BSL.Services;
-using AlnoTro.MAUI7.Resources.Data;
 using Microsoft.Extensions.Logging;
 using System.Windows.Input;
 

@@ -1,0 +1,149 @@
+// The app's Act! records (missing from the repository): items that live both here and in Act!,
+// with the queue of changes not yet sent to the Act! Web API.
+using Champ.Core;
+using Newtonsoft.Json;
+using SQLite;
+
+namespace AlnoTro.MAUI7
+{
+    /// <summary>What a notification shows of a queued change.</summary>
+    public interface IActQueuedItem
+    {
+        string ErrorMessage { get; }
+        DateTime ErrorAt { get; }
+    }
+
+    public abstract partial class ActQueuedItem<T> : IActQueuedItem
+    {
+        DateTime IActQueuedItem.ErrorAt => ErrorAt ?? default;
+    }
+
+    /// <summary>A queued change of a T, kept in the store of T.</summary>
+    public class QueuedItem<T> : ActQueuedItem<T> where T : ActItem, new()
+    {
+        protected override DatabaseAbstract GetDatabase() => new T().Database;
+    }
+
+    /// <summary>A record of Act!, with its Act! id and its place in the queue of changes.</summary>
+    public abstract class ActItem : Item
+    {
+        /// <summary>The Act! id; empty until Act! has the record.</summary>
+        [Indexed]
+        public string id { get; set; }
+
+        public QueueTypes QueueType { get; set; }
+
+        [Indexed]
+        public QueueStatuses QueueStatus { get; set; }
+
+        [JsonIgnore]
+        public bool IsReported { get; set; }
+
+        /// <summary>The queued change of this item, where it has one.</summary>
+        [Ignore, JsonIgnore]
+        public IActQueuedItem Queue { get; set; }
+
+        [JsonIgnore]
+        public bool IsPushable => QueueStatus == QueueStatuses.Queued && QueueType != QueueTypes.None;
+
+        [JsonIgnore]
+        public bool IsSendableToDeveloper => Queue?.ErrorMessage != null && !IsReported;
+
+        internal DatabaseAbstract Database => GetDatabase();
+
+        /// <summary>Takes the item out of the queue and drops its queued change.</summary>
+        public async Task Dequeue()
+        {
+            QueueType = QueueTypes.None;
+            QueueStatus = QueueStatuses.NotQueued;
+            if (Queue is Item queued)
+            {
+                var delete = typeof(DatabaseAbstract).GetMethod(nameof(DatabaseAbstract.Delete)).MakeGenericMethod(queued.GetType());
+                await (Task<int>)delete.Invoke(Database, [queued]);
+            }
+            Queue = null;
+            if (!IsNew()) await UpdateAsync();
+        }
+
+        public async Task SetAsReported()
+        {
+            IsReported = true;
+            if (!IsNew()) await UpdateAsync();
+        }
+    }
+
+    /// <summary>An Act! record with its short (list) form.</summary>
+    public abstract class ActItem<TShort> : ActItem, IShortable<TShort> where TShort : ShortItem
+    {
+        public abstract Task<TShort> ToShort();
+    }
+
+    /// <summary>The short form of an Act! record.</summary>
+    public abstract class ShortActItem<T> : ShortItem where T : ActItem
+    {
+        public string ActId { get; set; }
+        public string Name { get; set; }
+    }
+
+    /// <summary>What a sync is asked to do.</summary>
+    public class SyncContext
+    {
+        public bool IsIncremental { get; set; }
+        public bool DeleteAfter { get; set; }
+        public CancellationToken Token { get; set; }
+    }
+
+    /// <summary>Counts of a type's sync, shown on the sync screens.</summary>
+    public class ActSyncStat : CommunityToolkit.Mvvm.ComponentModel.ObservableObject
+    {
+        private int queued;
+
+        public ActSyncStat(string title)
+        {
+            Title = title;
+        }
+
+        public string Title { get; }
+        public string Image { get; set; }
+
+        public int Queued
+        {
+            get => queued;
+            set => SetProperty(ref queued, value);
+        }
+    }
+
+    public class ActSyncStat<T>(string title, ActQueuedItems<T> queue) : ActSyncStat(title) where T : ActItem, new()
+    {
+        public ActQueuedItems<T> Queue { get; } = queue;
+    }
+
+    /// <summary>Pulls all T from the Act! Web API into the store.</summary>
+    public class ActItemsSyncer<T>(IActItems<T> master, string endPoint, bool isIncremental, bool deleteAfter) where T : ActItem
+    {
+        public async Task<AsyncResult> Run()
+        {
+            var pulled = await ActAPIRestService.Instance.Value.GetAllFromEndPointAsync<T>(new ActAPIRequest(endPoint));
+            if (!pulled) return pulled;
+            var stored = await master.All();
+            if (!stored) return stored;
+            var byActId = stored.Data.Where(i => !string.IsNullOrEmpty(i.id)).ToDictionary(i => i.id);
+            foreach (var fresh in pulled.Data)
+            {
+                if (byActId.Remove(fresh.id, out var existing))
+                {
+                    // A record with a change queued keeps the local change.
+                    if (existing.IsPushable) continue;
+                    master.CopyInternalFields(existing, fresh);
+                    await master.Update(fresh);
+                }
+                else
+                    await master.Insert(fresh);
+            }
+            if (deleteAfter && !isIncremental)
+                foreach (var gone in byActId.Values.Where(i => !i.IsPushable))
+                    await master.Delete(gone);
+            return new AsyncResult(true);
+        }
+    }
+}

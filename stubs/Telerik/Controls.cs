@@ -1,0 +1,132 @@
+// Stands in for Telerik UI for .NET MAUI (not served by NuGet): plain MAUI controls with the members the
+// Contact Manager uses, holding their values and showing their content through MAUI's own controls.
+namespace Telerik.Maui.Controls
+{
+    /// <summary>A border around content.</summary>
+    public partial class RadBorder : Border
+    {
+        public static readonly BindableProperty BorderColorProperty = BindableProperty.Create(nameof(BorderColor), typeof(Color), typeof(RadBorder), null,
+            propertyChanged: (b, o, n) => ((RadBorder)b).Stroke = (Color)n);
+        public static readonly BindableProperty BorderThicknessProperty = BindableProperty.Create(nameof(BorderThickness), typeof(Thickness), typeof(RadBorder), default(Thickness),
+            propertyChanged: (b, o, n) => ((RadBorder)b).StrokeThickness = ((Thickness)n).Left);
+        public static readonly BindableProperty CornerRadiusProperty = BindableProperty.Create(nameof(CornerRadius), typeof(Thickness), typeof(RadBorder), default(Thickness),
+            propertyChanged: (b, o, n) => ((RadBorder)b).StrokeShape = new Microsoft.Maui.Controls.Shapes.RoundRectangle { CornerRadius = new CornerRadius(((Thickness)n).Left, ((Thickness)n).Top, ((Thickness)n).Bottom, ((Thickness)n).Right) });
+
+        public Color BorderColor { get => (Color)GetValue(BorderColorProperty); set => SetValue(BorderColorProperty, value); }
+        public Thickness BorderThickness { get => (Thickness)GetValue(BorderThicknessProperty); set => SetValue(BorderThicknessProperty, value); }
+        public Thickness CornerRadius { get => (Thickness)GetValue(CornerRadiusProperty); set => SetValue(CornerRadiusProperty, value); }
+    }
+
+    public partial class RadBorderContentView : ContentView
+    {
+        public static readonly BindableProperty CornerRadiusProperty = BindableProperty.Create(nameof(CornerRadius), typeof(Thickness), typeof(RadBorderContentView), default(Thickness));
+        public Thickness CornerRadius { get => (Thickness)GetValue(CornerRadiusProperty); set => SetValue(CornerRadiusProperty, value); }
+    }
+
+    /// <summary>Lays its children out in rows that wrap.</summary>
+    public partial class RadWrapLayout : FlexLayout
+    {
+        public RadWrapLayout()
+        {
+            Wrap = Microsoft.Maui.Layouts.FlexWrap.Wrap;
+        }
+
+        public static readonly BindableProperty OrientationProperty = BindableProperty.Create(nameof(Orientation), typeof(Telerik.Maui.Orientation), typeof(RadWrapLayout), Telerik.Maui.Orientation.Horizontal,
+            propertyChanged: (b, o, n) => ((RadWrapLayout)b).Direction = (Telerik.Maui.Orientation)n == Telerik.Maui.Orientation.Horizontal ? Microsoft.Maui.Layouts.FlexDirection.Row : Microsoft.Maui.Layouts.FlexDirection.Column);
+
+        public Telerik.Maui.Orientation Orientation { get => (Telerik.Maui.Orientation)GetValue(OrientationProperty); set => SetValue(OrientationProperty, value); }
+    }
+
+    public enum ToolbarItemPlacementOptions
+    {
+        Toolbar,
+        Overflow
+    }
+
+    /// <summary>An item of a RadToolbar.</summary>
+    public partial class ToolbarItem : View
+    {
+        public static readonly BindableProperty TextProperty = BindableProperty.Create(nameof(Text), typeof(string), typeof(ToolbarItem));
+        public static readonly BindableProperty ImageSourceProperty = BindableProperty.Create(nameof(ImageSource), typeof(ImageSource), typeof(ToolbarItem));
+        public static readonly BindableProperty CommandProperty = BindableProperty.Create(nameof(Command), typeof(System.Windows.Input.ICommand), typeof(ToolbarItem));
+        public static readonly BindableProperty CommandParameterProperty = BindableProperty.Create(nameof(CommandParameter), typeof(object), typeof(ToolbarItem));
+
+        public string Text { get => (string)GetValue(TextProperty); set => SetValue(TextProperty, value); }
+        public ImageSource ImageSource { get => (ImageSource)GetValue(ImageSourceProperty); set => SetValue(ImageSourceProperty, value); }
+        public System.Windows.Input.ICommand Command { get => (System.Windows.Input.ICommand)GetValue(CommandProperty); set => SetValue(CommandProperty, value); }
+        public object CommandParameter { get => GetValue(CommandParameterProperty); set => SetValue(CommandParameterProperty, value); }
+        public ToolbarItemPlacementOptions PlacementOptions { get; set; }
+
+        /// <summary>Runs the item's command, as a tap does.</summary>
+        public void Tap()
+        {
+            if (Command?.CanExecute(CommandParameter) == true) Command.Execute(CommandParameter);
+        }
+    }
+
+    public partial class ButtonToolbarItem : ToolbarItem { }
+
+    public partial class SeparatorToolbarItem : ToolbarItem { }
+
+    /// <summary>A row of toolbar items.</summary>
+    [ContentProperty(nameof(Items))]
+    public partial class RadToolbar : HorizontalStackLayout
+    {
+        public static readonly BindableProperty ItemsSourceProperty = BindableProperty.Create(nameof(ItemsSource), typeof(System.Collections.IEnumerable), typeof(RadToolbar),
+            propertyChanged: (b, o, n) => ((RadToolbar)b).Show((System.Collections.IEnumerable)n));
+
+        public System.Collections.IEnumerable ItemsSource { get => (System.Collections.IEnumerable)GetValue(ItemsSourceProperty); set => SetValue(ItemsSourceProperty, value); }
+
+        public IList<IView> Items => Children;
+
+        private void Show(System.Collections.IEnumerable items)
+        {
+            Children.Clear();
+            if (items == null) return;
+            foreach (var item in items.OfType<ToolbarItem>()) Children.Add(item);
+        }
+    }
+}
+
+namespace Telerik.Maui
+{
+    public enum Orientation
+    {
+        Horizontal,
+        Vertical
+    }
+}
+
+namespace Telerik.Maui.Data
+{
+    public enum TextOperator
+    {
+        IsEqualTo,
+        IsNotEqualTo,
+        StartsWith,
+        EndsWith,
+        Contains,
+        DoesNotContain,
+        IsEmpty,
+        IsNotEmpty
+    }
+
+    public enum NumericalOperator
+    {
+        IsEqualTo,
+        IsNotEqualTo,
+        IsLessThan,
+        IsLessThanOrEqualTo,
+        IsGreaterThan,
+        IsGreaterThanOrEqualTo
+    }
+}
+
+namespace Telerik.Maui.Controls.Compatibility
+{
+    public static partial class HostingExtensions
+    {
+        /// <summary>Registers the controls (nothing to register for the stand-ins).</summary>
+        public static MauiAppBuilder UseTelerik(this MauiAppBuilder builder) => builder;
+    }
+}
