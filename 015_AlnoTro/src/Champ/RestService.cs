@@ -39,6 +39,9 @@ namespace Champ.Core
             public T Data { get; }
         }
 
+        /// <summary>A successful result holding the data (also where the data is text).</summary>
+        protected static Result<T> Success<T>(T data) => new(data);
+
         private static HttpMethod ToHttp(Methods method) => method switch
         {
             Methods.Get => HttpMethod.Get,

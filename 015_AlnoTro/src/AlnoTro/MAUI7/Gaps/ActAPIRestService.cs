@@ -42,8 +42,8 @@ namespace AlnoTro.MAUI7
         private static readonly Lazy<IActAPIRestService> instance = new(Champ.Core.Services.Get<IActAPIRestService>, LazyExtensions.Mode);
 
         private readonly ActServerSettingsAll settings;
-        private readonly HttpClient client = new();
-        private string token;
+        private readonly HttpClient authClient = new();
+        private HttpClient client;
 
         public ActAPIRestService(ActServerSettingsAll settings)
         {
@@ -69,10 +69,10 @@ namespace AlnoTro.MAUI7
             message.Headers.Add("Act-Database-Name", db);
             try
             {
-                using var response = await client.SendAsync(message);
+                using var response = await authClient.SendAsync(message);
                 var raw = await response.Content.ReadAsStringAsync();
                 return response.IsSuccessStatusCode
-                    ? new Result<string>(raw.Trim('"')) { RawServerResponse = raw }
+                    ? Success(raw.Trim('"'))
                     : new Result<string>($"{(int)response.StatusCode} {response.ReasonPhrase}") { RawServerResponse = raw };
             }
             catch (Exception ex)
@@ -84,12 +84,13 @@ namespace AlnoTro.MAUI7
         private async Task<Result<T>> Send<T>(Methods method, string url, string payload)
         {
             if (string.IsNullOrEmpty(settings.Url)) return new Result<T>("No Act! server is set.");
-            if (token == null)
+            if (client == null)
             {
                 var auth = await Authorize(settings.Url, settings.Database, settings.UserName, settings.Password);
                 if (!auth) return new Result<T>(auth.ErrorMessage) { RawServerResponse = auth.RawServerResponse };
-                token = auth.Data;
-                client.DefaultRequestHeaders.Authorization = new AuthenticationHeaderValue("Bearer", token);
+                var signedIn = new HttpClient();
+                signedIn.DefaultRequestHeaders.Authorization = new AuthenticationHeaderValue("Bearer", auth.Data);
+                client = signedIn;
             }
             return await GetResponse<T>(client, method, url, payload);
         }
@@ -168,10 +169,7 @@ namespace AlnoTro.MAUI7
 
         public async Task WarmUp() => await CanConnect();
 
-        public void Invalidate()
-        {
-            token = null;
-            client.DefaultRequestHeaders.Authorization = null;
-        }
+        /// <summary>Signs in again on the next call.</summary>
+        public void Invalidate() => client = null;
     }
 }

@@ -27,13 +27,15 @@ namespace AlnoTro.MAUI7
     /// <summary>A record of Act!, with its Act! id and its place in the queue of changes.</summary>
     public abstract class ActItem : Item
     {
-        /// <summary>The Act! id; empty until Act! has the record.</summary>
-        [Indexed]
+        /// <summary>The Act! id; empty until Act! has the record. Its column is ActId, as SQLite
+        /// names are not case-sensitive and Id is the local id.</summary>
+        [Indexed, Column("ActId")]
         public string id { get; set; }
 
+        [JsonIgnore]
         public QueueTypes QueueType { get; set; }
 
-        [Indexed]
+        [Indexed, JsonIgnore]
         public QueueStatuses QueueStatus { get; set; }
 
         [JsonIgnore]

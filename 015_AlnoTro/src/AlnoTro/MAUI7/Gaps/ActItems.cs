@@ -57,7 +57,7 @@ namespace AlnoTro.MAUI7
 
         public async Task<AsyncResult<T>> GetByActId(string actId)
         {
-            var found = await Database.Connection.QueryAsync<T>("SELECT * FROM [" + Database.TableName<T>() + "] WHERE id = ?", actId);
+            var found = await Database.Connection.QueryAsync<T>("SELECT * FROM [" + Database.TableName<T>() + "] WHERE ActId = ?", actId);
             return found.Count == 0 ? new AsyncResult<T>(typeof(T).Name + " " + actId + " not found") : new AsyncResult<T>(found[0]);
         }
 

@@ -8,7 +8,7 @@ namespace AlnoTro.MAUI7
     /// <summary>A record of the local store, with its local integer id.</summary>
     public abstract class Item : CommunityToolkit.Mvvm.ComponentModel.ObservableObject
     {
-        [PrimaryKey, AutoIncrement]
+        [PrimaryKey, AutoIncrement, Newtonsoft.Json.JsonIgnore]
         public int Id { get; set; }
 
         protected abstract DatabaseAbstract GetDatabase();
