@@ -57,7 +57,8 @@ namespace AlnoTro.MAUI7
 
         public async Task<AsyncResult<T>> GetByActId(string actId)
         {
-            var found = await Database.Connection.QueryAsync<T>("SELECT * FROM [" + Database.TableName<T>() + "] WHERE ActId = ?", actId);
+            var db = await Database.For<T>();
+            var found = await db.QueryAsync<T>("SELECT * FROM [" + Database.TableName<T>() + "] WHERE ActId = ?", actId);
             return found.Count == 0 ? new AsyncResult<T>(typeof(T).Name + " " + actId + " not found") : new AsyncResult<T>(found[0]);
         }
 

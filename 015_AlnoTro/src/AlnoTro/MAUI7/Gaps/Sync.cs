@@ -108,8 +108,8 @@ namespace AlnoTro.MAUI7
         }
     }
 
-    /// <summary>Runs the parts of a sync one after the other.</summary>
-    public class ActSyncService
+    /// <summary>Runs the parts of a sync one after the other, into the stores it is given.</summary>
+    public class ActSyncService(Contacts contacts, Groups groups, Opportunities opportunities)
     {
         public List<ActSyncServiceProgressItem> Items { get; } = [new MultiContactsSync(), new ActSyncServiceProgressItemPullerMulti<Group>(), new ActSyncServiceProgressItemPullerMulti<Opportunity>()];
 

@@ -1,0 +1,84 @@
+using AlnoTro.MAUI7;
+using AlnoTro.MAUI7.Views;
+using Newtonsoft.Json.Linq;
+using Xunit;
+using Contacts = AlnoTro.MAUI7.Contacts;
+
+namespace AlnoTro.Tests;
+
+[Collection("app")]
+public class SyncTests
+{
+    private readonly FakeActApi api = new();
+
+    public SyncTests()
+    {
+        TestApp.Act.Handler = api.Handle;
+    }
+
+    private void AddContacts(int count)
+    {
+        for (int i = 0; i < count; i++)
+            api.Of("contacts").Add(new JObject { ["id"] = "c" + i, ["fullName"] = "Contact " + i });
+    }
+
+    [Fact]
+    public async Task MultiContactsSyncPullsEveryPageAndCachesGroupLinksWhileItRuns()
+    {
+        AddContacts(5);
+        var links = TestApp.Get<GroupsContacts>();
+        var cachingSeen = new List<bool>();
+        TestApp.Act.Handler = (m, p, q, b) =>
+        {
+            if (p == "/api/contacts") cachingSeen.Add(links.IsCaching);
+            return api.Handle(m, p, q, b);
+        };
+        var contacts = TestApp.Get<Contacts>();
+        var sync = new MultiContactsSync { PageSize = 2 };
+
+        var run = await sync.Run();
+        Assert.True(run, run.ErrorMessage);
+
+        foreach (var i in Enumerable.Range(0, 5))
+            Assert.True(await contacts.GetByActId("c" + i));
+        Assert.Equal(5, sync.Done);
+        Assert.Equal(1, sync.Progress);
+        Assert.All(cachingSeen, Assert.True);
+        Assert.False(links.IsCaching);
+    }
+
+    [Fact]
+    public async Task SplashShowsTheProgressOfTheSync()
+    {
+        AddContacts(3);
+        api.Of("groups").Add(new JObject { ["id"] = "g1", ["name"] = "Golfers" });
+        var splash = new SplashPageViewModel { ActSyncServiceViewModel = TestApp.Get<ActSyncServiceViewModel>(), IsSyncProgressVisible = true };
+        var titles = new List<string>();
+        splash.ActSyncServiceViewModel.PropertyChanged += (s, e) =>
+        {
+            if (e.PropertyName == nameof(ActSyncServiceViewModel.CurrentMessage) && splash.ActSyncServiceViewModel.CurrentMessage != null)
+                titles.Add(splash.ActSyncServiceViewModel.CurrentMessage);
+        };
+
+        Assert.True(await splash.ActSyncServiceViewModel.Sync());
+
+        Assert.Equal(1, splash.ActSyncServiceViewModel.Progress);
+        Assert.Equal(["Contact", "Group", "Opportunity"], titles);
+        Assert.Null(splash.ActSyncServiceViewModel.CurrentMessage);
+        Assert.True(await TestApp.Get<Groups>().GetByActId("g1"));
+    }
+
+    [Fact]
+    public async Task AFailedPullIsShownAndTheOtherPartsStillRun()
+    {
+        api.Of("groups").Add(new JObject { ["id"] = "g2", ["name"] = "Bowlers" });
+        TestApp.Act.Handler = (m, p, q, b) => p == "/api/contacts" ? (500, "broken") : api.Handle(m, p, q, b);
+        var sync = TestApp.Get<ActSyncServiceViewModel>();
+
+        Assert.False(await sync.Sync());
+
+        Assert.Contains("500", sync.CurrentMessage);
+        Assert.Contains("500", sync.Items[0].ErrorMessage);
+        Assert.True(await TestApp.Get<Groups>().GetByActId("g2"));
+    }
+}
