@@ -130,3 +130,31 @@ namespace Telerik.Maui.Controls.Compatibility
         public static MauiAppBuilder UseTelerik(this MauiAppBuilder builder) => builder;
     }
 }
+
+namespace Telerik.Maui.Controls
+{
+    /// <summary>A slider over a range with a start and an end thumb.</summary>
+    public partial class RadRangeSlider : View
+    {
+        public static readonly BindableProperty RangeStartProperty = BindableProperty.Create(nameof(RangeStart), typeof(double), typeof(RadRangeSlider), 0d,
+            coerceValue: (b, v) => Math.Clamp((double)v, ((RadRangeSlider)b).Minimum, ((RadRangeSlider)b).Maximum));
+        public static readonly BindableProperty RangeEndProperty = BindableProperty.Create(nameof(RangeEnd), typeof(double), typeof(RadRangeSlider), 0d,
+            coerceValue: (b, v) => Math.Clamp((double)v, ((RadRangeSlider)b).Minimum, ((RadRangeSlider)b).Maximum));
+
+        public double Minimum { get; set; }
+        public double Maximum { get; set; } = 1;
+        public RangeSlider.RangeSliderDragMode DragMode { get; set; }
+        public double RangeStart { get => (double)GetValue(RangeStartProperty); set => SetValue(RangeStartProperty, value); }
+        public double RangeEnd { get => (double)GetValue(RangeEndProperty); set => SetValue(RangeEndProperty, value); }
+    }
+}
+
+namespace Telerik.Maui.Controls.RangeSlider
+{
+    public enum RangeSliderDragMode
+    {
+        Thumbs,
+        Range,
+        ThumbsAndRange
+    }
+}

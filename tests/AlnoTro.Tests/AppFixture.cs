@@ -38,6 +38,8 @@ public static class TestApp
         collection.AddSingleton<Groups>();
         collection.AddSingleton<GroupsContacts>();
         collection.AddSingleton<Opportunities>();
+        collection.AddSingleton<Products>();
+        collection.AddSingleton<OpportunitiesProducts>();
         collection.AddSingleton<Logs>();
         collection.AddSingleton<Layouts>();
         var provider = collection.BuildServiceProvider();

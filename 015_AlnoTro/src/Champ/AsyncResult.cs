@@ -75,3 +75,9 @@ namespace Champ.Core
             => (T)Provider.GetService(typeof(T)) ?? throw new InvalidOperationException(typeof(T).FullName + " is not registered.");
     }
 }
+
+namespace Champ.Core
+{
+    /// <summary>Marks what the app keeps as serialised data.</summary>
+    public interface iSerializable { }
+}

@@ -5,6 +5,7 @@ using System.Diagnostics;
 using System.Globalization;
 using System.Linq;
 using System.Reflection;
+using System.Threading.Tasks;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 
@@ -27,6 +28,33 @@ namespace Champ.Core
         public static void LogVerbose(this object source, string text)
         {
             if (IsVerbose) source.Log(text);
+        }
+
+        public static string InnerQuote(this string value) => value?.Replace("'", "''");
+
+        public static double ToDouble(this string value) =>
+            double.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, out var d) ? d : 0;
+
+        public static bool ToBool(this string value) =>
+            bool.TryParse(value, out var b) ? b : value == "1";
+
+        public static DateTime ToDateTime(this string value) =>
+            DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.None, out var d) ? d : default;
+
+        public static int ToInteger(this bool value) => value ? 1 : 0;
+
+        public static string ToMoneyFormat(this double value) => value.ToString("0.00", CultureInfo.InvariantCulture);
+
+        /// <summary>Runs the action on the UI thread where there is one, else here.</summary>
+        public static Task TryStartOnUIThread(Action action)
+        {
+            var dispatcher = Microsoft.Maui.Dispatching.Dispatcher.GetForCurrentThread();
+            if (dispatcher == null || !dispatcher.IsDispatchRequired)
+            {
+                action();
+                return Task.CompletedTask;
+            }
+            return dispatcher.DispatchAsync(action);
         }
 
         public static bool IsEmpty(this string value) => string.IsNullOrEmpty(value);

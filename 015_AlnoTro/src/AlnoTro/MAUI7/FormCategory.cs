@@ -9,7 +9,7 @@ namespace AlnoTro.MAUI7;
 /// Group of form fields under one label. Changes to Label, CategoryName, IsVisible and FormFields
 /// are notified only when the value differs.
 /// </summary>
-public class FormCategory : IFormCategory
+public partial class FormCategory : IFormCategory
 {
     #region INames
     /// <summary>

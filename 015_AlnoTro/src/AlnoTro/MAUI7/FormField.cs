@@ -9,7 +9,7 @@ namespace AlnoTro.MAUI7;
 /// Bindable form field. Every setter raises PropertyChanged only when the value actually differs,
 /// so assigning the same value again notifies nothing.
 /// </summary>
-public class FormField : IFormField
+public partial class FormField : IFormField
 {
     #region INames
     /// <summary>

@@ -1,6 +1,5 @@
 using AlnoTro.Core.Models;
 using Champ.Core;
-using AlnoTro.Core.Extensions;
 
 namespace AlnoTro.MAUI7;
 

@@ -5,8 +5,8 @@ using Telerik.Maui.Data;
 
 namespace AlnoTro.MAUI7
 {
-    /// <summary>A filter of a list of items: its variable (what it filters on), its label and the test.</summary>
-    public abstract class ItemFilter<T> where T : Item
+    /// <summary>A filter of a list: its variable (what it filters on) and its label.</summary>
+    public abstract class ItemFilter
     {
         protected ItemFilter(string variable, string label)
         {
@@ -17,6 +17,11 @@ namespace AlnoTro.MAUI7
         public string Variable { get; }
         public string Label { get; }
         public virtual string SelectedValueLabel => Label;
+    }
+
+    /// <summary>A filter of a list of T: the test an item passes.</summary>
+    public abstract class ItemFilter<T>(string variable, string label) : ItemFilter(variable, label) where T : Item
+    {
 
         public abstract bool Matches(T item);
 

@@ -48,15 +48,15 @@ namespace AlnoTro.MAUI7
     }
 
     /// <summary>Plain views of an item type, titled by its type name.</summary>
-    public class ItemViews<T>(IItems<T> master) : IItemViews<T> where T : Item
+    public class ItemViews<TMaster, T>(TMaster master) : IItemViews<T> where TMaster : IItems<T> where T : Item
     {
-        public IItems<T> Master { get; } = master;
+        public TMaster Master { get; } = master;
         public virtual string GetTitleSingle() => typeof(T).Name;
         public virtual string GetTitlePlural() => typeof(T).Name + "s";
         public virtual bool IsDeleteEnabled => true;
     }
 
-    public class LogsViews(Logs master) : ItemViews<Log>(master)
+    public class LogsViews(Logs master) : ItemViews<Logs, Log>(master)
     {
         public override bool IsDeleteEnabled => false;
     }
@@ -77,7 +77,7 @@ namespace AlnoTro.MAUI7
 
         public IItemViews<T> Views => views ??= GetViews();
 
-        protected virtual IItemViews<T> GetViews() => new ItemViews<T>(this);
+        protected virtual IItemViews<T> GetViews() => new ItemViews<IItems<T>, T>(this);
 
         public abstract string GetIcon();
 

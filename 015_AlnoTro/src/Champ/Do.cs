@@ -1,0 +1,76 @@
+// The maker's Champ.Module.Do framework (missing from the repository): questions asked of the user
+// and the answers given.
+using System.Collections.Generic;
+using System.Linq;
+using System.Threading.Tasks;
+using Champ.Core;
+
+namespace Champ.Module.Do
+{
+    public enum InputFieldTypes
+    {
+        None,
+        Text,
+        Email,
+        Phone,
+        Url,
+        Number,
+        Date
+    }
+
+    /// <summary>One question of an input form.</summary>
+    public abstract class InputField
+    {
+        public string Question { get; set; }
+        public string Variable { get; set; }
+        public bool IsRequired { get; set; }
+        public string Value { get; set; }
+    }
+
+    public class TextField : InputField
+    {
+        public TextField(string variable, string question)
+        {
+            Variable = variable;
+            Question = question;
+            IsRequired = true;
+        }
+    }
+
+    /// <summary>The answers of an input form, by variable.</summary>
+    public class InputData : Dictionary<string, string>
+    {
+        public string Get(string variable) => TryGetValue(variable, out var value) ? value : null;
+    }
+
+    /// <summary>A form of questions shown to the user.</summary>
+    public class Input
+    {
+        /// <summary>Asks the questions (by default one prompt a question on the main page; null where one is cancelled).</summary>
+        public static System.Func<Input, Task<InputData>> Asker { get; set; } = async input =>
+        {
+            var page = Microsoft.Maui.Controls.Application.Current?.Windows.FirstOrDefault()?.Page;
+            if (page == null) return null;
+            var data = new InputData();
+            foreach (var field in input.Fields)
+            {
+                var answer = await page.DisplayPromptAsync(input.Title, field.Question, initialValue: field.Value);
+                if (answer == null) return null;
+                data[field.Variable] = answer;
+            }
+            return data;
+        };
+
+        public string Title { get; set; }
+        public List<InputField> Fields { get; set; } = new();
+
+        /// <summary>Shows the form; the answers, or a failure where it was cancelled or a required answer is missing.</summary>
+        public async Task<AsyncResult<InputData>> DisplayInputForm()
+        {
+            var data = Asker == null ? null : await Asker(this);
+            if (data == null) return new AsyncResult<InputData>("Cancelled");
+            var missing = Fields.Where(f => f.IsRequired && string.IsNullOrWhiteSpace(data.Get(f.Variable))).Select(f => f.Question).ToList();
+            return missing.Count > 0 ? new AsyncResult<InputData>(string.Join(", ", missing)) : new AsyncResult<InputData>(data);
+        }
+    }
+}
