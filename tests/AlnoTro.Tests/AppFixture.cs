@@ -39,6 +39,8 @@ public static class TestApp
         collection.AddSingleton<GroupsContacts>();
         collection.AddSingleton<Opportunities>();
         collection.AddSingleton<Products>();
+        collection.AddSingleton<Buckets>();
+        collection.AddSingleton<SavedFilters>();
         collection.AddSingleton<OpportunitiesProducts>();
         collection.AddSingleton<Logs>();
         collection.AddSingleton<Layouts>();

@@ -1,11 +1,8 @@
 using System.Collections.Concurrent;
 using Champ.Module.Do;
-using Champ.Module.Do.Fields;
 using AlnoTro.MAUI7.Controls;
 using CommunityToolkit.Maui.Alerts;
 using CommunityToolkit.Maui.Core;
-using AlnoTro.MAUI7.Exts;
-using Plugin.LocalNotification;
 using Microsoft.Maui.Controls;
 using Telerik.Maui.Controls;
 using Telerik.Maui.Controls.Compatibility;

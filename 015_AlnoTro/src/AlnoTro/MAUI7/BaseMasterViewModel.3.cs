@@ -138,7 +138,7 @@ where TShort : ShortItem
             }
             // A saved filter for the same variable replaces the default one, keyed by the saved
             // label; a duplicate default label is logged and skipped.
-            if (SavedFilters().TryGetValue(value.Variable, out var value2))
+            if (SavedFilterMap().TryGetValue(value.Variable, out var value2))
             {
                 map[value2.Label] = value2;
             }

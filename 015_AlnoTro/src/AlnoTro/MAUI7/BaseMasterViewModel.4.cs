@@ -1,15 +1,7 @@
 using Champ.Core;
 
-using Channel.Items;
 
 using AlnoTro.MAUI7.Controls;
-using AlnoTro.MAUI7.Extensions;
-using AlnoTro.MAUI7.Helpers;
-using AlnoTro.MAUI7.Views.Masters.ItemSearch;
-using AlnoTro.MAUI7.Views.Masters.ItemSearch.Alpha;
-using AlnoTro.MAUI7.Views.Masters.ItemSearch.Predefined;
-using AlnoTro.MAUI7.Views.Masters.SavedFilters;
-using AlnoTro.MAUI7.Views.Masters.Template;
 
 using System.Linq;
 
@@ -83,7 +75,7 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
     {
         // Pages outside 0 to GetLastPage are ignored silently, with no refresh and no page-changed
         // event.
-        if (page >= 0 && page <= GetLastPage())
+        if (page >= 0 && page <= LastPage)
         {
             CurrentPage = page;
             await Refresh().ConfigureAwait(true);
@@ -107,7 +99,7 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
             // never stays selected.
             i.__IsSelected = false;
 
-            if (GetSelectedLookup().TryRemove(i.Id(), out TShort _item))
+            if (SelectedMap().TryRemove(i.Id(), out TShort _item))
             {
                 // Only items found in the lookup are removed from the list; if none were found,
                 // SelectedItems is left untouched and no change event fires.
@@ -194,7 +186,7 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
             {
                 // The search text is only pushed into the search bar here; the filtered search
                 // itself starts once, at the end, after every filter is in place.
-                GetSearchBar().SetText(__search.Text);
+                SearchBar().SetText(__search.Text);
                 this.Log(aa.aop.족졑() + __search.Text);
             }
         }

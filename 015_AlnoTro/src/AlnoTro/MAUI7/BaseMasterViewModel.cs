@@ -188,23 +188,6 @@ namespace AlnoTro.MAUI7
             await base.LoadMasterPanelAsync();
         }
         #endregion LoadMasterPanelAsync
-        #region Refresh
-        /// <summary>
-        /// The counters and paging flags are raised before the selection is saved, so the bindings
-        /// reflect the current record count first.
-        /// </summary>
-        public override async Task Refresh()
-        {
-            OnPropertyChanged(nameof(AnyRecords));
-            OnPropertyChanged(nameof(NumberOfRecords));
-            OnPropertyChanged(nameof(NumberOfPages));
-            OnPropertyChanged(nameof(LastPage));
-            OnPropertyChanged(nameof(CurrentPage));
-            OnPropertyChanged(nameof(CanGotoFirstPage));
-            OnPropertyChanged(nameof(CanGotoLastPage));
-            await SaveCurrentSelection();
-        }
-        #endregion Refresh
         #region DataGrid
         #region PUBLIC
         #region CorrectPagerAsync

@@ -1,8 +1,6 @@
 using System.Collections.ObjectModel;
 using System.Runtime.CompilerServices;
-using Telerik.Data.Core;
 using Telerik.Maui.Controls;
-using Telerik.Maui.Controls.Compatibility;
 using Telerik.Maui.Controls.DataGrid;
 
 namespace AlnoTro.MAUI7

@@ -17,6 +17,9 @@ namespace AlnoTro.MAUI7
         public string Variable { get; }
         public string Label { get; }
         public virtual string SelectedValueLabel => Label;
+
+        /// <summary>The settings this filter is saved as.</summary>
+        public virtual ItemFilterSettings Get() => new() { Variable = Variable, Label = Label, Value = SelectedValueLabel };
     }
 
     /// <summary>A filter of a list of T: the test an item passes.</summary>
@@ -24,9 +27,6 @@ namespace AlnoTro.MAUI7
     {
 
         public abstract bool Matches(T item);
-
-        /// <summary>The settings this filter is saved as.</summary>
-        public virtual ItemFilterSettings Get() => new() { Variable = Variable, Label = Label, Value = SelectedValueLabel };
     }
 
     public class ItemFilterSettings
@@ -45,6 +45,9 @@ namespace AlnoTro.MAUI7
         public override bool Matches(T item) =>
             string.IsNullOrEmpty(Text) || phrases(item).Any(p => p.Contains(Text, StringComparison.OrdinalIgnoreCase));
     }
+
+    /// <summary>A search over every word of the items, asked for from the menu's search.</summary>
+    public class ExhaustiveSearchFilter<T>(IItems<T> master, string text) : SearchFilter<T>(text, master.GetPhrases) where T : Item { }
 
     /// <summary>Compares one property of the item with a value.</summary>
     public abstract class PropertyFilter<T>(PropertyInfo property, string variable) : ItemFilter<T>(variable, variable) where T : Item

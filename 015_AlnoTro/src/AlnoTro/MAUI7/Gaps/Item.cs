@@ -45,6 +45,8 @@ namespace AlnoTro.MAUI7
         string GetTitleSingle();
         string GetTitlePlural();
         bool IsDeleteEnabled { get; }
+        bool IsCreateEnabled { get; }
+        Task<ItemFilter<T>[]> GetDefaultFilters(string key);
     }
 
     /// <summary>Plain views of an item type, titled by its type name.</summary>
@@ -54,6 +56,8 @@ namespace AlnoTro.MAUI7
         public virtual string GetTitleSingle() => typeof(T).Name;
         public virtual string GetTitlePlural() => typeof(T).Name + "s";
         public virtual bool IsDeleteEnabled => true;
+        public virtual bool IsCreateEnabled => true;
+        public virtual Task<ItemFilter<T>[]> GetDefaultFilters(string key) => Task.FromResult(Array.Empty<ItemFilter<T>>());
     }
 
     public class LogsViews(Logs master) : ItemViews<Logs, Log>(master)

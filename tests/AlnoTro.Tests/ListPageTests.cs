@@ -1,0 +1,67 @@
+using AlnoTro.MAUI7;
+using Champ.Module.Do;
+using CommunityToolkit.Maui.Alerts;
+using CommunityToolkit.Mvvm.Input;
+using Xunit;
+
+namespace AlnoTro.Tests;
+
+[Collection("app")]
+public class ListPageTests
+{
+    private static async Task<Opportunities> Deals(int count)
+    {
+        var deals = TestApp.Get<Opportunities>();
+        foreach (var old in (await deals.All()).Data) await deals.Delete(old);
+        await deals.InsertMany(Enumerable.Range(0, count).Select(i => new Opportunity { name = $"Deal {i:0000}" + (i % 100 == 7 ? " golf" : "") }).ToArray());
+        return deals;
+    }
+
+    [Fact]
+    public async Task TheListIsShownPageByPageAndFilteredBySearch()
+    {
+        var page = new OpportunitiesTilePageViewModel(await Deals(1001));
+
+        await page.OnAppearing();
+
+        Assert.Equal(1001, page.NumberOfRecords);
+        Assert.Equal(3, page.NumberOfPages);
+        Assert.Equal(500, page.ItemsSource.Count);
+        Assert.True(page.IsFirstPage);
+        await Next(page);
+        await Next(page);
+        Assert.Equal(2, page.CurrentPage);
+        Assert.Equal("Deal 1000", Assert.Single(page.ItemsSource.Cast<OpportunityShort>()).Name);
+        Assert.True(page.IsLastPage);
+        await Next(page);
+        Assert.Equal(2, page.CurrentPage);
+
+        await page.WithExhaustiveSearch("golf");
+
+        Assert.Equal(0, page.CurrentPage);
+        Assert.Equal(10, page.NumberOfRecords);
+        Assert.All(page.ItemsSource.Cast<OpportunityShort>(), o => Assert.EndsWith("golf", o.Name));
+        var search = Assert.Single(page.SelectedFilters);
+        await ((IAsyncRelayCommand)page.RemoveFilterCommand).ExecuteAsync(search);
+        Assert.Equal(1001, page.NumberOfRecords);
+        Assert.Empty(page.SelectedFilters);
+    }
+
+    [Fact]
+    public async Task TheFiltersOfAListAreSavedUnderAName()
+    {
+        var page = new OpportunitiesTilePageViewModel(await Deals(20));
+        await page.OnAppearing();
+        await page.WithExhaustiveSearch("golf");
+        Input.Asker = input => Task.FromResult(new InputData { ["Name"] = "Golf deals" });
+
+        await page.SaveFilter();
+
+        var saved = Assert.Single((await TestApp.Get<SavedFilters>().AllFor<Opportunity>()).Data, f => f.Name == "Golf deals");
+        Assert.Equal("golf", Assert.Single(saved.Filters).Value);
+        Assert.Contains("Filter 'Golf deals' saved.", Toast.Shown);
+        Assert.True(page.ContainsSavedFilters);
+    }
+
+    private static Task Next(OpportunitiesTilePageViewModel page) => ((IAsyncRelayCommand)page.NextPageCommand).ExecuteAsync(null);
+}
