@@ -1,4 +1,3 @@
-using Champ.Core.Data;
 using System.Text.Json;
 using System.Text.Json.Serialization;
 

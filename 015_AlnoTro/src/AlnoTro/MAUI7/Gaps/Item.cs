@@ -79,6 +79,9 @@ namespace AlnoTro.MAUI7
 
         public DatabaseAbstract Database => database;
 
+        /// <summary>Whether the list of these items is refreshed when asked to.</summary>
+        public bool IsRefreshEnabled { get; protected set; } = true;
+
         public IItemViews<T> Views => views ??= GetViews();
 
         protected virtual IItemViews<T> GetViews() => new ItemViews<IItems<T>, T>(this);
