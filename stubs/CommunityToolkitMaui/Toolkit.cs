@@ -95,6 +95,8 @@ namespace CommunityToolkit.Maui.Views
         public Color Color { get; set; }
         public Size Size { get; set; }
         public bool CanBeDismissedByTappingOutsideOfPopup { get; set; } = true;
+        public Microsoft.Maui.Primitives.LayoutAlignment VerticalOptions { get; set; }
+        public Microsoft.Maui.Primitives.LayoutAlignment HorizontalOptions { get; set; }
 
         internal Task<object> Result => closed.Task;
 

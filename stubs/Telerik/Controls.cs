@@ -15,6 +15,7 @@ namespace Telerik.Maui.Controls
         public Color BorderColor { get => (Color)GetValue(BorderColorProperty); set => SetValue(BorderColorProperty, value); }
         public Thickness BorderThickness { get => (Thickness)GetValue(BorderThicknessProperty); set => SetValue(BorderThicknessProperty, value); }
         public Thickness CornerRadius { get => (Thickness)GetValue(CornerRadiusProperty); set => SetValue(CornerRadiusProperty, value); }
+        public bool IsClippedToBounds { get; set; }
     }
 
     public partial class RadBorderContentView : ContentView

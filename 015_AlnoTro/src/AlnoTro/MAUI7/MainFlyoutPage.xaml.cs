@@ -1,4 +1,3 @@
-using CommunityToolkit.Maui.Extensions;
 using System.Diagnostics.CodeAnalysis;
 
 namespace AlnoTro.MAUI7;

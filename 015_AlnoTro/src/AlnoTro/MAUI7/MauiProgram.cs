@@ -10,7 +10,6 @@ using AlnoTro.MAUI7.Views.Pages.Calendar.TelerikCalendar;
 using Localization;
 using Microsoft.Extensions.DependencyInjection;
 using Microsoft.Extensions.Logging;
-using PhoneNumbers;
 using SkiaSharp.Views.Maui.Controls.Hosting;
 using Telerik.Maui.Controls.Compatibility;
 using Extensions = AlnoTro.MAUI7.Services.Extensions;
@@ -82,7 +81,9 @@ namespace AlnoTro.MAUI7
 
 		private static void ConfigurePlatform(MauiAppBuilder builder)
 		{
+#if WINDOWS
 			new WindowsBuilder().Use(builder);
+#endif
 		}
 
 		// MODELS.

@@ -15,6 +15,7 @@ namespace AlnoTro.MAUI7
         public string Database { get; set; }
         public string UserName { get; set; }
         public string Password { get; set; }
+        public string MyContactId { get; set; }
     }
 
     /// <summary>One pull from an end point: its filter and order.</summary>

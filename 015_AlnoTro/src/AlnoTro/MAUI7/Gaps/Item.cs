@@ -47,6 +47,8 @@ namespace AlnoTro.MAUI7
         bool IsDeleteEnabled { get; }
         bool IsCreateEnabled { get; }
         Task<ItemFilter<T>[]> GetDefaultFilters(string key);
+        ItemForm<T> GetCreateForm(T item);
+        Task<ContentViewModel> GetCreatorPage(T newItem);
     }
 
     /// <summary>Plain views of an item type, titled by its type name.</summary>
@@ -58,6 +60,23 @@ namespace AlnoTro.MAUI7
         public virtual bool IsDeleteEnabled => true;
         public virtual bool IsCreateEnabled => true;
         public virtual Task<ItemFilter<T>[]> GetDefaultFilters(string key) => Task.FromResult(Array.Empty<ItemFilter<T>>());
+        public virtual ItemForm<T> GetCreateForm(T item) => new(Master, item, FormContexts.Create);
+        public virtual Task<ContentViewModel> GetCreatorPage(T newItem) => Task.FromResult<ContentViewModel>(new ItemFormViewModel<T>(GetCreateForm(newItem)));
+    }
+
+    /// <summary>The view model of a page showing one record's form: its categories, saved with SaveCommand.</summary>
+    public class ItemFormViewModel<T> : ContentViewModel where T : Item
+    {
+        public ItemFormViewModel(ItemForm<T> form)
+        {
+            Form = form;
+            Title = form.Master.Views.GetTitleSingle();
+            SaveCommand = new CommunityToolkit.Mvvm.Input.AsyncRelayCommand(async () => LastSave = await Form.SaveChanges());
+        }
+
+        public ItemForm<T> Form { get; }
+        public AsyncResult LastSave { get; private set; }
+        public System.Windows.Input.ICommand SaveCommand { get; }
     }
 
     public class LogsViews(Logs master) : ItemViews<Logs, Log>(master)

@@ -27,7 +27,7 @@ namespace AlnoTro.ObjectModel
 namespace AlnoTro.MAUI7
 {
     /// <summary>The user's preferences, kept in the app's store.</summary>
-    public class Preferences : Item
+    public partial class Preferences : Item
     {
         public bool IsDeveloperModeEnabled { get; set; }
         public bool IsAutoSyncEnabled { get; set; }
@@ -43,7 +43,7 @@ namespace AlnoTro.MAUI7
     }
 
     /// <summary>The app's settings.</summary>
-    public class Settings(PreferencesAll preferences)
+    public partial class Settings(PreferencesAll preferences)
     {
         private static readonly Lazy<Settings> instance = new(Champ.Core.Services.Get<Settings>, LazyExtensions.Mode);
 
@@ -102,8 +102,8 @@ namespace AlnoTro.MAUI7
             Version = Environment.OSVersion.VersionString,
         };
 
-        public static double GetCurrentWindowHeight(Element element) =>
-            (element as VisualElement)?.Window?.Height ?? Application.Current?.Windows.FirstOrDefault()?.Height ?? 0;
+        public static double GetCurrentWindowHeight(object source) =>
+            (source as VisualElement)?.Window?.Height ?? Application.Current?.Windows.FirstOrDefault()?.Height ?? 0;
     }
 
     /// <summary>An issue with a queued change, as reported to the developer.</summary>

@@ -39,6 +39,8 @@ namespace AlnoTro.MAUI7
 
     public static class Images
     {
+        public static ImageSource SidebarLogo => ImageSource.FromFile("norreren_wave_blue_nosm_nomargin.png");
+
         public static class ToolbarIcons
         {
             public static ImageSource Delete => new FontImageSource { Glyph = FontAwesomeRegular.TrashCan, FontFamily = FontNames.FARegular, Color = Colors.Black };

@@ -1,12 +1,9 @@
-using AlnoTro.MAUI7.Views.Pages;
-using AlnoTro.MAUI8.Services;
 using Microsoft.Maui.Controls;
-using OpenFolder.ViewModels;
 using SQLite;
+using Telerik.Maui.Controls;
 using Telerik.Maui.Controls.Compatibility;
 using Telerik.Maui.Controls.CommonFeatures;
 using Telerik.Maui.Controls.Scheduler;
-using Telerik.Maui.Controls.Win;
 
 namespace AlnoTro.MAUI7.Views.Pages.Calendar.TelerikCalendar;
 

@@ -1,47 +1,23 @@
 using Telerik.Maui.Controls;
-using Norreren.Managers;
 using Microsoft.Maui.Layouts;
-using AlnoTro.MAUI7.Managers;
 using Microsoft.Maui.Controls.Shapes;
 using AlnoTro.MAUI7.Controls;
-using TelerikCalendar.Global.ControlActions;
 using Telerik.Maui.Controls.Scheduler;
 using System.Globalization;
 using CommunityToolkit.Maui.Markup.LeftToRight;
 using CommunityToolkit.Maui.Markup;
 using Microsoft.Maui.Controls.Hosting;
 using Microsoft.Maui.Controls.Xaml;
-using TelerikCalendar.Global.Uicomponents.Messages;
-using Norreren.EventsAPI;
-using Norreren.Connect;
-using Norreren.EventsAPI.Apple;
-using Norreren.EventsAPI.Google;
-using AlnoTro.MAUI7.Views.Pages.Activity;
-using Norreren.Extensions;
-using Norreren.Interfaces;
-using Norreren.JobWizard;
-using Norreren.LocalDatabase;
-using PhoneNumbers;
-using Norreren.Global.Extensions;
-using Norreren.Controllers;
-using Norreren.ViewDefinitions;
 using System;
 using Microsoft.Maui.Platform;
 using Microsoft.Maui.Dispatching;
 using Telerik.Maui.Data;
-using Champ.Core.Shared.Models;
 using Microsoft.Maui.Controls.Internals;
-using TypeConverters;
-using Norreren.Resources.Mapping;
 using System.Resources;
 using CommunityToolkit.Maui.Storage;
 using Folder = CommunityToolkit.Maui.Storage.Folder;
 using System.Diagnostics.CodeAnalysis;
-using Norreren.Resources.Extensions;
 using Microsoft.Maui.Devices.Sensors;
-using Norreren.Global.Services;
-using Norreren.Global.Interfaces;
-using Norreren.JobForms;
 
 namespace AlnoTro.MAUI7.Views.Pages.Calendar.TelerikCalendar;
 
@@ -88,7 +64,7 @@ public partial class CalendarPage : ContentPage, INavigationListener
         pageLoader.SetBinding(BindableObject.BindingContextProperty, nameof(CalendarPageViewModel.LoaderViewModel));
         mainGrid.Children.Add(pageLoader);
 
-        var scheduler = new RadScheduler
+        scheduler = new RadScheduler
         {
             AutomationId = "Scheduler",
             Margin = new Thickness(0)
