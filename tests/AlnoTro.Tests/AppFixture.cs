@@ -1,10 +1,9 @@
 using AlnoTro.MAUI7;
-using Contacts = AlnoTro.MAUI7.Contacts;
 using Microsoft.Extensions.DependencyInjection;
 
 namespace AlnoTro.Tests;
 
-/// <summary>The app's services, once for the test run, with its store in a folder of its own
+/// <summary>The app (MauiProgram.CreateMauiApp), once for the test run, with its store in a folder of its own
 /// and the Act! server setting pointed at a server on this machine.</summary>
 public static class TestApp
 {
@@ -19,33 +18,10 @@ public static class TestApp
     private static IServiceProvider Build()
     {
         DatabaseAbstract.Folder = Path.Combine(Path.GetTempPath(), "alnotro-tests-" + Guid.NewGuid().ToString("N"));
-        var collection = new ServiceCollection();
-        collection.AddSingleton<Database>();
-        collection.AddSingleton<ContactsDatabase>();
-        collection.AddSingleton<GroupsDatabase>();
-        collection.AddSingleton<OpportunitiesDatabase>();
-        collection.AddSingleton<LogsDatabase>();
-        collection.AddSingleton<NorrerenRestService>();
-        collection.AddSingleton<LayoutsRestService>();
-        collection.AddSingleton<IActAPIRestService, ActAPIRestService>();
-        collection.AddSingleton<SupportRestService>();
-        collection.AddSingleton<ActSyncService>();
-        collection.AddSingleton<ActSyncServiceViewModel>();
-        collection.AddSingleton<Settings>();
-        collection.AddSingleton<PreferencesAll>();
-        collection.AddSingleton<ActServerSettingsAll>();
-        collection.AddSingleton<Contacts>();
-        collection.AddSingleton<Groups>();
-        collection.AddSingleton<GroupsContacts>();
-        collection.AddSingleton<Opportunities>();
-        collection.AddSingleton<Products>();
-        collection.AddSingleton<Buckets>();
-        collection.AddSingleton<SavedFilters>();
-        collection.AddSingleton<OpportunitiesProducts>();
-        collection.AddSingleton<Logs>();
-        collection.AddSingleton<Layouts>();
-        var provider = collection.BuildServiceProvider();
-        Champ.Core.Services.Use(provider);
+        var app = MauiProgram.CreateMauiApp();
+        // The app hands its services to its code when it is made.
+        app.Services.GetRequiredService<IApplication>();
+        var provider = app.Services;
         var act = provider.GetRequiredService<ActServerSettingsAll>();
         act.Url = Act.Url;
         act.Database = "Demo";

@@ -58,7 +58,11 @@ namespace AlnoTro.MAUI7
 				{
 					// VersionTracking only reports first-launch and version-history data if
 					// tracking is switched on here, at startup.
+#if ANDROID || IOS || MACCATALYST || WINDOWS
+					// Version tracking reads the platform's app info and preferences, so it runs on the
+					// MAUI platforms only.
 					versioning.UseVersionTracking();
+#endif
 				});
 
 			// Runs after the shared chain but before Build, so the Windows-specific setup can

@@ -139,7 +139,7 @@ namespace AlnoTro.MAUI7
     public partial class MainFlyoutPageViewModel : ObservableObject
     {
         [ObservableProperty]
-        private FlyoutLayoutBehavior flyoutLayoutBehavior = FlyoutLayoutBehavior.Split;
+        private FlyoutLayoutBehavior flyoutLayoutBehavior = FlyoutLayoutBehavior.Default;
 
         [ObservableProperty]
         private bool isPresented;

@@ -56,6 +56,9 @@ namespace AlnoTro.MAUI7
 
         public InputField Data { get; }
         public string Key { get; set; }
+
+        /// <summary>The value as text.</summary>
+        public string Value => text;
         public string Question { get; set; }
         public bool IsListening { get; set; }
         public ObservableCollection<string> Warnings { get; } = new();

@@ -56,7 +56,7 @@ namespace AlnoTro.MAUI7
     {
         public TMaster Master { get; } = master;
         public virtual string GetTitleSingle() => typeof(T).Name;
-        public virtual string GetTitlePlural() => typeof(T).Name + "s";
+        public virtual string GetTitlePlural() => typeof(T).Name.EndsWith("y") ? typeof(T).Name[..^1] + "ies" : typeof(T).Name + "s";
         public virtual bool IsDeleteEnabled => true;
         public virtual bool IsCreateEnabled => true;
         public virtual Task<ItemFilter<T>[]> GetDefaultFilters(string key) => Task.FromResult(Array.Empty<ItemFilter<T>>());

@@ -14,8 +14,24 @@ namespace AlnoTro.MAUI7
     {
         public TilesPageViewModel(IItems<T> master) : base(new BaseMasterPageModel<T, TShort>(master)) { }
 
-        public virtual DataTemplate ItemTemplate => null;
+        public virtual DataTemplate ItemTemplate => new(() =>
+        {
+            var name = new Label();
+            name.SetBinding(Label.TextProperty, nameof(ShortActItem<ActItem>.Name));
+            return name;
+        });
+
         public object SelectedItem { get; set; }
+
+        /// <summary>The page of the tiles: the items of the page shown, loaded when it appears.</summary>
+        public override Page ToPage()
+        {
+            var list = new CollectionView { ItemTemplate = ItemTemplate };
+            list.SetBinding(ItemsView.ItemsSourceProperty, nameof(ItemsSource));
+            var page = new ContentPage { Title = Title, BindingContext = this, Content = list };
+            page.Appearing += async (s, e) => await OnAppearing();
+            return page;
+        }
     }
 
     /// <summary>A list page showing its items in a grid, with the grid's commands.</summary>

@@ -1,0 +1,52 @@
+// Example host of the Contact Manager. MAUI has no Linux platform, so this does the host's part: it
+// builds the app through MauiProgram.CreateMauiApp, lets the app create its window and main page, and
+// opens each page of the main menu, printing what it shows. A dispatcher for this thread stands in for
+// the platform's UI thread.
+using AlnoTro.MAUI7;
+using Microsoft.Maui.Dispatching;
+
+DispatcherProvider.SetCurrent(new HostDispatcherProvider());
+if (args.Length > 0) DatabaseAbstract.Folder = args[0];
+
+var mauiApp = MauiProgram.CreateMauiApp();
+var app = (IApplication)mauiApp.Services.GetRequiredService<IApplication>();
+var window = (Window)app.CreateWindow(null);
+var main = (MainFlyoutPage)window.Page;
+Console.WriteLine($"Main page: {main.GetType().Name}, menu: {main.Flyout.Title}");
+
+foreach (var item in main.ViewModel.MenuItems)
+{
+    await item.OnClicked();
+    var shown = main.ViewModel.NavigationPage.CurrentPage;
+    // With no platform the page does not appear by itself: the host tells its view model.
+    if (shown.BindingContext is ContentViewModel viewModel) await viewModel.OnAppearing();
+    var items = (shown.BindingContext as IMasterViewModel)?.ItemsSource.Count;
+    Console.WriteLine($"Menu '{item.Title}' opened {shown.GetType().Name} ({shown.Title}){(items == null ? "" : $", {items} items")}");
+}
+
+/// <summary>Runs dispatched work on the calling thread (the host has one thread).</summary>
+internal sealed class HostDispatcherProvider : IDispatcherProvider
+{
+    private readonly HostDispatcher dispatcher = new();
+
+    public IDispatcher GetForCurrentThread() => dispatcher;
+}
+
+internal sealed class HostDispatcher : IDispatcher
+{
+    public bool IsDispatchRequired => false;
+
+    public bool Dispatch(Action action)
+    {
+        action();
+        return true;
+    }
+
+    public bool DispatchDelayed(TimeSpan delay, Action action)
+    {
+        Task.Delay(delay).ContinueWith(_ => action());
+        return true;
+    }
+
+    public IDispatcherTimer CreateTimer() => throw new NotSupportedException("The host has no timers.");
+}
