@@ -183,3 +183,32 @@ namespace CommunityToolkit.Maui.Markup.LeftToRight
         }
     }
 }
+
+namespace CommunityToolkit.Maui.Markup
+{
+    public static partial class LayoutExtensions
+    {
+        /// <summary>Adds the views to the layout.</summary>
+        public static TLayout Children<TLayout>(this TLayout layout, params IView[] children) where TLayout : Layout
+        {
+            foreach (var child in children) layout.Children.Add(child);
+            return layout;
+        }
+    }
+
+    public static partial class ViewExtensions
+    {
+        public static TView ColumnStart<TView>(this TView view) where TView : View
+        {
+            view.HorizontalOptions = LayoutOptions.Start;
+            return view;
+        }
+
+        public static TView FillExpand<TView>(this TView view) where TView : View
+        {
+            view.HorizontalOptions = LayoutOptions.FillAndExpand;
+            view.VerticalOptions = LayoutOptions.FillAndExpand;
+            return view;
+        }
+    }
+}

@@ -1,5 +1,6 @@
 using AlnoTro.MAUI7;
 using Microsoft.Extensions.DependencyInjection;
+using Microsoft.Maui.Dispatching;
 
 namespace AlnoTro.Tests;
 
@@ -17,6 +18,7 @@ public static class TestApp
 
     private static IServiceProvider Build()
     {
+        DispatcherProvider.SetCurrent(new TestDispatcherProvider());
         DatabaseAbstract.Folder = Path.Combine(Path.GetTempPath(), "alnotro-tests-" + Guid.NewGuid().ToString("N"));
         var app = MauiProgram.CreateMauiApp();
         // The app hands its services to its code when it is made.

@@ -25,6 +25,8 @@ namespace Champ.Core
             Logger?.Invoke(name, text);
         }
 
+        public static void Log(this Exception exception) => exception.Log(exception.Message);
+
         public static void LogVerbose(this object source, string text)
         {
             if (IsVerbose) source.Log(text);

@@ -197,6 +197,7 @@ namespace AlnoTro.MAUI7
         public SetupWizardViewModel()
         {
             GetStartedCommand = new RelayCommand(() => IsGetStartedButtonVisible = false);
+            MenuItems.Add(new MenuItem { Text = "Preferences", Command = new AsyncRelayCommand(OpenPreferences) });
         }
 
         public ObservableCollection<MenuItem> MenuItems { get; } = new();

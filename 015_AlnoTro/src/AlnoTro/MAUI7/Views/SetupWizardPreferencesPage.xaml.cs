@@ -1,9 +1,8 @@
-using AlnoTro.MAUI7.Mobile;
 using Microsoft.Extensions.Logging;
 
 namespace AlnoTro.MAUI7.Views;
 
-public partial class SetupWizardPreferencesPage : ContentPage
+public partial class SetupWizardPreferencesPage : ContentView
 {
 	public SetupWizardPreferencesPage()
 	{
