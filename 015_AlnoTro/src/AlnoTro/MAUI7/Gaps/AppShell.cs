@@ -282,3 +282,15 @@ namespace AlnoTro.MAUI7.Controls
         }
     }
 }
+
+namespace AlnoTro.MAUI7
+{
+    /// <summary>What the whole app shares: its logger.</summary>
+    public class GlobalVar
+    {
+        public static GlobalVar Current { get; } = new();
+
+        public Microsoft.Extensions.Logging.ILogger AppLogger =>
+            Champ.Core.Services.IsReady ? Champ.Core.Services.Get<Microsoft.Extensions.Logging.ILoggerFactory>().CreateLogger("AlnoTro.MAUI7") : null;
+    }
+}

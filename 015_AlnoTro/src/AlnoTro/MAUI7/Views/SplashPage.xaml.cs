@@ -1,10 +1,5 @@
 using CommunityToolkit.Mvvm.ComponentModel;
-using AlnoTro.MAUI7.BSL.Services;
-using AlnoTro.MAUI7.Resources.Data;
-using AlnoTro.MAUI7.Resources.Data.Tests;
-using AlnoTro.MAUI8.BSL.Woo.Rest;
 using Microsoft.Extensions.Logging;
-using Sentry;
 using System;
 
 
