@@ -7,5 +7,6 @@ public partial class FormCategoryView : ContentView
 {
     public FormCategoryView()
     {
+        InitializeComponent();
     }
 }

@@ -3,7 +3,7 @@ namespace AlnoTro.MAUI7;
 public partial class FormViewerView : ContentView
 {
     public static readonly BindableProperty ViewModelProperty =
-        BindableProperty.Create(nameof(ViewModel), typeof(ItemFormViewModel), typeof(ViewModel), defaultBindingMode: BindingMode.OneWay);
+        BindableProperty.Create(nameof(ViewModel), typeof(ItemFormViewModel), typeof(FormViewerView), defaultBindingMode: BindingMode.OneWay);
     
     public FormViewerView()
     {

@@ -1,5 +1,4 @@
 using AlnoTro.MAUI7.Controls;
-using AlnoTro.MAUI7.Models.Form;
 using System.Threading.Tasks;
 
 namespace AlnoTro.MAUI7.Views;
