@@ -116,18 +116,5 @@ namespace AlnoTro.MAUI7
             return border;
         }
 
-        /// <summary>
-        /// Looks in this dictionary first, then in the application resources. A key found in
-        /// neither throws from the indexer.
-        /// </summary>
-        private object FindResource(string key)
-        {
-            if (TryGetValue(key, out var value))
-            {
-                return value;
-            }
-
-            return Application.Current.Resources[key];
-        }
     }
 }

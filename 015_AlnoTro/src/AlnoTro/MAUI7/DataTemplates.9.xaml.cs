@@ -6,11 +6,6 @@ namespace AlnoTro.MAUI7;
 
 public partial class DataTemplates : ResourceDictionary
 {
-	public DataTemplates()
-	{
-		InitializeComponent();
-	}
-
     /// <summary>
     /// Picker option chip: action button, icon and caption inside a rounded border
     /// </summary>

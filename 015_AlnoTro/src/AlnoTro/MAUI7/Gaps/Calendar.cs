@@ -94,11 +94,11 @@ namespace AlnoTro.MAUI7
     /// <summary>Sets the mouse cursor over a view (where the platform shows one).</summary>
     public static class CursorBehavior
     {
-        public static readonly BindableProperty CursorProperty = BindableProperty.CreateAttached("Cursor", typeof(string), typeof(CursorBehavior), null);
+        public static readonly BindableProperty CursorProperty = BindableProperty.CreateAttached("Cursor", typeof(CursorIcon), typeof(CursorBehavior), CursorIcon.Arrow);
 
-        public static string GetCursor(BindableObject view) => (string)view.GetValue(CursorProperty);
+        public static CursorIcon GetCursor(BindableObject view) => (CursorIcon)view.GetValue(CursorProperty);
 
-        public static void SetCursor(BindableObject view, string value) => view.SetValue(CursorProperty, value);
+        public static void SetCursor(BindableObject view, CursorIcon value) => view.SetValue(CursorProperty, value);
     }
 }
 
