@@ -184,3 +184,13 @@ namespace Telerik.Maui.Controls
         public object SelectedItem { get => GetValue(SelectedItemProperty); set => SetValue(SelectedItemProperty, value); }
     }
 }
+
+namespace Telerik.Maui.Controls
+{
+    public static partial class RadToolbarExtensions
+    {
+        /// <summary>The items a toolbar shows, set on the toolbar.</summary>
+        public static readonly BindableProperty ItemsSourceProperty = BindableProperty.CreateAttached("ItemsSource", typeof(System.Collections.IEnumerable), typeof(RadToolbarExtensions), null,
+            propertyChanged: (b, o, n) => { if (b is RadToolbar toolbar) toolbar.ItemsSource = (System.Collections.IEnumerable)n; });
+    }
+}

@@ -1,4 +1,5 @@
 using AlnoTro.MAUI7.Views;
+using Telerik.Maui.Controls;
 using Microsoft.Maui;
 using Microsoft.Maui.Controls;
 

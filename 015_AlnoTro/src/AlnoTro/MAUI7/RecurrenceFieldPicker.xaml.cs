@@ -1,15 +1,13 @@
-using Plugin.LocalNotification;
 using System;
 using System.ComponentModel;
 using System.Windows.Input;
-using Telerik.Windows.Data;
 using static AlnoTro.MAUI7.ControlTemplates;
 using static AlnoTro.MAUI7.RecurrenceFieldPicker.RecurrencePickerViewModel;
 using static Microsoft.Maui.ApplicationModel.Permissions;
 
 namespace AlnoTro.MAUI7;
 
-public partial class RecurrenceFieldPicker : ContentView
+public partial class RecurrenceFieldPicker : Field
 {
     /// <summary>
     /// The numeric values are set explicitly, so code that stores or compares these as integers

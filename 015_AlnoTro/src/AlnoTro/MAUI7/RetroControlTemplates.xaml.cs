@@ -100,7 +100,7 @@ public partial class ControlTemplates : ResourceDictionary
 
 #region MODELS
 
-public partial class RecurrenceFieldPicker : ContentView
+public partial class RecurrenceFieldPicker : Field
 {
     /// <summary>
     /// The base type's generic argument is DayOfWeek; Day holds the weekday this entry represents.

@@ -37,6 +37,47 @@ namespace AlnoTro.MAUI7
         public Task NavigateTo() => NavigationExtensions.NavigateTo(this, ToPage());
     }
 
+    /// <summary>The model behind a list page: its items and when they were last synced.</summary>
+    public class BaseMasterPageModel<T, TShort>(IItems<T> master) where T : Item, IShortable<TShort> where TShort : ShortItem
+    {
+        public IItems<T> Master { get; } = master;
+        public DateTime? LastIn { get; set; }
+        public DateTime? LastOut { get; set; }
+
+        private static AsyncResult JustNow(DateTime? time, string never)
+        {
+            if (time == null) return new AsyncResult(never);
+            var age = DateTime.Now - time.Value;
+            var text = age.TotalMinutes < 1 ? "just now"
+                : age.TotalHours < 1 ? $"{(int)age.TotalMinutes} min ago"
+                : age.TotalDays < 1 ? $"{(int)age.TotalHours} h ago"
+                : time.Value.ToString("g");
+            return new AsyncResult(true) { Id = text };
+        }
+
+        /// <summary>How long ago items were last pulled in.</summary>
+        public AsyncResult JustNowIn() => JustNow(LastIn, "never pulled");
+
+        /// <summary>How long ago changes were last pushed out.</summary>
+        public AsyncResult JustNowOut() => JustNow(LastOut, "never pushed");
+    }
+
+    /// <summary>A page of the items of a list.</summary>
+    public class Pageable<TShort> : List<TShort>
+    {
+        public Pageable(IEnumerable<TShort> items, int page, int total) : base(items)
+        {
+            Page = page;
+            Total = total;
+        }
+
+        public int Page { get; }
+        public int Total { get; }
+    }
+}
+
+namespace AlnoTro.MAUI7.Controls
+{
     /// <summary>What is shown while work runs: a text and, where known, how far it is.</summary>
     public class LoaderViewModel : ObservableObject, ILoaderViewModel
     {
@@ -82,43 +123,5 @@ namespace AlnoTro.MAUI7
             LoaderText = text;
             return Task.CompletedTask;
         }
-    }
-
-    /// <summary>The model behind a list page: its items and when they were last synced.</summary>
-    public class BaseMasterPageModel<T, TShort>(IItems<T> master) where T : Item, IShortable<TShort> where TShort : ShortItem
-    {
-        public IItems<T> Master { get; } = master;
-        public DateTime? LastIn { get; set; }
-        public DateTime? LastOut { get; set; }
-
-        private static AsyncResult JustNow(DateTime? time, string never)
-        {
-            if (time == null) return new AsyncResult(never);
-            var age = DateTime.Now - time.Value;
-            var text = age.TotalMinutes < 1 ? "just now"
-                : age.TotalHours < 1 ? $"{(int)age.TotalMinutes} min ago"
-                : age.TotalDays < 1 ? $"{(int)age.TotalHours} h ago"
-                : time.Value.ToString("g");
-            return new AsyncResult(true) { Id = text };
-        }
-
-        /// <summary>How long ago items were last pulled in.</summary>
-        public AsyncResult JustNowIn() => JustNow(LastIn, "never pulled");
-
-        /// <summary>How long ago changes were last pushed out.</summary>
-        public AsyncResult JustNowOut() => JustNow(LastOut, "never pushed");
-    }
-
-    /// <summary>A page of the items of a list.</summary>
-    public class Pageable<TShort> : List<TShort>
-    {
-        public Pageable(IEnumerable<TShort> items, int page, int total) : base(items)
-        {
-            Page = page;
-            Total = total;
-        }
-
-        public int Page { get; }
-        public int Total { get; }
     }
 }
