@@ -47,12 +47,7 @@ namespace AlnoTro.MAUI7
             text = data?.Value;
         }
 
-        public Field(string key, string question, string value)
-        {
-            Key = key;
-            Question = question;
-            text = value;
-        }
+        public Field(string key, string question, string value) : this(new TextField(key, question) { Value = value, IsRequired = false }) { }
 
         public InputField Data { get; }
         public string Key { get; set; }
@@ -65,7 +60,7 @@ namespace AlnoTro.MAUI7
 
         public void OnChange(Func<string, Task> handler) => handlers.Add(handler);
 
-        public virtual Task<string> GetValue() => Task.FromResult(text);
+        public virtual Task<string> GetValue() => Task.FromResult(text ?? string.Empty);
 
         /// <summary>Sets the value and, while the field listens, tells the form.</summary>
         public virtual async Task SetValue(string value)
