@@ -61,7 +61,7 @@ namespace Champ.Core
 
         public static bool IsEmpty(this string value) => string.IsNullOrEmpty(value);
 
-        public static string OrDefault(this string value, string fallback) => string.IsNullOrEmpty(value) ? fallback : value;
+        public static string OrDefault(this string value, string fallback = "") => string.IsNullOrEmpty(value) ? fallback : value;
 
         public static string Join(this IEnumerable<string> values, string separator) => string.Join(separator, values);
 

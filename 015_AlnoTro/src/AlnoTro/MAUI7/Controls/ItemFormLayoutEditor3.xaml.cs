@@ -1,4 +1,3 @@
-using AlnoTro.MAUI7.Essentials;
 
 
 

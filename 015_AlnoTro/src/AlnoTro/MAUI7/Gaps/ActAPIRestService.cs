@@ -19,7 +19,7 @@ namespace AlnoTro.MAUI7
     }
 
     /// <summary>One pull from an end point: its filter and order.</summary>
-    public class ActAPIRequest
+    public partial class ActAPIRequest
     {
         public ActAPIRequest(string endPoint)
         {

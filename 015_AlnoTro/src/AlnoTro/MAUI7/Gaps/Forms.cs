@@ -495,7 +495,7 @@ namespace AlnoTro.MAUI7
     }
 
     /// <summary>An Act! field as the Act! Web API describes it.</summary>
-    public class MetaDataField : Item
+    public partial class MetaDataField : Item
     {
         public string name { get; set; }
         public string aliasName { get; set; }

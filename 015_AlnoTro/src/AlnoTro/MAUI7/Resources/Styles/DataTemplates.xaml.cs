@@ -1,8 +1,4 @@
 using AlnoTro.MAUI7;
-using AlnoTro.MAUI7.Data;
-using AlnoTro.MAUI7.Domain;
-using AlnoTro.MAUI7.Helpers;
-using AlnoTro.MAUI7.UX.Pages;
 
 namespace AlnoTro.MAUI7.Resources.Styles
 {
