@@ -194,3 +194,27 @@ namespace Telerik.Maui.Controls
             propertyChanged: (b, o, n) => { if (b is RadToolbar toolbar) toolbar.ItemsSource = (System.Collections.IEnumerable)n; });
     }
 }
+
+namespace Telerik.Maui.Controls.RichTextEditor
+{
+    /// <summary>An HTML editor; it keeps its HTML.</summary>
+    public partial class RadRichTextEditor : View
+    {
+        public static readonly BindableProperty SourceProperty = BindableProperty.Create(nameof(Source), typeof(string), typeof(RadRichTextEditor), string.Empty);
+
+        public string Source { get => (string)GetValue(SourceProperty); set => SetValue(SourceProperty, value); }
+    }
+
+    /// <summary>The toolbar of a rich text editor.</summary>
+    public partial class RadRichTextEditorToolbar : RadToolbar
+    {
+        public RadRichTextEditor RichTextEditor { get; set; }
+    }
+
+    /// <summary>A toolbar item of a rich text editor that opens a dialog.</summary>
+    public partial class RichTextEditorDialogToolbarItem : ButtonToolbarItem
+    {
+        /// <summary>The toolbar the item is on.</summary>
+        public RadToolbar Toolbar => Parent as RadToolbar;
+    }
+}

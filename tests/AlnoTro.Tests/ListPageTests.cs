@@ -53,7 +53,7 @@ public class ListPageTests
         var page = new OpportunitiesTilePageViewModel(await Deals(20));
         await page.OnAppearing();
         await page.WithExhaustiveSearch("golf");
-        Input.Asker = input => Task.FromResult(new InputData { ["Name"] = "Golf deals" });
+        Input.Asker = input => Task.FromResult(new Dictionary<string, string> { ["Name"] = "Golf deals" });
 
         await page.SaveFilter();
 

@@ -3,6 +3,7 @@ using SQLite;
 using Champ.Module.Do;
 using CommunityToolkit.Mvvm.Input;
 using CommunityToolkit.Mvvm.ComponentModel;
+using CommunityToolkit.Maui.Markup;
 
 namespace AlnoTro.MAUI7
 {
@@ -33,8 +34,8 @@ namespace AlnoTro.MAUI7
 				{
 					Text = "Add",
 				}.Bind(Button.CommandProperty, nameof(CreateTableVM.AddCommand))
-				 .Bind(Button.CommandParameterProperty, source: this.pickerSelectTable, path: nameof(Picker.SelectedItem))
-				 .Bind(IsEnabledProperty, source: this.pickerSelectTable, path: nameof(Picker.SelectedItem), converter: FuncConverter.Create<object>(value => value != null));
+				 .Bind(Button.CommandParameterProperty, source: pickerSelectTable, path: nameof(Picker.SelectedItem))
+				 .Bind(IsEnabledProperty, source: pickerSelectTable, path: nameof(Picker.SelectedItem), converter: FuncConverter.Create<object>(value => value != null));
 				// Remove takes the list's selected entry as its parameter, so it is enabled only
 				// while a row is selected.
 				var removeButton = new Button

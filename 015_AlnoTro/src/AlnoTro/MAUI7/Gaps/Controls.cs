@@ -51,3 +51,23 @@ namespace AlnoTro.MAUI7
         }
     }
 }
+
+namespace AlnoTro.MAUI7
+{
+    /// <summary>A picker whose text may also be typed.</summary>
+    public class ExtendedFreeEntryPicker : Picker { }
+
+    /// <summary>The custom table being made: its columns, added and removed by name.</summary>
+    public class CreateTableVM
+    {
+        public CreateTableVM()
+        {
+            AddCommand = new RelayCommand<object>(name => { if (name is string n && !DataObjects.Contains(n)) DataObjects.Add(n); });
+            RemoveCommand = new RelayCommand<object>(name => { if (name is string n) DataObjects.Remove(n); });
+        }
+
+        public System.Collections.ObjectModel.ObservableCollection<string> DataObjects { get; } = new();
+        public System.Windows.Input.ICommand AddCommand { get; }
+        public System.Windows.Input.ICommand RemoveCommand { get; }
+    }
+}

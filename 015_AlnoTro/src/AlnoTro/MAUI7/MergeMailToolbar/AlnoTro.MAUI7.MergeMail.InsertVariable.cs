@@ -32,7 +32,7 @@ public class InsertVariable : RichTextEditorDialogToolbarItem
 			Title = "Insert Merge Field",
 			Fields = new List<InputField>
 			{
-				new SelectField("Your Boss", "Simple Member,Advance Member,System Member,Printer-Friendly Version,Other")
+				new Champ.Module.Do.SelectField("Your Boss", "Simple Member,Advance Member,System Member,Printer-Friendly Version,Other")
 				{
 					// The Yes/No values are the strings "true" and "false" so that they can be
 					// read back as a bool.
@@ -42,7 +42,7 @@ public class InsertVariable : RichTextEditorDialogToolbarItem
 						new InputFieldOption("No", "false")
 					}
 				},
-				new SelectField("Select Field", "A field selection.")
+				new Champ.Module.Do.SelectField("Select Field", "A field selection.")
 				{
 					Options = (from x in allMergeMailProperties.Values
 						orderby x.Name
