@@ -1,5 +1,5 @@
 using AlnoTro.MAUI7;
-using AlnoTro.MAUI7.ViewModels;
+
 using AlnoTro.MAUI7.Views;
 using Xunit;
 

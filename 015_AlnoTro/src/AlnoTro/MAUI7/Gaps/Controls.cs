@@ -1,6 +1,5 @@
 // Parts of the app's small controls that are missing from the repository.
 using CommunityToolkit.Mvvm.Input;
-using AlnoTro.MAUI7.ViewModels;
 using AlnoTro.MAUI7.Views;
 
 namespace AlnoTro.MAUI7

@@ -142,3 +142,4 @@ namespace AlnoTro.MAUI7.Views
         }
     }
 }
+

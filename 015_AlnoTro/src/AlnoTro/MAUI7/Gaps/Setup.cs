@@ -58,7 +58,7 @@ namespace AlnoTro.MAUI7
     }
 }
 
-namespace AlnoTro.MAUI7.ViewModels
+namespace AlnoTro.MAUI7.Views
 {
     /// <summary>The preferences step of the setup wizard: the user's preferences, saved with Save.</summary>
     public partial class SetupWizardPreferencesPageViewModel : ObservableObject
