@@ -1,4 +1,5 @@
 using AlnoTro.MAUI7;
+using CommunityToolkit.Mvvm.Input;
 using Newtonsoft.Json.Linq;
 using Xunit;
 
@@ -46,5 +47,30 @@ public class ActQueueTests
         Assert.True(await groups.DeleteAndPush(stored));
         Assert.Empty(api.Of("groups"));
         Assert.False(await groups.Get(group.Id));
+    }
+
+    [Fact]
+    public async Task AFailedChangeIsRetriedOrClearedFromItsNotification()
+    {
+        var groups = TestApp.Get<Groups>();
+        api.IsDown = true;
+        var retried = new Group { name = "Retry me" };
+        var cleared = new Group { name = "Clear me" };
+        await groups.CreateAndPush(retried);
+        await groups.CreateAndPush(cleared);
+        api.IsDown = false;
+        var notes = (await groups.GetNotifications()).Cast<ActQueuedItemNotification<Group>>().ToList();
+        var cleaned = 0;
+        foreach (var note in notes) note.OnCleared = () => { cleaned++; return Task.CompletedTask; };
+        AsyncRelayCommand Action(INotification note, string text) => (AsyncRelayCommand)note.Menu.Single(m => m.Text == text).Command;
+
+        await Action(notes.Single(n => n.Text.StartsWith("Retry me")), "Retry").ExecuteAsync(null);
+        await Action(notes.Single(n => n.Text.StartsWith("Clear me")), "Clear").ExecuteAsync(null);
+
+        Assert.Equal("Retry me", (string)Assert.Single(api.Of("groups"))["name"]);
+        Assert.False(await groups.Get(cleared.Id));
+        Assert.Equal(2, cleaned);
+        Assert.Empty(await groups.GetNotifications());
+        await groups.DeleteAndPush((await groups.Get(retried.Id)).Data);
     }
 }

@@ -45,6 +45,6 @@ public class ActivityFormTests
 
         Assert.False(saved);
         Assert.Contains("Subject cannot be empty", saved.ErrorMessage);
-        Assert.True(activity.IsNew());
+        Assert.False(activity.IsStored);
     }
 }

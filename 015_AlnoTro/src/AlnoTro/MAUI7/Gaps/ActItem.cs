@@ -53,6 +53,9 @@ namespace AlnoTro.MAUI7
 
         internal DatabaseAbstract Database => GetDatabase();
 
+        /// <summary>A record is new until Act! has it (it has an Act! id).</summary>
+        public override bool IsNew() => string.IsNullOrEmpty(id);
+
         /// <summary>Takes the item out of the queue and drops its queued change.</summary>
         public async Task Dequeue()
         {
@@ -64,13 +67,13 @@ namespace AlnoTro.MAUI7
                 await (Task<int>)delete.Invoke(Database, [queued]);
             }
             Queue = null;
-            if (!IsNew()) await UpdateAsync();
+            if (IsStored) await UpdateAsync();
         }
 
         public async Task SetAsReported()
         {
             IsReported = true;
-            if (!IsNew()) await UpdateAsync();
+            if (IsStored) await UpdateAsync();
         }
     }
 

@@ -110,7 +110,7 @@ namespace AlnoTro.MAUI7
                 await Database.Delete(old);
             item.QueueType = type;
             item.QueueStatus = QueueStatuses.Queued;
-            if (item.IsNew()) await Database.Insert(item);
+            if (!item.IsStored) await Database.Insert(item);
             else await Database.Update(item);
             var row = new QueuedItem<T> { ItemId = item.Id, ActId = item.id, Date = DateTime.Now, Type = type, Item = item };
             await Database.Insert(row);

@@ -263,7 +263,7 @@ namespace AlnoTro.MAUI7
                 var value = await field.GetValue();
                 property.SetValue(Item, ConvertTo(value, property.PropertyType));
             }
-            var saved = Item.IsNew() ? await Master.Create(Item) : await Master.Update(Item);
+            var saved = !Item.IsStored ? await Master.Create(Item) : await Master.Update(Item);
             if (saved) IsChanged = false;
             return saved;
         }

@@ -13,7 +13,11 @@ namespace AlnoTro.MAUI7
 
         protected abstract DatabaseAbstract GetDatabase();
 
-        public bool IsNew() => Id == 0;
+        /// <summary>Whether the record is new (not stored yet).</summary>
+        public virtual bool IsNew() => Id == 0;
+
+        /// <summary>Whether the record is in the local store.</summary>
+        public bool IsStored => Id != 0;
 
         public virtual string GetName() => ToString();
 

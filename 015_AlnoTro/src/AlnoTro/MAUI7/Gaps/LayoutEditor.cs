@@ -71,7 +71,7 @@ namespace AlnoTro.MAUI7.Controls
                 Message = sent.ErrorMessage;
                 return sent;
             }
-            var stored = layout.IsNew() ? await store.Insert(layout) : await store.Update(layout);
+            var stored = !layout.IsStored ? await store.Insert(layout) : await store.Update(layout);
             Message = stored ? "Saved." : stored.ErrorMessage;
             return stored;
         }

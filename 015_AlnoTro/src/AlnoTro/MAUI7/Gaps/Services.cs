@@ -60,7 +60,7 @@ namespace AlnoTro.MAUI7
         }
 
         public async Task<AsyncResult> SavePreferences(Preferences value) =>
-            value.IsNew() ? await preferences.Insert(value) : await preferences.Update(value);
+            !value.IsStored ? await preferences.Insert(value) : await preferences.Update(value);
     }
 
     /// <summary>The logging server (a setting).</summary>
