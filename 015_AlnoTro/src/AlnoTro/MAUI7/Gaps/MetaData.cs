@@ -58,7 +58,7 @@ namespace AlnoTro.MAUI7
         : ItemViews<MetaDataFieldsCategoryByIsCustom<T>, MetaDataField>(category) where T : ActItem
     {
         public MetaDataFields Fields { get; } = master;
-        public override string GetTitlePlural() => category.IsCustom ? "Custom fields" : "Fields";
+        public override string GetTitlePlural() => Master.IsCustom ? "Custom fields" : "Fields";
         public override bool IsDeleteEnabled => false;
     }
 
