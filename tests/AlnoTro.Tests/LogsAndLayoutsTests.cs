@@ -2,6 +2,7 @@ using AlnoTro.MAUI7;
 using Champ.Core;
 using Newtonsoft.Json.Linq;
 using Norreren.ContactManager.ObjectModel;
+using AlnoTro.MAUI7.Controls;
 using Xunit;
 using Layout = AlnoTro.MAUI7.Layout;
 
@@ -32,24 +33,32 @@ public class LogsAndLayoutsTests
     }
 
     [Fact]
-    public async Task LayoutsAreSavedOnTheServerThroughTheirHooks()
+    public async Task ALayoutEditedInTheLayoutEditorIsSavedOnTheServerAndKept()
     {
         using var server = new FakeServer();
         server.Handler = (m, p, q, b) =>
         {
-            var layout = JObject.Parse(b)["Layout"];
+            var layout = (JObject)JObject.Parse(b)["Layout"];
+            layout["GlobalId"] = "L-" + layout["Name"];
             return (200, new JObject { ["status"] = "ok", ["data"] = new JObject { ["Layout"] = layout } }.ToString());
         };
         ServerInfo.SetServer(MAUI.Runtime, server.Url, "key-1");
         TestApp.Get<NorrerenRestService>();
-        var layout = new Layout { GlobalId = "L1", Name = "Contact detail", ItemType = nameof(Contact), Json = "[]" };
+        var layout = new Layout { Name = "Contact detail", ItemType = nameof(Contact) };
+        var model = new ItemFormLayoutEditorModel(layout, [new FormLayoutCategory("General") { Fields = [new FormLayoutField("fullName")] }], TestApp.Get<LayoutsRestService>(), TestApp.Get<Layouts>());
+        var editor = new ItemFormLayoutEditor3(model);
+        Telerik.Maui.Controls.ToolbarItem Button(string text) =>
+            editor.GetVisualTreeDescendants().OfType<Telerik.Maui.Controls.ButtonToolbarItem>().Single(b => b.Text == text);
 
-        var created = await TestApp.Get<LayoutsRestService>().Create(layout);
+        Button("Add Category").Tap();
+        Button("Save Changes").Tap();
+        for (int i = 0; i < 100 && layout.IsNew(); i++) await Task.Delay(20);
 
-        Assert.True(created, created.ErrorMessage);
-        Assert.Equal("Contact detail", created.Data.Layout.Name);
+        Assert.Equal("L-Contact detail", layout.GlobalId);
         var request = Assert.Single(server.Requests);
         Assert.Contains(Norreren.ContactManager.ObjectModel.Requests.CreateLayout.HOOK, request.Path);
         Assert.Contains("key-1", request.Headers.AllKeys.Select(k => request.Headers[k]));
+        var stored = (await TestApp.Get<Layouts>().Get(layout.Id)).Data;
+        Assert.Contains("Category 2", stored.Json);
     }
 }
