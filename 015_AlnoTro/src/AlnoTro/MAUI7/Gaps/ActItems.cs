@@ -28,14 +28,15 @@ namespace AlnoTro.MAUI7
         private bool syncRequired = true;
 
         /// <summary>spQueued_{type}_{queue type or empty}: the queued items; spQueuedNoDataLossAndNoConflicts: the queued items that can be pushed.</summary>
-        protected override string NamedQuery(string name)
+        protected override (string Where, object[] Args)? NamedQuery(string name)
         {
-            const string queued = "QueueStatus = 2";
             if (name == "spQueuedNoDataLossAndNoConflicts")
-                return queued + " AND QueueType <> 0";
+                return ("QueueStatus = ? AND QueueType <> ?", [QueueStatuses.Queued, QueueTypes.None]);
             var parts = name.Split('_');
             if (parts.Length == 3 && parts[0] == "spQueued")
-                return Enum.TryParse<QueueTypes>(parts[2], out var type) ? queued + " AND QueueType = " + (int)type : queued;
+                return Enum.TryParse<QueueTypes>(parts[2], out var type)
+                    ? ("QueueStatus = ? AND QueueType = ?", [QueueStatuses.Queued, type])
+                    : ("QueueStatus = ?", [QueueStatuses.Queued]);
             return null;
         }
 

@@ -48,11 +48,11 @@ namespace AlnoTro.MAUI7
 
         public string TableName<T>() => Connection.GetConnection().GetMapping(typeof(T)).TableName;
 
-        public async Task<List<T>> Query<T>(string where) where T : new()
+        public async Task<List<T>> Query<T>(string where, params object[] args) where T : new()
         {
             var db = await For<T>();
             var sql = "SELECT * FROM [" + TableName<T>() + "]" + (string.IsNullOrWhiteSpace(where) ? "" : " WHERE " + where);
-            var list = await db.QueryAsync<T>(sql);
+            var list = await db.QueryAsync<T>(sql, args);
             foreach (var item in list) ReadBlobs(item);
             return list;
         }

@@ -113,8 +113,8 @@ namespace AlnoTro.MAUI7
 
         public virtual string[] SearchColumns() => [];
 
-        /// <summary>The where clause of a named query ("sp…"); null where the name is unknown.</summary>
-        protected virtual string NamedQuery(string name) => null;
+        /// <summary>The where clause of a named query ("sp…") and its values; null where the name is unknown.</summary>
+        protected virtual (string Where, object[] Args)? NamedQuery(string name) => null;
 
         public virtual Task<AsyncResult<List<T>>> All() => Query(null);
 
@@ -122,14 +122,14 @@ namespace AlnoTro.MAUI7
         {
             try
             {
-                string where = query;
                 if (query != null && query.StartsWith("sp", StringComparison.Ordinal))
                 {
-                    where = NamedQuery(query);
-                    if (where == null)
+                    var named = NamedQuery(query);
+                    if (named == null)
                         return new AsyncResult<List<T>>("No query named " + query);
+                    return new AsyncResult<List<T>>(await Database.Query<T>(named.Value.Where, named.Value.Args));
                 }
-                return new AsyncResult<List<T>>(await Database.Query<T>(where));
+                return new AsyncResult<List<T>>(await Database.Query<T>(query));
             }
             catch (Exception ex)
             {
