@@ -10,7 +10,6 @@ using AlnoTro.MAUI7.Views.Pages.Calendar.TelerikCalendar;
 using Localization;
 using Microsoft.Extensions.DependencyInjection;
 using Microsoft.Extensions.Logging;
-using PhoneNumbers;
 using SkiaSharp.Views.Maui.Controls.Hosting;
 using Telerik.Maui.Controls.Compatibility;
 using Extensions = AlnoTro.MAUI7.Services.Extensions;
@@ -59,7 +58,11 @@ namespace AlnoTro.MAUI7
 				{
 					// VersionTracking only reports first-launch and version-history data if
 					// tracking is switched on here, at startup.
+#if ANDROID || IOS || MACCATALYST || WINDOWS
+					// Version tracking reads the platform's app info and preferences, so it runs on the
+					// MAUI platforms only.
 					versioning.UseVersionTracking();
+#endif
 				});
 
 			// Runs after the shared chain but before Build, so the Windows-specific setup can
@@ -82,7 +85,9 @@ namespace AlnoTro.MAUI7
 
 		private static void ConfigurePlatform(MauiAppBuilder builder)
 		{
+#if WINDOWS
 			new WindowsBuilder().Use(builder);
+#endif
 		}
 
 		// MODELS.
