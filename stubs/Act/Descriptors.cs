@@ -4,6 +4,7 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
+using System.Linq;
 
 namespace Act.Framework.Database
 {
@@ -12,7 +13,7 @@ namespace Act.Framework.Database
         Character, Memo, Date, DateTime, Time, Boolean, Long, Double, Decimal, Money, Currency, Number, Percent,
         Phone, Email, URL, Url, Initials, User, Annual, YesNo, Picture, TrackedDateTime, Guid, Uniqueidentifier,
         Address, Contact, Company, Group, Opportunity, Byte, Short, Integer, Float, Character_Fixed,
-        ACTURL, AutoLookup, Flag, Numeric, TrackedCharacter, String
+        ACTURL, AutoLookup, Flag, Numeric, TrackedCharacter, String, Enum, Binary
     }
 
     /// <summary>One column of a record table; a PropertyDescriptor so lists can bind to it. A descriptor made with
@@ -141,14 +142,14 @@ namespace Act.Framework.Database
         public override int GetHashCode() { return Column != null ? Column.GetHashCode() : base.GetHashCode(); }
     }
 
-    public partial class FieldDescriptorCollection : List<FieldDescriptor>
+    public partial class FieldDescriptorCollection : Act.Shared.Collections.DataList.DataDescriptorCollection
     {
         public FieldDescriptorCollection() { }
         public FieldDescriptorCollection(IEnumerable<FieldDescriptor> items) : base(items) { }
 
         public FieldDescriptor this[string name]
         {
-            get { return Find(f => Act.Framework.MutableEntities.MutableEntityManager.Matches(f, name)); }
+            get { return this.OfType<FieldDescriptor>().FirstOrDefault(f => Act.Framework.MutableEntities.MutableEntityManager.Matches(f, name)); }
         }
     }
 }

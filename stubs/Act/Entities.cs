@@ -173,7 +173,7 @@ namespace Act.Framework.MutableEntities
     }
 
     /// <summary>The records of one table: gets, creates, filters and sorts them, and describes their fields.</summary>
-    public abstract partial class MutableEntityManager
+    public abstract partial class MutableEntityManager : Act.Framework.Entities.EntityManager
     {
         internal ActFramework Framework;
         internal string TableName;
@@ -297,14 +297,14 @@ namespace Act.Framework.MutableEntities
     }
 
     /// <summary>A bindable list of records; its columns are the field descriptors it holds.</summary>
-    public partial class MutableEntityList<T> : BindingList<T>, ITypedList where T : MutableEntity
+    public partial class MutableEntityList<T> : Act.Shared.Collections.DataList<T>, ITypedList, Act.Framework.Entities.EntityList where T : MutableEntity
     {
         private readonly FieldDescriptorCollection _fieldDescriptors = new FieldDescriptorCollection();
         internal MutableEntityManager Mgr;
 
         public MutableEntityList() { }
 
-        internal MutableEntityList(MutableEntityManager manager, IEnumerable<MutableEntity> items) : base(items.Cast<T>().ToList())
+        internal MutableEntityList(MutableEntityManager manager, IEnumerable<MutableEntity> items) : base(items.Cast<T>())
         {
             Mgr = manager;
             AllowNew = true;
@@ -327,7 +327,7 @@ namespace Act.Framework.MutableEntities
 
         public PropertyDescriptorCollection GetItemProperties(PropertyDescriptor[] listAccessors)
         {
-            IEnumerable<FieldDescriptor> fds = _fieldDescriptors.Count > 0 || Mgr == null
+            IEnumerable<PropertyDescriptor> fds = _fieldDescriptors.Count > 0 || Mgr == null
                 ? _fieldDescriptors
                 : Mgr.AllDescriptors();
             return new PropertyDescriptorCollection(fds.Cast<PropertyDescriptor>().ToArray());
@@ -429,6 +429,23 @@ namespace Act.Shared.Collections
     public partial interface IData
     {
         object GetValue(string name);
+    }
+
+    public partial class DataList
+    {
+        /// <summary>The columns a list shows.</summary>
+        public partial class DataDescriptorCollection : List<PropertyDescriptor>
+        {
+            public DataDescriptorCollection() { }
+            public DataDescriptorCollection(IEnumerable<PropertyDescriptor> items) : base(items) { }
+        }
+    }
+
+    /// <summary>A bindable list of records.</summary>
+    public partial class DataList<T> : BindingList<T>
+    {
+        public DataList() { }
+        public DataList(IEnumerable<T> items) : base(items.ToList()) { }
     }
 
     public partial class SortCriteria

@@ -115,6 +115,7 @@ namespace Act.Framework.PickLists
     public partial class PickListItem
     {
         public PickListItem(string value, string description) { Value = value; Description = description; }
+        public PickListItem(string value) : this(value, "") { }
         public string Value { get; }
         public string Description { get; }
         public override string ToString() { return Value; }

@@ -117,6 +117,7 @@ namespace Act.Framework
             foreach (DataRow r in Links.Rows)
                 if ((string)r["Kind"] == kind && (Guid)r["FromID"] == from && (Guid)r["ToID"] == to) return;
             Links.Rows.Add(from, to, kind);
+            Act.UI.ActApplication.Instance?.RaiseLinkChanged(kind, true);
         }
 
         public void Unlink(string kind, Guid from, Guid to)
@@ -124,6 +125,7 @@ namespace Act.Framework
             foreach (DataRow r in Links.Select())
                 if ((string)r["Kind"] == kind && (Guid)r["FromID"] == from && (Guid)r["ToID"] == to) r.Delete();
             Links.AcceptChanges();
+            Act.UI.ActApplication.Instance?.RaiseLinkChanged(kind, false);
         }
 
         public List<Guid> Linked(string kind, Guid from)

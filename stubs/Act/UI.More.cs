@@ -75,12 +75,6 @@ namespace Act.UI
         }
     }
 
-    public partial class UIContactManager : UIEntityManager
-    {
-        internal UIContactManager(ActApplication app) : base(app, "Contacts", typeof(Act.Framework.Contacts.Contact)) { }
-        public void ShowContact(Act.Framework.Contacts.Contact contact) { Show(contact); }
-        public void SetCurrentContact(Act.Framework.Contacts.Contact contact) { App.SetCurrent(contact, typeof(Act.Framework.Contacts.Contact)); }
-    }
 
     public partial class UICompanyManager : UIEntityManager
     {
@@ -168,14 +162,29 @@ namespace Act.UI
 
     public partial class ActApplication
     {
-        private UIContactManager _uiContacts;
+        private Act.UI.Contacts.UIContactManager _uiContacts;
         private UICompanyManager _uiCompanies;
         private UIGroupManager _uiGroups;
         private UIOpportunityManager _uiOpportunities;
         private UIActivityManager _uiActivities;
         private UIMaintenanceManager _uiMaintenance;
 
-        public UIContactManager UIContactManager { get { return _uiContacts ?? (_uiContacts = new UIContactManager(this)); } }
+        public Act.UI.Contacts.UIContactManager UIContactManager { get { return _uiContacts ?? (_uiContacts = new Act.UI.Contacts.UIContactManager(this)); } }
+
+        public event EventHandler ContactAddedToFavorites, ContactRemovedFromFavorites;
+        public event EventHandler ContactsAddedToCompany, ContactsRemovedFromCompany;
+        public event EventHandler ContactsAddedToGroup, ContactsRemovedFromGroup;
+        public event EventHandler ContactsAddedToOpportunity, ContactsRemovedFromOpportunity;
+
+        /// <summary>Raises the event of a contact link change ("ContactCompany", "GroupContact" or "OpportunityContact").</summary>
+        internal void RaiseLinkChanged(string kind, bool added)
+        {
+            EventHandler h = kind == "ContactCompany" ? (added ? ContactsAddedToCompany : ContactsRemovedFromCompany)
+                : kind == "GroupContact" ? (added ? ContactsAddedToGroup : ContactsRemovedFromGroup)
+                : kind == "OpportunityContact" ? (added ? ContactsAddedToOpportunity : ContactsRemovedFromOpportunity)
+                : kind == "Favorite" ? (added ? ContactAddedToFavorites : ContactRemovedFromFavorites) : null;
+            h?.Invoke(this, EventArgs.Empty);
+        }
         public UICompanyManager UICompanyManager { get { return _uiCompanies ?? (_uiCompanies = new UICompanyManager(this)); } }
         public UIGroupManager UIGroupManager { get { return _uiGroups ?? (_uiGroups = new UIGroupManager(this)); } }
         public UIOpportunityManager UIOpportunityManager { get { return _uiOpportunities ?? (_uiOpportunities = new UIOpportunityManager(this)); } }
@@ -228,6 +237,16 @@ namespace Act.UI
             string text = System.Text.RegularExpressions.Regex.Replace(html, "<[^>]*>", "");
             return System.Net.WebUtility.HtmlDecode(text);
         }
+    }
+}
+
+namespace Act.UI.Contacts
+{
+    public partial class UIContactManager : UIEntityManager
+    {
+        internal UIContactManager(ActApplication app) : base(app, "Contacts", typeof(Act.Framework.Contacts.Contact)) { }
+        public void ShowContact(Act.Framework.Contacts.Contact contact) { Show(contact); }
+        public void SetCurrentContact(Act.Framework.Contacts.Contact contact) { App.SetCurrent(contact, typeof(Act.Framework.Contacts.Contact)); }
     }
 }
 

@@ -84,7 +84,7 @@ namespace Act.UI
             foreach (DataGridViewRow r in _fields.Rows)
             {
                 var fd = (Act.Framework.Database.FieldDescriptor)r.Tag;
-                if (fd.IsReadOnly) continue;
+                if (r.Cells[1].ReadOnly) continue;
                 object now = r.Cells[1].Value;
                 if (!Equals(Convert.ToString(now), Convert.ToString(_shown.Fields[fd]))) _shown.Fields[fd] = now;
             }
@@ -104,9 +104,12 @@ namespace Act.UI
             if (_shown == null) return;
             foreach (var fd in _shown.Mgr.AllDescriptors())
             {
-                int i = _fields.Rows.Add(fd.DisplayName, _shown.Fields[fd]);
+                object v = _shown.Fields[fd];
+                bool isLink = v is Guid;
+                if (isLink && fd.ColumnName == "STAGEID") v = _app.ActFramework.StageManager.GetStage((Guid)v);
+                int i = _fields.Rows.Add(fd.DisplayName, v);
                 _fields.Rows[i].Tag = fd;
-                _fields.Rows[i].Cells[1].ReadOnly = fd.IsReadOnly;
+                _fields.Rows[i].Cells[1].ReadOnly = fd.IsReadOnly || isLink;
             }
             var h = _app.ActFramework.Histories;
             var list = h.GetHistories(new[] { new Act.Shared.Collections.SortCriteria(h.GetFieldDescriptor("StartTime"), ListSortDirection.Descending) }, _shown, null, true);
