@@ -113,20 +113,17 @@ namespace Act.Framework.Database
         }
 
         /// <summary>Size, precision and default of the column, as the attributes the parts read.</summary>
-        public override AttributeCollection Attributes
+        private List<Attribute> ColumnAttributes()
         {
-            get
+            var list = new List<Attribute>();
+            if (Column != null)
             {
-                var list = new List<Attribute>();
-                if (Column != null)
-                {
-                    if (Column.DataType == typeof(string)) list.Add(new Act.Framework.MutableEntities.StringSizeAttribute(Column.MaxLength));
-                    if (Column.DataType == typeof(decimal)) list.Add(new Act.Framework.MutableEntities.DecimalPrecisionAttribute(
-                        Column.ExtendedProperties["PrecisionLeft"] is string l ? int.Parse(l) : 16, Column.ExtendedProperties["PrecisionRight"] is string r ? int.Parse(r) : 2));
-                    if (!(Column.DefaultValue is DBNull)) list.Add(new Act.Framework.MutableEntities.DefaultFieldValueAttribute(Column.DefaultValue));
-                }
-                return new AttributeCollection(list.ToArray());
+                if (Column.DataType == typeof(string)) list.Add(new Act.Framework.MutableEntities.StringSizeAttribute(Column.MaxLength));
+                if (Column.DataType == typeof(decimal)) list.Add(new Act.Framework.MutableEntities.DecimalPrecisionAttribute(
+                    Column.ExtendedProperties["PrecisionLeft"] is string l ? int.Parse(l) : 16, Column.ExtendedProperties["PrecisionRight"] is string r ? int.Parse(r) : 2));
+                if (!(Column.DefaultValue is DBNull)) list.Add(new Act.Framework.MutableEntities.DefaultFieldValueAttribute(Column.DefaultValue));
             }
+            return list;
         }
     }
 }
@@ -339,5 +336,106 @@ namespace Act.Framework.Lookups
         private readonly Func<SortCriteria[], Act.Framework.Companies.CompanyList> _get;
         internal CompanyLookup(Func<SortCriteria[], Act.Framework.Companies.CompanyList> get) { _get = get; }
         public Act.Framework.Companies.CompanyList GetCompanies(SortCriteria[] sorts) { return _get(sorts); }
+    }
+}
+
+namespace Act.Framework.Database
+{
+    public enum FieldProperty { PickList, Length, Size, Precision, DecimalPrecision, DefaultValue }
+
+    /// <summary>Binds a field to a pick list, with its options.</summary>
+    [AttributeUsage(AttributeTargets.All)]
+    public partial class PickListAttribute : Attribute
+    {
+        public static readonly PickListAttribute None = new PickListAttribute(null, false, false, false, false);
+
+        public PickListAttribute(Act.Framework.PickLists.PickList pickList, bool isLimitToList, bool isMultiSelect, bool isTypeAhead, bool showDescription)
+        {
+            PickList = pickList; IsLimitToList = isLimitToList; IsMultiSelect = isMultiSelect; IsTypeAhead = isTypeAhead; ShowDescription = showDescription;
+        }
+
+        public Act.Framework.PickLists.PickList PickList { get; }
+        public string PickListID { get { return PickList == null ? null : PickList.Name; } }
+        public bool IsBound { get { return PickList != null; } }
+        public bool IsLimitToList { get; }
+        public bool IsMultiSelect { get; }
+        public bool IsTypeAhead { get; }
+        public bool ShowDescription { get; }
+    }
+
+    [AttributeUsage(AttributeTargets.All)]
+    public partial class LengthAttribute : Attribute
+    {
+        public LengthAttribute(int length) { Length = length; }
+        public int Length { get; }
+    }
+
+    /// <summary>A field's attributes: read by attribute type, or read and set by field property (setting changes the column).</summary>
+    public partial class FieldAttributeCollection : AttributeCollection
+    {
+        private readonly FieldDescriptor _fd;
+
+        internal FieldAttributeCollection(FieldDescriptor fd, Attribute[] attributes) : base(attributes) { _fd = fd; }
+
+        public Attribute this[FieldProperty property]
+        {
+            get
+            {
+                switch (property)
+                {
+                    case FieldProperty.PickList: return this[typeof(PickListAttribute)];
+                    case FieldProperty.Length: case FieldProperty.Size: return this[typeof(Act.Framework.MutableEntities.StringSizeAttribute)];
+                    case FieldProperty.Precision: case FieldProperty.DecimalPrecision: return this[typeof(Act.Framework.MutableEntities.DecimalPrecisionAttribute)];
+                    default: return this[typeof(Act.Framework.MutableEntities.DefaultFieldValueAttribute)];
+                }
+            }
+            set { _fd.SetAttribute(property, value); }
+        }
+    }
+
+    public partial class FieldDescriptor
+    {
+        public new FieldAttributeCollection Attributes
+        {
+            get
+            {
+                var list = ColumnAttributes();
+                if (Column != null)
+                {
+                    string pl = Column.ExtendedProperties["PickList"] as string;
+                    if (pl != null)
+                    {
+                        Func<string, bool> flag = k => Column.ExtendedProperties[k] as string == "true";
+                        list.Add(new PickListAttribute(new Act.Framework.PickLists.PickList(pl, new Act.Framework.PickLists.PickListItem[0], Act.Framework.PickLists.PickListType.Character),
+                            flag("LimitToList"), flag("MultiSelect"), flag("TypeAhead"), flag("ShowDescription")));
+                    }
+                }
+                return new FieldAttributeCollection(this, list.ToArray());
+            }
+        }
+
+        internal void SetAttribute(FieldProperty property, Attribute value)
+        {
+            if (Column == null) throw new InvalidOperationException("Save the field before setting its attributes.");
+            switch (value)
+            {
+                case PickListAttribute p:
+                    if (p.PickList == null) Column.ExtendedProperties.Remove("PickList");
+                    else Column.ExtendedProperties["PickList"] = p.PickList.Name;
+                    Column.ExtendedProperties["LimitToList"] = p.IsLimitToList ? "true" : "false";
+                    Column.ExtendedProperties["MultiSelect"] = p.IsMultiSelect ? "true" : "false";
+                    Column.ExtendedProperties["TypeAhead"] = p.IsTypeAhead ? "true" : "false";
+                    Column.ExtendedProperties["ShowDescription"] = p.ShowDescription ? "true" : "false";
+                    break;
+                case LengthAttribute l: if (Column.DataType == typeof(string)) Column.MaxLength = l.Length; break;
+                case Act.Framework.MutableEntities.StringSizeAttribute s: if (Column.DataType == typeof(string)) Column.MaxLength = s.Size; break;
+                case Act.Framework.MutableEntities.DecimalPrecisionAttribute d:
+                    Column.ExtendedProperties["PrecisionLeft"] = d.Left.ToString();
+                    Column.ExtendedProperties["PrecisionRight"] = d.Right.ToString();
+                    break;
+                case DefaultValueAttribute v: Column.DefaultValue = v.Value == null || (v.Value is string sv && sv.Length == 0) ? DBNull.Value : Convert.ChangeType(v.Value, Column.DataType); break;
+                case Act.Framework.MutableEntities.DefaultFieldValueAttribute v: Column.DefaultValue = v.DefaultValue ?? DBNull.Value; break;
+            }
+        }
     }
 }
