@@ -21,6 +21,8 @@ namespace Act.Framework.Database
     public partial class FieldDescriptor : PropertyDescriptor
     {
         internal DataColumn Column;
+        // The record type the define-fields pages edit the field for (-1 when none).
+        private int recordType = -1;
         private readonly string _newColumn, _newTable, _newAlias;
         private readonly FieldDataType _newType;
         private string _newDisplay;

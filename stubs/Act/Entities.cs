@@ -313,6 +313,7 @@ namespace Act.Framework.MutableEntities
         public FieldDescriptorCollection FieldDescriptors { get { return _fieldDescriptors; } }
 
         public T[] ToArray() { return this.ToList().ToArray(); }
+        public Act.Framework.Entities.Entity GetEntity(int index) { return this[index]; }
 
         protected override object AddNewCore()
         {

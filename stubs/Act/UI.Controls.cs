@@ -152,15 +152,16 @@ namespace Act.UI.PickList
         public override string ToString() { return Item.Value; }
     }
 
-    public partial class BasePickListControl : PropertyEditor { }
+    public partial class BasePickListControl : PropertyEditor
+    {
+        protected MutableEntityFieldDescriptor _fd;
+        public MutableEntityFieldDescriptor MutableEntityFieldDescriptor { get { return _fd; } }
+    }
 
     /// <summary>Shows and sets one field of a record; the value goes to the record when the editor is left.</summary>
     public partial class MutableEntityFieldEditor : BasePickListControl
     {
-        private MutableEntityFieldDescriptor _fd;
         private MutableEntity _entity;
-
-        public MutableEntityFieldDescriptor MutableEntityFieldDescriptor { get { return _fd; } }
 
         public MutableEntityFieldDescriptor FieldDescriptor
         {
@@ -249,6 +250,9 @@ namespace Act.UI.GroupCompanyPicker
             AcceptButton = ok;
         }
 
+        /// <summary>Open on the companies (the dialog's list is the one its type names otherwise).</summary>
+        public bool StartWithCompanies { get; set; }
+
         private IEnumerable<MutableEntity> Checked { get { return _list.CheckedItems.Cast<MutableEntity>(); } }
 
         public Act.Framework.Companies.CompanyList SelectedCompanies { get { return new Act.Framework.Companies.CompanyList(_fwk.Companies, Checked.OfType<Act.Framework.Companies.Company>()); } }
@@ -293,6 +297,22 @@ namespace Act.UI.Contacts
 
 namespace Act.UI.Database
 {
+    /// <summary>A change the define-fields dialog carries out.</summary>
+    public abstract partial class UIProcess
+    {
+        internal readonly ActFramework Framework;
+        internal UIProcess(ActFramework framework) { Framework = framework; }
+        internal abstract void Commit();
+    }
+
+    /// <summary>Saves the changes made to one field.</summary>
+    internal sealed class UpdateFieldProcess : UIProcess
+    {
+        internal readonly Act.Framework.Database.FieldDescriptor Field;
+        internal UpdateFieldProcess(ActFramework framework, Act.Framework.Database.FieldDescriptor field) : base(framework) { Field = field; }
+        internal override void Commit() { Framework.Fields.Save(Field); }
+    }
+
     /// <summary>Lists the tables of the data file and their fields with type and pick list.</summary>
     public partial class DefineFieldsDialog : Form
     {
@@ -311,6 +331,47 @@ namespace Act.UI.Database
             foreach (var d in framework.CustomEntities.GetCustomEntityDescriptors())
                 foreach (var fd in framework.CustomEntities.GetCustomEntityManager(d).GetCustomEntityFieldDescriptors()) grid.Rows.Add(d.DisplayName, fd.DisplayName, fd.ACTFieldType.ToString(), fd.PickListName);
             Controls.Add(grid);
+        }
+
+        public UIProcess CurrentProcess { get; set; }
+    }
+}
+
+namespace Act.UI.Database.Pages
+{
+    /// <summary>Sets who may read and change a field: everyone, read only, or hidden (kept on its column).</summary>
+    internal sealed class FieldSecurityPage : UserControl
+    {
+        private readonly Act.Framework.Database.FieldDescriptor _field;
+        private readonly RadioButton[] _options;
+        private UIProcess updateProcess;
+        private DefineFieldsDialog wizard;
+
+        internal FieldSecurityPage(ActFramework framework, Act.Framework.Database.FieldDescriptor field)
+        {
+            _field = field;
+            var panel = new FlowLayoutPanel { Dock = DockStyle.Fill, FlowDirection = FlowDirection.TopDown };
+            _options = new[] { "Full", "ReadOnly", "Hidden" }.Select(a => new RadioButton { Text = a, Tag = a, AutoSize = true }).ToArray();
+            foreach (var o in _options)
+            {
+                o.CheckedChanged += (s, e) => { if (((RadioButton)s).Checked) Apply((string)((RadioButton)s).Tag); };
+                panel.Controls.Add(o);
+            }
+            Controls.Add(panel);
+        }
+
+        private void OnFocus()
+        {
+            string access = _field.Column == null ? "Full" : (_field.Column.ExtendedProperties["Access"] as string ?? "Full");
+            foreach (var o in _options) o.Checked = (string)o.Tag == access;
+        }
+
+        private void Apply(string access)
+        {
+            if (_field.Column == null) return;
+            _field.Column.ExtendedProperties["Access"] = access;
+            _field.Column.ReadOnly = access != "Full";
+            updateProcess?.Commit();
         }
     }
 }
@@ -355,6 +416,7 @@ namespace Act.Framework.Entities
     public partial interface EntityList : IList
     {
         Act.Framework.Database.FieldDescriptorCollection FieldDescriptors { get; }
+        Entity GetEntity(int index);
     }
 
     /// <summary>A manager of records of one kind.</summary>
