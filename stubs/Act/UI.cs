@@ -150,7 +150,8 @@ namespace Act.UI
         private readonly Dictionary<Type, IList> _lists = new Dictionary<Type, IList>();
         private readonly MenuStrip _menu = new MenuStrip();
         private readonly FlowLayoutPanel _toolbars = new FlowLayoutPanel { Dock = DockStyle.Top, AutoSize = true };
-        private readonly FlowLayoutPanel _nav = new FlowLayoutPanel { Dock = DockStyle.Left, Width = 170, FlowDirection = FlowDirection.TopDown, WrapContents = false, AutoScroll = true, BackColor = SystemColors.ControlLight };
+        // The nav bar: one group per view (its header shows the view); plug-ins add groups of their own.
+        private readonly Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar _nav = new Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar { Name = "ultraExplorerBar1", Dock = DockStyle.Left, Width = 170 };
         private readonly Panel _content = new Panel { Dock = DockStyle.Fill };
         private readonly StatusStrip _status = new StatusStrip();
         private readonly ViewManager ViewManagerField = new ViewManager();
@@ -180,6 +181,7 @@ namespace Act.UI
             Controls.Add(_menu);
             Controls.Add(_status);
             MainMenuStrip = _menu;
+            _nav.GroupClick += (s, e) => ShowView(e.Group.Key);
 
             foreach (var kind in new[] { "Contacts", "Companies", "Groups", "Opportunities" })
             {
@@ -295,11 +297,10 @@ namespace Act.UI
             if (!ViewManagerField.views.ContainsKey(packet.Name)) ViewManagerField.views[packet.Name] = packet;
             packet.View.OnLoad(this);
             packet.View.Initialize(packet.Agent);
-            if (!_nav.Controls.Cast<Control>().Any(b => b.Text == packet.DisplayName))
+            if (!_nav.Groups.Exists(packet.Name))
             {
-                var b = new Button { Text = packet.DisplayName, Width = 160, Height = 32, FlatStyle = FlatStyle.Flat };
-                b.Click += (s, e) => ShowView(packet.Name);
-                _nav.Controls.Add(b);
+                var container = new Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl { Name = packet.Name, Height = 0 };
+                _nav.Groups.Add(new Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup(packet.Name) { Text = packet.DisplayName, Container = container });
             }
             if (_navManager.initialized && (ActFramework == null || !ActFramework.IsLoggedOn)) return;
             ShowView(packet.Name);
