@@ -401,3 +401,36 @@ namespace Act.Framework.Notes
         }
     }
 }
+
+namespace Act.Framework.Histories
+{
+    /// <summary>Reads histories by id for a session (reached by reflection).</summary>
+    internal sealed class HistoryManagerDB
+    {
+        private readonly ActFramework _fwk;
+        public HistoryManagerDB(ActFramework framework, Act.Data.CommandLoader loader, Guid userId, object attachmentProxy) { _fwk = framework; }
+        public History GetData(Guid id) { return _fwk.Histories.ById(id); }
+        public IData[] GetDataRange(Guid[] ids) { return _fwk.Histories.ByIds(ids).Cast<IData>().ToArray(); }
+    }
+}
+
+namespace Act.Framework.Notes
+{
+    /// <summary>Reads notes by id for a session (reached by reflection).</summary>
+    internal sealed class NoteManagerDB
+    {
+        private readonly ActFramework _fwk;
+        public NoteManagerDB(ActFramework framework, Act.Data.CommandLoader loader, Guid userId, object attachmentProxy) { _fwk = framework; }
+        public Note GetData(Guid id) { return _fwk.Notes.ById(id); }
+        public IData[] GetDataRange(Guid[] ids) { return _fwk.Notes.ByIds(ids).Cast<IData>().ToArray(); }
+    }
+}
+
+namespace Act.Framework.SupplementalFiles
+{
+    public partial class SupplementalFileManager
+    {
+        /// <summary>The folder attachments are read from (reached by reflection).</summary>
+        internal string GetAttachmentProxy() { return System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Workgroup.Path), "Attachments"); }
+    }
+}
