@@ -53,10 +53,10 @@ namespace Act.UI
         public ActApplication Application { get; }
     }
 
-    /// <summary>A view with its name, agent and command bars, as the window keeps it.</summary>
-    internal sealed class ViewPacket
+    /// <summary>A view with its name, agent and command bars, as the window keeps it (plug-ins make one by reflection).</summary>
+    internal class ActView
     {
-        internal ViewPacket(IView view, string name, ViewAgent agent, CommandBar[] commandBars, string displayName)
+        internal ActView(IView view, string name, ViewAgent agent, CommandBar[] commandBars, string displayName)
         {
             View = view; Name = name; Agent = agent; CommandBars = commandBars ?? new CommandBar[0]; DisplayName = displayName;
         }
@@ -66,10 +66,25 @@ namespace Act.UI
         public readonly CommandBar[] CommandBars;
     }
 
+    /// <summary>The name older plug-ins make views under.</summary>
+    internal sealed class ViewPacket : ActView
+    {
+        internal ViewPacket(IView view, string name, ViewAgent agent, CommandBar[] commandBars, string displayName)
+            : base(view, name, agent, commandBars, displayName) { }
+    }
+
+    /// <summary>The window's command bars while views register (plug-ins switch viewAgents off around RegisterView).</summary>
+    internal sealed class CommandBarManager
+    {
+        internal bool viewAgents = true;
+    }
+
     /// <summary>The loaded views by name.</summary>
     public partial class ViewManager
     {
         internal Hashtable views = new Hashtable(StringComparer.OrdinalIgnoreCase);
+        internal Hashtable viewAgents;
+        internal ViewManager() { viewAgents = views; }
         public string[] ViewNames { get { return views.Keys.Cast<string>().OrderBy(k => k).ToArray(); } }
     }
 
@@ -156,7 +171,8 @@ namespace Act.UI
         private readonly StatusStrip _status = new StatusStrip();
         private readonly ViewManager ViewManagerField = new ViewManager();
         private readonly UINavigationManager _navManager = new UINavigationManager();
-        private ViewPacket _shown;
+        private ActView _shown;
+        private readonly CommandBarManager _commandBarManager = new CommandBarManager();
 
         public static ActApplication Instance { get; private set; }
 
@@ -197,6 +213,7 @@ namespace Act.UI
         public ActExplorer Explorer { get; }
         internal ViewManager ViewManager { get { return ViewManagerField; } }
         internal UINavigationManager UINavigationManager { get { return _navManager; } }
+        internal CommandBarManager CommandBarCollection { get { return _commandBarManager; } }
 
         public IView CurrentView { get { return _shown == null ? null : _shown.View; } }
         public IView ActiveView { get { return CurrentView; } }
@@ -257,7 +274,7 @@ namespace Act.UI
 
         public void RefreshLoadedViews()
         {
-            foreach (ViewPacket p in ViewManagerField.views.Values) p.View.RefreshView();
+            foreach (ActView p in ViewManagerField.views.Values) p.View.RefreshView();
         }
 
         public void RefreshCurrentView() { if (CurrentView != null) CurrentView.RefreshView(); }
@@ -265,7 +282,7 @@ namespace Act.UI
         /// <summary>Shows a view loaded before (by name).</summary>
         public void ShowView(string name)
         {
-            ViewPacket p = name == null ? null : ViewManagerField.views[name] as ViewPacket;
+            ActView p = name == null ? null : ViewManagerField.views[name] as ActView;
             if (p == null) return;
             if (_shown != null)
             {
@@ -292,7 +309,9 @@ namespace Act.UI
         }
 
         /// <summary>Adds a view to the nav bar (as plug-ins do through the view manager) and shows it.</summary>
-        internal void LoadView(ViewPacket packet)
+        internal void RegisterView(ActView view) { LoadView(view); }
+
+        internal void LoadView(ActView packet)
         {
             if (!ViewManagerField.views.ContainsKey(packet.Name)) ViewManagerField.views[packet.Name] = packet;
             packet.View.OnLoad(this);
