@@ -426,7 +426,7 @@ namespace Act.Framework.Entities
     }
 }
 
-namespace Act.UI.LayoutDesigner
+namespace Act.Shared.ComponentModel
 {
     /// <summary>Marks a control the layout designer's toolbox offers, under its class name.</summary>
     [AttributeUsage(AttributeTargets.Class)]
