@@ -270,7 +270,7 @@ namespace Act.Framework.Notes
 
 namespace Act.Framework.Activities
 {
-    public enum ActivityField { ID, Regarding, StartTime, StartDate, EndTime, Duration, ActivityType, Type, Priority, IsCleared, Timeless, ScheduledByID, ScheduledBy, Location, Details }
+    public enum ActivityField { ID, Regarding, StartTime, StartDate, EndTime, Duration, ActivityType, ActivityTypeId, Type, Priority, IsCleared, Timeless, ScheduledByID, ScheduledBy, Location, Details }
 }
 
 namespace Act.Framework
@@ -307,7 +307,8 @@ namespace Act.Framework
             switch (f)
             {
                 case Act.Framework.Activities.ActivityField.StartDate: return "StartTime";
-                case Act.Framework.Activities.ActivityField.Type: return "ActivityType";
+                case Act.Framework.Activities.ActivityField.Type:
+                case Act.Framework.Activities.ActivityField.ActivityTypeId: return "ActivityType";
                 case Act.Framework.Activities.ActivityField.IsCleared: return "Cleared";
                 case Act.Framework.Activities.ActivityField.ScheduledByID:
                 case Act.Framework.Activities.ActivityField.ScheduledBy: return "RECORDMANAGER";

@@ -33,6 +33,8 @@ namespace Act.Framework.MutableEntities
     using Act.Framework;
     using Act.Framework.Entities;
 
+    public enum FieldNameType { Name, DisplayName, Display, Alias, Real }
+
     public abstract partial class MutableEntity : Entity, Act.Shared.Collections.IData
     {
         private FieldCollection _fields;
@@ -128,6 +130,13 @@ namespace Act.Framework.MutableEntities
             }
 
             public object this[string name, bool isDisplayName]
+            {
+                get { return this[name]; }
+                set { this[name] = value; }
+            }
+
+            /// <summary>A field by its display name, real name ("TABLE.COLUMN") or alias; all are looked up alike.</summary>
+            public object this[string name, FieldNameType nameType]
             {
                 get { return this[name]; }
                 set { this[name] = value; }

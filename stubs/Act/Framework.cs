@@ -8,7 +8,7 @@ using Act.Framework.Database;
 
 namespace Act.Framework
 {
-    public enum DatabaseLockReason { SynchronousOperation, SaveActDatabase, Backup, Restore, Maintenance, SchemaChange }
+    public enum DatabaseLockReason { SynchronousOperation, SaveActDatabase, Backup, Restore, Maintenance, SchemaChange, CustomTool, Design, Explicit, Import }
 
     public partial class ActFramework : IDisposable
     {
@@ -108,6 +108,7 @@ namespace Act.Framework
             Fields = new FieldManager(this);
             SessionManager = new Act.Framework.Security.SessionManager(this);
 
+            RememberLogon(userName, password);
             Act.Framework.Users.User user = Users.GetUser(userName);
             if (user == null && Users.GetAllUsers().Length == 0)
             {

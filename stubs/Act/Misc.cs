@@ -1,0 +1,177 @@
+// Stand-in for the remaining Act! names the parts use: accessors of activities, the OLE DB connection string and
+// schema version of the data file, a few constant strings, and types the parts only name (GetType, attributes).
+using System;
+using System.ComponentModel;
+using System.Linq;
+using System.Windows.Forms;
+
+namespace Act.Framework
+{
+    public partial class ActFramework
+    {
+        private string _logonUser, _logonPassword;
+
+        /// <summary>The OLE DB connection string of the open database (the Act! provider, this data file).</summary>
+        public string CurrentACTOLEDB2
+        {
+            get { return "Provider=ACTOLEDB2.1;Data Source=" + DatabaseFile + ";User ID=" + _logonUser + ";Password=" + _logonPassword + ";Persist Security Info=False"; }
+        }
+
+        internal void RememberLogon(string user, string password) { _logonUser = user; _logonPassword = password; }
+    }
+
+    public partial class ActDatabase
+    {
+        /// <summary>The schema version the data file records (its "SchemaVersion" property), else this stand-in's.</summary>
+        public string SchemaVersion { get { return _fwk.Store.Data.ExtendedProperties["SchemaVersion"] as string ?? "20.0.0.0"; } }
+    }
+
+    public static partial class Constants
+    {
+        public static partial class Strings
+        {
+            public const string NoFieldFoundInDB = "No field found in the database";
+        }
+    }
+}
+
+namespace Act.Objects
+{
+    public partial class CustomEntity
+    {
+        public static partial class Lang
+        {
+            public const string MISSING_FIELD = "The field does not exist in this table.";
+            public const string PARENT_GUID_NULL = "The parent record id is empty.";
+        }
+    }
+}
+
+namespace Act.Framework.ActivityAccessors
+{
+    /// <summary>The user an activity is scheduled for.</summary>
+    public partial class ActivityAccessor
+    {
+        public ActivityAccessor(Guid accessorId, string accessorName, object grantor) { AccessorID = accessorId; AccessorName = accessorName; }
+        public Guid AccessorID { get; }
+        public string AccessorName { get; }
+    }
+}
+
+namespace Act.Framework.Activities
+{
+    public partial class Activity
+    {
+        /// <summary>The user the activity is scheduled for (its record manager).</summary>
+        public string AccessorName { get { return Convert.ToString(Fields["RECORDMANAGER"]); } }
+        public Guid AccessorID { get { var u = Mgr.Framework.Users.GetUser(AccessorName); return u == null ? Guid.Empty : u.ID; } }
+    }
+
+    public partial class ActivityManager
+    {
+        public ActivityList GetActivitiesForContact(Act.Framework.Contacts.Contact contact, FirstInstanceRestriction restriction)
+        {
+            return GetActivitiesForContact(null, null, contact, restriction);
+        }
+    }
+}
+
+namespace Act.Framework.Histories
+{
+    public partial class History
+    {
+        public string ManageUserName { get { return Convert.ToString(Fields["RECORDMANAGER"]); } }
+    }
+}
+
+namespace Act.Framework.Database
+{
+    public partial class FieldDescriptor
+    {
+        public bool IsCustom { get { return IsCustomField; } }
+    }
+}
+
+namespace Act.Framework.Synchronization
+{
+    public partial class SyncDB
+    {
+        public int ExpireDays { get { return Row.Table.Columns.Contains("EXPIREDAYS") && Row["EXPIREDAYS"] is int i ? i : 0; } }
+    }
+}
+
+namespace Act.Framework.CustomEntities
+{
+    public partial class CustomSubEntity
+    {
+        public Guid RecordManagerID { get { var u = OwnerUser; return u == null ? Guid.Empty : u.ID; } }
+    }
+
+    public partial class CustomEntityAccessorFieldDescriptor : CustomEntityFieldDescriptor
+    {
+        internal CustomEntityAccessorFieldDescriptor(System.Data.DataColumn c) : base(c) { }
+    }
+}
+
+namespace Act.Framework.Users
+{
+    public partial class UserManager
+    {
+        public User GetUser(Guid id) { return ById(id); }
+    }
+}
+
+namespace Act.Framework.Contacts
+{
+    public partial class Contact
+    {
+        public Act.Framework.MutableEntities.MutableEntity.FieldCollection ContactFields { get { return Fields; } }
+    }
+
+    public partial class ContactAccessorFieldDescriptor : ContactFieldDescriptor
+    {
+        internal ContactAccessorFieldDescriptor(System.Data.DataColumn c) : base(c) { }
+    }
+}
+
+namespace Act.Framework.ComponentModel
+{
+    /// <summary>A check box bound to a company field.</summary>
+    public partial class CompanyCheckBox : CheckBox { }
+
+    /// <summary>Shows a contact list component by name in property grids.</summary>
+    public partial class ContactListComponentReferenceConverter : ReferenceConverter
+    {
+        public ContactListComponentReferenceConverter(Type type) : base(type) { }
+    }
+}
+
+namespace Act.Framework.ComponentModel.Core
+{
+    /// <summary>A component holding a list of custom entity records.</summary>
+    public partial class CustomEntityListComponent : Component { }
+}
+
+namespace Act.Shared.Diagnostics
+{
+    public static partial class AppEnvironment
+    {
+        public static string ApplicationFolder { get { return AppDomain.CurrentDomain.BaseDirectory; } }
+    }
+}
+
+namespace Act.UI
+{
+    public enum RegisterType { Normal, Toolbar, Menu }
+
+    public static partial class Globals
+    {
+        /// <summary>The folder the host program runs from.</summary>
+        public static string ProgramFilesFolder { get { return AppDomain.CurrentDomain.BaseDirectory; } }
+    }
+
+    public partial class ActApplication
+    {
+        public void RegisterCommand(string command, CommandHandler handler, RegisterType type) { RegisterCommand(command, handler); }
+    }
+}
