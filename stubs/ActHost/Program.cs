@@ -1,6 +1,6 @@
 // Example host doing the part of the Act! program: ActHost.exe <data file> [/u<user>] [/p<password>] <plug-in dll>...
-// It loads each plug-in assembly, creates its IPlugin classes, calls OnLoad, logs on to the data file,
-// raises AfterLogon and shows the main window.
+// It loads each plug-in assembly, creates its IPlugin classes, calls OnLoad, shows the main window, logs on to
+// the data file and raises AfterLogon.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -49,7 +49,17 @@ namespace ActHost
                 }
             }
 
-            app.LogOn(dataFile, user, password);
+            // Logged on once the window shows, as the Act! program does, so a plug-in that ends the
+            // program at logon (Application.Exit) closes the window.
+            app.Shown += (s, e) =>
+            {
+                try { app.LogOn(dataFile, user, password); }
+                catch (Act.Framework.InvalidLogonException ex)
+                {
+                    MessageBox.Show(app, ex.Message, "Log on");
+                    app.Close();
+                }
+            };
             Application.Run(app);
             foreach (IPlugin p in plugins) p.OnUnLoad();
             return 0;
