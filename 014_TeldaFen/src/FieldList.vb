@@ -28,8 +28,8 @@ Public Class FieldList
         End Get
     End Property
 
-    Private _Screen As Designer.Layout.Screen
-    Private ReadOnly Property Screen() As Designer.Layout.Screen
+    Private _Screen As TeldaFen.Layout.Screen
+    Private ReadOnly Property Screen() As TeldaFen.Layout.Screen
         Get
             Return _Screen
         End Get

@@ -20,7 +20,7 @@ Partial Public Class ImportData
   ''' Each import result bumps exactly one counter, then every non-zero counter is appended in the
   ''' fixed order New, Updated, No Field Changed, No Main Entity Found.
   ''' </summary>
-  Private Sub IH_RecordImported(ByVal sender As Object, ByVal e As Act.Framework.ImportHelper.RecordImportedEventArgs)
+  Private Sub IH_RecordImported(ByVal sender As Object, ByVal e As ImportHelper.RecordImportedEventArgs)
 
     'set intial value
     Me.frmImportLog.lblNewRecords.Text = ""

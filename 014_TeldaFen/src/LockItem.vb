@@ -1,5 +1,5 @@
 Public Class LockItem
-    Inherits Designer.BaseDialog
+    Inherits TeldaFen.BaseDialog
 
     ''' <summary>
     ''' Must be set before the dialog is shown. Load closes the dialog when it is Nothing.

@@ -435,7 +435,7 @@ Public Class LookupFieldControl
         If Screen.ScreenType = TeldaFen.Layout.Screen.ScreenTypes.Original Then
 
             'Get the form
-            Dim form As Layout.SubEntityForm
+            Dim form As SubEntityForm
 
             'Get the form
             form = Nothing
@@ -516,7 +516,7 @@ Public Class LookupFieldControl
             End If
 
             'Get the ultra form and open it
-            Dim UltraScreenForm As Layout.UltraScreenForm = Screen.UltraScreen
+            Dim UltraScreenForm As UltraScreenForm = Screen.UltraScreen
 
             'Set the SEL and position
             UltraScreenForm.SetSubEntityList(SEL)
@@ -962,7 +962,7 @@ Public Class LookupFieldControl
         Else
 
             'Prompt the user with a dialog where they can select a record.
-            Dim LV As Layout.LookupForm = New Layout.LookupForm(MetadataManager, Me.Field.Relationship, CustomEntity, CSEDataGrid.ShowTypes.ParentRecords)
+            Dim LV As LookupForm = New LookupForm(MetadataManager, Me.Field.Relationship, CustomEntity, CSEDataGrid.ShowTypes.ParentRecords)
 
             'Show the dialog for the control
             Dim sbResult = LV.ShowDialog(Me)
@@ -1162,7 +1162,7 @@ Public Class LookupFieldControl
     Private Sub mnuLookupActivity_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 
         'Prompt the user with a dialog where they can select a record.
-        Dim LV As Layout.LookupForm = New Layout.LookupForm(MetadataManager, CSEDataGrid.ShowTypes.Activities)
+        Dim LV As LookupForm = New LookupForm(MetadataManager, CSEDataGrid.ShowTypes.Activities)
 
         'Show the dialog for the control
         Dim Result As DialogResult = LV.ShowDialog()

@@ -273,7 +273,7 @@ Public Class RelationshipCreationWizard
                     ' Names are compared without regard to case. The check only runs when creating
                     ' a relationship.
                     If Me.Relationship Is Nothing AndAlso UCase(txtName.Text) = UCase(rel.RelationshipName) Then
-                        EVTAVIK.Updater.Globals.ShowUpdatingForm = False
+                        Globals.ShowUpdatingForm = False
                         MsgBox("The relationship name already exists.  Choose a different name.", vbInformation)
                         Cancel = True
                         Exit Sub

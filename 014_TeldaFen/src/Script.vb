@@ -521,14 +521,14 @@ Public Class UIHelper
         End If
 
         'Get the screen 
-        Dim Screen As Designer.Layout.Screen = CustomTable.DefaultScreen
+        Dim Screen As TeldaFen.Layout.Screen = CustomTable.DefaultScreen
 
         If Not Screen Is Nothing Then
 
             'Get the record from the subentity list
             Dim CSE As CustomSubEntity = SEL(Index)
 
-            If Screen.ScreenType = Designer.Layout.Screen.ScreenTypes.Original Then
+            If Screen.ScreenType = TeldaFen.Layout.Screen.ScreenTypes.Original Then
 
                 Dim SEF As SubEntityForm = Nothing
 
@@ -572,7 +572,7 @@ Public Class UIHelper
                     ' This is reached when the fetched list holds no record with the selected ID.
                     MsgBox("The selected record could not be found.  It may have been deleted", MsgBoxStyle.Information, "Could not find record")
                 End If
-            ElseIf Screen.ScreenType = Designer.Layout.Screen.ScreenTypes.Ultra Then
+            ElseIf Screen.ScreenType = TeldaFen.Layout.Screen.ScreenTypes.Ultra Then
                 ' Holding Ctrl or having a dirty layout rebuilds the ultra screen before it is
                 ' shown.
                 If Control.ModifierKeys = Keys.Control OrElse Screen.UltraScreenLayoutDirty Then

@@ -21,7 +21,7 @@ Public Class TextBoxFieldControl : Inherits BaseFieldControl
     ''' <param name="Field">The ACT field that will go into the layout.</param>
     ''' <param name="ControlItem">The layout control item.</param>
     ''' <param name="CustomEntity">The actual entity.</param>
-    Public Sub New(ByVal Field As NorreRen.Designer.Field, ByVal ControlItem As Layout.ControlItem, ByVal CustomEntity As CustomSubEntity, ByVal CustomEntityList As CustomEntityList(Of CustomSubEntity))
+    Public Sub New(ByVal Field As TeldaFen.Field, ByVal ControlItem As Layout.ControlItem, ByVal CustomEntity As CustomSubEntity, ByVal CustomEntityList As CustomEntityList(Of CustomSubEntity))
 		' The base receives the field, control item and entity first. Field and CustomEntity, used
 		' below, come from it.
 		MyBase.New(Field, ControlItem, CustomEntity)

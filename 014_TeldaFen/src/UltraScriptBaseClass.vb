@@ -208,7 +208,7 @@ Public Sub LaunchDebugger()
     ''' </summary>
     ''' <param name="DisplayName">Control Display Name</param>
     ''' <see cref="DesignerControl"></see>
-    Public ReadOnly Property GetField(ByVal DisplayName As String) As Designer.DesignerControl
+    Public ReadOnly Property GetField(ByVal DisplayName As String) As TeldaFen.DesignerControl
         Get
             For Each ctl As DesignerControl In Me.UltraScreen.DesignerControlsOnScreen
                 ' Field controls match on the field's display name. The rest match on relationship
@@ -1423,7 +1423,7 @@ Public Sub LaunchDebugger()
 
     End Function
 
-    Public ReadOnly Property Tab(ByVal Name As String) As Designer.TabControl
+    Public ReadOnly Property Tab(ByVal Name As String) As TeldaFen.TabControl
         Get
             Return Me.UltraScreen(Name)
         End Get
@@ -1479,7 +1479,7 @@ Public Sub LaunchDebugger()
     ''' <summary>
     ''' Empty hooks for the screen script to override. The base class does nothing here.
     ''' </summary>
-    Public Overridable Sub OnBeforeClose(ByVal e As Designer.ScriptUltraOnBeforeCloseEventArgs) Implements IUltraScript.OnBeforeClose
+    Public Overridable Sub OnBeforeClose(ByVal e As TeldaFen.ScriptUltraOnBeforeCloseEventArgs) Implements IUltraScript.OnBeforeClose
     End Sub
     Public Overridable Sub OnFieldChange(ByVal e As ScriptUltraOnFieldChangeEventArgs) Implements IUltraScript.OnFieldChange
     End Sub

@@ -86,7 +86,7 @@ Namespace Scripting
             ACTScript = New Hashtable
         End Sub
 
-        Default Public ReadOnly Property Scripts(ByVal Screen As Designer.Layout.Screen) As List(Of Script)
+        Default Public ReadOnly Property Scripts(ByVal Screen As TeldaFen.Layout.Screen) As List(Of Script)
             Get
                 Dim ReturnList As New List(Of Script)
                 For Each Script As Script In _Scripts
@@ -138,7 +138,7 @@ Namespace Scripting
         ''' <summary>
         ''' Matches by reference and returns the first script found, or Nothing when there is none.
         ''' </summary>
-        Public ReadOnly Property Script(ByVal Screen As Designer.Layout.Screen) As Script
+        Public ReadOnly Property Script(ByVal Screen As TeldaFen.Layout.Screen) As Script
             Get
                 For Each CurrentScript As Script In _Scripts
                     If CurrentScript.Screen Is Screen Then

@@ -1,0 +1,5 @@
+Imports Infragistics.Win.FormattedLinkLabel
+
+Public Class ColumnLinkLabel
+    Inherits UltraFormattedTextEditor
+End Class
