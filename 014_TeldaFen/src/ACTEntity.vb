@@ -130,7 +130,7 @@ Public Class ACTEntity
                         ' wins. With no match, DatabaseFieldDescriptor is left unset.
                         For Each ffd As Act.Framework.Database.FieldDescriptor In fdc
                             If ffd.ColumnName = fd.ColumnName Then
-                                f.DatabaseFieldDescriptor = ffd
+                                f.Field = ffd
                             End If
                         Next
                     End If
@@ -246,6 +246,34 @@ Public Class ACTEntity
 
         Return fdc
     End Function
+
+    ''' <summary>
+    ''' Whether records of this table can be linked to contacts, companies, groups and
+    ''' opportunities. Only custom tables hold such links; the built-in tables answer False.
+    ''' </summary>
+    Public Overridable ReadOnly Property AllowedLinkToContact() As Boolean
+        Get
+            Return False
+        End Get
+    End Property
+
+    Public Overridable ReadOnly Property AllowedLinkToCompany() As Boolean
+        Get
+            Return False
+        End Get
+    End Property
+
+    Public Overridable ReadOnly Property AllowedLinkToGroup() As Boolean
+        Get
+            Return False
+        End Get
+    End Property
+
+    Public Overridable ReadOnly Property AllowedLinkToOpportunity() As Boolean
+        Get
+            Return False
+        End Get
+    End Property
 
     Public Overridable ReadOnly Property DisplayName() As String
         Get

@@ -808,13 +808,13 @@ Partial Public Class ACTPlugin
         Dim oWord As New MergeToWord(MetadataManager)
 
         If LCase(MetadataManager.ActUI.CurrentViewName).Contains("contact") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentContact, MetadataManager.ATM(MetaDataManager.EntityTypes.Contact), Nothing, MergeToWord.MergeTypes.Word)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentContact, MetadataManager.ATM(MetaDataManager.EntityTypes.Contact), Nothing, MergeToWord.MergeTypes.Word)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("company") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentCompany, MetadataManager.ATM(MetaDataManager.EntityTypes.Company), Nothing, MergeToWord.MergeTypes.Word)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentCompany, MetadataManager.ATM(MetaDataManager.EntityTypes.Company), Nothing, MergeToWord.MergeTypes.Word)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("group") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentGroup, MetadataManager.ATM(MetaDataManager.EntityTypes.Group), Nothing, MergeToWord.MergeTypes.Word)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentGroup, MetadataManager.ATM(MetaDataManager.EntityTypes.Group), Nothing, MergeToWord.MergeTypes.Word)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("opportunity") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentOpportunity, MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity), Nothing, MergeToWord.MergeTypes.Word)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentOpportunity, MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity), Nothing, MergeToWord.MergeTypes.Word)
         End If
     End Sub
 
@@ -825,13 +825,13 @@ Partial Public Class ACTPlugin
         Dim oWord As New MergeToWord(MetadataManager)
 
         If LCase(MetadataManager.ActUI.CurrentViewName).Contains("contact") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentContact, MetadataManager.ATM(MetaDataManager.EntityTypes.Contact), Nothing, MergeToWord.MergeTypes.Email)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentContact, MetadataManager.ATM(MetaDataManager.EntityTypes.Contact), Nothing, MergeToWord.MergeTypes.Email)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("company") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentCompany, MetadataManager.ATM(MetaDataManager.EntityTypes.Company), Nothing, MergeToWord.MergeTypes.Email)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentCompany, MetadataManager.ATM(MetaDataManager.EntityTypes.Company), Nothing, MergeToWord.MergeTypes.Email)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("group") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentGroup, MetadataManager.ATM(MetaDataManager.EntityTypes.Group), Nothing, MergeToWord.MergeTypes.Email)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentGroup, MetadataManager.ATM(MetaDataManager.EntityTypes.Group), Nothing, MergeToWord.MergeTypes.Email)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("opportunity") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentOpportunity, MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity), Nothing, MergeToWord.MergeTypes.Email)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentOpportunity, MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity), Nothing, MergeToWord.MergeTypes.Email)
         End If
     End Sub
 
@@ -894,7 +894,7 @@ Partial Public Class ACTPlugin
                             ' becomes "-", because "/" cannot appear in a file name.
                             Dim filename As String = ofdfolder.SelectedPath & "\" & efield.GetValue(cc) & " " & Now.ToShortDateString
                             filename = filename.Replace("/", "-")
-                            oWord.ProcessTemplate(cc, Entity, ofd.FileName, filename, MergeToWord.MergeTypes.Word)
+                            oWord.BeginMerge(cc, Entity, ofd.FileName, filename, MergeToWord.MergeTypes.Word)
                         Next
                     End If
 

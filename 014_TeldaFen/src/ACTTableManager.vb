@@ -93,6 +93,11 @@ Public Class ACTTableManager
         End Get
     End Property
 
+    ''' <summary>The built-in table of the given type, as an ACTEntity.</summary>
+    Public Function GetEntityManager(ByVal EntityType As MetaDataManager.EntityTypes) As ACTEntity
+        Return ACTTable(EntityType)
+    End Function
+
     Public ReadOnly Property ACTEntity(ByVal EntityName As String) As ACTEntity
         Get
             For Each t As ACTEntity In ACTEntities

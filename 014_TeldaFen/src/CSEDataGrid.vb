@@ -1738,7 +1738,7 @@ Partial Public Class CSEDataGrid
                 ur = re.Current
                 al.Add(ur.ListObject)
             Loop
-            Merge.Merge(al, PrimaryTable, Nothing, MergeToWord.MergeTypes.Word)
+            Merge.BeginMerge(al, PrimaryTable, Nothing, MergeToWord.MergeTypes.Word)
         End If
     End Sub
 
@@ -1752,7 +1752,7 @@ Partial Public Class CSEDataGrid
                 ur = re.Current
                 al.Add(ur.ListObject)
             Loop
-            Merge.Merge(al, PrimaryTable, Nothing, MergeToWord.MergeTypes.Email)
+            Merge.BeginMerge(al, PrimaryTable, Nothing, MergeToWord.MergeTypes.Email)
         End If
     End Sub
 

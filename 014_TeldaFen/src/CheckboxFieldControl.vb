@@ -49,10 +49,10 @@ Public Class CheckboxFieldControl
         chkCheckbox.SetPosition(CustomEntity)
 
         If Me.Field IsNot Nothing Then
-            If Me.Field.Column IsNot Nothing Then
+            If Me.Field.ColumnRestriction IsNot Nothing Then
                 ' Either read-only access type disables the checkbox, so the user cannot change
                 ' the stored value here.
-                If Me.Field.Column.AccessType = AccessTypeNum.ReadOnly2 OrElse Me.Field.Column.AccessType = AccessTypeNum.ReadOnlyUnlessAdmin Then
+                If Me.Field.ColumnRestriction.AccessType = AccessTypeNum.ReadOnly2 OrElse Me.Field.ColumnRestriction.AccessType = AccessTypeNum.ReadOnlyUnlessAdmin Then
                     Me.InputControl.Enabled = False
                 End If
             End If

@@ -113,7 +113,7 @@ Public Class CustomTable
 		End Set
 	End Property
 
-	Friend Property IsLocked() As Boolean
+	Friend Property IsLocked() As Boolean Implements ILockableItem.IsLocked
 		Get
 			Return False
 		End Get
@@ -294,7 +294,7 @@ Public Class CustomTable
 		End Set
 	End Property
 
-	Public ReadOnly Property AllowedLinkToContact() As Boolean
+	Public Overrides ReadOnly Property AllowedLinkToContact() As Boolean
 		Get
 			If Not Me.Descriptor Is Nothing AndAlso (Me.ParentEntity And ParentEntity.Contact) = ParentEntity.Contact Then
 				Return True
@@ -303,7 +303,7 @@ Public Class CustomTable
 		End Get
 	End Property
 
-	Public ReadOnly Property AllowedLinkToCompany() As Boolean
+	Public Overrides ReadOnly Property AllowedLinkToCompany() As Boolean
 		Get
 			If Not Me.Descriptor Is Nothing AndAlso (Me.ParentEntity And ParentEntity.Company) = ParentEntity.Company Then
 				Return True
@@ -312,7 +312,7 @@ Public Class CustomTable
 		End Get
 	End Property
 
-	Public ReadOnly Property AllowedLinkToGroup() As Boolean
+	Public Overrides ReadOnly Property AllowedLinkToGroup() As Boolean
 		Get
 			If Not Me.Descriptor Is Nothing AndAlso (Me.ParentEntity And ParentEntity.Group) = ParentEntity.Group Then
 				Return True
@@ -321,7 +321,7 @@ Public Class CustomTable
 		End Get
 	End Property
 
-	Public ReadOnly Property AllowedLinkToOpportunity() As Boolean
+	Public Overrides ReadOnly Property AllowedLinkToOpportunity() As Boolean
 		Get
 			If Not Me.Descriptor Is Nothing AndAlso (Me.ParentEntity And ParentEntity.Opportunity) = ParentEntity.Opportunity Then
 				Return True
@@ -914,11 +914,11 @@ Public Class CustomTable
 	End Function
 
 	Public Sub DeleteField(ByVal Field As Field)
-		If Field Is Nothing OrElse Field.DatabaseFieldDescriptor Is Nothing Then
+		If Field Is Nothing OrElse Field.Field Is Nothing Then
 			Return
 		End If
 		Try
-			Me.ATM.MetadataManager.ActFwk.Fields.Delete(Field.DatabaseFieldDescriptor)
+			Me.ATM.MetadataManager.ActFwk.Fields.Delete(Field.Field)
 		Catch ex As Exception
 			Log.WriteToLog("There was an error deleting the field", ex, Log.DiagnosticLevel.ErrorLog)
 		End Try
@@ -937,7 +937,7 @@ Public Class CustomTable
 		' be found. Without a match, Field.FieldDescriptor stays unset.
 		Me.ATM.MetadataManager.ActFwk.SchemaMetaData.Reload(False)
 		Dim Field As New Field(Me)
-		Field.DatabaseFieldDescriptor = fd
+		Field.Field = fd
 		For Each CEFD As CustomEntityFieldDescriptor In Me.Manager.GetCustomEntityFieldDescriptors
 			If CEFD.ColumnName = fd.ColumnName Then
 				Field.FieldDescriptor = New ACTFieldDescriptor(CEFD)
@@ -970,7 +970,7 @@ Public Class CustomTable
 				Field.FieldDescriptor = New ACTFieldDescriptor(FD)
 				For Each DD As FieldDescriptor In GetFields()
 					If DD.ColumnName = FD.ColumnName Then
-						Field.DatabaseFieldDescriptor = DD
+						Field.Field = DD
 					End If
 				Next
 

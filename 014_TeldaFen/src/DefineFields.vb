@@ -506,7 +506,7 @@ Public Class DefineFields
 	''' Permissions set the links only when a custom table is selected.
 	''' </summary>
 	Private Sub grdFields_AfterSelectChange(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.AfterSelectChangeEventArgs) Handles grdFields.AfterSelectChange
-		If Field IsNot Nothing AndAlso Field.Descriptor IsNot Nothing AndAlso Field.Relationship Is Nothing Then
+		If Field IsNot Nothing AndAlso Field.Field IsNot Nothing AndAlso Field.Relationship Is Nothing Then
 			If CustomTable IsNot Nothing Then
 				lnkEditField.Enabled = CustomTable.CanI(MetaDataManager.EntityPermissions.EditField)
 				lnkDeleteField.Enabled = CustomTable.CanI(MetaDataManager.EntityPermissions.DeleteField)
@@ -525,7 +525,7 @@ Public Class DefineFields
 	''' </summary>
 	Private Sub grdFields_DoubleClickRow(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs) Handles grdFields.DoubleClickRow
 		If CustomTable IsNot Nothing AndAlso CustomTable.CanI(MetaDataManager.EntityPermissions.EditField) Then
-			If Field IsNot Nothing AndAlso Field.Descriptor IsNot Nothing AndAlso Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Activity AndAlso Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Opportunity Then
+			If Field IsNot Nothing AndAlso Field.Field IsNot Nothing AndAlso Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Activity AndAlso Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Opportunity Then
 				Dim lEditWindow As New FieldWizard(MetadataManager)
 
 				If cboTable.SelectedItem.GetType Is GetType(CustomTable) Then
@@ -561,9 +561,9 @@ Public Class DefineFields
 		If grdFields.Selected.Rows.Count > 0 Then
 			If grdFields.Selected.Rows(0).ListObject IsNot Nothing Then
 				Dim lField As Field = DirectCast(grdFields.Selected.Rows(0).ListObject, Field)
-				If lField.Descriptor IsNot Nothing Then
+				If lField.Field IsNot Nothing Then
 					Dim lFieldSecurity As New FieldSecurity(MetadataManager)
-					lFieldSecurity.Field = lField.Descriptor
+					lFieldSecurity.Field = lField.Field
 					lFieldSecurity.ShowDialog(Me)
 				End If
 			End If

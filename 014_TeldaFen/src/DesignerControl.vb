@@ -274,7 +274,7 @@ Public Class DesignerControl
   Private ReadOnly Property AllowEditing() As Boolean
     Get
       If Me.Field IsNot Nothing Then
-        If Me.Field.DataColumn IsNot Nothing AndAlso (Me.Field.DataColumn.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.ReadOnly OrElse Me.Field.DataColumn.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.Hidden) Then
+        If Me.Field.ColumnRestriction IsNot Nothing AndAlso (Me.Field.ColumnRestriction.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.ReadOnly OrElse Me.Field.ColumnRestriction.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.Hidden) Then
           Return False
         End If
         If Me.Field.IsRecordManagerField = True Then

@@ -269,6 +269,12 @@ Public Class Field
         End If
     End Function
 
+    ''' <summary>
+    ''' The column security that applies to this field for the current user; Nothing when the
+    ''' field has no restriction.
+    ''' </summary>
+    Public Property ColumnRestriction() As Act.Framework.MetaData.Column
+
     Public Property Relationship() As Relationship
         Get
             Return _Relationship

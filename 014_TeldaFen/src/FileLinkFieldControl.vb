@@ -37,8 +37,8 @@ Public Class FileLinkFieldControl
 
         ' Access types 0 and 1 both disable input, and txtText_EnabledChanged makes the browse
         ' button follow. Other values leave the enabled state as it is.
-        If Not Field Is Nothing AndAlso Not Field.ah Is Nothing Then
-            Select Case Field.ah.AccessType
+        If Not Field Is Nothing AndAlso Not Field.ColumnRestriction Is Nothing Then
+            Select Case Field.ColumnRestriction.AccessType
                 Case 0
                     Me.InputControl.Enabled = False
                 Case 1

@@ -3,6 +3,7 @@
 ''' </summary>
 Public Interface ILockableItem
     Property IsDisabled() As Boolean
+    Property IsLocked() As Boolean
     Property LockInfo() As LockInfo
     ''' <summary>
     ''' Read-only, so callers cannot set the reason directly.

@@ -52,11 +52,11 @@ Public Class LookupFieldControl
         SetActivityFieldFormat()
 
         'Disable if this columns access type is readonly
-        If Field IsNot Nothing AndAlso Field.ah IsNot Nothing Then
+        If Field IsNot Nothing AndAlso Field.ColumnRestriction IsNot Nothing Then
 
             ' Hidden and Readonly columns disable the text box. The EnabledChanged handler then
             ' disables btnExtra too, so no picker or menu can change the link.
-            If Field.ah.AccessType = Column.AccessTypeNum.Hidden OrElse Field.ah.AccessType = Column.AccessTypeNum.Readonly Then
+            If Field.ColumnRestriction.AccessType = Column.AccessTypeNum.Hidden OrElse Field.ColumnRestriction.AccessType = Column.AccessTypeNum.Readonly Then
                 Me.InputControl.Enabled = False
             End If
 
@@ -280,7 +280,7 @@ Public Class LookupFieldControl
                     ContactList = CustomEntity.GetContacts
                 Else
                     Dim ContactID As String = Me.Field.FieldDescriptor.GetValue(CustomEntity)
-                    ContactList = MetadataManager.ActFwk.Contacts.GetContactAsContactList(Me.Field.Item(ContactID))
+                    ContactList = MetadataManager.ActFwk.Contacts.GetContactAsContactList(Me.Field.LookupRecord(ContactID))
                 End If
 
                 'Check to see that the contact list is valid and contains data
@@ -307,7 +307,7 @@ Public Class LookupFieldControl
                     CompanyList = CustomEntity.GetCompanies
                 Else
                     Dim CompanyID As String = Me.Field.FieldDescriptor.GetValue(CustomEntity)
-                    CompanyList = MetadataManager.ActFwk.Companies.GetCompanyAsCompanyList(Me.Field.Item(CompanyID))
+                    CompanyList = MetadataManager.ActFwk.Companies.GetCompanyAsCompanyList(Me.Field.LookupRecord(CompanyID))
                 End If
 
                 'Check to see that the contact list is valid and contains data
@@ -333,7 +333,7 @@ Public Class LookupFieldControl
                 GroupList = CustomEntity.GetGroups
             Else
                 Dim CompanyID As String = Me.Field.FieldDescriptor.GetValue(CustomEntity)
-                GroupList = MetadataManager.ActFwk.Groups.GetGroupAsGroupList(Me.Field.Item(CompanyID))
+                GroupList = MetadataManager.ActFwk.Groups.GetGroupAsGroupList(Me.Field.LookupRecord(CompanyID))
             End If
 
             'Check to see that the contact list is valid and contains data
@@ -354,7 +354,7 @@ Public Class LookupFieldControl
             ' An empty ID means no activity is linked, and nothing opens. After an OK edit, the
             ' text and strikeout are recomputed.
             If ActivityID.Length > 0 Then
-                Dim Result = MetadataManager.ActUI.UIActivityManager.EditActivity(Me.Field.Item(ActivityID))
+                Dim Result = MetadataManager.ActUI.UIActivityManager.EditActivity(Me.Field.LookupRecord(ActivityID))
                 If Result = Windows.Forms.DialogResult.OK Then
                     Me.SetLookupFieldValues()
                     SetActivityFieldFormat()
@@ -369,7 +369,7 @@ Public Class LookupFieldControl
                 OpportunityList = CustomEntity.GetOpportunities
             Else
                 Dim OpportunityID As String = Me.Field.FieldDescriptor.GetValue(CustomEntity)
-                OpportunityList = MetadataManager.ActFwk.Opportunities.GetOpportunityAsOpportunityList(Me.Field.Item(OpportunityID))
+                OpportunityList = MetadataManager.ActFwk.Opportunities.GetOpportunityAsOpportunityList(Me.Field.LookupRecord(OpportunityID))
             End If
 
             'Check to see that the contact list is valid and contains data
@@ -577,7 +577,7 @@ Public Class LookupFieldControl
 
         If Me.FieldType = TeldaFen.BaseFieldControl.FieldTypes.Activity AndAlso Not Me.CustomEntity Is Nothing Then
             Dim ActivityID As String = Me.Field.FieldDescriptor.GetValue(CustomEntity)
-            Dim Activity As Act.Framework.Activities.Activity = Me.Field.Item(ActivityID)
+            Dim Activity As Act.Framework.Activities.Activity = Me.Field.LookupRecord(ActivityID)
 
             If Not Activity Is Nothing Then
                 If Activity.IsCleared Then
@@ -651,7 +651,7 @@ Public Class LookupFieldControl
                 ' picker opens with nothing preselected.
                 If ContactID IsNot Nothing AndAlso ContactID.Length > 0 Then
                     Try
-                        Contacts = MetadataManager.ActFwk.Contacts.GetContactAsContactList(Me.Field.Item(ContactID))
+                        Contacts = MetadataManager.ActFwk.Contacts.GetContactAsContactList(Me.Field.LookupRecord(ContactID))
                     Catch ex As Exception
                         'contact wasnt found (a broken link)
                     End Try
@@ -752,7 +752,7 @@ Public Class LookupFieldControl
                 If CompanyID IsNot Nothing AndAlso CompanyID.Length > 0 Then
                     Try
                         ' A link that no longer resolves falls back to an empty preselection.
-                        Companies = MetadataManager.ActFwk.Companies.GetCompanyAsCompanyList(Me.Field.Item(CompanyID))
+                        Companies = MetadataManager.ActFwk.Companies.GetCompanyAsCompanyList(Me.Field.LookupRecord(CompanyID))
                     Catch
                         Companies = Nothing
                     End Try
@@ -849,7 +849,7 @@ Public Class LookupFieldControl
                 If GroupID IsNot Nothing AndAlso GroupID.Length > 0 Then
                     ' Unlike the contact and company branches, an exception while resolving a
                     ' group is not caught here.
-                    Groups = MetadataManager.ActFwk.Groups.GetGroupAsGroupList(Me.Field.Item(GroupID))
+                    Groups = MetadataManager.ActFwk.Groups.GetGroupAsGroupList(Me.Field.LookupRecord(GroupID))
                 End If
 
                 'Set this items group
@@ -1042,7 +1042,7 @@ Public Class LookupFieldControl
             OpportunityList = CustomEntity.GetOpportunities
         Else
             Dim OpportunityID As String = Me.Field.FieldDescriptor.GetValue(CustomEntity)
-            OpportunityList = MetadataManager.ActFwk.Opportunities.GetOpportunityAsOpportunityList(Me.Field.Item(OpportunityID))
+            OpportunityList = MetadataManager.ActFwk.Opportunities.GetOpportunityAsOpportunityList(Me.Field.LookupRecord(OpportunityID))
         End If
 
         'Check to see that the contact list is valid and contains data
@@ -1119,7 +1119,7 @@ Public Class LookupFieldControl
             'Cast the item into a company group
             Dim Opportunities As Act.Framework.Opportunities.OpportunityList = Nothing
             If OpportunityID IsNot Nothing AndAlso OpportunityID.Length > 0 Then
-                Opportunities = MetadataManager.ActFwk.Opportunities.GetOpportunityAsOpportunityList(Me.Field.Item(OpportunityID))
+                Opportunities = MetadataManager.ActFwk.Opportunities.GetOpportunityAsOpportunityList(Me.Field.LookupRecord(OpportunityID))
             End If
 
             'Set this items company
@@ -1255,7 +1255,7 @@ Public Class LookupFieldControl
             'Get the activity
             Dim ActivityID As String = Me.Field.FieldDescriptor.GetValue(CustomEntity)
 
-            Dim Result = MetadataManager.ActUI.UIActivityManager.EditActivity(Me.Field.Item(ActivityID))
+            Dim Result = MetadataManager.ActUI.UIActivityManager.EditActivity(Me.Field.LookupRecord(ActivityID))
             If Result = Windows.Forms.DialogResult.OK Then
                 'There is a bug in the call to EditActivity in the main code that causes the datalayer not to be updated.
                 'In this case, we must call the onExitField method to mimic the automatic onExitField call (that doesnt occur because EditActivity() is showing a dialog).
@@ -1271,7 +1271,7 @@ Public Class LookupFieldControl
         If (InputControl.Text <> "") Then
 
             Dim ActivityID As String = Me.Field.FieldDescriptor.GetValue(CustomEntity)
-            Dim aActivity As Act.Framework.Activities.Activity = Me.Field.Item(ActivityID)
+            Dim aActivity As Act.Framework.Activities.Activity = Me.Field.LookupRecord(ActivityID)
             ' A cleared activity reports IsCleared, so SetActivityFieldFormat below draws it
             ' struck out.
             MetadataManager.ActUI.UIActivityManager.ClearActivity(aActivity)

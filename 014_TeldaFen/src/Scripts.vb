@@ -459,7 +459,7 @@ Namespace Scripting
         ''' A manual unlock in LockInfo overrides the stored flag. IsLocked(True) and Serialize use
         ''' the raw stored value, so a manual unlock is not written into IsLocked.
         ''' </summary>
-        Public Overloads Property IsLocked() As Boolean
+        Public Overloads Property IsLocked() As Boolean Implements ILockableItem.IsLocked
             Get
                 If LockInfo IsNot Nothing AndAlso LockInfo.IsManuallyUnlocked Then Return False
                 Return _IsLocked

@@ -35,11 +35,11 @@ Public Class TextBoxFieldControl : Inherits BaseFieldControl
         ' The ACT field descriptor is unwrapped from the designer's ACTFieldDescriptor before it
         ' is given to the picklist control.
         Me.txtText.FieldDescriptor = CType(Field.FieldDescriptor, ACTFieldDescriptor).FieldDescriptor
-        If Field IsNot Nothing AndAlso Field.AtLabelColumn IsNot Nothing Then
+        If Field IsNot Nothing AndAlso Field.ColumnRestriction IsNot Nothing Then
             ' Columns marked DoNotSetValue or ReadOnly disable the editor, so no typed value is
             ' written back when focus leaves.
-            If Field.AtLabelColumn.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.DoNotSetValue _
-                OrElse Field.AtLabelColumn.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.ReadOnly Then
+            If Field.ColumnRestriction.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.DoNotSetValue _
+                OrElse Field.ColumnRestriction.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.ReadOnly Then
                 Me.InputControl.Enabled = False
             End If
         End If
@@ -225,13 +225,13 @@ Public Class TextBoxFieldControl : Inherits BaseFieldControl
         ' before it.
         Try
             ' Without a field or its column, there are no rules to check.
-            If Me.Field Is Nothing OrElse Me.Field.AtLabelColumn Is Nothing Then Exit Sub
+            If Me.Field Is Nothing OrElse Me.Field.ColumnRestriction Is Nothing Then Exit Sub
 
             Dim blnMatched As Boolean
             ' The previous error is cleared first, so each pass reflects only the current text.
             ClearError()
             'Check required
-            If Not Me.Field.AtLabelColumn.AllowEmpty Then
+            If Not Me.Field.ColumnRestriction.AllowEmpty Then
                 ' The required check runs before the type checks. A blank required field reports
                 ' only this error.
                 If Me.txtText.Text = "" Then
