@@ -175,6 +175,10 @@ Partial Public Class ACTPlugin
             MetadataManager._secureLicense = act.SecureLicense
         End If
 
+        ' Without an unlocked licence, startup stops here, with no metadata, menus or event
+        ' handlers.
+        If MetadataManager.IsLicenseUnlocked = False Then Exit Sub
+
         ' The serial number prefix selects the edition flags and edition name. A prefix not listed
         ' here sets neither.
         Select Case act.SecureLicense.SerialNumberInfo.Prefix
@@ -191,10 +195,6 @@ Partial Public Class ACTPlugin
                 MetadataManager._isLiteEdition = True
                 MetadataManager.SetEdition("Lite")
         End Select
-
-        ' Without an unlocked licence, startup stops here, with no metadata, menus or event
-        ' handlers.
-        If MetadataManager.IsLicenseUnlocked = False Then Exit Sub
 
         Log.WriteToEventLog("Activation Verified: " & MetadataManager.Edition)
 
@@ -1299,6 +1299,34 @@ Partial Public Class ACTPlugin
             End If
         Next
 
+    End Sub
+
+    ''' <summary>
+    ''' Runs the exit-field script of the Act! field whose editor the user has left. The script
+    ''' gets the editor, the field control that holds it and the field's descriptor.
+    ''' </summary>
+    Private Sub ACTUI_ExitField(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim SubControl As Control = TryCast(sender, Control)
+        Dim ACTControl As Control = SubControl
+        Do While ACTControl IsNot Nothing AndAlso Not TypeOf ACTControl Is Act.UI.PickList.MutableEntityFieldEditor
+            ACTControl = ACTControl.Parent
+        Loop
+        If ACTControl Is Nothing Then Exit Sub
+        Dim Descriptor As Act.Framework.MutableEntities.MutableEntityFieldDescriptor = CType(ACTControl, Act.UI.PickList.MutableEntityFieldEditor).MutableEntityFieldDescriptor
+        If Descriptor Is Nothing OrElse MetadataManager.ScriptManager Is Nothing Then Exit Sub
+        For Each Entity As ACTEntity In MetadataManager.ATM.ACTEntities
+            For Each Field As Field In Entity.FieldDescriptors
+                If Field.Script IsNot Nothing AndAlso Field.Field IsNot Nothing AndAlso Field.Field.ColumnName = Descriptor.ColumnName AndAlso Field.Field.TableName = Descriptor.TableName Then
+                    Try
+                        Dim Script As IExitFieldScript = MetadataManager.ScriptManager.GetIExitFieldScript(Field.Script)
+                        If Script IsNot Nothing Then Script.Run(New ExitFieldScriptRunEventArgs(New Object() {SubControl, ACTControl, Descriptor}))
+                    Catch ex As Exception
+                        Log.WriteToLog("There was an error running a field exit script.", ex, Log.DiagnosticLevel.ErrorLog)
+                    End Try
+                    Exit Sub
+                End If
+            Next
+        Next
     End Sub
 
     ''' <summary>

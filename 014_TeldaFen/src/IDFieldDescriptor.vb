@@ -29,6 +29,12 @@ Public Class IDFieldDescriptor
             Return GetType(String)
         End Get
     End Property
+    ''' <summary>The record's ID; Nothing for anything that is not a record.</summary>
+    Public Overrides Function GetValue(component As Object) As Object
+        Dim Record As MutableEntity = TryCast(component, MutableEntity)
+        If Record Is Nothing Then Return Nothing
+        Return Record.ID
+    End Function
     Public Overrides Sub ResetValue(component As Object)
 
     End Sub

@@ -86,7 +86,16 @@ Namespace Scripting
             ACTScript = New Hashtable
         End Sub
 
-        Default Public ReadOnly Property Scripts(ByVal Screen As TeldaFen.Layout.Screen) As List(Of Script)
+        ''' <summary>
+        ''' The scripts run on the given event, e.g. the ACT scripts listed in ManageScripts.
+        ''' </summary>
+        Public ReadOnly Property Scripts(ByVal TriggerEvent As Events) As List(Of Script)
+            Get
+                Return _Scripts.FindAll(Function(s) s.TriggerEvent = TriggerEvent)
+            End Get
+        End Property
+
+        Public ReadOnly Property Scripts(ByVal Screen As TeldaFen.Layout.Screen) As List(Of Script)
             Get
                 Dim ReturnList As New List(Of Script)
                 For Each Script As Script In _Scripts
