@@ -260,7 +260,7 @@ Partial Public Class ACTPlugin
                             If result = MsgBoxResult.Yes Then
                                 MsgBox("Click the Check Designer for Updates button and then Apply", , "Update")
                                 Windows.Forms.Application.Exit()
-                                Process.Start(Globals.ProgramFilesFolder + "\UpdateHarness.exe")
+                                System.Diagnostics.Process.Start(Globals.ProgramFilesFolder + "\UpdateHarness.exe")
                             End If
 
                         End If

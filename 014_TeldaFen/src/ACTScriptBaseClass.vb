@@ -296,7 +296,7 @@ Public Class ACTScriptBaseClass
             If EntityType = MetaDataManager.EntityTypes.CustomEntity Then
                 Field0 = MetadataManager.CTM.CustomTable(CustomTable).GetField(Field)
             Else
-                Field0 = MetadataManager.ATM.Item(EntityType).GetField(Field)
+                Field0 = MetadataManager.ATM(EntityType).GetField(Field)
             End If
 
 
@@ -393,7 +393,7 @@ Public Class ACTScriptBaseClass
             If EntityType = MetaDataManager.EntityTypes.CustomEntity Then
                 Field0 = MetadataManager.CTM.CustomTable(CustomTable).GetField(Field)
             Else
-                Field0 = MetadataManager.ATM.Item(EntityType).GetField(Field)
+                Field0 = MetadataManager.ATM(EntityType).GetField(Field)
             End If
             If Not Field0 Is Nothing Then
                 Return Field0.GetValue(Component)

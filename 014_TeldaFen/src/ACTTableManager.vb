@@ -112,7 +112,7 @@ Public Class ACTTableManager
         End Get
     End Property
 
-    Public Sub AssignPicklist(ByVal Field As FieldDescriptor, ByVal PickList As String, ByVal isLimitToList As Boolean, ByVal isMultiSelect As Boolean, ByVal isTypeAhead As Boolean, ByVal ShowDescription As Boolean, ByVal SaveChanges As Boolean)
+    Public Sub AssignPicklist(ByVal Field As FieldDescriptor, ByVal PickList As String, ByVal isLimitToList As Boolean, ByVal isMultiSelect As Boolean, ByVal isTypeAhead As Boolean, ByVal ShowDescription As Boolean, Optional ByVal SaveChanges As Boolean = False)
         Dim lp As PickList = MetadataManager.ActFwk.PickLists.GetPickList(PickList)
 
         ' A pick list name that is not found clears the field's pick list instead. That
@@ -131,7 +131,7 @@ Public Class ACTTableManager
 
     End Sub
 
-    Public Sub SetDefaultValue(ByVal Field As FieldDescriptor, ByVal DefaultValue As String, ByVal SaveChanges As Boolean)
+    Public Sub SetDefaultValue(ByVal Field As FieldDescriptor, ByVal DefaultValue As String, Optional ByVal SaveChanges As Boolean = False)
         ' This uses the same list-binding check as pick lists. Other fields are left
         ' unchanged, with no error.
         If Field IsNot Nothing AndAlso Field.CanBindTo(PickListType.List) Then
@@ -141,7 +141,7 @@ Public Class ACTTableManager
 
     End Sub
 
-    Public Sub SetMaxLength(ByVal Field As FieldDescriptor, ByVal MaxLength As Integer, ByVal SaveChanges As Boolean)
+    Public Sub SetMaxLength(ByVal Field As FieldDescriptor, ByVal MaxLength As Integer, Optional ByVal SaveChanges As Boolean = False)
         If Field IsNot Nothing AndAlso Field.CanBindTo(PickListType.List) Then
             Field.Attributes(FieldProperty.Length) = New LengthAttribute(MaxLength)
             If SaveChanges Then MetadataManager.ActFwk.Fields.Save(Field)
@@ -149,7 +149,7 @@ Public Class ACTTableManager
 
     End Sub
 
-    Public Sub SetRequired(ByVal Field As FieldDescriptor, ByVal Required As Boolean, ByVal SaveChanges As Boolean)
+    Public Sub SetRequired(ByVal Field As FieldDescriptor, ByVal Required As Boolean, Optional ByVal SaveChanges As Boolean = False)
         If Field IsNot Nothing Then
             ' Required is stored inverted: True sets AllowEmpty to False.
             Field.AllowEmpty = Not Required
@@ -166,7 +166,7 @@ Public Class ACTTableManager
 
     End Sub
 
-    Public Sub SetPrecision(ByVal Field As Act.Framework.Database.FieldDescriptor, ByVal LeftPrecision As Integer, ByVal RightPrecision As Integer, ByVal SaveChanges As Boolean)
+    Public Sub SetPrecision(ByVal Field As Act.Framework.Database.FieldDescriptor, ByVal LeftPrecision As Integer, ByVal RightPrecision As Integer, Optional ByVal SaveChanges As Boolean = False)
         If Field IsNot Nothing Then
 
             ' Only number or decimal fields take a precision. Other fields are left as they

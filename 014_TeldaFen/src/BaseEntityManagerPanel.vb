@@ -22,7 +22,7 @@ Public Class BaseEntityManagerPanel
     End Sub
 
 
-    Public Sub New(ByVal Action As Actions, ByVal Args() As String)
+    Public Sub New(ByVal Action As Actions, ByVal ParamArray Args() As String)
       Me.Action = Action
       Me.Args = Args
     End Sub

@@ -386,8 +386,8 @@ Partial Public Class CSEDataGrid
                 If lControls.Length > 0 Then
                     lControls = lControls(0).Controls.Find("theGrid", True)
                     If lControls.Length > 0 Then
-                        If lControls(0).styles.normal.border.style = 1 Then
-                            Datagrid.DisplayLayout.Override.CellAppearance.BorderColor = CType(lControls(0).styles.normal.border.color, Color)
+                        If CType(lControls(0), Object).styles.normal.border.style = 1 Then
+                            Datagrid.DisplayLayout.Override.CellAppearance.BorderColor = CType(CType(lControls(0), Object).styles.normal.border.color, Color)
                             Datagrid.DisplayLayout.Override.BorderStyleCell = Infragistics.Win.UIElementBorderStyle.Solid
                         Else
                             Datagrid.DisplayLayout.Override.BorderStyleCell = Infragistics.Win.UIElementBorderStyle.None
@@ -595,7 +595,7 @@ Partial Public Class CSEDataGrid
                                 ' both tables share, reloaded from the parent table by ID. A
                                 ' parent reached through several links is added to al once per
                                 ' link.
-                                cel = DirectCast(Me.Relationship.ParentTable.Manager, CustomEntityManager(Of CustomSubEntity)).GetCustomEntitiesByID(Nothing, (CType(al.ToArray(GetType(Guid)), Guid())))
+                                cel = DirectCast(DirectCast(Me.Relationship.ParentTable, CustomTable).Manager, CustomEntityManager(Of CustomSubEntity)).GetCustomEntitiesByID(Nothing, (CType(al.ToArray(GetType(Guid)), Guid())))
                             Catch ex As Exception
                                 'Do Nothing
                             End Try
@@ -780,7 +780,7 @@ Partial Public Class CSEDataGrid
                     ' the text.
                     ugc.Current.EditorControl = GetNewLinkLabel()
                     AddHandler CType(ugc.Current.EditorControl, Infragistics.Win.FormattedLinkLabel.UltraFormattedTextEditor).LinkClicked, AddressOf UltraFormattedTextEditor1_LinkClicked
-                    ugc.Current.CellActivation = Activation.NoEdit
+                    ugc.Current.CellActivation = Infragistics.Win.UltraWinGrid.Activation.NoEdit
                     CType(ugc.Current.EditorControl, Infragistics.Win.FormattedLinkLabel.UltraFormattedTextEditor).ReadOnly = True
                     ugc.Current.SortComparer = New LookupFieldSortComparer
                 End If
@@ -1540,7 +1540,7 @@ Partial Public Class CSEDataGrid
             Try
                 UltraGridExcelExporter1.Export(Datagrid, sfd.FileName)
                 ' Opens the exported file with its associated program.
-                Process.Start(sfd.FileName)
+                System.Diagnostics.Process.Start(sfd.FileName)
 
             Catch ex As System.IO.IOException
                 ' A file locked by another program is logged at info level; other I/O errors are

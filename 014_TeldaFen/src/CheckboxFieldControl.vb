@@ -21,7 +21,7 @@ Public Class CheckboxFieldControl
     Public Sub New()
         ' The designer path passes Nothing for Field, ControlItem and CustomEntity and leaves
         ' CtrlActivator unset.
-        MyBase.New(Nothing, Nothing, Nothing)
+        MyBase.New(CType(Nothing, Field), Nothing, Nothing)
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
@@ -52,7 +52,7 @@ Public Class CheckboxFieldControl
             If Me.Field.ColumnRestriction IsNot Nothing Then
                 ' Either read-only access type disables the checkbox, so the user cannot change
                 ' the stored value here.
-                If Me.Field.ColumnRestriction.AccessType = AccessTypeNum.ReadOnly2 OrElse Me.Field.ColumnRestriction.AccessType = AccessTypeNum.ReadOnlyUnlessAdmin Then
+                If Me.Field.ColumnRestriction.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.ReadOnly2 OrElse Me.Field.ColumnRestriction.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.ReadOnlyUnlessAdmin Then
                     Me.InputControl.Enabled = False
                 End If
             End If

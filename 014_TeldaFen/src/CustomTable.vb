@@ -147,9 +147,9 @@ Public Class CustomTable
 
 	Private Sub SetPermissions()
 		If IsDisabled = True Then
-			_Permissions = MetaDataManager.EntityPermissions.Create Or MetaDataManager.EntityPermissions.ExecuteFunctions Or MetaDataManager.EntityPermissions.ReadAuditInfo Or MetaDataManager.EntityPermissions.ReadEntityDefinition Or MetaDataManager.EntityPermissions.ReadOwnershipInfo
+			_Permissions = MetaDataManager.EntityPermissions.ViewEntity
 		ElseIf IsLocked = True Then
-			_Permissions = MetaDataManager.EntityPermissions.ReadEntityDefinition Or MetaDataManager.EntityPermissions.AppendEntity Or MetaDataManager.EntityPermissions.AppendToEntity Or MetaDataManager.EntityPermissions.ReadAuditInfo Or MetaDataManager.EntityPermissions.ReadEntity Or MetaDataManager.EntityPermissions.ReadOwnershipInfo Or MetaDataManager.EntityPermissions.ExecuteFunctions
+			_Permissions = MetaDataManager.EntityPermissions.ViewEntity
 		Else
 			_Permissions = MetaDataManager.EntityPermissions.Full
 		End If
@@ -748,7 +748,7 @@ Public Class CustomTable
 							'Get a contact for this company
 							Dim LUF As New LookupForm(Me.MetaDataManager, CSEDataGrid.ShowTypes.Contacts)
 							LUF.ParentRecord = ParentRecord
-							If LUF.ShowDialog = Windows.Forms.DialogResult.OK Then
+							If LUF.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 								CustomSubEntity.SetContacts(Me.MetaDataManager.ActFwk.Contacts.GetContactAsContactList(LUF.SelectedItem))
 							Else
 								MsgBox("Cannot create linked record.  No contact selected.")

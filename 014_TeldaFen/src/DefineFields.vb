@@ -600,7 +600,7 @@ Public Class DefineFields
 
 	Private Sub lnkAddTable_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkAddTable.LinkClicked
 		Dim lAddTable As New TableWizard(MetadataManager)
-		If lAddTable.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+		If lAddTable.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
 			LoadTableList()
 		End If
 	End Sub

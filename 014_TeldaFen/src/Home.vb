@@ -47,7 +47,7 @@ Public Class Home
         Else
             Try
                 Process.Start(Globals.ProgramFilesFolder & "\DesignerHelp.pdf")
-            Catch ex As ComponentModel.Win32Exception
+            Catch ex As System.ComponentModel.Win32Exception
                 MsgBox("Unable to find file 'DesignerHelp.pdf'")
             Catch ex As Exception
                 MsgBox("Unable to load the help file.  The help file is in PDF format.  If you do not have Adobe Acrobat Reader installed, please install it and try again")

@@ -50,7 +50,7 @@ Public Class LLMergeToWord
     ''' pick a template file.
     ''' </summary>
     Public Sub MergeToWord(ByVal LicenseCSEs As CustomSubEntity, ByVal BuyerCSEs As CustomSubEntity, ByVal LicenseTable As CustomTable, ByVal BuyerTable As CustomTable, ByVal TemplateName As String, ByVal MergeType As MergeTypes)
-        If Not MetadataManager.ContainsFeature(Features.MergeToWord) Then
+        If Not MetadataManager.ContainsFeature(Globals.Features.MergeToWord) Then
             FeatureNotAvailable()
             Exit Sub
         End If

@@ -303,9 +303,9 @@ Public Class Lookup
         ElseIf optGreaterThan.Checked Then
             If oFilterValue Is Nothing = False AndAlso cse Is Nothing = False Then
                 Select Case fdFilter.ACTFieldType
-                    Case MetaDataManager.FieldDataTypes.Double,
+                    Case MetaDataManager.FieldDataTypes.Number,
                         MetaDataManager.FieldDataTypes.Decimal,
-                        MetaDataManager.FieldDataTypes.Money
+                        MetaDataManager.FieldDataTypes.Currency
                         If oFilterValue Is Nothing = False Then
                             ' CDbl raises an exception when the bound is not numeric text, which
                             ' ends the search.
@@ -314,7 +314,7 @@ Public Class Lookup
 
                     Case MetadataManager.FieldDataTypes.Date,
                         MetadataManager.FieldDataTypes.DateTime,
-                        MetadataManager.FieldDataTypes.MonthDay,
+                        MetadataManager.FieldDataTypes.AnnualEvent,
                         MetadataManager.FieldDataTypes.Time
                         Dim dt As Date
                         ' A bound that does not parse leaves dt at Date's default, the minimum
@@ -332,15 +332,15 @@ Public Class Lookup
         ElseIf optLessThan.Checked Then
             If oFilterValue Is Nothing = False AndAlso cse Is Nothing = False Then
                 Select Case fdFilter.ACTFieldType
-                    Case MetaDataManager.FieldDataTypes.Double,
+                    Case MetaDataManager.FieldDataTypes.Number,
                         MetaDataManager.FieldDataTypes.Decimal,
-                        MetaDataManager.FieldDataTypes.Money
+                        MetaDataManager.FieldDataTypes.Currency
                         If oFilterValue Is Nothing = False Then
                             If CType(fdFilter.GetValue(cse), Single) < CDbl(Me.txtLessThan.Text) Then AddToList(cse)
                         End If
                     Case MetadataManager.FieldDataTypes.Date,
                         MetadataManager.FieldDataTypes.DateTime,
-                        MetadataManager.FieldDataTypes.MonthDay,
+                        MetadataManager.FieldDataTypes.AnnualEvent,
                         MetadataManager.FieldDataTypes.Time
                         Dim dt As Date
                         ' An unparsable bound becomes the minimum date here too, so no stored date

@@ -242,7 +242,7 @@ Public Class SchemaImportHelper
                         T = CreateNewTable(MT)
                     End If
 
-                    If T.EntityType = MetaDataManager.EntityTypes.Undefined OrElse T.EntityType = MetaDataManager.EntityTypes.History OrElse T.EntityType = MetaDataManager.EntityTypes.Note Then
+                    If T.EntityType = MetaDataManager.EntityTypes.History OrElse T.EntityType = MetaDataManager.EntityTypes.Note Then
                         'Don't do anything with undefined, history or note entities
                     Else
                         ImportTablesWriteToLog("------------------------------------------------------------", 1)

@@ -184,7 +184,7 @@ Public Class UIHelper
             Dim OBJ As Object = Ctrl.Tag
             OBJ.GetType.GetProperty("Selected").SetValue(OBJ, True, Nothing)
         Catch ex As Exception
-            Log.WriteToLog("There was a problem selecting the nav bar button when the View menu item was clicked.  " & ex.ToString)
+            Log.WriteToLog("There was a problem selecting the nav bar button when the View menu item was clicked.  " & ex.ToString, Log.DiagnosticLevel.ErrorLog)
         End Try
 
         Dim TableView As TableList
@@ -392,7 +392,7 @@ Public Class UIHelper
                 End If
             End If
         Catch ex As Exception
-            Log.WriteToLog("", ex)
+            Log.WriteToLog("", ex, Log.DiagnosticLevel.ErrorLog)
         End Try
     End Sub
 

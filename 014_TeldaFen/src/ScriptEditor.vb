@@ -212,7 +212,7 @@ Public Class ScriptEditor
         If MsgBox("Resetting will erase all of your code and replace it with a blank template.  Are you sure you want to continue?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
             ' Ultra is tested before the general screen case so that Ultra screens get their own
             ' template.
-            If Me.Script.Screen IsNot Nothing AndAlso Me.Script.Screen.ScreenType = Layout.Screen.ScreenTypes.Ultra Then
+            If Me.Script.Screen IsNot Nothing AndAlso Me.Script.Screen.ScreenType = TeldaFen.Layout.Screen.ScreenTypes.Ultra Then
                 Me.TextSource1.Text = My.Resources.DefaultUltraScript
                 ' "{0}" takes the script name with spaces as underscores, e.g. "Contact Exit"
                 ' becomes "Contact_Exit".

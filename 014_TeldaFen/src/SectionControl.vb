@@ -3,7 +3,7 @@ Public Class SectionControl
 
 
     Public Sub SetRecord(ByVal CustomEntityList As Act.Framework.CustomEntities.CustomEntityList(Of Act.Framework.CustomEntities.CustomSubEntity), ByVal CSE As Act.Framework.CustomEntities.CustomSubEntity)
-        For Each Column In Columns
+        For Each Column As SectionColumn In Columns
             Column.SetRecord(CustomEntityList, CSE)
         Next
     End Sub
@@ -280,7 +280,7 @@ Public Class SectionControl
     End Sub
 
     Private Function VerifyFormat(ByVal Formats As String(), ByVal Type As String) As Boolean
-        For Each format In Formats
+        For Each format As String In Formats
             If format = Type Then Return True
         Next
 

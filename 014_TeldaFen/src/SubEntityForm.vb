@@ -46,7 +46,7 @@ Public Class SubEntityForm
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
-        Me.StartPosition = Windows.Forms.FormStartPosition.CenterScreen
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
 
         Me._MetadataManager = MetadataManager
         Me._CustomTable = CustomTable
@@ -289,7 +289,7 @@ Public Class SubEntityForm
                     If DesignMode Then
                         Me.SuspendLayout()
                         btnDesignMode.Text = "Exit"
-                        Me.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
+                        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
                         Me.ShowCancelButton = False
                         ' The OK button is hidden in design mode whenever the designer button is
                         ' shown.
@@ -314,7 +314,7 @@ Public Class SubEntityForm
                         ' Recorded before the designer panel width is taken back off.
                         Screen.ScreenSize = Me.Size
                         btnDesignMode.Text = "Design"
-                        Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
+                        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                         Table.CellBorderStyle = TableLayoutPanelCellBorderStyle.None
                         CurrentlySelectedField = Nothing
                         Me.ShowCancelButton = True
@@ -829,7 +829,7 @@ Public Class SubEntityForm
     End Sub
 
     Private Sub btnEditScript_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnEditScript.Click
-        If MetadataManager.ContainsFeature(Features.Scripting) Then
+        If MetadataManager.ContainsFeature(Globals.Features.Scripting) Then
             Dim screeneditor As New ScriptEditor(MetadataManager)
             Dim script As TeldaFen.Scripting.Script = MetadataManager.ScriptManager.Script(Screen)
 

@@ -22,7 +22,7 @@ Partial Class TableList
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.grdList = New Act.Framework.CSEDataGrid()
+        Me.grdList = New CSEDataGrid()
         Me.SuspendLayout()
         '
         'grdList
@@ -37,7 +37,7 @@ Partial Class TableList
         Me.grdList.Relationship = Nothing
         Me.grdList.ShowAddButton = True
         Me.grdList.ShowDeleteButton = True
-        Me.grdList.ShowType = Act.Framework.CSEDataGrid.ShowTypes.ParentRecords
+        Me.grdList.ShowType = CSEDataGrid.ShowTypes.ParentRecords
         Me.grdList.Size = New System.Drawing.Size(774, 561)
         Me.grdList.TabIndex = 0
         '
@@ -52,5 +52,5 @@ Partial Class TableList
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents grdList As Act.Framework.CSEDataGrid
+    Friend WithEvents grdList As CSEDataGrid
 End Class

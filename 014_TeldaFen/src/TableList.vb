@@ -39,11 +39,11 @@ Public Class TableList
         End Set
     End Property
 
-    Private Sub grdList_BeforeGridUpdate(ByVal sender As Object, ByVal e As Act.Framework.BeforeGridUpdateEventArgs) Handles grdList.BeforeGridUpdate
+    Private Sub grdList_BeforeGridUpdate(ByVal sender As Object, ByVal e As BeforeGridUpdateEventArgs) Handles grdList.BeforeGridUpdate
         Dim ritems As CustomEntityList(Of CustomSubEntity)
         ' Rows are fetched again on every grid update, so the list reflects the table's current
         ' rows. CustomTable must already be set.
-        ritems = CustomTable.GetRows()
+        ritems = CustomTable.GetRows(Nothing)
         grdList.CustomEntityList = ritems
     End Sub
 

@@ -130,7 +130,7 @@ Public Class TextBoxFieldControl : Inherits BaseFieldControl
             ' Editor.Value set, not just the text.
             If Not (Me.Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Date AndAlso Me.Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Time) OrElse Me.Field.ACTFieldType = MetaDataManager.FieldDataTypes.DateTime Then
                 Me.txtText.Text = CType(Me.Field.GetValue(Me.CustomEntity), String)
-                Me.txtText.Editor.Value = Me.Field.GetValue(Me.CustomEntity)
+                CType(Me.txtText.Editor, Object).Value = Me.Field.GetValue(Me.CustomEntity)
             Else
                 Me.txtText.Text = CType(Me.Field.GetValue(Me.CustomEntity), String)
             End If

@@ -733,7 +733,7 @@ Public Sub LaunchDebugger()
             ' Only the first linked contact's rows are returned, and they include the current
             ' record. Nothing is returned on no contact or any error.
             If ContactList.Count > 0 Then
-                Return Me.UltraScreen.CustomTable.GetRows(ContactList(0))
+                Return Me.UltraScreen.CustomTable.GetRows(ContactList(0), Nothing)
 
             Else
                 Return Nothing
@@ -755,7 +755,7 @@ Public Sub LaunchDebugger()
 
             ' Only the first linked company is used. Nothing on no company or any error.
             If CompanyList.Count > 0 Then
-                Return Me.UltraScreen.CustomTable.GetRows(CompanyList(0))
+                Return Me.UltraScreen.CustomTable.GetRows(CompanyList(0), Nothing)
 
             Else
                 Return Nothing
@@ -777,7 +777,7 @@ Public Sub LaunchDebugger()
 
             ' Only the first linked group is used. Nothing on no group or any error.
             If GroupList.Count > 0 Then
-                Return Me.UltraScreen.CustomTable.GetRows(GroupList(0))
+                Return Me.UltraScreen.CustomTable.GetRows(GroupList(0), Nothing)
 
             Else
                 Return Nothing

@@ -11,7 +11,8 @@ namespace Act.Framework.Database
     {
         Character, Memo, Date, DateTime, Time, Boolean, Long, Double, Decimal, Money, Currency, Number, Percent,
         Phone, Email, URL, Url, Initials, User, Annual, YesNo, Picture, TrackedDateTime, Guid, Uniqueidentifier,
-        Address, Contact, Company, Group, Opportunity, Byte, Short, Integer, Float, Character_Fixed
+        Address, Contact, Company, Group, Opportunity, Byte, Short, Integer, Float, Character_Fixed,
+        String, Enum, ACTMemo, Note, ExchangeID, ACTImage
     }
 
     /// <summary>One column of a record table; a PropertyDescriptor so lists can bind to it. A descriptor made with

@@ -349,7 +349,7 @@ Public Class Screen
         Next
 
         ' The screen's scripts are written inside the Screen element, after the controls.
-        For Each S As Scripting.Script In MetadataManager.ScriptManager.Item(Me)
+        For Each S As Scripting.Script In MetadataManager.ScriptManager.Scripts(Me)
             S.Serialize(xw)
         Next
 

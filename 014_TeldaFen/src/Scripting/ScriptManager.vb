@@ -86,15 +86,6 @@ Namespace Scripting
             ACTScript = New Hashtable
         End Sub
 
-        ''' <summary>
-        ''' The scripts run on the given event, e.g. the ACT scripts listed in ManageScripts.
-        ''' </summary>
-        Public ReadOnly Property Scripts(ByVal TriggerEvent As Events) As List(Of Script)
-            Get
-                Return _Scripts.FindAll(Function(s) s.TriggerEvent = TriggerEvent)
-            End Get
-        End Property
-
         Public ReadOnly Property Scripts(ByVal Screen As TeldaFen.Layout.Screen) As List(Of Script)
             Get
                 Dim ReturnList As New List(Of Script)
@@ -120,7 +111,7 @@ Namespace Scripting
             End Get
         End Property
 
-        Default Public ReadOnly Property Scripts(ByVal TriggerEvent As ScriptManager.Events) As List(Of Script)
+        Public ReadOnly Property Scripts(ByVal TriggerEvent As ScriptManager.Events) As List(Of Script)
             Get
                 Dim ReturnList As New List(Of Script)
                 For Each Script As Script In _Scripts
