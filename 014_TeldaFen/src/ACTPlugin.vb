@@ -5,7 +5,6 @@ Imports Act.Framework.Database
 Imports Act.Framework.MutableEntities
 Imports Act.Framework.Opportunities
 Imports Act.Data
-Imports Act.Data.ActDb
 Imports Act.Shared.Collections
 Imports Act.UI
 Imports Act.UI.GroupCompanyPicker

@@ -1,7 +1,6 @@
 Imports TeldaFen.Layout
 Imports Infragistics.Win.UltraWinGrid
 Imports Infragistics.Win
-Imports Act.Data.ActDb
 
 Public Class DefineScreens
     Sub New(ByVal MetadataManager As MetaDataManager)

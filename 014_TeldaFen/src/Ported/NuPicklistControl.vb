@@ -1,6 +1,4 @@
 Imports Act.Framework.CustomEntities
-Imports Act.Framework.Database
-Imports Act.UI.PickList
 
 ''' <summary>
 ''' Act!'s pick-list text control bound to a field of a custom entity list.
@@ -54,27 +52,4 @@ Public Class NuPicklistControl
             Return Nothing
         End Get
     End Property
-
-    Public Overrides Function GetBinder(ByVal field As String) As Act.Shared.Windows.Forms.IPropertyEditorBinder
-        Dim binder As Act.Shared.Windows.Forms.IPropertyEditorBinder
-        ' The first request for the Enum key registers an editor built for Boolean.
-        If field = FieldDataType.Enum.ToString() AndAlso Not Me.binders.ContainsKey(field) Then
-            Me.AddBinder(New TLPickListEditor(FieldDataType.Boolean))
-            Return MyBase.GetBinder(field)
-        End If
-        binder = MyBase.GetBinder(field)
-        If binder IsNot Nothing AndAlso binder.GetType() IsNot GetType(PickListEditor) Then Return binder
-        Dim name As String = If(field, "")
-        If Not name.Equals(FieldDataType.Boolean.ToString()) Then
-            Return MyBase.GetBinder(field)
-        End If
-        binder = New TLPickListEditor(FieldDataType.Boolean)
-        If Me.binders.Contains(FieldDataType.Enum.ToString()) Then
-            If Me.binders(FieldDataType.Enum.ToString()).GetType() Is GetType(PickListEditor) Then
-                Me.binders.Remove(FieldDataType.Enum.ToString())
-            End If
-        End If
-        If Not Me.binders.Contains(FieldDataType.Enum.ToString()) Then Me.AddBinder(binder)
-        Return binder
-    End Function
 End Class
