@@ -626,7 +626,7 @@ Public Class DefineFields
 	Private Sub lnkEditTable_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkEditTable.LinkClicked
 		Dim lEditTable As New TableWizard(MetadataManager)
 		lEditTable.CustomTable = DirectCast(ACTEntity, CustomTable)
-		If lEditTable.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+		If lEditTable.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
 			LoadTableList()
 		End If
 	End Sub
@@ -684,7 +684,7 @@ Public Class DefineFields
 		lDialog.Item = ACTEntity
 
 		' The view refreshes only when the lock dialog returns OK.
-		If lDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
+		If lDialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 			cboTable_SelectedIndexChanged(Nothing, Nothing)
 		End If
 	End Sub

@@ -346,7 +346,7 @@ Partial Public Class ImportDataFromACT
 
 
       If MsgBox("Would you like to perform another migrate?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-        Me.DialogResult = Windows.Forms.DialogResult.None
+        Me.DialogResult = System.Windows.Forms.DialogResult.None
         Me.btnOK.Enabled = True
         Me.btnCancel.Enabled = True
         Me.progress.Value = 0
@@ -355,7 +355,7 @@ Partial Public Class ImportDataFromACT
 
 
     Else
-      Me.DialogResult = Windows.Forms.DialogResult.None
+      Me.DialogResult = System.Windows.Forms.DialogResult.None
       Exit Sub
     End If
 

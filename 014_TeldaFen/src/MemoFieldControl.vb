@@ -16,7 +16,7 @@ Public Class MemoFieldControl
     ''' handler is wired, and CleanUp expects both.
     ''' </summary>
     Public Sub New()
-        MyBase.New(Nothing, Nothing, Nothing)
+        MyBase.New(CType(Nothing, Field), Nothing, Nothing)
         Call Me.InitializeComponent()
 
     End Sub

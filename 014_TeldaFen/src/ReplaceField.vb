@@ -108,7 +108,7 @@ Public Class ReplaceField
 
         If (MsgBox("This action will be performed on the currently selected records.  Are you sure you want to proceed?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.No) Then
             ' None keeps the dialog open after the user declines.
-            Me.DialogResult = Windows.Forms.DialogResult.None
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
             Return
         End If
 

@@ -769,7 +769,7 @@ Public Class SubEntityForm
     Private Sub picBackgroundColor_ClickgbBackgroundColor_Click(ByVal sender As Object, ByVal e As EventArgs) Handles gbBackgroundColor.Click, picBackgroundColor.Click
         Dim c As New ColorDialog
         c.Color = picBackgroundColor.BackColor
-        If c.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        If c.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
             picBackgroundColor.BackColor = c.Color
             Table.BackColor = c.Color
             ' The Screen is updated as well, so the colour is stored with the layout.
@@ -781,7 +781,7 @@ Public Class SubEntityForm
     Private Sub btnAddImage_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAddImage.Click
         Dim ofd As New OpenFileDialog
         ofd.Filter = "Pictures|*.gif;*.png;*.jpg|All Files|*.*"
-        If ofd.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        If ofd.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
 
             ' Image.FromFile keeps the file open for the life of the image.
             Dim NewImage As Image = Drawing.Image.FromFile(ofd.FileName)
@@ -907,7 +907,7 @@ Public Class SubEntityForm
                                 ' Setting DialogResult to None keeps the dialog open when the
                                 ' script cancels the close.
                                 If args.Cancel Then
-                                    Me.DialogResult = Windows.Forms.DialogResult.None
+                                    Me.DialogResult = System.Windows.Forms.DialogResult.None
                                     Exit Sub
                                 End If
                             Catch ex As Exception
@@ -944,7 +944,7 @@ Public Class SubEntityForm
                         End Try
 
                     Else
-                        Me.DialogResult = Windows.Forms.DialogResult.None
+                        Me.DialogResult = System.Windows.Forms.DialogResult.None
                         MsgBox("You cannot save this record until you fix all errors.  Look for the red circle next to fields.", MsgBoxStyle.Information)
                     End If
 
@@ -983,7 +983,7 @@ Public Class SubEntityForm
                     Dim args As New ScriptOnBeforeCloseEventArgs("Cancel", False)
                     ScreenScript.OnBeforeClose(args)
                     If args.Cancel Then
-                        Me.DialogResult = Windows.Forms.DialogResult.None
+                        Me.DialogResult = System.Windows.Forms.DialogResult.None
                         Exit Sub
                     End If
                 Catch ex As Exception

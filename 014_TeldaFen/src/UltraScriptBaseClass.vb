@@ -1161,7 +1161,7 @@ Public Sub LaunchDebugger()
 
         Dim PickListItems As New ArrayList
 
-        For Each dataRecord As Act.Framework.CustomEntities.CustomSubEntity In cm.GetRows()
+        For Each dataRecord As Act.Framework.CustomEntities.CustomSubEntity In cm.GetRows(Nothing)
 
             Dim Match As Boolean = True
             ' Every pair must match. MatchValue needs at least as many entries as
@@ -1201,7 +1201,7 @@ Public Sub LaunchDebugger()
     Public Overridable Sub PopulateFieldFromAnotherTable(ByVal FieldName As String, ByVal DataSourceTable As String, ByVal DataSourceMatchField As String(), ByVal MatchValue As String(), ByVal DataSourceReturnField As String)
         Dim cm As CustomTable = MetadataManager.CTM.CustomTable(DataSourceTable)
 
-        For Each dataRecord As Act.Framework.CustomEntities.CustomSubEntity In cm.GetRows()
+        For Each dataRecord As Act.Framework.CustomEntities.CustomSubEntity In cm.GetRows(Nothing)
 
             Dim Match As Boolean = True
             For x As Integer = 0 To DataSourceMatchField.Length - 1
