@@ -13,7 +13,7 @@ Public Class RecordManagerFieldControl
     Inherits BaseFieldControl
 
     Public Sub New()
-        MyBase.New(Nothing, Nothing, Nothing)
+        MyBase.New(CType(Nothing, Field), Nothing, Nothing)
 
         ' This call is required by the Windows Form Designer.
         InitializeComponent()

@@ -11,7 +11,7 @@ Public Class RelatedEntityFieldControl
     Inherits BaseFieldControl
 
     Public Sub New()
-        MyBase.New(Nothing, Nothing, Nothing)
+        MyBase.New(CType(Nothing, Field), Nothing, Nothing)
 
         ' This call is required by the Windows Form Designer.
         InitializeComponent()

@@ -8,7 +8,7 @@ Public Class StaticPictureFieldControl : Inherits BaseFieldControl
     Public Sub New()
         ' Passes no field, control item or entity to the base, because a static picture is not
         ' bound to record data.
-        MyBase.New(Nothing, Nothing, Nothing)
+        MyBase.New(CType(Nothing, Field), Nothing, Nothing)
         InitializeComponent()
     End Sub
     ''' <summary>
@@ -16,7 +16,7 @@ Public Class StaticPictureFieldControl : Inherits BaseFieldControl
     ''' </summary>
     ''' <param name="Image">The image to display.</param>
     Public Sub New(ByVal Image As Image)
-        MyBase.New(Nothing, Nothing, Nothing)
+        MyBase.New(CType(Nothing, Field), Nothing, Nothing)
         InitializeComponent()
         Me.picPicture.Image = Image
         ' The minimum size is the image's own size, so the layout cannot shrink the control below

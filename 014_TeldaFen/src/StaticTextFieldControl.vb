@@ -9,7 +9,7 @@ Public Class StaticTextFieldControl : Inherits BaseFieldControl
 	Public Sub New()
 		' Passes no field, control item or entity, because static text is not bound to record
 		' data.
-		MyBase.New(Nothing, Nothing, Nothing)
+		MyBase.New(CType(Nothing, Field), Nothing, Nothing)
 		InitializeComponent()
 	End Sub
     ''' <summary>
@@ -17,7 +17,7 @@ Public Class StaticTextFieldControl : Inherits BaseFieldControl
     ''' </summary>
     ''' <param name="Text">The static text to display in the layout.</param>
     Public Sub New(ByVal Text As String, ByVal ControlItem As Layout.ControlItem)
-        MyBase.New(Nothing, Nothing, Nothing)
+        MyBase.New(CType(Nothing, Field), Nothing, Nothing)
         InitializeComponent()
 
         ' A minimum of 10 by 18 pixels keeps the label visible and clickable when the layout

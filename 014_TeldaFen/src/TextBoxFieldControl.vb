@@ -12,7 +12,7 @@ Public Class TextBoxFieldControl : Inherits BaseFieldControl
 	''' </summary>
 	Public Sub New()
 		' Creates a control with no field, control item or entity, for form inheritance only.
-		MyBase.New(Nothing, Nothing, Nothing)
+		MyBase.New(CType(Nothing, Field), Nothing, Nothing)
 		InitializeComponent()
 	End Sub
 	''' <summary>

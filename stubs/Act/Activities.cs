@@ -62,7 +62,7 @@ namespace Act.Framework
 
 namespace Act.Framework.Activities
 {
-    public enum FirstInstanceRestriction { AllInstances, FirstOnly, FirstOnlyIfScheduler }
+    public enum FirstInstanceRestriction { AllInstances, FirstOnly, FirstOnlyIfScheduler, NoRestriction, Unscheduled }
     public enum StandardActivityType { Call = 1, Meeting = 2, ToDo = 3, Personal = 4, Vacation = 5 }
     public enum RecurrenceFrequency { RecurrenceNone, Daily, Weekly, Monthly, Yearly }
     public enum ActivityInvitationStatus { None, Accepted, Declined, Tentative, Pending }
@@ -337,13 +337,14 @@ namespace Act.Framework.Histories
         public HistoryType HistoryType
         {
             get { return ((HistoryManager)Mgr).GetHistoryTypes().FirstOrDefault(t => Fields["HistoryTypeID"] is int i && t.ID == i); }
+            set { Fields["HistoryTypeID"] = value == null ? (object)null : value.ID; }
         }
 
         private List<Guid> About { get { return Act.Framework.Regarding.Of(this, "HistoryOf"); } }
-        public Act.Framework.Contacts.ContactList ContactList { get { var f = Mgr.Framework; return new Act.Framework.Contacts.ContactList(f.Contacts, f.Contacts.ByIds(About)); } }
-        public Act.Framework.Companies.CompanyList CompanyList { get { var f = Mgr.Framework; return new Act.Framework.Companies.CompanyList(f.Companies, f.Companies.ByIds(About)); } }
-        public Act.Framework.Groups.GroupList GroupList { get { var f = Mgr.Framework; return new Act.Framework.Groups.GroupList(f.Groups, f.Groups.ByIds(About)); } }
-        public Act.Framework.Opportunities.OpportunityList OpportunityList { get { var f = Mgr.Framework; return new Act.Framework.Opportunities.OpportunityList(f.Opportunities, f.Opportunities.ByIds(About)); } }
+        public Act.Framework.Contacts.ContactList ContactList { get { var f = Mgr.Framework; return new Act.Framework.Contacts.ContactList(f.Contacts, f.Contacts.ByIds(About)); } set { Regards(value); } }
+        public Act.Framework.Companies.CompanyList CompanyList { get { var f = Mgr.Framework; return new Act.Framework.Companies.CompanyList(f.Companies, f.Companies.ByIds(About)); } set { Regards(value); } }
+        public Act.Framework.Groups.GroupList GroupList { get { var f = Mgr.Framework; return new Act.Framework.Groups.GroupList(f.Groups, f.Groups.ByIds(About)); } set { Regards(value); } }
+        public Act.Framework.Opportunities.OpportunityList OpportunityList { get { var f = Mgr.Framework; return new Act.Framework.Opportunities.OpportunityList(f.Opportunities, f.Opportunities.ByIds(About)); } set { Regards(value); } }
     }
 
     public partial class HistoryManager

@@ -12,7 +12,7 @@ namespace Act.Framework.Database
         Character, Memo, Date, DateTime, Time, Boolean, Long, Double, Decimal, Money, Currency, Number, Percent,
         Phone, Email, URL, Url, Initials, User, Annual, YesNo, Picture, TrackedDateTime, Guid, Uniqueidentifier,
         Address, Contact, Company, Group, Opportunity, Byte, Short, Integer, Float, Character_Fixed,
-        ACTURL, AutoLookup, Flag, Numeric, TrackedCharacter, String
+        ACTURL, AutoLookup, Flag, Numeric, TrackedCharacter, String, Enum, ACTMemo, Note, ExchangeID, ACTImage
     }
 
     /// <summary>One column of a record table; a PropertyDescriptor so lists can bind to it. A descriptor made with

@@ -102,8 +102,8 @@ namespace Act.Framework.Database
 
     public partial class FieldDescriptor
     {
-        public bool AllowEmpty { get { return Column == null || Column.AllowDBNull; } }
-        public bool IsTracked { get { return ACTFieldType == FieldDataType.TrackedDateTime || ACTFieldType == FieldDataType.TrackedCharacter; } }
+        public bool AllowEmpty { get { return Column == null || Column.AllowDBNull; } set { if (Column != null) Column.AllowDBNull = value; } }
+        public bool IsTracked { get { return ACTFieldType == FieldDataType.TrackedDateTime || ACTFieldType == FieldDataType.TrackedCharacter || (Column != null && Column.ExtendedProperties["Tracked"] as string == "true"); } set { if (Column != null) Column.ExtendedProperties["Tracked"] = value ? "true" : "false"; } }
         public bool IsRelatedEntityField { get { return Column != null && Column.ExtendedProperties["Related"] as string == "true"; } }
 
         public bool CanBindTo(Act.Framework.PickLists.PickListType type)
@@ -113,7 +113,7 @@ namespace Act.Framework.Database
         }
 
         /// <summary>Size, precision and default of the column, as the attributes the parts read.</summary>
-        public override AttributeCollection Attributes
+        public new FieldAttributeCollection Attributes
         {
             get
             {
@@ -125,7 +125,7 @@ namespace Act.Framework.Database
                         Column.ExtendedProperties["PrecisionLeft"] is string l ? int.Parse(l) : 16, Column.ExtendedProperties["PrecisionRight"] is string r ? int.Parse(r) : 2));
                     if (!(Column.DefaultValue is DBNull)) list.Add(new Act.Framework.MutableEntities.DefaultFieldValueAttribute(Column.DefaultValue));
                 }
-                return new AttributeCollection(list.ToArray());
+                return new FieldAttributeCollection(this, list.ToArray());
             }
         }
     }

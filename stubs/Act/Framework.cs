@@ -8,7 +8,7 @@ using Act.Framework.Database;
 
 namespace Act.Framework
 {
-    public enum DatabaseLockReason { SynchronousOperation, SaveActDatabase, Backup, Restore, Maintenance, SchemaChange }
+    public enum DatabaseLockReason { SynchronousOperation, SaveActDatabase, Backup, Restore, Maintenance, SchemaChange, CustomTool, Design, Import }
 
     public partial class ActFramework : IDisposable
     {

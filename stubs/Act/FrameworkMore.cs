@@ -110,7 +110,7 @@ namespace Act.Framework.Preferences
 
 namespace Act.Framework.PickLists
 {
-    public enum PickListType { Character, Number, Date }
+    public enum PickListType { Character, Number, Date, List, Decimal }
 
     public partial class PickListItem
     {

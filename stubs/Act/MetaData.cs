@@ -15,7 +15,7 @@ namespace Act.Framework.MetaData
 
     public partial class Column
     {
-        public enum AccessTypeNum { Admin, System, SystemUse, ReadOnly, READONLY = ReadOnly, Hidden, HIDDEN = Hidden, UpdateOnly, NotAccessible, NotReadableOrWriteable, DoNotSetValue, Full }
+        public enum AccessTypeNum { Admin, System, SystemUse, ReadOnly, READONLY = ReadOnly, Hidden, HIDDEN = Hidden, UpdateOnly, NotAccessible, NotReadableOrWriteable, DoNotSetValue, Full, ReadOnly2, ReadOnlyUnlessAdmin }
 
         private readonly FieldDescriptor _fd;
         internal Column(FieldDescriptor fd) { _fd = fd; }

@@ -9,7 +9,7 @@ namespace Act.UI.Core
 {
     public partial class CommandBarControl
     {
-        public enum ItemDisplayStyle { MenuListOnly, TextOnly, Image, ImageAndText, Both }
+        public enum ItemDisplayStyle { MenuListOnly, TextOnly, Image, ImageAndText, Both, Text }
 
         private readonly List<CommandBarControl> _subItems = new List<CommandBarControl>();
         private bool _enabled = true, _visible = true;

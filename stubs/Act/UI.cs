@@ -86,12 +86,13 @@ namespace Act.UI
         internal ActApplicationState(ActApplication app) { _app = app; }
 
         public event LayoutChangeHandler LayoutLoaded;
-        public event LayoutChangeHandler LayoutChanging;
+        public delegate void LayoutChangingHandler(LayoutFileInfo layoutFileInfo, System.ComponentModel.CancelEventArgs e);
+        public event LayoutChangingHandler LayoutChanging;
         public event LayoutChangeHandler LayoutChanged;
 
         internal void RaiseLayout(LayoutFileInfo info)
         {
-            LayoutChanging?.Invoke(info);
+            LayoutChanging?.Invoke(info, new System.ComponentModel.CancelEventArgs());
             LayoutLoaded?.Invoke(info);
             LayoutChanged?.Invoke(info);
         }
@@ -102,9 +103,9 @@ namespace Act.UI
         public Act.Framework.Opportunities.Opportunity CurrentOpportunity { get { return _app.Current<Act.Framework.Opportunities.Opportunity>(); } }
 
         public Act.Framework.Contacts.ContactList CurrentContactList { get { return (Act.Framework.Contacts.ContactList)_app.CurrentList<Act.Framework.Contacts.Contact>(); } }
-        public Act.Framework.Companies.CompanyList CurrentCompanyList { get { return (Act.Framework.Companies.CompanyList)_app.CurrentList<Act.Framework.Companies.Company>(); } }
-        public Act.Framework.Groups.GroupList CurrentGroupList { get { return (Act.Framework.Groups.GroupList)_app.CurrentList<Act.Framework.Groups.Group>(); } }
-        public Act.Framework.Opportunities.OpportunityList CurrentOpportunities { get { return (Act.Framework.Opportunities.OpportunityList)_app.CurrentList<Act.Framework.Opportunities.Opportunity>(); } }
+        public Act.Framework.Companies.CompanyList CurrentCompanyList { get { return (Act.Framework.Companies.CompanyList)_app.CurrentList<Act.Framework.Companies.Company>(); } set { SetCurrentCompanyList(value); } }
+        public Act.Framework.Groups.GroupList CurrentGroupList { get { return (Act.Framework.Groups.GroupList)_app.CurrentList<Act.Framework.Groups.Group>(); } set { SetCurrentGroupList(value); } }
+        public Act.Framework.Opportunities.OpportunityList CurrentOpportunities { get { return (Act.Framework.Opportunities.OpportunityList)_app.CurrentList<Act.Framework.Opportunities.Opportunity>(); } set { SetCurrentOpportunityList(value); } }
 
         public void SetCurrentContactList(Act.Framework.Contacts.ContactList list) { _app.SetList(list); }
         public void SetCurrentCompanyList(Act.Framework.Companies.CompanyList list) { _app.SetList(list); }
