@@ -5,7 +5,6 @@ Imports Act.Framework.Database
 Imports Act.Framework.MutableEntities
 Imports Act.Framework.Opportunities
 Imports Act.Data
-Imports Act.Data.ActDb
 Imports Act.Shared.Collections
 Imports Act.UI
 Imports Act.UI.GroupCompanyPicker
@@ -175,6 +174,10 @@ Partial Public Class ACTPlugin
             MetadataManager._secureLicense = act.SecureLicense
         End If
 
+        ' Without an unlocked licence, startup stops here, with no metadata, menus or event
+        ' handlers.
+        If MetadataManager.IsLicenseUnlocked = False Then Exit Sub
+
         ' The serial number prefix selects the edition flags and edition name. A prefix not listed
         ' here sets neither.
         Select Case act.SecureLicense.SerialNumberInfo.Prefix
@@ -191,10 +194,6 @@ Partial Public Class ACTPlugin
                 MetadataManager._isLiteEdition = True
                 MetadataManager.SetEdition("Lite")
         End Select
-
-        ' Without an unlocked licence, startup stops here, with no metadata, menus or event
-        ' handlers.
-        If MetadataManager.IsLicenseUnlocked = False Then Exit Sub
 
         Log.WriteToEventLog("Activation Verified: " & MetadataManager.Edition)
 
@@ -260,7 +259,7 @@ Partial Public Class ACTPlugin
                             If result = MsgBoxResult.Yes Then
                                 MsgBox("Click the Check Designer for Updates button and then Apply", , "Update")
                                 Windows.Forms.Application.Exit()
-                                Process.Start(Globals.ProgramFilesFolder + "\UpdateHarness.exe")
+                                System.Diagnostics.Process.Start(Globals.ProgramFilesFolder + "\UpdateHarness.exe")
                             End If
 
                         End If
@@ -808,13 +807,13 @@ Partial Public Class ACTPlugin
         Dim oWord As New MergeToWord(MetadataManager)
 
         If LCase(MetadataManager.ActUI.CurrentViewName).Contains("contact") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentContact, MetadataManager.ATM(MetaDataManager.EntityTypes.Contact), Nothing, MergeToWord.MergeTypes.Word)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentContact, MetadataManager.ATM(MetaDataManager.EntityTypes.Contact), Nothing, MergeToWord.MergeTypes.Word)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("company") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentCompany, MetadataManager.ATM(MetaDataManager.EntityTypes.Company), Nothing, MergeToWord.MergeTypes.Word)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentCompany, MetadataManager.ATM(MetaDataManager.EntityTypes.Company), Nothing, MergeToWord.MergeTypes.Word)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("group") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentGroup, MetadataManager.ATM(MetaDataManager.EntityTypes.Group), Nothing, MergeToWord.MergeTypes.Word)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentGroup, MetadataManager.ATM(MetaDataManager.EntityTypes.Group), Nothing, MergeToWord.MergeTypes.Word)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("opportunity") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentOpportunity, MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity), Nothing, MergeToWord.MergeTypes.Word)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentOpportunity, MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity), Nothing, MergeToWord.MergeTypes.Word)
         End If
     End Sub
 
@@ -825,13 +824,13 @@ Partial Public Class ACTPlugin
         Dim oWord As New MergeToWord(MetadataManager)
 
         If LCase(MetadataManager.ActUI.CurrentViewName).Contains("contact") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentContact, MetadataManager.ATM(MetaDataManager.EntityTypes.Contact), Nothing, MergeToWord.MergeTypes.Email)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentContact, MetadataManager.ATM(MetaDataManager.EntityTypes.Contact), Nothing, MergeToWord.MergeTypes.Email)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("company") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentCompany, MetadataManager.ATM(MetaDataManager.EntityTypes.Company), Nothing, MergeToWord.MergeTypes.Email)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentCompany, MetadataManager.ATM(MetaDataManager.EntityTypes.Company), Nothing, MergeToWord.MergeTypes.Email)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("group") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentGroup, MetadataManager.ATM(MetaDataManager.EntityTypes.Group), Nothing, MergeToWord.MergeTypes.Email)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentGroup, MetadataManager.ATM(MetaDataManager.EntityTypes.Group), Nothing, MergeToWord.MergeTypes.Email)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("opportunity") Then
-            oWord.ProcessTemplate(MetadataManager.ActUI.ApplicationState.CurrentOpportunity, MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity), Nothing, MergeToWord.MergeTypes.Email)
+            oWord.BeginMerge(MetadataManager.ActUI.ApplicationState.CurrentOpportunity, MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity), Nothing, MergeToWord.MergeTypes.Email)
         End If
     End Sub
 
@@ -894,7 +893,7 @@ Partial Public Class ACTPlugin
                             ' becomes "-", because "/" cannot appear in a file name.
                             Dim filename As String = ofdfolder.SelectedPath & "\" & efield.GetValue(cc) & " " & Now.ToShortDateString
                             filename = filename.Replace("/", "-")
-                            oWord.ProcessTemplate(cc, Entity, ofd.FileName, filename, MergeToWord.MergeTypes.Word)
+                            oWord.BeginMerge(cc, Entity, ofd.FileName, filename, MergeToWord.MergeTypes.Word)
                         Next
                     End If
 
@@ -1299,6 +1298,34 @@ Partial Public Class ACTPlugin
             End If
         Next
 
+    End Sub
+
+    ''' <summary>
+    ''' Runs the exit-field script of the Act! field whose editor the user has left. The script
+    ''' gets the editor, the field control that holds it and the field's descriptor.
+    ''' </summary>
+    Private Sub ACTUI_ExitField(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim SubControl As Control = TryCast(sender, Control)
+        Dim ACTControl As Control = SubControl
+        Do While ACTControl IsNot Nothing AndAlso Not TypeOf ACTControl Is Act.UI.PickList.MutableEntityFieldEditor
+            ACTControl = ACTControl.Parent
+        Loop
+        If ACTControl Is Nothing Then Exit Sub
+        Dim Descriptor As Act.Framework.MutableEntities.MutableEntityFieldDescriptor = CType(ACTControl, Act.UI.PickList.MutableEntityFieldEditor).MutableEntityFieldDescriptor
+        If Descriptor Is Nothing OrElse MetadataManager.ScriptManager Is Nothing Then Exit Sub
+        For Each Entity As ACTEntity In MetadataManager.ATM.ACTEntities
+            For Each Field As Field In Entity.FieldDescriptors
+                If Field.Script IsNot Nothing AndAlso Field.Field IsNot Nothing AndAlso Field.Field.ColumnName = Descriptor.ColumnName AndAlso Field.Field.TableName = Descriptor.TableName Then
+                    Try
+                        Dim Script As IExitFieldScript = MetadataManager.ScriptManager.GetIExitFieldScript(Field.Script)
+                        If Script IsNot Nothing Then Script.Run(New ExitFieldScriptRunEventArgs(New Object() {SubControl, ACTControl, Descriptor}))
+                    Catch ex As Exception
+                        Log.WriteToLog("There was an error running a field exit script.", ex, Log.DiagnosticLevel.ErrorLog)
+                    End Try
+                    Exit Sub
+                End If
+            Next
+        Next
     End Sub
 
     ''' <summary>

@@ -208,7 +208,7 @@ Public Sub LaunchDebugger()
     ''' </summary>
     ''' <param name="DisplayName">Control Display Name</param>
     ''' <see cref="DesignerControl"></see>
-    Public ReadOnly Property GetField(ByVal DisplayName As String) As Designer.DesignerControl
+    Public ReadOnly Property GetField(ByVal DisplayName As String) As TeldaFen.DesignerControl
         Get
             For Each ctl As DesignerControl In Me.UltraScreen.DesignerControlsOnScreen
                 ' Field controls match on the field's display name. The rest match on relationship
@@ -733,7 +733,7 @@ Public Sub LaunchDebugger()
             ' Only the first linked contact's rows are returned, and they include the current
             ' record. Nothing is returned on no contact or any error.
             If ContactList.Count > 0 Then
-                Return Me.UltraScreen.CustomTable.GetRows(ContactList(0))
+                Return Me.UltraScreen.CustomTable.GetRows(ContactList(0), Nothing)
 
             Else
                 Return Nothing
@@ -755,7 +755,7 @@ Public Sub LaunchDebugger()
 
             ' Only the first linked company is used. Nothing on no company or any error.
             If CompanyList.Count > 0 Then
-                Return Me.UltraScreen.CustomTable.GetRows(CompanyList(0))
+                Return Me.UltraScreen.CustomTable.GetRows(CompanyList(0), Nothing)
 
             Else
                 Return Nothing
@@ -777,7 +777,7 @@ Public Sub LaunchDebugger()
 
             ' Only the first linked group is used. Nothing on no group or any error.
             If GroupList.Count > 0 Then
-                Return Me.UltraScreen.CustomTable.GetRows(GroupList(0))
+                Return Me.UltraScreen.CustomTable.GetRows(GroupList(0), Nothing)
 
             Else
                 Return Nothing
@@ -1161,7 +1161,7 @@ Public Sub LaunchDebugger()
 
         Dim PickListItems As New ArrayList
 
-        For Each dataRecord As Act.Framework.CustomEntities.CustomSubEntity In cm.GetRows()
+        For Each dataRecord As Act.Framework.CustomEntities.CustomSubEntity In cm.GetRows(Nothing)
 
             Dim Match As Boolean = True
             ' Every pair must match. MatchValue needs at least as many entries as
@@ -1201,7 +1201,7 @@ Public Sub LaunchDebugger()
     Public Overridable Sub PopulateFieldFromAnotherTable(ByVal FieldName As String, ByVal DataSourceTable As String, ByVal DataSourceMatchField As String(), ByVal MatchValue As String(), ByVal DataSourceReturnField As String)
         Dim cm As CustomTable = MetadataManager.CTM.CustomTable(DataSourceTable)
 
-        For Each dataRecord As Act.Framework.CustomEntities.CustomSubEntity In cm.GetRows()
+        For Each dataRecord As Act.Framework.CustomEntities.CustomSubEntity In cm.GetRows(Nothing)
 
             Dim Match As Boolean = True
             For x As Integer = 0 To DataSourceMatchField.Length - 1
@@ -1423,7 +1423,7 @@ Public Sub LaunchDebugger()
 
     End Function
 
-    Public ReadOnly Property Tab(ByVal Name As String) As Designer.TabControl
+    Public ReadOnly Property Tab(ByVal Name As String) As TeldaFen.TabControl
         Get
             Return Me.UltraScreen(Name)
         End Get
@@ -1479,7 +1479,7 @@ Public Sub LaunchDebugger()
     ''' <summary>
     ''' Empty hooks for the screen script to override. The base class does nothing here.
     ''' </summary>
-    Public Overridable Sub OnBeforeClose(ByVal e As Designer.ScriptUltraOnBeforeCloseEventArgs) Implements IUltraScript.OnBeforeClose
+    Public Overridable Sub OnBeforeClose(ByVal e As TeldaFen.ScriptUltraOnBeforeCloseEventArgs) Implements IUltraScript.OnBeforeClose
     End Sub
     Public Overridable Sub OnFieldChange(ByVal e As ScriptUltraOnFieldChangeEventArgs) Implements IUltraScript.OnFieldChange
     End Sub

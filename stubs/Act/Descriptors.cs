@@ -13,7 +13,7 @@ namespace Act.Framework.Database
         Character, Memo, Date, DateTime, Time, Boolean, Long, Double, Decimal, Money, Currency, Number, Percent,
         Phone, Email, URL, Url, Initials, User, Annual, YesNo, Picture, TrackedDateTime, Guid, Uniqueidentifier,
         Address, Contact, Company, Group, Opportunity, Byte, Short, Integer, Float, Character_Fixed,
-        ACTURL, AutoLookup, Flag, Numeric, TrackedCharacter, String, Enum, Binary
+        ACTURL, AutoLookup, Flag, Numeric, TrackedCharacter, String, Enum, Binary, ACTMemo, Note, ExchangeID, ACTImage
     }
 
     /// <summary>One column of a record table; a PropertyDescriptor so lists can bind to it. A descriptor made with
@@ -21,8 +21,6 @@ namespace Act.Framework.Database
     public partial class FieldDescriptor : PropertyDescriptor
     {
         internal DataColumn Column;
-        // The record type the define-fields pages edit the field for (-1 when none).
-        private int recordType = -1;
         private readonly string _newColumn, _newTable, _newAlias;
         private readonly FieldDataType _newType;
         private string _newDisplay;

@@ -33,8 +33,6 @@ namespace Act.Framework.MutableEntities
     using Act.Framework;
     using Act.Framework.Entities;
 
-    public enum FieldNameType { Name, DisplayName, Display, Alias, Real }
-
     public abstract partial class MutableEntity : Entity, Act.Shared.Collections.IData
     {
         private FieldCollection _fields;
@@ -322,7 +320,6 @@ namespace Act.Framework.MutableEntities
         public FieldDescriptorCollection FieldDescriptors { get { return _fieldDescriptors; } }
 
         public T[] ToArray() { return this.ToList().ToArray(); }
-        public Act.Framework.Entities.Entity GetEntity(int index) { return this[index]; }
 
         protected override object AddNewCore()
         {

@@ -41,12 +41,6 @@ namespace Act.Framework.Database
         public string Title { get { return DisplayName; } }
     }
 
-    [AttributeUsage(AttributeTargets.All)]
-    public partial class DefaultValueAttribute : Attribute
-    {
-        public DefaultValueAttribute(object value) { Value = value; }
-        public object Value { get; }
-    }
 }
 
 namespace Act.Framework.MutableEntities

@@ -67,13 +67,6 @@ namespace Act.Framework.Activities
         public Guid AccessorID { get { var u = Mgr.Framework.Users.GetUser(AccessorName); return u == null ? Guid.Empty : u.ID; } }
     }
 
-    public partial class ActivityManager
-    {
-        public ActivityList GetActivitiesForContact(Act.Framework.Contacts.Contact contact, FirstInstanceRestriction restriction)
-        {
-            return GetActivitiesForContact(null, null, contact, restriction);
-        }
-    }
 }
 
 namespace Act.Framework.Histories
@@ -84,13 +77,6 @@ namespace Act.Framework.Histories
     }
 }
 
-namespace Act.Framework.Database
-{
-    public partial class FieldDescriptor
-    {
-        public bool IsCustom { get { return IsCustomField; } }
-    }
-}
 
 namespace Act.Framework.Synchronization
 {
@@ -102,30 +88,13 @@ namespace Act.Framework.Synchronization
 
 namespace Act.Framework.CustomEntities
 {
-    public partial class CustomSubEntity
-    {
-        public Guid RecordManagerID { get { var u = OwnerUser; return u == null ? Guid.Empty : u.ID; } }
-    }
-
-    public partial class CustomEntityAccessorFieldDescriptor : CustomEntityFieldDescriptor
-    {
-        internal CustomEntityAccessorFieldDescriptor(System.Data.DataColumn c) : base(c) { }
-    }
 }
 
-namespace Act.Framework.Users
-{
-    public partial class UserManager
-    {
-        public User GetUser(Guid id) { return ById(id); }
-    }
-}
 
 namespace Act.Framework.Contacts
 {
     public partial class Contact
     {
-        public Act.Framework.MutableEntities.MutableEntity.FieldCollection ContactFields { get { return Fields; } }
     }
 
     public partial class ContactAccessorFieldDescriptor : ContactFieldDescriptor
@@ -136,8 +105,6 @@ namespace Act.Framework.Contacts
 
 namespace Act.Framework.ComponentModel
 {
-    /// <summary>A check box bound to a company field.</summary>
-    public partial class CompanyCheckBox : CheckBox { }
 
     /// <summary>Shows a contact list component by name in property grids.</summary>
     public partial class ContactListComponentReferenceConverter : ReferenceConverter
@@ -148,8 +115,6 @@ namespace Act.Framework.ComponentModel
 
 namespace Act.Framework.ComponentModel.Core
 {
-    /// <summary>A component holding a list of custom entity records.</summary>
-    public partial class CustomEntityListComponent : Component { }
 }
 
 namespace Act.Shared.Diagnostics
@@ -162,16 +127,10 @@ namespace Act.Shared.Diagnostics
 
 namespace Act.UI
 {
-    public enum RegisterType { Normal, Toolbar, Menu }
 
     public static partial class Globals
     {
         /// <summary>The folder the host program runs from.</summary>
         public static string ProgramFilesFolder { get { return AppDomain.CurrentDomain.BaseDirectory; } }
-    }
-
-    public partial class ActApplication
-    {
-        public void RegisterCommand(string command, CommandHandler handler, RegisterType type) { RegisterCommand(command, handler); }
     }
 }
