@@ -31,6 +31,15 @@ namespace ActHost
                 else pluginFiles.Add(Path.GetFullPath(a));
             }
 
+            // A plug-in's own libraries sit beside it; they are found there when the host's folder lacks them.
+            AppDomain.CurrentDomain.AssemblyResolve += (s, e) =>
+            {
+                string file = new AssemblyName(e.Name).Name + ".dll";
+                foreach (string dir in pluginFiles.Select(Path.GetDirectoryName).Distinct())
+                    if (File.Exists(Path.Combine(dir, file))) return Assembly.LoadFrom(Path.Combine(dir, file));
+                return null;
+            };
+
             Application.EnableVisualStyles();
             var app = new ActApplication();
             var plugins = new List<IPlugin>();
