@@ -297,12 +297,26 @@ namespace Act.Framework.Activities
         private readonly ActFramework _fwk;
         internal ActivityResourceManager(ActFramework fwk) { _fwk = fwk; }
 
-        public string[] GetResources()
+        public Act.Framework.ActivityResources.ActivityResourceCollection GetResources()
         {
-            if (!_fwk.Store.HasTable("ActivityResource")) return new string[0];
-            return _fwk.Store.Table("ActivityResource").Rows.Cast<DataRow>().Select(r => Convert.ToString(r["NAME"])).ToArray();
+            var list = new Act.Framework.ActivityResources.ActivityResourceCollection();
+            if (_fwk.Store.HasTable("ActivityResource"))
+                list.AddRange(_fwk.Store.Table("ActivityResource").Rows.Cast<DataRow>().Select(r => new Act.Framework.ActivityResources.ActivityResource(Convert.ToString(r["NAME"]))));
+            return list;
         }
     }
+}
+
+namespace Act.Framework.ActivityResources
+{
+    public partial class ActivityResource
+    {
+        internal ActivityResource(string name) { Name = name; }
+        public string Name { get; }
+        public override string ToString() { return Name; }
+    }
+
+    public partial class ActivityResourceCollection : List<ActivityResource> { }
 }
 
 namespace Act.Framework.Histories
