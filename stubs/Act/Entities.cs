@@ -80,7 +80,6 @@ namespace Act.Framework.MutableEntities
             OnUpdated(isNew, before);
             fwk.Store.Save();
             Updated?.Invoke();
-            fwk.RaiseRecordChanged(this, isNew ? "Created" : "Updated");
         }
 
         /// <summary>Hook for linked records written with the record (e.g. a sub-entity's parents).</summary>
@@ -96,7 +95,6 @@ namespace Act.Framework.MutableEntities
             fwk.Store.RemoveLinks(id);
             fwk.Store.Save();
             Deleted?.Invoke(this, EventArgs.Empty);
-            fwk.RaiseRecordChanged(this, "Deleted");
         }
 
         public void CancelUpdate() { Fields.Pending.Clear(); }

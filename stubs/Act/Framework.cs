@@ -10,24 +10,12 @@ namespace Act.Framework
 {
     public enum DatabaseLockReason { SynchronousOperation, SaveActDatabase, Backup, Restore, Maintenance, SchemaChange, CustomTool, Design, Explicit, Import }
 
-    public partial class ActFramework : IDisposable
+    public partial class ActFramework
     {
         internal ActStore Store;
         private Act.Framework.Users.User _currentUser;
 
         public ActFramework() { }
-
-        public event EventHandler AfterLogon;
-        public event EventHandler BeforeLogoff;
-        public event EventHandler DatabaseLoggedOff;
-
-        /// <summary>Raised after a record is created, updated or deleted (the string says which).</summary>
-        internal event Action<Act.Framework.MutableEntities.MutableEntity, string> RecordChanged;
-
-        internal void RaiseRecordChanged(Act.Framework.MutableEntities.MutableEntity e, string how)
-        {
-            RecordChanged?.Invoke(e, how);
-        }
 
         public bool IsLoggedOn { get { return Store != null; } }
         public string DatabaseName { get { return Store == null ? null : Path.GetFileNameWithoutExtension(Store.FilePath); } }
@@ -125,20 +113,15 @@ namespace Act.Framework
                 throw new InvalidLogonException("The user name or password is not valid for " + databaseFile + ".");
             }
             _currentUser = user;
-            AfterLogon?.Invoke(this, EventArgs.Empty);
         }
 
         public void LogOff()
         {
             if (!IsLoggedOn) return;
-            BeforeLogoff?.Invoke(this, EventArgs.Empty);
             Store.Save();
             Store = null;
             _currentUser = null;
-            DatabaseLoggedOff?.Invoke(this, EventArgs.Empty);
         }
-
-        public void Dispose() { LogOff(); }
     }
 
     public partial class InvalidLogonException : Exception
