@@ -78,14 +78,15 @@ namespace Act.UI.Core
             ToolTip = toolTip;
         }
 
-        public CommandBarButton(string name, string text, string toolTip, string command, Icon icon, Icon bigIcon)
+        public CommandBarButton(string name, string text, string toolTip, string command, Image image, Image largeImage)
             : this(name, text, toolTip, command)
         {
-            Image = icon != null ? icon.ToBitmap() : bigIcon != null ? bigIcon.ToBitmap() : null;
+            Image = image ?? largeImage;
+            LargeImage = largeImage;
         }
 
         public CommandBarButton(string name, string text, string toolTip, string command, Icon icon, ItemDisplayStyle displayStyle, bool beginGroup)
-            : this(name, text, toolTip, command, icon, null)
+            : this(name, text, toolTip, command, icon == null ? null : icon.ToBitmap(), null)
         {
             DisplayStyle = displayStyle;
             BeginGroup = beginGroup;
