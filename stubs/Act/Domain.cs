@@ -114,7 +114,7 @@ namespace Act.Framework.Companies
         public CompanyFieldDescriptor[] GetCompanyFieldDescriptors() { return AllDescriptors().Cast<CompanyFieldDescriptor>().ToArray(); }
         public CompanyList GetCompanies(SortCriteria[] sorts) { return new CompanyList(this, Query(null, sorts, null)); }
         public CompanyList GetCompanies(SortCriteria[] sorts, IFilterCriteria[] filters) { return new CompanyList(this, Query(null, sorts, filters)); }
-        public CompanyList GetCompaniesByID(SortCriteria[] sorts, Guid[] ids) { return new CompanyList(this, SortCriteria.Sort(ByIds(ids), sorts)); }
+        public CompanyList GetCompaniesByID([System.Runtime.InteropServices.Optional] SortCriteria[] sorts, Guid[] ids) { return new CompanyList(this, SortCriteria.Sort(ByIds(ids), sorts)); }
         public Company CreateCompany() { return Create(); }
     }
 }
@@ -160,7 +160,7 @@ namespace Act.Framework.Groups
         public GroupFieldDescriptor[] GetGroupFieldDescriptors() { return AllDescriptors().Cast<GroupFieldDescriptor>().ToArray(); }
         public GroupList GetGroups(SortCriteria[] sorts) { return new GroupList(this, Query(null, sorts, null)); }
         public GroupList GetGroups(SortCriteria[] sorts, IFilterCriteria[] filters) { return new GroupList(this, Query(null, sorts, filters)); }
-        public GroupList GetGroupsByID(SortCriteria[] sorts, Guid[] ids) { return new GroupList(this, SortCriteria.Sort(ByIds(ids), sorts)); }
+        public GroupList GetGroupsByID([System.Runtime.InteropServices.Optional] SortCriteria[] sorts, Guid[] ids) { return new GroupList(this, SortCriteria.Sort(ByIds(ids), sorts)); }
         public Group CreateGroup() { return Create(); }
     }
 }
