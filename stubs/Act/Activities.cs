@@ -62,7 +62,7 @@ namespace Act.Framework
 
 namespace Act.Framework.Activities
 {
-    public enum FirstInstanceRestriction { AllInstances, FirstOnly, FirstOnlyIfScheduler, NoRestriction, Unscheduled }
+    public enum FirstInstanceRestriction { AllInstances, FirstOnly, FirstOnlyIfScheduler, NoRestriction, Unscheduled, WholeOccurrences }
     public enum StandardActivityType { Call = 1, Meeting = 2, ToDo = 3, Personal = 4, Vacation = 5 }
     public enum RecurrenceFrequency { RecurrenceNone, Daily, Weekly, Monthly, Yearly }
     public enum ActivityInvitationStatus { None, Accepted, Declined, Tentative, Pending }
@@ -258,6 +258,11 @@ namespace Act.Framework.Activities
         public ActivityList GetActivityList(object sorts, object filters, DateTime from, DateTime to)
         {
             return new ActivityList(this, Query(InRange(from, to), Sorts(sorts), Filters(filters)));
+        }
+
+        public ActivityList GetActivities(object sorts, object filters, DateTime from, DateTime to, FirstInstanceRestriction restriction, bool includePrivate)
+        {
+            return GetActivityList(sorts, filters, from, to);
         }
 
         public ActivityList GetTaskListItems(object sorts, object filters, DateTime from, DateTime to, params object[] options)

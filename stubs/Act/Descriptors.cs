@@ -258,7 +258,7 @@ namespace Act.Framework.CustomEntities
 
 namespace Act.Framework.Histories
 {
-    public enum HistoryField { ID, Regarding, Details, StartTime, EndTime, OccurDate, Duration, Type, ManageUserName, ManageUserID, CreateDate, EditDate }
+    public enum HistoryField { ID, Regarding, Details, StartTime, EndTime, OccurDate, CompletedDate, Duration, Type, ManageUserName, ManageUserID, CreateDate, EditDate }
 }
 
 namespace Act.Framework.Notes
@@ -281,6 +281,7 @@ namespace Act.Framework
             switch (f)
             {
                 case Act.Framework.Histories.HistoryField.Type: return "HistoryTypeID";
+                case Act.Framework.Histories.HistoryField.CompletedDate: return "StartTime";
                 case Act.Framework.Histories.HistoryField.ManageUserName: return "RECORDMANAGER";
                 case Act.Framework.Histories.HistoryField.CreateDate: return "CREATEDATE";
                 case Act.Framework.Histories.HistoryField.EditDate: return "EDITDATE";

@@ -256,6 +256,15 @@ namespace Act.Framework.Opportunities
 
     public partial class Opportunity
     {
+        /// <summary>Adds and removes contacts of the opportunity by id.</summary>
+        public void UpdateContacts(Guid[] add, Guid[] remove)
+        {
+            var f = Mgr.Framework;
+            foreach (Guid id in remove ?? new Guid[0]) f.Store.Unlink("OpportunityContact", ID, id);
+            foreach (Guid id in add ?? new Guid[0]) f.Store.Link("OpportunityContact", ID, id);
+            f.Store.Save();
+        }
+
         /// <summary>Replaces the opportunity's contacts.</summary>
         public void UpdateContacts(Act.Framework.Contacts.Contact[] contacts)
         {
@@ -273,6 +282,17 @@ namespace Act.Framework.Opportunities
         public event EventHandler OpportunityDeleted;
 
         internal void RaiseAdded(Opportunity o) { AddOpportunity?.Invoke(o.Name, o.ID); }
+
+        /// <summary>A new open opportunity in the stage, closing on the date; saved by its Update.</summary>
+        public Opportunity CreateOpportunity(string name, OpportunityStatus status, Stage stage, DateTime estimatedClose, bool isPrivate)
+        {
+            Opportunity o = CreateOpportunity();
+            o.Fields["NAME"] = name;
+            o.Status = status;
+            if (stage != null) o.Stage = stage;
+            o.EstimatedCloseDate = estimatedClose;
+            return o;
+        }
         internal void RaiseDeleted(Opportunity o) { OpportunityDeleted?.Invoke(o, EventArgs.Empty); }
     }
 }

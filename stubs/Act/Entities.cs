@@ -209,7 +209,8 @@ namespace Act.Framework.MutableEntities
             return string.Equals(f.ColumnName, name, StringComparison.OrdinalIgnoreCase)
                 || string.Equals(f.DisplayName, name, StringComparison.OrdinalIgnoreCase)
                 || string.Equals(f.Name, name, StringComparison.OrdinalIgnoreCase)
-                || string.Equals(f.TableName + "." + f.DisplayName, name, StringComparison.OrdinalIgnoreCase);
+                || string.Equals(f.TableName + "." + f.DisplayName, name, StringComparison.OrdinalIgnoreCase)
+                || string.Equals(f.Alias, name, StringComparison.OrdinalIgnoreCase);
         }
 
         internal FieldDescriptor FindDescriptor(string name)

@@ -77,6 +77,8 @@ namespace Act.Framework
                         store.AddColumn(table[0], names[0], names[1], nameAndType.Length > 1 ? Type.GetType("System." + nameAndType[1]) : typeof(string));
                 }
             }
+            DataColumn fullName = store.Table("Contact").Columns["NAME"];
+            if (fullName.ExtendedProperties["Alias"] == null) fullName.ExtendedProperties["Alias"] = "FULLNAME";
             Store = store;
             Contacts = new Act.Framework.Contacts.ContactManager(this);
             Companies = new Act.Framework.Companies.CompanyManager(this);

@@ -195,6 +195,17 @@ namespace Act.Framework.Lookups
 
         public CriteriaColumn GetCriteriaColumn(FieldDescriptor fd) { return new CriteriaColumn(fd); }
 
+        /// <summary>The column of a table ("TBL_CONTACT" or "Contact") by column name, display name or alias.</summary>
+        public CriteriaColumn GetCriteriaColumn(string table, string column, bool isRealName)
+        {
+            string t = table.StartsWith("TBL_", StringComparison.OrdinalIgnoreCase) ? table.Substring(4) : table;
+            MutableEntityManager m = new[] { (MutableEntityManager)_fwk.Contacts, _fwk.Companies, _fwk.Groups, _fwk.Opportunities }
+                .FirstOrDefault(x => string.Equals(x.TableName, t, StringComparison.OrdinalIgnoreCase));
+            FieldDescriptor fd = m == null ? null : m.FindDescriptor(column);
+            if (fd == null) throw new CriteriaValidationException("No field " + column + " in " + table);
+            return new CriteriaColumn(fd);
+        }
+
         private static void Validate(Criteria[] criteria)
         {
             if (criteria == null || criteria.Length == 0) throw new CriteriaValidationException("The lookup has no criteria.");
