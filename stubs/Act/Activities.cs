@@ -62,7 +62,7 @@ namespace Act.Framework
 
 namespace Act.Framework.Activities
 {
-    public enum FirstInstanceRestriction { AllInstances, FirstOnly, FirstOnlyIfScheduler, NoRestriction, Unscheduled, WholeOccurrences }
+    public enum FirstInstanceRestriction { AllInstances, FirstOnly, FirstOnlyIfScheduler, NoRestriction, Unscheduled, WholeOccurrences, None = AllInstances }
     public enum StandardActivityType { Call = 1, Meeting = 2, ToDo = 3, Personal = 4, Vacation = 5 }
     public enum RecurrenceFrequency { RecurrenceNone, Daily, Weekly, Monthly, Yearly }
     public enum ActivityInvitationStatus { None, Accepted, Declined, Tentative, Pending }

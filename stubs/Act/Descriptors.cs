@@ -13,7 +13,9 @@ namespace Act.Framework.Database
         Character, Memo, Date, DateTime, Time, Boolean, Long, Double, Decimal, Money, Currency, Number, Percent,
         Phone, Email, URL, Url, Initials, User, Annual, YesNo, Picture, TrackedDateTime, Guid, Uniqueidentifier,
         Address, Contact, Company, Group, Opportunity, Byte, Short, Integer, Float, Character_Fixed,
-        ACTURL, AutoLookup, Flag, Numeric, TrackedCharacter, String, Enum, Binary, ACTMemo, Note, ExchangeID, ACTImage
+        ACTURL, AutoLookup, Flag, Numeric, TrackedCharacter, String, Enum, Binary, ACTMemo, Note, ExchangeID, ACTImage,
+        LongString, Object, LargeNumeric, Unknown, DateTime5, AutoIncrement, Int1, Int2, Int4, Rating, Char, Lookup, Calendar, TimeLess,
+        Blob, BlobLoc, CheckBox, TimeSpan
     }
 
     /// <summary>One column of a record table; a PropertyDescriptor so lists can bind to it. A descriptor made with

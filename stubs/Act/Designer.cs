@@ -12,7 +12,12 @@ using Act.Shared.Collections;
 
 namespace Act.Framework
 {
-    public enum RecordType { Contact, Company, Group, Opportunity, History, Note, Activity, User, CustomEntity }
+    public enum RecordType
+    {
+        Contact, Company, Group, Opportunity, History, Note, Activity, User, CustomEntity, Product, OpportunityPerson,
+        rtContact = Contact, rtCompany = Company, rtGroup = Group, rtProduct = Product, rtOpportunityPerson = OpportunityPerson,
+        Contacts = Contact, Companies = Company, Groups = Group, Opportunities = Opportunity
+    }
 
     public partial class ActFramework
     {
@@ -210,7 +215,7 @@ namespace Act.Framework.Users
 
 namespace Act.Framework.SupplementalFiles
 {
-    public enum AttachmentMate { LocalFile, Shortcut }
+    public enum AttachmentMate { LocalFile, Shortcut, File = LocalFile }
 
     public partial class Attachment
     {

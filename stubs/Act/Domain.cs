@@ -167,7 +167,7 @@ namespace Act.Framework.Groups
 
 namespace Act.Framework.Opportunities
 {
-    public enum OpportunityStatus { Open = 0, Closed_Won = 1, Won = 1, Closed_Lost = 2, Lost = 2, Inactive = 3 }
+    public enum OpportunityStatus { Open = 0, Closed_Won = 1, Won = 1, Closed_Lost = 2, Lost = 2, Inactive = 3, Pending = 4 }
     public enum ProcessStatus { Active = 0, Inactive = 1 }
 
     public partial class Opportunity : MutableEntity

@@ -8,7 +8,7 @@ using Act.Framework.Database;
 
 namespace Act.Framework
 {
-    public enum DatabaseLockReason { SynchronousOperation, SaveActDatabase, Backup, Restore, Maintenance, SchemaChange, CustomTool, Design, Explicit, Import }
+    public enum DatabaseLockReason { SynchronousOperation, SaveActDatabase, Backup, Restore, Maintenance, SchemaChange, CustomTool, Design, Explicit, Import, Administration, ReImportSchema }
 
     public partial class ActFramework
     {

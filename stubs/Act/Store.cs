@@ -61,20 +61,29 @@ namespace Act.Framework
                 case Act.Framework.Database.FieldDataType.DateTime:
                 case Act.Framework.Database.FieldDataType.Time:
                 case Act.Framework.Database.FieldDataType.TrackedDateTime:
-                case Act.Framework.Database.FieldDataType.Annual: return typeof(DateTime);
+                case Act.Framework.Database.FieldDataType.Annual:
+                case Act.Framework.Database.FieldDataType.DateTime5:
+                case Act.Framework.Database.FieldDataType.Calendar: return typeof(DateTime);
                 case Act.Framework.Database.FieldDataType.Boolean:
-                case Act.Framework.Database.FieldDataType.YesNo: return typeof(bool);
+                case Act.Framework.Database.FieldDataType.YesNo:
+                case Act.Framework.Database.FieldDataType.CheckBox: return typeof(bool);
                 case Act.Framework.Database.FieldDataType.Long:
                 case Act.Framework.Database.FieldDataType.Number:
                 case Act.Framework.Database.FieldDataType.Integer:
                 case Act.Framework.Database.FieldDataType.Short:
-                case Act.Framework.Database.FieldDataType.Byte: return typeof(int);
+                case Act.Framework.Database.FieldDataType.Byte:
+                case Act.Framework.Database.FieldDataType.Int1:
+                case Act.Framework.Database.FieldDataType.Int2:
+                case Act.Framework.Database.FieldDataType.Int4:
+                case Act.Framework.Database.FieldDataType.AutoIncrement:
+                case Act.Framework.Database.FieldDataType.Rating: return typeof(int);
                 case Act.Framework.Database.FieldDataType.Double:
                 case Act.Framework.Database.FieldDataType.Float:
                 case Act.Framework.Database.FieldDataType.Percent: return typeof(double);
                 case Act.Framework.Database.FieldDataType.Decimal:
                 case Act.Framework.Database.FieldDataType.Money:
-                case Act.Framework.Database.FieldDataType.Currency: return typeof(decimal);
+                case Act.Framework.Database.FieldDataType.Currency:
+                case Act.Framework.Database.FieldDataType.LargeNumeric: return typeof(decimal);
                 case Act.Framework.Database.FieldDataType.Guid:
                 case Act.Framework.Database.FieldDataType.Uniqueidentifier: return typeof(Guid);
                 default: return typeof(string);
