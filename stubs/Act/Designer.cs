@@ -12,7 +12,12 @@ using Act.Shared.Collections;
 
 namespace Act.Framework
 {
-    public enum RecordType { Contact, Company, Group, Opportunity, History, Note, Activity, User, CustomEntity }
+    public enum RecordType
+    {
+        Contact, Company, Group, Opportunity, History, Note, Activity, User, CustomEntity, Product, OpportunityPerson,
+        rtContact = Contact, rtCompany = Company, rtGroup = Group, rtProduct = Product, rtOpportunityPerson = OpportunityPerson,
+        Contacts = Contact, Companies = Company, Groups = Group, Opportunities = Opportunity
+    }
 
     public partial class ActFramework
     {
@@ -102,8 +107,8 @@ namespace Act.Framework.Database
 
     public partial class FieldDescriptor
     {
-        public bool AllowEmpty { get { return Column == null || Column.AllowDBNull; } }
-        public bool IsTracked { get { return ACTFieldType == FieldDataType.TrackedDateTime || ACTFieldType == FieldDataType.TrackedCharacter; } }
+        public bool AllowEmpty { get { return Column == null || Column.AllowDBNull; } set { if (Column != null) Column.AllowDBNull = value; } }
+        public bool IsTracked { get { return ACTFieldType == FieldDataType.TrackedDateTime || ACTFieldType == FieldDataType.TrackedCharacter || (Column != null && Column.ExtendedProperties["Tracked"] as string == "true"); } set { if (Column != null) Column.ExtendedProperties["Tracked"] = value ? "true" : "false"; } }
         public bool IsRelatedEntityField { get { return Column != null && Column.ExtendedProperties["Related"] as string == "true"; } }
 
         public bool CanBindTo(Act.Framework.PickLists.PickListType type)
@@ -113,20 +118,17 @@ namespace Act.Framework.Database
         }
 
         /// <summary>Size, precision and default of the column, as the attributes the parts read.</summary>
-        public override AttributeCollection Attributes
+        private List<Attribute> ColumnAttributes()
         {
-            get
+            var list = new List<Attribute>();
+            if (Column != null)
             {
-                var list = new List<Attribute>();
-                if (Column != null)
-                {
-                    if (Column.DataType == typeof(string)) list.Add(new Act.Framework.MutableEntities.StringSizeAttribute(Column.MaxLength));
-                    if (Column.DataType == typeof(decimal)) list.Add(new Act.Framework.MutableEntities.DecimalPrecisionAttribute(
-                        Column.ExtendedProperties["PrecisionLeft"] is string l ? int.Parse(l) : 16, Column.ExtendedProperties["PrecisionRight"] is string r ? int.Parse(r) : 2));
-                    if (!(Column.DefaultValue is DBNull)) list.Add(new Act.Framework.MutableEntities.DefaultFieldValueAttribute(Column.DefaultValue));
-                }
-                return new AttributeCollection(list.ToArray());
+                if (Column.DataType == typeof(string)) list.Add(new Act.Framework.MutableEntities.StringSizeAttribute(Column.MaxLength));
+                if (Column.DataType == typeof(decimal)) list.Add(new Act.Framework.MutableEntities.DecimalPrecisionAttribute(
+                    Column.ExtendedProperties["PrecisionLeft"] is string l ? int.Parse(l) : 16, Column.ExtendedProperties["PrecisionRight"] is string r ? int.Parse(r) : 2));
+                if (!(Column.DefaultValue is DBNull)) list.Add(new Act.Framework.MutableEntities.DefaultFieldValueAttribute(Column.DefaultValue));
             }
+            return list;
         }
     }
 }
@@ -213,7 +215,7 @@ namespace Act.Framework.Users
 
 namespace Act.Framework.SupplementalFiles
 {
-    public enum AttachmentMate { LocalFile, Shortcut }
+    public enum AttachmentMate { LocalFile, Shortcut, File = LocalFile }
 
     public partial class Attachment
     {
@@ -259,6 +261,15 @@ namespace Act.Framework.Opportunities
 
     public partial class Opportunity
     {
+        /// <summary>Adds and removes contacts of the opportunity by id.</summary>
+        public void UpdateContacts(Guid[] add, Guid[] remove)
+        {
+            var f = Mgr.Framework;
+            foreach (Guid id in remove ?? new Guid[0]) f.Store.Unlink("OpportunityContact", ID, id);
+            foreach (Guid id in add ?? new Guid[0]) f.Store.Link("OpportunityContact", ID, id);
+            f.Store.Save();
+        }
+
         /// <summary>Replaces the opportunity's contacts.</summary>
         public void UpdateContacts(Act.Framework.Contacts.Contact[] contacts)
         {
@@ -276,6 +287,17 @@ namespace Act.Framework.Opportunities
         public event EventHandler OpportunityDeleted;
 
         internal void RaiseAdded(Opportunity o) { AddOpportunity?.Invoke(o.Name, o.ID); }
+
+        /// <summary>A new open opportunity in the stage, closing on the date; saved by its Update.</summary>
+        public Opportunity CreateOpportunity(string name, OpportunityStatus status, Stage stage, DateTime estimatedClose, bool isPrivate)
+        {
+            Opportunity o = CreateOpportunity();
+            o.Fields["NAME"] = name;
+            o.Status = status;
+            if (stage != null) o.Stage = stage;
+            o.EstimatedCloseDate = estimatedClose;
+            return o;
+        }
         internal void RaiseDeleted(Opportunity o) { OpportunityDeleted?.Invoke(o, EventArgs.Empty); }
     }
 }
@@ -339,5 +361,30 @@ namespace Act.Framework.Lookups
         private readonly Func<SortCriteria[], Act.Framework.Companies.CompanyList> _get;
         internal CompanyLookup(Func<SortCriteria[], Act.Framework.Companies.CompanyList> get) { _get = get; }
         public Act.Framework.Companies.CompanyList GetCompanies(SortCriteria[] sorts) { return _get(sorts); }
+    }
+}
+
+namespace Act.Framework.Database
+{
+    public partial class FieldDescriptor
+    {
+        public new FieldAttributeCollection Attributes
+        {
+            get
+            {
+                var list = ColumnAttributes();
+                if (Column != null)
+                {
+                    string pl = Column.ExtendedProperties["PickList"] as string;
+                    if (pl != null)
+                    {
+                        Func<string, bool> flag = k => Column.ExtendedProperties[k] as string == "true";
+                        list.Add(new PickListAttribute(new Act.Framework.PickLists.PickList(pl, new Act.Framework.PickLists.PickListItem[0], Act.Framework.PickLists.PickListType.Character),
+                            flag("LimitToList"), flag("MultiSelect"), flag("TypeAhead"), flag("ShowDescription")));
+                    }
+                }
+                return new FieldAttributeCollection(this, list.ToArray());
+            }
+        }
     }
 }
