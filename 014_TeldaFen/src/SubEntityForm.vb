@@ -46,7 +46,7 @@ Public Class SubEntityForm
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
-        Me.StartPosition = Windows.Forms.FormStartPosition.CenterScreen
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
 
         Me._MetadataManager = MetadataManager
         Me._CustomTable = CustomTable
@@ -289,7 +289,7 @@ Public Class SubEntityForm
                     If DesignMode Then
                         Me.SuspendLayout()
                         btnDesignMode.Text = "Exit"
-                        Me.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
+                        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
                         Me.ShowCancelButton = False
                         ' The OK button is hidden in design mode whenever the designer button is
                         ' shown.
@@ -314,7 +314,7 @@ Public Class SubEntityForm
                         ' Recorded before the designer panel width is taken back off.
                         Screen.ScreenSize = Me.Size
                         btnDesignMode.Text = "Design"
-                        Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
+                        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                         Table.CellBorderStyle = TableLayoutPanelCellBorderStyle.None
                         CurrentlySelectedField = Nothing
                         Me.ShowCancelButton = True
@@ -769,7 +769,7 @@ Public Class SubEntityForm
     Private Sub picBackgroundColor_ClickgbBackgroundColor_Click(ByVal sender As Object, ByVal e As EventArgs) Handles gbBackgroundColor.Click, picBackgroundColor.Click
         Dim c As New ColorDialog
         c.Color = picBackgroundColor.BackColor
-        If c.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        If c.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
             picBackgroundColor.BackColor = c.Color
             Table.BackColor = c.Color
             ' The Screen is updated as well, so the colour is stored with the layout.
@@ -781,7 +781,7 @@ Public Class SubEntityForm
     Private Sub btnAddImage_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAddImage.Click
         Dim ofd As New OpenFileDialog
         ofd.Filter = "Pictures|*.gif;*.png;*.jpg|All Files|*.*"
-        If ofd.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        If ofd.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
 
             ' Image.FromFile keeps the file open for the life of the image.
             Dim NewImage As Image = Drawing.Image.FromFile(ofd.FileName)
@@ -829,7 +829,7 @@ Public Class SubEntityForm
     End Sub
 
     Private Sub btnEditScript_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnEditScript.Click
-        If MetadataManager.ContainsFeature(Features.Scripting) Then
+        If MetadataManager.ContainsFeature(Globals.Features.Scripting) Then
             Dim screeneditor As New ScriptEditor(MetadataManager)
             Dim script As TeldaFen.Scripting.Script = MetadataManager.ScriptManager.Script(Screen)
 
@@ -907,7 +907,7 @@ Public Class SubEntityForm
                                 ' Setting DialogResult to None keeps the dialog open when the
                                 ' script cancels the close.
                                 If args.Cancel Then
-                                    Me.DialogResult = Windows.Forms.DialogResult.None
+                                    Me.DialogResult = System.Windows.Forms.DialogResult.None
                                     Exit Sub
                                 End If
                             Catch ex As Exception
@@ -944,7 +944,7 @@ Public Class SubEntityForm
                         End Try
 
                     Else
-                        Me.DialogResult = Windows.Forms.DialogResult.None
+                        Me.DialogResult = System.Windows.Forms.DialogResult.None
                         MsgBox("You cannot save this record until you fix all errors.  Look for the red circle next to fields.", MsgBoxStyle.Information)
                     End If
 
@@ -983,7 +983,7 @@ Public Class SubEntityForm
                     Dim args As New ScriptOnBeforeCloseEventArgs("Cancel", False)
                     ScreenScript.OnBeforeClose(args)
                     If args.Cancel Then
-                        Me.DialogResult = Windows.Forms.DialogResult.None
+                        Me.DialogResult = System.Windows.Forms.DialogResult.None
                         Exit Sub
                     End If
                 Catch ex As Exception
