@@ -29,7 +29,7 @@ namespace TeldaFen.Layout
             // come back empty.
             try
             {
-                List<TeldaFen.Grid.CustomTable> list = TeldaFen.Grid.MetaDataManager.Instance.CTM.CustomTables;
+                List<TeldaFen.CustomTable> list = TeldaFen.MetaDataManager.Instance.CTM.CustomTables;
 
                 if (list != null)
                 {

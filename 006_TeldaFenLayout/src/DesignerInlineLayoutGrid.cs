@@ -47,9 +47,9 @@ namespace TeldaFen.Layout
 
             // Matching ignores case. If nothing matches, tab is null and is passed on as is. A
             // null CustomTableName throws here, and OnLoad reports it.
-            var tab = TeldaFen.Grid.MetaDataManager.Instance.CTM.CustomTables.FirstOrDefault(o => o.Name.ToLower() == CustomTableName.ToLower());
+            var tab = TeldaFen.MetaDataManager.Instance.CTM.CustomTables.FirstOrDefault(o => o.Name.ToLower() == CustomTableName.ToLower());
 
-            _designerGridView = new DesignerGridView(tab, TeldaFen.Grid.MetaDataManager.Instance, gridLinkType, LayoutType)
+            _designerGridView = new DesignerGridView(tab, TeldaFen.MetaDataManager.Instance, gridLinkType, LayoutType)
             {
                 Dock = DockStyle.Fill
             };
@@ -83,7 +83,7 @@ namespace TeldaFen.Layout
                 string message;
 
                 message = error.ToString();
-                MessageBox.Show(message, TeldaFen.Grid.Constants.COMPANYNAME, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(message, TeldaFen.Constants.COMPANYNAME, MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
 
 

@@ -9,12 +9,8 @@ using Act.UI;
 using Act.UI.PickList;
 using Act.Windows.Forms;
 using Act.Win;
-using Act.Data.ActDb;
 
 using KGI.EMail.Manager;
-using KGI.EMail.Service;
-using KGI.Victory.Common.DBGateway;
-using KGI.Victory.Common.Log;
 
 namespace TeldaFen.Grid
 {

@@ -8,7 +8,6 @@ using Act.Framework.Database;
 using Infragistics.Win.UltraWinProgressBar;
 using Act.Framework.Contacts;
 using Act.Framework.Companies;
-using Granite.Common;
 
 namespace TeldaFen.Grid
 {
@@ -17,7 +16,7 @@ namespace TeldaFen.Grid
     /// </summary>
     class FormatForACT
     {
-        public FieldClass CustomTableFieldClass { get; set; }
+        public Field CustomTableFieldClass { get; set; }
         public DBFieldDescriptor ActField { get; set; }
     }
 

@@ -7,7 +7,6 @@ using System.Windows.Forms;
 
 using Infragistics.Win.UltraWinGrid;
 
-using C1.Win.C1FlexGrid;
 
 using DevExpress.XtraEditors.Repository;
 using DevExpress.XtraGrid.Columns;
@@ -18,7 +17,6 @@ using KQC.Logging;
 using TeldaFen.Grid.Settings;
 using TeldaFen.Grid.Enums;
 using TeldaFen.Grid.Forms;
-using TeldaFen.Licensing;
 
 using TeldaFen.Core.Lookups;
 using DevExpress.XtraBars;
@@ -45,7 +43,7 @@ namespace TeldaFen.Grid.Controls
         private MutableEntityFieldDescriptor FindColumnInformationByGridType(CustomizeColumnsObject c, string column)
         {
             List<MutableEntityFieldDescriptor> fields = null;
-            CustomTable table = tri.CustomTables.Where((x) => x.Name == column).FirstOrDefault();
+            CustomTable table = _tableManager.CustomTables.Where((x) => x.Name == column).FirstOrDefault();
             // The custom table must exist even when the column belongs to a contact, group,
             // company or opportunity, otherwise this throws.
             if (table == null)
@@ -56,19 +54,19 @@ namespace TeldaFen.Grid.Controls
             }
             else if (c.RecordType == CRecordType.Contact)
             {
-                fields = this.tri.ContactFields;
+                fields = this._tableManager.ContactFields;
             }
             else if (c.RecordType == CRecordType.Group)
             {
-                fields = this.tri.GroupFields;
+                fields = this._tableManager.GroupFields;
             }
             else if (c.RecordType == CRecordType.Company)
             {
-                fields = this.tri.CompanyFields;
+                fields = this._tableManager.CompanyFields;
             }
             else if (c.RecordType == CRecordType.Opporunity)
             {
-                fields = this.tri.OpportunityFields;
+                fields = this._tableManager.OpportunityFields;
             }
             // Returns null when no field on the chosen entity has the saved name, so a renamed or
             // deleted field is skipped by the caller.
@@ -80,7 +78,7 @@ namespace TeldaFen.Grid.Controls
         /// </summary>
         public void LoadGridColumns(GridColumnPreferences c, GridView e, string tableName)
         {
-            trh.Debug("Loading grid columns for table: " + tableName);
+            logger.Debug("Loading grid columns for table: " + tableName);
             // Both checks return before the columns are cleared, so the grid keeps its previous
             // columns.
             if (string.IsNullOrEmpty(tableName))
@@ -90,7 +88,7 @@ namespace TeldaFen.Grid.Controls
             // The columns and the relationship map are rebuilt on every load, so repeated reloads
             // neither duplicate columns nor keep relationships of removed ones.
             e.Columns.Clear();
-            this.TableRelationships = new Dictionary<string, Relationship>();
+            this.RelationshipsDictionary = new Dictionary<string, Relationship>();
             foreach (CustomizeColumnsObject x in c.Columns)
             {
                 MutableEntityFieldDescriptor col = FindColumnInformationByGridType(x, tableName);
@@ -112,7 +110,7 @@ namespace TeldaFen.Grid.Controls
 
                 // The name joins record type, table and field, e.g. "Contact.Contacts.City", so
                 // equal field names from different entities stay distinct.
-                int index = e.Columns.Add(new GridColumn
+                int index = e.Columns.Add(new DevExpress.XtraGrid.Columns.GridColumn
                 {
                     Caption = col.Title,
                     FieldName = sFieldName.Trim(),
@@ -125,7 +123,7 @@ namespace TeldaFen.Grid.Controls
                 // field name makes the Add below throw.
                 Relationship r = _table.Relationships.Where((q) => q.ReferenceName == sFieldName).FirstOrDefault();
                 if (r != null)
-                    this.TableRelationships.Add(sFieldName.Trim(), r);
+                    this.RelationshipsDictionary.Add(sFieldName.Trim(), r);
 
                 if (col.DataType == FieldDataType.Memo)
                 {
@@ -188,64 +186,64 @@ namespace TeldaFen.Grid.Controls
                 return;
             if (!DesignerLicense.Current.IsValid)
             {
-                trh.Log("The grid could not be loaded because no valid license was found.", KQC.Logging.LogLevel.Error);
+                logger.Log("The grid could not be loaded because no valid license was found.", KQC.Logging.LogLevel.Error);
                 return;
             }
             ds = null;
-            tsb.OptionsView.ColumnAutoWidth = true;
+            gridView.OptionsView.ColumnAutoWidth = true;
             this.Refresh();
-            tsa.BeginUpdate();
+            gridControl.BeginUpdate();
             try
             {
                 // After the column dialog the stored layout is not restored, so it cannot
                 // overwrite the columns just chosen; the flag is cleared at the end of the reload.
-                if (!trp)
+                if (!_columnsChosen)
                     LoadLayout();
                 if (GridType == GridLinkType.Tab || GridType == default(GridLinkType))
                 {
                     // With no open document outside the list view there is no current record to
                     // filter by.
-                    if (trk != null && trk.ActiveDocument == null && trk.CurrentScreen.ToString() != "ListView")
+                    if (_act != null && _act.ActiveDocument == null && _act.CurrentScreen.ToString() != "ListView")
                         return;
                 }
-                trn = LoadColumnPreferences(TableName);
-                LoadGridColumns(trn, tsb, TableName);
+                _columnPreferences = GetColumnPreferences(TableName);
+                LoadGridColumns(_columnPreferences, gridView, TableName);
                 if (GridType == GridLinkType.List)
                 {
                     // A list grid shows every record of the table; a tab grid shows only those
                     // linked to the current record of its record type.
-                    ds = trg.LookupAllRecords(TableName, trn.Columns);
+                    ds = _lookupEngine.LookupAllRecords(TableName, _columnPreferences.Columns);
                 }
                 else if (GridType == GridLinkType.Tab || GridType == default(GridLinkType))
                 {
-                    if (trj == RecordType.Contact)
+                    if (_recordType == RecordType.Contact)
                     {
                         // Without an application window the current user's own contact is used.
-                        if (trk == null)
-                            ds = trg.LookupRecordsForEntity(TableName, trn?.Columns, GetActApplication().ActFramework.CurrentUser.Contact);
-                        else if (trk.ApplicationState.CurrentContact != null)
-                            ds = trg.LookupRecordsForEntity(TableName, trn.Columns, trk.ApplicationState.CurrentContact);
+                        if (_act == null)
+                            ds = _lookupEngine.LookupRecordsForEntity(TableName, _columnPreferences?.Columns, MetadataManager.ActUI.ActFramework.CurrentUser.Contact);
+                        else if (_act.ApplicationState.CurrentContact != null)
+                            ds = _lookupEngine.LookupRecordsForEntity(TableName, _columnPreferences.Columns, _act.ApplicationState.CurrentContact);
                         else
                             ds = null;
                     }
-                    else if (trj == RecordType.Company)
+                    else if (_recordType == RecordType.Company)
                     {
-                        if (trk.ApplicationState.CurrentCompany != null)
-                            ds = trg.LookupRecordsForEntity(TableName, trn.Columns, trk.ApplicationState.CurrentCompany);
+                        if (_act.ApplicationState.CurrentCompany != null)
+                            ds = _lookupEngine.LookupRecordsForEntity(TableName, _columnPreferences.Columns, _act.ApplicationState.CurrentCompany);
                         else
                             ds = null;
                     }
-                    else if (trj == RecordType.Group)
+                    else if (_recordType == RecordType.Group)
                     {
-                        if (trk.ApplicationState.CurrentGroup != null)
-                            ds = trg.LookupRecordsForEntity(TableName, trn.Columns, trk.ApplicationState.CurrentGroup);
+                        if (_act.ApplicationState.CurrentGroup != null)
+                            ds = _lookupEngine.LookupRecordsForEntity(TableName, _columnPreferences.Columns, _act.ApplicationState.CurrentGroup);
                         else
                             ds = null;
                     }
-                    else if (trj == RecordType.Opportunity)
+                    else if (_recordType == RecordType.Opportunity)
                     {
-                        if (trk.ApplicationState.CurrentOpportunity != null)
-                            ds = trg.LookupRecordsForEntity(TableName, trn.Columns, trk.ApplicationState.CurrentOpportunity);
+                        if (_act.ApplicationState.CurrentOpportunity != null)
+                            ds = _lookupEngine.LookupRecordsForEntity(TableName, _columnPreferences.Columns, _act.ApplicationState.CurrentOpportunity);
                         else
                             ds = null;
                     }
@@ -255,7 +253,7 @@ namespace TeldaFen.Grid.Controls
             {
                 // Any failure clears the grid and is both logged and shown to the user.
                 ds = null;
-                trh.Log("Error Grid View Reload Method:" + ex.ToString(), KQC.Logging.LogLevel.Error);
+                logger.Log("Error Grid View Reload Method:" + ex.ToString(), KQC.Logging.LogLevel.Error);
                 MessageBox.Show(ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
             }
             // Only the first table of the returned data set is bound.
@@ -267,15 +265,15 @@ namespace TeldaFen.Grid.Controls
             // The layout is saved after binding so the file always matches the columns just
             // loaded.
             SaveLayout();
-            tsa.EndUpdate();
-            trp = false;
+            gridControl.EndUpdate();
+            _columnsChosen = false;
             // Lets pending window messages run, which can raise other handlers before this method
             // returns.
             Application.DoEvents();
         }
         private void LoadGridView()
         {
-            tsa.DataSource = trm;
+            gridControl.DataSource = _prefDataTable;
         }
         /// <summary>
         /// Opens a window that lets users select the columns 
@@ -283,21 +281,21 @@ namespace TeldaFen.Grid.Controls
         /// </summary>
         private void SelectColumns_Clicked(object sender, ItemClickEventArgs e)
         {
-            using (CustomizeColumnsForm frm = new CustomizeColumnsForm(tri, _table))
+            using (CustomizeColumnsForm frm = new CustomizeColumnsForm(_tableManager, _table))
             {
                 frm.TableName = this.TableName;
-                frm.lstColumns = trn?.Columns;
+                frm.lstColumns = _columnPreferences?.Columns;
                 // Auto row height defaults to on when no preferences exist yet.
-                frm.RowAutoHeight = trn?.RowAutoHeight ?? true;
+                frm.RowAutoHeight = _columnPreferences?.RowAutoHeight ?? true;
 
                 if (frm.ShowDialog() == DialogResult.OK)
                 {
-                    if (trn == null) trn = new GridColumnPreferences();
-                    trn.Columns = frm.lstColumns;
-                    trn.RowAutoHeight = frm.RowAutoHeight;
+                    if (_columnPreferences == null) _columnPreferences = new GridColumnPreferences();
+                    _columnPreferences.Columns = frm.lstColumns;
+                    _columnPreferences.RowAutoHeight = frm.RowAutoHeight;
                     // Preferences are stored per table, grid type and user.
-                    new ColumnSettingsManager(TableName, GridType, GetActApplication().ActFramework.CurrentUserName).Save(trn);
-                    trp = true;
+                    new ColumnSettingsManager(TableName, GridType, MetadataManager.ActUI.ActFramework.CurrentUserName).SaveConfig(_columnPreferences);
+                    _columnsChosen = true;
 
                     this.ReloadGridView();
                 }
@@ -316,11 +314,11 @@ namespace TeldaFen.Grid.Controls
                 _options.StoreAppearance = true;
                 _options.StoreAllOptions = true;
                 // A failed or empty restore is only logged and leaves the current layout in place.
-                if (!File.Exists(tro))
-                    File.Create(tro);
-                tsb.RestoreLayoutFromXml(tro, _options);
+                if (!File.Exists(configFilepath))
+                    File.Create(configFilepath);
+                gridView.RestoreLayoutFromXml(configFilepath, _options);
             }
-            catch (Exception ex) { trh.Log(ex.Message, KQC.Logging.LogLevel.Error); }
+            catch (Exception ex) { logger.Log(ex.Message, KQC.Logging.LogLevel.Error); }
         }
         /// <summary>
         /// Saves the layout of the grid and sets the toggle buttons
@@ -335,13 +333,13 @@ namespace TeldaFen.Grid.Controls
                 _options.StoreDataSettings = true;
                 _options.StoreAppearance = true;
                 _options.StoreAllOptions = true;
-                tsb.SaveLayoutToXml(tro, _options);
+                gridView.SaveLayoutToXml(configFilepath, _options);
                 // Keeps the toggle buttons in step with the view options just saved.
-                tsx.Checked = tsb.OptionsView.ShowGroupPanel;
-                tsy.Checked = tsb.IsFindPanelVisible;
-                tsz.Checked = tsb.OptionsView.ShowAutoFilterRow;
+                toggleGroupByBoxSwitch.Checked = gridView.OptionsView.ShowGroupPanel;
+                toggleEditSwitch.Checked = gridView.IsFindPanelVisible;
+                toggleAutoHeightSwitch.Checked = gridView.OptionsView.ShowAutoFilterRow;
             }
-            catch (Exception ex) { trh.Log(ex.Message, KQC.Logging.LogLevel.Error); }
+            catch (Exception ex) { logger.Log(ex.Message, KQC.Logging.LogLevel.Error); }
         }
         private void OpenGroupFromBar(object sender, ItemClickEventArgs e)
         {
@@ -373,7 +371,7 @@ namespace TeldaFen.Grid.Controls
             }
             catch (Exception ex)
             {
-                Log("Error in accessing data: OpenGroupFromBar:", ex, Act.Framework.Log.DiagnosticLevel.ErrorLog);
+                Log.WriteToLog("Error in accessing data: OpenGroupFromBar:", ex, Log.DiagnosticLevel.ErrorLog);
             }
             return null;
         }

@@ -9,8 +9,8 @@ using DevExpress.XtraGrid;
 using DevExpress.XtraGrid.Views.Grid;
 using DevExpress.XtraGrid.Views.Grid.ViewInfo;
 using DevExpress.XtraPrinting;
-using EVTAVIK.Email;
 using EVLEVAN.Logging;
+using KGI.Email;
 using TeldaFen.Grid;
 using System;
 using System.Collections;
@@ -52,7 +52,7 @@ public partial class DesignerGridView : UserControl
         }
         // The delegate is copied to a local before the null check, so a handler removed between
         // the check and the call cannot cause a null invocation.
-        DesignerGridView.SubEntityFormClosedEventHandler subEntityClosedEventHandler = this.trx;
+        DesignerGridView.SubEntityFormClosedEventHandler subEntityClosedEventHandler = this.SubEntityFormClosed;
         if (subEntityClosedEventHandler != null)
         {
             subEntityClosedEventHandler(customSubEntity, new SubEntityFormClosedEventArgs(str));
@@ -67,14 +67,14 @@ public partial class DesignerGridView : UserControl
         CustomEntityList<CustomSubEntity> customEntityList;
         // The hit test uses the current mouse position, converted to grid client coordinates,
         // because DoubleClick's EventArgs carries no location.
-        gridHitInfo = (DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo)this.tsb.CalcHitInfo(this.tsb.GridControl.PointToClient(Control.MousePosition));
+        gridHitInfo = (DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo)this.gridView.CalcHitInfo(this.gridView.GridControl.PointToClient(Control.MousePosition));
         // Double-clicks anywhere but a data cell are ignored, such as on headers, group rows or
         // empty space.
         if (!gridHitInfo.InRow || !gridHitInfo.InRowCell)
         {
             return;
         }
-        dataRow = (DataRow)this.tsb.GetFocusedRow();
+        dataRow = (DataRow)this.gridView.GetFocusedRow();
         // Column 0 of each data row is taken as the record's Guid. The lookup returns at most the
         // records matching that single ID.
         customEntityList = ((CustomEntityManager<CustomSubEntity>)this._table.Manager).GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { (Guid)dataRow[0] });
@@ -86,7 +86,7 @@ public partial class DesignerGridView : UserControl
             this.ReloadGridView();
             return;
         }
-        (new UIHelper((MetaDataManager)this._table.Manager)).OpenRecord(this._table, customEntityList, 0, new UIHelper.OpenRecordCallback(this.OpenRecord_Callback), false);
+        (new UIHelper(MetadataManager)).OpenRecord(this._table, customEntityList, 0, new UIHelper.OpenRecordCallback(this.OpenRecord_Callback), false);
     }
 
     [MethodImpl(MethodImplOptions.NoInlining)]
@@ -97,17 +97,17 @@ public partial class DesignerGridView : UserControl
         int[] numArray;
         try
         {
-            this.tsa.BeginUpdate();
+            this.gridControl.BeginUpdate();
             // Nothing happens without a selection. The confirmation is asked only when at least
             // one row is selected, and only Yes proceeds.
-            if (this.tsb.SelectedRowsCount != 0 && MessageHelper.Show(StringTable.defaultInstance.Get<string>(14414), AppInfo.AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
+            if (this.gridView.SelectedRowsCount != 0 && MessageHelper.Show(StringTable.defaultInstance.Get<string>(14414), AppInfo.AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
             {
-                numArray = (int[])this.tsb.GetSelectedRows();
+                numArray = (int[])this.gridView.GetSelectedRows();
                 // All IDs are read from the row handles before any record is deleted.
                 list = new List<Guid>();
                 foreach (int rowHandle in numArray)
                 {
-                    DataRow dataRow = (DataRow)this.tsb.GetDataRow(rowHandle);
+                    DataRow dataRow = (DataRow)this.gridView.GetDataRow(rowHandle);
                     // Here the ID is parsed from its string form, unlike the direct cast used on
                     // double-click.
                     list.Add(new Guid(dataRow[0].ToString()));
@@ -137,7 +137,7 @@ public partial class DesignerGridView : UserControl
         {
             // This runs on every path, including a declined prompt or a failed delete, so
             // EndUpdate always pairs with BeginUpdate.
-            this.tsa.EndUpdate();
+            this.gridControl.EndUpdate();
         }
     }
 
@@ -195,7 +195,7 @@ public partial class DesignerGridView : UserControl
                     {
                         File.Delete(saveFileDialog.FileName);
                     }
-                    this.trh.InfoLog(StringTable.defaultInstance.Get<string>(144822));
+                    this.logger.InfoLog(StringTable.defaultInstance.Get<string>(144822));
                     if (exportFormat == GridExportFormat.XlsxEx)
                     {
                         // WYSIWYG export follows the grid's current layout. TextExportMode.Text
@@ -205,7 +205,7 @@ public partial class DesignerGridView : UserControl
                             ExportType = DevExpress.Export.ExportType.WYSIWYG,
                             TextExportMode = TextExportMode.Text
                         };
-                        this.tsa.ExportToXlsx(saveFileDialog.FileName, xlsxExportOptionsEx);
+                        this.gridControl.ExportToXlsx(saveFileDialog.FileName, xlsxExportOptionsEx);
                     }
                     else if (exportFormat == GridExportFormat.CsvEx)
                     {
@@ -214,7 +214,7 @@ public partial class DesignerGridView : UserControl
                             ExportType = DevExpress.Export.ExportType.WYSIWYG,
                             TextExportMode = TextExportMode.Text
                         };
-                        this.tsa.ExportToCsv(saveFileDialog.FileName, csvExportOptionsEx);
+                        this.gridControl.ExportToCsv(saveFileDialog.FileName, csvExportOptionsEx);
                     }
                     // The written file is opened with the application associated with its
                     // extension.
@@ -248,11 +248,11 @@ public partial class DesignerGridView : UserControl
                     // "a.xls" take the same branch. Any other extension is written as HTML.
                     if (Path.GetExtension(fileName).TrimStart(new char[] { '.' }).ToLower() == StringTable.defaultInstance.Get<string>(14622))
                     {
-                        this.tsb.ExportToXls(fileName);
+                        this.gridView.ExportToXls(fileName);
                     }
                     else
                     {
-                        this.tsb.ExportToHtml(fileName);
+                        this.gridView.ExportToHtml(fileName);
                     }
                     // Mailing is attempted only after the export returned. An exception from the
                     // export skips it.
@@ -260,16 +260,16 @@ public partial class DesignerGridView : UserControl
                 }
                 catch (IOException oException1) when (oException1.Message.Contains(StringTable.defaultInstance.Get<string>(14644)))
                 {
-                    Log.Exception(StringTable.defaultInstance.Get<string>(144868), oException1, Log.DiagnosticLevel.InfoLog);
+                    Log.WriteToLog(StringTable.defaultInstance.Get<string>(144868), oException1, Log.DiagnosticLevel.InfoLog);
                 }
                 catch (IOException oException2)
                 {
-                    Log.Exception(StringTable.defaultInstance.Get<string>(14898), oException2, Log.DiagnosticLevel.ErrorLog);
+                    Log.WriteToLog(StringTable.defaultInstance.Get<string>(14898), oException2, Log.DiagnosticLevel.ErrorLog);
                 }
                 catch (Exception exception1)
                 {
                     Exception exception = exception1;
-                    Log.Exception(StringTable.defaultInstance.Get<string>(15024), exception, Log.DiagnosticLevel.ErrorLog);
+                    Log.WriteToLog(StringTable.defaultInstance.Get<string>(15024), exception, Log.DiagnosticLevel.ErrorLog);
                 }
             }
         }
@@ -302,7 +302,7 @@ public partial class DesignerGridView : UserControl
             Host = str,
             UseDefaultCredentials = false,
             User = (string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15572), ""),
-            Pwd = crypto.Decrypt((string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15596), "")),
+            Pwd = crypto.DecryptStringAES((string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15596), "")),
             Port = Convert.ToInt32(SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15624), StringTable.defaultInstance.Get<string>(15644))),
             Timeout = Convert.ToInt32(SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15652), StringTable.defaultInstance.Get<string>(15678))),
             AlternateView = (string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15686), ""),
@@ -327,8 +327,8 @@ public partial class DesignerGridView : UserControl
             case 1:
                 {
                     emailPackage.SendMode = EmailSendMode.Office365;
-                    emailPackage.Office365AccessToken = crypto.Decrypt((string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15858), ""));
-                    emailPackage.Office365RefreshToken = crypto.Decrypt((string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15890), ""));
+                    emailPackage.Office365AccessToken = crypto.DecryptStringAES((string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15858), ""));
+                    emailPackage.Office365RefreshToken = crypto.DecryptStringAES((string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15890), ""));
                     // The expiry is stored as a tick count and rebuilt with DateTime(long).
                     emailPackage.Office365TokenExpiry = new DateTime(Convert.ToInt64(SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15926), "")));
                     emailPackage.Office365TenantId = (string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15968), "");
@@ -341,8 +341,8 @@ public partial class DesignerGridView : UserControl
             case 2:
                 {
                     emailPackage.SendMode = EmailSendMode.Gmail;
-                    emailPackage.GmailAccessToken = crypto.Decrypt((string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(16030), ""));
-                    emailPackage.GmailRefreshToken = crypto.Decrypt((string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(16054), ""));
+                    emailPackage.GmailAccessToken = crypto.DecryptStringAES((string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(16030), ""));
+                    emailPackage.GmailRefreshToken = crypto.DecryptStringAES((string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(16054), ""));
                     emailPackage.GmailTokenExpiry = new DateTime(Convert.ToInt64(SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(16082), "")));
                     break;
                 }
@@ -369,7 +369,7 @@ public partial class DesignerGridView : UserControl
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void btnMergeWord_ItemClick(object sender, ItemClickEventArgs e)
     {
-        MergeToWordClass mergeToWordClass;
+        MergeToWord mergeToWordClass;
         ArrayList arrayLists;
         int[] numArray;
         int num1;
@@ -377,20 +377,20 @@ public partial class DesignerGridView : UserControl
         CustomSubEntity customSubEntity;
         // Each selected row's Guid is looked up and added in selection order, then merged as Word.
         // With no selection a message is shown instead.
-        if (this.tsb.SelectedRowsCount > 0)
+        if (this.gridView.SelectedRowsCount > 0)
         {
-            mergeToWordClass = new MergeToWordClass((MetaDataManager)this._table.Manager);
+            mergeToWordClass = new MergeToWord(MetadataManager);
             arrayLists = new ArrayList();
-            numArray = (int[])this.tsb.GetSelectedRows();
+            numArray = (int[])this.gridView.GetSelectedRows();
             num1 = 0;
             while (num1 < (int)numArray.Length)
             {
-                guid = new Guid(this.tsb.GetDataRow(numArray[num1])[0].ToString());
+                guid = new Guid(this.gridView.GetDataRow(numArray[num1])[0].ToString());
                 customSubEntity = ((CustomEntityManager<CustomSubEntity>)this._table.Manager).GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guid })[0];
                 arrayLists.Add(customSubEntity);
                 num1++;
             }
-            mergeToWordClass.MergeToWord(arrayLists, this._table, null, MergeToWordClass.MergeTypes.Word);
+            mergeToWordClass.BeginMerge(arrayLists, this._table, null, MergeToWord.MergeTypes.Word);
             return;
         }
         MessageHelper.Show(StringTable.defaultInstance.Get<string>(14262), AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
@@ -399,27 +399,27 @@ public partial class DesignerGridView : UserControl
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void btnMergeEmail_ItemClick(object sender, ItemClickEventArgs e)
     {
-        MergeToWordClass mergeToWordClass;
+        MergeToWord mergeToWordClass;
         ArrayList arrayLists;
         int[] numArray;
         int num1;
         Guid guid;
         CustomSubEntity customSubEntity;
         // This matches the Word merge except that MergeTypes.Email is passed.
-        if (this.tsb.SelectedRowsCount > 0)
+        if (this.gridView.SelectedRowsCount > 0)
         {
-            mergeToWordClass = new MergeToWordClass((MetaDataManager)this._table.Manager);
+            mergeToWordClass = new MergeToWord(MetadataManager);
             arrayLists = new ArrayList();
-            numArray = (int[])this.tsb.GetSelectedRows();
+            numArray = (int[])this.gridView.GetSelectedRows();
             num1 = 0;
             while (num1 < (int)numArray.Length)
             {
-                guid = new Guid(this.tsb.GetDataRow(numArray[num1])[0].ToString());
+                guid = new Guid(this.gridView.GetDataRow(numArray[num1])[0].ToString());
                 customSubEntity = ((CustomEntityManager<CustomSubEntity>)this._table.Manager).GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guid })[0];
                 arrayLists.Add(customSubEntity);
                 num1++;
             }
-            mergeToWordClass.MergeToWord(arrayLists, this._table, null, MergeToWordClass.MergeTypes.Email);
+            mergeToWordClass.BeginMerge(arrayLists, this._table, null, MergeToWord.MergeTypes.Email);
             return;
         }
         MessageHelper.Show(StringTable.defaultInstance.Get<string>(14262), AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
@@ -428,7 +428,7 @@ public partial class DesignerGridView : UserControl
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void btnMergeExcelAll_ItemClick(object sender, ItemClickEventArgs e)
     {
-        MergeToWordClass mergeToWordClass = new MergeToWordClass((MetaDataManager)this._table.Manager);
+        MergeToWord mergeToWordClass = new MergeToWord(MetadataManager);
         // The All handler passes true and the Selected handler passes false. No row selection is
         // passed from here.
         mergeToWordClass.MergeToExcel(true, this._table);
@@ -437,48 +437,48 @@ public partial class DesignerGridView : UserControl
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void btnMergeExcelSelected_ItemClick(object sender, ItemClickEventArgs e)
     {
-        MergeToWordClass mergeToWordClass = new MergeToWordClass((MetaDataManager)this._table.Manager);
+        MergeToWord mergeToWordClass = new MergeToWord(MetadataManager);
         mergeToWordClass.MergeToExcel(false, this._table);
     }
 
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void btnClearGrouping_ItemClick(object sender, ItemClickEventArgs e)
     {
-        this.tsb.ClearGrouping();
+        this.gridView.ClearGrouping();
     }
 
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void btnFooterSum_ItemClick(object sender, ItemClickEventArgs e)
     {
-        // Footer visibility follows tsx's checked state after the click.
-        this.tsb.OptionsView.ShowFooter = this.tsx.Checked;
+        // Footer visibility follows toggleGroupByBoxSwitch's checked state after the click.
+        this.gridView.OptionsView.ShowFooter = this.toggleGroupByBoxSwitch.Checked;
     }
 
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void btnFoldHeader_ItemClick(object sender, ItemClickEventArgs e)
     {
         // Unchecked expands all groups, and checked collapses them.
-        if (!this.tsy.Checked)
+        if (!this.toggleEditSwitch.Checked)
         {
-            this.tsb.ExpandAllGroups();
+            this.gridView.ExpandAllGroups();
             return;
         }
-        this.tsb.CollapseAllGroups();
+        this.gridView.CollapseAllGroups();
     }
 
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void btnGroupFooter_ItemClick(object sender, ItemClickEventArgs e)
     {
         // Grouped-column display and group footers are switched together by one check state.
-        if (!this.tsz.Checked)
+        if (!this.toggleAutoHeightSwitch.Checked)
         {
-            this.tsb.OptionsView.ShowGroupedColumns = false;
-            this.tsb.OptionsView.GroupFooterShowMode = GroupFooterShowMode.Hidden;
+            this.gridView.OptionsView.ShowGroupedColumns = false;
+            this.gridView.OptionsView.GroupFooterShowMode = GroupFooterShowMode.Hidden;
         }
         else
         {
-            this.tsb.OptionsView.ShowGroupedColumns = true;
-            this.tsb.OptionsView.GroupFooterShowMode = GroupFooterShowMode.VisibleAlways;
+            this.gridView.OptionsView.ShowGroupedColumns = true;
+            this.gridView.OptionsView.GroupFooterShowMode = GroupFooterShowMode.VisibleAlways;
         }
     }
 
@@ -490,7 +490,7 @@ public partial class DesignerGridView : UserControl
         // it is converted to screen coordinates for ShowPopup.
         if (e.HitInfo.HitTest == DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitTest.RowCell)
         {
-            this.tta.ShowPopup(this.tsc, gridView.GridControl.PointToScreen(e.Point));
+            this.gridPopupMenu.ShowPopup(this.barManager, gridView.GridControl.PointToScreen(e.Point));
         }
     }
 }

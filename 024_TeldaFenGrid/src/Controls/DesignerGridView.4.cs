@@ -17,7 +17,6 @@ using Act.Shared.Collections;
 using Act.Shared.Diagnostics;
 using TeldaFen.Helpers;
 using TeldaFen.Grid.Forms;
-using TeldaFen.Grid.BaseClasses;
 using TeldaFen.Core.Lookups;
 
 namespace TeldaFen.Grid.Controls
@@ -33,7 +32,7 @@ namespace TeldaFen.Grid.Controls
         {
             try
             {
-                DevExpress.XtraGrid.Views.Grid.GridView gridView = tsa.MainView as DevExpress.XtraGrid.Views.Grid.GridView;
+                DevExpress.XtraGrid.Views.Grid.GridView gridView = gridControl.MainView as DevExpress.XtraGrid.Views.Grid.GridView;
 
                 // Returning here still runs the finally block, so ResetWaitCursor must cope with
                 // having no matching SetWaitCursor.
@@ -54,7 +53,7 @@ namespace TeldaFen.Grid.Controls
                     selectedRecords.Add((Guid)dr[0]);
                 }
 
-                List<Guid> entityList = trg.LookupMainEntities(RecordType.Contact, selectedRecords, TableName);
+                List<Guid> entityList = _lookupEngine.LookupMainEntities(RecordType.Contact, selectedRecords, TableName);
                 OpenForm(entityList, RecordType.Contact);
             }
             catch (Exception ex)
@@ -74,7 +73,7 @@ namespace TeldaFen.Grid.Controls
         {
             try
             {
-                DevExpress.XtraGrid.Views.Grid.GridView gridView = tsa.MainView as DevExpress.XtraGrid.Views.Grid.GridView;
+                DevExpress.XtraGrid.Views.Grid.GridView gridView = gridControl.MainView as DevExpress.XtraGrid.Views.Grid.GridView;
 
                 if (gridView.SelectedRowsCount <= 0)
                     return;
@@ -90,7 +89,7 @@ namespace TeldaFen.Grid.Controls
                     selectedRecords.Add((Guid)dr[0]);
                 }
 
-                List<Guid> entityList = trg.LookupMainEntities(RecordType.Group, selectedRecords, TableName);
+                List<Guid> entityList = _lookupEngine.LookupMainEntities(RecordType.Group, selectedRecords, TableName);
 
                 OpenForm(entityList, RecordType.Group);
             }
@@ -111,7 +110,7 @@ namespace TeldaFen.Grid.Controls
         {
             try
             {
-                DevExpress.XtraGrid.Views.Grid.GridView gridView = tsa.MainView as DevExpress.XtraGrid.Views.Grid.GridView;
+                DevExpress.XtraGrid.Views.Grid.GridView gridView = gridControl.MainView as DevExpress.XtraGrid.Views.Grid.GridView;
 
                 if (gridView.SelectedRowsCount <= 0)
                     return;
@@ -127,7 +126,7 @@ namespace TeldaFen.Grid.Controls
                     selectedRecords.Add((Guid)dr[0]);
                 }
 
-                List<Guid> entityList = trg.LookupMainEntities(RecordType.Company, selectedRecords, TableName);
+                List<Guid> entityList = _lookupEngine.LookupMainEntities(RecordType.Company, selectedRecords, TableName);
                 OpenForm(entityList, RecordType.Company);
             }
             catch (Exception ex)
@@ -147,7 +146,7 @@ namespace TeldaFen.Grid.Controls
         {
             try
             {
-                DevExpress.XtraGrid.Views.Grid.GridView gridView = tsa.MainView as DevExpress.XtraGrid.Views.Grid.GridView;
+                DevExpress.XtraGrid.Views.Grid.GridView gridView = gridControl.MainView as DevExpress.XtraGrid.Views.Grid.GridView;
 
                 if (gridView.SelectedRowsCount <= 0)
                     return;
@@ -164,7 +163,7 @@ namespace TeldaFen.Grid.Controls
                     selectedRecords.Add((Guid)dr[0]);
                 }
 
-                List<Guid> entityList = trg.LookupMainEntities(RecordType.Opportunity, selectedRecords, TableName);
+                List<Guid> entityList = _lookupEngine.LookupMainEntities(RecordType.Opportunity, selectedRecords, TableName);
 
                 OpenForm(entityList, RecordType.Opportunity);
             }
@@ -226,7 +225,7 @@ namespace TeldaFen.Grid.Controls
                         if (customEntity != null)
                         {
                             CustomSubEntity customSubEntity = CreateCustomSubEntity(false);
-                            foreach (FieldClass field in _table.FieldDescriptors)
+                            foreach (Field field in _table.FieldDescriptors)
                             {
                                 // If reading or writing a field throws, that field is left unset
                                 // and the remaining fields are still copied.
@@ -295,13 +294,13 @@ namespace TeldaFen.Grid.Controls
         private void CopyRecordsMenuItem_ItemClick(object sender, DevExpress.XtraBars.ItemClickEventArgs e)
         {
             string msg = string.Concat(Constants.CopiedTablePrefix, _table.Name);
-            int[] selectedRows = tsb.GetSelectedRows();
+            int[] selectedRows = gridView.GetSelectedRows();
 
             for (int i = 0; i < selectedRows.Length; i++)
             {
                 // The ID is read through the text form of column 0, so either a Guid or its string
                 // form is accepted. The paste handler reads these IDs back.
-                Guid guidSelectedRecord = new Guid(((System.Data.DataRow)tsb.GetRow(selectedRows[i]))[0].ToString());
+                Guid guidSelectedRecord = new Guid(((System.Data.DataRow)gridView.GetRow(selectedRows[i]))[0].ToString());
                 CustomSubEntity customEntity = _table.Manager.GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guidSelectedRecord })[0];
                 // Each record is fetched again and its ID appended after the table header, in
                 // selection order.
@@ -313,13 +312,13 @@ namespace TeldaFen.Grid.Controls
 
         private void ReplaceFieldMenuItem_ItemClick(object sender, DevExpress.XtraBars.ItemClickEventArgs e)
         {
-            ReplaceField replaceField = new ReplaceField(trk.ActFramework.MetaDataManager);
-            replaceField.BindingSource = _table;
-            int[] selectedRows = tsb.GetSelectedRows();
+            ReplaceField replaceField = new ReplaceField(MetadataManager);
+            replaceField.CustomTable = _table;
+            int[] selectedRows = gridView.GetSelectedRows();
             List<Guid> guidSelectedRecords = new List<Guid>();
             foreach (int selectedRow in selectedRows)
             {
-                System.Data.DataRow dataRow = (System.Data.DataRow)tsb.GetRow(selectedRow);
+                System.Data.DataRow dataRow = (System.Data.DataRow)gridView.GetRow(selectedRow);
                 guidSelectedRecords.Add(new Guid(dataRow[0].ToString()));
             }
             CustomEntityList<CustomSubEntity> customSubEntities = _table.Manager.GetCustomEntitiesByID(null, guidSelectedRecords.ToArray());
@@ -328,7 +327,7 @@ namespace TeldaFen.Grid.Controls
             // metadata refresh run.
             replaceField.ShowDialog();
             replaceField.Dispose();
-            trk.ActFramework.MetaDataManager.Refresh();
+            _act.ActFramework.MetaDataManager.Refresh();
         }
 
         private void GridView_ColumnChanged(object sender, DevExpress.XtraGrid.Views.Base.ColumnEventArgs e)
@@ -355,14 +354,14 @@ namespace TeldaFen.Grid.Controls
                 if (string.IsNullOrEmpty(e.Value.ToString()))
                     return;
 
-                if (GetRelationships() == null)
+                if (RelationshipsDictionary == null)
                     return;
 
-                if (GetRelationships().Count == 0)
+                if (RelationshipsDictionary.Count == 0)
                     return;
 
                 // Only columns whose field name is a relationship key get a display name.
-                string fieldName = GetRelationships().Keys.FirstOrDefault(k => k == e.Column.FieldName);
+                string fieldName = RelationshipsDictionary.Keys.FirstOrDefault(k => k == e.Column.FieldName);
                 if (string.IsNullOrEmpty(fieldName))
                     return;
 
@@ -370,7 +369,7 @@ namespace TeldaFen.Grid.Controls
                 if (!Guid.TryParse(e.Value.ToString(), out outValue))
                     return;
 
-                Relationship relationship = GetRelationships()[fieldName];
+                Relationship relationship = RelationshipsDictionary[fieldName];
                 CustomTable table = relationship.Table as CustomTable;
                 MutableEntityFieldDescriptor fieldDescriptor = table.CustomFields
                     .FirstOrDefault(field => field.Name == relationship.DisplayFieldName);
@@ -392,7 +391,7 @@ namespace TeldaFen.Grid.Controls
 
         private void GridView_SelectionChanged(object sender, EventArgs e)
         {
-            ttm.Caption = string.Concat(tsb.RowCount.ToString(), Constants._selected);
+            stateLineStaticItem.Caption = string.Concat(gridView.RowCount.ToString(), Constants._selected);
         }
 
         private void AddContactRelationship_ItemClick(object sender, DevExpress.XtraBars.ItemClickEventArgs e)
@@ -429,65 +428,65 @@ namespace TeldaFen.Grid.Controls
 			switch (recordType)
 			{
 				case RecordType.Contact:
-					records = trk.ActFramework.Contacts.GetContactsByID(new SortCriteria[0], entityIds.ToArray());
+					records = _act.ActFramework.Contacts.GetContactsByID(new SortCriteria[0], entityIds.ToArray());
 					if (records == null || records.Count == 0)
 						return;
 					// Contacts and groups are loaded through the lookup manager. Companies and
 					// opportunities are loaded by setting the current list in the application
 					// state.
-					trk.UILookupManager.LookupContacts(records as ContactList);
+					_act.UILookupManager.LookupContacts(records as ContactList);
 					if (records.Count > 1)
-						trk.UIContactManager.ShowListView();
+						_act.UIContactManager.ShowListView();
 					else
-						trk.UIContactManager.ShowDetailView();
+						_act.UIContactManager.ShowDetailView();
 					break;
 				case RecordType.Company:
-					records = trk.ActFramework.Companies.GetCompaniesByID(new SortCriteria[0], entityIds.ToArray());
+					records = _act.ActFramework.Companies.GetCompaniesByID(new SortCriteria[0], entityIds.ToArray());
 					if (records == null || records.Count == 0)
 						return;
-					trk.ApplicationState.CurrentCompanyList = records as CompanyList;
+					_act.ApplicationState.CurrentCompanyList = records as CompanyList;
 					if (records.Count > 1)
 					{
-						trk.UICompanyManager.ShowListView();
+						_act.UICompanyManager.ShowListView();
 					}
 					else
 					{
-						trk.UICompanyManager.ShowCompany((records as CompanyList)[0]);
-						trk.UICompanyManager.ShowDetailView();
+						_act.UICompanyManager.ShowCompany((records as CompanyList)[0]);
+						_act.UICompanyManager.ShowDetailView();
 					}
 					break;
 				case RecordType.Group:
-					records = trk.ActFramework.Groups.GetGroupsByID(new SortCriteria[0], entityIds.ToArray());
+					records = _act.ActFramework.Groups.GetGroupsByID(new SortCriteria[0], entityIds.ToArray());
 					if (records == null || records.Count == 0)
 						return;
-					trk.UILookupManager.LookupGroups(records as GroupList);
+					_act.UILookupManager.LookupGroups(records as GroupList);
 					if (records.Count > 1)
-						trk.UIGroupManager.ShowListView();
+						_act.UIGroupManager.ShowListView();
 					else
-						trk.UIGroupManager.ShowDetailView();
+						_act.UIGroupManager.ShowDetailView();
 					break;
 				case RecordType.Opportunity:
-					records = trk.ActFramework.Opportunities.GetOpportunitiesByID(new SortCriteria[0], entityIds.ToArray());
+					records = _act.ActFramework.Opportunities.GetOpportunitiesByID(new SortCriteria[0], entityIds.ToArray());
 					if (records == null || records.Count == 0)
 						return;
-					trk.ApplicationState.CurrentOpportunities = records as OpportunityList;
+					_act.ApplicationState.CurrentOpportunities = records as OpportunityList;
 					if (records.Count > 1)
 					{
-						trk.UIOpportunityManager.ShowListView();
+						_act.UIOpportunityManager.ShowListView();
 					}
 					else
 					{
-						trk.UIOpportunityManager.ShowOpportunity((records as OpportunityList)[0]);
-						trk.UIOpportunityManager.ShowDetailView();
+						_act.UIOpportunityManager.ShowOpportunity((records as OpportunityList)[0]);
+						_act.UIOpportunityManager.ShowDetailView();
 					}
-					trk.ApplicationState.CurrentOpportunities = records as OpportunityList;
+					_act.ApplicationState.CurrentOpportunities = records as OpportunityList;
 					break;
 			}
 		}
 		
 		private void GridControl_AddRelationship(RecordType recordType)
 		{
-			DevExpress.XtraGrid.Views.Grid.GridView gridView = tsa.MainView as DevExpress.XtraGrid.Views.Grid.GridView;
+			DevExpress.XtraGrid.Views.Grid.GridView gridView = gridControl.MainView as DevExpress.XtraGrid.Views.Grid.GridView;
 			// This check runs before BeginUpdate, so this return needs no matching EndUpdate.
 			if (gridView.SelectedRowsCount <= 0)
 				return;
@@ -496,23 +495,23 @@ namespace TeldaFen.Grid.Controls
 			{
 				// Every later return, including cancelling either prompt, goes through the finally
 				// block, which keeps BeginUpdate and EndUpdate paired.
-				tsa.BeginUpdate();
-				if (MessageBox.Show(string.Format(Constants._WillAddRelationshipsFor, tsb.SelectedRowsCount), Constants.PRODUCTNAME, MessageBoxButtons.YesNo, MessageBoxIcon.Question) != DialogResult.Yes)
+				gridControl.BeginUpdate();
+				if (MessageBox.Show(string.Format(Constants._WillAddRelationshipsFor, gridView.SelectedRowsCount), Constants.PRODUCTNAME, MessageBoxButtons.YesNo, MessageBoxIcon.Question) != DialogResult.Yes)
 				{
 					return;
 				}
 
 				int[] selectedRows = gridView.GetSelectedRows();
 				EntityLinkForm entityLinkForm = new EntityLinkForm();
-				entityLinkForm.ActFramework = trk.ActFramework;
-				entityLinkForm.RecordType = recordType;
+				entityLinkForm._actFwk = _act.ActFramework;
+				entityLinkForm.LookupType = recordType;
 				if (entityLinkForm.ShowDialog() != DialogResult.OK)
 				{
 					return;
 				}
 				CustomSubEntityManager<CustomSubEntity> customEntityManager = null;
 
-				if (Equals(gridView.DataSource, tsb.DataSource))
+				if (Equals(gridView.DataSource, gridView.DataSource))
 				{
 					customEntityManager = _table.Manager;
 				}
@@ -523,7 +522,7 @@ namespace TeldaFen.Grid.Controls
 				{
 					try
 					{
-						System.Data.DataRow dr = (System.Data.DataRow)tsb.GetRow(rw);
+						System.Data.DataRow dr = (System.Data.DataRow)gridView.GetRow(rw);
 						Guid guidSelectedRecord = (Guid)dr[0];
 
 						CustomSubEntity customEntity = customEntityManager.GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guidSelectedRecord })[0];
@@ -567,7 +566,7 @@ namespace TeldaFen.Grid.Controls
 			}
 			finally
 			{
-				tsa.EndUpdate();
+				gridControl.EndUpdate();
 			}
 		}
 		

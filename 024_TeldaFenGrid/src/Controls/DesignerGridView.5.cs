@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
 using System.Linq;
-using EVLEVAN.Logging.ComponentModel;
 using System.Windows.Forms;
 using Infragistics.Win.UltraWinGrid;
 using DevExpress.XtraPrinting;
@@ -12,12 +11,10 @@ using DevExpress.XtraGrid.Views.Grid;
 
 
 using DevExpress.XtraBars;
-using DevExpress.XtraGrid.Views.BandedGrid;
 using DevExpress.Utils;
 using Act.UI;
 using Act.UI.PickList;
 using Act.UI.GroupCompanyPicker;
-using Act.Data.ActDb;
 using Act.Shared.Data;
 using Act.Data;
 using Act.Shared.Collections;
@@ -40,22 +37,16 @@ using Act.Shared.Diagnostics;
 
 
 using Act.Framework.MutableEntities;
-using TeldaFen.Licensing;
-using TeldaFen.EditorControls;
-using Act.UI.ActDb;
 
 
 using TeldaFen.Grid;
 using DevExpress.XtraEditors.Repository;
-using DevExpress.XtraGrid.Views.Layout;
 using DevExpress.XtraEditors;
 
 
 using Act.Framework.MutableEntities.Commands;
 using Act.Framework.MutableEntities.ComponentModel.Design;
 using EVLEVAN.Logging;
-using DevExpress.XtraGrid.Menu;
-using DevExpress.XtraGrid.Registrator;
 
 
 namespace TeldaFen.Grid.Controls
@@ -66,10 +57,10 @@ namespace TeldaFen.Grid.Controls
         {
             try
             {
-                SetWaitCursor(trk.ActFramework, true);
+                SetWaitCursor(_act.ActFramework, true);
                 
-                GridControlData(tsa);
-                var _view = tsa.MainView as GridView;
+                GridControlData(gridControl);
+                var _view = gridControl.MainView as GridView;
 
                 if (_view.SelectedRowsCount > 0)
                 {
@@ -94,7 +85,7 @@ namespace TeldaFen.Grid.Controls
                     if (MessageBox.Show("Convert " + _meeting.Count.ToString() + " record(s) to Recurrence Meeting?", Constants.PRODUCTNAME, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == System.Windows.Forms.DialogResult.Yes)
                     {
                         int _counter = 0;
-                        Log(trh, "Query started.");
+                        logger.Log("Query started.");
                         foreach (CustomSubEntity _ce in _ces)
                         {
                             // Each record gets its own try block, so one failure does not undo
@@ -103,11 +94,11 @@ namespace TeldaFen.Grid.Controls
                             try
                             {
                                 CustomSubEntity _newCustomEntity = ((CustomEntityManager<CustomSubEntity>)_table.Manager).CreateCustomEntity();
-                                Log(trh, "Custom Entity Counter started.");
+                                logger.Log("Custom Entity Counter started.");
 
                                 foreach (MutableEntityFieldDescriptor _field in _mutableFields)
                                 {
-                                    Log(trh, "Mutable Field - " + _field);
+                                    logger.Log("Mutable Field - " + _field);
                                     _field.SetValue(_newCustomEntity, _field.GetValue(_ce));
                                 }
                                 ContactList _contact = (ContactList)_ce.GetContacts(new SortCriteria[] { });
@@ -128,13 +119,13 @@ namespace TeldaFen.Grid.Controls
                                 if (_opportunity != null)
                                     _newCustomEntity.CurrentOpportunityID = _opportunity;
 
-                                Log(trh, "Set Owner.");
+                                logger.Log("Set Owner.");
                                 // The owner is matched by UserID among all users. If no user
                                 // matches, FirstOrDefault gives null.
-                                _newCustomEntity.OwnerUser = trk.ActFramework.Users.GetAllUsers().Where(i => i.UserID == _ce.OwnerUser.UserID).FirstOrDefault();
-                                Log(trh, "Update Recurrence Table.");
+                                _newCustomEntity.OwnerUser = _act.ActFramework.Users.GetAllUsers().Where(i => i.UserID == _ce.OwnerUser.UserID).FirstOrDefault();
+                                logger.Log("Update Recurrence Table.");
                                 (_newCustomEntity).Update();
-                                Log(trh, "Counter incremented.");
+                                logger.Log("Counter incremented.");
                                 // Reached only after Update returns, so the total counts
                                 // successful conversions only. It is still shown when the loop
                                 // stops early.
@@ -142,7 +133,7 @@ namespace TeldaFen.Grid.Controls
                             }
                             catch (Exception ex)
                             {
-                                ErrLog(trh, ex.Message, LogLevel.ERROR);
+                                ErrLog(logger, ex.Message, LogLevel.ERROR);
                                 if (MessageBox.Show("Detailed Error: " + ex.Message, Constants.ProgramName, MessageBoxButtons.YesNo, MessageBoxIcon.Error) == System.Windows.Forms.DialogResult.Yes)
                                 {
                                     break;
@@ -162,8 +153,8 @@ namespace TeldaFen.Grid.Controls
             {
                 // This runs on every exit path, including no selection, No, or an error, so the
                 // cursor is restored and the grid reloaded.
-                SetWaitCursor(trk.ActFramework, false);
-                GridControlFinish(tsa);
+                SetWaitCursor(_act.ActFramework, false);
+                GridControlFinish(gridControl);
                 ReloadGridView();
             }
         }
@@ -171,10 +162,10 @@ namespace TeldaFen.Grid.Controls
         #region Designer Elements
         protected override void Dispose(bool disposing)
         {
-            // Dispose trz only on explicit disposal, not from a finalizer.
-            if (disposing && ((this.trz != null)))
+            // Dispose components only on explicit disposal, not from a finalizer.
+            if (disposing && ((this.components != null)))
             {
-                this.trz.Dispose();
+                this.components.Dispose();
             }
             base.Dispose(disposing);
         }

@@ -26,7 +26,7 @@ namespace TeldaFen.Grid.Controls
     {
         #region Variable Declaration
 
-        private LookupEngine _lookupEngine = new LookupEngine(LookupSettings.Default);
+        private LookupEngine _lookupEngine = new LookupEngine();
 
         private Logger logger = new Logger();
         private readonly CustomTableManager _tableManager;
@@ -46,7 +46,7 @@ namespace TeldaFen.Grid.Controls
         private bool _allowAdd;
         private bool _allowDelete;
 
-        public delegate void SubEntityFormClosedEventHandler(object sender, DialogResult dialogResult);
+        public delegate void SubEntityFormClosedEventHandler(object sender, SubEntityFormClosedEventArgs e);
         public event SubEntityFormClosedEventHandler SubEntityFormClosed;
 
         private System.ComponentModel.IContainer components = null;
@@ -348,7 +348,7 @@ namespace TeldaFen.Grid.Controls
 
             // Saved preferences are keyed by table name, grid type and database name, so the same
             // table in another database starts from its own settings.
-            priorPreferences = new ColumnSettingsManager(tableName, GridType, ((ActApplication)ApplicationServices.Current).ActFramework.DatabaseName).Load();
+            priorPreferences = new ColumnSettingsManager(tableName, GridType, ((ActApplication)ApplicationServices.Current).ActFramework.DatabaseName).LoadConfig();
 
             // When nothing is saved, default columns are built from _table, not from the tableName
             // argument.

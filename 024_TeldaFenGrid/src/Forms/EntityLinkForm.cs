@@ -141,7 +141,7 @@ namespace TeldaFen.Grid.Forms
         /// Appends this type's search conditions to the caller's criteria list and runs the lookup.
         /// Returns null for any other type; the callers' casts then fail inside their try blocks.
         /// </summary>
-        private Lookup GetEntityLookup(string filter, List<Criteria> criteria, RecordType lookupType)
+        private object GetEntityLookup(string filter, List<Criteria> criteria, RecordType lookupType)
         {
             if (lookupType == RecordType.Contact)
             {

@@ -194,13 +194,13 @@ namespace TeldaFen.Helpers
 
             switch (recordType)
             {
-                case RecordType.Contacts:
+                case RecordType.Contact:
                     return actApplication.ActFramework.Contacts.GetContactsByID(new SortCriteria[] { }, iDList.ToArray());
-                case RecordType.Companies:
+                case RecordType.Company:
                     return actApplication.ActFramework.Companies.GetCompaniesByID(new SortCriteria[] { }, iDList.ToArray());
-                case RecordType.Groups:
+                case RecordType.Group:
                     return actApplication.ActFramework.Groups.GetGroupsByID(new SortCriteria[] { }, iDList.ToArray());
-                case RecordType.Opportunities:
+                case RecordType.Opportunity:
                     return actApplication.ActFramework.Opportunities.GetOpportunitiesByID(new SortCriteria[] { }, iDList.ToArray());
                 default:
                     throw new Exception("Unrecognized RecordType");

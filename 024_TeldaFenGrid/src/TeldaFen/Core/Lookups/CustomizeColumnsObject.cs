@@ -6,6 +6,7 @@ namespace TeldaFen.Core.Lookups
     {
         public CRecordType RecordType { get; set; }
         public string FieldName { get; set; }
+        public string ColumnCaption { get; set; }
 
         public CustomizeColumnsObject(CRecordType recordType, string fieldname)
         {

@@ -10,7 +10,6 @@ using Act.Framework.Opportunities;
 using TeldaFen.Grid;
 using TeldaFen.Helpers;
 using TeldaFen;
-using TeldaFen.Core.Entities;
 using KQC.Logging;
 using System;
 using System.Collections.Generic;
