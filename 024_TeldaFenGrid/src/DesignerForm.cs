@@ -7,7 +7,6 @@ namespace TeldaFen.Grid
 
 	using DevExpress.XtraEditors;
 
-	using TeldaFen.Forms;
 
 	/// <summary>
 	/// Dialog that holds a CustomTable; its load handler does nothing.
