@@ -53,6 +53,8 @@ namespace TeldaFen.Layout
             {
                 Dock = DockStyle.Fill
             };
+            _designerGridView.AllowAdd = AllowAdd;
+            _designerGridView.AllowDelete = AllowDelete;
 
             this.Controls.Add(_designerGridView);
             _designerGridView.ReloadGridView();

@@ -179,6 +179,8 @@ namespace TeldaFen.Grid.Controls
         public void ReloadGridView()
         {
             DataSet ds = null;
+            // Applies AllowAdd/AllowDelete set after Init (as the layout grid sets them).
+            SetMainToolBarButtonStatus();
             // Nothing loads while the control is hidden, has no parent or has no valid license.
             if (!this.Visible)
                 return;

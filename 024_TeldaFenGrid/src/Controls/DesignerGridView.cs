@@ -251,7 +251,7 @@ namespace TeldaFen.Grid.Controls
         /// </summary>
         private void SetMainToolBarButtonStatus()
         {
-            if (GridType == GridLinkType.General)
+            if (GridType == GridLinkType.General || GridType == GridLinkType.DesignerInLineLayout)
             {
                 if (addButton.Enabled)
                     addButton.Enabled = AllowAdd;
@@ -269,8 +269,7 @@ namespace TeldaFen.Grid.Controls
         private void SetToolBarButtonVisibility()
         {
             // Both flags are reset to true on every Init, so values assigned before Init are
-            // overwritten. Changing them afterwards has no effect on the buttons until Init runs
-            // again.
+            // overwritten. Values set afterwards turn the buttons off at the next reload.
             AllowAdd = true;
             AllowDelete = true;
 
