@@ -1,0 +1,163 @@
+using System;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Act.Framework;
+using Act.Framework.Database;
+using DevExpress.XtraEditors.Repository;
+using DevExpress.XtraGrid;
+using DevExpress.XtraGrid.Views.Grid;
+using TeldaFen.Core.Lookups;
+using TeldaFen.Grid.Controls;
+using TeldaFen.Grid.Enums;
+using TeldaFen.Grid.Settings;
+using Xunit;
+
+namespace TeldaFenGrid.Tests
+{
+    public class GridTests
+    {
+        private static DesignerGridView ShownGrid(Designer designer, Form form, GridLinkType type)
+        {
+            var table = designer.Metadata.CTM.get_CustomTable("Orders");
+            var grid = new DesignerGridView(table, designer.Metadata, type, RecordType.Contact) { Dock = DockStyle.Fill };
+            form.Controls.Add(grid);
+            form.Show();
+            return grid;
+        }
+
+        private static Designer OrdersDesigner()
+        {
+            var designer = new Designer("Orders");
+            var table = designer.Metadata.CTM.get_CustomTable("Orders");
+            table.AddField("NOTES", "NOTES", "Notes", FieldDataType.Memo, true);
+            table.AddField("PAID", "PAID", "Paid", FieldDataType.Boolean, true);
+            table.AddField("AMOUNT", "AMOUNT", "Amount", FieldDataType.Currency, true);
+            return designer;
+        }
+
+        private static ToolStripItem Button(Control root, string text) =>
+            LayoutGridTests.Descendants(root).OfType<ToolStrip>().SelectMany(s => s.Items.Cast<ToolStripItem>())
+                .SelectMany(i => i is ToolStripDropDownItem d ? new[] { i }.Concat(d.DropDownItems.Cast<ToolStripItem>()) : new[] { i })
+                .First(i => i.Text == text);
+
+        [Fact]
+        public void ColumnsAreBuiltFromThePreferencesWithEditorsByFieldType()
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            {
+                var grid = ShownGrid(designer, form, GridLinkType.List);
+                var prefs = new GridColumnPreferences();
+                foreach (string f in new[] { "Notes", "Paid", "Amount", "Gone" })
+                    prefs.Columns.Add(new CustomizeColumnsObject(CRecordType.CustomTable, f));
+                prefs.RowAutoHeight = false;
+                var view = new GridView();
+
+                grid.LoadGridColumns(prefs, view, "Orders");
+
+                // A field the table no longer has is left out.
+                Assert.Equal(new[] { "Notes", "Paid", "Amount" }, view.Columns.Select(c => c.Caption).ToArray());
+                Assert.Equal("NOTES", view.Columns[0].FieldName);
+                Assert.StartsWith("CustomTable.", view.Columns[0].Name);
+                var memo = Assert.IsType<RepositoryItemMemoEdit>(view.Columns[0].ColumnEdit);
+                Assert.Equal(1, memo.LinesCount);
+                var check = Assert.IsType<RepositoryItemCheckEdit>(view.Columns[1].ColumnEdit);
+                Assert.Equal("1", check.ValueChecked);
+                Assert.Equal("0", check.ValueUnchecked);
+                var money = Assert.IsType<RepositoryItemTextEdit>(view.Columns[2].ColumnEdit);
+                Assert.Equal("c2", money.Mask.EditMask);
+
+                // Without a table name the view keeps the columns it has.
+                grid.LoadGridColumns(new GridColumnPreferences(), view, "");
+                Assert.Equal(3, view.Columns.Count);
+            }
+        }
+
+        [Fact]
+        public void WithoutTheDesignerLicenceTheGridLoadsNothing()
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            {
+                KQC.Logging.Logger.LogFile = Path.Combine(designer.Folder, "grid.log");
+                var grid = ShownGrid(designer, form, GridLinkType.List);
+                grid.ReloadGridView();
+
+                var control = LayoutGridTests.Descendants(grid).OfType<GridControl>().Single();
+                Assert.Null(control.DataSource);
+                Assert.Contains("no valid license", File.ReadAllText(KQC.Logging.Logger.LogFile));
+            }
+        }
+
+        [Theory]
+        [InlineData(GridLinkType.Tab, true)]
+        [InlineData(GridLinkType.General, true)]
+        [InlineData(GridLinkType.List, false)]
+        [InlineData(GridLinkType.DesignerInLineLayout, false)]
+        public void OnlyTabAndGeneralGridsReloadWhenContactsJoinOrLeave(GridLinkType type, bool reloads)
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            {
+                KQC.Logging.Logger.LogFile = Path.Combine(designer.Folder, "grid.log");
+                ShownGrid(designer, form, type);
+                File.Delete(KQC.Logging.Logger.LogFile);
+
+                designer.App.OnMembershipChanged("Favorites", true);
+
+                // Each reload tries to load and (unlicensed here) logs that it could not.
+                Assert.Equal(reloads, File.Exists(KQC.Logging.Logger.LogFile));
+            }
+        }
+
+        [Fact]
+        public void FooterSumsAndGroupingFollowTheViewButtons()
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            {
+                var grid = ShownGrid(designer, form, GridLinkType.List);
+                var data = new DataTable();
+                data.Columns.Add("ID", typeof(Guid));
+                data.Columns.Add("AMOUNT", typeof(decimal));
+                data.Rows.Add(Guid.NewGuid(), 2.5m);
+                data.Rows.Add(Guid.NewGuid(), 4m);
+                grid.DataSource = data;
+                // The binding step of the reload, behind its licence check.
+                typeof(DesignerGridView).GetMethod("LoadGridView", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, null);
+                var view = (GridView)LayoutGridTests.Descendants(grid).OfType<GridControl>().Single().MainView;
+                view.Columns.AddField("AMOUNT");
+                view.Columns.AddField("ID").GroupIndex = 0;
+
+                Button(grid, "Footer sums").PerformClick();
+                Assert.True(view.OptionsView.ShowFooter);
+                Assert.Contains((6.5m).ToString(), view.FooterText);
+
+                Button(grid, "Clear grouping").PerformClick();
+                Assert.Equal(0, view.GroupCount);
+            }
+        }
+
+        [Fact]
+        public void AddMakesARecordLinkedToTheCurrentContact()
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            {
+                var grid = ShownGrid(designer, form, GridLinkType.Tab);
+                var contact = designer.App.ApplicationState.CurrentContact;
+                var table = designer.Metadata.CTM.get_CustomTable("Orders");
+                Assert.Empty(table.Manager.GetCustomSubEntities(contact, null));
+
+                // What the Add button does, short of opening the new record's form.
+                typeof(DesignerGridView).GetMethod("OpenGroupFromBar", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(bool) }, null)
+                    .Invoke(grid, new object[] { false });
+
+                Assert.Single(table.Manager.GetCustomSubEntities(contact, null));
+            }
+        }
+    }
+}
