@@ -153,6 +153,28 @@ namespace Act.UI
         public event EventHandler ContactsAddedToCompany, ContactsRemovedFromCompany;
         public event EventHandler ContactsAddedToOpportunity, ContactsRemovedFromOpportunity;
 
+        /// <summary>
+        /// Places a custom layout control (a control marked for the layout designer's toolbox) on a detail view's
+        /// layout, as a tab of its own; the control loads when the view shows it.
+        /// </summary>
+        public void AddLayoutControl(string viewName, System.Windows.Forms.Control control)
+        {
+            ShowView(viewName);
+            var view = CurrentView as System.Windows.Forms.Control;
+            var tabs = view == null ? null : Descendants(view).OfType<System.Windows.Forms.TabControl>().FirstOrDefault();
+            if (tabs == null) return;
+            var page = new System.Windows.Forms.TabPage(control.Name);
+            control.Dock = System.Windows.Forms.DockStyle.Fill;
+            page.Controls.Add(control);
+            tabs.TabPages.Add(page);
+            tabs.SelectedTab = page;
+        }
+
+        private static IEnumerable<System.Windows.Forms.Control> Descendants(System.Windows.Forms.Control c)
+        {
+            return new[] { c }.Concat(c.Controls.Cast<System.Windows.Forms.Control>().SelectMany(Descendants));
+        }
+
         /// <summary>Raised by the host when contacts join or leave a favorite list, group, company or opportunity.</summary>
         public void OnMembershipChanged(string kind, bool added)
         {

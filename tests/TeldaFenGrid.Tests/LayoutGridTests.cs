@@ -23,11 +23,10 @@ namespace TeldaFenGrid.Tests
         public void InlineGridOnALayoutOffersAddAndDeleteAsAllowed()
         {
             using (var designer = new Designer("Orders"))
-            using (var form = new Form())
             {
                 var grid = new DesignerInlineLayoutGrid { CustomTableName = "orders", LayoutType = RecordType.Contact, AllowAdd = false, AllowDelete = true };
-                form.Controls.Add(grid);
-                form.Show();
+                designer.App.Show();
+                designer.App.AddLayoutControl("Contacts", grid);
 
                 var buttons = grid.Controls.OfType<Control>().SelectMany(Descendants).OfType<ToolStrip>()
                     .SelectMany(s => s.Items.Cast<ToolStripItem>()).ToList();
