@@ -284,6 +284,13 @@ namespace DevExpress.XtraGrid.Views.Grid
                 if (Grid.CurrentRow != null) RowChanged?.Invoke(this, new RowEventArgs(Grid.CurrentRow.Index));
             };
             Grid.CellFormatting += OnCellFormatting;
+            // Ctrl+click on a column header groups by the column (or ungroups it), as dragging it to the group panel does.
+            Grid.ColumnHeaderMouseClick += (s, e) =>
+            {
+                if ((Control.ModifierKeys & Keys.Control) == 0 || !(Grid.Columns[e.ColumnIndex].Tag is GridColumn c)) return;
+                c.GroupIndex = c.GroupIndex >= 0 ? -1 : GroupCount;
+                Refresh();
+            };
             Grid.ColumnWidthChanged += (s, e) => ColumnChanged?.Invoke(this, new ColumnEventArgs(e.Column.Tag as GridColumn));
             Grid.MouseUp += (s, e) =>
             {
