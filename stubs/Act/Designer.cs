@@ -113,20 +113,17 @@ namespace Act.Framework.Database
         }
 
         /// <summary>Size, precision and default of the column, as the attributes the parts read.</summary>
-        public new FieldAttributeCollection Attributes
+        private List<Attribute> ColumnAttributes()
         {
-            get
+            var list = new List<Attribute>();
+            if (Column != null)
             {
-                var list = new List<Attribute>();
-                if (Column != null)
-                {
-                    if (Column.DataType == typeof(string)) list.Add(new Act.Framework.MutableEntities.StringSizeAttribute(Column.MaxLength));
-                    if (Column.DataType == typeof(decimal)) list.Add(new Act.Framework.MutableEntities.DecimalPrecisionAttribute(
-                        Column.ExtendedProperties["PrecisionLeft"] is string l ? int.Parse(l) : 16, Column.ExtendedProperties["PrecisionRight"] is string r ? int.Parse(r) : 2));
-                    if (!(Column.DefaultValue is DBNull)) list.Add(new Act.Framework.MutableEntities.DefaultFieldValueAttribute(Column.DefaultValue));
-                }
-                return new FieldAttributeCollection(this, list.ToArray());
+                if (Column.DataType == typeof(string)) list.Add(new Act.Framework.MutableEntities.StringSizeAttribute(Column.MaxLength));
+                if (Column.DataType == typeof(decimal)) list.Add(new Act.Framework.MutableEntities.DecimalPrecisionAttribute(
+                    Column.ExtendedProperties["PrecisionLeft"] is string l ? int.Parse(l) : 16, Column.ExtendedProperties["PrecisionRight"] is string r ? int.Parse(r) : 2));
+                if (!(Column.DefaultValue is DBNull)) list.Add(new Act.Framework.MutableEntities.DefaultFieldValueAttribute(Column.DefaultValue));
             }
+            return list;
         }
     }
 }
@@ -339,5 +336,30 @@ namespace Act.Framework.Lookups
         private readonly Func<SortCriteria[], Act.Framework.Companies.CompanyList> _get;
         internal CompanyLookup(Func<SortCriteria[], Act.Framework.Companies.CompanyList> get) { _get = get; }
         public Act.Framework.Companies.CompanyList GetCompanies(SortCriteria[] sorts) { return _get(sorts); }
+    }
+}
+
+namespace Act.Framework.Database
+{
+    public partial class FieldDescriptor
+    {
+        public new FieldAttributeCollection Attributes
+        {
+            get
+            {
+                var list = ColumnAttributes();
+                if (Column != null)
+                {
+                    string pl = Column.ExtendedProperties["PickList"] as string;
+                    if (pl != null)
+                    {
+                        Func<string, bool> flag = k => Column.ExtendedProperties[k] as string == "true";
+                        list.Add(new PickListAttribute(new Act.Framework.PickLists.PickList(pl, new Act.Framework.PickLists.PickListItem[0], Act.Framework.PickLists.PickListType.Character),
+                            flag("LimitToList"), flag("MultiSelect"), flag("TypeAhead"), flag("ShowDescription")));
+                    }
+                }
+                return new FieldAttributeCollection(this, list.ToArray());
+            }
+        }
     }
 }
