@@ -1,6 +1,6 @@
 // Stands in for the Act! members that 024's grid (DesignerGridView, the lookup engine, the entity link dialog)
-// calls: record links and owner of custom records, field descriptor types, role features, the application's
-// membership events, lookup manager and current screen, and the OLE DB connection string of the open database.
+// calls and the rest of the stand-in lacks: child field editors, entity descriptors, deletes, the application's
+// lookup manager, current screen and layout controls, and the running application service.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -11,12 +11,6 @@ namespace Act.Framework.MutableEntities
 {
     public partial class MutableEntityFieldDescriptor
     {
-        /// <summary>The field's data type.</summary>
-        public FieldDataType DataType { get { return ACTFieldType; } }
-        /// <summary>The data type's name, lower case ("character", "number", ...).</summary>
-        public string DataTypeName { get { return ACTFieldType.ToString().ToLowerInvariant(); } }
-        public string Title { get { return DisplayName; } }
-
         /// <summary>The editor of the field's child entity; recurrence fields have a RecurrenceCriteriaEditor.</summary>
         public object GetChildEntityEditor()
         {
@@ -35,30 +29,6 @@ namespace Act.Framework.MutableEntities.ComponentModel.Design
 
 namespace Act.Framework.CustomEntities
 {
-    public partial class CustomSubEntity
-    {
-        private Act.Framework.Users.User _owner;
-
-        public void Save() { Update(); }
-
-        /// <summary>The user the record belongs to.</summary>
-        public Act.Framework.Users.User OwnerUser
-        {
-            get { return _owner ?? Mgr.Framework.CurrentUser; }
-            set { _owner = value; }
-        }
-
-        public Act.Framework.Contacts.ContactList Contacts { set { SetContacts(value); } }
-        public Act.Framework.Companies.CompanyList Companies { set { SetCompanies(value); } }
-        public Act.Framework.Groups.GroupList Groups { set { SetGroups(value); } }
-        public Act.Framework.Opportunities.OpportunityList Opportunities { set { SetOpportunities(value); } }
-
-        public Act.Framework.Contacts.ContactList CurrentContactID { set { SetContacts(value); } }
-        public Act.Framework.Companies.CompanyList CurrentCompanyID { set { SetCompanies(value); } }
-        public Act.Framework.Groups.GroupList CurrentGroupID { set { SetGroups(value); } }
-        public Act.Framework.Opportunities.OpportunityList CurrentOpportunityID { set { SetOpportunities(value); } }
-    }
-
     public partial class CustomEntityDescriptor
     {
         /// <summary>The fields of the entity's records.</summary>
@@ -73,57 +43,6 @@ namespace Act.Framework.CustomEntities
             var d = ((ICustomEntityManager)this).Descriptor;
             d._fields = () => GetMutableEntityFieldDescriptors();
             return d;
-        }
-    }
-}
-
-namespace Act.Framework.Roles
-{
-    public partial class Role
-    {
-        public bool HasFeature(string feature) { return CanI(feature); }
-    }
-}
-
-namespace Act.Framework.Features
-{
-    public partial class FeatureManager
-    {
-        public const string Contact_DeleteMyContacts = "Contact_DeleteMyContacts";
-    }
-}
-
-namespace Act.Framework.Users
-{
-    public partial class User
-    {
-        public Guid UserID { get { return ID; } }
-    }
-}
-
-namespace Act.Framework.MetaData
-{
-    /// <summary>The framework's view of its database schema; Refresh re-reads it after records' fields change.</summary>
-    public partial class MetaDataManager
-    {
-        private readonly ActFramework _fwk;
-        internal MetaDataManager(ActFramework fwk) { _fwk = fwk; }
-        public DateTime LastRefresh { get; private set; }
-        public void Refresh() { LastRefresh = DateTime.Now; }
-    }
-}
-
-namespace Act.Framework
-{
-    public partial class ActFramework
-    {
-        private Act.Framework.MetaData.MetaDataManager _metaData;
-        public Act.Framework.MetaData.MetaDataManager MetaDataManager { get { return _metaData ?? (_metaData = new Act.Framework.MetaData.MetaDataManager(this)); } }
-
-        /// <summary>The OLE DB connection string of the open database (the Act! OLE DB provider over its file).</summary>
-        public string CurrentACTOLEDB2
-        {
-            get { return DatabaseFile == null ? null : "Provider=ACTOLEDB2.1;Data Source=" + DatabaseFile + ";User ID=" + (CurrentUser == null ? "" : CurrentUser.UserLogOn) + ";Persist Security Info=False"; }
         }
     }
 }
@@ -148,11 +67,6 @@ namespace Act.UI
         /// <summary>The shown view, when one is shown.</summary>
         public object ActiveDocument { get { return CurrentView; } }
 
-        public event EventHandler ContactAddedToFavorites, ContactRemovedFromFavorites;
-        public event EventHandler ContactsAddedToGroup, ContactsRemovedFromGroup;
-        public event EventHandler ContactsAddedToCompany, ContactsRemovedFromCompany;
-        public event EventHandler ContactsAddedToOpportunity, ContactsRemovedFromOpportunity;
-
         /// <summary>
         /// Places a custom layout control (a control marked for the layout designer's toolbox) on a detail view's
         /// layout, as a tab of its own; the control loads when the view shows it.
@@ -174,20 +88,6 @@ namespace Act.UI
         {
             return new[] { c }.Concat(c.Controls.Cast<System.Windows.Forms.Control>().SelectMany(Descendants));
         }
-
-        /// <summary>Raised by the host when contacts join or leave a favorite list, group, company or opportunity.</summary>
-        public void OnMembershipChanged(string kind, bool added)
-        {
-            EventHandler h = null;
-            switch (kind)
-            {
-                case "Favorites": h = added ? ContactAddedToFavorites : ContactRemovedFromFavorites; break;
-                case "Group": h = added ? ContactsAddedToGroup : ContactsRemovedFromGroup; break;
-                case "Company": h = added ? ContactsAddedToCompany : ContactsRemovedFromCompany; break;
-                case "Opportunity": h = added ? ContactsAddedToOpportunity : ContactsRemovedFromOpportunity; break;
-            }
-            h?.Invoke(this, EventArgs.Empty);
-        }
     }
 }
 
@@ -202,34 +102,8 @@ namespace Act.UI.Core
 
 namespace Act.Framework.CustomEntities
 {
-    public partial class CustomEntityManager
-    {
-        /// <summary>The custom entity with this name.</summary>
-        public CustomEntityDescriptor GetEntityDescriptor(string name) { return GetCustomEntityDescriptor(name); }
-    }
-
     public partial class CustomEntityManager<T>
     {
         public void DeleteCustomEntity(T entity) { entity.Delete(); }
-    }
-}
-
-namespace Act.Shared.ComponentModel
-{
-    /// <summary>Marks a control for the layout designer's toolbox, under its class name unless a name is given.</summary>
-    [AttributeUsage(AttributeTargets.Class)]
-    public partial class LayoutToolboxItemFriendlyNameAttribute : Attribute
-    {
-        public LayoutToolboxItemFriendlyNameAttribute() { }
-        public LayoutToolboxItemFriendlyNameAttribute(string name) { Name = name; }
-        public string Name { get; }
-    }
-
-    /// <summary>Marks a control that a layout may hold as a custom control.</summary>
-    [AttributeUsage(AttributeTargets.Class)]
-    public partial class CustomControlAttribute : Attribute
-    {
-        public CustomControlAttribute(bool isCustomControl) { IsCustomControl = isCustomControl; }
-        public bool IsCustomControl { get; }
     }
 }

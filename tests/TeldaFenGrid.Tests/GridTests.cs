@@ -19,10 +19,10 @@ namespace TeldaFenGrid.Tests
 {
     public class GridTests
     {
-        private static DesignerGridView ShownGrid(Designer designer, Form form, GridLinkType type)
+        private static DesignerGridView ShownGrid(Designer designer, Form form, GridLinkType type, RecordType records = RecordType.Contact)
         {
             var table = designer.Metadata.CTM.get_CustomTable("Orders");
-            var grid = new DesignerGridView(table, designer.Metadata, type, RecordType.Contact) { Dock = DockStyle.Fill };
+            var grid = new DesignerGridView(table, designer.Metadata, type, records) { Dock = DockStyle.Fill };
             form.Controls.Add(grid);
             form.Show();
             return grid;
@@ -97,16 +97,20 @@ namespace TeldaFenGrid.Tests
         [InlineData(GridLinkType.General, true)]
         [InlineData(GridLinkType.List, false)]
         [InlineData(GridLinkType.DesignerInLineLayout, false)]
-        public void OnlyTabAndGeneralGridsReloadWhenContactsJoinOrLeave(GridLinkType type, bool reloads)
+        public void OnlyTabAndGeneralGridsReloadWhenContactsJoinTheirGroup(GridLinkType type, bool reloads)
         {
             using (var designer = OrdersDesigner())
             using (var form = new Form())
             {
                 KQC.Logging.Logger.LogFile = Path.Combine(designer.Folder, "grid.log");
-                ShownGrid(designer, form, type);
+                ShownGrid(designer, form, type, RecordType.Group);
                 File.Delete(KQC.Logging.Logger.LogFile);
 
-                designer.App.OnMembershipChanged("Favorites", true);
+                var fw = designer.App.ActFramework;
+                var group = fw.Groups.GetGroups(null)[0];
+                var members = group.GetContacts(null).Select(c => c.ID).ToList();
+                var outsider = fw.Contacts.GetContacts(null).First(c => !members.Contains(c.ID));
+                group.AddContacts(fw.Contacts.GetContactsByID(null, new[] { outsider.ID }));
 
                 // Each reload tries to load and (unlicensed here) logs that it could not.
                 Assert.Equal(reloads, File.Exists(KQC.Logging.Logger.LogFile));

@@ -109,15 +109,15 @@ namespace TeldaFen.Grid.Controls
                                 // A null list is skipped, so the new record keeps its default link
                                 // for that kind.
                                 if (_contact != null)
-                                    _newCustomEntity.CurrentContactID = _contact;
+                                    _newCustomEntity.Contacts = _contact;
 
                                 if (_company != null)
-                                    _newCustomEntity.CurrentCompanyID = _company;
+                                    _newCustomEntity.Companies = _company;
 
                                 if (_group != null)
-                                    _newCustomEntity.CurrentGroupID = _group;
+                                    _newCustomEntity.Groups = _group;
                                 if (_opportunity != null)
-                                    _newCustomEntity.CurrentOpportunityID = _opportunity;
+                                    _newCustomEntity.Opportunities = _opportunity;
 
                                 logger.Log("Set Owner.");
                                 // The owner is matched by UserID among all users. If no user
