@@ -19,6 +19,7 @@ using TeldaFen.Grid.Enums;
 using TeldaFen.Grid.Forms;
 
 using TeldaFen.Core.Lookups;
+using TeldaFen.Helpers;
 using DevExpress.XtraBars;
 using DevExpress.XtraGrid;
 using Infragistics.Shared;
@@ -197,6 +198,13 @@ namespace TeldaFen.Grid.Controls
             gridControl.BeginUpdate();
             try
             {
+                // The lookups read the database over the Act! OLE DB connection: both are opened on first use.
+                if (ActHelper.Instance.LookupEngine == null)
+                {
+                    ActHelper.Instance.Initialize(MetadataManager.ActFwk);
+                    ActHelper.Instance.InitializeLookupEngine(MetadataManager.ATM, _tableManager);
+                }
+                _lookupEngine = ActHelper.Instance.LookupEngine;
                 // After the column dialog the stored layout is not restored, so it cannot
                 // overwrite the columns just chosen; the flag is cleared at the end of the reload.
                 if (!_columnsChosen)
