@@ -1,0 +1,97 @@
+Imports System.IO
+Imports System.Linq
+Imports Act.UI
+
+''' <summary>
+''' The Designer plug-in loaded by an Act! window on a copy of the sample data file, as the host
+''' does it; Start then runs the steps of ACTPlugin.Startup that follow the licence check.
+''' </summary>
+Public Class DesignerSetup
+    Implements IDisposable
+
+    Public ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "designer-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly App As New ActApplication
+    Public ReadOnly Plugin As New ACTPlugin
+
+    ''' <summary>The windows the code opened modally (error windows, messages), closed by the watchdog.</summary>
+    Public ReadOnly Dialogs As New List(Of String)
+    Private WithEvents Watchdog As New Timer With {.Interval = 200}
+
+    Public Sub New()
+        Watchdog.Start()
+        Directory.CreateDirectory(Dir)
+        Dim pad As String = Path.Combine(Dir, "Sample.pad")
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sample.pad"), pad)
+        ' The folders an Act! install keeps in the database's workgroup folder.
+        For Each folder As String In New String() {"Layouts", "Reports", "Templates"}
+            Directory.CreateDirectory(Path.Combine(Dir, "Sample-database files", "Workgroup", folder))
+        Next
+        Plugin.OnLoad(App)
+        App.LogOn(pad, "Admin", "")
+    End Sub
+
+    Public ReadOnly Property Manager As MetaDataManager
+        Get
+            ' The plug-in keeps its manager to itself (Friend), as the host never needs it.
+            Return CType(GetType(ACTPlugin).GetProperty("MetadataManager", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Plugin, Nothing), MetaDataManager)
+        End Get
+    End Property
+
+    ''' <summary>The steps of Startup past the licence check, on a licence taken as unlocked.</summary>
+    Public Function Start() As MetaDataManager
+        Manager._isLicenseUnlocked = True
+        Manager._isFullEdition = True
+        Manager.SetEdition("Standard")
+        Dim duc As New DesignerUserController(Manager)
+        duc.VerifyDesignerUser()
+        duc.CreateDatabaseId()
+        Manager.MetadataFile = "Metadata.dna.xml"
+        Manager.MetadataBackupFile = "Designer.dna.xml"
+        Manager.ScriptManager = New Scripting.ScriptManager(App.ActFramework, App, Manager)
+        Assert.True(Manager.LoadMetaData(), String.Join(vbLf, Dialogs))
+        Manager.LoadPersonalSettingsFromFile()
+        Manager.SetPermissionsFlags()
+        Assert.Empty(Dialogs)
+        Return Manager
+    End Function
+
+    ''' <summary>
+    ''' A modal window runs its own message loop on this thread, where this timer still ticks: each
+    ''' such window is written down and closed, so no test waits on a click.
+    ''' </summary>
+    Private Sub Watchdog_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Watchdog.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f IsNot App AndAlso f.Modal Then
+                Dim text As String = f.GetType().Name & ": " & f.Text
+                For Each t As TextBox In TextBoxes(f)
+                    text &= " | " & t.Text
+                Next
+                Dialogs.Add(text)
+                f.DialogResult = DialogResult.OK
+                f.Close()
+            End If
+        Next
+    End Sub
+
+    Private Shared Function TextBoxes(ByVal c As Control) As IEnumerable(Of TextBox)
+        Dim all As New List(Of TextBox)
+        For Each child As Control In c.Controls
+            If TypeOf child Is TextBox Then all.Add(CType(child, TextBox))
+            all.AddRange(TextBoxes(child))
+        Next
+        Return all
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Watchdog.Stop()
+        Try
+            App.LogOff()
+            App.Dispose()
+        Catch
+        End Try
+        Try
+            Directory.Delete(Dir, True)
+        Catch
+        End Try
+    End Sub
+End Class
