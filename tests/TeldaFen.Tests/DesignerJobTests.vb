@@ -1,3 +1,7 @@
+Imports System.IO
+Imports Act.Framework.CustomEntities
+Imports Act.Framework.Database
+
 ''' <summary>One test a job of the Designer plug-in, through the classes as ACTPlugin joins them.</summary>
 Public Class DesignerJobTests
 
@@ -12,12 +16,31 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>Creates the table Orders on contacts with a field Amount, as TableWizard and FieldWizard do.</summary>
+    Friend Shared Function CreateOrders(ByVal m As MetaDataManager) As CustomTable
+        Dim t As CustomTable = m.CTM.CreateNewTable("Orders", "Orders", ParentEntity.Contact)
+        Dim fd As FieldDescriptor = t.AddField("Amount", "Amount", "Amount", FieldDataType.Decimal, False)
+        m.ActFwk.Fields.Save(fd)
+        t.AddFieldToList(fd)
+        Return t
+    End Function
+
     <Fact>
-    Public Sub Startup_PastTheCheck_LoadsTheMetadata()
+    Public Sub DefineCustomTables_CreatesTableFieldAndRelationship()
         Using s As New DesignerSetup
             Dim m As MetaDataManager = s.Start()
-            Assert.NotNull(m.CTM.CustomTables)
-            Assert.True(m.ScriptManager.Scripts.Count >= 1)
+            Dim orders As CustomTable = CreateOrders(m)
+            Assert.Same(orders, m.CTM.CustomTable("orders"))
+            Assert.Contains(orders.FieldDescriptors, Function(f) f.DisplayName = "Amount")
+            Assert.True(orders.AllowedLinkToContact)
+
+            Dim lines As CustomTable = m.CTM.CreateNewTable("OrderLines", "Order Lines", ParentEntity.Contact)
+            Dim rel As Relationship = m.CreateNewRelationship("Order - Lines", MetaDataManager.EntityTypes.CustomEntity, "Orders", "OrderLines", "OrderID", "Amount", "")
+            Assert.NotNull(rel)
+            Assert.Contains(rel, m.Relationships)
+            Assert.Same(orders, rel.ParentTable)
+            Assert.Same(lines, rel.ChildTable)
+            Assert.Contains(lines.FieldDescriptors, Function(f) f.DisplayName = "OrderID")
         End Using
     End Sub
 End Class
