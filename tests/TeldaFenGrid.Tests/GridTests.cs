@@ -150,17 +150,61 @@ namespace TeldaFenGrid.Tests
         {
             using (var designer = OrdersDesigner())
             using (var form = new Form())
+            using (var answer = new Timer { Interval = 50 })
             {
                 var grid = ShownGrid(designer, form, GridLinkType.Tab);
                 var contact = designer.App.ApplicationState.CurrentContact;
                 var table = designer.Metadata.CTM.get_CustomTable("Orders");
                 Assert.Empty(table.Manager.GetCustomSubEntities(contact, null));
-
-                // What the Add button does, short of opening the new record's form.
-                typeof(DesignerGridView).GetMethod("OpenGroupFromBar", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(bool) }, null)
-                    .Invoke(grid, new object[] { false });
+                // Opening the new record then asks for a contact layout first (its hook sits behind the
+                // designer's licence check); the user answers OK.
+                answer.Tick += (s, e) =>
+                {
+                    foreach (Form open in Application.OpenForms.Cast<Form>().ToList())
+                        if (open.Modal && open != form) open.DialogResult = DialogResult.OK;
+                };
+                answer.Start();
+                Button(grid, "Add").PerformClick();
+                answer.Stop();
 
                 Assert.Single(table.Manager.GetCustomSubEntities(contact, null));
+            }
+        }
+
+        [Fact]
+        public void DeleteRemovesTheSelectedRecordsOnceConfirmed()
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            using (var answer = new Timer { Interval = 50 })
+            {
+                var grid = ShownGrid(designer, form, GridLinkType.List);
+                var table = designer.Metadata.CTM.get_CustomTable("Orders");
+                var data = new DataTable();
+                data.Columns.Add("ID", typeof(Guid));
+                for (int i = 0; i < 3; i++)
+                {
+                    var record = table.Manager.CreateCustomEntity();
+                    record.Update();
+                    data.Rows.Add(record.ID);
+                }
+                grid.DataSource = data;
+                typeof(DesignerGridView).GetMethod("LoadGridView", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, null);
+                var view = (GridView)LayoutGridTests.Descendants(grid).OfType<GridControl>().Single().MainView;
+                view.SelectRows(0, 2);
+
+                // The user answers Yes to the confirmation.
+                answer.Tick += (s, e) =>
+                {
+                    foreach (Form open in Application.OpenForms.Cast<Form>().ToList())
+                        if (open.Modal && open != form) open.DialogResult = DialogResult.Yes;
+                };
+                answer.Start();
+                Button(grid, "Delete").PerformClick();
+                answer.Stop();
+
+                var left = table.Manager.GetCustomEntitiesByID(null, data.Rows.Cast<DataRow>().Select(r => (Guid)r["ID"]).ToArray());
+                Assert.Equal(new[] { (Guid)data.Rows[1]["ID"] }, left.Cast<Act.Framework.CustomEntities.CustomSubEntity>().Select(r => r.ID).ToArray());
             }
         }
     }
