@@ -12,7 +12,12 @@ using Act.Shared.Collections;
 
 namespace Act.Framework
 {
-    public enum RecordType { Contact, Company, Group, Opportunity, History, Note, Activity, User, CustomEntity }
+    public enum RecordType
+    {
+        Contact, Company, Group, Opportunity, History, Note, Activity, User, CustomEntity, Product, OpportunityPerson,
+        rtContact = Contact, rtCompany = Company, rtGroup = Group, rtProduct = Product, rtOpportunityPerson = OpportunityPerson,
+        Contacts = Contact, Companies = Company, Groups = Group, Opportunities = Opportunity
+    }
 
     public partial class ActFramework
     {
@@ -210,7 +215,7 @@ namespace Act.Framework.Users
 
 namespace Act.Framework.SupplementalFiles
 {
-    public enum AttachmentMate { LocalFile, Shortcut }
+    public enum AttachmentMate { LocalFile, Shortcut, File = LocalFile }
 
     public partial class Attachment
     {
@@ -256,6 +261,15 @@ namespace Act.Framework.Opportunities
 
     public partial class Opportunity
     {
+        /// <summary>Adds and removes contacts of the opportunity by id.</summary>
+        public void UpdateContacts(Guid[] add, Guid[] remove)
+        {
+            var f = Mgr.Framework;
+            foreach (Guid id in remove ?? new Guid[0]) f.Store.Unlink("OpportunityContact", ID, id);
+            foreach (Guid id in add ?? new Guid[0]) f.Store.Link("OpportunityContact", ID, id);
+            f.Store.Save();
+        }
+
         /// <summary>Replaces the opportunity's contacts.</summary>
         public void UpdateContacts(Act.Framework.Contacts.Contact[] contacts)
         {
@@ -273,6 +287,17 @@ namespace Act.Framework.Opportunities
         public event EventHandler OpportunityDeleted;
 
         internal void RaiseAdded(Opportunity o) { AddOpportunity?.Invoke(o.Name, o.ID); }
+
+        /// <summary>A new open opportunity in the stage, closing on the date; saved by its Update.</summary>
+        public Opportunity CreateOpportunity(string name, OpportunityStatus status, Stage stage, DateTime estimatedClose, bool isPrivate)
+        {
+            Opportunity o = CreateOpportunity();
+            o.Fields["NAME"] = name;
+            o.Status = status;
+            if (stage != null) o.Stage = stage;
+            o.EstimatedCloseDate = estimatedClose;
+            return o;
+        }
         internal void RaiseDeleted(Opportunity o) { OpportunityDeleted?.Invoke(o, EventArgs.Empty); }
     }
 }
