@@ -1,6 +1,8 @@
-// Example host doing the part of the Act! program: ActHost.exe <data file> [/u<user>] [/p<password>] <plug-in dll>...
+// Example host doing the part of the Act! program:
+//   ActHost.exe <data file> [/u<user>] [/p<password>] [/layout:<view>;<dll>;<type>[;<property>=<value>...]] <plug-in dll>...
 // It loads each plug-in assembly, creates its IPlugin classes, calls OnLoad, shows the main window, logs on to
-// the data file and raises AfterLogon.
+// the data file and raises AfterLogon; then it places each /layout control on that view's detail view, as a
+// layout holding the custom control would.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -24,9 +26,11 @@ namespace ActHost
             string dataFile = Path.GetFullPath(args[0]);
             string user = "Admin", password = "";
             var pluginFiles = new List<string>();
+            var layoutControls = new List<string[]>();
             foreach (string a in args.Skip(1))
             {
-                if (a.StartsWith("/u", StringComparison.OrdinalIgnoreCase)) user = a.Substring(2);
+                if (a.StartsWith("/layout:", StringComparison.OrdinalIgnoreCase)) layoutControls.Add(a.Substring(8).Split(';'));
+                else if (a.StartsWith("/u", StringComparison.OrdinalIgnoreCase)) user = a.Substring(2);
                 else if (a.StartsWith("/p", StringComparison.OrdinalIgnoreCase)) password = a.Substring(2);
                 else pluginFiles.Add(Path.GetFullPath(a));
             }
@@ -67,6 +71,21 @@ namespace ActHost
                 {
                     MessageBox.Show(app, ex.Message, "Log on");
                     app.Close();
+                    return;
+                }
+                foreach (string[] spec in layoutControls)
+                {
+                    Type type = Assembly.LoadFrom(Path.GetFullPath(spec[1])).GetType(spec[2], true);
+                    var control = (Control)Activator.CreateInstance(type);
+                    control.Name = type.Name;
+                    foreach (string[] pair in spec.Skip(3).Select(p => p.Split(new[] { '=' }, 2)))
+                    {
+                        PropertyInfo property = type.GetProperty(pair[0]);
+                        property.SetValue(control, property.PropertyType.IsEnum
+                            ? Enum.Parse(property.PropertyType, pair[1])
+                            : Convert.ChangeType(pair[1], property.PropertyType));
+                    }
+                    app.AddLayoutControl(spec[0], control);
                 }
             };
             Application.Run(app);
