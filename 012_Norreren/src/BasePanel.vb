@@ -435,7 +435,7 @@ Public Class BasePanel
         If pw.ShowDialog(Me.ParentForm) = Windows.Forms.DialogResult.OK AndAlso Not pw.Panel Is Nothing Then
             If Not Me.GetType Is pw.Panel.GetType Then
                 'Update Cell's Panel
-                Me.HostStrip.Item(Me.CellIndex) = pw.Panel
+                Me.HostStrip.Panel(Me.CellIndex) = pw.Panel
                 pw.Panel.BeginRefreshData(True)
                 Me.Dispose()
             Else       'Same panel type selected.  Changes were made to the datasource or the display style

@@ -40,13 +40,19 @@ Public Class BlankField : Implements IField
         End Get
     End Property
 
-    Public Overridable ReadOnly Property Value(ByVal Obj As Object) As Object
+    Public Overridable ReadOnly Property Value(ByVal Obj As Object) As Object Implements IField.Value
         Get
             Return Nothing
         End Get
     End Property
 
 #End Region
+
+    Public ReadOnly Property TableID() As String Implements IField.TableID
+        Get
+            Return String.Empty
+        End Get
+    End Property
 
     Public ReadOnly Property DataType() As IField.DataTypes Implements IField.DataType
         Get

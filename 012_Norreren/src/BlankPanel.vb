@@ -25,7 +25,7 @@ Public Class BlankPanel
     ''' data.
     ''' </summary>
     Private Sub LoadStart(ByVal SelectedType As String)
-        For Each Controller As Type In PluginController.StartControllers
+        For Each Controller As Type In Globals.PluginController.StartControllers
             With DirectCast(Activator.CreateInstance(Controller), IStartController)
                 Dim p As BasePanel = .Begin(Me, SelectedType)
                 If p.Component IsNot Nothing Then

@@ -53,7 +53,7 @@ Public Partial Class BlankPanelWPF
     ''' showing.
     ''' </summary>
     Private Sub LoadStart(ByVal SelectedType As String)
-        For Each T As Type In PluginController.StartControllers
+        For Each T As Type In Globals.PluginController.StartControllers
             Dim BP As BasePanel = CType(CreateInstance(T), IStartController).Begin(ParentPanel, SelectedType)
             If BP.Component IsNot Nothing Then
                 BP.Dock = DockStyle.Fill

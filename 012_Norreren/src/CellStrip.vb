@@ -88,7 +88,7 @@ Public Class CellStrip
             If Panel(i) IsNot Nothing Then
 
                 xw.WriteStartElement("Panel")
-                xw.WriteAttributeString("PanelType", PluginController.GetPanelName(Panel(i).GetType))
+                xw.WriteAttributeString("PanelType", Globals.PluginController.GetPanelName(Panel(i).GetType))
                 xw.WriteAttributeString("ID", Panel(i).ID)
                 xw.WriteAttributeString("Title", Panel(i).Title)
 
@@ -143,7 +143,7 @@ Public Class CellStrip
                             ' An unknown type or a failed construction yields a BlankPanel.
                             ' Assigning closes and disposes the BlankPanel that AddCell placed
                             ' here.
-                            Panel(i - 1) = PanelFactory.CreateNewPanel(PluginController.GetPanelType(t))
+                            Panel(i - 1) = PanelFactory.CreateNewPanel(Globals.PluginController.GetPanelType(t))
                             If reader.Item("ID") <> "" Then
                                 Panel(i - 1).SetID(reader.Item("ID"))
                             End If
