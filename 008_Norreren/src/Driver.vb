@@ -49,7 +49,7 @@ Public Class Driver
             
 
         Catch ex As Exception
-            Logging.WriteToLog("Could not show dashform.", Logging.DiagnosticLevel.Info, ex)
+            Logging.WriteToLog("Could not show dashform.", Logging.DiagnosticLevel.InfoLog, ex)
         End Try
 
     End Sub
