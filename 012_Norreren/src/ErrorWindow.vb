@@ -26,7 +26,7 @@ Public Class ErrorWindow
 
     Private Sub btnSendEmail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendEmail.Click
         If MsgBox("This will send the error to Lumen via email.  You may add additional information to the email message if you feel it is necessary.  Are you sure you want to send?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            SendEmailViaOutlook("support@lumen.example", "Lumen Dash v" + Version, "Add your own comments below." + vbCrLf + vbCrLf + vbCrLf + vbCrLf + "**********************************" + vbCrLf + "Lumen Dash v" + Version + ": Registration - " + Edition + vbCrLf + "Please see error details below: " + vbCrLf + vbCrLf + Now + vbCrLf + vbCrLf + Message + vbCrLf + vbCrLf + Details + vbCrLf + vbCrLf + If(Err IsNot Nothing, Err.ToString, ""), 0)
+            SendEmailViaOutlook("support@lumen.example", "Lumen Dash v" + Globals.Version, "Add your own comments below." + vbCrLf + vbCrLf + vbCrLf + vbCrLf + "**********************************" + vbCrLf + "Lumen Dash v" + Globals.Version + ": Registration - " + Edition + vbCrLf + "Please see error details below: " + vbCrLf + vbCrLf + Now + vbCrLf + vbCrLf + Message + vbCrLf + vbCrLf + Details + vbCrLf + vbCrLf + If(Err IsNot Nothing, Err.ToString, ""), 0)
         End If
     End Sub
 

@@ -650,7 +650,7 @@ Public Class GraphControl
     Private Function GetValue(ByVal Item As Object, ByVal Field As IField) As String
         Dim strValue As String = ""
         If Not Field Is Nothing Then
-            Dim objValue As Object = Field.Item(Item)
+            Dim objValue As Object = Field.Value(Item)
             If Not objValue Is Nothing Then
                 strValue = objValue.ToString
             End If

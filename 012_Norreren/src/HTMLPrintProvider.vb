@@ -218,7 +218,7 @@ Public Class HTMLPrintProvider
 
                     ' Id is updated only on Success. Every other status leaves the earlier value
                     ' in place.
-                    Id = WebPage.id
+                    Me.Id = WebPage.id
                 End If
 
             Catch ex As Exception
