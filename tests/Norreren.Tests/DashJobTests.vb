@@ -1,0 +1,206 @@
+Imports System.IO
+Imports System.Linq
+Imports Norreren.ReportService
+
+''' <summary>
+''' One test a job of the Dash, through the Dashboard as Form1 holds it. The licence stand-in always
+''' refuses, so the edition is "None" and panels refuse to refresh; where a job needs a panel's data,
+''' the test runs the panel's refresh past that check.
+''' </summary>
+Public Class DashJobTests
+
+    Private Shared Function NewFile(ByVal Name As String) As String
+        DashSetup.EnsureInstalled()
+        Dim p As String = Path.Combine(DashSetup.Root, Guid.NewGuid().ToString("N") & Name)
+        Return p
+    End Function
+
+    Private Shared Function SaveSalesDash(ByVal Style As BaseDisplayStyle) As String
+        Dim DashFile As String = NewFile(".dash")
+        DashSetup.RunOnUIThread(Sub()
+                                    Dim p As TestPanel = Nothing
+                                    Using f As Form1 = DashSetup.NewDashWithPanel(Style, p)
+                                        DashSetup.Dash(f).Title = "Regions"
+                                        DashSetup.Dash(f).SaveDashboard(DashFile)
+                                    End Using
+                                End Sub)
+        Return DashFile
+    End Function
+
+    <Fact>
+    Public Sub Job1_UnattendedRun_ParsesSwitches_WritesTheCsv_AndExits()
+        Dim DashFile As String = SaveSalesDash(New UltraList)
+        Dim Csv As String = NewFile(".csv")
+        Try
+            DashSetup.RunOnUIThread(Sub() Driver.Main({"/excel", "/o" & Csv, "/d" & DashFile, "/uAnna", "/psecret", "/fsales.pad"}))
+            Assert.True(File.Exists(Csv))
+            Assert.Equal("Anna", Globals.Args("Username"))
+            Assert.Equal("secret", Globals.Args("Password"))
+            Assert.Equal("sales.pad", Globals.Args("DatabasePath"))
+            Assert.Equal(DashFile, Globals.Args("StartupDash"))
+        Finally
+            Globals.Init(New Hashtable)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Job2_SavedDashboard_OpensAgainWithItsPanelAndTitle()
+        Dim DashFile As String = SaveSalesDash(New UltraList)
+        DashSetup.RunOnUIThread(Sub()
+                                    Using f As New Form1
+                                        DashSetup.Dash(f).StartupDash = DashFile
+                                        f.Show()
+                                        Application.DoEvents()
+                                        Assert.Equal("Regions", DashSetup.Dash(f).Title)
+                                        Assert.Equal(DashFile, DashSetup.Dash(f).FileName)
+                                        Dim Panels = DashSetup.Grid(f).GetAllPanels()
+                                        Assert.Single(Panels)
+                                        Assert.Equal("Sales", Panels(0).Title)
+                                        Assert.IsType(Of UltraList)(Panels(0).DisplayStyle)
+                                    End Using
+                                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Job3_Preferences_AreKeptForTheNextStart()
+        DashSetup.RunOnUIThread(Sub()
+                                    Using f As New Form1
+                                        DashSetup.Dash(f).RefreshInterval = 15
+                                        DashSetup.Dash(f).StartupDash = "Weekly"
+                                        DashSetup.Dash(f).SerializeGlobalSettings()
+                                    End Using
+                                    Using f As New Form1
+                                        Assert.Equal(15, DashSetup.Dash(f).RefreshInterval)
+                                        Assert.Equal("Weekly", DashSetup.Dash(f).StartupDash)
+                                        DashSetup.Dash(f).StartupDash = "Last"
+                                        DashSetup.Dash(f).RefreshInterval = 0
+                                        DashSetup.Dash(f).SerializeGlobalSettings()
+                                    End Using
+                                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Job4_Panels_SwapCellsAndClose()
+        DashSetup.RunOnUIThread(Sub()
+                                    Dim First As TestPanel = Nothing
+                                    Using f As Form1 = DashSetup.NewDashWithPanel(New UltraList, First)
+                                        Dim g As DashboardGrid = DashSetup.Grid(f)
+                                        g.GetStrip(0).AddCell()
+                                        Dim Second As TestPanel = CType(PanelFactory.CreateNewPanel(GetType(TestPanel)), TestPanel)
+                                        Second.Title = "Second"
+                                        g.CellPanel(0, 1) = Second
+                                        ' A drag of the first panel onto the second swaps them.
+                                        g.RemovePanel(0, 1)
+                                        g.RemovePanel(0, 0)
+                                        g.CellPanel(0, 1) = First
+                                        g.CellPanel(0, 0) = Second
+                                        Assert.Equal({"Second", "Sales"}, g.GetAllPanels().Select(Function(p) p.Title).ToArray())
+                                        ' Closing a panel removes its cell.
+                                        g.RemoveCell(0, 0)
+                                        Assert.Equal(1, g.GetStrip(0).NumCells)
+                                        Assert.Equal("Sales", g.GetAllPanels().Single().Title)
+                                    End Using
+                                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Job5_DisplayStyles_ShowTheComponentsData()
+        DashSetup.RunOnUIThread(Sub()
+                                    Dim p As TestPanel = Nothing
+                                    Using f As Form1 = DashSetup.NewDashWithPanel(New UltraList, p)
+                                        Assert.Equal(2, CType(p.DisplayStyle, UltraList).List.Rows.Count)
+                                        Dim Kpi As New UltraKPIControl
+                                        Kpi.KPIs.AddRange(p.Component.KPIs)
+                                        p.DisplayStyle = Kpi
+                                        Assert.Equal(2, Kpi.List.Rows.Count)
+                                    End Using
+                                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Job6_CsvExport_WritesHeaderAndQuotedRows()
+        Dim Csv As String = NewFile(".csv")
+        DashSetup.RunOnUIThread(Sub()
+                                    Dim p As TestPanel = Nothing
+                                    Using f As Form1 = DashSetup.NewDashWithPanel(New UltraList, p)
+                                        Dim Provider As New CSVPrintProvider(DashSetup.Grid(f))
+                                        Provider.Filename = Csv
+                                        Provider.AddPrintItem(p)
+                                        Provider.Print()
+                                    End Using
+                                End Sub)
+        Dim Lines() As String = File.ReadAllLines(Csv).Where(Function(l) l.Trim() <> "").ToArray()
+        Assert.StartsWith("""Name"",""Amount""", Lines(0))
+        Assert.Contains(Lines, Function(l) l.StartsWith("""North"","))
+        Assert.Contains(Lines, Function(l) l.StartsWith("""South """"Bay"""""","))
+    End Sub
+
+    <Fact>
+    Public Sub Job7_EmailReport_IsSentOverSmtpWithItsAttachment()
+        Dim Attachment As String = NewFile(".pdf")
+        File.WriteAllText(Attachment, "%PDF-1.4 report")
+        Using Server = netDumbster.smtp.SimpleSmtpServer.Start()
+            Dim Response As String = New Emailer().SendEmail(New EmailPackage With {
+                .From_Email = "dash@example.test", .From_Name = "Dash", .To_Email = "boss@example.test", .To_Name = "Boss",
+                .Subject = "Dash Report From:  Dash", .Body = "Your dash report is attached.", .Attachment = Attachment,
+                .SmtpHost = "localhost", .SmtpPort = Server.Configuration.Port, .SmtpTimeout = 20})
+            Assert.Equal("", Response)
+            Assert.Equal(1, Server.ReceivedEmailCount)
+            Dim Mail As String = Server.ReceivedEmail(0).Data
+            Assert.Contains("Dash Report From:", Mail)
+            Assert.Contains(Path.GetFileName(Attachment), Mail)
+        End Using
+        ' With no server, the error's text comes back instead of "".
+        Assert.NotEqual("", New Emailer().SendEmail(New EmailPackage With {.From_Email = "a@example.test", .To_Email = "b@example.test",
+                                                                          .SmtpHost = "localhost", .SmtpPort = 1, .SmtpTimeout = 5}))
+    End Sub
+
+    <Fact>
+    Public Sub Job8_HtmlReport_IsUploadedToTheReportService()
+        Dim Folder As String = NewFile("-reports")
+        Dim Service As New Global.ReportService.ReportUploaderService("http://localhost:8731/", Folder)
+        Service.Start()
+        Try
+            Dim Uploader As New ReportUploader
+            Dim Account As Account = Uploader.CreateAccount(New Account With {.CompanyName = "Acme", .SerialNumber = "S-1"})
+            Dim User As User = Uploader.CreateUser(New User With {.AccountId = Account.AccountId, .Name = "Anna"})
+            DashSetup.RunOnUIThread(Sub()
+                                        Dim p As TestPanel = Nothing
+                                        Using f As Form1 = DashSetup.NewDashWithPanel(New UltraList, p)
+                                            DashSetup.Dash(f).PrintOptions.ReportTitle = "Regional sales"
+                                            Dim Provider As New HTMLPrintProvider(DashSetup.Grid(f))
+                                            Provider.AccountId = Account.AccountId
+                                            Provider.UserId = User.UserId
+                                            Provider.UserName = "Anna"
+                                            Provider.Category = "Sales"
+                                            Provider.AddPrintItem(p)
+                                            Provider.Print()
+                                        End Using
+                                    End Sub)
+            Dim Html As String = File.ReadAllText(Directory.GetFiles(Folder, "report.html", SearchOption.AllDirectories).Single())
+            Assert.Contains("North", Html)
+            Assert.Contains("Sales", Html)
+            Assert.Equal({"Sales"}, Uploader.GetCategoriesByAccountId(Account.AccountId))
+        Finally
+            Service.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Job9_Error_ShowsOnTheStatusBar_AndGoesIntoTheReport()
+        DashSetup.RunOnUIThread(Sub()
+                                    Using f As New Form1
+                                        f.Show()
+                                        Application.DoEvents()
+                                        Dim ex As New InvalidOperationException("Query timed out")
+                                        ErrorController.HandleError(ex, "Could not refresh", False)
+                                        Assert.Equal("Could not refresh", DashSetup.Dash(f).StatusText)
+                                        Using Collector As New ErrorInformationCollector(ex)
+                                            Assert.Contains("Query timed out", Collector.ReportText())
+                                            Assert.Contains("None", Collector.ReportText())
+                                        End Using
+                                    End Using
+                                End Sub)
+    End Sub
+
+End Class

@@ -1,0 +1,82 @@
+Imports System.IO
+Imports System.Linq
+
+''' <summary>
+''' The rules the Dash's jobs rest on: switch parsing, a dashboard's save and load, edition gating.
+''' </summary>
+Public Class DashRuleTests
+
+    <Fact>
+    Public Sub Switches_PrintIsNotReadAsAPassword_AndAShortSwitchFails()
+        DashSetup.EnsureInstalled()
+        Dim Pdf As String = Path.Combine(DashSetup.Root, Guid.NewGuid().ToString("N") & ".pdf")
+        Try
+            DashSetup.RunOnUIThread(Sub() Driver.Main({"/print", "/o" & Pdf, "/dNone"}))
+            Assert.True(CBool(Globals.Args("PrintAtStartup")))
+            Assert.False(Globals.Args.ContainsKey("Password"))
+            Assert.Equal("None", Globals.Args("StartupDash"))
+        Finally
+            Globals.Init(New Hashtable)
+        End Try
+        ' A switch shorter than two characters cannot be read.
+        Assert.ThrowsAny(Of ArgumentOutOfRangeException)(Sub() Driver.Main({"x"}))
+    End Sub
+
+    <Fact>
+    Public Sub Dashboard_SaveKeepsLayoutColoursAndPanel()
+        Dim File1 As String = Path.Combine(DashSetup.Root, Guid.NewGuid().ToString("N") & ".dash")
+        Dim File2 As String = Path.ChangeExtension(File1, ".2.dash")
+        DashSetup.RunOnUIThread(Sub()
+                                    Dim p As TestPanel = Nothing
+                                    Using f As Form1 = DashSetup.NewDashWithPanel(New UltraList, p)
+                                        DashSetup.Grid(f).Color1 = Color.Red
+                                        DashSetup.Grid(f).AddStrip()
+                                        DashSetup.Dash(f).SaveDashboard(File1)
+                                    End Using
+                                    Using f As New Form1
+                                        DashSetup.Dash(f).StartupDash = File1
+                                        f.Show()
+                                        Application.DoEvents()
+                                        Dim g As DashboardGrid = DashSetup.Grid(f)
+                                        Assert.Equal(Color.Red.ToArgb, g.Color1.ToArgb)
+                                        Assert.Equal(2, g.NumStrips)
+                                        Assert.Equal(TestPanel.PanelName, Globals.PluginController.GetPanelName(g.GetAllPanels().Single().GetType))
+                                        DashSetup.Dash(f).SaveDashboard(File2)
+                                    End Using
+                                End Sub)
+        ' Saving what was loaded gives the same structure again.
+        Dim Structure1 As String = File.ReadAllText(File1).Substring(File.ReadAllText(File1).IndexOf("<Structure"))
+        Dim Structure2 As String = File.ReadAllText(File2).Substring(File.ReadAllText(File2).IndexOf("<Structure"))
+        Assert.Equal(Structure1.Split(New String() {"ID="}, StringSplitOptions.None).Length, Structure2.Split(New String() {"ID="}, StringSplitOptions.None).Length)
+        Assert.Contains("PanelType=""Test Panel""", Structure2)
+    End Sub
+
+    <Fact>
+    Public Sub EditionNone_PanelsRefuseToRefresh()
+        DashSetup.RunOnUIThread(Sub()
+                                    Dim p As TestPanel = Nothing
+                                    Using f As Form1 = DashSetup.NewDashWithPanel(New UltraList, p)
+                                        Assert.Equal("None", Globals.Edition)
+                                        p.Data = Nothing
+                                        p.BeginRefreshData(True)
+                                        Threading.Thread.Sleep(200)
+                                        Assert.Null(p.Data)
+                                        Assert.False(p.Refreshing)
+                                    End Using
+                                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EditionNone_AllowsEveryPanelType_ButNoHigherEdition()
+        DashSetup.EnsureInstalled()
+        Globals.Init(New Hashtable)
+        Assert.Equal(Of Object)(GetType(TestPanel), Globals.PluginController.GetPanelType(TestPanel.PanelName))
+        Assert.Contains(GetType(TestComponent), Globals.PluginController.GetComponentTypes().Cast(Of Type)())
+        Assert.True(Globals.PluginController.IsAllowed(GetType(TestPanel)))
+        Assert.True(Globals.IsInReducedMode)
+        Assert.True(Globals.IsExpressEdition)
+        Assert.False(Globals.IsPersonalEdition)
+        Assert.False(Globals.IsManagerEdition)
+    End Sub
+
+End Class

@@ -1,0 +1,71 @@
+Imports System.IO
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Sets the Dash up as its installer would, once per test run: the registry's InstallPath (in a
+''' registry store of its own) with a Plugins folder holding this assembly as the plug-in, and the
+''' error pop-ups held back so that nothing waits for a click.
+''' </summary>
+Public Module DashSetup
+
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "DashTests" & Process.GetCurrentProcess().Id)
+    Private Done As Boolean
+
+    Public Sub EnsureInstalled()
+        If Done Then Return
+        Done = True
+        Directory.CreateDirectory(Path.Combine(Root, "Registry"))
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Root, "Registry"))
+        Dim Install As String = Path.Combine(Root, "Install") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(Install & "Plugins")
+        File.Copy(GetType(DashSetup).Assembly.Location, Install & "Plugins" & Path.DirectorySeparatorChar & "Norreren.TestPanels.dll", True)
+        Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Norreren\Dash").SetValue("InstallPath", Install)
+        Globals.SuppressErrorsUntilTime = DateTime.MaxValue
+        Globals.SavesFolder = Path.Combine(Root, "Saves")
+        Directory.CreateDirectory(Globals.SavesFolder)
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action on its own STA thread, as the program's UI thread, and waits for it.
+    ''' </summary>
+    Public Sub RunOnUIThread(ByVal Action As Action, Optional ByVal TimeoutSeconds As Integer = 120)
+        Dim Failure As Exception = Nothing
+        Dim t As New Threading.Thread(Sub()
+                                          Try
+                                              Action()
+                                          Catch ex As Exception
+                                              Failure = ex
+                                          End Try
+                                      End Sub)
+        t.SetApartmentState(Threading.ApartmentState.STA)
+        t.Start()
+        Assert.True(t.Join(TimeoutSeconds * 1000), "The UI thread did not finish.")
+        If Failure IsNot Nothing Then Throw New Exception("On the UI thread: " & Failure.Message, Failure)
+    End Sub
+
+    ''' <summary>
+    ''' A new dashboard as Form1 holds it, with a test panel in its first cell showing its data in
+    ''' the given display style.
+    ''' </summary>
+    Public Function NewDashWithPanel(ByVal Style As BaseDisplayStyle, ByRef Panel As TestPanel) As Form1
+        EnsureInstalled()
+        Dim f As New Form1
+        Panel = CType(PanelFactory.CreateNewPanel(Globals.PluginController.GetPanelType(TestPanel.PanelName)), TestPanel)
+        Panel.Title = "Sales"
+        Grid(f).CellPanel(0, 0) = Panel
+        Panel.Component = New TestComponent
+        Panel.DisplayStyle = Style
+        Panel.RefreshPastLicenceCheck()
+        Return f
+    End Function
+
+    Public Function Dash(ByVal f As Form1) As Dashboard
+        Return CType(f.Controls.Find("Dashboard1", True)(0), Dashboard)
+    End Function
+
+    Public Function Grid(ByVal f As Form1) As DashboardGrid
+        Return CType(f.Controls.Find("DashboardGrid", True)(0), DashboardGrid)
+    End Function
+
+End Module
