@@ -27,7 +27,6 @@ Partial Class Form1
         'Dashboard1
         '
         Me.Dashboard1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Dashboard1.LastOpenedDash = Nothing
         Me.Dashboard1.Location = New System.Drawing.Point(0, 0)
         Me.Dashboard1.Name = "Dashboard1"
         PrintOptions2.FooterText = Nothing
@@ -41,11 +40,7 @@ Partial Class Form1
         PrintOptions2.Styles = CType(resources.GetObject("PrintOptions1.Styles"), System.ComponentModel.BindingList(Of Norreren.StyleOption))
         PrintOptions2.TextFont = New System.Drawing.Font("Arial", 12.0!)
         Me.Dashboard1.PrintOptions = PrintOptions2
-        Me.Dashboard1.RefreshInterval = 0
-        Me.Dashboard1.ShowGettingStartedWizard = True
-        Me.Dashboard1.ShowPanelWizardWelcome = True
         Me.Dashboard1.Size = New System.Drawing.Size(813, 505)
-        Me.Dashboard1.StartupDash = "Last"
         Me.Dashboard1.StatusText = ""
         Me.Dashboard1.TabIndex = 0
         Me.Dashboard1.Title = "New Dashboard"

@@ -9,15 +9,12 @@ Public Class DashRuleTests
     <Fact>
     Public Sub Switches_PrintIsNotReadAsAPassword_AndAShortSwitchFails()
         DashSetup.EnsureInstalled()
-        Dim Pdf As String = Path.Combine(DashSetup.Root, Guid.NewGuid().ToString("N") & ".pdf")
-        Try
-            DashSetup.RunOnUIThread(Sub() Driver.Main({"/print", "/o" & Pdf, "/dNone"}))
-            Assert.True(CBool(Globals.Args("PrintAtStartup")))
-            Assert.False(Globals.Args.ContainsKey("Password"))
-            Assert.Equal("None", Globals.Args("StartupDash"))
-        Finally
-            Globals.Init(New Hashtable)
-        End Try
+        Dim DashFile As String = DashJobTests.SaveSalesDash(New UltraList)
+        Dim Pdf As String = Path.ChangeExtension(DashFile, ".pdf")
+        Dim Args As Hashtable = ProgramRun.Start({"/print", "/o" & Pdf, "/d" & DashFile})
+        Assert.True(CBool(Args("PrintAtStartup")))
+        Assert.False(Args.ContainsKey("Password"))
+        ' The run ends; the PDF itself needs a printer's paper sizes, which this machine lacks.
         ' A switch shorter than two characters cannot be read.
         Assert.ThrowsAny(Of ArgumentOutOfRangeException)(Sub() Driver.Main({"x"}))
     End Sub

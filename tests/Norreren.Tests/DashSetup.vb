@@ -15,6 +15,9 @@ Public Module DashSetup
     Public Sub EnsureInstalled()
         If Done Then Return
         Done = True
+        ' The Dash's settings, log and saves go to folders of the test run's own.
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "Config"))
+        Environment.SetEnvironmentVariable("XDG_DOCUMENTS_DIR", Path.Combine(Root, "Documents"))
         Directory.CreateDirectory(Path.Combine(Root, "Registry"))
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Root, "Registry"))
         Dim Install As String = Path.Combine(Root, "Install") & Path.DirectorySeparatorChar
@@ -69,3 +72,28 @@ Public Module DashSetup
     End Function
 
 End Module
+
+''' <summary>
+''' Runs the program's Main in an application domain of its own, where the WinForms run-time starts
+''' afresh on the thread that runs it, so that Application.Exit ends that run as in the program.
+''' </summary>
+Public Class ProgramRun
+    Inherits MarshalByRefObject
+
+    Public Shared Function Start(ByVal Args() As String) As Hashtable
+        Dim Domain As AppDomain = AppDomain.CreateDomain("Dash", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Try
+            Dim Run As ProgramRun = CType(Domain.CreateInstanceAndUnwrap(GetType(ProgramRun).Assembly.FullName, GetType(ProgramRun).FullName), ProgramRun)
+            Return Run.Main(Args)
+        Finally
+            AppDomain.Unload(Domain)
+        End Try
+    End Function
+
+    ''' <summary>Returns the switches as the program read them.</summary>
+    Public Function Main(ByVal Args() As String) As Hashtable
+        DashSetup.EnsureInstalled()
+        DashSetup.RunOnUIThread(Sub() Driver.Main(Args), 60)
+        Return New Hashtable(Globals.Args)
+    End Function
+End Class
