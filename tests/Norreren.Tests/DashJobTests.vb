@@ -113,6 +113,9 @@ Public Class DashJobTests
                                         Kpi.KPIs.AddRange(p.Component.KPIs)
                                         p.DisplayStyle = Kpi
                                         Assert.Equal(2, Kpi.List.Rows.Count)
+                                        Dim Graph As New GraphControl
+                                        p.DisplayStyle = Graph
+                                        Assert.Equal(2, Graph.Chart.SeriesCollection.Cast(Of dotnetCHARTING.WinForms.Series)().Sum(Function(sr) sr.Elements.Count))
                                     End Using
                                 End Sub)
     End Sub

@@ -66,7 +66,6 @@ Public Class DashRuleTests
     <Fact>
     Public Sub EditionNone_AllowsEveryPanelType_ButNoHigherEdition()
         DashSetup.EnsureInstalled()
-        Globals.Init(New Hashtable)
         Assert.Equal(Of Object)(GetType(TestPanel), Globals.PluginController.GetPanelType(TestPanel.PanelName))
         Assert.Contains(GetType(TestComponent), Globals.PluginController.GetComponentTypes().Cast(Of Type)())
         Assert.True(Globals.PluginController.IsAllowed(GetType(TestPanel)))

@@ -25,6 +25,7 @@ Public Module DashSetup
         File.Copy(GetType(DashSetup).Assembly.Location, Install & "Plugins" & Path.DirectorySeparatorChar & "Norreren.TestPanels.dll", True)
         Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Norreren\Dash").SetValue("InstallPath", Install)
         Globals.SuppressErrorsUntilTime = DateTime.MaxValue
+        Globals.Init(New Hashtable)
         Globals.SavesFolder = Path.Combine(Root, "Saves")
         Directory.CreateDirectory(Globals.SavesFolder)
     End Sub
