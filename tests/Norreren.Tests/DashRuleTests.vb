@@ -75,4 +75,16 @@ Public Class DashRuleTests
         Assert.False(Globals.IsManagerEdition)
     End Sub
 
+    <Fact>
+    Public Sub EmailSetup_StoredTextReadsBackAsPortAndFlags()
+        ' The e-mail setup stores CheckBox.Checked.ToString and the port as text.
+        Assert.True(Parser.GetBoolValue(True.ToString()))
+        Assert.False(Parser.GetBoolValue(False.ToString()))
+        Assert.True(Parser.GetBoolValue("y"))
+        Assert.False(Parser.GetBoolValue(Nothing))
+        Assert.Equal(587, Parser.GetIntValue("587"))
+        Assert.Equal(0, Parser.GetIntValue("25.5"))
+        Assert.Equal(60, Parser.GetIntValue(DBNull.Value, 60))
+    End Sub
+
 End Class
