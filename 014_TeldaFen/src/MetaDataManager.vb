@@ -696,14 +696,10 @@ Public Class MetaDataManager
                     Select Case r.NodeType
                         Case XmlNodeType.Element
                             Select Case r.LocalName
-                                Case "TeldaFen"
-                                Case "TeldaFen"
-
-                                Case "TopLine"
-                                Case "Topline"
+                                Case "TeldaFen", "TopLine", "Topline"
 
                                     DecryptedXMLString = r.Item("Data")
-                                    DecryptedXMLString = Encryption.Decrypt(DecryptedXMLString, "")
+                                    DecryptedXMLString = Encryption.Decrypt(DecryptedXMLString, "ENCRYPTION_KEY_PLACEHOLDER")
                                 Case Else
                             End Select
                     End Select
@@ -712,7 +708,7 @@ Public Class MetaDataManager
             Else
                 Log.WriteToEventLog("Loading directly")
                 'Decrypt directly 
-                DecryptedXMLString = Encryption.Decrypt(XMLString, "")
+                DecryptedXMLString = Encryption.Decrypt(XMLString, "ENCRYPTION_KEY_PLACEHOLDER")
                 If DecryptedXMLString.StartsWith("<?xml") = False Then
                     Return False
                 End If

@@ -39,7 +39,7 @@ Public Class SchemaImportHelper
                     Select Case (reader.LocalName)
                         Case "TeldaFen"
                             XMLString = reader("Data")
-                            XMLString = Encryption.Decrypt(XMLString, "")
+                            XMLString = Encryption.Decrypt(XMLString, "ENCRYPTION_KEY_PLACEHOLDER")
                     End Select
                 End If
 

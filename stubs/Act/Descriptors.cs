@@ -9,10 +9,11 @@ namespace Act.Framework.Database
 {
     public enum FieldDataType
     {
-        Character, Memo, Date, DateTime, Time, Boolean, Long, Double, Decimal, Money, Currency, Number, Percent,
-        Phone, Email, URL, Url, Initials, User, Annual, YesNo, Picture, TrackedDateTime, Guid, Uniqueidentifier,
-        Address, Contact, Company, Group, Opportunity, Byte, Short, Integer, Float, Character_Fixed,
-        ACTURL, AutoLookup, Flag, Numeric, TrackedCharacter, String, Enum, ACTMemo, Note, ExchangeID, ACTImage
+        // The numbers of the common types are those the designer plug-in (014) converts to its own field types.
+        Character = 1, Memo = 5, Date = 10, DateTime = 12, Time = 11, Boolean = 18, Long = 19, Double = 20, Decimal = 9,
+        Money = 21, Currency = 8, Number = 7, Percent = 22, Phone = 17, Email = 16, URL = 6, Url = URL, Initials = 2, User = 23, Annual = 13,
+        YesNo = 0, Picture = 14, TrackedDateTime = 24, Guid = 25, Uniqueidentifier = 26, Address = 27, Contact = 28, Company = 29, Group = 30, Opportunity = 31, Byte = 32, Short = 33,
+        Integer = 34, Float = 35, Character_Fixed = 36, ACTURL = 37, AutoLookup = 38, Flag = 39, Numeric = 40, TrackedCharacter = 41, String = 42, Enum = 43, ACTMemo = 44, Note = 45, ExchangeID = 46, ACTImage = 47
     }
 
     /// <summary>One column of a record table; a PropertyDescriptor so lists can bind to it. A descriptor made with

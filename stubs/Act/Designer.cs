@@ -168,7 +168,17 @@ namespace Act.Framework.Roles
         private static readonly string[] Known = { "Administrator", "Manager", "Standard", "Restricted", "Browse" };
 
         /// <summary>The role's fixed id (its place among the known roles).</summary>
-        public Guid RoleID { get { int i = Array.IndexOf(Known, Name); return new Guid(i + 1, 0, 0, new byte[8]); } }
+        public Guid RoleID
+        {
+            get
+            {
+                // The administrator and manager roles have the fixed ids the designer plug-in checks.
+                if (Name == "Administrator") return new Guid("dcd9ff3a-117b-4585-932d-03cd56ef10de");
+                if (Name == "Manager") return new Guid("bb4bfa48-a9dd-423b-8e8c-21675e7f5d53");
+                int i = Array.IndexOf(Known, Name);
+                return new Guid(i + 1, 0, 0, new byte[8]);
+            }
+        }
 
         public static bool operator ==(Role a, Role b) { return ReferenceEquals(a, b) || (!ReferenceEquals(a, null) && !ReferenceEquals(b, null) && a.Name == b.Name); }
         public static bool operator !=(Role a, Role b) { return !(a == b); }

@@ -2,6 +2,9 @@ Imports System.IO
 Imports System.Linq
 Imports Act.UI
 
+' Windows Forms on Mono is not thread-safe: the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' The Designer plug-in loaded by an Act! window on a copy of the sample data file, as the host
 ''' does it; Start then runs the steps of ACTPlugin.Startup that follow the licence check.
