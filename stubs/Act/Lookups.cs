@@ -29,11 +29,12 @@ namespace Act.Framework.Lookups
 
     public enum OperatorEnum
     {
-        None = 0, EqualTo = 1, NotEqualTo = 2, LessThan = 3, LessThanOrEqualTo = 4, LessThanEqualTo = 4, GreaterThan = 5,
+        // EqualTo is 3 and IsNull 101, the numbers the designer's import matching uses (014, 024).
+        None = 0, LessThan = 1, NotEqualTo = 2, EqualTo = 3, LessThanOrEqualTo = 4, LessThanEqualTo = 4, GreaterThan = 5,
         GreaterThanOrEqualTo = 6, GreaterThanEqualTo = 6, Contains = 7, DoesNotContain = 8, StartsWith = 9, EndsWith = 10, IsLike = 11,
         ContainsData = 12, DoesNotContainData = 13, OnOrBefore = 14, OnOrAfter = 15, WithinLast = 16, WithinNext = 17, OlderThan = 18,
         AfterNext = 19, CurrentMonth = 20, CurrentYear = 21, LastMonth = 22, LastYear = 23, NextMonth = 24, NextYear = 25,
-        DayEquals = 26, MonthEquals = 27, YearEquals = 28
+        DayEquals = 26, MonthEquals = 27, YearEquals = 28, IsNull = 101
     }
 
     public enum ValueEnum { None, Value, CurrentUser, Today }
@@ -99,6 +100,7 @@ namespace Act.Framework.Lookups
                 case OperatorEnum.StartsWith: return s.StartsWith(val, StringComparison.OrdinalIgnoreCase);
                 case OperatorEnum.EndsWith: return s.EndsWith(val, StringComparison.OrdinalIgnoreCase);
                 case OperatorEnum.IsLike: return System.Text.RegularExpressions.Regex.IsMatch(s, "^" + System.Text.RegularExpressions.Regex.Escape(val).Replace("%", ".*").Replace("_", ".") + "$", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+                case OperatorEnum.IsNull: return s.Length == 0;
                 case OperatorEnum.ContainsData: return s.Length > 0;
                 case OperatorEnum.DoesNotContainData: return s.Length == 0;
                 case OperatorEnum.WithinLast: return d.HasValue && d <= today && d >= today.AddDays(-Convert.ToInt32(Value));

@@ -43,4 +43,29 @@ Public Class DesignerJobTests
             Assert.Contains(lines.FieldDescriptors, Function(f) f.DisplayName = "OrderID")
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Import_FromCsv_AddsRecordsToTheMatchingContact()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim csv As String = IO.Path.Combine(s.Dir, "orders.csv")
+            IO.File.WriteAllText(csv, "Email,Amount" & vbCrLf & "anna@example.com,42.5" & vbCrLf & "nobody@example.com,7" & vbCrLf)
+
+            Dim ih As New ImportHelper(m)
+            ih.CustomTable = orders
+            ih.LoadDataFromCSV(csv)
+            ih.ContactMatch.Add(New ImportHelper.DataMapItem With {.SourceField = "Email", .ACTField = m.ActFwk.Contacts.GetContactFieldDescriptor("Email", True)})
+            ih.DataMap.Add(New ImportHelper.DataMapItem With {.SourceField = "Amount", .ACTField = orders.GetField("Amount")})
+            Dim results As New List(Of ImportHelper.RecordImportedEventArgs.ResultsList)
+            AddHandler ih.RecordImported, Sub(sender, e) results.Add(e.Results)
+            ih.Import(0, True)
+
+            Assert.Equal({ImportHelper.RecordImportedEventArgs.ResultsList.Added, ImportHelper.RecordImportedEventArgs.ResultsList.NoMainEntityFound}, results.ToArray())
+            Dim rows = orders.GetRows(Nothing)
+            Assert.Equal(1, rows.Count)
+            Assert.Equal(42.5D, CDec(orders.GetField("Amount").GetValue(rows(0))))
+            Assert.Equal("Anna Berg", rows(0).GetContacts().Item(0).FullName)
+        End Using
+    End Sub
 End Class

@@ -52,4 +52,39 @@ Public Class DesignerRuleTests
             Assert.Contains(again.ScriptManager.Scripts, Function(x) x.Name = "Locked Script" AndAlso x.IsLocked)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Calculation_SumsTheChildRecordsIntoTheParent()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim customers As CustomTable = m.CTM.CreateNewTable("Customers", "Customers", ParentEntity.Contact)
+            Dim total As FieldDescriptor = customers.AddField("Total", "Total", "Total", FieldDataType.Decimal, False)
+            m.ActFwk.Fields.Save(total)
+            customers.AddFieldToList(total)
+            Dim orders As CustomTable = DesignerJobTests.CreateOrders(m)
+            Dim rel As Relationship = m.CreateNewRelationship("Customer - Orders", MetaDataManager.EntityTypes.CustomEntity, "Customers", "Orders", "CustomerID", "Total", "")
+            Dim calc As New Calculation(m, "Total = Sum of Amount", rel, customers.GetField("Total"), orders.GetField("Amount"), Calculation.Operations.Sum)
+            m.AddCalculation(calc)
+
+            Dim customer As CustomSubEntity = customers.CreateRow()
+            customer.SetContacts(m.ActFwk.Contacts.GetContacts(Nothing))
+            customer.Update()
+            Dim first As CustomSubEntity = Nothing
+            For Each amount As Decimal In {10D, 15.5D}
+                Dim order As CustomSubEntity = orders.CreateRow()
+                order.SetContacts(m.ActFwk.Contacts.GetContacts(Nothing))
+                orders.GetField("CustomerID").SetValue(order, customer.ID.ToString())
+                orders.GetField("Amount").SetValue(order, amount)
+                order.Update()
+                If first Is Nothing Then first = order
+            Next
+
+            calc.Calculate(first)
+            Assert.Equal(25.5D, CDec(customers.GetField("Total").GetValue(customers.GetRows(Nothing)(0))))
+            ' Leaving the first order out, as when it is being deleted, gives the other one only.
+            calc.Calculate(first, True)
+            Assert.Equal(15.5D, CDec(customers.GetField("Total").GetValue(customers.GetRows(Nothing)(0))))
+            Assert.Empty(s.Dialogs)
+        End Using
+    End Sub
 End Class
