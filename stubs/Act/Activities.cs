@@ -62,7 +62,7 @@ namespace Act.Framework
 
 namespace Act.Framework.Activities
 {
-    public enum FirstInstanceRestriction { AllInstances, FirstOnly, FirstOnlyIfScheduler, NoRestriction, Unscheduled }
+    public enum FirstInstanceRestriction { AllInstances, FirstOnly, FirstOnlyIfScheduler, NoRestriction, Unscheduled, WholeOccurrences, None = AllInstances }
     public enum StandardActivityType { Call = 1, Meeting = 2, ToDo = 3, Personal = 4, Vacation = 5 }
     public enum RecurrenceFrequency { RecurrenceNone, Daily, Weekly, Monthly, Yearly }
     public enum ActivityInvitationStatus { None, Accepted, Declined, Tentative, Pending }
@@ -260,6 +260,11 @@ namespace Act.Framework.Activities
             return new ActivityList(this, Query(InRange(from, to), Sorts(sorts), Filters(filters)));
         }
 
+        public ActivityList GetActivities(object sorts, object filters, DateTime from, DateTime to, FirstInstanceRestriction restriction, bool includePrivate)
+        {
+            return GetActivityList(sorts, filters, from, to);
+        }
+
         public ActivityList GetTaskListItems(object sorts, object filters, DateTime from, DateTime to, params object[] options)
         {
             return GetActivityList(sorts, filters, from, to);
@@ -297,12 +302,26 @@ namespace Act.Framework.Activities
         private readonly ActFramework _fwk;
         internal ActivityResourceManager(ActFramework fwk) { _fwk = fwk; }
 
-        public string[] GetResources()
+        public Act.Framework.ActivityResources.ActivityResourceCollection GetResources()
         {
-            if (!_fwk.Store.HasTable("ActivityResource")) return new string[0];
-            return _fwk.Store.Table("ActivityResource").Rows.Cast<DataRow>().Select(r => Convert.ToString(r["NAME"])).ToArray();
+            var list = new Act.Framework.ActivityResources.ActivityResourceCollection();
+            if (_fwk.Store.HasTable("ActivityResource"))
+                list.AddRange(_fwk.Store.Table("ActivityResource").Rows.Cast<DataRow>().Select(r => new Act.Framework.ActivityResources.ActivityResource(Convert.ToString(r["NAME"]))));
+            return list;
         }
     }
+}
+
+namespace Act.Framework.ActivityResources
+{
+    public partial class ActivityResource
+    {
+        internal ActivityResource(string name) { Name = name; }
+        public string Name { get; }
+        public override string ToString() { return Name; }
+    }
+
+    public partial class ActivityResourceCollection : List<ActivityResource> { }
 }
 
 namespace Act.Framework.Histories
@@ -400,5 +419,38 @@ namespace Act.Framework.Notes
             }
             return new NoteList(this, Query(scope, sorts, filters));
         }
+    }
+}
+
+namespace Act.Framework.Histories
+{
+    /// <summary>Reads histories by id for a session (reached by reflection).</summary>
+    internal sealed class HistoryManagerDB
+    {
+        private readonly ActFramework _fwk;
+        public HistoryManagerDB(ActFramework framework, Act.Data.CommandLoader loader, Guid userId, object attachmentProxy) { _fwk = framework; }
+        public History GetData(Guid id) { return _fwk.Histories.ById(id); }
+        public IData[] GetDataRange(Guid[] ids) { return _fwk.Histories.ByIds(ids).Cast<IData>().ToArray(); }
+    }
+}
+
+namespace Act.Framework.Notes
+{
+    /// <summary>Reads notes by id for a session (reached by reflection).</summary>
+    internal sealed class NoteManagerDB
+    {
+        private readonly ActFramework _fwk;
+        public NoteManagerDB(ActFramework framework, Act.Data.CommandLoader loader, Guid userId, object attachmentProxy) { _fwk = framework; }
+        public Note GetData(Guid id) { return _fwk.Notes.ById(id); }
+        public IData[] GetDataRange(Guid[] ids) { return _fwk.Notes.ByIds(ids).Cast<IData>().ToArray(); }
+    }
+}
+
+namespace Act.Framework.SupplementalFiles
+{
+    public partial class SupplementalFileManager
+    {
+        /// <summary>The folder attachments are read from (reached by reflection).</summary>
+        internal string GetAttachmentProxy() { return System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Workgroup.Path), "Attachments"); }
     }
 }

@@ -4,16 +4,20 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
+using System.Linq;
 
 namespace Act.Framework.Database
 {
     public enum FieldDataType
     {
         // The numbers of the common types are those the designer plug-in (014) converts to its own field types.
-        Character = 1, Memo = 5, Date = 10, DateTime = 12, Time = 11, Boolean = 18, Long = 19, Double = 20, Decimal = 9,
-        Money = 21, Currency = 8, Number = 7, Percent = 22, Phone = 17, Email = 16, URL = 6, Url = URL, Initials = 2, User = 23, Annual = 13,
-        YesNo = 0, Picture = 14, TrackedDateTime = 24, Guid = 25, Uniqueidentifier = 26, Address = 27, Contact = 28, Company = 29, Group = 30, Opportunity = 31, Byte = 32, Short = 33,
-        Integer = 34, Float = 35, Character_Fixed = 36, ACTURL = 37, AutoLookup = 38, Flag = 39, Numeric = 40, TrackedCharacter = 41, String = 42, Enum = 43, ACTMemo = 44, Note = 45, ExchangeID = 46, ACTImage = 47
+        Character = 1, Memo = 5, Date = 10, DateTime = 12, Time = 11, Boolean = 18, Long = 19, Double = 20, Decimal = 9, Money = 21,
+        Currency = 8, Number = 7, Percent = 22, Phone = 17, Email = 16, URL = 6, Url = URL, Initials = 2, User = 23, Annual = 13,
+        YesNo = 0, Picture = 14, TrackedDateTime = 24, Guid = 25, Uniqueidentifier = 26, Address = 27, Contact = 28, Company = 29, Group = 30, Opportunity = 31,
+        Byte = 32, Short = 33, Integer = 34, Float = 35, Character_Fixed = 36, ACTURL = 37, AutoLookup = 38, Flag = 39, Numeric = 40, TrackedCharacter = 41,
+        String = 42, Enum = 43, Binary = 44, ACTMemo = 45, Note = 46, ExchangeID = 47, ACTImage = 48, LongString = 49, Object = 50, LargeNumeric = 51,
+        Unknown = 52, DateTime5 = 53, AutoIncrement = 54, Int1 = 55, Int2 = 56, Int4 = 57, Rating = 58, Char = 59, Lookup = 60, Calendar = 61,
+        TimeLess = 62, Blob = 63, BlobLoc = 64, CheckBox = 65, TimeSpan = 66
     }
 
     /// <summary>One column of a record table; a PropertyDescriptor so lists can bind to it. A descriptor made with
@@ -142,14 +146,14 @@ namespace Act.Framework.Database
         public override int GetHashCode() { return Column != null ? Column.GetHashCode() : base.GetHashCode(); }
     }
 
-    public partial class FieldDescriptorCollection : List<FieldDescriptor>
+    public partial class FieldDescriptorCollection : Act.Shared.Collections.DataList.DataDescriptorCollection
     {
         public FieldDescriptorCollection() { }
         public FieldDescriptorCollection(IEnumerable<FieldDescriptor> items) : base(items) { }
 
         public FieldDescriptor this[string name]
         {
-            get { return Find(f => Act.Framework.MutableEntities.MutableEntityManager.Matches(f, name)); }
+            get { return this.OfType<FieldDescriptor>().FirstOrDefault(f => Act.Framework.MutableEntities.MutableEntityManager.Matches(f, name)); }
         }
     }
 }
@@ -258,7 +262,7 @@ namespace Act.Framework.CustomEntities
 
 namespace Act.Framework.Histories
 {
-    public enum HistoryField { ID, Regarding, Details, StartTime, EndTime, OccurDate, Duration, Type, ManageUserName, ManageUserID, CreateDate, EditDate }
+    public enum HistoryField { ID, Regarding, Details, StartTime, EndTime, OccurDate, CompletedDate, Duration, Type, ManageUserName, ManageUserID, CreateDate, EditDate }
 }
 
 namespace Act.Framework.Notes
@@ -268,7 +272,7 @@ namespace Act.Framework.Notes
 
 namespace Act.Framework.Activities
 {
-    public enum ActivityField { ID, Regarding, StartTime, StartDate, EndTime, Duration, ActivityType, Type, Priority, IsCleared, Timeless, ScheduledByID, ScheduledBy, Location, Details }
+    public enum ActivityField { ID, Regarding, StartTime, StartDate, EndTime, Duration, ActivityType, ActivityTypeId, Type, Priority, IsCleared, Timeless, ScheduledByID, ScheduledBy, Location, Details }
 }
 
 namespace Act.Framework
@@ -281,6 +285,7 @@ namespace Act.Framework
             switch (f)
             {
                 case Act.Framework.Histories.HistoryField.Type: return "HistoryTypeID";
+                case Act.Framework.Histories.HistoryField.CompletedDate: return "StartTime";
                 case Act.Framework.Histories.HistoryField.ManageUserName: return "RECORDMANAGER";
                 case Act.Framework.Histories.HistoryField.CreateDate: return "CREATEDATE";
                 case Act.Framework.Histories.HistoryField.EditDate: return "EDITDATE";
@@ -305,7 +310,8 @@ namespace Act.Framework
             switch (f)
             {
                 case Act.Framework.Activities.ActivityField.StartDate: return "StartTime";
-                case Act.Framework.Activities.ActivityField.Type: return "ActivityType";
+                case Act.Framework.Activities.ActivityField.Type:
+                case Act.Framework.Activities.ActivityField.ActivityTypeId: return "ActivityType";
                 case Act.Framework.Activities.ActivityField.IsCleared: return "Cleared";
                 case Act.Framework.Activities.ActivityField.ScheduledByID:
                 case Act.Framework.Activities.ActivityField.ScheduledBy: return "RECORDMANAGER";
