@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.ComponentModel
+Imports System.Linq
 Imports Act.Framework.CustomEntities
 Imports Act.Framework.Database
 
@@ -66,6 +68,43 @@ Public Class DesignerJobTests
             Assert.Equal(1, rows.Count)
             Assert.Equal(42.5D, CDec(orders.GetField("Amount").GetValue(rows(0))))
             Assert.Equal("Anna Berg", rows(0).GetContacts().Item(0).FullName)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The user scripts are Visual Basic, compiled at run time; Mono has no Visual Basic compiler,
+    ''' so the compile is followed to its error and the scripts' class is compiled here from C#,
+    ''' as CompileScripts would load it.
+    ''' </summary>
+    <Fact>
+    Public Sub Scripting_RunsTheActScriptOnAnActEvent()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim script As New Scripting.Script(m)
+            script.Name = "Greeter"
+            script.TriggerEvent = Scripting.ScriptManager.Events.ACT
+            m.ScriptManager.AddScript(script)
+            Assert.Contains("Inherits ACTScriptBaseClass", script.SourceCode)
+            m.ScriptManager.CompileScripts()
+            Assert.True(File.Exists(Path.Combine(Globals.ScriptsFolder, "Greeter.vb")))
+
+            Dim cs As New Microsoft.CSharp.CSharpCodeProvider
+            Dim cp As New CodeDom.Compiler.CompilerParameters With {.GenerateInMemory = True}
+            For Each t As Type In {GetType(ACTScriptBaseClass), GetType(Act.Framework.ActFramework), GetType(Form), GetType(Component)}
+                cp.ReferencedAssemblies.Add(t.Assembly.Location)
+            Next
+            Dim compiled = cs.CompileAssemblyFromSource(cp,
+                "namespace TeldaFen { public class Greeter_Script : ACTScriptBaseClass {" &
+                " public static string Seen;" &
+                " public Greeter_Script(Act.Framework.ActFramework f, Act.UI.ActApplication u, MetaDataManager m, TeldaFen.Scripting.Script s) : base(f, u, m, s) { }" &
+                " public override void CurrentContactChanged(Act.Framework.Contacts.Contact c) { Seen = c == null ? null : c.FullName; } } }")
+            Assert.Empty(compiled.Errors)
+            GetType(Scripting.ScriptManager).GetField("_Assembly", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(m.ScriptManager, compiled.CompiledAssembly)
+
+            m.ScriptManager.RegisterGlobalScriptEvents()
+            Dim anna = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).First(Function(c) c.FullName = "Anna Berg")
+            s.App.UIContactManager.SetCurrentContact(anna)
+            Assert.Equal("Anna Berg", CStr(compiled.CompiledAssembly.GetType("TeldaFen.Greeter_Script").GetField("Seen").GetValue(Nothing)))
         End Using
     End Sub
 End Class
