@@ -107,4 +107,36 @@ Public Class DesignerJobTests
             Assert.Equal("Anna Berg", CStr(compiled.CompiledAssembly.GetType("TeldaFen.Greeter_Script").GetField("Seen").GetValue(Nothing)))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Schema_ExportedAndAppliedToAnotherDatabase_CreatesItsTablesAndFields()
+        Dim schema As String
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            DesignerJobTests.CreateOrders(m)
+            schema = IO.Path.Combine(IO.Path.GetTempPath(), "schema-" & Guid.NewGuid().ToString("N") & ".adtd")
+            ' As ExportSchema saves it: the custom tables, no Act! tables.
+            m.Save(schema, "exported", True, False, False, New ArrayList, New ArrayList, New ArrayList, New ArrayList)
+        End Using
+        Try
+            Using s As New DesignerSetup
+                Dim m As MetaDataManager = s.Start()
+                Assert.Null(m.CTM.CustomTable("Orders"))
+                ' As ImportSchema applies it: read the file, create the chosen tables.
+                Dim sih As New SchemaImportHelper(m)
+                sih.GetMetaDataFromFile(schema)
+                Dim orders = sih.MetaTables.Find(Function(t) t.TableName = "Orders")
+                Assert.NotNull(orders)
+                sih.CreateSchema(New ArrayList From {orders}, New ArrayList, New ArrayList)
+                sih.CreateDesignerMetadataFromFile(schema)
+                Assert.Empty(s.Dialogs)
+                Dim created As CustomTable = m.CTM.CustomTable("Orders")
+                Assert.NotNull(created)
+                Assert.True(created.AllowedLinkToContact)
+                Assert.Equal(MetaDataManager.FieldDataTypes.Decimal, created.GetField("Amount").ACTFieldType)
+            End Using
+        Finally
+            IO.File.Delete(schema)
+        End Try
+    End Sub
 End Class
