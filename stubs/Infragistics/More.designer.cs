@@ -1,0 +1,39 @@
+// Stand-in for more of the Infragistics WinForms controls, written from the calls of 014_TeldaFen: the
+// designer-generated code of its forms brackets these controls' set-up with ISupportInitialize.
+using System.ComponentModel;
+
+namespace Infragistics.Win.UltraWinEditors
+{
+    public partial class UltraComboEditor : ISupportInitialize
+    {
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+}
+
+namespace Infragistics.Win.UltraWinTabControl
+{
+    public partial class UltraTabControl : ISupportInitialize
+    {
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+}
+
+namespace Infragistics.Win.UltraWinTree
+{
+    public partial class UltraTree : ISupportInitialize
+    {
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+}
+
+namespace Infragistics.Win.UltraWinExplorerBar
+{
+    public partial class UltraExplorerBar : ISupportInitialize
+    {
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+}
