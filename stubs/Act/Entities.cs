@@ -333,7 +333,9 @@ namespace Act.Framework.MutableEntities
 
         public PropertyDescriptorCollection GetItemProperties(PropertyDescriptor[] listAccessors)
         {
-            IEnumerable<PropertyDescriptor> fds = _fieldDescriptors.Count > 0 || Mgr == null
+            IEnumerable<PropertyDescriptor> fds = _fieldDescriptors.Bound.Count > 0
+                ? _fieldDescriptors.Bound.Concat(_fieldDescriptors.Where(f => !_fieldDescriptors.Bound.Contains(f)))
+                : _fieldDescriptors.Count > 0 || Mgr == null
                 ? _fieldDescriptors
                 : Mgr.AllDescriptors();
             return new PropertyDescriptorCollection(fds.Cast<PropertyDescriptor>().ToArray());

@@ -293,13 +293,11 @@ namespace Act.Framework.Database
 
     public partial class FieldDescriptorCollection
     {
-        /// <summary>A property of the list's items that is not a database field (a computed column).</summary>
-        public void Add(PropertyDescriptor descriptor)
-        {
-            if (descriptor is FieldDescriptor fd) base.Add(fd); else Computed.Add(descriptor);
-        }
+        /// <summary>Adds a column of the list by any property descriptor (such as a designer field); the
+        /// list then shows these columns, in the order they were added.</summary>
+        public void Add(PropertyDescriptor descriptor) { Bound.Add(descriptor); }
 
-        public List<PropertyDescriptor> Computed { get; } = new List<PropertyDescriptor>();
+        internal List<PropertyDescriptor> Bound { get; } = new List<PropertyDescriptor>();
     }
 }
 

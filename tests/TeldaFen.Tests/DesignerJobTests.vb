@@ -139,4 +139,27 @@ Public Class DesignerJobTests
             IO.File.Delete(schema)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TableList_ShowsTheRecordsOfTheTable()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            For Each amount As Decimal In {3D, 4D}
+                Dim order As CustomSubEntity = orders.CreateRow()
+                order.SetContacts(m.ActFwk.Contacts.GetContacts(Nothing))
+                orders.GetField("Amount").SetValue(order, amount)
+                order.Update()
+            Next
+            Using f As New TableList(m)
+                f.CustomTable = orders
+                f.Show()
+                Application.DoEvents()
+                Dim grid = CType(f.Controls.Find("grdList", True)(0), CSEDataGrid)
+                Assert.Equal(2, grid.Grid.Rows.Count)
+                Assert.Equal("Orders", f.Text)
+                Assert.Empty(s.Dialogs)
+            End Using
+        End Using
+    End Sub
 End Class
