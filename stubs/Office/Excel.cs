@@ -316,13 +316,19 @@ namespace Microsoft.Office.Interop.Excel
                     int lr = array.GetLowerBound(0), lc = array.GetLowerBound(1);
                     for (int r = 0; r < Math.Min(RowCount, array.GetLength(0)); r++)
                         for (int c = 0; c < Math.Min(ColumnCount, array.GetLength(1)); c++)
-                            Worksheet.Data(Row + r, Column + c, true).Value = array[lr + r, lc + c];
+                            Worksheet.Data(Row + r, Column + c, true).Value = Entered(array[lr + r, lc + c]);
                 }
-                else Each(d => d.Value = value);
+                else Each(d => d.Value = Entered(value));
             }
         }
 
         public object Value2 { get { return Value; } set { Value = value; } }
+
+        /// <summary>As in Excel, a leading apostrophe only marks the entry as text and is not kept.</summary>
+        private static object Entered(object value)
+        {
+            return value is string s && s.StartsWith("'") ? s.Substring(1) : value;
+        }
 
         public string Text { get { return Convert.ToString(First(false)?.Value, CultureInfo.CurrentCulture) ?? ""; } }
 

@@ -162,4 +162,29 @@ Public Class DesignerJobTests
             End Using
         End Using
     End Sub
+
+    <Fact>
+    Public Sub MergeToWord_FillsTheTemplateWithTheRecord()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            ' A template as MergeWordToolbar makes it: text with a merge field of the contact table.
+            Dim template As String = IO.Path.Combine(s.Dir, "Letter.adtd")
+            Dim word As New Microsoft.Office.Interop.Word.Application
+            Dim doc = word.Documents.Add()
+            doc.Content.Text = "Dear ,"
+            doc.MailMerge.Fields.Add(doc.Range(5, 5), "Primary__Contact")
+            doc.SaveAs(template)
+            doc.Close(False)
+            word.Quit()
+
+            Dim anna = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).First(Function(c) c.FullName = "Anna Berg")
+            Dim merged As String = IO.Path.Combine(s.Dir, "Anna.doc")
+            Dim merge As New MergeToWord(m)
+            merge.BeginMerge(anna, m.ATM(MetaDataManager.EntityTypes.Contact), template, merged, MergeToWord.MergeTypes.Word)
+
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+            Assert.True(IO.File.Exists(merged))
+            Assert.Contains("Dear Anna Berg,", IO.File.ReadAllText(merged))
+        End Using
+    End Sub
 End Class
