@@ -21,6 +21,8 @@ Public Class DesignerJobTests
     ''' <summary>Creates the table Orders on contacts with a field Amount, as TableWizard and FieldWizard do.</summary>
     Friend Shared Function CreateOrders(ByVal m As MetaDataManager) As CustomTable
         Dim t As CustomTable = m.CTM.CreateNewTable("Orders", "Orders", ParentEntity.Contact)
+        ' A tab on the contact's detail view: its relationship and default screen.
+        t.ShowContactTab = True
         Dim fd As FieldDescriptor = t.AddField("Amount", "Amount", "Amount", FieldDataType.Decimal, False)
         m.ActFwk.Fields.Save(fd)
         t.AddFieldToList(fd)
@@ -185,6 +187,27 @@ Public Class DesignerJobTests
             Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
             Assert.True(IO.File.Exists(merged))
             Assert.Contains("Dear Anna Berg,", IO.File.ReadAllText(merged))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DesignScreens_OpensARecordOnItsScreen()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim screen As Layout.Screen = orders.DefaultScreen
+            Assert.Equal(Layout.Screen.ScreenTypes.Ultra, screen.ScreenType)
+            Dim order As CustomSubEntity = orders.CreateRow()
+            order.SetContacts(m.ActFwk.Contacts.GetContacts(Nothing))
+            order.Update()
+
+            ' The host has shown a contact layout, as it does before any record is opened.
+            m.ContactLayoutLoaded = True
+            Dim result As DialogResult = DialogResult.None
+            Dim ui As New UIHelper(m)
+            ui.OpenRecord(orders, orders.GetRows(Nothing), 0, Sub(t, r, d, isNew) result = d)
+            Assert.Equal(DialogResult.OK, result)
+            Assert.Equal({"UltraScreenForm: Orders"}, s.Dialogs.Select(Function(d) d.Split("|"c)(0).Trim()).ToArray())
         End Using
     End Sub
 End Class
