@@ -210,4 +210,35 @@ Public Class DesignerJobTests
             Assert.Equal({"UltraScreenForm: Orders"}, s.Dialogs.Select(Function(d) d.Split("|"c)(0).Trim()).ToArray())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub DetailViewTab_ListsTheRecordsOfTheCurrentContact()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim contacts = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).ToList()
+            Dim anna = contacts.First(Function(c) c.FullName = "Anna Berg")
+            Dim other = contacts.First(Function(c) c.FullName <> "Anna Berg")
+            For Each owner In {anna, anna, other}
+                Dim order As CustomSubEntity = orders.CreateRow()
+                order.SetContacts(m.ActFwk.Contacts.GetContactAsContactList(owner))
+                order.Update()
+            Next
+
+            ' As ACTPlugin adds it to the contact layout for the contact relationship of the table.
+            Dim rel As Relationship = m.Relationships.Find(Function(r) r.ParentTableName = "Contact" AndAlso r.ChildTableName = "Orders")
+            Using tab As New ACTTabPage(m)
+                tab.Relationship = rel
+                tab.ParentEntity = ACTTabPage.EntityTypes.Contact
+                s.App.UIContactManager.SetCurrentContact(anna)
+                tab.UpdateGrid()
+                Dim grid = CType(tab.Controls(0), CSEDataGrid)
+                Assert.Equal(2, grid.Grid.Rows.Count)
+                s.App.UIContactManager.SetCurrentContact(other)
+                tab.UpdateGrid()
+                Assert.Equal(1, grid.Grid.Rows.Count)
+                Assert.Empty(s.Dialogs)
+            End Using
+        End Using
+    End Sub
 End Class
