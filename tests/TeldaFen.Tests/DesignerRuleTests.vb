@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports Act.Framework.CustomEntities
 Imports Act.Framework.Database
 
@@ -87,4 +88,33 @@ Public Class DesignerRuleTests
             Assert.Empty(s.Dialogs)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub FieldSecurity_MakesAFieldReadOnly()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = DesignerJobTests.CreateOrders(m)
+            Dim amount As FieldDescriptor = orders.GetField("Amount").Field
+            Assert.False(amount.IsReadOnly)
+            Using f As New FieldSecurity(m)
+                f.Field = amount
+                f.Show()
+                Application.DoEvents()
+                Dim readOnlyBox = AllOf(Of CheckBox)(f).First(Function(c) c.Text = "Read only")
+                readOnlyBox.Checked = True
+                f.Close()
+            End Using
+            Assert.True(amount.IsReadOnly)
+            Assert.Empty(s.Dialogs)
+        End Using
+    End Sub
+
+    Private Shared Function AllOf(Of T As Control)(ByVal c As Control) As IEnumerable(Of T)
+        Dim found As New List(Of T)
+        For Each child As Control In c.Controls
+            If TypeOf child Is T Then found.Add(CType(child, T))
+            found.AddRange(AllOf(Of T)(child))
+        Next
+        Return found
+    End Function
 End Class
