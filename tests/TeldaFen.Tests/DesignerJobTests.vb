@@ -241,4 +241,42 @@ Public Class DesignerJobTests
             End Using
         End Using
     End Sub
+
+    ''' <summary>A control of a form that the form keeps to itself (its designer declares it Friend).</summary>
+    Friend Shared Function Part(Of T)(ByVal owner As Object, ByVal name As String) As T
+        Return CType(owner.GetType().GetProperty(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(owner, Nothing), T)
+    End Function
+
+    <Fact>
+    Public Sub Lookup_FindsTheContactsOfTheMatchingRecords()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim contacts = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).ToList()
+            Dim anna = contacts.First(Function(c) c.FullName = "Anna Berg")
+            Dim other = contacts.First(Function(c) c.FullName <> "Anna Berg")
+            For Each pair In {Tuple.Create(anna, 42D), Tuple.Create(other, 7D)}
+                Dim order As CustomSubEntity = orders.CreateRow()
+                order.SetContacts(m.ActFwk.Contacts.GetContactAsContactList(pair.Item1))
+                orders.GetField("Amount").SetValue(order, pair.Item2)
+                order.Update()
+            Next
+
+            Using f As New Lookup(m)
+                f.CustomTable = orders
+                f.Show()
+                Application.DoEvents()
+                Dim field = Part(Of ComboBox)(f, "cboField")
+                field.SelectedItem = field.Items.Cast(Of Object).First(Function(i) i.ToString() = "Amount")
+                Part(Of RadioButton)(f, "optGreaterThan").Checked = True
+                Part(Of TextBox)(f, "txtGreaterThan").Text = "10"
+                Part(Of RadioButton)(f, "optReplace").Checked = True
+                Part(Of RadioButton)(f, "optContacts").Checked = True
+                Part(Of Button)(f, "btnOK").PerformClick()
+            End Using
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+            Dim found = s.App.ApplicationState.CurrentContactList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.FullName).ToArray()
+            Assert.Equal({"Anna Berg"}, found)
+        End Using
+    End Sub
 End Class
