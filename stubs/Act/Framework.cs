@@ -182,6 +182,7 @@ namespace Act.Framework
             c.ExtendedProperties["FieldDataType"] = descriptor.NewType.ToString();
             c.ExtendedProperties["Custom"] = "true";
             descriptor.Column = c;
+            descriptor.ApplyPendingAttributes();
             _fwk.Store.Save();
         }
 

@@ -258,7 +258,8 @@ namespace Act.Framework.Database
             set
             {
                 System.Data.DataColumn c = _fd.Column;
-                if (c == null) return;
+                // A field not saved yet keeps its attributes until Fields.Save adds its column.
+                if (c == null) { _fd.PendingAttributes[property] = value; return; }
                 if (value is LengthAttribute l && c.DataType == typeof(string)) c.MaxLength = l.Length;
                 else if (value is DefaultValueAttribute d) c.DefaultValue = d.Value == null || Convert.ToString(d.Value) == "" ? (object)DBNull.Value : Convert.ChangeType(d.Value, c.DataType);
                 else if (value is DecimalPrecisionAttribute p) { c.ExtendedProperties["PrecisionLeft"] = p.Left.ToString(); c.ExtendedProperties["PrecisionRight"] = p.Right.ToString(); }
@@ -275,6 +276,15 @@ namespace Act.Framework.Database
     public partial class FieldDescriptor
     {
         public bool IsCustom { get { return IsCustomField; } }
+
+        internal readonly Dictionary<FieldProperty, Attribute> PendingAttributes = new Dictionary<FieldProperty, Attribute>();
+
+        /// <summary>Writes the attributes set before the field was saved into its new column.</summary>
+        internal void ApplyPendingAttributes()
+        {
+            foreach (KeyValuePair<FieldProperty, Attribute> kv in PendingAttributes.ToList()) Attributes[kv.Key] = kv.Value;
+            PendingAttributes.Clear();
+        }
 
         /// <summary>The record type the field security page works on (set through reflection).</summary>
         private int recordType = -1;

@@ -244,7 +244,10 @@ Public Class DesignerJobTests
 
     ''' <summary>A control of a form that the form keeps to itself (its designer declares it Friend).</summary>
     Friend Shared Function Part(Of T)(ByVal owner As Object, ByVal name As String) As T
-        Return CType(owner.GetType().GetProperty(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(owner, Nothing), T)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
+        Dim p As Reflection.PropertyInfo = owner.GetType().GetProperty(name, flags)
+        If p IsNot Nothing Then Return CType(p.GetValue(owner, Nothing), T)
+        Return CType(owner.GetType().GetField(name, flags).GetValue(owner), T)
     End Function
 
     <Fact>
@@ -277,6 +280,28 @@ Public Class DesignerJobTests
             Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
             Dim found = s.App.ApplicationState.CurrentContactList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.FullName).ToArray()
             Assert.Equal({"Anna Berg"}, found)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FieldWizard_AddsATextFieldWithItsLength()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Using f As New FieldWizard(m)
+                f.CustomTable = orders
+                f.Show()
+                Application.DoEvents()
+                Part(Of TextBox)(f, "txtFieldName").Text = "Reference"
+                Part(Of ComboBox)(f, "cboFieldType").SelectedItem = MetaDataManager.FieldDataTypes.Character
+                Part(Of TextBox)(f, "txtFieldLength").Text = "20"
+                Part(Of Button)(f, "btnOK").PerformClick()
+            End Using
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+            Dim field As Field = orders.GetField("Reference")
+            Assert.NotNull(field)
+            Assert.Equal(MetaDataManager.FieldDataTypes.Character, field.ACTFieldType)
+            Assert.Equal(20, field.MaxLength)
         End Using
     End Sub
 End Class
