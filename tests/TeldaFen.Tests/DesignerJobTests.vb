@@ -304,4 +304,32 @@ Public Class DesignerJobTests
             Assert.Equal(20, field.MaxLength)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ManagerCalculationsPanel_AddsASumCalculation()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim customers As CustomTable = m.CTM.CreateNewTable("Customers", "Customers", ParentEntity.Contact)
+            Dim total As Act.Framework.Database.FieldDescriptor = customers.AddField("Total", "Total", "Total", Act.Framework.Database.FieldDataType.Decimal, False)
+            m.ActFwk.Fields.Save(total)
+            customers.AddFieldToList(total)
+            CreateOrders(m)
+            Dim rel As Relationship = m.CreateNewRelationship("Customer - Orders", MetaDataManager.EntityTypes.CustomEntity, "Customers", "Orders", "CustomerID", "Total", "")
+            Using f As New Form, panel As New DesignCalculation(m)
+                f.Controls.Add(panel)
+                f.Show()
+                panel.UpdateCalculations()
+                Part(Of ComboBox)(panel, "cboCalcRelationship").SelectedItem = rel
+                Part(Of ComboBox)(panel, "cboCalcResult").SelectedItem = customers.GetField("Total")
+                Part(Of ComboBox)(panel, "cboCalcOperation").SelectedItem = Calculation.Operations.Sum
+                Part(Of ComboBox)(panel, "cboCalcField").SelectedItem = m.CTM.CustomTable("Orders").GetField("Amount")
+                Part(Of Button)(panel, "btnSaveRelCalculation").PerformClick()
+            End Using
+            Dim calc As Calculation = Assert.Single(m.Calculations)
+            Assert.Same(rel, calc.Relationship)
+            Assert.Equal("Amount", calc.ChildField.DisplayName)
+            Assert.Equal(Calculation.Operations.Sum, calc.Operation)
+            Assert.Empty(s.Dialogs)
+        End Using
+    End Sub
 End Class
