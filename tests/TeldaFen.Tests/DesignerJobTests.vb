@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.ComponentModel
+Imports System.Linq
 Imports Act.Framework.CustomEntities
 Imports Act.Framework.Database
 
@@ -19,6 +21,8 @@ Public Class DesignerJobTests
     ''' <summary>Creates the table Orders on contacts with a field Amount, as TableWizard and FieldWizard do.</summary>
     Friend Shared Function CreateOrders(ByVal m As MetaDataManager) As CustomTable
         Dim t As CustomTable = m.CTM.CreateNewTable("Orders", "Orders", ParentEntity.Contact)
+        ' A tab on the contact's detail view: its relationship and default screen.
+        t.ShowContactTab = True
         Dim fd As FieldDescriptor = t.AddField("Amount", "Amount", "Amount", FieldDataType.Decimal, False)
         m.ActFwk.Fields.Save(fd)
         t.AddFieldToList(fd)
@@ -41,6 +45,291 @@ Public Class DesignerJobTests
             Assert.Same(orders, rel.ParentTable)
             Assert.Same(lines, rel.ChildTable)
             Assert.Contains(lines.FieldDescriptors, Function(f) f.DisplayName = "OrderID")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Import_FromCsv_AddsRecordsToTheMatchingContact()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim csv As String = IO.Path.Combine(s.Dir, "orders.csv")
+            IO.File.WriteAllText(csv, "Email,Amount" & vbCrLf & "anna@example.com,42.5" & vbCrLf & "nobody@example.com,7" & vbCrLf)
+
+            Dim ih As New ImportHelper(m)
+            ih.CustomTable = orders
+            ih.LoadDataFromCSV(csv)
+            ih.ContactMatch.Add(New ImportHelper.DataMapItem With {.SourceField = "Email", .ACTField = m.ActFwk.Contacts.GetContactFieldDescriptor("Email", True)})
+            ih.DataMap.Add(New ImportHelper.DataMapItem With {.SourceField = "Amount", .ACTField = orders.GetField("Amount")})
+            Dim results As New List(Of ImportHelper.RecordImportedEventArgs.ResultsList)
+            AddHandler ih.RecordImported, Sub(sender, e) results.Add(e.Results)
+            ih.Import(0, True)
+
+            Assert.Equal({ImportHelper.RecordImportedEventArgs.ResultsList.Added, ImportHelper.RecordImportedEventArgs.ResultsList.NoMainEntityFound}, results.ToArray())
+            Dim rows = orders.GetRows(Nothing)
+            Assert.Equal(1, rows.Count)
+            Assert.Equal(42.5D, CDec(orders.GetField("Amount").GetValue(rows(0))))
+            Assert.Equal("Anna Berg", rows(0).GetContacts().Item(0).FullName)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The user scripts are Visual Basic, compiled at run time; Mono has no Visual Basic compiler,
+    ''' so the compile is followed to its error and the scripts' class is compiled here from C#,
+    ''' as CompileScripts would load it.
+    ''' </summary>
+    <Fact>
+    Public Sub Scripting_RunsTheActScriptOnAnActEvent()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim script As New Scripting.Script(m)
+            script.Name = "Greeter"
+            script.TriggerEvent = Scripting.ScriptManager.Events.ACT
+            m.ScriptManager.AddScript(script)
+            Assert.Contains("Inherits ACTScriptBaseClass", script.SourceCode)
+            m.ScriptManager.CompileScripts()
+            Assert.True(File.Exists(Path.Combine(Globals.ScriptsFolder, "Greeter.vb")))
+
+            Dim cs As New Microsoft.CSharp.CSharpCodeProvider
+            Dim cp As New CodeDom.Compiler.CompilerParameters With {.GenerateInMemory = True}
+            For Each t As Type In {GetType(ACTScriptBaseClass), GetType(Act.Framework.ActFramework), GetType(Form), GetType(Component)}
+                cp.ReferencedAssemblies.Add(t.Assembly.Location)
+            Next
+            Dim compiled = cs.CompileAssemblyFromSource(cp,
+                "namespace TeldaFen { public class Greeter_Script : ACTScriptBaseClass {" &
+                " public static string Seen;" &
+                " public Greeter_Script(Act.Framework.ActFramework f, Act.UI.ActApplication u, MetaDataManager m, TeldaFen.Scripting.Script s) : base(f, u, m, s) { }" &
+                " public override void CurrentContactChanged(Act.Framework.Contacts.Contact c) { Seen = c == null ? null : c.FullName; } } }")
+            Assert.Empty(compiled.Errors)
+            GetType(Scripting.ScriptManager).GetField("_Assembly", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(m.ScriptManager, compiled.CompiledAssembly)
+
+            m.ScriptManager.RegisterGlobalScriptEvents()
+            Dim anna = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).First(Function(c) c.FullName = "Anna Berg")
+            s.App.UIContactManager.SetCurrentContact(anna)
+            Assert.Equal("Anna Berg", CStr(compiled.CompiledAssembly.GetType("TeldaFen.Greeter_Script").GetField("Seen").GetValue(Nothing)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Schema_ExportedAndAppliedToAnotherDatabase_CreatesItsTablesAndFields()
+        Dim schema As String
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            DesignerJobTests.CreateOrders(m)
+            schema = IO.Path.Combine(IO.Path.GetTempPath(), "schema-" & Guid.NewGuid().ToString("N") & ".adtd")
+            ' As ExportSchema saves it: the custom tables, no Act! tables.
+            m.Save(schema, "exported", True, False, False, New ArrayList, New ArrayList, New ArrayList, New ArrayList)
+        End Using
+        Try
+            Using s As New DesignerSetup
+                Dim m As MetaDataManager = s.Start()
+                Assert.Null(m.CTM.CustomTable("Orders"))
+                ' As ImportSchema applies it: read the file, create the chosen tables.
+                Dim sih As New SchemaImportHelper(m)
+                sih.GetMetaDataFromFile(schema)
+                Dim orders = sih.MetaTables.Find(Function(t) t.TableName = "Orders")
+                Assert.NotNull(orders)
+                sih.CreateSchema(New ArrayList From {orders}, New ArrayList, New ArrayList)
+                sih.CreateDesignerMetadataFromFile(schema)
+                Assert.Empty(s.Dialogs)
+                Dim created As CustomTable = m.CTM.CustomTable("Orders")
+                Assert.NotNull(created)
+                Assert.True(created.AllowedLinkToContact)
+                Assert.Equal(MetaDataManager.FieldDataTypes.Decimal, created.GetField("Amount").ACTFieldType)
+            End Using
+        Finally
+            IO.File.Delete(schema)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TableList_ShowsTheRecordsOfTheTable()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            For Each amount As Decimal In {3D, 4D}
+                Dim order As CustomSubEntity = orders.CreateRow()
+                order.SetContacts(m.ActFwk.Contacts.GetContacts(Nothing))
+                orders.GetField("Amount").SetValue(order, amount)
+                order.Update()
+            Next
+            Using f As New TableList(m)
+                f.CustomTable = orders
+                f.Show()
+                Application.DoEvents()
+                Dim grid = CType(f.Controls.Find("grdList", True)(0), CSEDataGrid)
+                Assert.Equal(2, grid.Grid.Rows.Count)
+                Assert.Equal("Orders", f.Text)
+                Assert.Empty(s.Dialogs)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MergeToWord_FillsTheTemplateWithTheRecord()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            ' A template as MergeWordToolbar makes it: text with a merge field of the contact table.
+            Dim template As String = IO.Path.Combine(s.Dir, "Letter.adtd")
+            Dim word As New Microsoft.Office.Interop.Word.Application
+            Dim doc = word.Documents.Add()
+            doc.Content.Text = "Dear ,"
+            doc.MailMerge.Fields.Add(doc.Range(5, 5), "Primary__Contact")
+            doc.SaveAs(template)
+            doc.Close(False)
+            word.Quit()
+
+            Dim anna = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).First(Function(c) c.FullName = "Anna Berg")
+            Dim merged As String = IO.Path.Combine(s.Dir, "Anna.doc")
+            Dim merge As New MergeToWord(m)
+            merge.BeginMerge(anna, m.ATM(MetaDataManager.EntityTypes.Contact), template, merged, MergeToWord.MergeTypes.Word)
+
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+            Assert.True(IO.File.Exists(merged))
+            Assert.Contains("Dear Anna Berg,", IO.File.ReadAllText(merged))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DesignScreens_OpensARecordOnItsScreen()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim screen As Layout.Screen = orders.DefaultScreen
+            Assert.Equal(Layout.Screen.ScreenTypes.Ultra, screen.ScreenType)
+            Dim order As CustomSubEntity = orders.CreateRow()
+            order.SetContacts(m.ActFwk.Contacts.GetContacts(Nothing))
+            order.Update()
+
+            ' The host has shown a contact layout, as it does before any record is opened.
+            m.ContactLayoutLoaded = True
+            Dim result As DialogResult = DialogResult.None
+            Dim ui As New UIHelper(m)
+            ui.OpenRecord(orders, orders.GetRows(Nothing), 0, Sub(t, r, d, isNew) result = d)
+            Assert.Equal(DialogResult.OK, result)
+            Assert.Equal({"UltraScreenForm: Orders"}, s.Dialogs.Select(Function(d) d.Split("|"c)(0).Trim()).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DetailViewTab_ListsTheRecordsOfTheCurrentContact()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim contacts = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).ToList()
+            Dim anna = contacts.First(Function(c) c.FullName = "Anna Berg")
+            Dim other = contacts.First(Function(c) c.FullName <> "Anna Berg")
+            For Each owner In {anna, anna, other}
+                Dim order As CustomSubEntity = orders.CreateRow()
+                order.SetContacts(m.ActFwk.Contacts.GetContactAsContactList(owner))
+                order.Update()
+            Next
+
+            ' As ACTPlugin adds it to the contact layout for the contact relationship of the table.
+            Dim rel As Relationship = m.Relationships.Find(Function(r) r.ParentTableName = "Contact" AndAlso r.ChildTableName = "Orders")
+            Using tab As New ACTTabPage(m)
+                tab.Relationship = rel
+                tab.ParentEntity = ACTTabPage.EntityTypes.Contact
+                s.App.UIContactManager.SetCurrentContact(anna)
+                tab.UpdateGrid()
+                Dim grid = CType(tab.Controls(0), CSEDataGrid)
+                Assert.Equal(2, grid.Grid.Rows.Count)
+                s.App.UIContactManager.SetCurrentContact(other)
+                tab.UpdateGrid()
+                Assert.Equal(1, grid.Grid.Rows.Count)
+                Assert.Empty(s.Dialogs)
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>A control of a form that the form keeps to itself (its designer declares it Friend).</summary>
+    Friend Shared Function Part(Of T)(ByVal owner As Object, ByVal name As String) As T
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
+        Dim p As Reflection.PropertyInfo = owner.GetType().GetProperty(name, flags)
+        If p IsNot Nothing Then Return CType(p.GetValue(owner, Nothing), T)
+        Return CType(owner.GetType().GetField(name, flags).GetValue(owner), T)
+    End Function
+
+    <Fact>
+    Public Sub Lookup_FindsTheContactsOfTheMatchingRecords()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim contacts = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).ToList()
+            Dim anna = contacts.First(Function(c) c.FullName = "Anna Berg")
+            Dim other = contacts.First(Function(c) c.FullName <> "Anna Berg")
+            For Each pair In {Tuple.Create(anna, 42D), Tuple.Create(other, 7D)}
+                Dim order As CustomSubEntity = orders.CreateRow()
+                order.SetContacts(m.ActFwk.Contacts.GetContactAsContactList(pair.Item1))
+                orders.GetField("Amount").SetValue(order, pair.Item2)
+                order.Update()
+            Next
+
+            Using f As New Lookup(m)
+                f.CustomTable = orders
+                f.Show()
+                Application.DoEvents()
+                Dim field = Part(Of ComboBox)(f, "cboField")
+                field.SelectedItem = field.Items.Cast(Of Object).First(Function(i) i.ToString() = "Amount")
+                Part(Of RadioButton)(f, "optGreaterThan").Checked = True
+                Part(Of TextBox)(f, "txtGreaterThan").Text = "10"
+                Part(Of RadioButton)(f, "optReplace").Checked = True
+                Part(Of RadioButton)(f, "optContacts").Checked = True
+                Part(Of Button)(f, "btnOK").PerformClick()
+            End Using
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+            Dim found = s.App.ApplicationState.CurrentContactList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.FullName).ToArray()
+            Assert.Equal({"Anna Berg"}, found)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FieldWizard_AddsATextFieldWithItsLength()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Using f As New FieldWizard(m)
+                f.CustomTable = orders
+                f.Show()
+                Application.DoEvents()
+                Part(Of TextBox)(f, "txtFieldName").Text = "Reference"
+                Part(Of ComboBox)(f, "cboFieldType").SelectedItem = MetaDataManager.FieldDataTypes.Character
+                Part(Of TextBox)(f, "txtFieldLength").Text = "20"
+                Part(Of Button)(f, "btnOK").PerformClick()
+            End Using
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+            Dim field As Field = orders.GetField("Reference")
+            Assert.NotNull(field)
+            Assert.Equal(MetaDataManager.FieldDataTypes.Character, field.ACTFieldType)
+            Assert.Equal(20, field.MaxLength)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ManagerCalculationsPanel_AddsASumCalculation()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim customers As CustomTable = m.CTM.CreateNewTable("Customers", "Customers", ParentEntity.Contact)
+            Dim total As Act.Framework.Database.FieldDescriptor = customers.AddField("Total", "Total", "Total", Act.Framework.Database.FieldDataType.Decimal, False)
+            m.ActFwk.Fields.Save(total)
+            customers.AddFieldToList(total)
+            CreateOrders(m)
+            Dim rel As Relationship = m.CreateNewRelationship("Customer - Orders", MetaDataManager.EntityTypes.CustomEntity, "Customers", "Orders", "CustomerID", "Total", "")
+            Using f As New Form, panel As New DesignCalculation(m)
+                f.Controls.Add(panel)
+                f.Show()
+                panel.UpdateCalculations()
+                Part(Of ComboBox)(panel, "cboCalcRelationship").SelectedItem = rel
+                Part(Of ComboBox)(panel, "cboCalcResult").SelectedItem = customers.GetField("Total")
+                Part(Of ComboBox)(panel, "cboCalcOperation").SelectedItem = Calculation.Operations.Sum
+                Part(Of ComboBox)(panel, "cboCalcField").SelectedItem = m.CTM.CustomTable("Orders").GetField("Amount")
+                Part(Of Button)(panel, "btnSaveRelCalculation").PerformClick()
+            End Using
+            Dim calc As Calculation = Assert.Single(m.Calculations)
+            Assert.Same(rel, calc.Relationship)
+            Assert.Equal("Amount", calc.ChildField.DisplayName)
+            Assert.Equal(Calculation.Operations.Sum, calc.Operation)
+            Assert.Empty(s.Dialogs)
         End Using
     End Sub
 End Class
