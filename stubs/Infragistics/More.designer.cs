@@ -1,5 +1,5 @@
-// Stand-in for more of the Infragistics WinForms controls, written from the calls of 014_TeldaFen: the
-// designer-generated code of its forms brackets these controls' set-up with ISupportInitialize.
+// Stand-in for more of the Infragistics WinForms controls, written from the calls of 014_TeldaFen and 002: the
+// designer-generated code of their forms brackets these controls' set-up with ISupportInitialize.
 using System.ComponentModel;
 
 namespace Infragistics.Win.UltraWinEditors
@@ -23,15 +23,6 @@ namespace Infragistics.Win.UltraWinTabControl
 namespace Infragistics.Win.UltraWinTree
 {
     public partial class UltraTree : ISupportInitialize
-    {
-        public void BeginInit() { }
-        public void EndInit() { }
-    }
-}
-
-namespace Infragistics.Win.UltraWinExplorerBar
-{
-    public partial class UltraExplorerBar : ISupportInitialize
     {
         public void BeginInit() { }
         public void EndInit() { }
