@@ -141,7 +141,7 @@ namespace Norreren.SalesCloser.WinUI.Forms
 		{
 			// With nothing selected or a process selected, the step panel is emptied and not
 			// rebuilt.
-			if (m_selectedNode == null || m_selectedNode.NodeType.Equals(SMNodeType.NodeTypeProcess))
+			if (m_selectedNode == null || m_selectedNode.NodeType.Equals(SMNodeType.Process))
 			{
 				this.tlpStageSteps.RowStyles.Clear();
 				this.tlpStageSteps.Controls.Clear();
@@ -158,7 +158,7 @@ namespace Norreren.SalesCloser.WinUI.Forms
 			SMStage m_selectedStage = null;
 			// Only the node type is read from m_selectedNode; the stage itself comes from the
 			// tree's current selection.
-			if (m_selectedNode != null && m_selectedNode.NodeType.Equals(SMNodeType.NodeTypeStage))
+			if (m_selectedNode != null && m_selectedNode.NodeType.Equals(SMNodeType.Stage))
 			{
 				m_selectedStage = (SMStage)this.tvProcesses.SelectedNode.Tag;
 			}
@@ -193,7 +193,7 @@ namespace Norreren.SalesCloser.WinUI.Forms
 			m_selectedNode = (SMTreeNode)this.tvProcesses.SelectedNode;
 			// The icon is recomputed from the stage's step count on every selection: 2 for none, 1
 			// otherwise.
-			if (m_selectedNode.NodeType.Equals(SMNodeType.NodeTypeStage))
+			if (m_selectedNode.NodeType.Equals(SMNodeType.Stage))
 			{
 				if (((SMStage)this.tvProcesses.SelectedNode.Tag).StageStepsList == null || ((SMStage)this.tvProcesses.SelectedNode.Tag).StageStepsList.Length == 0)
 				{
@@ -499,7 +499,7 @@ namespace Norreren.SalesCloser.WinUI.Forms
 				this.Text = oNode.NodeText;
 				// Process nodes build their stage children here, so adding a process node brings
 				// its stages with it.
-				if (oNode.NodeType == SMNodeType.NodeTypeProcess)
+				if (oNode.NodeType == SMNodeType.Process)
 					LoadProcessNodes((SMProcess)this.Tag);
 			}
 

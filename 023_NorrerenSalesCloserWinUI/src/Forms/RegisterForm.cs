@@ -33,9 +33,9 @@ namespace Norreren.SalesCloser.WinUI.Forms
         private void InitRegisterForm()
         {
             // Any other mode leaves the designer's default texts and visibility unchanged.
-            if (ACTAddon.AppMode.Equals(AppMode.TRIAL))
+            if (ACTAddon.AppMode.Equals(AppMode.TRIAL_ACTIVE))
             {
-                if (ACTAddon.UserMode.Equals(UserMode.USER))
+                if (ACTAddon.UserMode.Equals(UserMode.REGULAR))
                 {
                     btnPurchase.Visible = true;
                     lblCompanyName.Visible = true;
@@ -53,9 +53,9 @@ namespace Norreren.SalesCloser.WinUI.Forms
                 // by the warn.trial.days string.
                 lblTrialDays.Text = TrialDaysNo.ToString()+GlobalUtils.getResourceString("warn.trial.days");
             }
-            else if (ACTAddon.AppMode.Equals(AppMode.EXPIRED))
+            else if (ACTAddon.AppMode.Equals(AppMode.TRIAL_INACTIVE))
             {
-                if (ACTAddon.UserMode.Equals(UserMode.USER))
+                if (ACTAddon.UserMode.Equals(UserMode.REGULAR))
                 {
                     btnPurchase.Visible = true;
                     lblCompanyName.Visible = true;
