@@ -177,7 +177,7 @@ namespace Norreren.SalesCloser.Shared
         {
             string dir = getRegistryValue(SalesCloserRegistryKey, "InstallDir", "") as string;
             if (string.IsNullOrEmpty(dir))
-                dir = Path.GetDirectoryName(typeof(GlobalUtils).Assembly.Location);
+                dir = AssemblyFolder();
             if (!dir.EndsWith("\\") && !dir.EndsWith(Path.DirectorySeparatorChar.ToString()))
                 dir += Path.DirectorySeparatorChar;
             return dir;
@@ -188,7 +188,15 @@ namespace Norreren.SalesCloser.Shared
         /// </summary>
         public static string GetLoggerConfigFilePath()
         {
-            return Path.Combine(Path.GetDirectoryName(typeof(GlobalUtils).Assembly.Location), "SalesCloser.log4net.config");
+            return Path.Combine(AssemblyFolder(), "SalesCloser.log4net.config");
+        }
+
+        /// <summary>
+        /// The folder the assembly was loaded from (not a shadow copy of it).
+        /// </summary>
+        private static string AssemblyFolder()
+        {
+            return Path.GetDirectoryName(new Uri(typeof(GlobalUtils).Assembly.CodeBase).LocalPath);
         }
 
         #endregion
