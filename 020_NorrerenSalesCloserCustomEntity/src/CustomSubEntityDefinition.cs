@@ -14,7 +14,7 @@ namespace Norreren.SalesCloser.CustomEntity {
         public const String ENTITY_NAME = "NORRERENSALESCLOSER";
         public const String ENTITY_DISPLAY_NAME = "SalesCloser";
         public const String ENTITY_DESCRPTION = "SalesCloser add-on";
-        public const ParentEntity PARENT_ENTITY = ParentEntity.Contact;
+        public const ParentEntity PARENT_ENTITY = ParentEntity.Opportunity;
 
 
         #region CustomEntity Fields

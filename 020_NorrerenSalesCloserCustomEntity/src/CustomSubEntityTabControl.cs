@@ -692,7 +692,7 @@ namespace Norreren.SalesCloser.CustomEntity {
         private CustomEntityList<SalesCloserSubEntity> getSMEntitiesByStage(int filterIndex, CustomSubEntityManager<SalesCloserSubEntity> manager, Stage actStage) {
 
             CustomEntityList<SalesCloserSubEntity> metaList = manager.GetCustomSubEntities(currentOpportunity,
-                    new SortCriteria[]{new SortCriteria(manager.GetCustomEntityFieldDescriptor("Step_ID"),ListSortDirection.Ascending)});
+                    new SortCriteria[]{new SortCriteria(manager.GetCustomEntityFieldDescriptor("STEP_ID"),ListSortDirection.Ascending)});
 
 
             IFilterCriteria[] filterCriteria = null;
@@ -976,7 +976,7 @@ namespace Norreren.SalesCloser.CustomEntity {
         /// </summary>
         private void subEntityDataGridView_CellValueChanged(object sender, DataGridViewCellEventArgs e) {
             log.Debug("subEntityDataGridView_CellValueChanged");
-            if (subEntityDataGridView.Columns[e.ColumnIndex].Name.StartsWith("CUST_KEYSTROKESALESCLOSER.CUST_IsStepCompleted")) {
+            if (subEntityDataGridView.Columns[e.ColumnIndex].Name.EndsWith(CustomSubEntityDefinition.STEP_COMPLETED)) {
                 CustomSubEntity customSubEntity = bindingSource1.Current as CustomSubEntity;
                 if (customSubEntity != null && customSubEntity.HasChanges) {
                     customSubEntity.Update();
@@ -1005,7 +1005,7 @@ namespace Norreren.SalesCloser.CustomEntity {
         /// Handle click event on grid view
         /// </summary>
         private void subEntityDataGridView_CellClick(object sender, DataGridViewCellEventArgs e) {
-            if (subEntityDataGridView.Columns[e.ColumnIndex].Name.StartsWith("CUST_KEYSTROKESALESCLOSER.CUST_Assets")) {
+            if (subEntityDataGridView.Columns[e.ColumnIndex].Name.EndsWith(CustomSubEntityDefinition.STEP_ASSETS)) {
                 SMAsset[] smAssets = getAssets();
                 if (smAssets != null && smAssets.Length != 0) {
                     OpenAssetForm oaf = new OpenAssetForm(smAssets);
@@ -1013,7 +1013,7 @@ namespace Norreren.SalesCloser.CustomEntity {
                     oaf.ShowDialog();
                 }
             }
-            if (subEntityDataGridView.Columns[e.ColumnIndex].Name.StartsWith("CUST_KEYSTROKESALESCLOSER.CUST_Tips")) {
+            if (subEntityDataGridView.Columns[e.ColumnIndex].Name.EndsWith(CustomSubEntityDefinition.STEP_TIPS)) {
                 SMTip[] smTips = getTips();
                 if (smTips != null && smTips.Length != 0) {
                     OpenTipsForm otf = new OpenTipsForm(smTips);
