@@ -28,7 +28,17 @@ namespace Norreren.SalesCloser.Tests
         {
             if (Directory.Exists(Dir)) Directory.Delete(Dir, true);
             Directory.CreateDirectory(Dir);
-            GlobalUtils.setSettingsFilePath(Dir);
+            UseSettingsFolder(Dir);
+        }
+
+        /// <summary>
+        /// Points the settings at a folder; the path ConfigurationMgr worked out before is
+        /// dropped, as a new process would start without it.
+        /// </summary>
+        public static void UseSettingsFolder(string dir)
+        {
+            GlobalUtils.setSettingsFilePath(dir);
+            typeof(ConfigurationMgr).GetField("m_settingsFileName", BindingFlags.NonPublic | BindingFlags.Static).SetValue(null, null);
         }
 
         public static ACTAddon AddonPastLicenceCheck(ConfigurationMgr config)

@@ -1,0 +1,67 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Act.UI;
+using Norreren.SalesCloser.Loader;
+using Norreren.SalesCloser.Shared;
+
+namespace Norreren.SalesCloser.Tests
+{
+    /// <summary>
+    /// Does what the example host does: the plug-in's Connect is loaded into an Act! window, which
+    /// logs on to a copy of the sample data file. The add-on object stands past the licence check.
+    /// </summary>
+    public class ActHostFixture : SalesCloserFixture
+    {
+        public readonly ActApplication App = new ActApplication();
+        public readonly Connect Plugin = new Connect();
+        public readonly ACTAddon Addon = AddonPastLicenceCheck(null);
+        public readonly string DataFile;
+
+        public ActHostFixture()
+        {
+            DataFile = Path.Combine(Dir, "Sample.pad");
+            string bin = Path.GetDirectoryName(new Uri(typeof(ActHostFixture).Assembly.CodeBase).LocalPath);
+            File.Copy(Path.Combine(bin, "Sample.pad"), DataFile);
+            typeof(ACTAddon).GetField("smSingleInstance", BindingFlags.NonPublic | BindingFlags.Static).SetValue(null, Addon);
+            Plugin.OnLoad(App);
+        }
+
+        /// <summary>
+        /// Logs on; the question whether to enable SalesCloser gets the given answer.
+        /// </summary>
+        public DialogCloser LogOn(DialogResult enableAnswer)
+        {
+            DialogCloser closer = new DialogCloser();
+            closer.Handle = f =>
+            {
+                if (f.GetType().Name != "EnableAddonForm") return false;
+                f.DialogResult = enableAnswer;
+                return true;
+            };
+            App.LogOn(DataFile, "Admin", "");
+            Ui.Pump();
+            return closer;
+        }
+
+        public string SettingsFolder
+        {
+            get { return GlobalUtils.getSettingsFilePath(); }
+        }
+
+        public ToolStripMenuItem ToolsMenuItem(string text)
+        {
+            ToolStripMenuItem tools = App.MainMenuStrip.Items.OfType<ToolStripMenuItem>().First(i => i.Text.Replace("&", "") == "Tools");
+            return tools.DropDownItems.OfType<ToolStripMenuItem>().FirstOrDefault(i => i.Text.Replace("&", "") == text);
+        }
+
+        public override void Dispose()
+        {
+            App.LogOff();
+            App.Dispose();
+            UseSettingsFolder(Dir);
+        }
+    }
+}
