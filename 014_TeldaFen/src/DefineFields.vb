@@ -506,7 +506,7 @@ Public Class DefineFields
 	''' Permissions set the links only when a custom table is selected.
 	''' </summary>
 	Private Sub grdFields_AfterSelectChange(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.AfterSelectChangeEventArgs) Handles grdFields.AfterSelectChange
-		If Field IsNot Nothing AndAlso Field.Descriptor IsNot Nothing AndAlso Field.Relationship Is Nothing Then
+		If Field IsNot Nothing AndAlso Field.Field IsNot Nothing AndAlso Field.Relationship Is Nothing Then
 			If CustomTable IsNot Nothing Then
 				lnkEditField.Enabled = CustomTable.CanI(MetaDataManager.EntityPermissions.EditField)
 				lnkDeleteField.Enabled = CustomTable.CanI(MetaDataManager.EntityPermissions.DeleteField)
@@ -525,7 +525,7 @@ Public Class DefineFields
 	''' </summary>
 	Private Sub grdFields_DoubleClickRow(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs) Handles grdFields.DoubleClickRow
 		If CustomTable IsNot Nothing AndAlso CustomTable.CanI(MetaDataManager.EntityPermissions.EditField) Then
-			If Field IsNot Nothing AndAlso Field.Descriptor IsNot Nothing AndAlso Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Activity AndAlso Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Opportunity Then
+			If Field IsNot Nothing AndAlso Field.Field IsNot Nothing AndAlso Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Activity AndAlso Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Opportunity Then
 				Dim lEditWindow As New FieldWizard(MetadataManager)
 
 				If cboTable.SelectedItem.GetType Is GetType(CustomTable) Then
@@ -561,9 +561,9 @@ Public Class DefineFields
 		If grdFields.Selected.Rows.Count > 0 Then
 			If grdFields.Selected.Rows(0).ListObject IsNot Nothing Then
 				Dim lField As Field = DirectCast(grdFields.Selected.Rows(0).ListObject, Field)
-				If lField.Descriptor IsNot Nothing Then
+				If lField.Field IsNot Nothing Then
 					Dim lFieldSecurity As New FieldSecurity(MetadataManager)
-					lFieldSecurity.Field = lField.Descriptor
+					lFieldSecurity.Field = lField.Field
 					lFieldSecurity.ShowDialog(Me)
 				End If
 			End If
@@ -600,7 +600,7 @@ Public Class DefineFields
 
 	Private Sub lnkAddTable_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkAddTable.LinkClicked
 		Dim lAddTable As New TableWizard(MetadataManager)
-		If lAddTable.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+		If lAddTable.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
 			LoadTableList()
 		End If
 	End Sub
@@ -626,7 +626,7 @@ Public Class DefineFields
 	Private Sub lnkEditTable_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkEditTable.LinkClicked
 		Dim lEditTable As New TableWizard(MetadataManager)
 		lEditTable.CustomTable = DirectCast(ACTEntity, CustomTable)
-		If lEditTable.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+		If lEditTable.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
 			LoadTableList()
 		End If
 	End Sub
@@ -684,7 +684,7 @@ Public Class DefineFields
 		lDialog.Item = ACTEntity
 
 		' The view refreshes only when the lock dialog returns OK.
-		If lDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
+		If lDialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 			cboTable_SelectedIndexChanged(Nothing, Nothing)
 		End If
 	End Sub

@@ -53,10 +53,10 @@ namespace Act.UI
         public ActApplication Application { get; }
     }
 
-    /// <summary>A view with its name, agent and command bars, as the window keeps it.</summary>
-    internal sealed class ViewPacket
+    /// <summary>A view with its name, agent and command bars, as the window keeps it (plug-ins make one by reflection).</summary>
+    internal class ActView
     {
-        internal ViewPacket(IView view, string name, ViewAgent agent, CommandBar[] commandBars, string displayName)
+        internal ActView(IView view, string name, ViewAgent agent, CommandBar[] commandBars, string displayName)
         {
             View = view; Name = name; Agent = agent; CommandBars = commandBars ?? new CommandBar[0]; DisplayName = displayName;
         }
@@ -66,10 +66,25 @@ namespace Act.UI
         public readonly CommandBar[] CommandBars;
     }
 
+    /// <summary>The name older plug-ins make views under.</summary>
+    internal sealed class ViewPacket : ActView
+    {
+        internal ViewPacket(IView view, string name, ViewAgent agent, CommandBar[] commandBars, string displayName)
+            : base(view, name, agent, commandBars, displayName) { }
+    }
+
+    /// <summary>The window's command bars while views register (plug-ins switch viewAgents off around RegisterView).</summary>
+    internal sealed class CommandBarManager
+    {
+        internal bool viewAgents = true;
+    }
+
     /// <summary>The loaded views by name.</summary>
     public partial class ViewManager
     {
         internal Hashtable views = new Hashtable(StringComparer.OrdinalIgnoreCase);
+        internal Hashtable viewAgents;
+        internal ViewManager() { viewAgents = views; }
         public string[] ViewNames { get { return views.Keys.Cast<string>().OrderBy(k => k).ToArray(); } }
     }
 
@@ -86,12 +101,13 @@ namespace Act.UI
         internal ActApplicationState(ActApplication app) { _app = app; }
 
         public event LayoutChangeHandler LayoutLoaded;
-        public event LayoutChangeHandler LayoutChanging;
+        public delegate void LayoutChangingHandler(LayoutFileInfo layoutFileInfo, System.ComponentModel.CancelEventArgs e);
+        public event LayoutChangingHandler LayoutChanging;
         public event LayoutChangeHandler LayoutChanged;
 
         internal void RaiseLayout(LayoutFileInfo info)
         {
-            LayoutChanging?.Invoke(info);
+            LayoutChanging?.Invoke(info, new System.ComponentModel.CancelEventArgs());
             LayoutLoaded?.Invoke(info);
             LayoutChanged?.Invoke(info);
         }
@@ -102,9 +118,9 @@ namespace Act.UI
         public Act.Framework.Opportunities.Opportunity CurrentOpportunity { get { return _app.Current<Act.Framework.Opportunities.Opportunity>(); } }
 
         public Act.Framework.Contacts.ContactList CurrentContactList { get { return (Act.Framework.Contacts.ContactList)_app.CurrentList<Act.Framework.Contacts.Contact>(); } }
-        public Act.Framework.Companies.CompanyList CurrentCompanyList { get { return (Act.Framework.Companies.CompanyList)_app.CurrentList<Act.Framework.Companies.Company>(); } }
-        public Act.Framework.Groups.GroupList CurrentGroupList { get { return (Act.Framework.Groups.GroupList)_app.CurrentList<Act.Framework.Groups.Group>(); } }
-        public Act.Framework.Opportunities.OpportunityList CurrentOpportunities { get { return (Act.Framework.Opportunities.OpportunityList)_app.CurrentList<Act.Framework.Opportunities.Opportunity>(); } }
+        public Act.Framework.Companies.CompanyList CurrentCompanyList { get { return (Act.Framework.Companies.CompanyList)_app.CurrentList<Act.Framework.Companies.Company>(); } set { SetCurrentCompanyList(value); } }
+        public Act.Framework.Groups.GroupList CurrentGroupList { get { return (Act.Framework.Groups.GroupList)_app.CurrentList<Act.Framework.Groups.Group>(); } set { SetCurrentGroupList(value); } }
+        public Act.Framework.Opportunities.OpportunityList CurrentOpportunities { get { return (Act.Framework.Opportunities.OpportunityList)_app.CurrentList<Act.Framework.Opportunities.Opportunity>(); } set { SetCurrentOpportunityList(value); } }
 
         public void SetCurrentContactList(Act.Framework.Contacts.ContactList list) { _app.SetList(list); }
         public void SetCurrentCompanyList(Act.Framework.Companies.CompanyList list) { _app.SetList(list); }
@@ -150,12 +166,14 @@ namespace Act.UI
         private readonly Dictionary<Type, IList> _lists = new Dictionary<Type, IList>();
         private readonly MenuStrip _menu = new MenuStrip();
         private readonly FlowLayoutPanel _toolbars = new FlowLayoutPanel { Dock = DockStyle.Top, AutoSize = true };
-        private readonly FlowLayoutPanel _nav = new FlowLayoutPanel { Dock = DockStyle.Left, Width = 170, FlowDirection = FlowDirection.TopDown, WrapContents = false, AutoScroll = true, BackColor = SystemColors.ControlLight };
+        // The nav bar: one group per view (its header shows the view); plug-ins add groups of their own.
+        private readonly Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar _nav = new Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar { Name = "ultraExplorerBar1", Dock = DockStyle.Left, Width = 170 };
         private readonly Panel _content = new Panel { Dock = DockStyle.Fill };
         private readonly StatusStrip _status = new StatusStrip();
         private readonly ViewManager ViewManagerField = new ViewManager();
         private readonly UINavigationManager _navManager = new UINavigationManager();
-        private ViewPacket _shown;
+        private ActView _shown;
+        private readonly CommandBarManager _commandBarManager = new CommandBarManager();
 
         public static ActApplication Instance { get; private set; }
 
@@ -180,6 +198,7 @@ namespace Act.UI
             Controls.Add(_menu);
             Controls.Add(_status);
             MainMenuStrip = _menu;
+            _nav.GroupClick += (s, e) => ShowView(e.Group.Key);
 
             foreach (var kind in new[] { "Contacts", "Companies", "Groups", "Opportunities" })
             {
@@ -195,6 +214,7 @@ namespace Act.UI
         public ActExplorer Explorer { get; }
         internal ViewManager ViewManager { get { return ViewManagerField; } }
         internal UINavigationManager UINavigationManager { get { return _navManager; } }
+        internal CommandBarManager CommandBarCollection { get { return _commandBarManager; } }
 
         public IView CurrentView { get { return _shown == null ? null : _shown.View; } }
         public IView ActiveView { get { return CurrentView; } }
@@ -255,7 +275,7 @@ namespace Act.UI
 
         public void RefreshLoadedViews()
         {
-            foreach (ViewPacket p in ViewManagerField.views.Values) p.View.RefreshView();
+            foreach (ActView p in ViewManagerField.views.Values) p.View.RefreshView();
         }
 
         public void RefreshCurrentView() { if (CurrentView != null) CurrentView.RefreshView(); }
@@ -263,7 +283,7 @@ namespace Act.UI
         /// <summary>Shows a view loaded before (by name).</summary>
         public void ShowView(string name)
         {
-            ViewPacket p = name == null ? null : ViewManagerField.views[name] as ViewPacket;
+            ActView p = name == null ? null : ViewManagerField.views[name] as ActView;
             if (p == null) return;
             if (_shown != null)
             {
@@ -290,16 +310,17 @@ namespace Act.UI
         }
 
         /// <summary>Adds a view to the nav bar (as plug-ins do through the view manager) and shows it.</summary>
-        internal void LoadView(ViewPacket packet)
+        internal void RegisterView(ActView view) { LoadView(view); }
+
+        internal void LoadView(ActView packet)
         {
             if (!ViewManagerField.views.ContainsKey(packet.Name)) ViewManagerField.views[packet.Name] = packet;
             packet.View.OnLoad(this);
             packet.View.Initialize(packet.Agent);
-            if (!_nav.Controls.Cast<Control>().Any(b => b.Text == packet.DisplayName))
+            if (!_nav.Groups.Exists(packet.Name))
             {
-                var b = new Button { Text = packet.DisplayName, Width = 160, Height = 32, FlatStyle = FlatStyle.Flat };
-                b.Click += (s, e) => ShowView(packet.Name);
-                _nav.Controls.Add(b);
+                var container = new Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl { Name = packet.Name, Height = 0 };
+                _nav.Groups.Add(new Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup(packet.Name) { Text = packet.DisplayName, Container = container });
             }
             if (_navManager.initialized && (ActFramework == null || !ActFramework.IsLoggedOn)) return;
             ShowView(packet.Name);
