@@ -1,0 +1,97 @@
+using System;
+using System.Linq;
+using System.Windows.Forms;
+using Act.Framework.CustomEntities;
+using Act.Framework.Opportunities;
+using Norreren.SalesCloser.CustomEntity;
+using Norreren.SalesCloser.DomainModel;
+using Xunit;
+
+namespace Norreren.SalesCloser.Tests
+{
+    public class TabTests : ActHostFixture
+    {
+        Opportunity opportunity;
+        CustomSubEntityTabControl tab;
+        DataGridView grid;
+
+        /// <summary>
+        /// The opportunity's stage gets a required step and an optional one with a file; then the
+        /// opportunity view is shown and its SalesCloser tab selected.
+        /// </summary>
+        void ShowTab()
+        {
+            using (LogOn(DialogResult.Yes)) { }
+            opportunity = App.ApplicationState.CurrentOpportunity;
+            Stage stage = opportunity.Stage;
+            SMStage smStage = new SMStage { ID = stage.ID.ToString(), StageName = stage.Name, StageNumber = stage.Number };
+            smStage.StageStepsList = new[]
+            {
+                new SMStep { ID = "s1", StepTitle = "Send the quote", IsRequired = true, StepOrderNumber = 0,
+                    TipList = new[] { new SMTip { ID = "t1", TipDetails = "Ask for the budget first" } } },
+                new SMStep { ID = "s2", StepTitle = "Show the demo", IsRequired = false, StepOrderNumber = 1,
+                    AssetList = new[] { new SMAsset { ID = "a1", AssetFileName = "demo.pdf", AssetLocation = "/tmp/demo.pdf" } } },
+            };
+            Addon.ConfigManager.DataSettings.ProcessList = new[]
+            {
+                new SMProcess { ID = stage.Process.ID.ToString(), ProcessName = stage.Process.Name, ProcessStages = new[] { smStage } }
+            };
+            Addon.ConfigManager.SaveConfiguration();
+
+            App.Show();
+            App.ShowView("Opportunities");
+            TabPage page = Ui.Field<TabPage>(Plugin, "page");
+            ((TabControl)page.Parent).SelectedTab = page;
+            Ui.Pump();
+            tab = Ui.Field<CustomSubEntityTabControl>(Plugin, "tabControl");
+            grid = Ui.Field<DataGridView>(tab, "subEntityDataGridView");
+        }
+
+        CustomEntityList<SalesCloserSubEntity> SavedSteps()
+        {
+            CustomEntityDescriptor table = App.ActFramework.CustomEntities.GetCustomEntityDescriptor(CustomSubEntityDefinition.ENTITY_NAME);
+            var manager = App.ActFramework.CustomEntities.GetSubEntityManager<SalesCloserSubEntity>(table);
+            return manager.GetCustomSubEntities(opportunity, null);
+        }
+
+        string[] ShownTitles()
+        {
+            return grid.Rows.Cast<DataGridViewRow>().Where(r => r.Visible)
+                .Select(r => Convert.ToString(r.Cells[2].Value)).ToArray();
+        }
+
+        [Fact]
+        public void TheTabListsTheStagesStepsAndTickingOneSavesIt()
+        {
+            ShowTab();
+            Assert.Equal(new[] { "Send the quote", "Show the demo" }, ShownTitles());
+            Assert.Equal(2, SavedSteps().Count);
+
+            grid.CurrentCell = grid.Rows[0].Cells[0];
+            grid.Rows[0].Cells[0].Value = true;
+            Ui.Pump();
+
+            SalesCloserSubEntity saved = SavedSteps().Cast<SalesCloserSubEntity>().Single(s => (string)s.Fields["STEP_TITLE"] == "Send the quote");
+            Assert.Equal(true, saved.Fields["IS_STEP_COMPLETED"]);
+        }
+
+        [Fact]
+        public void TheFilterShowsCompletedIncompleteOrStepsWithFiles()
+        {
+            ShowTab();
+            grid.CurrentCell = grid.Rows[0].Cells[0];
+            grid.Rows[0].Cells[0].Value = true;
+            Ui.Pump();
+            ToolStripComboBox filter = Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter");
+
+            filter.SelectedIndex = 1;
+            Assert.Equal(new[] { "Send the quote" }, ShownTitles());
+            filter.SelectedIndex = 2;
+            Assert.Equal(new[] { "Show the demo" }, ShownTitles());
+            filter.SelectedIndex = 3;
+            Assert.Equal(new[] { "Show the demo" }, ShownTitles());
+            filter.SelectedIndex = 0;
+            Assert.Equal(2, ShownTitles().Length);
+        }
+    }
+}
