@@ -16,7 +16,7 @@ namespace Norreren.SalesCloser.Tests
         DataGridView grid;
 
         /// <summary>
-        /// The opportunity's stage gets a required step and an optional one with a file; then the
+        /// The opportunity's process is in the settings; its stage gets a required step and an optional one with a file; then the
         /// opportunity view is shown and its SalesCloser tab selected.
         /// </summary>
         void ShowTab()
@@ -34,7 +34,9 @@ namespace Norreren.SalesCloser.Tests
             };
             Addon.ConfigManager.DataSettings.ProcessList = new[]
             {
-                new SMProcess { ID = stage.Process.ID.ToString(), ProcessName = stage.Process.Name, ProcessStages = new[] { smStage } }
+                new SMProcess { ID = stage.Process.ID.ToString(), ProcessName = stage.Process.Name,
+                    ProcessStages = stage.Process.Stages.OrderBy(s => s.Number)
+                        .Select(s => s.ID == stage.ID ? smStage : new SMStage { ID = s.ID.ToString(), StageName = s.Name, StageNumber = s.Number }).ToArray() }
             };
             Addon.ConfigManager.SaveConfiguration();
 
@@ -92,6 +94,54 @@ namespace Norreren.SalesCloser.Tests
             Assert.Equal(new[] { "Show the demo" }, ShownTitles());
             filter.SelectedIndex = 0;
             Assert.Equal(2, ShownTitles().Length);
+        }
+
+        string MoveToNextStage(bool completeRequiredStep)
+        {
+            if (completeRequiredStep)
+            {
+                grid.CurrentCell = grid.Rows[0].Cells[0];
+                grid.Rows[0].Cells[0].Value = true;
+                Ui.Pump();
+            }
+            Stage next = opportunity.Stage.Process.Stages.OrderBy(s => s.Number).First(s => s.Number > opportunity.Stage.Number);
+            using (DialogCloser closer = new DialogCloser(App))
+            {
+                opportunity.Stage = next;
+                // Act! names the changed field by table and column; the stand-in by column only, so
+                // the name Act! gives is raised here.
+                var changed = (MulticastDelegate)typeof(Act.Framework.MutableEntities.MutableEntity.FieldCollection)
+                    .GetField("FieldChanged", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                    .GetValue(opportunity.Fields);
+                changed.DynamicInvoke("TBL_OPPORTUNITY.STAGEID");
+                opportunity.Update();
+                Ui.Pump();
+                return string.Join("|", closer.Closed);
+            }
+        }
+
+        string LatestStageHistory()
+        {
+            return App.ActFramework.Histories.GetHistories(null, opportunity, null, false).Cast<Act.Framework.Histories.History>()
+                .Where(h => h.Fields["HistoryTypeID"] is int t && t == 61).OrderByDescending(h => h.Fields["EDITDATE"]).First().Details;
+        }
+
+        [Fact]
+        public void MovingOnWithARequiredStepOpenWarnsAndNotesItInTheStageHistory()
+        {
+            ShowTab();
+            string shown = MoveToNextStage(false);
+            Assert.Contains("Not all required SalesCloser steps are completed", shown);
+            Assert.EndsWith("SalesCloser: This stage was updated without the required steps completed.", LatestStageHistory());
+        }
+
+        [Fact]
+        public void MovingOnWithTheRequiredStepsCompletedNeitherWarnsNorNotes()
+        {
+            ShowTab();
+            string shown = MoveToNextStage(true);
+            Assert.Equal("", shown);
+            Assert.DoesNotContain("SalesCloser:", LatestStageHistory());
         }
     }
 }
