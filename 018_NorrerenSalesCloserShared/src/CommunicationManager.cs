@@ -1,4 +1,4 @@
-// The namespace the options screen imports; its types now live in Norreren.SalesCloser.Shared.
+// The namespace the options screen imports; it holds no types.
 namespace Norreren.SalesCloser.CommunicationManager
 {
 }

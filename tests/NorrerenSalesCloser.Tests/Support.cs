@@ -70,7 +70,7 @@ namespace Norreren.SalesCloser.Tests
             timer.Interval = 100;
             timer.Tick += delegate
             {
-                foreach (Form f in new List<Form>(Application.OpenForms as IEnumerable<Form> ?? Cast(Application.OpenForms)))
+                foreach (Form f in new List<Form>(Cast(Application.OpenForms)))
                 {
                     if (keep.Contains(f) || !f.Visible) continue;
                     Closed.Add(f.GetType().Name + ":" + f.Text + ":" + MessageText(f));
