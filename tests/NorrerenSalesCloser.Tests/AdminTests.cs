@@ -15,22 +15,27 @@ namespace Norreren.SalesCloser.Tests
             string[] treeStages = null;
             using (DialogCloser closer = LogOn(DialogResult.Yes))
             {
-                bool adminSeen = false;
+                int adminTicks = 0;
                 closer.Handle = f =>
                 {
                     if (f is AdminForm)
                     {
-                        if (adminSeen) return true;
-                        adminSeen = true;
                         TreeView tree = Ui.Field<TreeView>(f, "tvProcesses");
-                        treeStages = tree.Nodes[0].Nodes.Cast<TreeNode>().Select(n => n.Text).ToArray();
-                        tree.SelectedNode = tree.Nodes[0].Nodes[0];
-                        // The click runs after this tick, in the console's own modal loop.
-                        f.BeginInvoke((MethodInvoker)delegate
+                        if (++adminTicks == 1)
                         {
-                            Ui.Field<Button>(f, "btnAddStep").PerformClick();
-                            f.Close();
-                        });
+                            treeStages = tree.Nodes[0].Nodes.Cast<TreeNode>().Select(n => n.Text).ToArray();
+                            tree.SelectedNode = tree.Nodes[0].Nodes[0];
+                        }
+                        else if (adminTicks == 2)
+                        {
+                            // A tick later, once the console has enabled Add step for the stage;
+                            // the click runs after this tick, in the console's own modal loop.
+                            f.BeginInvoke((MethodInvoker)delegate
+                            {
+                                Ui.Field<Button>(f, "btnAddStep").PerformClick();
+                                f.Close();
+                            });
+                        }
                         return true;
                     }
                     if (f is StepForm)
@@ -43,7 +48,7 @@ namespace Norreren.SalesCloser.Tests
                     return false;
                 };
                 ToolsMenuItem("SalesCloser").PerformClick();
-                Assert.True(adminSeen, string.Join("|", closer.Closed));
+                Assert.True(adminTicks >= 2, string.Join("|", closer.Closed));
             }
 
             var actProcess = App.ActFramework.StageManager.Processes[0];
