@@ -77,6 +77,27 @@ namespace Norreren.SalesCloser.Tests
             Assert.Equal(true, saved.Fields["IS_STEP_COMPLETED"]);
         }
 
+        string ClickCell(int row, string field)
+        {
+            int column = grid.Columns.Cast<DataGridViewColumn>().First(c => c.Name.EndsWith(field)).Index;
+            grid.CurrentCell = grid.Rows[row].Cells[column];
+            using (DialogCloser closer = new DialogCloser(App))
+            {
+                typeof(DataGridView).GetMethod("OnCellClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                    .Invoke(grid, new object[] { new DataGridViewCellEventArgs(column, row) });
+                return string.Join("|", closer.Closed);
+            }
+        }
+
+        [Fact]
+        public void ClickingAStepsTipsOrFilesOpensThem()
+        {
+            ShowTab();
+            Assert.StartsWith("OpenTipsForm", ClickCell(0, "TIPS"));
+            Assert.StartsWith("OpenAssetForm", ClickCell(1, "ASSETS"));
+            Assert.Equal("", ClickCell(0, "ASSETS"));
+        }
+
         [Fact]
         public void TheFilterShowsCompletedIncompleteOrStepsWithFiles()
         {
