@@ -167,7 +167,8 @@ namespace Act.Framework.MutableEntities
                 else if (!c.DataType.IsInstanceOfType(v))
                     v = c.DataType == typeof(Guid) ? new Guid(v.ToString()) : Convert.ChangeType(v, c.DataType);
                 Pending[c.ColumnName] = v;
-                FieldChanged?.Invoke(c.ColumnName);
+                // Act! names the changed field by its real name, "TBL_<TABLE>.<COLUMN>".
+                FieldChanged?.Invoke("TBL_" + c.Table.TableName.ToUpperInvariant() + "." + c.ColumnName);
             }
 
             public IEnumerator GetEnumerator()

@@ -129,12 +129,6 @@ namespace Norreren.SalesCloser.Tests
             using (DialogCloser closer = new DialogCloser(App))
             {
                 opportunity.Stage = next;
-                // Act! names the changed field by table and column; the stand-in by column only, so
-                // the name Act! gives is raised here.
-                var changed = (MulticastDelegate)typeof(Act.Framework.MutableEntities.MutableEntity.FieldCollection)
-                    .GetField("FieldChanged", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
-                    .GetValue(opportunity.Fields);
-                changed.DynamicInvoke("TBL_OPPORTUNITY.STAGEID");
                 opportunity.Update();
                 Ui.Pump();
                 return string.Join("|", closer.Closed);
