@@ -39,7 +39,6 @@ Partial Class Form1
         PrintOptions2.ReportTitle = Nothing
         PrintOptions2.Styles = CType(resources.GetObject("PrintOptions1.Styles"), System.ComponentModel.BindingList(Of Norreren.StyleOption))
         PrintOptions2.TextFont = New System.Drawing.Font("Arial", 12.0!)
-        Me.Dashboard1.PrintOptions = PrintOptions2
         Me.Dashboard1.Size = New System.Drawing.Size(813, 505)
         Me.Dashboard1.StatusText = ""
         Me.Dashboard1.TabIndex = 0

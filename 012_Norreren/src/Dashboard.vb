@@ -912,6 +912,7 @@ Public Class Dashboard
             Dim res = ofd.ShowDialog
 
             If res = DialogResult.OK OrElse res = DialogResult.Yes Then
+                Filename = ofd.FileName
                 If File.Exists(ofd.FileName) = True Then
                     'Read File
                     Dim sr As New StreamReader(ofd.FileName)

@@ -21,6 +21,7 @@ Public Class DashJobTests
                                     Dim p As TestPanel = Nothing
                                     Using f As Form1 = DashSetup.NewDashWithPanel(Style, p)
                                         DashSetup.Dash(f).Title = "Regions"
+                                        DashSetup.Dash(f).PrintOptions.ReportTitle = "Regional sales"
                                         DashSetup.Dash(f).SaveDashboard(DashFile)
                                     End Using
                                 End Sub)
@@ -41,6 +42,8 @@ Public Class DashJobTests
         Assert.Equal("secret", Args("Password"))
         Assert.Equal("sales.pad", Args("DatabasePath"))
         Assert.Equal(DashFile, Args("StartupDash"))
+        ' The print settings are the loaded dashboard's, not Form1's defaults.
+        Assert.Equal("Regional sales", Args("ReportTitle"))
     End Sub
 
     <Fact>
@@ -113,6 +116,7 @@ Public Class DashJobTests
                                         Kpi.KPIs.AddRange(p.Component.KPIs)
                                         p.DisplayStyle = Kpi
                                         Assert.Equal(2, Kpi.List.Rows.Count)
+                                        Assert.NotNull(Kpi.PropertiesControl)
                                         Dim Graph As New GraphControl
                                         p.DisplayStyle = Graph
                                         Assert.Equal(2, Graph.Chart.SeriesCollection.Cast(Of dotnetCHARTING.WinForms.Series)().Sum(Function(sr) sr.Elements.Count))

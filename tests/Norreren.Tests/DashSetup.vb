@@ -91,10 +91,12 @@ Public Class ProgramRun
         End Try
     End Function
 
-    ''' <summary>Returns the switches as the program read them.</summary>
+    ''' <summary>Returns the switches as the program read them, and the report title of the dashboard it loaded.</summary>
     Public Function Main(ByVal Args() As String) As Hashtable
         DashSetup.EnsureInstalled()
         DashSetup.RunOnUIThread(Sub() Driver.Main(Args), 60)
-        Return New Hashtable(Globals.Args)
+        Dim Result As New Hashtable(Globals.Args)
+        If ErrorController.Dashboard IsNot Nothing Then Result("ReportTitle") = ErrorController.Dashboard.PrintOptions.ReportTitle
+        Return Result
     End Function
 End Class
