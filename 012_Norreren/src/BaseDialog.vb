@@ -5,13 +5,13 @@
 Public Class BaseDialog
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents pnlHeader As System.Windows.Forms.Panel
-    Friend WithEvents lblTitle As System.Windows.Forms.Label
-    Friend WithEvents pnlMain As System.Windows.Forms.Panel
-    Friend WithEvents Panel2 As System.Windows.Forms.Panel
-    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-    Friend WithEvents btnOK As System.Windows.Forms.Button
-    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Protected Friend WithEvents pnlHeader As System.Windows.Forms.Panel
+    Protected Friend WithEvents lblTitle As System.Windows.Forms.Label
+    Protected Friend WithEvents pnlMain As System.Windows.Forms.Panel
+    Protected Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Protected Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Protected Friend WithEvents btnOK As System.Windows.Forms.Button
+    Protected Friend WithEvents btnCancel As System.Windows.Forms.Button
 
     Public Sub New()
         MyBase.New()
