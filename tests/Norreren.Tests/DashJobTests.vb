@@ -65,6 +65,37 @@ Public Class DashJobTests
     End Sub
 
     <Fact>
+    Public Sub Job2_DashboardOpenedThroughTheDialog_IsTheOneSaveWritesTo()
+        Dim DashFile As String = SaveSalesDash(New UltraList)
+        DashSetup.RunOnUIThread(Sub()
+                                    Using f As New Form1
+                                        f.Show()
+                                        Application.DoEvents()
+                                        ' The open dialog is answered as a user would: the file's name typed in, then Open.
+                                        Dim Answer As New Timer With {.Interval = 200}
+                                        AddHandler Answer.Tick, Sub()
+                                                                    Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o IsNot f)
+                                                                    If d Is Nothing Then Return
+                                                                    Answer.Stop()
+                                                                    Dim All As New List(Of Control)
+                                                                    Dim Walk As Action(Of Control) = Sub(c)
+                                                                                                         All.Add(c)
+                                                                                                         For Each k As Control In c.Controls
+                                                                                                             Walk(k)
+                                                                                                         Next
+                                                                                                     End Sub
+                                                                    Walk(d)
+                                                                    All.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = DashFile
+                                                                    All.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                                                End Sub
+                                        Answer.Start()
+                                        CType(f.Controls.Find("toolStripMainMenu", True)(0), ToolStrip).Items("btnLoad").PerformClick()
+                                        Assert.Equal(DashFile, DashSetup.Dash(f).FileName)
+                                    End Using
+                                End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Job3_Preferences_AreKeptForTheNextStart()
         DashSetup.RunOnUIThread(Sub()
                                     Using f As New Form1
