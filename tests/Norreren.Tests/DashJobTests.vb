@@ -72,23 +72,18 @@ Public Class DashJobTests
                                         f.Show()
                                         Application.DoEvents()
                                         ' The open dialog is answered as a user would: the file's name typed in, then Open.
-                                        Dim Answer As New Timer With {.Interval = 200}
-                                        AddHandler Answer.Tick, Sub()
-                                                                    Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o IsNot f)
-                                                                    If d Is Nothing Then Return
-                                                                    Answer.Stop()
-                                                                    Dim All As New List(Of Control)
-                                                                    Dim Walk As Action(Of Control) = Sub(c)
-                                                                                                         All.Add(c)
-                                                                                                         For Each k As Control In c.Controls
-                                                                                                             Walk(k)
-                                                                                                         Next
-                                                                                                     End Sub
-                                                                    Walk(d)
-                                                                    All.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = DashFile
-                                                                    All.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
-                                                                End Sub
-                                        Answer.Start()
+                                        DashSetup.AnswerNextDialog(Sub(d)
+                                                                       Dim All As New List(Of Control)
+                                                                       Dim Walk As Action(Of Control) = Sub(c)
+                                                                                                            All.Add(c)
+                                                                                                            For Each k As Control In c.Controls
+                                                                                                                Walk(k)
+                                                                                                            Next
+                                                                                                        End Sub
+                                                                       Walk(d)
+                                                                       All.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = DashFile
+                                                                       All.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                                                   End Sub)
                                         CType(f.Controls.Find("toolStripMainMenu", True)(0), ToolStrip).Items("btnLoad").PerformClick()
                                         Assert.Equal(DashFile, DashSetup.Dash(f).FileName)
                                     End Using
@@ -150,6 +145,19 @@ Public Class DashJobTests
                                         Assert.NotNull(Kpi.PropertiesControl)
                                         Dim Graph As New GraphControl
                                         p.DisplayStyle = Graph
+                                        ' The chart's properties open its colour selector.
+                                        Using Host As New Form
+                                            Dim Props As Control = Graph.PropertiesControl
+                                            Host.Controls.Add(Props)
+                                            Host.Show()
+                                            Dim Shown As String = Nothing
+                                            DashSetup.AnswerNextDialog(Sub(d)
+                                                                           Shown = d.Text
+                                                                           d.Close()
+                                                                       End Sub)
+                                            CType(Props.Controls.Find("btnSelectColors", True)(0), Button).PerformClick()
+                                            Assert.Equal("Color Selector", Shown)
+                                        End Using
                                         Assert.Equal(2, Graph.Chart.SeriesCollection.Cast(Of dotnetCHARTING.WinForms.Series)().Sum(Function(sr) sr.Elements.Count))
                                     End Using
                                 End Sub)

@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.IO
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -63,6 +64,20 @@ Public Module DashSetup
         Panel.RefreshPastLicenceCheck()
         Return f
     End Function
+
+    ''' <summary>
+    ''' Answers the next modal dialog, once it is open, as a user would.
+    ''' </summary>
+    Public Sub AnswerNextDialog(ByVal Answer As Action(Of Form))
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o.Modal)
+                               If d Is Nothing Then Return
+                               t.Stop()
+                               Answer(d)
+                           End Sub
+        t.Start()
+    End Sub
 
     Public Function Dash(ByVal f As Form1) As Dashboard
         Return CType(f.Controls.Find("Dashboard1", True)(0), Dashboard)
