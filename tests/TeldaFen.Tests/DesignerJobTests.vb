@@ -332,4 +332,23 @@ Public Class DesignerJobTests
             Assert.Empty(s.Dialogs)
         End Using
     End Sub
+    <Fact>
+    Public Sub Manager_OpensEachPanelFromItsTree()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Using f As New EntityManager(Nothing, m)
+                f.Show()
+                Application.DoEvents()
+                Dim tree = Part(Of Infragistics.Win.UltraWinTree.UltraTree)(f, "treeNav")
+                Dim panels = Part(Of Panel)(f, "pnlDesigners")
+                Assert.IsType(Of Home)(Assert.Single(panels.Controls.Cast(Of Control)))
+                Dim home = tree.Nodes("Home")
+                For Each pair In {Tuple.Create("Tables", GetType(Tables)), Tuple.Create("Screens", GetType(Screens)), Tuple.Create("Calculations", GetType(DesignCalculation)), Tuple.Create("Scripts", GetType(ManageScripts))}
+                    home.Nodes(pair.Item1).Selected = True
+                    Assert.IsType(pair.Item2, Assert.Single(panels.Controls.Cast(Of Control)))
+                Next
+            End Using
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+        End Using
+    End Sub
 End Class
