@@ -351,4 +351,29 @@ Public Class DesignerJobTests
             Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
         End Using
     End Sub
+    ''' <summary>A double click on a cell of the grid, as the user gives it.</summary>
+    Friend Shared Sub DoubleClick(ByVal grid As DataGridView, ByVal column As String, ByVal row As Integer)
+        Dim onDoubleClick = GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        onDoubleClick.Invoke(grid, {New DataGridViewCellEventArgs(grid.Columns(column).Index, row)})
+    End Sub
+
+    <Fact>
+    Public Sub QuickView_TurnsATableOnAndOffByItsName()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            orders.ShowListView = True
+            Using f As New QuickView(m)
+                f.Show()
+                Application.DoEvents()
+                Dim grid = Part(Of Infragistics.Win.UltraWinGrid.UltraGrid)(f, "grdData")
+                Assert.Equal("Orders", grid.Rows(0).Cells("DisplayName").Text)
+                DoubleClick(grid, "DisplayName", 0)
+                Assert.False(orders.ShowContactTab OrElse orders.ShowListView OrElse orders.ShowInLookupMenu)
+                DoubleClick(grid, "DisplayName", 0)
+                Assert.True(orders.ShowContactTab AndAlso orders.ShowListView AndAlso orders.ShowInLookupMenu)
+            End Using
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+        End Using
+    End Sub
 End Class
