@@ -376,4 +376,44 @@ Public Class DesignerJobTests
             Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
         End Using
     End Sub
+    <Fact>
+    Public Sub ImportWizard_ImportsACsvFileStepByStep()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim csv As String = Path.Combine(s.Dir, "orders.csv")
+            File.WriteAllText(csv, "Email,Amount" & vbCrLf & "anna@example.com,42.5" & vbCrLf)
+            ' The import log goes to the desktop, here the test's folder.
+            Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", s.Dir)
+            Using f As New ImportData(m)
+                f.Show()
+                Application.DoEvents()
+                Dim nextButton = Part(Of Button)(f, "btnNext")
+                nextButton.PerformClick()
+                Part(Of RadioButton)(f, "optCSV").Checked = True
+                Part(Of TextBox)(f, "txtSourceFile").Text = csv
+                nextButton.PerformClick()
+                Part(Of ComboBox)(f, "cboEntities").SelectedItem = orders
+                Part(Of RadioButton)(f, "optCreateNewDataMap").Checked = True
+                nextButton.PerformClick()
+                Part(Of Button)(f, "btnAddContactMatch").PerformClick()
+                Dim match = CType(Part(Of Infragistics.Win.UltraWinGrid.UltraGrid)(f, "GridContactMatch").Rows(0).ListObject, ImportHelper.DataMapItem)
+                match.SourceField = "Email"
+                match.ACTField = m.ActFwk.Contacts.GetContactFieldDescriptor("Email", True)
+                nextButton.PerformClick()
+                For Each row In Part(Of Infragistics.Win.UltraWinGrid.UltraGrid)(f, "gridMap").Rows
+                    Dim item = CType(row.ListObject, ImportHelper.DataMapItem)
+                    If item.SourceField = "Amount" Then item.ACTField = orders.GetField("Amount")
+                Next
+                nextButton.PerformClick()
+                Assert.Equal("Finish", nextButton.Text)
+                nextButton.PerformClick()
+            End Using
+            ' The one message: "Import Complete."
+            Assert.Equal({"MessageBoxForm: TeldaFen"}, s.Dialogs.ToArray())
+            Assert.Contains("New records: 1", File.ReadAllText(Path.Combine(s.Dir, "ACTDesignerImport.txt")))
+            Dim rows = orders.GetRows(Nothing)
+            Assert.Equal(42.5D, CDec(orders.GetField("Amount").GetValue(Assert.Single(rows.Cast(Of CustomSubEntity)))))
+        End Using
+    End Sub
 End Class
