@@ -123,7 +123,8 @@ namespace Act.Framework.Database
             var list = new List<Attribute>();
             if (Column != null)
             {
-                if (Column.DataType == typeof(string)) list.Add(new Act.Framework.MutableEntities.StringSizeAttribute(Column.MaxLength));
+                // A text column with no limit (MaxLength -1) has no size to give.
+                if (Column.DataType == typeof(string) && Column.MaxLength > 0) list.Add(new Act.Framework.MutableEntities.StringSizeAttribute(Column.MaxLength));
                 if (Column.DataType == typeof(decimal)) list.Add(new Act.Framework.MutableEntities.DecimalPrecisionAttribute(
                     Column.ExtendedProperties["PrecisionLeft"] is string l ? int.Parse(l) : 16, Column.ExtendedProperties["PrecisionRight"] is string r ? int.Parse(r) : 2));
                 if (!(Column.DefaultValue is DBNull)) list.Add(new Act.Framework.MutableEntities.DefaultFieldValueAttribute(Column.DefaultValue));

@@ -416,4 +416,29 @@ Public Class DesignerJobTests
             Assert.Equal(42.5D, CDec(orders.GetField("Amount").GetValue(Assert.Single(rows.Cast(Of CustomSubEntity)))))
         End Using
     End Sub
+    <Fact>
+    Public Sub Migrate_CopiesTheActFieldOfTheLookupIntoTheTable()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim visits As CustomTable = m.CTM.CreateNewTable("Visits", "Visits", ParentEntity.Contact)
+            Dim city As FieldDescriptor = visits.AddField("City", "City", "City", FieldDataType.Character, False)
+            m.CTM.SetMaxLength(city, 50, False)
+            m.ActFwk.Fields.Save(city)
+            visits.AddFieldToList(city)
+            Dim anna = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).First(Function(c) c.FullName = "Anna Berg")
+            s.App.ApplicationState.SetCurrentContactList(m.ActFwk.Contacts.GetContactAsContactList(anna))
+            s.Answer = DialogResult.Yes
+            Using f As New ImportDataFromACT(m)
+                f.Show()
+                Application.DoEvents()
+                Part(Of ComboBox)(f, "cboTable").SelectedItem = visits
+                Part(Of Button)(f, "btnOK").PerformClick()
+            End Using
+            ' Asked to go on, then whether to migrate again.
+            Assert.True(s.Dialogs.Count = 2, String.Join(vbLf, s.Dialogs))
+            Dim row As CustomSubEntity = Assert.Single(visits.GetRows(Nothing).Cast(Of CustomSubEntity))
+            Assert.Equal(CStr(m.ActFwk.Contacts.GetContactFieldDescriptor("City", True).GetValue(anna)), CStr(visits.GetField("City").GetValue(row)))
+            Assert.Equal("Anna Berg", row.GetContacts().Item(0).FullName)
+        End Using
+    End Sub
 End Class

@@ -18,6 +18,8 @@ Public Class DesignerSetup
 
     ''' <summary>The windows the code opened modally (error windows, messages), closed by the watchdog.</summary>
     Public ReadOnly Dialogs As New List(Of String)
+    ''' <summary>The answer the watchdog gives them (OK; Yes where a test asks it).</summary>
+    Public Answer As DialogResult = DialogResult.OK
     Private WithEvents Watchdog As New Timer With {.Interval = 200}
 
     Public Sub New()
@@ -70,7 +72,7 @@ Public Class DesignerSetup
                     text &= " | " & t.Text
                 Next
                 Dialogs.Add(text)
-                f.DialogResult = DialogResult.OK
+                f.DialogResult = Answer
                 f.Close()
             End If
         Next
