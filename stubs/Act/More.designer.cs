@@ -94,6 +94,8 @@ namespace Act.UI.PickList
 
         public FieldDataType DataType { get; }
 
+        internal void RaiseLeave() { OnLeave(EventArgs.Empty); }
+
         public virtual string BinderKey { get { return DataType.ToString(); } }
 
         Control IPropertyEditorBinder.Editor { get { return this; } }
@@ -125,8 +127,14 @@ namespace Act.UI.PickList
         {
             _textBox.Dock = DockStyle.Fill;
             Controls.Add(_textBox);
+            // The field's editor: the pick list's drop-down beside the text; an item chosen there
+            // becomes the text, and leaving the text leaves the editor.
+            var editor = new PickListEditor { Dock = DockStyle.Right, Width = 18, DropDownStyle = ComboBoxStyle.DropDownList, TabStop = false };
+            editor.SelectionChangeCommitted += (s, e) => { _textBox.Text = editor.Text; WriteValue(); };
+            Editor = editor;
+            Controls.Add(editor);
             Height = _textBox.Height;
-            _textBox.Leave += (s, e) => WriteValue();
+            _textBox.Leave += (s, e) => { WriteValue(); editor.RaiseLeave(); };
         }
 
         public TextBox TextBox { get { return _textBox; } }

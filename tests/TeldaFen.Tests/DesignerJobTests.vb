@@ -441,4 +441,53 @@ Public Class DesignerJobTests
             Assert.Equal("Anna Berg", row.GetContacts().Item(0).FullName)
         End Using
     End Sub
+    <Fact>
+    Public Sub ScreenDesigner_PlacesAFieldFromTheChooserAndKeepsIt()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim screen As Layout.Screen = orders.DefaultScreen
+            ' As DefineScreens opens a screen for design.
+            screen.ResetUltraScreen()
+            Dim f As UltraScreenForm = screen.UltraScreen
+            f.EditMode = True
+            f.Show()
+            Application.DoEvents()
+            Dim us = Part(Of UltraScreen)(f, "UltraScreen1")
+            Dim chooser = Part(Of Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)(f.FieldChooser, "UltraExplorerBar1")
+            Dim amount = chooser.Groups("Orders").Items("Amount")
+            ' The field dragged from the chooser onto the first column of the tab's section.
+            Dim column As SectionColumn = us.Tabs(0).Sections(0)(0)
+            GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(column,
+                {New DragEventArgs(New DataObject(amount), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move)})
+            Assert.Equal("Amount", Assert.Single(column.Fields).Field.DisplayName)
+            Assert.False(chooser.Groups("Orders").Items.Exists("Amount"))
+            ' A second tab, named in the box the designer asks.
+            Part(Of Button)(Part(Of TabListControl)(us, "TabListControl1"), "btnAddTab").PerformClick()
+            Assert.Equal({"Main", "New Tab"}, us.Tabs.Select(Function(t) t.TabName).ToArray())
+            ' The properties of the field and of its section, as typed in their dialogs.
+            s.OnDialog = Sub(d)
+                             If TypeOf d Is UltraFieldProperties Then Part(Of TextBox)(d, "txtFieldLabel").Text = "Total"
+                             If TypeOf d Is SectionProperties Then Part(Of TextBox)(d, "txtLabel").Text = "Sums"
+                             If TypeOf d Is SectionProperties Then Part(Of RadioButton)(d, "opt2").Checked = True
+                             Part(Of Button)(d, "btnClose").PerformClick()
+                         End Sub
+            Part(Of Button)(column.Fields(0), "btnEdit").PerformClick()
+            Assert.Equal("Total", column.Fields(0).LabelText)
+            GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Part(Of Control)(us.Tabs(0).Sections(0), "pnlEdit"),
+                {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+            Assert.Equal("Sums", CStr(us.Tabs(0).Sections(0).Title))
+            Assert.Equal(2, us.Tabs(0).Sections(0).NumColumns)
+            f.Close()
+            ' As DefineScreens keeps it after the design.
+            f.EditMode = False
+            f.Serialize()
+            screen.ResetUltraScreen()
+            us = Part(Of UltraScreen)(screen.UltraScreen, "UltraScreen1")
+            Assert.Equal(2, us.Tabs.Count)
+            Assert.Equal("Total", Assert.Single(us.Tabs(0).Sections(0)(0).Fields).LabelText)
+            Assert.Equal("Sums", CStr(us.Tabs(0).Sections(0).Title))
+            Assert.Equal({"Form", "UltraFieldProperties", "SectionProperties"}, s.Dialogs.Select(Function(d) d.Split(":"c)(0)).ToArray())
+        End Using
+    End Sub
 End Class

@@ -20,6 +20,8 @@ Public Class DesignerSetup
     Public ReadOnly Dialogs As New List(Of String)
     ''' <summary>The answer the watchdog gives them (OK; Yes where a test asks it).</summary>
     Public Answer As DialogResult = DialogResult.OK
+    ''' <summary>What a test does in such a window before it is closed (type, click), where it asks it.</summary>
+    Public OnDialog As Action(Of Form)
     Private WithEvents Watchdog As New Timer With {.Interval = 200}
 
     Public Sub New()
@@ -72,6 +74,7 @@ Public Class DesignerSetup
                     text &= " | " & t.Text
                 Next
                 Dialogs.Add(text)
+                If OnDialog IsNot Nothing Then OnDialog(f)
                 f.DialogResult = Answer
                 f.Close()
             End If
