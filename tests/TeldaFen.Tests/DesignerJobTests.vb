@@ -490,4 +490,44 @@ Public Class DesignerJobTests
             Assert.Equal({"Form", "UltraFieldProperties", "SectionProperties"}, s.Dialogs.Select(Function(d) d.Split(":"c)(0)).ToArray())
         End Using
     End Sub
+    <Fact>
+    Public Sub ManageScripts_AddsAScriptAndOpensItInTheEditor()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            CreateOrders(m)
+            Dim source As String = Nothing
+            Dim tables As String() = Nothing
+            s.OnDialog = Sub(d)
+                             If d.GetType() Is GetType(Form) Then d.Controls.OfType(Of TextBox)().First().Text = "Greeter"
+                             If TypeOf d Is ScriptEditor Then
+                                 source = Part(Of QWhale.Editor.TextSource.TextSource)(d, "TextSource1").Text
+                                 tables = Part(Of TreeView)(d, "treeFields").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+                                 Part(Of Button)(d, "btnCancel").PerformClick()
+                             End If
+                         End Sub
+            Using f As New Form, panel As New ManageScripts(m)
+                f.Controls.Add(panel)
+                f.Show()
+                Application.DoEvents()
+                ' The new script is named in the box the panel asks, then opened in the editor.
+                Dim link = Part(Of LinkLabel)(panel, "lnkAddGlobalScript")
+                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+            End Using
+            Assert.Contains("Inherits ACTScriptBaseClass", source)
+            Assert.Contains("Orders", tables)
+            ' The panel opened again lists the script; a double click opens it in the editor.
+            source = Nothing
+            Using f As New Form, panel As New ManageScripts(m)
+                f.Controls.Add(panel)
+                f.Show()
+                Application.DoEvents()
+                Dim grid = Part(Of Infragistics.Win.UltraWinGrid.UltraGrid)(panel, "grdScripts")
+                Assert.Equal("Greeter", CType(Assert.Single(grid.Rows).ListObject, Scripting.Script).Name)
+                grid.Rows(0).Selected = True
+                DoubleClick(grid, grid.Columns(0).Name, 0)
+            End Using
+            Assert.Equal({"Form", "ScriptEditor", "ScriptEditor"}, s.Dialogs.Select(Function(d) d.Split(":"c)(0)).ToArray())
+            Assert.Contains("Inherits ACTScriptBaseClass", source)
+        End Using
+    End Sub
 End Class
