@@ -43,7 +43,7 @@ Partial Public Class MergeToWord
         Dim TemplateName As String
         Dim fd As FileDialog
         If IsNew Then fd = New SaveFileDialog Else fd = New OpenFileDialog
-        fd.Filter = "{(*.adtd)}|*.adtd"
+        fd.Filter = "(*.adtd)|*.adtd"
         fd.InitialDirectory = MetadataManager.ActFwk.SupplementalFileManager.Workgroup.Path & "\Templates"
         If fd.ShowDialog() <> DialogResult.OK Then Exit Sub
         TemplateName = fd.FileName

@@ -530,4 +530,39 @@ Public Class DesignerJobTests
             Assert.Contains("Inherits ACTScriptBaseClass", source)
         End Using
     End Sub
+    <Fact>
+    Public Sub WordTemplate_IsCreatedAndEditedWithItsMergeFields()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim template As String = Path.Combine(s.Dir, "Sample-database files", "Workgroup", "Templates", "Letter.adtd")
+            Dim field As String = "Phone"
+            ' The file named in the save or open dialog; in Word, text typed and a field of the
+            ' list inserted at the caret, then the list closed.
+            s.OnDialog = Sub(d)
+                             If TypeOf d Is MergeWordToolbar Then
+                                 Part(Of Microsoft.Office.Interop.Word.Document)(d, "Doc").ActiveWindow.Selection.TypeText(field & ": ")
+                                 Dim fields = Part(Of ComboBox)(d, "cboFields")
+                                 fields.SelectedItem = fields.Items.Cast(Of ComponentModel.PropertyDescriptor).First(Function(p) p.DisplayName = field)
+                                 Part(Of Button)(d, "btnClose").PerformClick()
+                             ElseIf d.Text = "Save As" OrElse d.Text = "Open" Then
+                                 d.Controls.OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = template
+                                 d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                             End If
+                         End Sub
+            Dim contact As ACTEntity = m.ATM(MetaDataManager.EntityTypes.Contact)
+            Call New MergeToWord(m).EditTemplate(True, contact)
+            field = "Title"
+            Call New MergeToWord(m).EditTemplate(False, contact)
+
+            Assert.Equal({"Save As", "TeldaFen Merge Fields", "Open", "TeldaFen Merge Fields"}, s.Dialogs.Select(Function(d) d.Split(":"c)(1).Split("|"c)(0).Trim()).ToArray())
+            Dim word As New Microsoft.Office.Interop.Word.Application
+            Dim doc = word.Documents.Open(template)
+            Dim codes = doc.MailMerge.Fields.Cast(Of Microsoft.Office.Interop.Word.MailMergeField).Select(Function(f) f.Code.Text).ToArray()
+            doc.Close(False)
+            word.Quit()
+            Assert.Equal(2, codes.Length)
+            Assert.Contains("Primary__Phone", codes(0))
+            Assert.Contains("Primary__Title", codes(1))
+        End Using
+    End Sub
 End Class
