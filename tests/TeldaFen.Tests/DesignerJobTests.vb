@@ -565,4 +565,35 @@ Public Class DesignerJobTests
             Assert.Contains("Primary__Title", codes(1))
         End Using
     End Sub
+    <Fact>
+    Public Sub ClassicScreenDesigner_AddsAFieldFromTheList()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim screen As Layout.Screen = m.LayoutManager.AddScreen("Classic")
+            screen.Table = orders
+            ' As DefineScreens opens a classic screen for design.
+            Dim f As SubEntityForm = screen.EntityForm
+            f.DesignMode = True
+            f.Show()
+            Application.DoEvents()
+            Part(Of Button)(f, "btnAddField").PerformClick()
+            Application.DoEvents()
+            Dim dialog = Application.OpenForms.OfType(Of AddFieldToScreenDialog)().Single()
+            Dim list = Part(Of Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)(dialog, "lstFields")
+            Dim item = list.Groups("Orders").Items("Amount")
+            Dim view = CType(item.GetType().GetField("View", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(item), Control)
+            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(view, {EventArgs.Empty})
+            Assert.True(screen.ContainsField(orders.GetField("Amount")))
+            dialog.Close()
+            ' The field selected on the screen, its label renamed in its properties.
+            Dim placed = Part(Of TableLayoutPanel)(f, "Table").Controls.OfType(Of ACTFieldControl)().Single()
+            f.ScreenControl_MouseDown(placed, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+            Part(Of Button)(f, "btnFieldProperties").PerformClick()
+            Part(Of TextBox)(Application.OpenForms.OfType(Of FieldProperties)().Single(), "txtLabelText").Text = "Total"
+            Assert.Equal("Total", placed.ControlItem.LabelText)
+            f.Close()
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+        End Using
+    End Sub
 End Class
