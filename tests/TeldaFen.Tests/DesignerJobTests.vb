@@ -332,4 +332,268 @@ Public Class DesignerJobTests
             Assert.Empty(s.Dialogs)
         End Using
     End Sub
+    <Fact>
+    Public Sub Manager_OpensEachPanelFromItsTree()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Using f As New EntityManager(Nothing, m)
+                f.Show()
+                Application.DoEvents()
+                Dim tree = Part(Of Infragistics.Win.UltraWinTree.UltraTree)(f, "treeNav")
+                Dim panels = Part(Of Panel)(f, "pnlDesigners")
+                Assert.IsType(Of Home)(Assert.Single(panels.Controls.Cast(Of Control)))
+                Dim home = tree.Nodes("Home")
+                For Each pair In {Tuple.Create("Tables", GetType(Tables)), Tuple.Create("Screens", GetType(Screens)), Tuple.Create("Calculations", GetType(DesignCalculation)), Tuple.Create("Scripts", GetType(ManageScripts))}
+                    home.Nodes(pair.Item1).Selected = True
+                    Assert.IsType(pair.Item2, Assert.Single(panels.Controls.Cast(Of Control)))
+                Next
+            End Using
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+        End Using
+    End Sub
+    ''' <summary>A double click on a cell of the grid, as the user gives it.</summary>
+    Friend Shared Sub DoubleClick(ByVal grid As DataGridView, ByVal column As String, ByVal row As Integer)
+        Dim onDoubleClick = GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        onDoubleClick.Invoke(grid, {New DataGridViewCellEventArgs(grid.Columns(column).Index, row)})
+    End Sub
+
+    <Fact>
+    Public Sub QuickView_TurnsATableOnAndOffByItsName()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            orders.ShowListView = True
+            Using f As New QuickView(m)
+                f.Show()
+                Application.DoEvents()
+                Dim grid = Part(Of Infragistics.Win.UltraWinGrid.UltraGrid)(f, "grdData")
+                Assert.Equal("Orders", grid.Rows(0).Cells("DisplayName").Text)
+                DoubleClick(grid, "DisplayName", 0)
+                Assert.False(orders.ShowContactTab OrElse orders.ShowListView OrElse orders.ShowInLookupMenu)
+                DoubleClick(grid, "DisplayName", 0)
+                Assert.True(orders.ShowContactTab AndAlso orders.ShowListView AndAlso orders.ShowInLookupMenu)
+            End Using
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+        End Using
+    End Sub
+    <Fact>
+    Public Sub ImportWizard_ImportsACsvFileStepByStep()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim csv As String = Path.Combine(s.Dir, "orders.csv")
+            File.WriteAllText(csv, "Email,Amount" & vbCrLf & "anna@example.com,42.5" & vbCrLf)
+            ' The import log goes to the desktop, here the test's folder.
+            Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", s.Dir)
+            Using f As New ImportData(m)
+                f.Show()
+                Application.DoEvents()
+                Dim nextButton = Part(Of Button)(f, "btnNext")
+                nextButton.PerformClick()
+                Part(Of RadioButton)(f, "optCSV").Checked = True
+                Part(Of TextBox)(f, "txtSourceFile").Text = csv
+                nextButton.PerformClick()
+                Part(Of ComboBox)(f, "cboEntities").SelectedItem = orders
+                Part(Of RadioButton)(f, "optCreateNewDataMap").Checked = True
+                nextButton.PerformClick()
+                Part(Of Button)(f, "btnAddContactMatch").PerformClick()
+                Dim match = CType(Part(Of Infragistics.Win.UltraWinGrid.UltraGrid)(f, "GridContactMatch").Rows(0).ListObject, ImportHelper.DataMapItem)
+                match.SourceField = "Email"
+                match.ACTField = m.ActFwk.Contacts.GetContactFieldDescriptor("Email", True)
+                nextButton.PerformClick()
+                For Each row In Part(Of Infragistics.Win.UltraWinGrid.UltraGrid)(f, "gridMap").Rows
+                    Dim item = CType(row.ListObject, ImportHelper.DataMapItem)
+                    If item.SourceField = "Amount" Then item.ACTField = orders.GetField("Amount")
+                Next
+                nextButton.PerformClick()
+                Assert.Equal("Finish", nextButton.Text)
+                nextButton.PerformClick()
+            End Using
+            ' The one message: "Import Complete."
+            Assert.Equal({"MessageBoxForm: TeldaFen"}, s.Dialogs.ToArray())
+            Assert.Contains("New records: 1", File.ReadAllText(Path.Combine(s.Dir, "ACTDesignerImport.txt")))
+            Dim rows = orders.GetRows(Nothing)
+            Assert.Equal(42.5D, CDec(orders.GetField("Amount").GetValue(Assert.Single(rows.Cast(Of CustomSubEntity)))))
+        End Using
+    End Sub
+    <Fact>
+    Public Sub Migrate_CopiesTheActFieldOfTheLookupIntoTheTable()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim visits As CustomTable = m.CTM.CreateNewTable("Visits", "Visits", ParentEntity.Contact)
+            Dim city As FieldDescriptor = visits.AddField("City", "City", "City", FieldDataType.Character, False)
+            m.CTM.SetMaxLength(city, 50, False)
+            m.ActFwk.Fields.Save(city)
+            visits.AddFieldToList(city)
+            Dim anna = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).First(Function(c) c.FullName = "Anna Berg")
+            s.App.ApplicationState.SetCurrentContactList(m.ActFwk.Contacts.GetContactAsContactList(anna))
+            s.Answer = DialogResult.Yes
+            Using f As New ImportDataFromACT(m)
+                f.Show()
+                Application.DoEvents()
+                Part(Of ComboBox)(f, "cboTable").SelectedItem = visits
+                Part(Of Button)(f, "btnOK").PerformClick()
+            End Using
+            ' Asked to go on, then whether to migrate again.
+            Assert.True(s.Dialogs.Count = 2, String.Join(vbLf, s.Dialogs))
+            Dim row As CustomSubEntity = Assert.Single(visits.GetRows(Nothing).Cast(Of CustomSubEntity))
+            Assert.Equal(CStr(m.ActFwk.Contacts.GetContactFieldDescriptor("City", True).GetValue(anna)), CStr(visits.GetField("City").GetValue(row)))
+            Assert.Equal("Anna Berg", row.GetContacts().Item(0).FullName)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub ScreenDesigner_PlacesAFieldFromTheChooserAndKeepsIt()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim screen As Layout.Screen = orders.DefaultScreen
+            ' As DefineScreens opens a screen for design.
+            screen.ResetUltraScreen()
+            Dim f As UltraScreenForm = screen.UltraScreen
+            f.EditMode = True
+            f.Show()
+            Application.DoEvents()
+            Dim us = Part(Of UltraScreen)(f, "UltraScreen1")
+            Dim chooser = Part(Of Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)(f.FieldChooser, "UltraExplorerBar1")
+            Dim amount = chooser.Groups("Orders").Items("Amount")
+            ' The field dragged from the chooser onto the first column of the tab's section.
+            Dim column As SectionColumn = us.Tabs(0).Sections(0)(0)
+            GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(column,
+                {New DragEventArgs(New DataObject(amount), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move)})
+            Assert.Equal("Amount", Assert.Single(column.Fields).Field.DisplayName)
+            Assert.False(chooser.Groups("Orders").Items.Exists("Amount"))
+            ' A second tab, named in the box the designer asks.
+            Part(Of Button)(Part(Of TabListControl)(us, "TabListControl1"), "btnAddTab").PerformClick()
+            Assert.Equal({"Main", "New Tab"}, us.Tabs.Select(Function(t) t.TabName).ToArray())
+            ' The properties of the field and of its section, as typed in their dialogs.
+            s.OnDialog = Sub(d)
+                             If TypeOf d Is UltraFieldProperties Then Part(Of TextBox)(d, "txtFieldLabel").Text = "Total"
+                             If TypeOf d Is SectionProperties Then Part(Of TextBox)(d, "txtLabel").Text = "Sums"
+                             If TypeOf d Is SectionProperties Then Part(Of RadioButton)(d, "opt2").Checked = True
+                             Part(Of Button)(d, "btnClose").PerformClick()
+                         End Sub
+            Part(Of Button)(column.Fields(0), "btnEdit").PerformClick()
+            Assert.Equal("Total", column.Fields(0).LabelText)
+            GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Part(Of Control)(us.Tabs(0).Sections(0), "pnlEdit"),
+                {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+            Assert.Equal("Sums", CStr(us.Tabs(0).Sections(0).Title))
+            Assert.Equal(2, us.Tabs(0).Sections(0).NumColumns)
+            f.Close()
+            ' As DefineScreens keeps it after the design.
+            f.EditMode = False
+            f.Serialize()
+            screen.ResetUltraScreen()
+            us = Part(Of UltraScreen)(screen.UltraScreen, "UltraScreen1")
+            Assert.Equal(2, us.Tabs.Count)
+            Assert.Equal("Total", Assert.Single(us.Tabs(0).Sections(0)(0).Fields).LabelText)
+            Assert.Equal("Sums", CStr(us.Tabs(0).Sections(0).Title))
+            Assert.Equal({"Form", "UltraFieldProperties", "SectionProperties"}, s.Dialogs.Select(Function(d) d.Split(":"c)(0)).ToArray())
+        End Using
+    End Sub
+    <Fact>
+    Public Sub ManageScripts_AddsAScriptAndOpensItInTheEditor()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            CreateOrders(m)
+            Dim source As String = Nothing
+            Dim tables As String() = Nothing
+            s.OnDialog = Sub(d)
+                             If d.GetType() Is GetType(Form) Then d.Controls.OfType(Of TextBox)().First().Text = "Greeter"
+                             If TypeOf d Is ScriptEditor Then
+                                 source = Part(Of QWhale.Editor.TextSource.TextSource)(d, "TextSource1").Text
+                                 tables = Part(Of TreeView)(d, "treeFields").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+                                 Part(Of Button)(d, "btnCancel").PerformClick()
+                             End If
+                         End Sub
+            Using f As New Form, panel As New ManageScripts(m)
+                f.Controls.Add(panel)
+                f.Show()
+                Application.DoEvents()
+                ' The new script is named in the box the panel asks, then opened in the editor.
+                Dim link = Part(Of LinkLabel)(panel, "lnkAddGlobalScript")
+                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+            End Using
+            Assert.Contains("Inherits ACTScriptBaseClass", source)
+            Assert.Contains("Orders", tables)
+            ' The panel opened again lists the script; a double click opens it in the editor.
+            source = Nothing
+            Using f As New Form, panel As New ManageScripts(m)
+                f.Controls.Add(panel)
+                f.Show()
+                Application.DoEvents()
+                Dim grid = Part(Of Infragistics.Win.UltraWinGrid.UltraGrid)(panel, "grdScripts")
+                Assert.Equal("Greeter", CType(Assert.Single(grid.Rows).ListObject, Scripting.Script).Name)
+                grid.Rows(0).Selected = True
+                DoubleClick(grid, grid.Columns(0).Name, 0)
+            End Using
+            Assert.Equal({"Form", "ScriptEditor", "ScriptEditor"}, s.Dialogs.Select(Function(d) d.Split(":"c)(0)).ToArray())
+            Assert.Contains("Inherits ACTScriptBaseClass", source)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub WordTemplate_IsCreatedAndEditedWithItsMergeFields()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim template As String = Path.Combine(s.Dir, "Sample-database files", "Workgroup", "Templates", "Letter.adtd")
+            Dim field As String = "Phone"
+            ' The file named in the save or open dialog; in Word, text typed and a field of the
+            ' list inserted at the caret, then the list closed.
+            s.OnDialog = Sub(d)
+                             If TypeOf d Is MergeWordToolbar Then
+                                 Part(Of Microsoft.Office.Interop.Word.Document)(d, "Doc").ActiveWindow.Selection.TypeText(field & ": ")
+                                 Dim fields = Part(Of ComboBox)(d, "cboFields")
+                                 fields.SelectedItem = fields.Items.Cast(Of ComponentModel.PropertyDescriptor).First(Function(p) p.DisplayName = field)
+                                 Part(Of Button)(d, "btnClose").PerformClick()
+                             ElseIf d.Text = "Save As" OrElse d.Text = "Open" Then
+                                 d.Controls.OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = template
+                                 d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                             End If
+                         End Sub
+            Dim contact As ACTEntity = m.ATM(MetaDataManager.EntityTypes.Contact)
+            Call New MergeToWord(m).EditTemplate(True, contact)
+            field = "Title"
+            Call New MergeToWord(m).EditTemplate(False, contact)
+
+            Assert.Equal({"Save As", "TeldaFen Merge Fields", "Open", "TeldaFen Merge Fields"}, s.Dialogs.Select(Function(d) d.Split(":"c)(1).Split("|"c)(0).Trim()).ToArray())
+            Dim word As New Microsoft.Office.Interop.Word.Application
+            Dim doc = word.Documents.Open(template)
+            Dim codes = doc.MailMerge.Fields.Cast(Of Microsoft.Office.Interop.Word.MailMergeField).Select(Function(f) f.Code.Text).ToArray()
+            doc.Close(False)
+            word.Quit()
+            Assert.Equal(2, codes.Length)
+            Assert.Contains("Primary__Phone", codes(0))
+            Assert.Contains("Primary__Title", codes(1))
+        End Using
+    End Sub
+    <Fact>
+    Public Sub ClassicScreenDesigner_AddsAFieldFromTheList()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim screen As Layout.Screen = m.LayoutManager.AddScreen("Classic")
+            screen.Table = orders
+            ' As DefineScreens opens a classic screen for design.
+            Dim f As SubEntityForm = screen.EntityForm
+            f.DesignMode = True
+            f.Show()
+            Application.DoEvents()
+            Part(Of Button)(f, "btnAddField").PerformClick()
+            Application.DoEvents()
+            Dim dialog = Application.OpenForms.OfType(Of AddFieldToScreenDialog)().Single()
+            Dim list = Part(Of Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)(dialog, "lstFields")
+            Dim item = list.Groups("Orders").Items("Amount")
+            Dim view = CType(item.GetType().GetField("View", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(item), Control)
+            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(view, {EventArgs.Empty})
+            Assert.True(screen.ContainsField(orders.GetField("Amount")))
+            dialog.Close()
+            ' The field selected on the screen, its label renamed in its properties.
+            Dim placed = Part(Of TableLayoutPanel)(f, "Table").Controls.OfType(Of ACTFieldControl)().Single()
+            f.ScreenControl_MouseDown(placed, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+            Part(Of Button)(f, "btnFieldProperties").PerformClick()
+            Part(Of TextBox)(Application.OpenForms.OfType(Of FieldProperties)().Single(), "txtLabelText").Text = "Total"
+            Assert.Equal("Total", placed.ControlItem.LabelText)
+            f.Close()
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+        End Using
+    End Sub
 End Class
