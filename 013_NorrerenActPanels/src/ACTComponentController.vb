@@ -1623,16 +1623,16 @@ Public Class ACTComponentController
 
                     ' Raw descriptors are typed by the entity kind. Other kinds leave ACTField
                     ' as Nothing and are dropped.
-                    Select Case CType(Entity, Designer.ACTEntity).EntityType
-                        Case Designer.MetaDataManager.EntityTypes.Activity
+                    Select Case CType(Entity, TeldaFen.ACTEntity).EntityType
+                        Case TeldaFen.MetaDataManager.EntityTypes.Activity
                             ACTField = New ACTField(f.FieldDescriptor, Globals.ComponentTypes.Activity, Entity.DisplayName)
-                        Case Designer.MetaDataManager.EntityTypes.Contact
+                        Case TeldaFen.MetaDataManager.EntityTypes.Contact
                             ACTField = New ACTField(f.FieldDescriptor, Globals.ComponentTypes.Contact, Entity.DisplayName)
-                        Case Designer.MetaDataManager.EntityTypes.Company
+                        Case TeldaFen.MetaDataManager.EntityTypes.Company
                             ACTField = New ACTField(f.FieldDescriptor, Globals.ComponentTypes.Company, Entity.DisplayName)
-                        Case Designer.MetaDataManager.EntityTypes.Group
+                        Case TeldaFen.MetaDataManager.EntityTypes.Group
                             ACTField = New ACTField(f.FieldDescriptor, Globals.ComponentTypes.Group, Entity.DisplayName)
-                        Case Designer.MetaDataManager.EntityTypes.Opportunity
+                        Case TeldaFen.MetaDataManager.EntityTypes.Opportunity
                             ACTField = New ACTField(f.FieldDescriptor, Globals.ComponentTypes.Opportunity, Entity.DisplayName)
                     End Select
 

@@ -264,7 +264,7 @@ Public Class ACTDriver
     Private Sub lnkAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         With New AboutBox
-            .AppEntryAssembly = Reflection.Assembly.GetAssembly(GetType(Norreren.ActPanels.Dashboard))
+            .AppEntryAssembly = Reflection.Assembly.GetAssembly(GetType(Norreren.Dashboard))
             .ShowDialog()
         End With
 

@@ -226,7 +226,7 @@ Public Class ACTField
         End Select
     End Function
 
-    Public Overridable Sub Serialize(ByVal xw As XmlWriter)
+    Public Overridable Sub Serialize(ByVal xw As XmlWriter) Implements IField.Serialize
         xw.WriteStartElement("ACTFieldDescriptor")
         xw.WriteAttributeString("ComponentType", TableID)
         ' Name has the form "alias$field", and this keeps only the text after the first "$". For
@@ -496,7 +496,7 @@ Public Class ACTField
         End If
     End Function
 
-    Public Sub SetCompareDelegate(ByVal CompareMethod As IField.dCompare)
+    Public Sub SetCompareDelegate(ByVal CompareMethod As IField.dCompare) Implements IField.SetCompareDelegate
         _CompareMethod = CompareMethod
     End Sub
 

@@ -78,13 +78,13 @@ Public Class ACTPanel
         MyBase.StatusText = ""
     End Sub
 
-    Private _Data As Collections.ICollection
-    Public ReadOnly Property Data() As Collections.ICollection
+    Private _Data As System.Collections.ICollection
+    Public ReadOnly Property Data() As System.Collections.ICollection
         Get
             Return _Data
         End Get
     End Property
-    Private Sub SetData(ByVal Data As Collections.ICollection)
+    Private Sub SetData(ByVal Data As System.Collections.ICollection)
         _Data = Data
     End Sub
 

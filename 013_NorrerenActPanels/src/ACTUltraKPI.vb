@@ -2,7 +2,7 @@
 ''' KPI display style for Act! panels.
 ''' </summary>
 Public Class ACTUltraKPI
-    Inherits ActPanels.UltraKPIControl
+    Inherits Norreren.UltraKPIControl
 
     Public Overrides ReadOnly Property StyleType() As String
         Get

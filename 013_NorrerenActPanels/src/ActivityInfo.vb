@@ -340,9 +340,9 @@ Public Class ActivityInfo
     End Sub
 #End Region
 
-    Public Overrides ReadOnly Property DateField() As Act.Framework.ACTField
+    Public Overrides ReadOnly Property DateField() As ACTField
         Get
-            Return New Act.Framework.ACTField(ACTApp.Activities.GetFieldDescriptor("OccurDate"), Globals.ComponentTypes.Activity)
+            Return New ACTField(ACTApp.Activities.GetFieldDescriptor("OccurDate"), Globals.ComponentTypes.Activity)
         End Get
     End Property
 
@@ -527,7 +527,7 @@ Public Class ActivityInfo
     'No Category Field named added, use the manager.
     'This will allow you to create contact categories from the manager's name.
     'For example, Joe Salesperson will have a chart catagory of Joe Salesperson
-    Public Overrides ReadOnly Property DefaultGraphCategoryField As Act.Framework.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField As Norreren.IField
         Get
             ' Categories come from the contact's manager user name, so each manager becomes one
             ' chart category.
@@ -536,7 +536,7 @@ Public Class ActivityInfo
     End Property
 
     'This will set a default graph group
-    Public Overrides ReadOnly Property DefaultGraphGroupField As Act.Framework.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField As Norreren.IField
         Get
             Return MyBase.DefaultGraphGroupField
         End Get
@@ -730,7 +730,7 @@ Public Class ActivityInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property fdRecordManager() As Act.Framework.IField
+    Public Overrides ReadOnly Property fdRecordManager() As Norreren.IField
         Get
             Return GetField(ComponentTypes.Activity, FieldNameType.Name, "ScheduledFor")
         End Get

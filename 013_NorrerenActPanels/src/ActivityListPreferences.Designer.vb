@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ActivityListPreferences
-    Inherits Norreren.ActPanels.BaseComponentProperties
+    Inherits Norreren.BaseComponentProperties
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

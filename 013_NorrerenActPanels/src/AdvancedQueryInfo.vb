@@ -255,7 +255,7 @@ Public Class AdvancedQueryInfo
 
         'Custom Tables:
         Try
-            For Each ctb As Designer.CustomTable In Globals.Designer.CTM.CustomTables
+            For Each ctb As TeldaFen.CustomTable In Globals.Designer.CTM.CustomTables
                 Dim IsValidCondition As Boolean = False
                 ' Only these four base tables can get custom-table queries. Any other BaseTable
                 ' skips every custom table.
@@ -295,7 +295,7 @@ Public Class AdvancedQueryInfo
                     ' custom-table rows that have no related record. A foreign parent table is
                     ' aliased by the child field name, so the same parent can be joined more than
                     ' once.
-                    For Each rel As Designer.Relationship In ctb.Relationships
+                    For Each rel As TeldaFen.Relationship In ctb.Relationships
 
                         'Add the relationships that are not blocked:
                         If rel.ChildTableField IsNot Nothing Then

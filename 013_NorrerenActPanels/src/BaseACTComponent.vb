@@ -95,19 +95,19 @@ Public Class BaseACTComponent
         End Get
     End Property
 
-    Public Overridable ReadOnly Property DefaultGraphCategoryField() As Act.Framework.IField Implements IDataComponent.DefaultGraphCategoryField
+    Public Overridable ReadOnly Property DefaultGraphCategoryField() As Norreren.IField Implements IDataComponent.DefaultGraphCategoryField
         Get
             Return Nothing
         End Get
     End Property
 
-    Public Overridable ReadOnly Property DefaultGraphGroupField() As Act.Framework.IField Implements IDataComponent.DefaultGraphGroupField
+    Public Overridable ReadOnly Property DefaultGraphGroupField() As Norreren.IField Implements IDataComponent.DefaultGraphGroupField
         Get
             Return Nothing
         End Get
     End Property
 
-    Public Overridable ReadOnly Property DefaultGraphValueField() As Act.Framework.IField Implements IDataComponent.DefaultGraphValueField
+    Public Overridable ReadOnly Property DefaultGraphValueField() As Norreren.IField Implements IDataComponent.DefaultGraphValueField
         Get
             Return Nothing
         End Get
@@ -230,7 +230,7 @@ Implements IDataComponent.RightClickActions
 #Region " Common Helper Methods "
 
     'This is a duplicate of the version inside the panel.
-    Public Function DeserializeField(ByVal reader As XmlReader) As Object
+    Public Function DeserializeField(ByVal reader As XmlReader) As Object Implements IDataComponent.DeserializeField
         ' Two reads move from the current node onto the descriptor element. Any other element name
         ' returns Nothing.
         reader.Read()
@@ -249,7 +249,7 @@ Implements IDataComponent.RightClickActions
 
 #Region " Filterable "
 
-    Public Overridable ReadOnly Property fdRecordManager As Act.Framework.IField Implements TeldaFen.IFilterableTableComponent.fdRecordManager
+    Public Overridable ReadOnly Property fdRecordManager As Norreren.IField Implements TeldaFen.IFilterableTableComponent.fdRecordManager
         Get
             Return Nothing
         End Get
@@ -271,32 +271,32 @@ Implements IDataComponent.RightClickActions
 
 #End Region
 
-    Public ReadOnly Property PanelType As String
+    Public ReadOnly Property PanelType As String Implements IDataComponent.PanelType
         Get
             Return "ACT Panel"
         End Get
     End Property
 
-    Public ReadOnly Property DefaultListControl As System.Type
+    Public ReadOnly Property DefaultListControl As System.Type Implements IDataComponent.DefaultListControl
         Get
             Return GetType(ACTUltraListControl)
         End Get
     End Property
 
 
-    Public Overridable ReadOnly Property UsesDateFields As Boolean Implements Designer.IDataComponent.UsesDateFields
+    Public Overridable ReadOnly Property UsesDateFields As Boolean Implements Norreren.IDataComponent.UsesDateFields
         Get
             Return False
         End Get
     End Property
 
-    Public Overridable ReadOnly Property MultiNames As List(Of NameDescriptionPair) Implements Designer.IDataComponent.MultiNames
+    Public Overridable ReadOnly Property MultiNames As List(Of NameDescriptionPair) Implements Norreren.IDataComponent.MultiNames
         Get
             Return New List(Of NameDescriptionPair)
         End Get
     End Property
 
-    Public Overridable Property SelectedMultiName As NameDescriptionPair Implements Designer.IDataComponent.SelectedMultiName
+    Public Overridable Property SelectedMultiName As NameDescriptionPair Implements Norreren.IDataComponent.SelectedMultiName
         Get
             ' The getter always returns Nothing and the setter discards the value.
             Return Nothing
@@ -305,7 +305,7 @@ Implements IDataComponent.RightClickActions
         End Set
     End Property
 
-    Public Property ParentPanel As BasePanel Implements Designer.IDataComponent.ParentPanel
+    Public Property ParentPanel As BasePanel Implements Norreren.IDataComponent.ParentPanel
         Get
             Return _ParentPanel
         End Get

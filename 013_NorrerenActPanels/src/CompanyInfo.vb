@@ -24,7 +24,7 @@ Public Class CompanyInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property ComponentType() As Norreren.Dashboard.Globals.ComponentTypes
+    Public Overrides ReadOnly Property ComponentType() As Norreren.Globals.ComponentTypes
         Get
             Return Globals.ComponentTypes.Company
         End Get
@@ -58,7 +58,7 @@ Public Class CompanyInfo
     ''' This field identifies the record manager, the same field used as the default chart category
     ''' below.
     ''' </summary>
-    Public Overrides ReadOnly Property fdRecordManager() As Norreren.Dashboard.IField
+    Public Overrides ReadOnly Property fdRecordManager() As Norreren.IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Company, ACTComponentController.FieldNameType.Name, "TBL_COMPANY.MANAGERUSERNAME")
         End Get
@@ -84,12 +84,12 @@ Public Class CompanyInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Norreren.Dashboard.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Norreren.IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Company, ACTComponentController.FieldNameType.Name, "TBL_COMPANY.MANAGERUSERNAME")
         End Get
     End Property
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Norreren.Dashboard.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As Norreren.IField
         Get
             Return MyBase.DefaultGraphGroupField
         End Get

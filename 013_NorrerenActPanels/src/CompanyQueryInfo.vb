@@ -185,7 +185,7 @@ Public Class CompanyQueryInfo
                     Case "ACTComponent"
                     Case "CompanyQuery"
                         XML = reader.Item("Data")
-                        Criteria = Norreren.AdvancedQuery.Query.LoadFromXML(ACTApp, XML)
+                        Criteria = Query.LoadFromXML(ACTApp, XML)
                 End Select
             End If
         Loop Until reader.LocalName = "CompanyQuery"
@@ -213,7 +213,7 @@ Public Class CompanyQueryInfo
             If Not Criteria Is Nothing AndAlso Criteria.Length > 0 Then
                 ' CompCriteria is what gets validated and sent to the lookup. The stored Criteria
                 ' is left for the restore loop further down.
-                Dim CompCriteria As Criteria() = Norreren.AdvancedQuery.Query.GetRealDates(Criteria)
+                Dim CompCriteria As Criteria() = Query.GetRealDates(Criteria)
 
                 Try
                     ' An invalid query is logged and gives Nothing, so the panel shows no data

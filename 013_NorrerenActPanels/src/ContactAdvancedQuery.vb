@@ -64,7 +64,7 @@ Public Class ContactAdvancedQuery
     ''' </summary>
     Public Overrides ReadOnly Property IsAllowed() As Boolean
         Get
-            If Norreren.IsNorrerenEdition Then
+            If Norreren.Globals.IsNorrerenEdition Then
                 Return True
             Else
                 Return True

@@ -22,7 +22,7 @@ Public Class ContactByGroupInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property ComponentType() As Norreren.Dashboard.Globals.ComponentTypes
+    Public Overrides ReadOnly Property ComponentType() As Norreren.Globals.ComponentTypes
         Get
             Return Globals.ComponentTypes.Contact
         End Get
@@ -53,7 +53,7 @@ Public Class ContactByGroupInfo
         RemoveHandler CType(sender, System.Windows.Forms.Form).Closed, AddressOf PropertiesForm_Closed
         GroupID = CType(sender, SelectGroup).GroupID
     End Sub
-    Public Overrides ReadOnly Property fdRecordManager() As Norreren.Dashboard.IField
+    Public Overrides ReadOnly Property fdRecordManager() As Norreren.IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
         End Get
@@ -106,7 +106,7 @@ Public Class ContactByGroupInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Norreren.Dashboard.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Norreren.IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
         End Get
@@ -114,7 +114,7 @@ Public Class ContactByGroupInfo
     ''' <summary>
     ''' There is no default chart grouping; only the category field is preset.
     ''' </summary>
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Norreren.Dashboard.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As Norreren.IField
         Get
             Return Nothing
         End Get

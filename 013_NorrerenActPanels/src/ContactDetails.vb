@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class ContactDetails
 
-  Inherits Norreren.ActPanels.BaseDisplayStyle
+  Inherits Norreren.BaseDisplayStyle
 
 #Region "Private Variables"
 
@@ -137,12 +137,12 @@ Public Class ContactDetails
         End If
       End If
     Catch ex As Exception
-      Call Norreren.Common.ErrorController.HandleError(ex)
+      Call Norreren.ErrorController.HandleError(ex)
     End Try
 
   End Sub
 
-  Public Overrides Function IsDisplayStyleAllowed(ByVal Panel As Norreren.ActPanels.BasePanel) As Boolean
+  Public Overrides Function IsDisplayStyleAllowed(ByVal Panel As Norreren.BasePanel) As Boolean
     If IsVersionAllowed = False Then Return False
     If ACTUI Is Nothing Then Return False
     ' Accepts a panel with no component or one holding a ContactDetailsInfo. Any other component

@@ -5,9 +5,9 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class ContactDetailsPropertiesControl
 
-  Inherits Norreren.ActPanels.BaseDisplayStyleProperties
+  Inherits Norreren.BaseDisplayStyleProperties
 
-  Private _Component As Norreren.ActPanels.IDataComponent
+  Private _Component As Norreren.IDataComponent
 
   Private _ParentControl As ContactDetails
 
@@ -31,11 +31,11 @@ Public Class ContactDetailsPropertiesControl
 
   End Sub
 
-  Public Property Component() As Norreren.ActPanels.IDataComponent
+  Public Property Component() As Norreren.IDataComponent
     Get
       Return _Component
     End Get
-    Set(ByVal value As Norreren.ActPanels.IDataComponent)
+    Set(ByVal value As Norreren.IDataComponent)
       _Component = value
     End Set
   End Property

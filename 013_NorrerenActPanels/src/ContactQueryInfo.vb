@@ -23,7 +23,7 @@ Public Class ContactQueryInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property ComponentType() As Norreren.Dashboard.Globals.ComponentTypes
+    Public Overrides ReadOnly Property ComponentType() As Norreren.Globals.ComponentTypes
         Get
             Return Globals.ComponentTypes.Contact
         End Get
@@ -63,7 +63,7 @@ Public Class ContactQueryInfo
         Criteria = DirectCast(CType(sender, QueryDialog).Lookup.ToArray(GetType(Act.Framework.Lookups.Criteria)), Act.Framework.Lookups.Criteria())
         XML = CType(sender, QueryDialog).SaveToXML
     End Sub
-    Public Overrides ReadOnly Property fdRecordManager() As Norreren.Dashboard.IField
+    Public Overrides ReadOnly Property fdRecordManager() As Norreren.IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
         End Get
@@ -110,13 +110,13 @@ Public Class ContactQueryInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Norreren.Dashboard.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Norreren.IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Norreren.Dashboard.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As Norreren.IField
         Get
             Return Nothing
         End Get

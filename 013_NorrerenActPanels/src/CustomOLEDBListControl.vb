@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class CustomOLEDBListControl
 
-  Inherits Norreren.ActPanels.UltraList
+  Inherits Norreren.UltraList
 
 #Region "Construction and Destruction"
   Public Sub New()
@@ -40,7 +40,7 @@ Public Class CustomOLEDBListControl
 
 #Region "Validation"
 
-  Public Overrides Function IsDisplayStyleAllowed(ByVal Panel As Norreren.ActPanels.BasePanel) As Boolean
+  Public Overrides Function IsDisplayStyleAllowed(ByVal Panel As Norreren.BasePanel) As Boolean
 
     If IsVersionAllowed = False Then Return False
 

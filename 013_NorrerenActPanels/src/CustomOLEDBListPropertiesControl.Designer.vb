@@ -2,7 +2,7 @@ Imports System.ComponentModel
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class CustomOLEDBListPropertiesControl
-    Inherits Norreren.ActPanels.BaseDisplayStyleProperties
+    Inherits Norreren.BaseDisplayStyleProperties
 
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

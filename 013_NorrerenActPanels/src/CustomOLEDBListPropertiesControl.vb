@@ -4,9 +4,9 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class CustomOLEDBListPropertiesControl
 
-  Inherits Norreren.ActPanels.BaseDisplayStyleProperties
+  Inherits Norreren.BaseDisplayStyleProperties
 
-  Private _Component As Norreren.ActPanels.IDataComponent
+  Private _Component As Norreren.IDataComponent
 
   Private _ParentControl As CustomOLEDBInfo
 
@@ -30,11 +30,11 @@ Public Class CustomOLEDBListPropertiesControl
 
   End Sub
 
-  Public Property Component() As Norreren.ActPanels.IDataComponent
+  Public Property Component() As Norreren.IDataComponent
     Get
       Return _Component
     End Get
-    Set(ByVal value As Norreren.ActPanels.IDataComponent)
+    Set(ByVal value As Norreren.IDataComponent)
       _Component = value
     End Set
   End Property

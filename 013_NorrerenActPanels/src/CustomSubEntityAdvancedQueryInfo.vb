@@ -38,10 +38,10 @@ Public Class CustomSubEntityAdvancedQueryInfo
     Public Overrides ReadOnly Property MultiNames As List(Of NameDescriptionPair)
         Get
             Dim Pairs As New List(Of NameDescriptionPair)
-            If Not TeldaFen.Globals.Designer.CTM Is Nothing Then
+            If Not Globals.Designer.CTM Is Nothing Then
                 ' Tables are sorted by display name. The result is an empty list when no custom
                 ' table manager exists.
-                Dim Tables = (From Table In TeldaFen.Globals.Designer.CTM.CustomTables Order By Table.DisplayName).ToList
+                Dim Tables = (From Table In Globals.Designer.CTM.CustomTables Order By Table.DisplayName).ToList
                 For Each CT As CustomTable In Tables
                     Dim s As String = ""
                     s = String.Format("Selecting this will allow you to perform an advanced query on {0}.  This will allow you to take all of the {0} records in the database and filter them to show only the information that you're need to see.", CT.DisplayName.ToLower)
@@ -56,7 +56,7 @@ Public Class CustomSubEntityAdvancedQueryInfo
             If SelectedMultiName Is Nothing Then Return Nothing
             ' SelectedMultiName.Name holds the table's DisplayName (see MultiNames), so the lookup
             ' is by display name. This returns Nothing until a name is selected.
-            Return TeldaFen.Globals.Designer.CTM.CustomTable(SelectedMultiName.Name)
+            Return Globals.Designer.CTM.CustomTable(SelectedMultiName.Name)
         End Get
     End Property
     Public Overrides Property SelectedMultiName As NameDescriptionPair
@@ -67,17 +67,17 @@ Public Class CustomSubEntityAdvancedQueryInfo
             _SelectedMultiName = value
         End Set
     End Property
-    Public Overrides ReadOnly Property ComponentType() As Norreren.Framework.Globals.ComponentTypes
+    Public Overrides ReadOnly Property ComponentType() As Norreren.Globals.ComponentTypes
         Get
             Return Framework.Globals.ComponentTypes.CustomSubEntityAdvancedQuery
         End Get
     End Property
     Public Overrides ReadOnly Property IsAllowed() As Boolean
         Get
-            If Not TeldaFen.Globals.Designer Is Nothing Then
-                If Not TeldaFen.Globals.Designer.CTM Is Nothing Then
+            If Not Globals.Designer Is Nothing Then
+                If Not Globals.Designer.CTM Is Nothing Then
                     ' The component is allowed only when at least one custom table is defined.
-                    If TeldaFen.Globals.Designer.CTM.CustomTables.Count > 0 Then Return True
+                    If Globals.Designer.CTM.CustomTables.Count > 0 Then Return True
                 End If
             End If
             Return False
@@ -410,7 +410,7 @@ Public Class CustomSubEntityAdvancedQueryInfo
     Public Overrides Sub DoubleClickAction(ByVal Component As Object)
         '---Open up the manager for the Component
         If Not Globals.ACTUI Is Nothing AndAlso Not CustomTable Is Nothing Then
-            Dim cs As New Designer.UIHelper(TeldaFen.Globals.Designer)
+            Dim cs As New TeldaFen.UIHelper(Globals.Designer)
             Dim ID As Guid
             ' Column 0 is the ID that the base queries select first. Both text and Guid forms are
             ' accepted.
@@ -584,7 +584,7 @@ Public Class CustomSubEntityAdvancedQueryInfo
         For Each c As Act.Framework.CustomEntities.CustomSubEntity In cl
             CS.Add(c)
         Next
-        Dim Merger = New TeldaFen.MergeToWord(TeldaFen.Globals.Designer)
+        Dim Merger = New TeldaFen.MergeToWord(Globals.Designer)
         ' This is the same merger call as SendEmail; only the merge type differs.
         Merger.MergeToWord(CS, CustomTable, "", TeldaFen.MergeToWord.MergeTypes.MergeToWord)
     End Sub
@@ -595,13 +595,13 @@ Public Class CustomSubEntityAdvancedQueryInfo
         For Each c As Act.Framework.CustomEntities.CustomSubEntity In cl
             CS.Add(c)
         Next
-        Dim Merger = New TeldaFen.MergeToWord(TeldaFen.Globals.Designer)
+        Dim Merger = New TeldaFen.MergeToWord(Globals.Designer)
         Merger.MergeToWord(CS, CustomTable, "", TeldaFen.MergeToWord.MergeTypes.SendEmail)
     End Sub
     Private Sub ReplaceFieldValues(sender As Object, e As RightClickAction.RightClickActionEventArgs)
         Dim IDs As List(Of Guid) = GetSelectedRecordIDs(e.SelectedObjects)
         Dim cl As CustomEntityList(Of Act.Framework.CustomEntities.CustomSubEntity) = CustomTable.Manager.GetCustomEntitiesByID(Nothing, IDs.ToArray)
-        With New TeldaFen.ReplaceField(TeldaFen.Globals.Designer)
+        With New TeldaFen.ReplaceField(Globals.Designer)
             .CustomTable = CustomTable
             .Entities = cl
             .ShowDialog()
@@ -614,7 +614,7 @@ Public Class CustomSubEntityAdvancedQueryInfo
     ''' The copy is made by round-tripping through this class's own XML serialization, so only state
     ''' written by Serialize carries over.
     ''' </summary>
-    Public Overrides Function Clone() As Norreren.Framework.IDataComponent
+    Public Overrides Function Clone() As Norreren.IDataComponent
         Dim s As New Xml.XmlWriterSettings()
         s.NewLineChars = ControlChars.CrLf
         s.Indent = True

@@ -19,7 +19,7 @@ Public Class CustomSubEntityInfo
     Private _SubEntityDescriptor As CustomEntityDescriptor
     Private _SubEntityManager As CustomSubEntityManager(Of CustomSubEntity)
 
-    Private _CustomTable As Designer.CustomTable
+    Private _CustomTable As TeldaFen.CustomTable
 
     Private _Field As ACTField
     Private _Operator As String
@@ -109,7 +109,7 @@ Public Class CustomSubEntityInfo
         End Get
     End Property
 
-    Public ReadOnly Property CustomTable() As Designer.CustomTable
+    Public ReadOnly Property CustomTable() As TeldaFen.CustomTable
         Get
             If Not Globals.Designer.ActFwk Is Nothing Then
                 ' Looked up by SubEntityName. This is Nothing when no framework connection is
@@ -662,7 +662,7 @@ Public Class CustomSubEntityInfo
     Public Overrides Sub DoubleClickAction(ByVal Component As Object)
 
         If Not Globals.ACTUI Is Nothing Then
-            Dim table As Designer.CustomTable = Globals.Designer.CTM.CustomTables(Me.SubEntityName)
+            Dim table As TeldaFen.CustomTable = Globals.Designer.CTM.CustomTables(Me.SubEntityName)
 
             If Not table Is Nothing Then
                 Dim f As SubEntityForm = Nothing

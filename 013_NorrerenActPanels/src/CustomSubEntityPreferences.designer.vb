@@ -1,7 +1,7 @@
 Partial Class CustomSubEntityPreferences
 
-    Friend WithEvents dtTo As Norreren.AdvancedQuery.DateField
-    Friend WithEvents dtFrom As Norreren.AdvancedQuery.DateField
+    Friend WithEvents dtTo As Norreren.DateField
+    Friend WithEvents dtFrom As Norreren.DateField
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents cboDateField As System.Windows.Forms.ComboBox
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
@@ -34,8 +34,8 @@ Partial Class CustomSubEntityPreferences
         Me.cboValue = New System.Windows.Forms.ComboBox
         Me.cboDateField = New System.Windows.Forms.ComboBox
         Me.Label2 = New System.Windows.Forms.Label
-        Me.dtFrom = New Norreren.AdvancedQuery.DateField
-        Me.dtTo = New Norreren.AdvancedQuery.DateField
+        Me.dtFrom = New Norreren.DateField
+        Me.dtTo = New Norreren.DateField
         Me.GroupBox2 = New System.Windows.Forms.GroupBox
         Me.chkFilterByDate = New System.Windows.Forms.CheckBox
         Me.Label3 = New System.Windows.Forms.Label

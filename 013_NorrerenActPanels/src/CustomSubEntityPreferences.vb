@@ -23,7 +23,7 @@ Public Class CustomSubEntityPreferences
 
  
    
-    Public Overrides Sub SetComponent(ByVal Component As Act.UI.IDataComponent)
+    Public Overrides Sub SetComponent(ByVal Component As Norreren.IDataComponent)
         ' Load reads this object without a check, so SetComponent must run before the form loads.
         _CustomSubEntityInfo = Component
     End Sub

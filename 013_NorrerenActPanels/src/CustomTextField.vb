@@ -67,13 +67,13 @@ Public Class CustomTextField
         Return Nothing
     End Function
 
-    Public ReadOnly Property DisplayName() As String Implements Act.Framework.IField.DisplayName
+    Public ReadOnly Property DisplayName() As String Implements Norreren.IField.DisplayName
         Get
             Return Name
         End Get
     End Property
 
-    Public ReadOnly Property IsDate() As Boolean Implements Act.Framework.IField.IsDate
+    Public ReadOnly Property IsDate() As Boolean Implements Norreren.IField.IsDate
         Get
             Return False
         End Get
@@ -81,14 +81,14 @@ Public Class CustomTextField
     End Property
 
 
-    Public ReadOnly Property IsNumeric() As Boolean Implements Act.Framework.IField.IsNumeric
+    Public ReadOnly Property IsNumeric() As Boolean Implements Norreren.IField.IsNumeric
         Get
             Return False
         End Get
     End Property
 
 
-    Public ReadOnly Property Name() As String Implements Act.Framework.IField.Name
+    Public ReadOnly Property Name() As String Implements Norreren.IField.Name
         Get
             Return _Name
         End Get
@@ -99,7 +99,7 @@ Public Class CustomTextField
     ''' Only Name is written, so reading it back gives a DisplayName equal to Name and no DataType
     ''' or TableName.
     ''' </summary>
-    Public Sub Serialize(ByVal xw As System.Xml.XmlWriter) Implements Act.Framework.IField.Serialize
+    Public Sub Serialize(ByVal xw As System.Xml.XmlWriter) Implements Norreren.IField.Serialize
         xw.WriteStartElement("SQLFieldDescriptor")
         xw.WriteAttributeString("Name", Name)
         xw.WriteEndElement()
@@ -108,11 +108,11 @@ Public Class CustomTextField
     ''' <summary>
     ''' The delegate is ignored; Compare always uses its own rule.
     ''' </summary>
-    Public Sub SetCompareDelegate(ByVal CompareMethod As Act.Framework.IField.dCompare) Implements Act.Framework.IField.SetCompareDelegate
+    Public Sub SetCompareDelegate(ByVal CompareMethod As Norreren.IField.dCompare) Implements Norreren.IField.SetCompareDelegate
     End Sub
 
     'compares first and second based on the type held in IField.
-    Public Function Compare(ByVal Component As Act.Framework.IDataComponent, ByVal First As Object, ByVal Second As Object) As Integer Implements Act.Framework.IField.Compare
+    Public Function Compare(ByVal Component As Norreren.IDataComponent, ByVal First As Object, ByVal Second As Object) As Integer Implements Norreren.IField.Compare
         Try
 
             ' DBNull becomes "" so a null value sorts as an empty string.
@@ -130,7 +130,7 @@ Public Class CustomTextField
 
     End Function
 
-    Public ReadOnly Property Table() As String Implements Act.Framework.IField.Table
+    Public ReadOnly Property Table() As String Implements Norreren.IField.Table, Norreren.IField.TableID
         Get
             Return "Custom"
         End Get
@@ -140,7 +140,7 @@ Public Class CustomTextField
     ''' obj must be a DataRow or the cast throws. A missing column gives the text "(Field Not
     ''' Found)" instead of an error.
     ''' </summary>
-    Public ReadOnly Property Value(ByVal obj As Object) As Object Implements Act.Framework.IField.Value
+    Public ReadOnly Property Value(ByVal obj As Object) As Object Implements Norreren.IField.Value
         Get
             Dim r As DataRow = CType(obj, DataRow)
             If r.Table.Columns.Contains(DisplayName) Then

@@ -21,7 +21,7 @@ Partial Class DashboardForm
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     Private Sub InitializeComponent()
-        Me.Dashboard1 = New Norreren.ActPanels.Dashboard
+        Me.Dashboard1 = New Norreren.Dashboard
         Me.SuspendLayout()
         '
         'Dashboard1
@@ -49,5 +49,5 @@ Partial Class DashboardForm
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents Dashboard1 As Norreren.ActPanels.Dashboard
+    Friend WithEvents Dashboard1 As Norreren.Dashboard
 End Class

@@ -11,6 +11,7 @@ Imports Act.Framework.ComponentModel
 Imports Act.Framework.Histories
 
 Public Class Globals
+    Inherits Norreren.Globals
 
 #Region "Variables"
     Private Shared _DashboardForm As DashboardForm
@@ -293,40 +294,6 @@ Public Class Globals
     ''' Values are implicit by position. Inserting or reordering a member changes the integer of
     ''' every later one.
     ''' </summary>
-    Public Enum ComponentTypes
-        Opportunity
-        Activity
-        History
-        Note
-        Contact
-        Company
-        Product
-        ContactQuery
-        OpportunityQuery
-        Group
-        User
-        Sync
-        PridelorReferral
-        CustomSubEntity
-        CompanyQuery
-        IconMargin
-        GroupQuery
-        ContactAdvancedQuery
-        CustomSubEntityAdvancedQuery
-        OpportunityAdvancedQuery
-        CompanyAdvancedQuery
-        GroupAdvancedQuery
-        NoteAdvancedQuery
-        HistoryAdvancedQuery
-        ActivityAdvancedQuery
-        ContactDetails
-        ACTCalendar
-        UpdateDBDates
-        JalbeDorMembershipAdvancedQuery
-        ProductAdvancedQuery
-        CustomOLEDBQuery
-    End Enum
-
     Friend Shared Function GetFieldDescriptorComponentType(ByVal FD As Act.Framework.ComponentModel.DBFieldDescriptor) As ComponentTypes
         ' Exact type comparison, so subclasses of these descriptors do not match. Any other type
         ' reaches End Function and returns the default, Opportunity.

@@ -109,13 +109,13 @@ Public Class GroupQueryInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Act.Framework.Interfaces.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Norreren.IField
         Get
             Return Nothing
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Act.Framework.Interfaces.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As Norreren.IField
         Get
             Return Nothing
         End Get
@@ -284,7 +284,7 @@ Public Class GroupQueryInfo
     ''' type. The copy carries only the saved query and criteria rebuilt from it, not the cached
     ''' _Components. The type needs a public parameterless constructor.
     ''' </summary>
-    Public Overrides Function Clone() As Act.Framework.Interfaces.IDataComponent
+    Public Overrides Function Clone() As Norreren.IDataComponent
         Dim xws As New XmlWriterSettings
         xws.NewLineChars = vbCrLf
         xws.Indent = True

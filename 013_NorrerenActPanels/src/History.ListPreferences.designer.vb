@@ -1,9 +1,9 @@
 Partial Class HistoryListPreferences
     Inherits BaseComponentProperties
 
-    Friend WithEvents cblHistoryTypes As Norreren.ActPanels.CheckBoxList
-    Friend WithEvents dfFrom As Norreren.ActPanels.DateField
-    Friend WithEvents dfTo As Norreren.ActPanels.DateField
+    Friend WithEvents cblHistoryTypes As Norreren.CheckBoxList
+    Friend WithEvents dfFrom As Norreren.DateField
+    Friend WithEvents dfTo As Norreren.DateField
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents cboDateField As System.Windows.Forms.ComboBox
     Friend WithEvents txtRegardings As System.Windows.Forms.TextBox
@@ -25,9 +25,9 @@ Partial Class HistoryListPreferences
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.cblHistoryTypes = New Norreren.ActPanels.CheckBoxList
-        Me.dfFrom = New Norreren.ActPanels.DateField
-        Me.dfTo = New Norreren.ActPanels.DateField
+        Me.cblHistoryTypes = New Norreren.CheckBoxList
+        Me.dfFrom = New Norreren.DateField
+        Me.dfTo = New Norreren.DateField
         Me.Label1 = New System.Windows.Forms.Label
         Me.cboDateField = New System.Windows.Forms.ComboBox
         Me.txtRegardings = New System.Windows.Forms.TextBox

@@ -19,7 +19,7 @@ Public Class HistoryListPreferences : Inherits BaseComponentProperties
     ''' The component must be a HistoryInfo. The assignment converts it, and every other member
     ''' reads it through HistoryInfo.
     ''' </summary>
-    Public Overrides Sub SetComponent(ByVal Component As Act.Framework.Base.IDataComponent)
+    Public Overrides Sub SetComponent(ByVal Component As Norreren.IDataComponent)
         Me.m_HistoryInfo = Component
     End Sub
 

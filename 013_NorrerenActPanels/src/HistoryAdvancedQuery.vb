@@ -179,21 +179,21 @@ Public Class HistoryAdvancedQuery
     Public Overrides ReadOnly Property DefaultFields() As System.Collections.ICollection
         Get
             Dim cols As New ArrayList
-            cols.Add(New Act.UI.ListColumn(GetField(BaseTable, "Start Date/Time"), 100))
-            cols.Add(New Act.UI.ListColumn(GetField(BaseTable, "History Type"), 100))
-            cols.Add(New Act.UI.ListColumn(GetField(BaseTable, "Regarding"), 100))
-            cols.Add(New Act.UI.ListColumn(GetField(BaseTable, "Record Manager"), 100))
+            cols.Add(New Norreren.ListColumn(GetField(BaseTable, "Start Date/Time"), 100))
+            cols.Add(New Norreren.ListColumn(GetField(BaseTable, "History Type"), 100))
+            cols.Add(New Norreren.ListColumn(GetField(BaseTable, "Regarding"), 100))
+            cols.Add(New Norreren.ListColumn(GetField(BaseTable, "Record Manager"), 100))
             Return cols
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Act.Shared.Collections.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Norreren.IField
         Get
             Return GetField(BaseTable, "Record Manager")
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Act.Shared.Collections.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As Norreren.IField
         Get
             Return Nothing
         End Get
@@ -264,7 +264,7 @@ Public Class HistoryAdvancedQuery
     ''' Actions are offered only when the UI is present, since each one drives UI managers. The
     ''' "-" entry with no handler is a menu separator.
     ''' </summary>
-    Public Overrides ReadOnly Property RightClickActions(ByVal SampleData As System.Collections.ICollection) As System.Collections.Generic.List(Of Act.UI.RightClickAction)
+    Public Overrides ReadOnly Property RightClickActions(ByVal SampleData As System.Collections.ICollection) As System.Collections.Generic.List(Of Norreren.RightClickAction)
         Get
             Dim info As New List(Of RightClickAction)
 

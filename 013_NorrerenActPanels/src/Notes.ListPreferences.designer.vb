@@ -1,8 +1,8 @@
 Partial Class NoteListPreferences
     Inherits BaseComponentProperties
 
-    Friend WithEvents dfFrom As Norreren.ActPanels.DateField
-    Friend WithEvents dfTo As Norreren.ActPanels.DateField
+    Friend WithEvents dfFrom As Norreren.DateField
+    Friend WithEvents dfTo As Norreren.DateField
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents cboDateField As System.Windows.Forms.ComboBox
 
@@ -22,8 +22,8 @@ Partial Class NoteListPreferences
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.dfFrom = New Norreren.ActPanels.DateField
-        Me.dfTo = New Norreren.ActPanels.DateField
+        Me.dfFrom = New Norreren.DateField
+        Me.dfTo = New Norreren.DateField
         Me.Label1 = New System.Windows.Forms.Label
         Me.cboDateField = New System.Windows.Forms.ComboBox
         Me.Panel2.SuspendLayout()

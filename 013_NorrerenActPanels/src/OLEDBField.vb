@@ -225,7 +225,7 @@ Public Class OLEDBField
 		End Try
 	End Function
 
-	Public ReadOnly Property Table As String Implements IField.Table
+	Public ReadOnly Property Table As String Implements IField.Table, IField.TableID
 		Get
 			Return _Table
 		End Get

@@ -76,7 +76,7 @@ Public Class OpportunityInfo
             fieldList.AddRange(ACTComponentController.GetActivityFields)
             ' Icon margin fields are offered only when one of these custom options is set.
             If Globals.CheckCustomOption("Icon") OrElse Globals.CheckCustomOption("Norreren") Then
-                fieldList.AddRange(ACTComponentController.GetIconIdentityMarginFields)
+                fieldList.AddRange(ACTComponentController.GetBraraLorMarginFields)
             End If
             Return fieldList
         End Get

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class OpportunityListPreferences
-    Inherits Norreren.ActPanels.BaseComponentProperties
+    Inherits Norreren.BaseComponentProperties
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -16,8 +16,8 @@ Partial Class OpportunityListPreferences
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
     Friend WithEvents cboProcess As System.Windows.Forms.ComboBox
-    Friend WithEvents dfFrom As Norreren.ActPanels.DateField
-    Friend WithEvents dfTo As Norreren.ActPanels.DateField
+    Friend WithEvents dfFrom As Norreren.DateField
+    Friend WithEvents dfTo As Norreren.DateField
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -25,9 +25,9 @@ Partial Class OpportunityListPreferences
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.cboProcess = New System.Windows.Forms.ComboBox()
-        Me.dfFrom = New Norreren.ActPanels.DateField()
-        Me.dfTo = New Norreren.ActPanels.DateField()
-        Me.lstStages = New Norreren.ActPanels.CheckBoxList()
+        Me.dfFrom = New Norreren.DateField()
+        Me.dfTo = New Norreren.DateField()
+        Me.lstStages = New Norreren.CheckBoxList()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
         Me.chkLost = New System.Windows.Forms.CheckBox()
         Me.chkWon = New System.Windows.Forms.CheckBox()
@@ -176,7 +176,7 @@ Partial Class OpportunityListPreferences
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents lstStages As Norreren.ActPanels.CheckBoxList
+    Friend WithEvents lstStages As Norreren.CheckBoxList
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents chkOpen As System.Windows.Forms.CheckBox
     Friend WithEvents chkWon As System.Windows.Forms.CheckBox

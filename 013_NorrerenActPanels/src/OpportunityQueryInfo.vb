@@ -70,7 +70,7 @@ Public Class OpportunityQueryInfo
 		XML = CType(sender, QueryDialog).SaveToXML
 	End Sub
 
-	Public Overrides ReadOnly Property fdRecordManager() As Act.Framework.Interfaces.IField
+	Public Overrides ReadOnly Property fdRecordManager() As Norreren.IField
 		Get
 			Return ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.Name, "Manager")
 		End Get
@@ -90,24 +90,24 @@ Public Class OpportunityQueryInfo
 	Public Overrides ReadOnly Property DefaultFields() As System.Collections.ICollection
 		Get
 			Dim List As New ArrayList
-			List.Add(New Globals.ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.Name, "EstimatedCloseDate"), 100))
-			List.Add(New Globals.ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Company"), 100))
-			List.Add(New Globals.ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Contact"), 100))
-			List.Add(New Globals.ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Stage"), 100))
-			List.Add(New Globals.ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Total"), 100))
-			List.Add(New Globals.ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CATEGORY"), 100))
-			List.Add(New Globals.ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Record Manager"), 100))
+			List.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.Name, "EstimatedCloseDate"), 100))
+			List.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Company"), 100))
+			List.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Contact"), 100))
+			List.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Stage"), 100))
+			List.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Total"), 100))
+			List.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CATEGORY"), 100))
+			List.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Record Manager"), 100))
 			Return List
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DefaultGraphCategoryField() As Act.Framework.Interfaces.IField
+	Public Overrides ReadOnly Property DefaultGraphCategoryField() As Norreren.IField
 		Get
 			Return ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Record Manager")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DefaultGraphGroupField() As Act.Framework.Interfaces.IField
+	Public Overrides ReadOnly Property DefaultGraphGroupField() As Norreren.IField
 		Get
 			Return Nothing
 		End Get
@@ -195,9 +195,9 @@ Public Class OpportunityQueryInfo
 		End If
 	End Sub
 
-	Default Public Overrides ReadOnly Property RightClickActions(ByVal SampleData As System.Collections.ICollection) As System.Collections.Generic.List(Of ActPanels.RightClickAction)
+	Default Public Overrides ReadOnly Property RightClickActions(ByVal SampleData As System.Collections.ICollection) As System.Collections.Generic.List(Of Norreren.RightClickAction)
 		Get
-			Dim R As New Generic.List(Of ActPanels.RightClickAction)
+			Dim R As New Generic.List(Of Norreren.RightClickAction)
 			R.Add(New RightClickAction("Update Record Manager", AddressOf UpdateRecordManager))
 			R.Add(New RightClickAction("Update Stage", AddressOf UpdateStage))
 			R.Add(New RightClickAction("Update Status", AddressOf UpdateStatus))
@@ -217,7 +217,7 @@ Public Class OpportunityQueryInfo
     ''' <summary>
     ''' No DefaultFieldName is set, so the user picks the field to update.
     ''' </summary>
-    Private Sub UpdateFields(ByVal sender As Object, ByVal e As ActPanels.RightClickAction.RightClickActionEventArgs)
+    Private Sub UpdateFields(ByVal sender As Object, ByVal e As Norreren.RightClickAction.RightClickActionEventArgs)
         Dim Opportunities As New ArrayList
         For Each MyItem As ListViewItem In e.SelectedObjects
             If Not MyItem.Tag Is Nothing Then
@@ -228,7 +228,7 @@ Public Class OpportunityQueryInfo
         f.Objects = Opportunities
         f.ShowDialog()
     End Sub
-	Private Sub UpdateRecordManager(ByVal sender As Object, ByVal e As ActPanels.RightClickAction.RightClickActionEventArgs)
+	Private Sub UpdateRecordManager(ByVal sender As Object, ByVal e As Norreren.RightClickAction.RightClickActionEventArgs)
 		Dim Opportunities As New ArrayList
 		For Each MyItem As ListViewItem In e.SelectedObjects
 			If Not MyItem.Tag Is Nothing Then
@@ -241,7 +241,7 @@ Public Class OpportunityQueryInfo
 		f.ShowDialog()
 	End Sub
 
-	Private Sub UpdateStage(ByVal sender As Object, ByVal e As ActPanels.RightClickAction.RightClickActionEventArgs)
+	Private Sub UpdateStage(ByVal sender As Object, ByVal e As Norreren.RightClickAction.RightClickActionEventArgs)
 		Dim Opportunities As ArrayList = GetSelectedComponents(CType(e.SelectedObjects, System.Windows.Forms.ListView.SelectedListViewItemCollection))
 		Dim f As New UpdateFields
 		f.Objects = Opportunities
@@ -249,7 +249,7 @@ Public Class OpportunityQueryInfo
 		f.ShowDialog()
 	End Sub
 
-	Private Sub UpdateStatus(ByVal sender As Object, ByVal e As ActPanels.RightClickAction.RightClickActionEventArgs)
+	Private Sub UpdateStatus(ByVal sender As Object, ByVal e As Norreren.RightClickAction.RightClickActionEventArgs)
 		Dim Opportunities As ArrayList = GetSelectedComponents(CType(e.SelectedObjects, System.Windows.Forms.ListView.SelectedListViewItemCollection))
 		Dim f As New UpdateFields
 		f.Objects = Opportunities
@@ -257,7 +257,7 @@ Public Class OpportunityQueryInfo
 		f.ShowDialog()
 	End Sub
 
-	Private Sub CreateFollowUp(ByVal sender As Object, ByVal e As ActPanels.RightClickAction.RightClickActionEventArgs)
+	Private Sub CreateFollowUp(ByVal sender As Object, ByVal e As Norreren.RightClickAction.RightClickActionEventArgs)
 		Dim Opportunities As ArrayList = GetSelectedComponents(CType(e.SelectedObjects, System.Windows.Forms.ListView.SelectedListViewItemCollection))
 		If Opportunities.Count = 1 Then
 			Dim ContactIDs As New ArrayList
@@ -285,7 +285,7 @@ Public Class OpportunityQueryInfo
 		Return Opportunities
 	End Function
 
-	Private Sub DeleteOpportunity(ByVal sender As Object, ByVal e As ActPanels.RightClickAction.RightClickActionEventArgs)
+	Private Sub DeleteOpportunity(ByVal sender As Object, ByVal e As Norreren.RightClickAction.RightClickActionEventArgs)
 		If e.SelectedObjects.Count > 0 Then
 			' One confirmation covers the whole selection.
 			Dim result As MsgBoxResult = MsgBox("Warning: This will delete all selected opportunities.  Are you sure that you want to continue?", MsgBoxStyle.YesNo)
@@ -303,7 +303,7 @@ Public Class OpportunityQueryInfo
 		End If
 	End Sub
 
-	Private Sub GoToContact(ByVal sender As Object, ByVal e As ActPanels.RightClickAction.RightClickActionEventArgs)
+	Private Sub GoToContact(ByVal sender As Object, ByVal e As Norreren.RightClickAction.RightClickActionEventArgs)
 		If e.SelectedObjects.Count > 0 Then
 			Dim ContactIDs As New ArrayList
 			For Each MyItem As ListViewItem In e.SelectedObjects
@@ -325,7 +325,7 @@ Public Class OpportunityQueryInfo
 		End If
 	End Sub
 
-	Public Overrides ReadOnly Property KPIs() As System.Collections.Generic.List(Of ActPanels.KPI)
+	Public Overrides ReadOnly Property KPIs() As System.Collections.Generic.List(Of Norreren.KPI)
 		Get
 			Dim K As New Generic.List(Of KPI)
 			' Several KPIs share one handler. The handler branches on the KPI name, so these names
@@ -348,7 +348,7 @@ Public Class OpportunityQueryInfo
 
 #Region " KPI "
 
-	Private Function KPINumOpportunities(ByVal sender As Object, ByVal e As ActPanels.KPI.KPIEventHandlerEventArgs) As ActPanels.KPI.KPIReturnSet
+	Private Function KPINumOpportunities(ByVal sender As Object, ByVal e As Norreren.KPI.KPIEventHandlerEventArgs) As Norreren.KPI.KPIReturnSet
 		Dim R As New Generic.Dictionary(Of String, Double)
 		Dim U As New Generic.Dictionary(Of String, Act.Framework.Users.User)
 
@@ -402,10 +402,10 @@ Public Class OpportunityQueryInfo
 			End If
 		Next
 
-		Return New ActPanels.KPI.KPIReturnSet(R)
+		Return New Norreren.KPI.KPIReturnSet(R)
 	End Function
 
-	Private Function KPIWinningRatio(ByVal sender As Object, ByVal e As ActPanels.KPI.KPIEventHandlerEventArgs) As ActPanels.KPI.KPIReturnSet
+	Private Function KPIWinningRatio(ByVal sender As Object, ByVal e As Norreren.KPI.KPIEventHandlerEventArgs) As Norreren.KPI.KPIReturnSet
 		Dim Won As New Generic.Dictionary(Of String, Double)
 		Dim Lost As New Generic.Dictionary(Of String, Double)
 		Dim R As New Generic.Dictionary(Of String, Double)
@@ -448,10 +448,10 @@ Public Class OpportunityQueryInfo
             R(s) = Won(s) / (Won(s) + Lost(s)) * 100
         Next
 
-		Return New ActPanels.KPI.KPIReturnSet(R)
+		Return New Norreren.KPI.KPIReturnSet(R)
 	End Function
 
-	Private Function KPIAmtOpportunities(ByVal sender As Object, ByVal e As ActPanels.KPI.KPIEventHandlerEventArgs) As ActPanels.KPI.KPIReturnSet
+	Private Function KPIAmtOpportunities(ByVal sender As Object, ByVal e As Norreren.KPI.KPIEventHandlerEventArgs) As Norreren.KPI.KPIReturnSet
 		Dim R As New Generic.Dictionary(Of String, Double)
 		Dim U As New Generic.Dictionary(Of String, Act.Framework.Users.User)
 
@@ -518,10 +518,10 @@ Public Class OpportunityQueryInfo
             End If
         Next
 
-		Return New ActPanels.KPI.KPIReturnSet(R)
+		Return New Norreren.KPI.KPIReturnSet(R)
 	End Function
 
-	Private Function KPIAvgSale(ByVal sender As Object, ByVal e As ActPanels.KPI.KPIEventHandlerEventArgs) As ActPanels.KPI.KPIReturnSet
+	Private Function KPIAvgSale(ByVal sender As Object, ByVal e As Norreren.KPI.KPIEventHandlerEventArgs) As Norreren.KPI.KPIReturnSet
 		Dim R As New Generic.Dictionary(Of String, Double)
 		Dim Opportunities As New Generic.Dictionary(Of String, ArrayList)
 		Dim U As New Generic.Dictionary(Of String, Act.Framework.Users.User)
@@ -564,7 +564,7 @@ Public Class OpportunityQueryInfo
 			End If
 		Next
 
-		Return New ActPanels.KPI.KPIReturnSet(R)
+		Return New Norreren.KPI.KPIReturnSet(R)
 	End Function
 
 	Public Shared Function GetOpportunitiesTotal(ByVal Components As System.Collections.ICollection) As Double

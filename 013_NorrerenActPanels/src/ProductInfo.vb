@@ -72,7 +72,7 @@ Public Class ProductInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property fdRecordManager() As Global.Act.Control.IField
+    Public Overrides ReadOnly Property fdRecordManager() As Norreren.IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.Name, "Manager")
         End Get
@@ -123,13 +123,13 @@ Public Class ProductInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Global.Act.Control.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Norreren.IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.Name, "Manager")
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Global.Act.Control.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As Norreren.IField
         Get
             Return MyBase.DefaultGraphGroupField
         End Get

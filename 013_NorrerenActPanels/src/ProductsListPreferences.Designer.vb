@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ProductsListPreferences
-    Inherits Norreren.ActPanels.BaseComponentProperties
+    Inherits Norreren.BaseComponentProperties
 
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents cboDateField As System.Windows.Forms.ComboBox
@@ -22,10 +22,10 @@ Partial Class ProductsListPreferences
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.cboProcess = New System.Windows.Forms.ComboBox()
-        Me.dfTo = New Norreren.ActPanels.DateField()
-        Me.dfFrom = New Norreren.ActPanels.DateField()
-        Me.lstProducts = New Norreren.ActPanels.CheckBoxList()
-        Me.lstStages = New Norreren.ActPanels.CheckBoxList()
+        Me.dfTo = New Norreren.DateField()
+        Me.dfFrom = New Norreren.DateField()
+        Me.lstProducts = New Norreren.CheckBoxList()
+        Me.lstStages = New Norreren.CheckBoxList()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
         Me.chkLost = New System.Windows.Forms.CheckBox()
         Me.chkWon = New System.Windows.Forms.CheckBox()
@@ -190,10 +190,10 @@ Partial Class ProductsListPreferences
 
     End Sub
     Friend WithEvents cboProcess As System.Windows.Forms.ComboBox
-    Friend WithEvents dfTo As Norreren.ActPanels.DateField
-    Friend WithEvents dfFrom As Norreren.ActPanels.DateField
-    Friend WithEvents lstProducts As Norreren.ActPanels.CheckBoxList
-    Friend WithEvents lstStages As Norreren.ActPanels.CheckBoxList
+    Friend WithEvents dfTo As Norreren.DateField
+    Friend WithEvents dfFrom As Norreren.DateField
+    Friend WithEvents lstProducts As Norreren.CheckBoxList
+    Friend WithEvents lstStages As Norreren.CheckBoxList
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents chkLost As System.Windows.Forms.CheckBox
     Friend WithEvents chkWon As System.Windows.Forms.CheckBox

@@ -8,7 +8,7 @@ Imports Act.Framework.Synchronization
 
 Imports Act.Framework.Versions
 Imports Norreren.AdvancedQuery
-Imports Norreren.ActPanels.PrintProvider
+Imports Norreren.PrintProvider
 
 ''' <summary>
 ''' Admin panel listing the subscriber databases returned by the synchronization manager.
@@ -65,11 +65,11 @@ Public Class SyncInfo
         End Get
     End Property
 
-    Public Overrides Function Print(ByRef e As System.Drawing.Printing.PrintPageEventArgs, ByRef pa As Norreren.ActPanels.PrintProvider.PrintEventArgs) As Boolean
+    Public Overrides Function Print(ByRef e As System.Drawing.Printing.PrintPageEventArgs, ByRef pa As Norreren.PrintProvider.PrintEventArgs) As Boolean
         Return False
     End Function
 
-    Public Overrides ReadOnly Property fdRecordManager() As Global.Act.Control.IField
+    Public Overrides ReadOnly Property fdRecordManager() As Norreren.IField
         Get
             Return Nothing
         End Get
@@ -106,13 +106,13 @@ Public Class SyncInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Global.Act.Control.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Norreren.IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Sync, ACTComponentController.FieldNameType.Name, "RemoteName")
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Global.Act.Control.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As Norreren.IField
         Get
             Return Nothing
         End Get
@@ -160,7 +160,7 @@ Public Class SyncInfo
     ''' <summary>
     ''' Always returns an empty list, so sync rows offer no right-click actions.
     ''' </summary>
-    Default Public Overrides ReadOnly Property RightClickActions(ByVal SampleData As System.Collections.ICollection) As System.Collections.Generic.List(Of Norreren.ActPanels.RightClickAction)
+    Default Public Overrides ReadOnly Property RightClickActions(ByVal SampleData As System.Collections.ICollection) As System.Collections.Generic.List(Of Norreren.RightClickAction)
         Get
             Dim arReturn As New List(Of RightClickAction)
             If Globals.ACTUI Is Nothing Then

@@ -17,7 +17,7 @@ Imports Act.Shared.Collections
 ''' fields and opens a filtered child list on double-click.
 ''' </summary>
 Public Class UltraACTAQKPI
-    Inherits Global.Norreren.ActPanels.UltraAQKPI
+    Inherits Norreren.UltraAQKPI
 
 
 #Region "Group By Fields"

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Public Class UltraAQKPIPropertiesControl
-    Inherits Norreren.ActPanels.BaseDisplayStyleProperties
+Partial Public Class UltraAQKPIPropertiesControl
+    Inherits Norreren.BaseDisplayStyleProperties
 
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

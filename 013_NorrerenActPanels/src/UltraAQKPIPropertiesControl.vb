@@ -1,7 +1,7 @@
 Imports TeldaFen.Data
 
 Public Class UltraAQKPIPropertiesControl
-    Inherits Norreren.ActPanels.BaseDisplayStyleProperties
+    Inherits Norreren.BaseDisplayStyleProperties
 
     Private _Component As IDataComponent
     Private _ParentControl As UltraACTAQKPI

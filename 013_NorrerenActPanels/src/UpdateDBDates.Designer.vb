@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class UpdateDBDates
-    Inherits Norreren.ActPanels.BaseDisplayStyle
+    Inherits Norreren.BaseDisplayStyle
 
     'UserControl overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -1,5 +1,5 @@
 Public Class UpdateFields
-	Inherits Norreren.ActPanels.BaseDialog
+	Inherits TeldaFen.BaseDialog
 
 	Private _Objects As ArrayList
 	Property Objects() As ArrayList

@@ -8,7 +8,7 @@ Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Printing
 Imports System.Xml
-Imports Norreren.ActPanels.PrintProvider
+Imports Norreren.PrintProvider
 
 ''' <summary>
 ''' Admin panel listing named users. It offers right-click actions that grant or remove delete
@@ -63,11 +63,11 @@ Public Class UserInfo
         End Get
     End Property
 
-    Public Overrides Function Print(ByRef e As System.Drawing.Printing.PrintPageEventArgs, ByRef pa As Norreren.ActPanels.PrintProvider.PrintEventArgs) As Boolean
+    Public Overrides Function Print(ByRef e As System.Drawing.Printing.PrintPageEventArgs, ByRef pa As Norreren.PrintProvider.PrintEventArgs) As Boolean
         Return False
     End Function
 
-    Public Overrides ReadOnly Property fdRecordManager() As Global.Act.Control.IField
+    Public Overrides ReadOnly Property fdRecordManager() As Norreren.IField
         Get
             ' For user rows, the record manager field is the display name.
             Return ACTComponentController.GetField(Globals.ComponentTypes.User, ACTComponentController.FieldNameType.Name, "DisplayName")
@@ -100,13 +100,13 @@ Public Class UserInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Global.Act.Control.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Norreren.IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.User, ACTComponentController.FieldNameType.Name, "Role")
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Global.Act.Control.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As Norreren.IField
         Get
             Return Nothing
         End Get
@@ -151,7 +151,7 @@ Public Class UserInfo
     Public Overrides Sub DoubleClickAction(ByVal Component As Object)
     End Sub
 
-    Default Public Overrides ReadOnly Property RightClickActions(ByVal SampleData As System.Collections.ICollection) As System.Collections.Generic.List(Of Norreren.ActPanels.RightClickAction)
+    Default Public Overrides ReadOnly Property RightClickActions(ByVal SampleData As System.Collections.ICollection) As System.Collections.Generic.List(Of Norreren.RightClickAction)
         Get
             Dim arReturn As New List(Of RightClickAction)
 
@@ -190,7 +190,7 @@ Public Class UserInfo
     ''' <summary>
     ''' This panel defines no KPIs and always returns an empty list.
     ''' </summary>
-    Public Overrides ReadOnly Property KPIs() As System.Collections.Generic.List(Of Norreren.ActPanels.KPI)
+    Public Overrides ReadOnly Property KPIs() As System.Collections.Generic.List(Of Norreren.KPI)
         Get
             Dim newList As New List(Of KPI)
 
