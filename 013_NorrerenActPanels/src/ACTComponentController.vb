@@ -1402,7 +1402,7 @@ Public Class ACTComponentController
     ''' </summary>
     Public Shared Function GetSyncPreviewReport() As String
         If SyncPreviewReport = "" OrElse SyncPreviewSetTime.AddMinutes(10) < Now Then
-            Logging.WriteToLog("Refreshing Sync Report", Logging.DiagnosticLevel.Informational)
+            Logging.WriteToLog("Refreshing Sync Report", Logging.DiagnosticLevel.InfoLog)
             SyncPreviewSetTime = Now
 
             Dim ds As DataSet = New DataSet()
@@ -1781,11 +1781,11 @@ Public Class ACTComponentController
         Else
             ' Types without a list here, such as CustomSubEntity, log a warning and return
             ' Nothing.
-            Logging.WriteToLog("Cannot find field: " & ComponentType.ToString & "." & Name, Logging.DiagnosticLevel.Warning)
+            Logging.WriteToLog("Cannot find field: " & ComponentType.ToString & "." & Name, Logging.DiagnosticLevel.WarningLog)
             Return Nothing
         End If
 
-        Logging.WriteToLog("Cannot find field: " & ComponentType.ToString & "." & Name, Logging.DiagnosticLevel.Warning)
+        Logging.WriteToLog("Cannot find field: " & ComponentType.ToString & "." & Name, Logging.DiagnosticLevel.WarningLog)
         Return Nothing
     End Function
 

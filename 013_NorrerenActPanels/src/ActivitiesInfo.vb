@@ -258,7 +258,7 @@ Public Class HistoryInfo
 					ShowTimeoutError(ex, "HistoryInfo")
 				End If
 			Catch ex As OutOfMemoryException
-				Logging.WriteToLog("There was too much data for Act! to return.  Please refine your filters to show less data", Logging.DiagnosticLevel.Errors, ex)
+				Logging.WriteToLog("There was too much data for Act! to return.  Please refine your filters to show less data", Logging.DiagnosticLevel.ErrorLog, ex)
 			End Try
 
 			' Raised after the call finishes, including after a caught exception, in which
@@ -375,7 +375,7 @@ Public Class HistoryInfo
 					Try
 						histories.Add(lvi.Tag)
 					Catch ex As Exception
-						Logging.WriteToLog("Could not get history.", Logging.DiagnosticLevel.Errors, ex)
+						Logging.WriteToLog("Could not get history.", Logging.DiagnosticLevel.ErrorLog, ex)
 					End Try
 				End If
 			Next
@@ -591,7 +591,7 @@ Public Class NoteInfo
 					Throw New Exception("", ex)
 				End If
 			Catch ex As OutOfMemoryException
-				Logging.WriteToLog("There was too much data for Act! to return.  Please refine your filters to show less data", Logging.DiagnosticLevel.Errors, ex)
+				Logging.WriteToLog("There was too much data for Act! to return.  Please refine your filters to show less data", Logging.DiagnosticLevel.ErrorLog, ex)
 			End Try
 			onRetrieveDataComplete(Me, New EventArgs)
 			Return hlActivities
@@ -627,7 +627,7 @@ Public Class NoteInfo
 					Try
 						notes.Add(lvi.Tag)
 					Catch ex As Exception
-						Logging.WriteToLog("Could not get note", Logging.DiagnosticLevel.Errors, ex)
+						Logging.WriteToLog("Could not get note", Logging.DiagnosticLevel.ErrorLog, ex)
 					End Try
 				End If
 			Next

@@ -106,7 +106,7 @@ Public Class ActivityInfo
                     Catch ex As OutOfMemoryException
                         ' actList stays Nothing here, so the property raises the complete event
                         ' and returns Nothing.
-                        WriteToLog("There was too much data for Act! to return.  Please refine your filters to show less data", DiagnosticLevel.Informational, ex)
+                        WriteToLog("There was too much data for Act! to return.  Please refine your filters to show less data", DiagnosticLevel.InfoLog, ex)
                     End Try
 
                 End If

@@ -351,7 +351,7 @@ Public Class AdvancedQueryInfo
                 End If
             Next ctb
         Catch ex As Exception
-            Logging.WriteToLog("There was an error loading custom entities.", Logging.DiagnosticLevel.Errors, ex)
+            Logging.WriteToLog("There was an error loading custom entities.", Logging.DiagnosticLevel.ErrorLog, ex)
 
         End Try
 

@@ -372,7 +372,7 @@ Public Class CustomSubEntityInfo
             If Not _SubEntityDescriptor Is Nothing Then
                 _SubEntityManager = ACTApp.CustomEntities.GetSubEntityManager(Of CustomSubEntity)(_SubEntityDescriptor)
             Else
-                Logging.WriteToLog("Panel could not be loaded because sub-entity (" & Value & ") does not exist.", Logging.DiagnosticLevel.Warn, Nothing)
+                Logging.WriteToLog("Panel could not be loaded because sub-entity (" & Value & ") does not exist.", Logging.DiagnosticLevel.WarningLog, Nothing)
             End If
         End Set
     End Property
@@ -623,7 +623,7 @@ Public Class CustomSubEntityInfo
                     Globals.ShowTimeoutError(sex, "CustomSubEntityInfo - No Group")
                 Catch ex As Exception
                     If Not Me.IsKnownError(ex) Then
-                        Logging.WriteToLog("", Logging.DiagnosticLevel.Error, ex)
+                        Logging.WriteToLog("", Logging.DiagnosticLevel.ErrorLog, ex)
                     Else
                         ' A known error leads to a one-second pause and then the whole getter
                         ' again. This step repeats for as long as the same error keeps

@@ -180,7 +180,7 @@ Public Class GroupQueryInfo
                 Try
                     Globals.ACTApp.Lookups.ValidateCriteria(c)
                 Catch ex As Exception
-                    Logging.WriteToLog("Your query is invalid.", Logging.DiagnosticLevel.Error, ex)
+                    Logging.WriteToLog("Your query is invalid.", Logging.DiagnosticLevel.ErrorLog, ex)
                     onRetrieveDataComplete(Me, New System.EventArgs)
                     Return Nothing
                 End Try

@@ -221,7 +221,7 @@ Public Class OLEDBField
 			Return 0
 
 		Catch ex As Exception
-			Logging.WriteToLog("Unable to compare two value: " & First & ", " & Second, Logging.DiagnosticLevel.Error, ex, False)
+			Logging.WriteToLog("Unable to compare two value: " & First & ", " & Second, Logging.DiagnosticLevel.ErrorLog, ex, False)
 		End Try
 	End Function
 

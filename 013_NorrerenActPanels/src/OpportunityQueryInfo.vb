@@ -361,7 +361,7 @@ Public Class OpportunityQueryInfo
                     R.Add(User, 0)
                     U.Add(Globals.ACTApp.Users.GetUser(User).DisplayName, Globals.ACTApp.Users.GetUser(User))
                 Catch ex As Exception
-                    Logging.WriteToLog("Could not find user " + User, Logging.DiagnosticLevel.Error, Nothing)
+                    Logging.WriteToLog("Could not find user " + User, Logging.DiagnosticLevel.ErrorLog, Nothing)
                 End Try
 			End If
 		Next

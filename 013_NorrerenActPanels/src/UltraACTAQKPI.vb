@@ -449,7 +449,7 @@ Public Class UltraACTAQKPI
                 MyBase.SetGridColumns()
 
             Catch ex As Exception
-                Logging.WriteToLog("Error loading data into collection", Logging.DiagnosticLevel.Info, ex)
+                Logging.WriteToLog("Error loading data into collection", Logging.DiagnosticLevel.InfoLog, ex)
             End Try
 
             ' The range checks keep a saved index from exceeding the bound columns; -1 means no
