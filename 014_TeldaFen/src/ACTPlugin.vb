@@ -5,7 +5,6 @@ Imports Act.Framework.Database
 Imports Act.Framework.MutableEntities
 Imports Act.Framework.Opportunities
 Imports Act.Data
-Imports Act.Data.ActDb
 Imports Act.Shared.Collections
 Imports Act.UI
 Imports Act.UI.GroupCompanyPicker
@@ -260,7 +259,7 @@ Partial Public Class ACTPlugin
                             If result = MsgBoxResult.Yes Then
                                 MsgBox("Click the Check Designer for Updates button and then Apply", , "Update")
                                 Windows.Forms.Application.Exit()
-                                Process.Start(Globals.ProgramFilesFolder + "\UpdateHarness.exe")
+                                System.Diagnostics.Process.Start(Globals.ProgramFilesFolder + "\UpdateHarness.exe")
                             End If
 
                         End If
