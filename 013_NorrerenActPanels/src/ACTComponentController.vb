@@ -48,7 +48,7 @@ Public Class ACTComponentController
                 If Component.GetType Is GetType(Act.Framework.Activities.Activity) Then
                     Me.Hash = Component.activityid.ToString & ParentType.ToString & SubType.ToString & TableName.ToString & "(none)"
                 ElseIf Component.GetType Is GetType(Act.Framework.Synchronization.SyncDB) Then
-                    Me.Hash = CType(Component, SyncDB).SyncDBID & ParentType.ToString & SubType.ToString & TableName.ToString & "(none)"
+                    Me.Hash = CType(Component, SyncDB).SyncDBID.ToString & ParentType.ToString & SubType.ToString & TableName.ToString & "(none)"
                 Else
                     Me.Hash = Component.id.ToString & ParentType.ToString & SubType.ToString & TableName.ToString & "(none)"
                 End If

@@ -45,7 +45,7 @@ Public Class ACTUltraListControl
         ' row.
         If e.Type.Name = "UltraGridRow" AndAlso Me.grdData.Selected.Rows.Count > 0 Then
             ' This is Nothing when the dashboard has no "Contact Details" panel.
-            Dim CDp As ContactDetails = CType(MyBase.ParentPanel.HostDashboard.CellPanel("Contact Details"), ContactDetails)
+            Dim CDp As ContactDetails = TryCast(MyBase.ParentPanel.HostDashboard.CellPanel("Contact Details")?.DisplayStyle, ContactDetails)
             If CDp IsNot Nothing Then
                 ' Only direct subclasses of AdvancedQueryInfo take this path. Their rows are
                 ' DataRows whose first column holds the contact Guid.

@@ -65,9 +65,9 @@ Public Class ActivityInfo
                         ' The custom option only changes the first-instance restriction, FirstOnly
                         ' instead of FirstOnlyIfScheduler; the sort and filters stay the same.
                         If CheckCustomOption("Wellspring") = True Then
-                            actList = ACTApp.Activities.GetTaskListItems(New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.Priority), ComponentModel.ListSortDirection.Ascending), FilterCriteria, DateTime.Parse(DateFrom), DateTime.Parse(DateTo), FirstInstanceRestriction.FirstOnly, False)
+                            actList = ACTApp.Activities.GetTaskListItems(New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.Priority), System.ComponentModel.ListSortDirection.Ascending), FilterCriteria, DateTime.Parse(DateFrom), DateTime.Parse(DateTo), FirstInstanceRestriction.FirstOnly, False)
                         Else
-                            actList = ACTApp.Activities.GetTaskListItems(New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.Priority), ComponentModel.ListSortDirection.Ascending), FilterCriteria, DateTime.Parse(DateFrom), DateTime.Parse(DateTo), FirstInstanceRestriction.FirstOnlyIfScheduler, False)
+                            actList = ACTApp.Activities.GetTaskListItems(New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.Priority), System.ComponentModel.ListSortDirection.Ascending), FilterCriteria, DateTime.Parse(DateFrom), DateTime.Parse(DateTo), FirstInstanceRestriction.FirstOnlyIfScheduler, False)
                         End If
                     Catch ex As SqlException
                         ' A timeout is reported to the user and ends retrieval with Nothing. Any
@@ -84,7 +84,7 @@ Public Class ActivityInfo
                 Else  'There is a Group
                     ' With a group the list is sorted by priority descending, while the ungrouped
                     ' task list above sorts ascending.
-                    Dim activitySortCriteria As New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.Priority), ComponentModel.ListSortDirection.Descending)
+                    Dim activitySortCriteria As New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.Priority), System.ComponentModel.ListSortDirection.Descending)
 
                     Try
                         ' True asks for activities attached to the group itself; False asks for

@@ -206,7 +206,7 @@ Public Class CompanyQueryInfo
     Public Overrides Property Components() As System.Collections.ICollection
         Get
             If Not _Components Is Nothing Then
-                Return DirectCast(_Components, Collections.ICollection)
+                Return DirectCast(_Components, System.Collections.ICollection)
             End If
             onRetrieveDataBegin(Me, New EventArgs)
 

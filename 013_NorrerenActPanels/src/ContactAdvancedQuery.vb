@@ -82,7 +82,7 @@ Public Class ContactAdvancedQuery
     ''' call would add the same queries again.
     ''' </summary>
     Public Overrides Sub LoadQueries()
-        QueryEngine.BaseQueries.Clear()
+        Globals.QueryEngine.BaseQueries.Clear()
 
         ' {0} stands for the IN list of contact IDs. The left outer join keeps contacts that have
         ' no company.
@@ -98,7 +98,7 @@ Public Class ContactAdvancedQuery
         ' columns in DefaultFields ask for. ReturnSQL is empty here, unlike the main ReturnSQL.
         Dim bq As New Norreren.QueryFramework.BaseQuery With {.Name = "Contacts with Relationships", .Description = "Allows you to query the relationships between Contact records.", .ReturnEntity = BaseTable, .ReturnSQL = "", .QuerySQL = relquery}
 
-        QueryEngine.BaseQueries.Add(bq)
+        Globals.QueryEngine.BaseQueries.Add(bq)
     End Sub
 
     ''' <summary>
@@ -107,7 +107,7 @@ Public Class ContactAdvancedQuery
     Private Function GetFD(ByVal DisplayName As String) As DBFieldDescriptor
         Dim fds As ContactFieldDescriptor() = ACTApp.Contacts.GetContactFieldDescriptors
         For Each fd In fds
-            If DirectCast(fd, MemberDescriptor).DisplayName = DisplayName Then
+            If DirectCast(fd, System.ComponentModel.MemberDescriptor).DisplayName = DisplayName Then
                 Return fd
             End If
         Next

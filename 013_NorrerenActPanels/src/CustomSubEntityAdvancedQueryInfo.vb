@@ -69,7 +69,7 @@ Public Class CustomSubEntityAdvancedQueryInfo
     End Property
     Public Overrides ReadOnly Property ComponentType() As Norreren.Globals.ComponentTypes
         Get
-            Return Framework.Globals.ComponentTypes.CustomSubEntityAdvancedQuery
+            Return Globals.ComponentTypes.CustomSubEntityAdvancedQuery
         End Get
     End Property
     Public Overrides ReadOnly Property IsAllowed() As Boolean

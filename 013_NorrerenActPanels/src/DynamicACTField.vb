@@ -19,7 +19,7 @@ Public Class DynamicACTField
         Me.New(FieldDescriptor, Table, Name, DisplayName, ValueMethod, False, False, IField.DataTypes.Text)
     End Sub
 
-    Public Sub New(ByVal FieldDescriptor As Act.Framework.ComponentModel.DBFieldDescriptor, ByVal Table As Globals.ComponentTypes, ByVal Name As String, ByVal DisplayName As String, ByVal ValueMethod As dValue, ByVal IsDate As Boolean, ByVal IsNumeric As Boolean, ByVal DataType As IField.DataTypes)
+    Public Sub New(ByVal FieldDescriptor As Act.Framework.ComponentModel.DBFieldDescriptor, ByVal Table As Globals.ComponentTypes, ByVal Name As String, ByVal DisplayName As String, ByVal ValueMethod As dValue, Optional ByVal IsDate As Boolean = False, Optional ByVal IsNumeric As Boolean = False, Optional ByVal DataType As IField.DataTypes = IField.DataTypes.Text)
         MyBase.New(FieldDescriptor, Table, ACTField.Type.Dynamic, Table.ToString())
         _Name = Name
         _DisplayName = DisplayName

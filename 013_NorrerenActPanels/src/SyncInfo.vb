@@ -142,7 +142,7 @@ Public Class SyncInfo
                 ' Kept in _Components until the setter replaces it. Setting Nothing makes the next
                 ' get reload from the synchronization manager.
                 Dim subDBs() As SyncDB = Globals.ACTApp.SynchronizationManager.GetAllSubDBs
-                _Components.AddRange(subDBs)
+                CType(_Components, ArrayList).AddRange(subDBs)
                 onRetrieveDataComplete(Me, New EventArgs)
                 Return _Components
             Else

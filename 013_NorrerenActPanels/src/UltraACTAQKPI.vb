@@ -71,7 +71,7 @@ Public Class UltraACTAQKPI
 #Region "Grid Columns"
 
     Private Function IsField1DateField() As Boolean
-        If (Field1.DataType = Norreren.QueryFramework.IField.DataTypes.Date OrElse Field1.DataType = Norreren.QueryFramework.IField.DataTypes.DateTime OrElse Field1.DataType = Norreren.QueryFramework.IField.DataTypes.Time) Then
+        If (Field1.DataType = Norreren.IField.DataTypes.Date OrElse Field1.DataType = Norreren.IField.DataTypes.DateTime OrElse Field1.DataType = Norreren.IField.DataTypes.Time) Then
             Return True
         End If
     End Function
@@ -396,7 +396,7 @@ Public Class UltraACTAQKPI
 
                 Else
                     If Me.FunctionType() = "Count" Then
-                        blv.GetItemProperties(Nothing).Add(New Field(New CustomNumberField(dc.ColumnName, Norreren.QueryFramework.IField.DataTypes.Numeric), "", Nothing))
+                        blv.GetItemProperties(Nothing).Add(New Field(New CustomNumberField(dc.ColumnName, Norreren.IField.DataTypes.Numeric), "", Nothing))
                     Else
                         Dim fldField As IField = Me.Columns(MyBase.NumKPIFields).Field
                         blv.GetItemProperties(Nothing).Add(New Field(New CustomNumberField(dc.ColumnName, fldField.DataType), "", Nothing))
@@ -484,7 +484,7 @@ Public Class UltraACTAQKPI
 
         For Each dr As DataRow In DataTable.Rows
             Dim strField1 As String = GetValue(dr, 0)
-            If Field1.DataType = Norreren.QueryFramework.IField.DataTypes.Date OrElse Field1.DataType = Norreren.QueryFramework.IField.DataTypes.DateTime Then
+            If Field1.DataType = Norreren.IField.DataTypes.Date OrElse Field1.DataType = Norreren.IField.DataTypes.DateTime Then
                 If Not strField1 = "Blank" Then
                     ' Parsed as UTC and shifted to local time, then stored back as text. Grouping
                     ' and ordering therefore use that textual form, not the date.
@@ -601,7 +601,7 @@ Public Class UltraACTAQKPI
         Dim strField1Item As String = GroupByFields(0).DisplayName
         Dim strField1Value As String = CStr(rw.Cells(0).Value)
         ' Yes/No captions are turned into Boolean text for the query value.
-        If GroupByFields(0).DataType = Norreren.QueryFramework.IField.DataTypes.YesNo Then
+        If GroupByFields(0).DataType = Norreren.IField.DataTypes.YesNo Then
             If strField1Value = "Yes" Then
                 strField1Value = CStr(True)
             ElseIf strField1Value = "No" Then

@@ -1,5 +1,5 @@
 Public Class UpdateFields
-	Inherits TeldaFen.BaseDialog
+	Inherits Norreren.BaseDialog
 
 	Private _Objects As ArrayList
 	Property Objects() As ArrayList

@@ -135,7 +135,7 @@ Public Class UserInfo
                 ' Cached in _Components until the setter replaces it. Setting Nothing makes the
                 ' next get reload the users.
                 Dim users() As User = Globals.ACTApp.Users.Users
-                _Components.AddRange(users)
+                CType(_Components, ArrayList).AddRange(users)
 
                 onRetrieveDataComplete(Me, New EventArgs)
                 Return _Components
