@@ -514,7 +514,7 @@ Public Class ACTComponentController
 
         If Not (Relationship Is Nothing) Then
             ' The child field's value is the target entity's id as a string.
-            Dim EntityID As String = CType(Relationship.ChildTableField.FieldDescriptor.FieldDescriptor, Act.Framework.ComponentModel.DBFieldDescriptor).GetValue(Component)
+            Dim EntityID As String = CType(CType(Relationship.ChildTableField.FieldDescriptor, ACTFieldDescriptor).FieldDescriptor, Act.Framework.ComponentModel.DBFieldDescriptor).GetValue(Component)
             If Not EntityID Is Nothing Then
                 Try
                     ' TableName must name a table registered in Designer.CTM.CustomTables. The
@@ -1608,8 +1608,8 @@ Public Class ACTComponentController
     Public Shared Function GetCustomSubEntityFields(ByVal Relationship As Relationship, ByVal Entity As ACTEntity) As ArrayList
         Dim fl As New ArrayList
         If Not (Entity Is Nothing) Then
-            Dim FieldDescriptorList As List(Of Field) = Entity.FieldDescriptors
-            For Each f As Field In FieldDescriptorList
+            Dim FieldDescriptorList As List(Of TeldaFen.Field) = Entity.FieldDescriptors
+            For Each f As TeldaFen.Field In FieldDescriptorList
                 ' Exact type check: only ACTFieldDescriptor-wrapped fields become
                 ' CustomSubEntity fields. The Tag set here is what GetSubComponent reads back
                 ' as the Relationship.

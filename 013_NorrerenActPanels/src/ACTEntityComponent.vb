@@ -264,10 +264,10 @@ Public MustInherit Class ACTEntityComponent
     Public Overridable ReadOnly Property Group() As Act.Framework.Groups.Group
         Get
             If GroupID <> "" Then
-                If Norreren.Globals.ACTApp.Groups.GetGroupsByID(, _
+                If Globals.ACTApp.Groups.GetGroupsByID(, _
                     New Guid() {New Guid(GroupID)}).Count > 0 Then
 
-                    Return Norreren.Globals.ACTApp.Groups.GetGroupsByID(, _
+                    Return Globals.ACTApp.Groups.GetGroupsByID(, _
                     New Guid() {New Guid(GroupID)})(0)
                 Else
                     Return Nothing

@@ -586,7 +586,7 @@ Public Class CustomSubEntityAdvancedQueryInfo
         Next
         Dim Merger = New TeldaFen.MergeToWord(Globals.Designer)
         ' This is the same merger call as SendEmail; only the merge type differs.
-        Merger.MergeToWord(CS, CustomTable, "", TeldaFen.MergeToWord.MergeTypes.MergeToWord)
+        Merger.BeginMerge(CS, CustomTable, "", TeldaFen.MergeToWord.MergeTypes.Word)
     End Sub
     Private Sub SendEmail(sender As Object, e As RightClickAction.RightClickActionEventArgs)
         Dim IDs As List(Of Guid) = GetSelectedRecordIDs(e.SelectedObjects)
@@ -596,7 +596,7 @@ Public Class CustomSubEntityAdvancedQueryInfo
             CS.Add(c)
         Next
         Dim Merger = New TeldaFen.MergeToWord(Globals.Designer)
-        Merger.MergeToWord(CS, CustomTable, "", TeldaFen.MergeToWord.MergeTypes.SendEmail)
+        Merger.BeginMerge(CS, CustomTable, "", TeldaFen.MergeToWord.MergeTypes.Email)
     End Sub
     Private Sub ReplaceFieldValues(sender As Object, e As RightClickAction.RightClickActionEventArgs)
         Dim IDs As List(Of Guid) = GetSelectedRecordIDs(e.SelectedObjects)
