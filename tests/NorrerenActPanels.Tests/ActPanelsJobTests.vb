@@ -34,4 +34,97 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
+    Private Shared Function Panel(ByVal Component As IDataComponent, ByVal Style As BaseDisplayStyle) As TestACTPanel
+        Dim p As New TestACTPanel
+        p.Component = Component
+        p.DisplayStyle = Style
+        p.RefreshPastLicenceCheck()
+        Return p
+    End Function
+
+    Private Shared Function FirstGroup() As Act.Framework.Groups.Group
+        Return ActSetup.Framework.Groups.GetGroups(Nothing)(0)
+    End Function
+
+    <Fact>
+    Public Sub Job1_Components_GetTheirSampleRecords_AndTheUserListShowsThemInListAndGraph()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim p As New TestACTPanel
+                                   p.Component = New ContactByGroupInfo With {.GroupID = FirstGroup().ID.ToString}
+                                   p.RefreshDataPastLicenceCheck()
+                                   Assert.Equal(FirstGroup().GetContacts(Nothing).Count, p.Data.Count)
+                                   p.Component = New CompanyInfo
+                                   p.RefreshDataPastLicenceCheck()
+                                   Assert.Equal(ActSetup.Framework.Companies.GetCompanies(Nothing).Count, p.Data.Count)
+
+                                   For Each Style As BaseDisplayStyle In {New ACTUltraListControl, CType(New ACTGraphControl, BaseDisplayStyle)}
+                                       Dim u As TestACTPanel = Panel(New UserInfo, Style)
+                                       Assert.Same(Style, u.DisplayStyle)
+                                       Assert.Equal(ActSetup.Framework.Users.Users.Length, u.Data.Count)
+                                   Next
+                               End Sub)
+    End Sub
+
+    ''' <summary>Activities dated by their start time.</summary>
+    Private Class ActivitiesByStart
+        Inherits ActivityInfo
+        Public Overrides ReadOnly Property DateField() As ACTField
+            Get
+                Return New ACTField(ActSetup.Framework.Activities.GetFieldDescriptor("Start Time"), Norreren.Globals.ComponentTypes.Activity)
+            End Get
+        End Property
+    End Class
+
+    <Fact>
+    Public Sub Job2_CalendarStyle_BoldsTheDaysThatHoldActivities_AndListsADay()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Activities = ActSetup.Framework.Activities.GetActivities(Nothing, Nothing)
+                                   Dim p As TestACTPanel = Panel(New ActivitiesByStart With {.Components = Activities}, New Calendar)
+                                   Assert.IsType(Of Calendar)(p.DisplayStyle)
+                                   Dim Month As MonthCalendar = p.DisplayStyle.Controls.OfType(Of MonthCalendar).Single()
+                                   Dim Expected = Activities.Cast(Of Act.Framework.Activities.Activity).Select(Function(a) a.StartTime.Date).Distinct().OrderBy(Function(d) d).ToList()
+                                   Assert.Equal(Expected, Month.BoldedDates.OrderBy(Function(d) d))
+
+                                   Dim Day As Date = Expected.First()
+                                   Month.SetDate(Day)
+                                   Dim List As ListBox = p.DisplayStyle.Controls.OfType(Of ListBox).Single()
+                                   Assert.Equal(Activities.Cast(Of Act.Framework.Activities.Activity).Count(Function(a) a.StartTime.Date = Day), List.Items.Count)
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Job3_HeaderButtons_GroupAndDisplayPreferences_NoUserChoiceOutsideTheManagerEdition()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Using f As New Form
+                                       Dim p As New TestACTPanel
+                                       f.Controls.Add(p)
+                                       p.Component = New ActivityInfo
+                                       Dim Names = p.Controls.Find("SelectGroup", True).Concat(p.Controls.Find("QuickPreferences", True)).Select(Function(c) c.Name).ToList()
+                                       Assert.Equal({"SelectGroup", "QuickPreferences"}, Names)
+                                       Assert.Empty(p.Controls.Find("SelectUser", True))
+
+                                       ' A component whose name holds "Company" gets no user or group choice.
+                                       p.Component = New CompanyInfo
+                                       Assert.Empty(p.Controls.Find("SelectGroup", True))
+                                   End Using
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Job4_RightClick_GoToCompany_ShowsTheCompanyInAct()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim c As New CompanyInfo
+                                   Dim Company = ActSetup.Framework.Companies.GetCompanies(Nothing)(1)
+                                   Dim Actions = c.RightClickActions(Nothing)
+                                   Assert.Equal({"Delete Company", "Go To Company"}, Actions.Select(Function(a) a.Name))
+                                   Dim Selected As New ArrayList From {New ListViewItem With {.Tag = Company}}
+                                   Actions(1).Handler.Invoke(Me, New RightClickAction.RightClickActionEventArgs("Go To Company", Selected))
+                                   Assert.Equal(Company.ID, ActSetup.App.ApplicationState.CurrentCompany.ID)
+                               End Sub)
+    End Sub
+
 End Class

@@ -105,4 +105,8 @@ Public Class TestACTPanel
         RefreshDisplay()
     End Sub
 
+    Public Sub RefreshDataPastLicenceCheck()
+        RefreshData()
+    End Sub
+
 End Class
