@@ -66,16 +66,6 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
-    ''' <summary>Activities dated by their start time.</summary>
-    Private Class ActivitiesByStart
-        Inherits ActivityInfo
-        Public Overrides ReadOnly Property DateField() As ACTField
-            Get
-                Return New ACTField(ActSetup.Framework.Activities.GetFieldDescriptor("Start Time"), Norreren.Globals.ComponentTypes.Activity)
-            End Get
-        End Property
-    End Class
-
     <Fact>
     Public Sub Job2_CalendarStyle_BoldsTheDaysThatHoldActivities_AndListsADay()
         ActSetup.EnsureInstalled()

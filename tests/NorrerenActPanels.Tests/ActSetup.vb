@@ -110,3 +110,13 @@ Public Class TestACTPanel
     End Sub
 
 End Class
+
+''' <summary>Activities dated by their start time.</summary>
+Public Class ActivitiesByStart
+    Inherits ActivityInfo
+    Public Overrides ReadOnly Property DateField() As ACTField
+        Get
+            Return New ACTField(ActSetup.Framework.Activities.GetFieldDescriptor("Start Time"), Norreren.Globals.ComponentTypes.Activity)
+        End Get
+    End Property
+End Class

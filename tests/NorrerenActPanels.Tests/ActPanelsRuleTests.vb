@@ -1,0 +1,97 @@
+''' <summary>
+''' The rules the plug-in's jobs rest on: date ranges, the user and group filters, KPI counts and the
+''' save and load of a component's properties.
+''' </summary>
+Public Class ActPanelsRuleTests
+
+    <Fact>
+    Public Sub DateRange_DefaultsAreRelative_AndTheHeaderShowsTheResolvedRange()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim c As New ActivityInfo
+                                   Assert.Equal("Last 30 Days", c.DateFrom(False))
+                                   Assert.Equal("Next 30 Days", c.DateTo(False))
+                                   Assert.Equal(Today.AddDays(-30), CDate(c.DateFrom).Date)
+                                   Assert.Equal(Today.AddDays(30), CDate(c.DateTo).Date)
+
+                                   c.DateFrom = "12/01/2026"
+                                   Dim Dated As New ActivitiesByStart With {.DateFrom = c.DateFrom(False), .Components = ActSetup.Framework.Activities.GetActivities(Nothing, Nothing)}
+                                   Using f As New Form
+                                       Dim p As New TestACTPanel
+                                       f.Controls.Add(p)
+                                       f.Show()
+                                       p.Component = Dated
+                                       p.DisplayStyle = New Calendar
+                                       p.RefreshPastLicenceCheck()
+                                       Assert.Equal(New Date(2026, 12, 1).ToShortDateString & " - " & Today.AddDays(30).ToShortDateString, p.RightHeaderText)
+                                   End Using
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub UserFilter_OutsideTheManagerEdition_IsAlwaysTheCurrentUser()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim c As New ActivityInfo
+                                   c.UserNames = {"Someone Else", "Nobody"}
+                                   Assert.Equal({ActSetup.Framework.CurrentUser.DisplayName}, c.UserNames)
+                                   Assert.Equal(ActSetup.Framework.CurrentUser.ID, c.Users.Single().ID)
+                                   Assert.True(c.IsUserInList(ActSetup.Framework.CurrentUser.DisplayName))
+                                   Assert.False(c.IsUserInList("Someone Else"))
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub GroupFilter_ContactsByGroup_FollowsTheChosenGroup()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim c As New ContactByGroupInfo
+                                   Assert.Null(c.Group)
+                                   For Each g As Act.Framework.Groups.Group In ActSetup.Framework.Groups.GetGroups(Nothing)
+                                       c.GroupID = g.ID.ToString
+                                       Assert.Equal(g.ID, c.Group.ID)
+                                       Dim Expected = g.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).Select(Function(x) x.ID).OrderBy(Function(x) x)
+                                       Assert.Equal(Expected, c.Components.Cast(Of Act.Framework.Contacts.Contact).Select(Function(x) x.ID).OrderBy(Function(x) x))
+                                   Next
+                                   c.GroupID = Guid.NewGuid().ToString
+                                   Assert.Null(c.Group)
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Kpi_HistoryCounts_ArePerRecordManager_ForEachHistoryType()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Histories = ActSetup.Framework.Histories.GetHistories(CType(Nothing, Act.Shared.Collections.SortCriteria()), CType(Nothing, Act.Framework.IFilterCriteria()))
+                                   Dim c As New HistoryInfo With {.Components = Histories}
+                                   Dim Me1 As String = ActSetup.Framework.CurrentUser.DisplayName
+                                   For Each k As KPI In c.KPIs
+                                       Dim TypeName As String = k.Name.Substring(2)
+                                       Dim Result = k.Handler.Invoke(Me, New KPI.KPIEventHandlerEventArgs(k.Name, New ArrayList(Histories), Nothing)).KPIValue
+                                       Dim Expected As Integer = Histories.Cast(Of Act.Framework.Histories.History).Count(Function(h) h.HistoryType IsNot Nothing AndAlso h.HistoryType.Name = TypeName AndAlso h.ManageUserName = Me1)
+                                       Assert.Equal(CDbl(Expected), Result(Me1))
+                                   Next
+                                   Assert.Contains(c.KPIs, Function(k) Histories.Cast(Of Act.Framework.Histories.History).Any(Function(h) h.HistoryType IsNot Nothing AndAlso "# " & h.HistoryType.Name = k.Name))
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Properties_SavedAndLoaded_KeepTheRangeTextAndTheGroup()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Group = ActSetup.Framework.Groups.GetGroups(Nothing)(1)
+                                   Dim c As New ActivityInfo
+                                   c.DateFrom = "Last Week"
+                                   c.DateTo = "12/31/2026"
+                                   c.GroupID = Group.ID.ToString
+                                   Dim Copy As ActivityInfo = CType(c.Clone(), ActivityInfo)
+                                   Assert.Equal("Last Week", Copy.DateFrom(False))
+                                   Assert.Equal("12/31/2026", Copy.DateTo(False))
+                                   Assert.Equal(Group.ID, Copy.Group.ID)
+
+                                   Dim q As New CustomOLEDBInfo With {.SQL = "SELECT NAME FROM CONTACT WHERE CITY = 'Leeds'"}
+                                   Assert.Equal(q.SQL, CType(q.Clone(), CustomOLEDBInfo).SQL)
+                               End Sub)
+    End Sub
+
+End Class
