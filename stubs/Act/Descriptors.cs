@@ -4,6 +4,7 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
+using System.Linq;
 
 namespace Act.Framework.Database
 {
@@ -12,7 +13,9 @@ namespace Act.Framework.Database
         Character, Memo, Date, DateTime, Time, Boolean, Long, Double, Decimal, Money, Currency, Number, Percent,
         Phone, Email, URL, Url, Initials, User, Annual, YesNo, Picture, TrackedDateTime, Guid, Uniqueidentifier,
         Address, Contact, Company, Group, Opportunity, Byte, Short, Integer, Float, Character_Fixed,
-        ACTURL, AutoLookup, Flag, Numeric, TrackedCharacter, String, Enum, ACTMemo, Note, ExchangeID, ACTImage
+        ACTURL, AutoLookup, Flag, Numeric, TrackedCharacter, String, Enum, Binary, ACTMemo, Note, ExchangeID, ACTImage,
+        LongString, Object, LargeNumeric, Unknown, DateTime5, AutoIncrement, Int1, Int2, Int4, Rating, Char, Lookup, Calendar, TimeLess,
+        Blob, BlobLoc, CheckBox, TimeSpan
     }
 
     /// <summary>One column of a record table; a PropertyDescriptor so lists can bind to it. A descriptor made with
@@ -141,14 +144,14 @@ namespace Act.Framework.Database
         public override int GetHashCode() { return Column != null ? Column.GetHashCode() : base.GetHashCode(); }
     }
 
-    public partial class FieldDescriptorCollection : List<FieldDescriptor>
+    public partial class FieldDescriptorCollection : Act.Shared.Collections.DataList.DataDescriptorCollection
     {
         public FieldDescriptorCollection() { }
         public FieldDescriptorCollection(IEnumerable<FieldDescriptor> items) : base(items) { }
 
         public FieldDescriptor this[string name]
         {
-            get { return Find(f => Act.Framework.MutableEntities.MutableEntityManager.Matches(f, name)); }
+            get { return this.OfType<FieldDescriptor>().FirstOrDefault(f => Act.Framework.MutableEntities.MutableEntityManager.Matches(f, name)); }
         }
     }
 }
@@ -257,7 +260,7 @@ namespace Act.Framework.CustomEntities
 
 namespace Act.Framework.Histories
 {
-    public enum HistoryField { ID, Regarding, Details, StartTime, EndTime, OccurDate, Duration, Type, ManageUserName, ManageUserID, CreateDate, EditDate }
+    public enum HistoryField { ID, Regarding, Details, StartTime, EndTime, OccurDate, CompletedDate, Duration, Type, ManageUserName, ManageUserID, CreateDate, EditDate }
 }
 
 namespace Act.Framework.Notes
@@ -267,7 +270,7 @@ namespace Act.Framework.Notes
 
 namespace Act.Framework.Activities
 {
-    public enum ActivityField { ID, Regarding, StartTime, StartDate, EndTime, Duration, ActivityType, Type, Priority, IsCleared, Timeless, ScheduledByID, ScheduledBy, Location, Details }
+    public enum ActivityField { ID, Regarding, StartTime, StartDate, EndTime, Duration, ActivityType, ActivityTypeId, Type, Priority, IsCleared, Timeless, ScheduledByID, ScheduledBy, Location, Details }
 }
 
 namespace Act.Framework
@@ -280,6 +283,7 @@ namespace Act.Framework
             switch (f)
             {
                 case Act.Framework.Histories.HistoryField.Type: return "HistoryTypeID";
+                case Act.Framework.Histories.HistoryField.CompletedDate: return "StartTime";
                 case Act.Framework.Histories.HistoryField.ManageUserName: return "RECORDMANAGER";
                 case Act.Framework.Histories.HistoryField.CreateDate: return "CREATEDATE";
                 case Act.Framework.Histories.HistoryField.EditDate: return "EDITDATE";
@@ -304,7 +308,8 @@ namespace Act.Framework
             switch (f)
             {
                 case Act.Framework.Activities.ActivityField.StartDate: return "StartTime";
-                case Act.Framework.Activities.ActivityField.Type: return "ActivityType";
+                case Act.Framework.Activities.ActivityField.Type:
+                case Act.Framework.Activities.ActivityField.ActivityTypeId: return "ActivityType";
                 case Act.Framework.Activities.ActivityField.IsCleared: return "Cleared";
                 case Act.Framework.Activities.ActivityField.ScheduledByID:
                 case Act.Framework.Activities.ActivityField.ScheduledBy: return "RECORDMANAGER";

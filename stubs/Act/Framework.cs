@@ -8,26 +8,14 @@ using Act.Framework.Database;
 
 namespace Act.Framework
 {
-    public enum DatabaseLockReason { SynchronousOperation, SaveActDatabase, Backup, Restore, Maintenance, SchemaChange, CustomTool, Design, Import }
+    public enum DatabaseLockReason { SynchronousOperation, SaveActDatabase, Backup, Restore, Maintenance, SchemaChange, CustomTool, Design, Explicit, Import, Administration, ReImportSchema }
 
-    public partial class ActFramework : IDisposable
+    public partial class ActFramework
     {
         internal ActStore Store;
         private Act.Framework.Users.User _currentUser;
 
         public ActFramework() { }
-
-        public event EventHandler AfterLogon;
-        public event EventHandler BeforeLogoff;
-        public event EventHandler DatabaseLoggedOff;
-
-        /// <summary>Raised after a record is created, updated or deleted (the string says which).</summary>
-        internal event Action<Act.Framework.MutableEntities.MutableEntity, string> RecordChanged;
-
-        internal void RaiseRecordChanged(Act.Framework.MutableEntities.MutableEntity e, string how)
-        {
-            RecordChanged?.Invoke(e, how);
-        }
 
         public bool IsLoggedOn { get { return Store != null; } }
         public string DatabaseName { get { return Store == null ? null : Path.GetFileNameWithoutExtension(Store.FilePath); } }
@@ -89,6 +77,8 @@ namespace Act.Framework
                         store.AddColumn(table[0], names[0], names[1], nameAndType.Length > 1 ? Type.GetType("System." + nameAndType[1]) : typeof(string));
                 }
             }
+            DataColumn fullName = store.Table("Contact").Columns["NAME"];
+            if (fullName.ExtendedProperties["Alias"] == null) fullName.ExtendedProperties["Alias"] = "FULLNAME";
             Store = store;
             Contacts = new Act.Framework.Contacts.ContactManager(this);
             Companies = new Act.Framework.Companies.CompanyManager(this);
@@ -108,6 +98,7 @@ namespace Act.Framework
             Fields = new FieldManager(this);
             SessionManager = new Act.Framework.Security.SessionManager(this);
 
+            RememberLogon(userName, password);
             Act.Framework.Users.User user = Users.GetUser(userName);
             if (user == null && Users.GetAllUsers().Length == 0)
             {
@@ -124,20 +115,15 @@ namespace Act.Framework
                 throw new InvalidLogonException("The user name or password is not valid for " + databaseFile + ".");
             }
             _currentUser = user;
-            AfterLogon?.Invoke(this, EventArgs.Empty);
         }
 
         public void LogOff()
         {
             if (!IsLoggedOn) return;
-            BeforeLogoff?.Invoke(this, EventArgs.Empty);
             Store.Save();
             Store = null;
             _currentUser = null;
-            DatabaseLoggedOff?.Invoke(this, EventArgs.Empty);
         }
-
-        public void Dispose() { LogOff(); }
     }
 
     public partial class InvalidLogonException : Exception
