@@ -11,7 +11,13 @@ namespace Infragistics.Documents.Graphics
     /// <summary>Draws report pages on a System.Drawing surface, in points.</summary>
     public partial class Graphics
     {
-        public Graphics(SD.Graphics g) { Native = g; g.PageUnit = SD.GraphicsUnit.Point; }
+        /// <summary>Draws in points: the surface is set to device pixels and scaled by its resolution.</summary>
+        public Graphics(SD.Graphics g)
+        {
+            Native = g;
+            g.PageUnit = SD.GraphicsUnit.Pixel;
+            g.ScaleTransform(g.DpiX / 72f, g.DpiY / 72f);
+        }
         public SD.Graphics Native { get; private set; }
         public void Scale(float sx, float sy) { Native.ScaleTransform(sx, sy); }
         public void Translate(float dx, float dy) { Native.TranslateTransform(dx, dy); }
@@ -144,7 +150,7 @@ namespace Infragistics.Documents.Report
         {
             get
             {
-                if (_g == null) { _bmp = new SD.Bitmap(1, 1); _g = SD.Graphics.FromImage(_bmp); _g.PageUnit = SD.GraphicsUnit.Point; }
+                if (_g == null) { _bmp = new SD.Bitmap(1, 1); _g = SD.Graphics.FromImage(_bmp); _g.PageUnit = SD.GraphicsUnit.Pixel; }
                 return _g;
             }
         }
@@ -153,8 +159,12 @@ namespace Infragistics.Documents.Report
             lock (typeof(TextMeasure))
             {
                 if (string.IsNullOrEmpty(s)) return new SD.SizeF(0, f.SizeInPoints * 1.2f);
-                var sz = width > 0 ? G.MeasureString(s, f, new SD.SizeF(width, 100000f)) : G.MeasureString(s, f);
-                return new SD.SizeF(sz.Width, Math.Max(sz.Height, f.SizeInPoints * 1.2f));
+                // A font sized in pixels, measured in pixels, gives sizes in points whatever the resolution.
+                using (var pf = new SD.Font(f.FontFamily, f.SizeInPoints, f.Style, SD.GraphicsUnit.Pixel))
+                {
+                    var sz = width > 0 ? G.MeasureString(s, pf, new SD.SizeF(width, 100000f)) : G.MeasureString(s, pf);
+                    return new SD.SizeF(sz.Width, Math.Max(sz.Height, f.SizeInPoints * 1.2f));
+                }
             }
         }
     }
@@ -228,7 +238,7 @@ namespace Infragistics.Documents.Report
                 if (Header != null) Header.Draw(p, left, m.Top, width);
                 if (Footer != null && (Footer.Repeat || i == pages.Count - 1)) Footer.Draw(p, left, ph - m.Bottom - footerH, width);
                 if (PageNumbering != null && !string.IsNullOrEmpty(PageNumbering.Template) && !(PageNumbering.SkipFirst && i == first))
-                    p.Numbering = new PendingNumber(PageNumbering, i + 1, left, m.Top, width, ph - m.Top - m.Bottom);
+                    p.Numbering = new PendingNumber(PageNumbering, i + 1, left, width, ph);
             }
         }
     }
@@ -302,15 +312,16 @@ namespace Infragistics.Documents.Report
 
     internal sealed class PendingNumber
     {
-        private readonly PageNumbering _n; private readonly int _page; private readonly float _l, _t, _w, _h;
-        internal PendingNumber(PageNumbering n, int page, float l, float t, float w, float h) { _n = n; _page = page; _l = l; _t = t; _w = w; _h = h; }
+        private readonly PageNumbering _n; private readonly int _page; private readonly float _l, _w, _h;
+        /// <summary>A page number placed across the page's width between the margins, and vertically on the whole page, then moved by the offsets.</summary>
+        internal PendingNumber(PageNumbering n, int page, float l, float w, float pageHeight) { _n = n; _page = page; _l = l; _w = w; _h = pageHeight; }
         internal DrawText Make(int total)
         {
             string s = _n.Template.Replace("[Page #]", _page.ToString()).Replace("[TotalPages]", total.ToString());
             var f = _n.Style.Font.Native;
             var sz = TextMeasure.Text(s, f, 0);
-            float y = _n.Alignment.Vertical == Alignment.Bottom ? _t + _h - sz.Height : _n.Alignment.Vertical == Alignment.Middle ? _t + (_h - sz.Height) / 2 : _t;
-            return new DrawText(_l + _n.OffsetX, y + _n.OffsetY + 36, _w, sz.Height, s, f, _n.Style.Brush.Color, _n.Alignment.Horizontal, false);
+            float y = _n.Alignment.Vertical == Alignment.Bottom ? _h - sz.Height : _n.Alignment.Vertical == Alignment.Middle ? (_h - sz.Height) / 2 : 0;
+            return new DrawText(_l + _n.OffsetX, y + _n.OffsetY, _w, sz.Height, s, f, _n.Style.Brush.Color, _n.Alignment.Horizontal, false);
         }
     }
 
@@ -336,6 +347,7 @@ namespace Infragistics.Documents.Report
                 for (int i = 0; i < cells.Count && i < ws.Count; i++) h = Math.Max(h, TextMeasure.Text(cells[i], f, Math.Max(1, ws[i] - 2 * pad)).Height);
                 return h + 2 * pad;
             };
+            Func<GridLine, float> lineH = l => l.Span ? TextMeasure.Text(l.Cells.Count > 0 ? l.Cells[0] : "", l.Bold ? HeaderFont : Font, Math.Max(1, Sum(ws) - 2 * pad - l.Indent)).Height + 2 * pad : rowH(l.Cells, l.Bold ? HeaderFont : Font);
             float hh = rowH(Headers, HeaderFont);
             Action<ProjectionPage> header = null;
             float yy = y;
@@ -351,7 +363,7 @@ namespace Infragistics.Documents.Report
             header(page);
             foreach (var line in Lines)
             {
-                float h = rowH(line.Cells, line.Bold ? HeaderFont : Font);
+                float h = lineH(line);
                 if (yy + h > bottom)
                 {
                     newPage();
