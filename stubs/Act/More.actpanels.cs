@@ -1,6 +1,7 @@
-// Stand-in for the Act! members the Dash plug-in (013) calls beyond the rest of this folder: activity
-// resources and accessors, SQL-text filters, record managers, sync expiry, the schema version,
-// lookup columns by table and column name, process stages, the contact view and a blank layout entry.
+// Stand-in for the Act! members the Dash plug-in (013) calls beyond the rest of this folder: timeless
+// activities, SQL-text filters, last logon dates, the entity a custom entity manager holds, parent entity
+// kinds, process stages, record managers of opportunities, decimal precision, the contact view and a blank
+// layout entry.
 using System;
 using System.Collections;
 using System.Collections.Generic;
