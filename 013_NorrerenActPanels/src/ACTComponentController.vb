@@ -48,7 +48,7 @@ Public Class ACTComponentController
                 If Component.GetType Is GetType(Act.Framework.Activities.Activity) Then
                     Me.Hash = Component.activityid.ToString & ParentType.ToString & SubType.ToString & TableName.ToString & "(none)"
                 ElseIf Component.GetType Is GetType(Act.Framework.Synchronization.SyncDB) Then
-                    Me.Hash = CType(Component, SyncDB).SyncDBID & ParentType.ToString & SubType.ToString & TableName.ToString & "(none)"
+                    Me.Hash = CType(Component, SyncDB).SyncDBID.ToString & ParentType.ToString & SubType.ToString & TableName.ToString & "(none)"
                 Else
                     Me.Hash = Component.id.ToString & ParentType.ToString & SubType.ToString & TableName.ToString & "(none)"
                 End If
@@ -514,7 +514,7 @@ Public Class ACTComponentController
 
         If Not (Relationship Is Nothing) Then
             ' The child field's value is the target entity's id as a string.
-            Dim EntityID As String = CType(Relationship.ChildTableField.FieldDescriptor.FieldDescriptor, Act.Framework.ComponentModel.DBFieldDescriptor).GetValue(Component)
+            Dim EntityID As String = CType(CType(Relationship.ChildTableField.FieldDescriptor, ACTFieldDescriptor).FieldDescriptor, Act.Framework.ComponentModel.DBFieldDescriptor).GetValue(Component)
             If Not EntityID Is Nothing Then
                 Try
                     ' TableName must name a table registered in Designer.CTM.CustomTables. The
@@ -1402,7 +1402,7 @@ Public Class ACTComponentController
     ''' </summary>
     Public Shared Function GetSyncPreviewReport() As String
         If SyncPreviewReport = "" OrElse SyncPreviewSetTime.AddMinutes(10) < Now Then
-            Logging.WriteToLog("Refreshing Sync Report", Logging.DiagnosticLevel.Informational)
+            Logging.WriteToLog("Refreshing Sync Report", Logging.DiagnosticLevel.InfoLog)
             SyncPreviewSetTime = Now
 
             Dim ds As DataSet = New DataSet()
@@ -1608,8 +1608,8 @@ Public Class ACTComponentController
     Public Shared Function GetCustomSubEntityFields(ByVal Relationship As Relationship, ByVal Entity As ACTEntity) As ArrayList
         Dim fl As New ArrayList
         If Not (Entity Is Nothing) Then
-            Dim FieldDescriptorList As List(Of Field) = Entity.FieldDescriptors
-            For Each f As Field In FieldDescriptorList
+            Dim FieldDescriptorList As List(Of TeldaFen.Field) = Entity.FieldDescriptors
+            For Each f As TeldaFen.Field In FieldDescriptorList
                 ' Exact type check: only ACTFieldDescriptor-wrapped fields become
                 ' CustomSubEntity fields. The Tag set here is what GetSubComponent reads back
                 ' as the Relationship.
@@ -1623,16 +1623,16 @@ Public Class ACTComponentController
 
                     ' Raw descriptors are typed by the entity kind. Other kinds leave ACTField
                     ' as Nothing and are dropped.
-                    Select Case CType(Entity, Designer.ACTEntity).EntityType
-                        Case Designer.MetaDataManager.EntityTypes.Activity
+                    Select Case CType(Entity, TeldaFen.ACTEntity).EntityType
+                        Case TeldaFen.MetaDataManager.EntityTypes.Activity
                             ACTField = New ACTField(f.FieldDescriptor, Globals.ComponentTypes.Activity, Entity.DisplayName)
-                        Case Designer.MetaDataManager.EntityTypes.Contact
+                        Case TeldaFen.MetaDataManager.EntityTypes.Contact
                             ACTField = New ACTField(f.FieldDescriptor, Globals.ComponentTypes.Contact, Entity.DisplayName)
-                        Case Designer.MetaDataManager.EntityTypes.Company
+                        Case TeldaFen.MetaDataManager.EntityTypes.Company
                             ACTField = New ACTField(f.FieldDescriptor, Globals.ComponentTypes.Company, Entity.DisplayName)
-                        Case Designer.MetaDataManager.EntityTypes.Group
+                        Case TeldaFen.MetaDataManager.EntityTypes.Group
                             ACTField = New ACTField(f.FieldDescriptor, Globals.ComponentTypes.Group, Entity.DisplayName)
-                        Case Designer.MetaDataManager.EntityTypes.Opportunity
+                        Case TeldaFen.MetaDataManager.EntityTypes.Opportunity
                             ACTField = New ACTField(f.FieldDescriptor, Globals.ComponentTypes.Opportunity, Entity.DisplayName)
                     End Select
 
@@ -1781,11 +1781,11 @@ Public Class ACTComponentController
         Else
             ' Types without a list here, such as CustomSubEntity, log a warning and return
             ' Nothing.
-            Logging.WriteToLog("Cannot find field: " & ComponentType.ToString & "." & Name, Logging.DiagnosticLevel.Warning)
+            Logging.WriteToLog("Cannot find field: " & ComponentType.ToString & "." & Name, Logging.DiagnosticLevel.WarningLog)
             Return Nothing
         End If
 
-        Logging.WriteToLog("Cannot find field: " & ComponentType.ToString & "." & Name, Logging.DiagnosticLevel.Warning)
+        Logging.WriteToLog("Cannot find field: " & ComponentType.ToString & "." & Name, Logging.DiagnosticLevel.WarningLog)
         Return Nothing
     End Function
 

@@ -65,9 +65,9 @@ Public Class ActivityInfo
                         ' The custom option only changes the first-instance restriction, FirstOnly
                         ' instead of FirstOnlyIfScheduler; the sort and filters stay the same.
                         If CheckCustomOption("Wellspring") = True Then
-                            actList = ACTApp.Activities.GetTaskListItems(New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.Priority), ComponentModel.ListSortDirection.Ascending), FilterCriteria, DateTime.Parse(DateFrom), DateTime.Parse(DateTo), FirstInstanceRestriction.FirstOnly, False)
+                            actList = ACTApp.Activities.GetTaskListItems(New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.Priority), System.ComponentModel.ListSortDirection.Ascending), FilterCriteria, DateTime.Parse(DateFrom), DateTime.Parse(DateTo), FirstInstanceRestriction.FirstOnly, False)
                         Else
-                            actList = ACTApp.Activities.GetTaskListItems(New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.Priority), ComponentModel.ListSortDirection.Ascending), FilterCriteria, DateTime.Parse(DateFrom), DateTime.Parse(DateTo), FirstInstanceRestriction.FirstOnlyIfScheduler, False)
+                            actList = ACTApp.Activities.GetTaskListItems(New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.Priority), System.ComponentModel.ListSortDirection.Ascending), FilterCriteria, DateTime.Parse(DateFrom), DateTime.Parse(DateTo), FirstInstanceRestriction.FirstOnlyIfScheduler, False)
                         End If
                     Catch ex As SqlException
                         ' A timeout is reported to the user and ends retrieval with Nothing. Any
@@ -84,7 +84,7 @@ Public Class ActivityInfo
                 Else  'There is a Group
                     ' With a group the list is sorted by priority descending, while the ungrouped
                     ' task list above sorts ascending.
-                    Dim activitySortCriteria As New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.Priority), ComponentModel.ListSortDirection.Descending)
+                    Dim activitySortCriteria As New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.Priority), System.ComponentModel.ListSortDirection.Descending)
 
                     Try
                         ' True asks for activities attached to the group itself; False asks for
@@ -106,7 +106,7 @@ Public Class ActivityInfo
                     Catch ex As OutOfMemoryException
                         ' actList stays Nothing here, so the property raises the complete event
                         ' and returns Nothing.
-                        WriteToLog("There was too much data for Act! to return.  Please refine your filters to show less data", DiagnosticLevel.Informational, ex)
+                        WriteToLog("There was too much data for Act! to return.  Please refine your filters to show less data", DiagnosticLevel.InfoLog, ex)
                     End Try
 
                 End If
@@ -340,9 +340,9 @@ Public Class ActivityInfo
     End Sub
 #End Region
 
-    Public Overrides ReadOnly Property DateField() As Act.Framework.ACTField
+    Public Overrides ReadOnly Property DateField() As ACTField
         Get
-            Return New Act.Framework.ACTField(ACTApp.Activities.GetFieldDescriptor("OccurDate"), Globals.ComponentTypes.Activity)
+            Return New ACTField(ACTApp.Activities.GetFieldDescriptor("OccurDate"), Globals.ComponentTypes.Activity)
         End Get
     End Property
 
@@ -527,7 +527,7 @@ Public Class ActivityInfo
     'No Category Field named added, use the manager.
     'This will allow you to create contact categories from the manager's name.
     'For example, Joe Salesperson will have a chart catagory of Joe Salesperson
-    Public Overrides ReadOnly Property DefaultGraphCategoryField As Act.Framework.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField As Norreren.IField
         Get
             ' Categories come from the contact's manager user name, so each manager becomes one
             ' chart category.
@@ -536,7 +536,7 @@ Public Class ActivityInfo
     End Property
 
     'This will set a default graph group
-    Public Overrides ReadOnly Property DefaultGraphGroupField As Act.Framework.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField As Norreren.IField
         Get
             Return MyBase.DefaultGraphGroupField
         End Get
@@ -730,7 +730,7 @@ Public Class ActivityInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property fdRecordManager() As Act.Framework.IField
+    Public Overrides ReadOnly Property fdRecordManager() As Norreren.IField
         Get
             Return GetField(ComponentTypes.Activity, FieldNameType.Name, "ScheduledFor")
         End Get

@@ -185,7 +185,7 @@ Public Class CompanyQueryInfo
                     Case "ACTComponent"
                     Case "CompanyQuery"
                         XML = reader.Item("Data")
-                        Criteria = Norreren.AdvancedQuery.Query.LoadFromXML(ACTApp, XML)
+                        Criteria = Query.LoadFromXML(ACTApp, XML)
                 End Select
             End If
         Loop Until reader.LocalName = "CompanyQuery"
@@ -206,14 +206,14 @@ Public Class CompanyQueryInfo
     Public Overrides Property Components() As System.Collections.ICollection
         Get
             If Not _Components Is Nothing Then
-                Return DirectCast(_Components, Collections.ICollection)
+                Return DirectCast(_Components, System.Collections.ICollection)
             End If
             onRetrieveDataBegin(Me, New EventArgs)
 
             If Not Criteria Is Nothing AndAlso Criteria.Length > 0 Then
                 ' CompCriteria is what gets validated and sent to the lookup. The stored Criteria
                 ' is left for the restore loop further down.
-                Dim CompCriteria As Criteria() = Norreren.AdvancedQuery.Query.GetRealDates(Criteria)
+                Dim CompCriteria As Criteria() = Query.GetRealDates(Criteria)
 
                 Try
                     ' An invalid query is logged and gives Nothing, so the panel shows no data
