@@ -39,15 +39,8 @@ Public Class Logging
     '0 - Error
     '1 - Warning
     '2 - Info
-    Public Shared Sub WriteToLog(ByVal Message As String, ByVal Level As DiagnosticLevel)
-        Call WriteToLog(Message, Level, Nothing)
-    End Sub
-    Public Shared Sub WriteToLog(ByVal Message As String, ByVal Level As DiagnosticLevel, ByVal ex As Exception)
-        ' Errors show a popup unless the caller passes ShowPopup as False.
-        Call WriteToLog(Message, Level, ex, True)
-    End Sub
-
-    Public Shared Sub WriteToLog(ByVal Message As String, ByVal Level As DiagnosticLevel, ByVal ex As Exception, ByVal ShowPopup As Boolean)
+    ' Errors show a popup unless the caller passes ShowPopup as False.
+    Public Shared Sub WriteToLog(ByVal Message As String, Optional ByVal Level As DiagnosticLevel = DiagnosticLevel.ErrorLog, Optional ByVal ex As Exception = Nothing, Optional ByVal ShowPopup As Boolean = True)
         ' One line per entry: the quoted time, enum name and message, separated by commas.
         Dim ANew As String = """" & Now.ToString & """,""" & Level.ToString & """,""" & Message & """"
 

@@ -194,7 +194,7 @@ Public Class ACTDriver
                 DashForm.Dashboard1.CustomGlobalSettings.Add("Company", Globals.ACTApp.CurrentUser.Contact.Company)
 
             Catch ex As Exception
-                Logging.WriteToLog("There was a problem setting the custom settings.", Logging.DiagnosticLevel.A, ex, True)
+                Logging.WriteToLog("There was a problem setting the custom settings.", Logging.DiagnosticLevel.ErrorLog, ex, True)
             End Try
 
             DashForm.Dashboard1.Dock = DockStyle.Fill

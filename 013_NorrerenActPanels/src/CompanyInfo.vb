@@ -206,7 +206,7 @@ Public Class CompanyInfo
                         Try
                             Globals.ACTApp.Companies.DeleteCompany(DirectCast(Item.Tag, Act.Framework.Companies.Company))
                         Catch ex As Exception
-                            Logging.WriteToLog("Could not get company.", Logging.DiagnosticLevel.Standard, ex)
+                            Logging.WriteToLog("Could not get company.", Logging.DiagnosticLevel.ErrorLog, ex)
                         End Try
                     End If
                 Next

@@ -220,7 +220,7 @@ Public Class CompanyQueryInfo
                     ' instead of raising an error.
                     ACTApp.Lookups.ValidateCriteria(CompCriteria)
                 Catch ex As Exception
-                    Logging.WriteToLog("Your query is invalid.", Logging.DiagnosticLevel.None, ex)
+                    Logging.WriteToLog("Your query is invalid.", Logging.DiagnosticLevel.ErrorLog, ex)
                     onRetrieveDataComplete(Me, New EventArgs)
                     Return Nothing
                 End Try

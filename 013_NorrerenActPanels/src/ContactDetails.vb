@@ -68,7 +68,7 @@ Public Class ContactDetails
 
         _Splitter.SplitPosition = value
       Catch ex As Exception
-        Call Logging.WriteToLog("There was an error setting the splitter location for the contact details view.", Logging.DiagnosticLevel.DebugAndGeneralInfo, ex)
+        Call Logging.WriteToLog("There was an error setting the splitter location for the contact details view.", Logging.DiagnosticLevel.InfoLog, ex)
       End Try
 
     End Set

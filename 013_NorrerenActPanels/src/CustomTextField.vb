@@ -125,7 +125,7 @@ Public Class CustomTextField
             If First < Second Then Return -1
             Return 0
         Catch ex As Exception
-            Logging.WriteToLog("Unable to compare two value: " & First & ", " & Second, Logging.DiagnosticLevel.Minimal, ex, False)
+            Logging.WriteToLog("Unable to compare two value: " & First & ", " & Second, Logging.DiagnosticLevel.ErrorLog, ex, False)
         End Try
 
     End Function

@@ -76,7 +76,7 @@ Public Class DynamicACTField
                 End If
                 Return ""
             Catch ex As Exception
-                Logging.WriteToLog("There was an error in a delegate method with a virtual act field.", Logging.DiagnosticLevel.A, ex)
+                Logging.WriteToLog("There was an error in a delegate method with a virtual act field.", Logging.DiagnosticLevel.ErrorLog, ex)
                 Return ""
             End Try
         End Get

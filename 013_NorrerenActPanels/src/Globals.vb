@@ -159,7 +159,7 @@ Public Class Globals
                         ' runs only write to the log.
                         MsgBox("There was a problem connecting to the OLEDB engine.  Please rebuild the Act! OLEDB engine and try again")
                     End If
-                    Logging.WriteToLog("There was a problem connecting to the OLEDB engine.  Please rebuild the Act! OLEDB engine and try again", Logging.DiagnosticLevel.None, ex)
+                    Logging.WriteToLog("There was a problem connecting to the OLEDB engine.  Please rebuild the Act! OLEDB engine and try again", Logging.DiagnosticLevel.WarningLog, ex)
                     Return Nothing
                 End Try
             End If
@@ -175,7 +175,7 @@ Public Class Globals
                 ' Checked on every access, so a dropped session triggers a new logon. Sources are
                 ' tried in order: host UI, then command-line arguments, then interactive prompts.
                 If _ACTApp Is Nothing OrElse Not _ACTApp.IsLoggedOn Then
-                    Logging.WriteToLog("ACTApp Is Not Logged On", Logging.DiagnosticLevel.MajorThroughMinor, Nothing)
+                    Logging.WriteToLog("ACTApp Is Not Logged On", Logging.DiagnosticLevel.InfoLog, Nothing)
                     If ACTUI IsNot Nothing Then
 
                         ' The framework is read from the host by reflection and returned at once,
@@ -186,7 +186,7 @@ Public Class Globals
                             Return _ACTApp
                         End With
                     ElseIf Global.Norreren.Globals.Args IsNot Nothing AndAlso Global.Norreren.Globals.Args.ContainsKey("DatabasePath") AndAlso Global.Norreren.Globals.Args.ContainsKey("Username") Then
-                        Logging.WriteToLog("ACTApp Is Logging On", Logging.DiagnosticLevel.MajorThroughMinor, Nothing)
+                        Logging.WriteToLog("ACTApp Is Logging On", Logging.DiagnosticLevel.InfoLog, Nothing)
 
                         ' Password is optional and defaults to an empty string.
                         LogIntoACT(CStr(Global.Norreren.Globals.Args.Item("DatabasePath")), CStr(Global.Norreren.Globals.Args.Item("Username")), CStr(IIf(Global.Norreren.Globals.Args.ContainsKey("Password"), Global.Norreren.Globals.Args.Item("Password"), "")))
@@ -324,7 +324,7 @@ Public Class Globals
             ' Guards re-entry, since DoEvents below can run handlers that call back in. Such a
             ' caller just waits for the running logon.
             If Not LoggingIn Then
-                Logging.WriteToLog("Beginning Login", Logging.DiagnosticLevel.MajorThroughMinor, Nothing)
+                Logging.WriteToLog("Beginning Login", Logging.DiagnosticLevel.InfoLog, Nothing)
                 AlertsWriteToLog("Logging into Act!", EventLogEntryType.Information)
                 LoggingIn = True
                 Dim d As LogIntoACTProgress = New LogIntoACTProgress()
@@ -351,7 +351,7 @@ Public Class Globals
                         System.Threading.Thread.Sleep(100)
                     Loop While LoggingIn
                 Else
-                    Logging.WriteToLog("Could not find database file folder:  " & DatabaseFile, Logging.DiagnosticLevel.MajorThroughMinor, Nothing)
+                    Logging.WriteToLog("Could not find database file folder:  " & DatabaseFile, Logging.DiagnosticLevel.WarningLog, Nothing)
                 End If
                 Try
                     d.Close()
@@ -359,14 +359,14 @@ Public Class Globals
                 End Try
                 LoggingIn = False
             Else
-                Logging.WriteToLog("Already trying to log in.", Logging.DiagnosticLevel.MajorThroughMinor, Nothing)
+                Logging.WriteToLog("Already trying to log in.", Logging.DiagnosticLevel.InfoLog, Nothing)
                 Do
                     Application.DoEvents()
                     System.Threading.Thread.Sleep(100)
                 Loop While LoggingIn
             End If
         Catch ex As Exception
-            Logging.WriteToLog("There was an error logging into Act! " & ex.ToString, Logging.DiagnosticLevel.MajorThroughMinor, Nothing)
+            Logging.WriteToLog("There was an error logging into Act! " & ex.ToString, Logging.DiagnosticLevel.WarningLog, Nothing)
         End Try
         If _ACTApp IsNot Nothing Then
             If Not _ACTApp.IsLoggedOn Then
@@ -389,11 +389,11 @@ Public Class Globals
             ' All exceptions are caught and only logged, so callers can see the outcome only
             ' through IsLoggedOn.
             _ACTApp.LogOn(DatabaseFile, Username, Password)
-            Logging.WriteToLog("Login Complete", Logging.DiagnosticLevel.MajorThroughMinor, Nothing)
+            Logging.WriteToLog("Login Complete", Logging.DiagnosticLevel.InfoLog, Nothing)
         Catch ex As Act.Framework.UnsupportedSQLServerEngineException
-            Logging.WriteToLog("Unable to log in - " & ex.ToString, Logging.DiagnosticLevel.MajorThroughMinor, ex)
+            Logging.WriteToLog("Unable to log in - " & ex.ToString, Logging.DiagnosticLevel.WarningLog, ex)
         Catch ex As Exception
-            Logging.WriteToLog("Unable to log in.  " & ex.ToString, Logging.DiagnosticLevel.None, ex)
+            Logging.WriteToLog("Unable to log in.  " & ex.ToString, Logging.DiagnosticLevel.WarningLog, ex)
         End Try
     End Sub
 

@@ -80,7 +80,7 @@ Public Class Query
             rdr.ReadEndElement()
             rdr.ReadEndElement()
         Catch ex As System.Exception
-            Logging.WriteToLog(ex.ToString, Logging.DiagnosticLevel.None, ex)
+            Logging.WriteToLog(ex.ToString, Logging.DiagnosticLevel.WarningLog, ex)
             Criteria = Nothing
         End Try
         Return Criteria

@@ -29,6 +29,28 @@ namespace Act.Framework
         }
     }
 
+    /// <summary>Criteria joined by And or Or.</summary>
+    public partial class FilterClause : IFilterCriteria
+    {
+        public enum LogicalConnector { And, Or }
+
+        public FilterClause(IFilterCriteria[] criteria, LogicalConnector connector)
+        {
+            Criteria = criteria; Connector = connector;
+        }
+
+        public IFilterCriteria[] Criteria { get; }
+        public LogicalConnector Connector { get; }
+
+        public bool IsMatch(MutableEntity entity)
+        {
+            if (Criteria == null || Criteria.Length == 0) return true;
+            return Connector == LogicalConnector.Or ? Criteria.Any(c => c.IsMatch(entity)) : Criteria.All(c => c.IsMatch(entity));
+        }
+    }
+
+    public enum AggregationType { None, Contact, Company, Group }
+
     public partial class UnsupportedSQLServerEngineException : Exception
     {
         public UnsupportedSQLServerEngineException(string message) : base(message) { }
@@ -126,27 +148,9 @@ namespace Act.Framework.Activities
         }
     }
 
-    public partial class FilterClause
+    public partial class ActivityFilterClause : FilterClause, IActivityFilterCriteria
     {
-        public enum LogicalConnector { And, Or }
-    }
-
-    /// <summary>Criteria joined by And or Or.</summary>
-    public partial class ActivityFilterClause : IActivityFilterCriteria
-    {
-        public ActivityFilterClause(IActivityFilterCriteria[] criteria, FilterClause.LogicalConnector connector)
-        {
-            Criteria = criteria; Connector = connector;
-        }
-
-        public IActivityFilterCriteria[] Criteria { get; }
-        public FilterClause.LogicalConnector Connector { get; }
-
-        public bool IsMatch(MutableEntity entity)
-        {
-            if (Criteria == null || Criteria.Length == 0) return true;
-            return Connector == FilterClause.LogicalConnector.Or ? Criteria.Any(c => c.IsMatch(entity)) : Criteria.All(c => c.IsMatch(entity));
-        }
+        public ActivityFilterClause(IActivityFilterCriteria[] criteria, LogicalConnector connector) : base(criteria, connector) { }
     }
 
     public partial class ActivitySortCriteria : SortCriteria
@@ -328,8 +332,6 @@ namespace Act.Framework.Histories
 {
     public partial class HistoryType : Act.Framework.ReferenceItem { }
 
-    public enum AggregationType { None, Contact, Company, Group }
-
     public partial class History
     {
         public DateTime EndTime { get { return Fields["EndTime"] is DateTime d ? d : DateTime.MinValue; } set { Fields["EndTime"] = value; } }
@@ -409,7 +411,7 @@ namespace Act.Framework.Notes
         public void DeleteNotes(Note[] notes) { foreach (Note n in notes) n.Delete(); }
 
         /// <summary>The notes about one record (all when it is null).</summary>
-        public NoteList GetNotes(SortCriteria[] sorts, MutableEntity about, Act.Framework.Histories.AggregationType aggregation, IFilterCriteria[] filters, bool includePrivate)
+        public NoteList GetNotes(SortCriteria[] sorts, MutableEntity about, AggregationType aggregation, IFilterCriteria[] filters, bool includePrivate)
         {
             Func<MutableEntity, bool> scope = null;
             if (about != null)

@@ -202,8 +202,12 @@ namespace Act.Framework.Users
 {
     public partial class User
     {
-        /// <summary>Only administrators and managers may delete records.</summary>
-        public bool AllowDelete { get { return Role.Name == "Administrator" || Role.Name == "Manager"; } }
+        /// <summary>Administrators and managers may delete records unless the permission is set for the user; setting it saves it.</summary>
+        public bool AllowDelete
+        {
+            get { return Fields["ALLOWDELETE"] is bool b ? b : Role.Name == "Administrator" || Role.Name == "Manager"; }
+            set { Fields["ALLOWDELETE"] = value; Update(); }
+        }
     }
 
     public partial class UserManager

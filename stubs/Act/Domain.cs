@@ -123,7 +123,7 @@ namespace Act.Framework.Groups
 {
     public partial class Group : MutableEntity
     {
-        public string Name { get { return Convert.ToString(Fields["NAME"]); } }
+        public string Name { get { return Convert.ToString(Fields["NAME"]); } set { Fields["NAME"] = value; } }
 
         public Act.Framework.Contacts.ContactList GetContacts(SortCriteria[] sorts)
         {

@@ -52,7 +52,7 @@ namespace Act.Framework
             new[] { "Note", "NoteText:Note", "ManageDate:Date#DateTime" },
             new[] { "Activity", "Regarding:Regarding", "StartTime:Start Time#DateTime", "EndTime:End Time#DateTime", "Duration:Duration#Int32", "ActivityType:Type", "Priority:Priority", "Cleared:Cleared#Boolean", "Timeless:Timeless#Boolean", "Location:Location", "Details:Details" },
             new[] { "Product", "NAME:Name", "ITEMNUMBER:Item Number", "PRICE:Price#Decimal", "COST:Cost#Decimal" },
-            new[] { "User", "NAME:Name", "PASSWORD:Password", "ROLE:Role", "STATUS:Status", "CONTACTID:Contact#Guid" },
+            new[] { "User", "NAME:Name", "PASSWORD:Password", "ROLE:Role", "STATUS:Status", "CONTACTID:Contact#Guid", "ALLOWDELETE:Allow Delete#Boolean" },
             new[] { "ActivityType", "NAME:Name", "NUMBER:Number#Int32" },
             new[] { "ActivityPriority", "NAME:Name", "NUMBER:Number#Int32" },
             new[] { "HistoryType", "NAME:Name", "NUMBER:Number#Int32" },

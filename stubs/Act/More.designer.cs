@@ -387,11 +387,10 @@ namespace Act.Framework.Opportunities
 
     public partial class OpportunityManager
     {
-        public OpportunityList GetOpportunities(Guid[] ids, IFilterCriteria[] filters) { return GetOpportunitiesByID(null, ids); }
-        /// <summary>The opportunities with the given ids (one array of ids, or the ids one by one).</summary>
+        /// <summary>The opportunities with the given ids (an array of ids, then filters left unused; or the ids one by one).</summary>
         public OpportunityList GetOpportunities(params object[] ids)
         {
-            IEnumerable<Guid> list = ids.Length == 1 && ids[0] is Guid[] g ? g : ids.OfType<Guid>();
+            IEnumerable<Guid> list = ids.Length >= 1 && ids[0] is Guid[] g ? g : ids.OfType<Guid>();
             return GetOpportunitiesByID(null, list.ToArray());
         }
         public OpportunityList GetOpportunitiesByID(SortCriteria[] sorts, Guid id) { return GetOpportunitiesByID(sorts, new[] { id }); }

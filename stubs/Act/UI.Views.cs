@@ -22,7 +22,7 @@ namespace Act.UI
             AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill, BackgroundColor = Color.White
         };
         private readonly DataGridView _history = new DataGridView { Dock = DockStyle.Fill, ReadOnly = true, AllowUserToAddRows = false, RowHeadersVisible = false, AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill, BackgroundColor = Color.White };
-        private ActApplication _app;
+        protected ActApplication _app;
         private MutableEntity _shown;
 
         internal readonly TabControl Tabs = new TabControl { Dock = DockStyle.Fill };
@@ -77,7 +77,7 @@ namespace Act.UI
             _app.SetCurrent((MutableEntity)l[i], Kind);
         }
 
-        private void Save()
+        public void Save()
         {
             if (_shown == null) return;
             _fields.EndEdit();
@@ -136,7 +136,10 @@ namespace Act.UI
         public void RefreshView() { ShowRecord(); }
     }
 
-    internal sealed class ContactDetailView : DetailView, IContactDetailView { }
+    internal sealed class ContactDetailView : DetailView, IContactDetailView
+    {
+        public void ShowContact(Act.Framework.Contacts.Contact contact) { _app.SetCurrent(contact, Kind); ShowRecord(); }
+    }
     internal sealed class CompanyDetailView : DetailView, ICompanyDetailView { }
     internal sealed class GroupDetailView : DetailView, IGroupDetailView { }
     internal sealed class OpportunityDetailView : DetailView, IOpportunityDetailView { }

@@ -34,7 +34,12 @@ namespace Act.UI
         void RefreshView();
     }
 
-    public partial interface IContactDetailView : IView { }
+    public partial interface IContactDetailView : IView
+    {
+        System.Windows.Forms.Control.ControlCollection Controls { get; }
+        void Save();
+        void ShowContact(Act.Framework.Contacts.Contact contact);
+    }
     public partial interface ICompanyDetailView : IView { }
     public partial interface IGroupDetailView : IView { }
     public partial interface IOpportunityDetailView : IView { }
