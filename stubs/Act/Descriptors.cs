@@ -62,10 +62,10 @@ namespace Act.Framework.Database
         internal string NewAlias { get { return _newAlias; } }
         internal FieldDataType NewType { get { return _newType; } }
 
-        /// <summary>The field's name as shown; settable on a new field before it is saved.</summary>
+        /// <summary>The field's Act! name where the data file gives one, else its name as shown; settable on a new field before it is saved.</summary>
         public new string Name
         {
-            get { return DisplayName; }
+            get { return Column?.ExtendedProperties["Name"] as string ?? DisplayName; }
             set
             {
                 if (Column != null) Column.ExtendedProperties["DisplayName"] = value;

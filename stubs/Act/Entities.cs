@@ -210,6 +210,8 @@ namespace Act.Framework.MutableEntities
             return string.Equals(f.ColumnName, name, StringComparison.OrdinalIgnoreCase)
                 || string.Equals(f.DisplayName, name, StringComparison.OrdinalIgnoreCase)
                 || string.Equals(f.Name, name, StringComparison.OrdinalIgnoreCase)
+                || f.Name != null && f.Name.StartsWith("TBL_") && string.Equals(f.Name.Substring(f.Name.IndexOf('.') + 1), name, StringComparison.OrdinalIgnoreCase)
+                || string.Equals("TBL_" + f.TableName + "." + f.ColumnName, name, StringComparison.OrdinalIgnoreCase)
                 || string.Equals(f.TableName + "." + f.DisplayName, name, StringComparison.OrdinalIgnoreCase)
                 || string.Equals(f.Alias, name, StringComparison.OrdinalIgnoreCase);
         }

@@ -44,8 +44,8 @@ namespace Act.Framework
         // Columns a data file's tables hold at least (more come from the file itself).
         private static readonly string[][] Schema =
         {
-            new[] { "Contact", "NAME:Contact", "FIRSTNAME:First Name", "LASTNAME:Last Name", "COMPANY:Company", "TITLE:Title", "PHONE:Phone", "EMAIL:Email 1", "CITY:City" },
-            new[] { "Company", "NAME:Name", "PHONE:Phone", "CITY:City", "WEBSITE:Web Site" },
+            new[] { "Contact", "NAME:Contact", "FIRSTNAME:First Name", "LASTNAME:Last Name", "COMPANY:Company", "TITLE:Title", "PHONE:Phone", "EMAIL:Email 1", "CITY:City", "LINE1:Address 1", "STATE:State", "COUNTRY:Country", "CATEGORY:Category", "REFERREDBY:Referred By" },
+            new[] { "Company", "NAME:Name", "PHONE:Phone", "CITY:City", "WEBSITE:Web Site", "LINE1:Address 1", "STATE:State", "COUNTRY:Country", "CATEGORY:Category" },
             new[] { "Group", "NAME:Name", "DESCRIPTION:Description" },
             new[] { "Opportunity", "NAME:Name", "STAGEID:Stage#Guid", "STATUS:Status#Int32", "TOTAL:Total#Decimal", "PROBABILITY:Probability#Int32", "CLOSEDATE:Estimated Close Date#DateTime", "OPENDATE:Open Date#DateTime", "ACTUALCLOSEDATE:Actual Close Date#DateTime", "USER5:User 5" },
             new[] { "History", "Regarding:Regarding", "Details:Details", "StartTime:Date#DateTime", "EndTime:End Time#DateTime", "OccurDate:Occur Date#DateTime", "Duration:Duration#Int32", "HistoryTypeID:Type#Int32" },
@@ -59,6 +59,18 @@ namespace Act.Framework
             new[] { "PickList", "NAME:Name", "VALUE:Value", "DESCRIPTION:Description" },
             new[] { "Preference", "NAME:Name", "VALUE:Value" },
             new[] { "OpportunityProduct", "OPPORTUNITYID:Opportunity#Guid", "PRODUCTID:Product#Guid", "NAME:Name", "QUANTITY:Quantity#Decimal", "PRICE:Price#Decimal", "TOTAL:Total#Decimal" },
+        };
+
+        // The names Act! gives built-in fields (FieldDescriptor.Name) where they differ from the names shown.
+        private static readonly string[][] ActNames =
+        {
+            new[] { "Contact", "NAME:TBL_CONTACT.FULLNAME", "COMPANY:TBL_CONTACT.COMPANYNAME", "CITY:TBL_CONTACT.BUSINESS_CITY", "PHONE:TBL_CONTACT.BUSINESS_PHONE", "EMAIL:TBL_CONTACT.BUSINESS_EMAIL", "RECORDMANAGER:TBL_CONTACT.MANAGERUSERNAME", "CREATEDATE:TBL_CONTACT.CREATEDATE",
+                "LINE1:TBL_CONTACT.BUSINESS_LINE1", "STATE:TBL_CONTACT.BUSINESS_STATE", "COUNTRY:TBL_CONTACT.BUSINESS_COUNTRYNAME", "CATEGORY:TBL_CONTACT.CATEGORY", "REFERREDBY:TBL_CONTACT.REFERREDBY" },
+            new[] { "Company", "NAME:TBL_COMPANY.NAME", "CITY:TBL_COMPANY.BUSINESS_CITY", "PHONE:TBL_COMPANY.BUSINESS_PHONE", "RECORDMANAGER:TBL_COMPANY.MANAGERUSERNAME", "CREATEDATE:TBL_COMPANY.CREATEDATE",
+                "LINE1:TBL_COMPANY.BUSINESS_LINE1", "STATE:TBL_COMPANY.BUSINESS_STATE", "COUNTRY:TBL_COMPANY.BUSINESS_COUNTRYNAME", "CATEGORY:TBL_COMPANY.CATEGORY" },
+            new[] { "Opportunity", "CLOSEDATE:TBL_OPPORTUNITY.ESTIMATEDCLOSEDATE", "RECORDMANAGER:TBL_OPPORTUNITY.MANAGER" },
+            new[] { "History", "StartTime:StartDate", "RECORDMANAGER:ManageUserName", "HistoryTypeID:HistoryType" },
+            new[] { "Note", "ManageDate:DisplayDate", "RECORDMANAGER:ManageUserName" },
         };
 
         /// <summary>Opens the data file (made empty when missing) and logs the user on.</summary>
@@ -77,6 +89,9 @@ namespace Act.Framework
                         store.AddColumn(table[0], names[0], names[1], nameAndType.Length > 1 ? Type.GetType("System." + nameAndType[1]) : typeof(string));
                 }
             }
+            foreach (string[] table in ActNames)
+                foreach (string[] names in table.Skip(1).Select(n => n.Split(':')))
+                    store.Table(table[0]).Columns[names[0]].ExtendedProperties["Name"] = names[1];
             DataColumn fullName = store.Table("Contact").Columns["NAME"];
             if (fullName.ExtendedProperties["Alias"] == null) fullName.ExtendedProperties["Alias"] = "FULLNAME";
             Store = store;
