@@ -71,6 +71,7 @@ namespace Act.Framework
             new[] { "Opportunity", "CLOSEDATE:TBL_OPPORTUNITY.ESTIMATEDCLOSEDATE", "RECORDMANAGER:TBL_OPPORTUNITY.MANAGER" },
             new[] { "History", "StartTime:StartDate", "RECORDMANAGER:ManageUserName", "HistoryTypeID:HistoryType" },
             new[] { "Note", "ManageDate:DisplayDate", "RECORDMANAGER:ManageUserName" },
+            new[] { "Activity", "RECORDMANAGER:ScheduledFor", "ActivityType:Type", "Cleared:IsCleared" },
         };
 
         /// <summary>Opens the data file (made empty when missing) and logs the user on.</summary>
@@ -94,6 +95,9 @@ namespace Act.Framework
                     store.Table(table[0]).Columns[names[0]].ExtendedProperties["Name"] = names[1];
             DataColumn fullName = store.Table("Contact").Columns["NAME"];
             if (fullName.ExtendedProperties["Alias"] == null) fullName.ExtendedProperties["Alias"] = "FULLNAME";
+            // An activity occurs at its start time.
+            DataColumn start = store.Table("Activity").Columns["StartTime"];
+            if (start.ExtendedProperties["Alias"] == null) start.ExtendedProperties["Alias"] = "OccurDate";
             Store = store;
             Contacts = new Act.Framework.Contacts.ContactManager(this);
             Companies = new Act.Framework.Companies.CompanyManager(this);

@@ -121,13 +121,14 @@ Public Class ActPanelsJobTests
     Public Sub Job1_Components_FindTheirDateListAndManagerFields_ByTheirActNames()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
-                                   For Each c As Object In {New HistoryInfo, New NoteInfo, New OpportunityInfo, New CompanyInfo}
+                                   For Each c As Object In {New HistoryInfo, New NoteInfo, New OpportunityInfo, New CompanyInfo, New ActivityInfo}
                                        Assert.NotNull(c.DateField.FieldDescriptor)
                                        Assert.NotNull(c.fdRecordManager)
                                    Next
                                    Assert.Equal("Date", New HistoryInfo().DateField.DisplayName)
                                    Assert.Equal("Date", New NoteInfo().DateField.DisplayName)
                                    Assert.Equal("Estimated Close Date", New OpportunityInfo().DateField.DisplayName)
+                                   Assert.Equal("Start Time", New ActivityInfo().DateField.DisplayName)
                                    For Each c As IDataComponent In {New CompanyInfo, New ContactByGroupInfo}
                                        Assert.All(c.DefaultFields.Cast(Of ListColumn), Sub(lc) Assert.NotNull(lc.Field))
                                    Next
