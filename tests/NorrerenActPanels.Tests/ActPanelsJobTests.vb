@@ -135,4 +135,17 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Job4_RightClick_UserDeletePermissions_AreRemovedAndGivenBack()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Actions = New UserInfo().RightClickActions(Nothing)
+                                   Dim Selected As New ArrayList From {New ListViewItem With {.Tag = ActSetup.Framework.CurrentUser}}
+                                   Actions(1).Handler.Invoke(Me, New RightClickAction.RightClickActionEventArgs(Actions(1).Name, Selected))
+                                   Assert.False(ActSetup.Framework.Users.GetUser(ActSetup.Framework.CurrentUser.Name).AllowDelete)
+                                   Actions(0).Handler.Invoke(Me, New RightClickAction.RightClickActionEventArgs(Actions(0).Name, Selected))
+                                   Assert.True(ActSetup.Framework.Users.GetUser(ActSetup.Framework.CurrentUser.Name).AllowDelete)
+                               End Sub)
+    End Sub
+
 End Class
