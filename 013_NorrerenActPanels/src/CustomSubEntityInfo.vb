@@ -19,7 +19,7 @@ Public Class CustomSubEntityInfo
     Private _SubEntityDescriptor As CustomEntityDescriptor
     Private _SubEntityManager As CustomSubEntityManager(Of CustomSubEntity)
 
-    Private _CustomTable As Designer.CustomTable
+    Private _CustomTable As TeldaFen.CustomTable
 
     Private _Field As ACTField
     Private _Operator As String
@@ -109,7 +109,7 @@ Public Class CustomSubEntityInfo
         End Get
     End Property
 
-    Public ReadOnly Property CustomTable() As Designer.CustomTable
+    Public ReadOnly Property CustomTable() As TeldaFen.CustomTable
         Get
             If Not Globals.Designer.ActFwk Is Nothing Then
                 ' Looked up by SubEntityName. This is Nothing when no framework connection is
@@ -372,7 +372,7 @@ Public Class CustomSubEntityInfo
             If Not _SubEntityDescriptor Is Nothing Then
                 _SubEntityManager = ACTApp.CustomEntities.GetSubEntityManager(Of CustomSubEntity)(_SubEntityDescriptor)
             Else
-                Logging.WriteToLog("Panel could not be loaded because sub-entity (" & Value & ") does not exist.", Logging.DiagnosticLevel.Warn, Nothing)
+                Logging.WriteToLog("Panel could not be loaded because sub-entity (" & Value & ") does not exist.", Logging.DiagnosticLevel.WarningLog, Nothing)
             End If
         End Set
     End Property
@@ -623,7 +623,7 @@ Public Class CustomSubEntityInfo
                     Globals.ShowTimeoutError(sex, "CustomSubEntityInfo - No Group")
                 Catch ex As Exception
                     If Not Me.IsKnownError(ex) Then
-                        Logging.WriteToLog("", Logging.DiagnosticLevel.Error, ex)
+                        Logging.WriteToLog("", Logging.DiagnosticLevel.ErrorLog, ex)
                     Else
                         ' A known error leads to a one-second pause and then the whole getter
                         ' again. This step repeats for as long as the same error keeps
@@ -662,7 +662,7 @@ Public Class CustomSubEntityInfo
     Public Overrides Sub DoubleClickAction(ByVal Component As Object)
 
         If Not Globals.ACTUI Is Nothing Then
-            Dim table As Designer.CustomTable = Globals.Designer.CTM.CustomTables(Me.SubEntityName)
+            Dim table As TeldaFen.CustomTable = Globals.Designer.CTM.CustomTables(Me.SubEntityName)
 
             If Not table Is Nothing Then
                 Dim f As SubEntityForm = Nothing

@@ -221,11 +221,11 @@ Public Class OLEDBField
 			Return 0
 
 		Catch ex As Exception
-			Logging.WriteToLog("Unable to compare two value: " & First & ", " & Second, Logging.DiagnosticLevel.Error, ex, False)
+			Logging.WriteToLog("Unable to compare two value: " & First & ", " & Second, Logging.DiagnosticLevel.ErrorLog, ex, False)
 		End Try
 	End Function
 
-	Public ReadOnly Property Table As String Implements IField.Table
+	Public ReadOnly Property Table As String Implements IField.Table, IField.TableID
 		Get
 			Return _Table
 		End Get
