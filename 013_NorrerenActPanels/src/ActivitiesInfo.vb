@@ -5,7 +5,7 @@ Imports Act.Framework
 Public Class HistoryInfo
 	Inherits ACTEntityComponent
 
-	Private _Types As String()
+	Private _Types As String() = {"Call Completed", "Meeting Held", "To-do Done", "E-mail Sent", "New Opportunity"}
 	Private _Regardings As String
 
 #Region "Object Overrides"

@@ -79,6 +79,29 @@ namespace Act.Framework
         {
             return e.Mgr.Framework.Store.Linked(kind, e.ID);
         }
+
+        /// <summary>Fields Act! fills from the contacts a record is about (by table and column).</summary>
+        internal static readonly Dictionary<string, Func<MutableEntity, object>> Computed = new Dictionary<string, Func<MutableEntity, object>>
+        {
+            { "History.ContactSummary", e => ContactNames(e, "HistoryOf", "NAME") },
+            { "Note.ContactSummary", e => ContactNames(e, "NoteOf", "NAME") },
+            { "Opportunity.CONTACT", e => ContactNames(e, "OpportunityContact", "NAME") },
+            { "Opportunity.COMPANY", e => ContactNames(e, "OpportunityContact", "COMPANY") },
+        };
+
+        private static string ContactNames(MutableEntity e, string kind, string column)
+        {
+            return string.Join("; ", e.Mgr.Framework.Contacts.ByIds(Of(e, kind)).Select(c => Convert.ToString(c.Fields[column])).Distinct());
+        }
+
+        /// <summary>The records linked to the entity; a group's also include those of its member contacts, as in Act!.</summary>
+        public static HashSet<Guid> To(MutableEntity about, string kind)
+        {
+            var ids = new HashSet<Guid>(about.Mgr.Framework.Store.LinkedTo(kind, about.ID));
+            if (about is Act.Framework.Groups.Group g)
+                foreach (var c in g.GetContacts(null)) ids.UnionWith(about.Mgr.Framework.Store.LinkedTo(kind, c.ID));
+            return ids;
+        }
     }
 }
 
@@ -416,7 +439,7 @@ namespace Act.Framework.Notes
             Func<MutableEntity, bool> scope = null;
             if (about != null)
             {
-                var ids = new HashSet<Guid>(Framework.Store.LinkedTo("NoteOf", about.ID));
+                var ids = Act.Framework.Regarding.To(about, "NoteOf");
                 scope = e => ids.Contains(e.ID);
             }
             return new NoteList(this, Query(scope, sorts, filters));

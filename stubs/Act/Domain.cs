@@ -369,7 +369,7 @@ namespace Act.Framework.Histories
             Func<MutableEntity, bool> scope = null;
             if (about != null)
             {
-                var ids = new HashSet<Guid>(Framework.Store.LinkedTo("HistoryOf", about.ID));
+                var ids = Act.Framework.Regarding.To(about, "HistoryOf");
                 scope = e => ids.Contains(e.ID);
             }
             return new HistoryList(this, Query(scope, sorts, filters));

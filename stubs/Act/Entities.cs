@@ -155,6 +155,7 @@ namespace Act.Framework.MutableEntities
             private object Get(DataColumn c)
             {
                 if (Pending.TryGetValue(c.ColumnName, out object v)) return v;
+                if (Act.Framework.Regarding.Computed.TryGetValue(c.Table.TableName + "." + c.ColumnName, out var f)) return f(_owner);
                 object o = _owner.Row[c];
                 return o is DBNull ? null : o;
             }
@@ -388,6 +389,10 @@ namespace Act.Framework
         public bool IsMatch(MutableEntity entity)
         {
             object v = entity.Fields[FieldDescriptor];
+            // Act! filters a history's type by its name as well as its number.
+            if (entity is Act.Framework.Histories.History h && FieldDescriptor.ColumnName == "HistoryTypeID" && Values is string[]) v = h.HistoryType?.Name;
+            // The record manager is kept by name; Act! filters it by the user's ID too.
+            if (v is string user && FieldDescriptor.ColumnName == "RECORDMANAGER" && Values is Guid[]) v = entity.Mgr.Framework.Users.GetUser(user)?.ID;
             if (Values == null) return false;
             foreach (object o in Values)
                 if (FieldCompare.Compare(v, o) == 0) return true;

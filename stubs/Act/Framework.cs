@@ -47,9 +47,9 @@ namespace Act.Framework
             new[] { "Contact", "NAME:Contact", "FIRSTNAME:First Name", "LASTNAME:Last Name", "COMPANY:Company", "TITLE:Title", "PHONE:Phone", "EMAIL:Email 1", "CITY:City", "LINE1:Address 1", "STATE:State", "COUNTRY:Country", "CATEGORY:Category", "REFERREDBY:Referred By" },
             new[] { "Company", "NAME:Name", "PHONE:Phone", "CITY:City", "WEBSITE:Web Site", "LINE1:Address 1", "STATE:State", "COUNTRY:Country", "CATEGORY:Category" },
             new[] { "Group", "NAME:Name", "DESCRIPTION:Description" },
-            new[] { "Opportunity", "NAME:Name", "STAGEID:Stage#Guid", "STATUS:Status#Int32", "TOTAL:Total#Decimal", "PROBABILITY:Probability#Int32", "CLOSEDATE:Estimated Close Date#DateTime", "OPENDATE:Open Date#DateTime", "ACTUALCLOSEDATE:Actual Close Date#DateTime", "USER5:User 5" },
-            new[] { "History", "Regarding:Regarding", "Details:Details", "StartTime:Date#DateTime", "EndTime:End Time#DateTime", "OccurDate:Occur Date#DateTime", "Duration:Duration#Int32", "HistoryTypeID:Type#Int32" },
-            new[] { "Note", "NoteText:Note", "ManageDate:Date#DateTime" },
+            new[] { "Opportunity", "NAME:Name", "STAGEID:Stage#Guid", "STATUS:Status#Int32", "TOTAL:Total#Decimal", "PROBABILITY:Probability#Int32", "CLOSEDATE:Estimated Close Date#DateTime", "OPENDATE:Open Date#DateTime", "ACTUALCLOSEDATE:Actual Close Date#DateTime", "USER5:User 5", "CONTACT:Contact", "COMPANY:Company" },
+            new[] { "History", "Regarding:Regarding", "Details:Details", "StartTime:Date#DateTime", "EndTime:End Time#DateTime", "OccurDate:Occur Date#DateTime", "Duration:Duration#Int32", "HistoryTypeID:Type#Int32", "ContactSummary:Regarding Contacts" },
+            new[] { "Note", "NoteText:Note", "ManageDate:Date#DateTime", "ContactSummary:Regarding Contacts" },
             new[] { "Activity", "Regarding:Regarding", "StartTime:Start Time#DateTime", "EndTime:End Time#DateTime", "Duration:Duration#Int32", "ActivityType:Type", "Priority:Priority", "Cleared:Cleared#Boolean", "Timeless:Timeless#Boolean", "Location:Location", "Details:Details" },
             new[] { "Product", "NAME:Name", "ITEMNUMBER:Item Number", "PRICE:Price#Decimal", "COST:Cost#Decimal" },
             new[] { "User", "NAME:Name", "PASSWORD:Password", "ROLE:Role", "STATUS:Status", "CONTACTID:Contact#Guid", "ALLOWDELETE:Allow Delete#Boolean" },
@@ -69,8 +69,8 @@ namespace Act.Framework
             new[] { "Company", "NAME:TBL_COMPANY.NAME", "CITY:TBL_COMPANY.BUSINESS_CITY", "PHONE:TBL_COMPANY.BUSINESS_PHONE", "RECORDMANAGER:TBL_COMPANY.MANAGERUSERNAME", "CREATEDATE:TBL_COMPANY.CREATEDATE",
                 "LINE1:TBL_COMPANY.BUSINESS_LINE1", "STATE:TBL_COMPANY.BUSINESS_STATE", "COUNTRY:TBL_COMPANY.BUSINESS_COUNTRYNAME", "CATEGORY:TBL_COMPANY.CATEGORY" },
             new[] { "Opportunity", "CLOSEDATE:TBL_OPPORTUNITY.ESTIMATEDCLOSEDATE", "RECORDMANAGER:TBL_OPPORTUNITY.MANAGER" },
-            new[] { "History", "StartTime:StartDate", "RECORDMANAGER:ManageUserName", "HistoryTypeID:HistoryType" },
-            new[] { "Note", "ManageDate:DisplayDate", "RECORDMANAGER:ManageUserName" },
+            new[] { "History", "StartTime:StartDate", "RECORDMANAGER:ManageUserName", "HistoryTypeID:HistoryType", "ContactSummary:ContactSummary" },
+            new[] { "Note", "ManageDate:DisplayDate", "RECORDMANAGER:ManageUserName", "ContactSummary:ContactSummary" },
             new[] { "Activity", "RECORDMANAGER:ScheduledFor", "ActivityType:Type", "Cleared:IsCleared" },
         };
 

@@ -99,7 +99,8 @@ namespace Act.Framework.Lookups
                 case OperatorEnum.DoesNotContain: return s.IndexOf(val, StringComparison.OrdinalIgnoreCase) < 0;
                 case OperatorEnum.StartsWith: return s.StartsWith(val, StringComparison.OrdinalIgnoreCase);
                 case OperatorEnum.EndsWith: return s.EndsWith(val, StringComparison.OrdinalIgnoreCase);
-                case OperatorEnum.IsLike: return System.Text.RegularExpressions.Regex.IsMatch(s, "^" + System.Text.RegularExpressions.Regex.Escape(val).Replace("%", ".*").Replace("_", ".") + "$", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+                // Is Like finds the pattern anywhere in the value; "%" stands for any text, "_" and "." for any one character.
+                case OperatorEnum.IsLike: return System.Text.RegularExpressions.Regex.IsMatch(s, System.Text.RegularExpressions.Regex.Escape(val).Replace("%", ".*").Replace("_", ".").Replace("\\.", "."), System.Text.RegularExpressions.RegexOptions.IgnoreCase);
                 case OperatorEnum.IsNull: return s.Length == 0;
                 case OperatorEnum.ContainsData: return s.Length > 0;
                 case OperatorEnum.DoesNotContainData: return s.Length == 0;

@@ -67,6 +67,23 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
+    Public Sub Job1_DataComponents_ListTheSampleRecords_InTheirDefaultColumns()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   ' The sample's 3 histories and 2 notes (about contacts of the All Contacts
+                                   ' group), 2 opportunities, 1 product line and 3 activities.
+                                   Dim Expected As New Dictionary(Of ACTEntityComponent, Integer) From {
+                                       {New HistoryInfo, 3}, {New NoteInfo, 2}, {New OpportunityInfo, 2}, {New ProductInfo, 1}, {New ActivityInfo, 3}}
+                                   For Each c As ACTEntityComponent In Expected.Keys
+                                       c.DateFrom = "1/1/2000"
+                                       c.DateTo = "1/1/2100"
+                                       Assert.All(c.DefaultFields.Cast(Of ListColumn), Sub(lc) Assert.NotNull(lc.Field))
+                                       Assert.Equal(Expected(c), Panel(c, New ACTUltraListControl).Data.Count)
+                                   Next
+                               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Job2_CalendarStyle_BoldsTheDaysThatHoldActivities_AndListsADay()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
