@@ -47,7 +47,7 @@ namespace Act.Framework
             new[] { "Contact", "NAME:Contact", "FIRSTNAME:First Name", "LASTNAME:Last Name", "COMPANY:Company", "TITLE:Title", "PHONE:Phone", "EMAIL:Email 1", "CITY:City", "LINE1:Address 1", "STATE:State", "COUNTRY:Country", "CATEGORY:Category", "REFERREDBY:Referred By" },
             new[] { "Company", "NAME:Name", "PHONE:Phone", "CITY:City", "WEBSITE:Web Site", "LINE1:Address 1", "STATE:State", "COUNTRY:Country", "CATEGORY:Category" },
             new[] { "Group", "NAME:Name", "DESCRIPTION:Description" },
-            new[] { "Opportunity", "NAME:Name", "STAGEID:Stage#Guid", "STATUS:Status#Int32", "TOTAL:Total#Decimal", "PROBABILITY:Probability#Int32", "CLOSEDATE:Estimated Close Date#DateTime", "OPENDATE:Open Date#DateTime", "ACTUALCLOSEDATE:Actual Close Date#DateTime", "USER5:User 5", "CONTACT:Contact", "COMPANY:Company" },
+            new[] { "Opportunity", "NAME:Name", "STAGEID:Stage#Guid", "STATUS:Status#Int32", "TOTAL:Total#Decimal", "PROBABILITY:Probability#Int32", "CLOSEDATE:Estimated Close Date#DateTime", "OPENDATE:Open Date#DateTime", "ACTUALCLOSEDATE:Actual Close Date#DateTime", "USER5:User 5", "CONTACT:Contact", "COMPANY:Company", "COMPETITOR:Competitor" },
             new[] { "History", "Regarding:Regarding", "Details:Details", "StartTime:Date#DateTime", "EndTime:End Time#DateTime", "OccurDate:Occur Date#DateTime", "Duration:Duration#Int32", "HistoryTypeID:Type#Int32", "ContactSummary:Regarding Contacts" },
             new[] { "Note", "NoteText:Note", "ManageDate:Date#DateTime", "ContactSummary:Regarding Contacts" },
             new[] { "Activity", "Regarding:Regarding", "StartTime:Start Time#DateTime", "EndTime:End Time#DateTime", "Duration:Duration#Int32", "ActivityType:Type", "Priority:Priority", "Cleared:Cleared#Boolean", "Timeless:Timeless#Boolean", "Location:Location", "Details:Details" },
@@ -71,7 +71,7 @@ namespace Act.Framework
             new[] { "Opportunity", "CLOSEDATE:TBL_OPPORTUNITY.ESTIMATEDCLOSEDATE", "RECORDMANAGER:TBL_OPPORTUNITY.MANAGER" },
             new[] { "History", "StartTime:StartDate", "RECORDMANAGER:ManageUserName", "HistoryTypeID:HistoryType", "ContactSummary:ContactSummary" },
             new[] { "Note", "ManageDate:DisplayDate", "RECORDMANAGER:ManageUserName", "ContactSummary:ContactSummary" },
-            new[] { "Activity", "RECORDMANAGER:ScheduledFor", "ActivityType:Type", "Cleared:IsCleared" },
+            new[] { "Activity", "RECORDMANAGER:ScheduledFor", "ActivityType:Type", "Cleared:IsCleared", "Priority:PriorityName", "CREATEDATE:CreateDate", "EDITDATE:EditDate" },
         };
 
         /// <summary>Opens the data file (made empty when missing) and logs the user on.</summary>
