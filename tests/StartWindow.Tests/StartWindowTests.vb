@@ -1,0 +1,122 @@
+Imports System.IO
+Imports System.Windows.Controls
+Imports Norreren
+Imports Norreren.ActPanels
+Imports Norreren.QueryFramework
+
+''' <summary>
+''' The start window's jobs: pick an entity, then its search fields, then a chart or KPI field, and
+''' build the panel that takes the empty cell. The WPF screens run on the run-time stand-in, which
+''' draws nothing: the tests do what the screens' clicks do.
+''' </summary>
+Public Class StartWindowTests
+
+    ''' <summary>
+    ''' Runs a start tile's Begin on a UI thread; once the start window shows, Play does the user's part
+    ''' on its StartControl. Returns the panel Begin gives back.
+    ''' </summary>
+    Private Function Start(ByVal Controller As ActStartController, ByVal SelectedType As String, ByVal Play As Action(Of StartControl)) As BasePanel
+        Dim Panel As BasePanel = Nothing
+        Dim Failure As Exception = Nothing
+        RunOnUIThread(Sub()
+                          Dim Played As Boolean = False
+                          Dim OnIdle As EventHandler = Sub()
+                                                           Dim f = Application.OpenForms.OfType(Of StartForm).FirstOrDefault()
+                                                           If Played OrElse f Is Nothing Then Exit Sub
+                                                           Played = True
+                                                           Try
+                                                               Play(CType(Member(f, "StartControl1"), StartControl))
+                                                           Catch ex As Exception
+                                                               Failure = ex
+                                                               f.Close()
+                                                           End Try
+                                                       End Sub
+                          AddHandler Application.Idle, OnIdle
+                          Panel = Controller.Begin(Nothing, SelectedType)
+                          RemoveHandler Application.Idle, OnIdle
+                      End Sub)
+        If Failure IsNot Nothing Then Throw New Exception("In the start window: " & Failure.ToString, Failure)
+        Return Panel
+    End Function
+
+    Private Shared Function SearchControl(ByVal Start As StartControl, ByVal FieldName As String) As SearchFieldControl
+        Return CType(Member(Start, "SearchControls"), List(Of SearchFieldControl)).First(Function(s) s.Field.DisplayName = FieldName)
+    End Function
+
+    <Fact>
+    Public Sub Job1_Entities_OfferTheirSearchFieldsWithTheirChoices()
+        Dim fwk = LogOn()
+        Dim Contact = New ActStartController().Entities.First(Function(e) e.Name = "Contact")
+
+        Assert.Equal(GetType(ContactAdvancedQuery), Contact.DataComponentType)
+        Assert.Equal({"Record Manager", "ID/Status", "Create Date"}, Contact.Fields.Select(Function(f) f.DisplayName).ToArray())
+        Dim Manager = Contact.Fields(0)
+        Assert.Equal(StartField.ControlDisplayType.MultiSelect, Manager.DisplayType)
+        Assert.Equal(fwk.Users.GetAllUsers().Select(Function(u) u.DisplayName), Manager.Options.Select(Function(o) o.Name))
+        Assert.Contains(Contact.Fields(2).Options, Function(o) o.Name = "This Week")
+    End Sub
+
+    <Fact>
+    Public Sub Job2_Begin_GivesTheCellAChartOfTheChosenEntityFieldsAndChartField()
+        LogOn()
+        Dim Controller As New ActStartController
+        Dim Panel = Start(Controller, "Graph",
+                          Sub(s)
+                              ' The entity list's selection, a ticked record manager, the chart field, Next.
+                              s.SearchEntitySelected(Controller.Entities.First(Function(e) e.Name = "Contact"))
+                              CType(SearchControl(s, "Record Manager").Value, SearchFieldControl.MultiSelectList)(0).IsSelected = True
+                              Dim Chart = CType(Member(s, "SelectChartControl"), ChartOptionsControl)
+                              Chart.SelectedItem = Chart.Items.Cast(Of IField).First(Function(f) f.DisplayName = "City")
+                              s.CreateDashboardPanel()
+                          End Sub)
+
+        Assert.IsType(Of ContactAdvancedQuery)(Panel.Component)
+        Dim Graph = Assert.IsType(Of ACTGraphControl)(Panel.DisplayStyle)
+        Assert.Equal("City", Graph.CategoryField.DisplayName)
+        Dim Row As QueryItem = Assert.Single(CType(Panel.Component, ContactAdvancedQuery).QueryItems)
+        Assert.Equal({"Record Manager", "Equals", "Chris Huffman"}, {Row.Field.DisplayName, Row.Operator.Name, Row.Value})
+    End Sub
+
+    <Fact>
+    Public Sub SearchValues_SeveralTickedAreEitherOr_ADateWordIsItsRange_BlankAddsNothing()
+        Dim fwk = LogOn()
+        ' A second user, made as the framework makes the first.
+        Dim Sam = CType(fwk.Users.GetType().BaseType.GetMethod("Create", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fwk.Users, Nothing), Act.Framework.Users.User)
+        Sam.Fields("NAME") = "Sam Lee"
+        Sam.Update()
+        Dim Controller As New ActStartController
+        Dim Panel = Start(Controller, "List",
+                          Sub(s)
+                              s.SearchEntitySelected(Controller.Entities.First(Function(e) e.Name = "Contact"))
+                              For Each Item As SearchFieldControl.MultipleSelectItem In CType(SearchControl(s, "Record Manager").Value, SearchFieldControl.MultiSelectList)
+                                  Item.IsSelected = True
+                              Next
+                              CType(Member(SearchControl(s, "Create Date"), "InputControl"), ComboBox).Text = "This Week"
+                              s.CreateDashboardPanel()
+                          End Sub)
+
+        Assert.IsType(Of ACTUltraListControl)(Panel.DisplayStyle)
+        Dim Sunday = Date.Today.AddDays(-Date.Today.DayOfWeek)
+        Assert.Equal({"Create Date On or After " & Sunday.ToShortDateString & " AND", "Create Date On or Before " & Sunday.AddDays(6).ToShortDateString & " AND",
+                      "((Record Manager Equals Chris Huffman) OR", "(Record Manager Equals Sam Lee)) AND"},
+                     CType(Panel.Component, ContactAdvancedQuery).QueryItems.Select(Function(r) r.LParenthesis & r.Field.DisplayName & " " & r.Operator.Name & " " & r.Value & r.RParenthesis & " " & r.NextOperation).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub SearchFieldsSetAtOneStart_ComeBackAtTheNext_AndClosingBuildsNothing()
+        LogOn()
+        Dim Controller As New ActStartController
+        Start(Controller, "KPI",
+              Sub(s)
+                  s.SearchEntitySelected(Controller.Entities.First(Function(e) e.Name = "Contact"))
+                  Controller.Entities.First(Function(e) e.Name = "Contact").Fields(1).DisplayType = StartField.ControlDisplayType.None
+                  s.CreateDashboardPanel()
+              End Sub)
+
+        Dim NextStart As New ActStartController
+        Assert.Equal(StartField.ControlDisplayType.None, NextStart.Entities.First(Function(e) e.Name = "Contact").Fields(1).DisplayType)
+        Dim Closed = Start(NextStart, "List", Sub(s) s.Owner.Close())
+        Assert.Null(Closed.Component)
+    End Sub
+
+End Class
