@@ -66,7 +66,7 @@ Friend Module Fixture
         engine.TableController = tc
         engine.LoadOperators()
 
-        Dim g = GetType(Norreren.ActPanels.Globals)
+        Dim g = Type.GetType("Norreren.ActPanels.Globals, NorrerenActPanels", True)
         SetField(g, "_ACTApp", fwk)
         SetField(g, "_QueryEngine", engine)
         SetField(g, "_ACTUI", New Act.UI.ActApplication())
