@@ -66,7 +66,6 @@ Public Class DashRuleTests
     <Fact>
     Public Sub EditionNone_AllowsEveryPanelType_ButNoHigherEdition()
         DashSetup.EnsureInstalled()
-        Globals.Init(New Hashtable)
         Assert.Equal(Of Object)(GetType(TestPanel), Globals.PluginController.GetPanelType(TestPanel.PanelName))
         Assert.Contains(GetType(TestComponent), Globals.PluginController.GetComponentTypes().Cast(Of Type)())
         Assert.True(Globals.PluginController.IsAllowed(GetType(TestPanel)))
@@ -74,6 +73,18 @@ Public Class DashRuleTests
         Assert.True(Globals.IsExpressEdition)
         Assert.False(Globals.IsPersonalEdition)
         Assert.False(Globals.IsManagerEdition)
+    End Sub
+
+    <Fact>
+    Public Sub EmailSetup_StoredTextReadsBackAsPortAndFlags()
+        ' The e-mail setup stores CheckBox.Checked.ToString and the port as text.
+        Assert.True(Parser.GetBoolValue(True.ToString()))
+        Assert.False(Parser.GetBoolValue(False.ToString()))
+        Assert.True(Parser.GetBoolValue("y"))
+        Assert.False(Parser.GetBoolValue(Nothing))
+        Assert.Equal(587, Parser.GetIntValue("587"))
+        Assert.Equal(0, Parser.GetIntValue("25.5"))
+        Assert.Equal(60, Parser.GetIntValue(DBNull.Value, 60))
     End Sub
 
 End Class
