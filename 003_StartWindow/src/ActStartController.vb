@@ -45,23 +45,31 @@ Public Class ActStartController
     End Property
 
     ''' <summary>
-    ''' Fields are given as {table, field, display type}; the saved fields of the entity replace
-    ''' them.
+    ''' Fields are given as {table display name, field, display type}; the saved fields of the
+    ''' entity replace them.
     ''' </summary>
     Private Sub AddEntity(Saved As XmlElement, Name As String, DataComponentType As Type, ParamArray Fields As Object()())
         Dim Entity As New GeneralStartEntity(Name, DataComponentType, Nothing)
         Dim SavedFields = If(Saved Is Nothing, Nothing, Saved.Item(Name.Replace(" ", "___")))
         If SavedFields IsNot Nothing Then
             For Each Field As XmlElement In SavedFields.GetElementsByTagName("Field")
-                Entity.AddField(Field.GetAttribute("Table"), Field.GetAttribute("FieldName"), CInt(Field.GetAttribute("DisplayType")))
+                Entity.AddField(ViewName(Field.GetAttribute("Table")), Field.GetAttribute("FieldName"), CInt(Field.GetAttribute("DisplayType")))
             Next
         Else
             For Each Field In Fields
-                Entity.AddField(Field(0), Field(1), Field(2))
+                Entity.AddField(ViewName(Field(0)), Field(1), Field(2))
             Next
         End If
         _Entities.Add(Entity)
     End Sub
+
+    ''' <summary>
+    ''' The view name AddField looks the table up by, for a table's display name.
+    ''' </summary>
+    Private Shared Function ViewName(DisplayName As String) As String
+        Dim Table = GetTable(DisplayName)
+        Return If(Table Is Nothing, DisplayName, Table.ProviderViewName)
+    End Function
 
     ''' <summary>
     ''' The General element of Start.xml, as StartControl saves it, or Nothing without one.
@@ -100,6 +108,15 @@ Public Class ActStartController
             Return Norreren.ActPanels.Globals.QueryEngine.TableController.ActFwk
         End Get
     End Property
+
+    ''' <summary>
+    ''' The query engine's table of that display name; Nothing without it or without an engine.
+    ''' </summary>
+    Public Shared Function GetTable(DisplayName As String) As Norreren.QueryFramework.Table
+        Dim Engine = Norreren.ActPanels.Globals.QueryEngine
+        If Engine Is Nothing Then Return Nothing
+        Return Engine.TableController.Tables.FirstOrDefault(Function(t) t.DisplayName = DisplayName)
+    End Function
 
     ''' <summary>
     ''' The date words the query items read as ranges.
