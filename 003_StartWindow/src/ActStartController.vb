@@ -27,16 +27,17 @@ Public Class ActStartController
             If _Entities Is Nothing Then
                 _Entities = New List(Of GeneralStartEntity)
                 Dim Saved = LoadFieldSettings()
-                AddEntity(Saved, "Contact", GetType(ContactAdvancedQuery), {"Contact", "Record Manager", 2}, {"Contact", "ID/Status", 1}, {"Contact", "Create Date", 1})
-                AddEntity(Saved, "Company", GetType(CompanyAdvancedQueryInfo), {"Company", "Record Manager", 2}, {"Company", "Create Date", 1})
-                AddEntity(Saved, "Group", GetType(GroupAdvancedQueryInfo), {"Group", "Record Manager", 2})
-                AddEntity(Saved, "History", GetType(HistoryAdvancedQuery), {"History", "History Type", 2}, {"History", "Record Manager", 2}, {"History", "Date", 1})
-                AddEntity(Saved, "Note", GetType(NoteAdvancedQueryInfo), {"Note", "Record Manager", 2}, {"Note", "Create Date", 1})
+                Const Multi = StartField.ControlDisplayType.MultiSelect, One = StartField.ControlDisplayType.SingleSelect
+                AddEntity(Saved, "Contact", GetType(ContactAdvancedQuery), {"Contact", "Record Manager", Multi}, {"Contact", "ID/Status", One}, {"Contact", "Create Date", One})
+                AddEntity(Saved, "Company", GetType(CompanyAdvancedQueryInfo), {"Company", "Record Manager", Multi}, {"Company", "Create Date", One})
+                AddEntity(Saved, "Group", GetType(GroupAdvancedQueryInfo), {"Group", "Record Manager", Multi})
+                AddEntity(Saved, "History", GetType(HistoryAdvancedQuery), {"History", "History Type", Multi}, {"History", "Record Manager", Multi}, {"History", "Date", One})
+                AddEntity(Saved, "Note", GetType(NoteAdvancedQueryInfo), {"Note", "Record Manager", Multi}, {"Note", "Create Date", One})
                 AddEntity(Saved, "Product", GetType(ProductAdvancedQuery))
                 Dim SubEntities = New CustomSubEntityAdvancedQueryInfo().MultiNames
                 If SubEntities IsNot Nothing Then
                     For Each SubEntity As NameDescriptionPair In SubEntities
-                        AddEntity(Saved, SubEntity.Name, GetType(CustomSubEntityAdvancedQueryInfo), {SubEntity.Name, "Record Manager", 2})
+                        AddEntity(Saved, SubEntity.Name, GetType(CustomSubEntityAdvancedQueryInfo), {SubEntity.Name, "Record Manager", Multi})
                     Next
                 End If
             End If
