@@ -17,6 +17,14 @@ Public Class StartWindowTests
     ''' </summary>
     Private Function Start(ByVal Controller As ActStartController, ByVal SelectedType As String, ByVal Play As Action(Of StartControl)) As BasePanel
         Dim Panel As BasePanel = Nothing
+        Start(Sub() Panel = Controller.Begin(Nothing, SelectedType), Play)
+        Return Panel
+    End Function
+
+    ''' <summary>
+    ''' Runs Click, which opens the start window, on a UI thread; Play does the user's part there.
+    ''' </summary>
+    Private Sub Start(ByVal Click As Action, ByVal Play As Action(Of StartControl))
         Dim Failure As Exception = Nothing
         RunOnUIThread(Sub()
                           Dim Played As Boolean = False
@@ -32,12 +40,11 @@ Public Class StartWindowTests
                                                            End Try
                                                        End Sub
                           AddHandler Application.Idle, OnIdle
-                          Panel = Controller.Begin(Nothing, SelectedType)
+                          Click()
                           RemoveHandler Application.Idle, OnIdle
                       End Sub)
         If Failure IsNot Nothing Then Throw New Exception("In the start window: " & Failure.ToString, Failure)
-        Return Panel
-    End Function
+    End Sub
 
     Private Shared Function SearchControl(ByVal Start As StartControl, ByVal FieldName As String) As SearchFieldControl
         Return CType(Member(Start, "SearchControls"), List(Of SearchFieldControl)).First(Function(s) s.Field.DisplayName = FieldName)
@@ -75,6 +82,35 @@ Public Class StartWindowTests
         Assert.Equal("City", Graph.CategoryField.DisplayName)
         Dim Row As QueryItem = Assert.Single(CType(Panel.Component, ContactAdvancedQuery).QueryItems)
         Assert.Equal({"Record Manager", "Equals", "Chris Huffman"}, {Row.Field.DisplayName, Row.Operator.Name, Row.Value})
+    End Sub
+
+    <Fact>
+    Public Sub Job3_TheListTileOfAnEmptyCell_PutsTheBuiltPanelInTheCell()
+        LogOn()
+        ' The Dash has found this plug-in's start controller in its Plugins folder.
+        Dim Plugins As New PluginController
+        CType(Member(Plugins, "StartControllers"), ArrayList).Add(GetType(ActStartController))
+        GetType(Norreren.Globals).GetField("_PluginController", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Plugins)
+        Dim Built As System.Windows.Forms.Control = Nothing
+        ' The click on the list tile; in the start window, an entity and Next.
+        Start(Sub()
+                  Dim Cell As New System.Windows.Forms.Panel
+                  Dim Blank As New BlankPanel
+                  Cell.Controls.Add(Blank)
+                  Dim Tiles = CType(Member(Blank, "BlankPanelWPF1"), BlankPanelWPF)
+                  Tiles.ParentPanel = Blank
+                  Tiles.HostCell = Cell
+                  GetType(BlankPanelWPF).GetMethod("imgList_MouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tiles, {Nothing, Nothing})
+                  Built = Cell.Controls.Cast(Of System.Windows.Forms.Control).Single()
+              End Sub,
+              Sub(s)
+                  s.SearchEntitySelected(s.Controller.Entities.First(Function(e) e.Name = "Company"))
+                  s.CreateDashboardPanel()
+              End Sub)
+
+        Dim Panel = Assert.IsAssignableFrom(Of BasePanel)(Built)
+        Assert.IsType(Of CompanyAdvancedQueryInfo)(Panel.Component)
+        Assert.IsType(Of ACTUltraListControl)(Panel.DisplayStyle)
     End Sub
 
     <Fact>
