@@ -167,7 +167,8 @@ namespace Act.Framework.MutableEntities
                 else if (!c.DataType.IsInstanceOfType(v))
                     v = c.DataType == typeof(Guid) ? new Guid(v.ToString()) : Convert.ChangeType(v, c.DataType);
                 Pending[c.ColumnName] = v;
-                FieldChanged?.Invoke(c.ColumnName);
+                // Act! names the changed field by its real name, "TBL_<TABLE>.<COLUMN>".
+                FieldChanged?.Invoke("TBL_" + c.Table.TableName.ToUpperInvariant() + "." + c.ColumnName);
             }
 
             public IEnumerator GetEnumerator()
@@ -333,7 +334,9 @@ namespace Act.Framework.MutableEntities
 
         public PropertyDescriptorCollection GetItemProperties(PropertyDescriptor[] listAccessors)
         {
-            IEnumerable<PropertyDescriptor> fds = _fieldDescriptors.Count > 0 || Mgr == null
+            IEnumerable<PropertyDescriptor> fds = _fieldDescriptors.Bound.Count > 0
+                ? _fieldDescriptors.Bound.Concat(_fieldDescriptors.Where(f => !_fieldDescriptors.Bound.Contains(f)))
+                : _fieldDescriptors.Count > 0 || Mgr == null
                 ? _fieldDescriptors
                 : Mgr.AllDescriptors();
             return new PropertyDescriptorCollection(fds.Cast<PropertyDescriptor>().ToArray());

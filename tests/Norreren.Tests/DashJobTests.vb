@@ -21,6 +21,7 @@ Public Class DashJobTests
                                     Dim p As TestPanel = Nothing
                                     Using f As Form1 = DashSetup.NewDashWithPanel(Style, p)
                                         DashSetup.Dash(f).Title = "Regions"
+                                        DashSetup.Dash(f).PrintOptions.ReportTitle = "Regional sales"
                                         DashSetup.Dash(f).SaveDashboard(DashFile)
                                     End Using
                                 End Sub)
@@ -41,6 +42,8 @@ Public Class DashJobTests
         Assert.Equal("secret", Args("Password"))
         Assert.Equal("sales.pad", Args("DatabasePath"))
         Assert.Equal(DashFile, Args("StartupDash"))
+        ' The print settings are the loaded dashboard's, not Form1's defaults.
+        Assert.Equal("Regional sales", Args("ReportTitle"))
     End Sub
 
     <Fact>
@@ -57,6 +60,32 @@ Public Class DashJobTests
                                         Assert.Single(Panels)
                                         Assert.Equal("Sales", Panels(0).Title)
                                         Assert.IsType(Of UltraList)(Panels(0).DisplayStyle)
+                                    End Using
+                                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Job2_DashboardOpenedThroughTheDialog_IsTheOneSaveWritesTo()
+        Dim DashFile As String = SaveSalesDash(New UltraList)
+        DashSetup.RunOnUIThread(Sub()
+                                    Using f As New Form1
+                                        f.Show()
+                                        Application.DoEvents()
+                                        ' The open dialog is answered as a user would: the file's name typed in, then Open.
+                                        DashSetup.AnswerNextDialog(Sub(d)
+                                                                       Dim All As New List(Of Control)
+                                                                       Dim Walk As Action(Of Control) = Sub(c)
+                                                                                                            All.Add(c)
+                                                                                                            For Each k As Control In c.Controls
+                                                                                                                Walk(k)
+                                                                                                            Next
+                                                                                                        End Sub
+                                                                       Walk(d)
+                                                                       All.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = DashFile
+                                                                       All.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                                                   End Sub)
+                                        CType(f.Controls.Find("toolStripMainMenu", True)(0), ToolStrip).Items("btnLoad").PerformClick()
+                                        Assert.Equal(DashFile, DashSetup.Dash(f).FileName)
                                     End Using
                                 End Sub)
     End Sub
@@ -113,8 +142,22 @@ Public Class DashJobTests
                                         Kpi.KPIs.AddRange(p.Component.KPIs)
                                         p.DisplayStyle = Kpi
                                         Assert.Equal(2, Kpi.List.Rows.Count)
+                                        Assert.NotNull(Kpi.PropertiesControl)
                                         Dim Graph As New GraphControl
                                         p.DisplayStyle = Graph
+                                        ' The chart's properties open its colour selector.
+                                        Using Host As New Form
+                                            Dim Props As Control = Graph.PropertiesControl
+                                            Host.Controls.Add(Props)
+                                            Host.Show()
+                                            Dim Shown As String = Nothing
+                                            DashSetup.AnswerNextDialog(Sub(d)
+                                                                           Shown = d.Text
+                                                                           d.Close()
+                                                                       End Sub)
+                                            CType(Props.Controls.Find("btnSelectColors", True)(0), Button).PerformClick()
+                                            Assert.Equal("Color Selector", Shown)
+                                        End Using
                                         Assert.Equal(2, Graph.Chart.SeriesCollection.Cast(Of dotnetCHARTING.WinForms.Series)().Sum(Function(sr) sr.Elements.Count))
                                     End Using
                                 End Sub)

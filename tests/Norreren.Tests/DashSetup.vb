@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.IO
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -64,6 +65,20 @@ Public Module DashSetup
         Return f
     End Function
 
+    ''' <summary>
+    ''' Answers the next modal dialog, once it is open, as a user would.
+    ''' </summary>
+    Public Sub AnswerNextDialog(ByVal Answer As Action(Of Form))
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o.Modal)
+                               If d Is Nothing Then Return
+                               t.Stop()
+                               Answer(d)
+                           End Sub
+        t.Start()
+    End Sub
+
     Public Function Dash(ByVal f As Form1) As Dashboard
         Return CType(f.Controls.Find("Dashboard1", True)(0), Dashboard)
     End Function
@@ -91,10 +106,12 @@ Public Class ProgramRun
         End Try
     End Function
 
-    ''' <summary>Returns the switches as the program read them.</summary>
+    ''' <summary>Returns the switches as the program read them, and the report title of the dashboard it loaded.</summary>
     Public Function Main(ByVal Args() As String) As Hashtable
         DashSetup.EnsureInstalled()
         DashSetup.RunOnUIThread(Sub() Driver.Main(Args), 60)
-        Return New Hashtable(Globals.Args)
+        Dim Result As New Hashtable(Globals.Args)
+        If ErrorController.Dashboard IsNot Nothing Then Result("ReportTitle") = ErrorController.Dashboard.PrintOptions.ReportTitle
+        Return Result
     End Function
 End Class

@@ -26,7 +26,7 @@ namespace TeldaFen.Grid.Controls
     {
         #region Variable Declaration
 
-        private LookupEngine _lookupEngine = new LookupEngine(LookupSettings.Default);
+        private LookupEngine _lookupEngine = new LookupEngine();
 
         private Logger logger = new Logger();
         private readonly CustomTableManager _tableManager;
@@ -46,7 +46,7 @@ namespace TeldaFen.Grid.Controls
         private bool _allowAdd;
         private bool _allowDelete;
 
-        public delegate void SubEntityFormClosedEventHandler(object sender, DialogResult dialogResult);
+        public delegate void SubEntityFormClosedEventHandler(object sender, SubEntityFormClosedEventArgs e);
         public event SubEntityFormClosedEventHandler SubEntityFormClosed;
 
         private System.ComponentModel.IContainer components = null;
@@ -251,7 +251,7 @@ namespace TeldaFen.Grid.Controls
         /// </summary>
         private void SetMainToolBarButtonStatus()
         {
-            if (GridType == GridLinkType.General)
+            if (GridType == GridLinkType.General || GridType == GridLinkType.DesignerInLineLayout)
             {
                 if (addButton.Enabled)
                     addButton.Enabled = AllowAdd;
@@ -269,8 +269,7 @@ namespace TeldaFen.Grid.Controls
         private void SetToolBarButtonVisibility()
         {
             // Both flags are reset to true on every Init, so values assigned before Init are
-            // overwritten. Changing them afterwards has no effect on the buttons until Init runs
-            // again.
+            // overwritten. Values set afterwards turn the buttons off at the next reload.
             AllowAdd = true;
             AllowDelete = true;
 
@@ -348,7 +347,7 @@ namespace TeldaFen.Grid.Controls
 
             // Saved preferences are keyed by table name, grid type and database name, so the same
             // table in another database starts from its own settings.
-            priorPreferences = new ColumnSettingsManager(tableName, GridType, ((ActApplication)ApplicationServices.Current).ActFramework.DatabaseName).Load();
+            priorPreferences = new ColumnSettingsManager(tableName, GridType, ((ActApplication)ApplicationServices.Current).ActFramework.DatabaseName).LoadConfig();
 
             // When nothing is saved, default columns are built from _table, not from the tableName
             // argument.

@@ -1,0 +1,76 @@
+using AlnoTro.MAUI7;
+using CommunityToolkit.Mvvm.Input;
+using Newtonsoft.Json.Linq;
+using Xunit;
+
+namespace AlnoTro.Tests;
+
+[Collection("app")]
+public class ActQueueTests
+{
+    private readonly FakeActApi api = new();
+
+    public ActQueueTests()
+    {
+        TestApp.Act.Handler = api.Handle;
+    }
+
+    [Fact]
+    public async Task ChangesMadeOfflineAreQueuedAndReplayedAgainstTheActWebApi()
+    {
+        var groups = TestApp.Get<Groups>();
+        api.IsDown = true;
+        var group = new Group { name = "Golfers" };
+
+        var create = await groups.CreateAndPush(group);
+
+        Assert.False(create);
+        Assert.Equal(QueueStatuses.Queued, group.QueueStatus);
+        Assert.Equal(QueueTypes.Create, group.QueueType);
+        Assert.Equal(1, groups.Queues.Stats.Queued);
+        var note = Assert.Single(await groups.GetNotifications());
+        Assert.Contains("503", note.Text);
+
+        api.IsDown = false;
+        await groups.PushQueues();
+
+        var stored = (await groups.Get(group.Id)).Data;
+        var remote = Assert.Single(api.Of("groups"));
+        Assert.Equal((string)remote["id"], stored.id);
+        Assert.Equal(QueueStatuses.Pushed, stored.QueueStatus);
+        Assert.Equal(0, groups.Queues.Stats.Queued);
+
+        stored.description = "Thursday league";
+        Assert.True(await groups.UpdateAndPush(stored));
+        Assert.Equal("Thursday league", (string)remote["description"]);
+
+        Assert.True(await groups.DeleteAndPush(stored));
+        Assert.Empty(api.Of("groups"));
+        Assert.False(await groups.Get(group.Id));
+    }
+
+    [Fact]
+    public async Task AFailedChangeIsRetriedOrClearedFromItsNotification()
+    {
+        var groups = TestApp.Get<Groups>();
+        api.IsDown = true;
+        var retried = new Group { name = "Retry me" };
+        var cleared = new Group { name = "Clear me" };
+        await groups.CreateAndPush(retried);
+        await groups.CreateAndPush(cleared);
+        api.IsDown = false;
+        var notes = (await groups.GetNotifications()).Cast<ActQueuedItemNotification<Group>>().ToList();
+        var cleaned = 0;
+        foreach (var note in notes) note.OnCleared = () => { cleaned++; return Task.CompletedTask; };
+        AsyncRelayCommand Action(INotification note, string text) => (AsyncRelayCommand)note.Menu.Single(m => m.Text == text).Command;
+
+        await Action(notes.Single(n => n.Text.StartsWith("Retry me")), "Retry").ExecuteAsync(null);
+        await Action(notes.Single(n => n.Text.StartsWith("Clear me")), "Clear").ExecuteAsync(null);
+
+        Assert.Equal("Retry me", (string)Assert.Single(api.Of("groups"))["name"]);
+        Assert.False(await groups.Get(cleared.Id));
+        Assert.Equal(2, cleaned);
+        Assert.Empty(await groups.GetNotifications());
+        await groups.DeleteAndPush((await groups.Get(retried.Id)).Data);
+    }
+}
