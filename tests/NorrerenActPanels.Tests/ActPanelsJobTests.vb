@@ -117,4 +117,35 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Job1_Components_FindTheirDateListAndManagerFields_ByTheirActNames()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   For Each c As Object In {New HistoryInfo, New NoteInfo, New OpportunityInfo, New CompanyInfo, New ActivityInfo}
+                                       Assert.NotNull(c.DateField.FieldDescriptor)
+                                       Assert.NotNull(c.fdRecordManager)
+                                   Next
+                                   Assert.Equal("Date", New HistoryInfo().DateField.DisplayName)
+                                   Assert.Equal("Date", New NoteInfo().DateField.DisplayName)
+                                   Assert.Equal("Estimated Close Date", New OpportunityInfo().DateField.DisplayName)
+                                   Assert.Equal("Start Time", New ActivityInfo().DateField.DisplayName)
+                                   For Each c As IDataComponent In {New CompanyInfo, New ContactByGroupInfo}
+                                       Assert.All(c.DefaultFields.Cast(Of ListColumn), Sub(lc) Assert.NotNull(lc.Field))
+                                   Next
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Job4_RightClick_UserDeletePermissions_AreRemovedAndGivenBack()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Actions = New UserInfo().RightClickActions(Nothing)
+                                   Dim Selected As New ArrayList From {New ListViewItem With {.Tag = ActSetup.Framework.CurrentUser}}
+                                   Actions(1).Handler.Invoke(Me, New RightClickAction.RightClickActionEventArgs(Actions(1).Name, Selected))
+                                   Assert.False(ActSetup.Framework.Users.GetUser(ActSetup.Framework.CurrentUser.Name).AllowDelete)
+                                   Actions(0).Handler.Invoke(Me, New RightClickAction.RightClickActionEventArgs(Actions(0).Name, Selected))
+                                   Assert.True(ActSetup.Framework.Users.GetUser(ActSetup.Framework.CurrentUser.Name).AllowDelete)
+                               End Sub)
+    End Sub
+
 End Class
