@@ -4,6 +4,8 @@ Imports Norreren.ActPanels
 Imports System.Windows.Forms.Integration
 Imports System.Windows.Controls
 Imports Microsoft.VisualBasic.ApplicationServices
+' Act.UI has a Globals too; the plug-in's is meant.
+Imports Globals = Norreren.ActPanels.Globals
 
 Public Class StartForm
 
