@@ -207,5 +207,53 @@ namespace TeldaFenGrid.Tests
                 Assert.Equal(new[] { (Guid)data.Rows[1]["ID"] }, left.Cast<Act.Framework.CustomEntities.CustomSubEntity>().Select(r => r.ID).ToArray());
             }
         }
+
+        /// <summary>Behind the designer's licence check, a table made in the designer:
+        /// its contact tab and default screen.</summary>
+        private static void DesignedOrders(Designer designer)
+        {
+            designer.Metadata._isLicenseUnlocked = designer.Metadata._isFullEdition = true;
+            var table = designer.Metadata.CTM.CreateNewTable("Orders", "Orders", Act.Framework.CustomEntities.ParentEntity.Contact);
+            table.ShowContactTab = true;
+        }
+
+        [Fact]
+        public void DoubleClickOpensTheRecordUnderTheMouseInItsForm()
+        {
+            using (var designer = new Designer())
+            using (var form = new Form())
+            using (var answer = new Timer { Interval = 50 })
+            {
+                DesignedOrders(designer);
+                var grid = ShownGrid(designer, form, GridLinkType.List);
+                var table = designer.Metadata.CTM.get_CustomTable("Orders");
+                var record = table.Manager.CreateCustomEntity();
+                record.Update();
+                var data = new DataTable();
+                data.Columns.Add("ID", typeof(Guid));
+                data.Rows.Add(record.ID);
+                grid.DataSource = data;
+                typeof(DesignerGridView).GetMethod("LoadGridView", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, null);
+                Application.DoEvents();
+                designer.Metadata.ContactLayoutLoaded = true;
+                object closed = null;
+                grid.SubEntityFormClosed += (s, e) => closed = s;
+
+                // The mouse rests on the row's cell; the record form opens and the user answers OK.
+                var cells = LayoutGridTests.Descendants(grid).OfType<DataGridView>().Single();
+                var cell = cells.GetCellDisplayRectangle(0, 0, false);
+                Cursor.Position = cells.PointToScreen(new System.Drawing.Point(cell.X + cell.Width / 2, cell.Y + cell.Height / 2));
+                answer.Tick += (s, e) =>
+                {
+                    foreach (Form open in Application.OpenForms.Cast<Form>().ToList())
+                        if (open.Modal && open != form) open.DialogResult = DialogResult.OK;
+                };
+                answer.Start();
+                typeof(DesignerGridView).GetMethod("grdRecords_DoubleClick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, new object[] { grid, EventArgs.Empty });
+                answer.Stop();
+
+                Assert.Equal(record.ID, Assert.IsAssignableFrom<Act.Framework.CustomEntities.CustomSubEntity>(closed).ID);
+            }
+        }
     }
 }
