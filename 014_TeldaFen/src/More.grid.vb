@@ -144,8 +144,8 @@ End Class
 
 Partial Public Class MergeToWord
     ''' <summary>
-    ''' Writes the table's records (all of them, or those of the current contact) with their field values to a
-    ''' CSV file and opens it with the program that opens such files (Excel).
+    ''' Puts the table's records (all of them, or those of the current contact) with their field values on a
+    ''' new Excel worksheet, one row each under a row of field names, and shows Excel.
     ''' </summary>
     Public Sub MergeToExcel(ByVal AllRecords As Boolean, ByVal Table As CustomTable)
         Dim Rows As Act.Framework.CustomEntities.CustomEntityList(Of Act.Framework.CustomEntities.CustomSubEntity)
@@ -157,21 +157,20 @@ Partial Public Class MergeToWord
             Rows = Table.GetRows(CurrentContact, Nothing)
         End If
         Dim Fields As List(Of MutableEntityFieldDescriptor) = Table.CustomFields
-        Dim sb As New System.Text.StringBuilder
-        sb.AppendLine(String.Join(",", Fields.Select(Function(f) CsvValue(f.DisplayName))))
-        For Each Row As Act.Framework.CustomEntities.CustomSubEntity In Rows
-            sb.AppendLine(String.Join(",", Fields.Select(Function(f) CsvValue(Convert.ToString(f.GetValue(Row))))))
+        Dim ExcelApp As New Microsoft.Office.Interop.Excel.Application
+        Dim Sheet As Microsoft.Office.Interop.Excel.Worksheet = ExcelApp.Workbooks.Add(Microsoft.Office.Interop.Excel.XlWBATemplate.xlWBATWorksheet).Sheets.Item(1)
+        For Col As Integer = 1 To Fields.Count
+            Sheet.Cells(1, Col).Value = Fields(Col - 1).DisplayName
         Next
-        Dim FileName As String = IO.Path.Combine(IO.Path.GetTempPath(), Table.Name & "-" & Now.ToString("yyyyMMddHHmmss") & ".csv")
-        IO.File.WriteAllText(FileName, sb.ToString(), System.Text.Encoding.UTF8)
-        Process.Start(FileName)
+        Dim RowNumber As Integer = 2
+        For Each Row As Act.Framework.CustomEntities.CustomSubEntity In Rows
+            For Col As Integer = 1 To Fields.Count
+                Sheet.Cells(RowNumber, Col).Value = Convert.ToString(Fields(Col - 1).GetValue(Row))
+            Next
+            RowNumber += 1
+        Next
+        ExcelApp.Visible = True
     End Sub
-
-    Private Shared Function CsvValue(ByVal Value As String) As String
-        If Value Is Nothing Then Return ""
-        If Value.Contains(",") OrElse Value.Contains("""") OrElse Value.Contains(vbLf) Then Return """" & Value.Replace("""", """""") & """"
-        Return Value
-    End Function
 End Class
 
 ''' <summary>One database table that holds a custom table's fields, with its key column.</summary>

@@ -17,7 +17,7 @@ using Xunit;
 
 namespace TeldaFenGrid.Tests
 {
-    public class GridTests
+    public partial class GridTests
     {
         private static DesignerGridView ShownGrid(Designer designer, Form form, GridLinkType type, RecordType records = RecordType.Contact)
         {

@@ -1,0 +1,169 @@
+using System;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Act.Framework.Database;
+using DevExpress.XtraGrid;
+using DevExpress.XtraGrid.Views.Grid;
+using TeldaFen.Grid.Controls;
+using TeldaFen.Grid.Enums;
+using Xunit;
+using Word = Microsoft.Office.Interop.Word;
+
+namespace TeldaFenGrid.Tests
+{
+    /// <summary>The grid's merge buttons: to Word, to e-mail, to Excel.</summary>
+    public partial class GridTests
+    {
+        /// <summary>Behind the designer's licence check (full edition): an Orders grid whose records, one per
+        /// note and e-mail address, are all selected.</summary>
+        private static DesignerGridView OrdersGrid(Designer designer, Form form, params string[] notesAndMail)
+        {
+            designer.Metadata._isLicenseUnlocked = designer.Metadata._isFullEdition = true;
+            var table = designer.Metadata.CTM.get_CustomTable("Orders");
+            table.AddField("EMAIL", "EMAIL", "Email", FieldDataType.Email, true);
+            table.RefreshFieldsLists();
+            var grid = ShownGrid(designer, form, GridLinkType.List);
+            var data = new DataTable();
+            data.Columns.Add("ID", typeof(Guid));
+            for (int i = 0; i < notesAndMail.Length; i += 2)
+            {
+                var record = table.Manager.CreateCustomEntity();
+                record.Fields["Notes"] = notesAndMail[i];
+                record.Fields["Email"] = notesAndMail[i + 1];
+                record.Update();
+                data.Rows.Add(record.ID);
+            }
+            grid.DataSource = data;
+            typeof(DesignerGridView).GetMethod("LoadGridView", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, null);
+            var view = (GridView)LayoutGridTests.Descendants(grid).OfType<GridControl>().Single().MainView;
+            view.SelectRows(Enumerable.Range(0, notesAndMail.Length / 2).ToArray());
+            return grid;
+        }
+
+        /// <summary>A merge template, as the designer's template editor saves it, in the workgroup's Templates folder.</summary>
+        private static string Template(Designer designer, string text, params string[] fields)
+        {
+            string folder = designer.App.ActFramework.SupplementalFileManager.Workgroup.Path + "/Templates";
+            Directory.CreateDirectory(folder);
+            var word = new Word.Application();
+            var doc = word.Documents.Add();
+            doc.Content.Text = text;
+            foreach (string field in fields)
+                doc.MailMerge.Fields.Add(doc.Range(doc.Content.Text.Length, doc.Content.Text.Length), field);
+            string file = Path.Combine(folder, "Order.adtd");
+            doc.SaveAs(file);
+            doc.Close(false);
+            word.Quit();
+            return file;
+        }
+
+        /// <summary>The user picks the template in the open dialog and answers the other windows the merge opens.</summary>
+        private static Timer Answering(Form main, string template, Action<Form> other)
+        {
+            var timer = new Timer { Interval = 100 };
+            timer.Tick += (s, e) =>
+            {
+                foreach (Form open in Application.OpenForms.Cast<Form>().ToList())
+                {
+                    if (!open.Modal || open == main) continue;
+                    if (open.Text == "Open")
+                    {
+                        open.Controls.OfType<ComboBox>().First(c => c.Text == "").Text = template;
+                        open.Controls.OfType<Button>().First(b => b.Text == "Open").PerformClick();
+                    }
+                    else other(open);
+                }
+            };
+            timer.Start();
+            return timer;
+        }
+
+        private static void CloseOthers(Form main)
+        {
+            foreach (Form open in Application.OpenForms.Cast<Form>().ToList())
+                if (open != main) open.Close();
+        }
+
+        [Fact]
+        public void MergeToWordFillsTheTemplateOncePerSelectedRecord()
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            {
+                var grid = OrdersGrid(designer, form, "Blue car", "ann@example.com", "Red bike", "bo@example.com");
+                string template = Template(designer, "Order: ", "Primary__Notes");
+                try
+                {
+                    using (Answering(form, template, d => d.DialogResult = DialogResult.OK))
+                        Button(grid, "Merge to Word").PerformClick();
+
+                    var word = Application.OpenForms.Cast<Form>().Single(f => f.Text.EndsWith(" - Word"));
+                    string merged = word.Controls.OfType<TextBox>().Single().Text;
+                    Assert.Contains("Order: Blue car", merged);
+                    Assert.Contains("Order: Red bike", merged);
+                }
+                finally { CloseOthers(form); }
+            }
+        }
+
+        [Fact]
+        public void MergeToEmailSendsOneMessagePerRecordToTheChosenField()
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            {
+                var grid = OrdersGrid(designer, form, "Blue car", "ann@example.com", "Red bike", "bo@example.com");
+                string template = Template(designer, "Your order: ", "Primary__Notes", "Primary__Email");
+                string outbox = Microsoft.Office.Interop.Outlook.MailItem.OutboxFolder;
+                Directory.CreateDirectory(outbox);
+                var before = Directory.GetFiles(outbox);
+                try
+                {
+                    // The e-mail wizard: the address field and the subject, then Next to the end.
+                    using (Answering(form, template, d =>
+                    {
+                        if (d.GetType().Name != "WordEmailPopup") { d.DialogResult = DialogResult.OK; return; }
+                        ((ComboBox)d.Controls.Find("cboEmailField", true)[0]).SelectedItem = "Primary__Email";
+                        d.Controls.Find("txtSubject", true)[0].Text = "Your order";
+                        var next = (Button)d.Controls.Find("btnNext", true)[0];
+                        while (!d.IsDisposed && d.Visible) next.PerformClick();
+                    }))
+                        Button(grid, "Merge to e-mail").PerformClick();
+
+                    var sent = Directory.GetFiles(outbox).Except(before).Select(File.ReadAllText).ToList();
+                    Assert.Equal(2, sent.Count);
+                    Assert.Contains(sent, m => m.Contains("To: ann@example.com"));
+                    Assert.Contains(sent, m => m.Contains("To: bo@example.com"));
+                    Assert.All(sent, m => Assert.Contains(Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes("Your order")), m));
+                }
+                finally { CloseOthers(form); }
+            }
+        }
+
+        [Fact]
+        public void MergeAllToExcelListsEveryRecordUnderTheFieldNames()
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            {
+                var grid = OrdersGrid(designer, form, "Blue car", "ann@example.com", "Red bike", "bo@example.com");
+                try
+                {
+                    Button(grid, "Merge all to Excel").PerformClick();
+
+                    var excel = Application.OpenForms.Cast<Form>().Single(f => f.Text == "Excel");
+                    var sheet = LayoutGridTests.Descendants(excel).OfType<DataGridView>().Single();
+                    var rows = sheet.Rows.Cast<DataGridViewRow>().Select(r => string.Join("|", r.Cells.Cast<DataGridViewCell>().Select(c => c.Value))).ToList();
+                    Assert.Contains("Notes", rows[0].Split('|'));
+                    Assert.Equal(3, rows.Count);
+                    Assert.Contains(rows, r => r.Contains("Blue car") && r.Contains("ann@example.com"));
+                    Assert.Contains(rows, r => r.Contains("Red bike") && r.Contains("bo@example.com"));
+                }
+                finally { CloseOthers(form); }
+            }
+        }
+    }
+}
