@@ -139,7 +139,11 @@ namespace TeldaFenGrid.Tests
                     Assert.Contains(sent, m => m.Contains("To: bo@example.com"));
                     Assert.All(sent, m => Assert.Contains(Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes("Your order")), m));
                 }
-                finally { CloseOthers(form); }
+                finally
+                {
+                    CloseOthers(form);
+                    foreach (string message in Directory.GetFiles(outbox).Except(before)) File.Delete(message);
+                }
             }
         }
 
