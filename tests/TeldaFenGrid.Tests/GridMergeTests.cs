@@ -1,12 +1,8 @@
 using System;
-using System.Data;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using Act.Framework.Database;
-using DevExpress.XtraGrid;
-using DevExpress.XtraGrid.Views.Grid;
 using TeldaFen.Grid.Controls;
 using TeldaFen.Grid.Enums;
 using Xunit;
@@ -26,20 +22,16 @@ namespace TeldaFenGrid.Tests
             table.AddField("EMAIL", "EMAIL", "Email", FieldDataType.Email, true);
             table.RefreshFieldsLists();
             var grid = ShownGrid(designer, form, GridLinkType.List);
-            var data = new DataTable();
-            data.Columns.Add("ID", typeof(Guid));
-            for (int i = 0; i < notesAndMail.Length; i += 2)
+            var ids = new Guid[notesAndMail.Length / 2];
+            for (int i = 0; i < ids.Length; i++)
             {
                 var record = table.Manager.CreateCustomEntity();
-                record.Fields["Notes"] = notesAndMail[i];
-                record.Fields["Email"] = notesAndMail[i + 1];
+                record.Fields["Notes"] = notesAndMail[2 * i];
+                record.Fields["Email"] = notesAndMail[2 * i + 1];
                 record.Update();
-                data.Rows.Add(record.ID);
+                ids[i] = record.ID;
             }
-            grid.DataSource = data;
-            typeof(DesignerGridView).GetMethod("LoadGridView", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, null);
-            var view = (GridView)LayoutGridTests.Descendants(grid).OfType<GridControl>().Single().MainView;
-            view.SelectRows(Enumerable.Range(0, notesAndMail.Length / 2).ToArray());
+            ShowRecords(grid, ids).SelectRows(Enumerable.Range(0, ids.Length).ToArray());
             return grid;
         }
 
@@ -61,25 +53,16 @@ namespace TeldaFenGrid.Tests
         }
 
         /// <summary>The user picks the template in the open dialog and answers the other windows the merge opens.</summary>
-        private static Timer Answering(Form main, string template, Action<Form> other)
-        {
-            var timer = new Timer { Interval = 100 };
-            timer.Tick += (s, e) =>
+        private static Timer AnsweringWithTemplate(Form main, string template, Action<Form> other) =>
+            Answering(main, open =>
             {
-                foreach (Form open in Application.OpenForms.Cast<Form>().ToList())
+                if (open.Text == "Open")
                 {
-                    if (!open.Modal || open == main) continue;
-                    if (open.Text == "Open")
-                    {
-                        open.Controls.OfType<ComboBox>().First(c => c.Text == "").Text = template;
-                        open.Controls.OfType<Button>().First(b => b.Text == "Open").PerformClick();
-                    }
-                    else other(open);
+                    open.Controls.OfType<ComboBox>().First(c => c.Text == "").Text = template;
+                    open.Controls.OfType<Button>().First(b => b.Text == "Open").PerformClick();
                 }
-            };
-            timer.Start();
-            return timer;
-        }
+                else other(open);
+            });
 
         private static void CloseOthers(Form main)
         {
@@ -97,7 +80,7 @@ namespace TeldaFenGrid.Tests
                 string template = Template(designer, "Order: ", "Primary__Notes");
                 try
                 {
-                    using (Answering(form, template, d => d.DialogResult = DialogResult.OK))
+                    using (AnsweringWithTemplate(form, template, d => d.DialogResult = DialogResult.OK))
                         Button(grid, "Merge to Word").PerformClick();
 
                     var word = Application.OpenForms.Cast<Form>().Single(f => f.Text.EndsWith(" - Word"));
@@ -123,7 +106,7 @@ namespace TeldaFenGrid.Tests
                 try
                 {
                     // The e-mail wizard: the address field and the subject, then Next to the end.
-                    using (Answering(form, template, d =>
+                    using (AnsweringWithTemplate(form, template, d =>
                     {
                         if (d.GetType().Name != "WordEmailPopup") { d.DialogResult = DialogResult.OK; return; }
                         ((ComboBox)d.Controls.Find("cboEmailField", true)[0]).SelectedItem = "Primary__Email";

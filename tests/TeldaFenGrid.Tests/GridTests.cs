@@ -28,6 +28,32 @@ namespace TeldaFenGrid.Tests
             return grid;
         }
 
+        /// <summary>The records shown in the grid as its reload shows them: their IDs in the first column.</summary>
+        private static GridView ShowRecords(DesignerGridView grid, params Guid[] ids)
+        {
+            var data = new DataTable();
+            data.Columns.Add("ID", typeof(Guid));
+            foreach (Guid id in ids)
+                data.Rows.Add(id);
+            grid.DataSource = data;
+            typeof(DesignerGridView).GetMethod("LoadGridView", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, null);
+            return (GridView)LayoutGridTests.Descendants(grid).OfType<GridControl>().Single().MainView;
+        }
+
+        /// <summary>A modal window runs its own message loop, where this timer still ticks: the user answers
+        /// each window the code opens over the main form.</summary>
+        private static Timer Answering(Form main, Action<Form> answer)
+        {
+            var timer = new Timer { Interval = 50 };
+            timer.Tick += (s, e) =>
+            {
+                foreach (Form open in Application.OpenForms.Cast<Form>().ToList())
+                    if (open.Modal && open != main) answer(open);
+            };
+            timer.Start();
+            return timer;
+        }
+
         private static Designer OrdersDesigner()
         {
             var designer = new Designer("Orders");
@@ -150,7 +176,6 @@ namespace TeldaFenGrid.Tests
         {
             using (var designer = OrdersDesigner())
             using (var form = new Form())
-            using (var answer = new Timer { Interval = 50 })
             {
                 var grid = ShownGrid(designer, form, GridLinkType.Tab);
                 var contact = designer.App.ApplicationState.CurrentContact;
@@ -158,14 +183,8 @@ namespace TeldaFenGrid.Tests
                 Assert.Empty(table.Manager.GetCustomSubEntities(contact, null));
                 // Opening the new record then asks for a contact layout first (its hook sits behind the
                 // designer's licence check); the user answers OK.
-                answer.Tick += (s, e) =>
-                {
-                    foreach (Form open in Application.OpenForms.Cast<Form>().ToList())
-                        if (open.Modal && open != form) open.DialogResult = DialogResult.OK;
-                };
-                answer.Start();
-                Button(grid, "Add").PerformClick();
-                answer.Stop();
+                using (Answering(form, open => open.DialogResult = DialogResult.OK))
+                    Button(grid, "Add").PerformClick();
 
                 Assert.Single(table.Manager.GetCustomSubEntities(contact, null));
             }
@@ -176,35 +195,24 @@ namespace TeldaFenGrid.Tests
         {
             using (var designer = OrdersDesigner())
             using (var form = new Form())
-            using (var answer = new Timer { Interval = 50 })
             {
                 var grid = ShownGrid(designer, form, GridLinkType.List);
                 var table = designer.Metadata.CTM.get_CustomTable("Orders");
-                var data = new DataTable();
-                data.Columns.Add("ID", typeof(Guid));
+                var ids = new Guid[3];
                 for (int i = 0; i < 3; i++)
                 {
                     var record = table.Manager.CreateCustomEntity();
                     record.Update();
-                    data.Rows.Add(record.ID);
+                    ids[i] = record.ID;
                 }
-                grid.DataSource = data;
-                typeof(DesignerGridView).GetMethod("LoadGridView", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, null);
-                var view = (GridView)LayoutGridTests.Descendants(grid).OfType<GridControl>().Single().MainView;
-                view.SelectRows(0, 2);
+                ShowRecords(grid, ids).SelectRows(0, 2);
 
                 // The user answers Yes to the confirmation.
-                answer.Tick += (s, e) =>
-                {
-                    foreach (Form open in Application.OpenForms.Cast<Form>().ToList())
-                        if (open.Modal && open != form) open.DialogResult = DialogResult.Yes;
-                };
-                answer.Start();
-                Button(grid, "Delete").PerformClick();
-                answer.Stop();
+                using (Answering(form, open => open.DialogResult = DialogResult.Yes))
+                    Button(grid, "Delete").PerformClick();
 
-                var left = table.Manager.GetCustomEntitiesByID(null, data.Rows.Cast<DataRow>().Select(r => (Guid)r["ID"]).ToArray());
-                Assert.Equal(new[] { (Guid)data.Rows[1]["ID"] }, left.Cast<Act.Framework.CustomEntities.CustomSubEntity>().Select(r => r.ID).ToArray());
+                var left = table.Manager.GetCustomEntitiesByID(null, ids);
+                Assert.Equal(new[] { ids[1] }, left.Cast<Act.Framework.CustomEntities.CustomSubEntity>().Select(r => r.ID).ToArray());
             }
         }
 
@@ -222,18 +230,13 @@ namespace TeldaFenGrid.Tests
         {
             using (var designer = new Designer())
             using (var form = new Form())
-            using (var answer = new Timer { Interval = 50 })
             {
                 DesignedOrders(designer);
                 var grid = ShownGrid(designer, form, GridLinkType.List);
                 var table = designer.Metadata.CTM.get_CustomTable("Orders");
                 var record = table.Manager.CreateCustomEntity();
                 record.Update();
-                var data = new DataTable();
-                data.Columns.Add("ID", typeof(Guid));
-                data.Rows.Add(record.ID);
-                grid.DataSource = data;
-                typeof(DesignerGridView).GetMethod("LoadGridView", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, null);
+                ShowRecords(grid, record.ID);
                 Application.DoEvents();
                 designer.Metadata.ContactLayoutLoaded = true;
                 object closed = null;
@@ -243,14 +246,8 @@ namespace TeldaFenGrid.Tests
                 var cells = LayoutGridTests.Descendants(grid).OfType<DataGridView>().Single();
                 var cell = cells.GetCellDisplayRectangle(0, 0, false);
                 Cursor.Position = cells.PointToScreen(new System.Drawing.Point(cell.X + cell.Width / 2, cell.Y + cell.Height / 2));
-                answer.Tick += (s, e) =>
-                {
-                    foreach (Form open in Application.OpenForms.Cast<Form>().ToList())
-                        if (open.Modal && open != form) open.DialogResult = DialogResult.OK;
-                };
-                answer.Start();
-                typeof(DesignerGridView).GetMethod("grdRecords_DoubleClick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, new object[] { grid, EventArgs.Empty });
-                answer.Stop();
+                using (Answering(form, open => open.DialogResult = DialogResult.OK))
+                    typeof(DesignerGridView).GetMethod("grdRecords_DoubleClick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, new object[] { grid, EventArgs.Empty });
 
                 Assert.Equal(record.ID, Assert.IsAssignableFrom<Act.Framework.CustomEntities.CustomSubEntity>(closed).ID);
             }
