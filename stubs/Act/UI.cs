@@ -223,7 +223,8 @@ namespace Act.UI
 
         public IView CurrentView { get { return _shown == null ? null : _shown.View; } }
         public IView ActiveView { get { return CurrentView; } }
-        public string CurrentViewName { get { return _shown == null ? "" : _shown.Name; } }
+        /// <summary>The shown view's name: a detail view by its interface's full name (Act.UI.IContactDetailView), others by the name they were loaded under.</summary>
+        public string CurrentViewName { get { return _shown == null ? "" : _shown.View is DetailView ? "Act.UI.I" + _shown.View.GetType().Name : _shown.Name; } }
 
         public event EventHandler AfterLogon;
         public event EventHandler BeforeLogoff;
