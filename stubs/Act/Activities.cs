@@ -243,6 +243,7 @@ namespace Act.Framework.Activities
         {
             var a = new ActivityTemplate { Row = Table.NewRow(), Mgr = this };
             a.Row["ID"] = Guid.NewGuid();
+            a.Row["Cleared"] = false;
             a.Type = type;
             a.StartTime = start;
             a.EndTime = end;

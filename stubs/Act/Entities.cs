@@ -157,7 +157,9 @@ namespace Act.Framework.MutableEntities
                 if (Pending.TryGetValue(c.ColumnName, out object v)) return v;
                 if (Act.Framework.Regarding.Computed.TryGetValue(c.Table.TableName + "." + c.ColumnName, out var f)) return f(_owner);
                 object o = _owner.Row[c];
-                return o is DBNull ? null : o;
+                // A blank memo field holds empty text.
+                if (o is DBNull) return c.ExtendedProperties["FieldDataType"] as string == "Memo" ? "" : null;
+                return o;
             }
 
             private void Set(DataColumn c, object value)
@@ -335,14 +337,19 @@ namespace Act.Framework.MutableEntities
 
         internal virtual void InitNew(T entity) { }
 
+        private PropertyDescriptorCollection _itemProperties;
+        private int _itemPropertiesFrom = -1;
+
+        /// <summary>The list's columns: one collection, kept, so that descriptors added to it (as the Dash adds
+        /// its own) are the columns; it is made again from the field descriptors when more are added to them.
+        /// A list whose fields were never given has none.</summary>
         public PropertyDescriptorCollection GetItemProperties(PropertyDescriptor[] listAccessors)
         {
-            IEnumerable<PropertyDescriptor> fds = _fieldDescriptors.Bound.Count > 0
-                ? _fieldDescriptors.Bound.Concat(_fieldDescriptors.Where(f => !_fieldDescriptors.Bound.Contains(f)))
-                : _fieldDescriptors.Count > 0 || Mgr == null
-                ? _fieldDescriptors
-                : Mgr.AllDescriptors();
-            return new PropertyDescriptorCollection(fds.Cast<PropertyDescriptor>().ToArray());
+            int from = _fieldDescriptors.Bound.Count + _fieldDescriptors.Count;
+            if (_itemProperties != null && from == _itemPropertiesFrom) return _itemProperties;
+            _itemPropertiesFrom = from;
+            IEnumerable<PropertyDescriptor> fds = _fieldDescriptors.Bound.Concat(_fieldDescriptors.Where(f => !_fieldDescriptors.Bound.Contains(f)));
+            return _itemProperties = new PropertyDescriptorCollection(fds.ToArray());
         }
 
         public string GetListName(PropertyDescriptor[] listAccessors) { return typeof(T).Name; }

@@ -95,6 +95,9 @@ namespace Act.Framework
                     store.Table(table[0]).Columns[names[0]].ExtendedProperties["Name"] = names[1];
             DataColumn fullName = store.Table("Contact").Columns["NAME"];
             if (fullName.ExtendedProperties["Alias"] == null) fullName.ExtendedProperties["Alias"] = "FULLNAME";
+            // Details and notes are memo fields.
+            foreach (string[] memo in new[] { new[] { "Activity", "Details" }, new[] { "History", "Details" }, new[] { "Note", "NoteText" } })
+                store.Table(memo[0]).Columns[memo[1]].ExtendedProperties["FieldDataType"] = FieldDataType.Memo.ToString();
             // An activity occurs at its start time.
             DataColumn start = store.Table("Activity").Columns["StartTime"];
             if (start.ExtendedProperties["Alias"] == null) start.ExtendedProperties["Alias"] = "OccurDate";

@@ -165,4 +165,36 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Job1_ListStyle_ShowsTheComponentsColumns_AndSavesThem()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Component As New CompanyInfo
+                                   Dim p As TestACTPanel = Panel(Component, New ACTUltraListControl)
+                                   Dim Grid = CType(p.DisplayStyle.Controls.Find("grdData", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                                   Dim Expected = Component.DefaultFields.Cast(Of ListColumn).Select(Function(c) c.Field.DisplayName)
+                                   Assert.Equal(Expected, Grid.DisplayLayout.Bands(0).Columns.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridColumn).Select(Function(c) c.Header.Caption))
+                                   Assert.Equal(Expected.Count, Text.RegularExpressions.Regex.Matches(p.DisplayStyle.SerializeToString(), "<Column ").Count)
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Job1_ActivityList_ShowsAnActivityWithoutDetails()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Activities = ActSetup.Framework.Activities
+                                   Dim a = Activities.CreateActivity(Activities.GetActivityType("Call"), #1/20/2027 9:00#, #1/20/2027 9:30#, ActSetup.Framework.CurrentUser.ID)
+                                   a.ActivityContacts.Add(ActSetup.Framework.Contacts.GetContacts(Nothing)(0))
+                                   a.Update()
+                                   Try
+                                       Dim p As TestACTPanel = Panel(New ActivityInfo With {.DateFrom = "1/20/2027", .DateTo = "1/21/2027"}, New ACTUltraListControl)
+                                       Dim Grid = CType(p.DisplayStyle.Controls.Find("grdData", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                                       Assert.Equal(1, Grid.Rows.Count)
+                                       Assert.Equal("", Grid.Rows(0).Cells("Details").Text)
+                                   Finally
+                                       a.Delete()
+                                   End Try
+                               End Sub)
+    End Sub
+
 End Class

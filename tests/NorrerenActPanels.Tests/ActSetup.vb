@@ -23,7 +23,6 @@ Public Module ActSetup
         Directory.CreateDirectory(Install & "Plugins")
         File.Copy(GetType(ACTPanel).Assembly.Location, Install & "Plugins" & Path.DirectorySeparatorChar & "NorrerenActPanels.dll", True)
         Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Norreren\Dash").SetValue("InstallPath", Install)
-        Norreren.Globals.SuppressErrorsUntilTime = DateTime.MaxValue
 
         RunOnUIThread(Sub()
                           App = New Act.UI.ActApplication
@@ -57,10 +56,11 @@ Public Module ActSetup
 
     ''' <summary>
     ''' Runs the action on its own STA thread, as the program's UI thread, and waits for it; modal
-    ''' dialogs it opens are closed as a user would close them.
+    ''' dialogs it opens are closed as a user would close them, and an error window fails it.
     ''' </summary>
     Public Sub RunOnUIThread(ByVal Action As Action, Optional ByVal TimeoutSeconds As Integer = 120)
         Dim Failure As Exception = Nothing
+        ErrorsShown.Clear()
         Dim t As New Threading.Thread(Sub()
                                           Try
                                               Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
@@ -77,7 +77,11 @@ Public Module ActSetup
         t.Start()
         Assert.True(t.Join(TimeoutSeconds * 1000), "The UI thread did not finish.")
         If Failure IsNot Nothing Then Throw New Exception("On the UI thread: " & Failure.ToString, Failure)
+        Assert.True(ErrorsShown.Count = 0, String.Join(vbCrLf, ErrorsShown))
     End Sub
+
+    ''' <summary>The details of the error windows closed while the last action ran.</summary>
+    Public ReadOnly ErrorsShown As New List(Of String)
 
     ''' <summary>The titles of the modal dialogs closed while the actions ran, as the user would have closed them.</summary>
     Public ReadOnly DialogsClosed As New List(Of String)
@@ -85,6 +89,8 @@ Public Module ActSetup
     Private Sub CloseDialogs()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.Modal Then
+                ' The licence stand-in's refusal is the one error window the program rightly shows.
+                If TypeOf f Is ErrorWindow AndAlso Not f.Controls.Find("txtDetails", True)(0).Text.Contains("Activation Error") Then ErrorsShown.Add(String.Join(vbCrLf, f.Controls.Find("txtDetails", True).Select(Function(c) c.Text)))
                 DialogsClosed.Add(f.Text & ": " & String.Join(" | ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
                 f.Close()
             End If
