@@ -119,6 +119,9 @@ namespace Act.Framework
             SupplementalFileManager = new Act.Framework.SupplementalFiles.SupplementalFileManager(this);
             Fields = new FieldManager(this);
             SessionManager = new Act.Framework.Security.SessionManager(this);
+            // An Act! database keeps its layouts, reports and templates in its workgroup folder.
+            foreach (string folder in new[] { "Layouts", "Reports", "Templates" })
+                Directory.CreateDirectory(Path.Combine(SupplementalFileManager.Workgroup.Path, folder));
 
             RememberLogon(userName, password);
             Act.Framework.Users.User user = Users.GetUser(userName);

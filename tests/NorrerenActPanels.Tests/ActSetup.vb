@@ -17,6 +17,7 @@ Public Module ActSetup
     Public Sub EnsureInstalled()
         If _Framework IsNot Nothing Then Return
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "Config"))
         Directory.CreateDirectory(Path.Combine(Root, "Registry"))
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Root, "Registry"))
         Dim Install As String = Path.Combine(Root, "Install") & Path.DirectorySeparatorChar
@@ -37,13 +38,11 @@ Public Module ActSetup
     Public App As Act.UI.ActApplication
 
     ''' <summary>
-    ''' A fresh copy of the sample data file, with the folders an Act! database keeps beside it.
+    ''' A fresh copy of the sample data file.
     ''' </summary>
     Public Function NewSampleFile() As String
         Dim Pad As String = Path.Combine(Root, Guid.NewGuid().ToString("N") & ".pad")
         File.Copy(Path.Combine(Path.GetDirectoryName(New Uri(GetType(ActSetup).Assembly.CodeBase).LocalPath), "Sample.pad"), Pad)
-        Directory.CreateDirectory(Path.Combine(Path.GetDirectoryName(Pad), Path.GetFileNameWithoutExtension(Pad) & "-database files", "Workgroup", "Layouts"))
-        Directory.CreateDirectory(Path.Combine(Path.GetDirectoryName(Pad), Path.GetFileNameWithoutExtension(Pad) & "-database files", "Workgroup", "Reports"))
         Return Pad
     End Function
 

@@ -46,8 +46,6 @@ Friend Module Fixture
         Directory.CreateDirectory(Root)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "Config"))
         Dim Name As String = Guid.NewGuid().ToString("N")
-        ' The data file's own folders, as Act! makes them: the designer reads its layouts there.
-        Directory.CreateDirectory(Path.Combine(Root, Name & "-database files", "Workgroup", "Layouts"))
         Dim fwk As New ActFramework()
         fwk.LogOn(Path.Combine(Root, Name & ".pad"), "Chris Huffman", "")
 
