@@ -16,6 +16,8 @@ Public Class StartForm
         StartControl1.Controller = Controller
         StartControl1.Owner = Me
 
+        ' Outside Act! (the standalone Dash) the form keeps its own size, centred on the Dash.
+        If Globals.ACTUI Is Nothing Then Exit Sub
         ' Half the Act! window size, offset by a quarter, centres the form on it. A window 1000
         ' tall at top 100 gives 500 tall at 350.
         Me.Height = Globals.ACTUI.Height / 2

@@ -39,8 +39,8 @@ Friend Module Fixture
     End Sub
 
     ''' <summary>
-    ''' Logs on and hands the framework, its query engine and an Act! window to the plug-ins' globals,
-    ''' as the Act! driver does; settings go to a folder of the test's own.
+    ''' Logs on and hands the framework and its query engine to the plug-ins' globals, as the standalone
+    ''' Dash's driver does; settings go to a folder of the test's own.
     ''' </summary>
     Friend Function LogOn() As ActFramework
         Directory.CreateDirectory(Root)
@@ -67,7 +67,6 @@ Friend Module Fixture
         Dim g = Type.GetType("Norreren.ActPanels.Globals, NorrerenActPanels", True)
         SetField(g, "_ACTApp", fwk)
         SetField(g, "_QueryEngine", engine)
-        SetField(g, "_ACTUI", New Act.UI.ActApplication())
         Return fwk
     End Function
 
