@@ -87,6 +87,8 @@ namespace Act.Framework
             { "Note.ContactSummary", e => ContactNames(e, "NoteOf", "NAME") },
             { "Opportunity.CONTACT", e => ContactNames(e, "OpportunityContact", "NAME") },
             { "Opportunity.COMPANY", e => ContactNames(e, "OpportunityContact", "COMPANY") },
+            { "Opportunity.PROCESS", e => ((Act.Framework.Opportunities.Opportunity)e).Process?.Name },
+            { "Opportunity.STAGE", e => ((Act.Framework.Opportunities.Opportunity)e).Stage?.Name },
         };
 
         private static string ContactNames(MutableEntity e, string kind, string column)

@@ -16,8 +16,9 @@ namespace Act.Framework.Database
         YesNo = 0, Picture = 14, TrackedDateTime = 24, Guid = 25, Uniqueidentifier = 26, Address = 27, Contact = 28, Company = 29, Group = 30, Opportunity = 31,
         Byte = 32, Short = 33, Integer = 34, Float = 35, Character_Fixed = 36, ACTURL = 37, AutoLookup = 38, Flag = 39, Numeric = 40, TrackedCharacter = 41,
         String = 42, Enum = 43, Binary = 44, ACTMemo = 45, Note = 46, ExchangeID = 47, ACTImage = 48, LongString = 49, Object = 50, LargeNumeric = 51,
-        Unknown = 52, DateTime5 = 53, AutoIncrement = 54, Int1 = 55, Int2 = 56, Int4 = 57, Rating = 58, Char = 59, Lookup = 60, Calendar = 61,
-        TimeLess = 62, Blob = 63, BlobLoc = 64, CheckBox = 65, TimeSpan = 66, Null = 67
+        Unknown = 52, DateTime5 = 53, AutoIncrement = 54, Int1 = 55, Int2 = 56, Int4 = 57, Rating = 58, Char = 59, Lookup = 60,
+        // A calendar field holds a date and time, a timeless one a date; the Dash offers an opportunity's date fields by these names.
+        Calendar = DateTime, TimeLess = Date, Blob = 63, BlobLoc = 64, CheckBox = 65, TimeSpan = 66, Null = 67
     }
 
     /// <summary>One column of a record table; a PropertyDescriptor so lists can bind to it. A descriptor made with

@@ -240,7 +240,13 @@ namespace Act.Framework.Opportunities
         {
             return new OpportunityList(this, opportunity == null ? new MutableEntity[0] : new MutableEntity[] { opportunity });
         }
-        public Opportunity CreateOpportunity() { return Create(); }
+        /// <summary>A new opportunity, open until it is closed.</summary>
+        public Opportunity CreateOpportunity()
+        {
+            Opportunity o = Create();
+            o.Row["STATUS"] = (int)OpportunityStatus.Open;
+            return o;
+        }
     }
 
     public partial class Process

@@ -47,7 +47,7 @@ namespace Act.Framework
             new[] { "Contact", "NAME:Contact", "FIRSTNAME:First Name", "LASTNAME:Last Name", "COMPANY:Company", "TITLE:Title", "PHONE:Phone", "EMAIL:Email 1", "CITY:City", "LINE1:Address 1", "STATE:State", "COUNTRY:Country", "CATEGORY:Category", "REFERREDBY:Referred By" },
             new[] { "Company", "NAME:Name", "PHONE:Phone", "CITY:City", "WEBSITE:Web Site", "LINE1:Address 1", "STATE:State", "COUNTRY:Country", "CATEGORY:Category" },
             new[] { "Group", "NAME:Name", "DESCRIPTION:Description" },
-            new[] { "Opportunity", "NAME:Name", "STAGEID:Stage#Guid", "STATUS:Status#Int32", "TOTAL:Total#Decimal", "PROBABILITY:Probability#Int32", "CLOSEDATE:Estimated Close Date#DateTime", "OPENDATE:Open Date#DateTime", "ACTUALCLOSEDATE:Actual Close Date#DateTime", "USER5:User 5", "CONTACT:Contact", "COMPANY:Company", "COMPETITOR:Competitor" },
+            new[] { "Opportunity", "NAME:Name", "STAGEID:Stage#Guid", "STATUS:Status#Int32", "TOTAL:Total#Decimal", "PROBABILITY:Probability#Int32", "CLOSEDATE:Estimated Close Date#DateTime", "OPENDATE:Open Date#DateTime", "ACTUALCLOSEDATE:Actual Close Date#DateTime", "USER5:User 5", "CONTACT:Contact", "COMPANY:Company", "COMPETITOR:Competitor", "PROCESS:Process", "STAGE:Stage" },
             new[] { "History", "Regarding:Regarding", "Details:Details", "StartTime:Date#DateTime", "EndTime:End Time#DateTime", "OccurDate:Occur Date#DateTime", "Duration:Duration#Int32", "HistoryTypeID:Type#Int32", "ContactSummary:Regarding Contacts" },
             new[] { "Note", "NoteText:Note", "ManageDate:Date#DateTime", "ContactSummary:Regarding Contacts" },
             new[] { "Activity", "Regarding:Regarding", "StartTime:Start Time#DateTime", "EndTime:End Time#DateTime", "Duration:Duration#Int32", "ActivityType:Type", "Priority:Priority", "Cleared:Cleared#Boolean", "Timeless:Timeless#Boolean", "Location:Location", "Details:Details" },
@@ -68,7 +68,7 @@ namespace Act.Framework
                 "LINE1:TBL_CONTACT.BUSINESS_LINE1", "STATE:TBL_CONTACT.BUSINESS_STATE", "COUNTRY:TBL_CONTACT.BUSINESS_COUNTRYNAME", "CATEGORY:TBL_CONTACT.CATEGORY", "REFERREDBY:TBL_CONTACT.REFERREDBY" },
             new[] { "Company", "NAME:TBL_COMPANY.NAME", "CITY:TBL_COMPANY.BUSINESS_CITY", "PHONE:TBL_COMPANY.BUSINESS_PHONE", "RECORDMANAGER:TBL_COMPANY.MANAGERUSERNAME", "CREATEDATE:TBL_COMPANY.CREATEDATE",
                 "LINE1:TBL_COMPANY.BUSINESS_LINE1", "STATE:TBL_COMPANY.BUSINESS_STATE", "COUNTRY:TBL_COMPANY.BUSINESS_COUNTRYNAME", "CATEGORY:TBL_COMPANY.CATEGORY" },
-            new[] { "Opportunity", "CLOSEDATE:TBL_OPPORTUNITY.ESTIMATEDCLOSEDATE", "RECORDMANAGER:TBL_OPPORTUNITY.MANAGER" },
+            new[] { "Opportunity", "CLOSEDATE:TBL_OPPORTUNITY.ESTIMATEDCLOSEDATE", "RECORDMANAGER:TBL_OPPORTUNITY.MANAGER", "PROCESS:VWT_OPPORTUNITY_STAGE_PROCESS.PROCESS", "STAGE:VWT_OPPORTUNITY_STAGE_PROCESS.STAGE" },
             new[] { "History", "StartTime:StartDate", "RECORDMANAGER:ManageUserName", "HistoryTypeID:HistoryType", "ContactSummary:ContactSummary" },
             new[] { "Note", "ManageDate:DisplayDate", "RECORDMANAGER:ManageUserName", "ContactSummary:ContactSummary" },
             new[] { "Activity", "RECORDMANAGER:ScheduledFor", "ActivityType:Type", "Cleared:IsCleared", "Priority:PriorityName", "CREATEDATE:CreateDate", "EDITDATE:EditDate" },
@@ -95,6 +95,8 @@ namespace Act.Framework
                     store.Table(table[0]).Columns[names[0]].ExtendedProperties["Name"] = names[1];
             DataColumn fullName = store.Table("Contact").Columns["NAME"];
             if (fullName.ExtendedProperties["Alias"] == null) fullName.ExtendedProperties["Alias"] = "FULLNAME";
+            // An opportunity's stage is kept by its ID; its Stage and Process fields show their names.
+            store.Table("Opportunity").Columns["STAGEID"].ExtendedProperties["DisplayName"] = "Stage ID";
             // Details and notes are memo fields.
             foreach (string[] memo in new[] { new[] { "Activity", "Details" }, new[] { "History", "Details" }, new[] { "Note", "NoteText" } })
                 store.Table(memo[0]).Columns[memo[1]].ExtendedProperties["FieldDataType"] = FieldDataType.Memo.ToString();

@@ -296,8 +296,8 @@ namespace Act.Framework.Opportunities
     {
         public void DeleteEntity(Opportunity opportunity) { opportunity.Delete(); }
 
-        public OpportunityFieldDescriptor GetProcessFieldDescriptor() { return GetStageFieldDescriptor(false); }
-        public OpportunityFieldDescriptor GetStageFieldDescriptor(bool displayName) { return (OpportunityFieldDescriptor)FindDescriptor("STAGEID"); }
+        public OpportunityFieldDescriptor GetProcessFieldDescriptor() { return (OpportunityFieldDescriptor)FindDescriptor("PROCESS"); }
+        public OpportunityFieldDescriptor GetStageFieldDescriptor(bool displayName) { return (OpportunityFieldDescriptor)FindDescriptor("STAGE"); }
         public OpportunityFieldDescriptor GetStatusFieldDescriptor() { return (OpportunityFieldDescriptor)FindDescriptor("STATUS"); }
 
         /// <summary>The opportunities of the group's contacts.</summary>

@@ -62,8 +62,7 @@ namespace Act.Framework
                 case Act.Framework.Database.FieldDataType.Time:
                 case Act.Framework.Database.FieldDataType.TrackedDateTime:
                 case Act.Framework.Database.FieldDataType.Annual:
-                case Act.Framework.Database.FieldDataType.DateTime5:
-                case Act.Framework.Database.FieldDataType.Calendar: return typeof(DateTime);
+                case Act.Framework.Database.FieldDataType.DateTime5: return typeof(DateTime);
                 case Act.Framework.Database.FieldDataType.Boolean:
                 case Act.Framework.Database.FieldDataType.YesNo:
                 case Act.Framework.Database.FieldDataType.CheckBox: return typeof(bool);

@@ -197,4 +197,28 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Job1_OpportunityProperties_OfferTheDateFields_AndTheListShowsTheOpportunity()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim o = ActSetup.Framework.Opportunities.CreateOpportunity()
+                                   o.Fields("NAME") = "Lobby lamps"
+                                   o.Fields("CLOSEDATE") = #2/15/2027#
+                                   o.Stage = ActSetup.Framework.StageManager.Processes(0).Stages(0)
+                                   o.Update()
+                                   Try
+                                       ' The Panel Wizard's properties step, as it shows it, then OK.
+                                       Dim Component As New OpportunityInfo With {.DateFrom = "2/1/2027", .DateTo = "2/28/2027"}
+                                       Using f As Form = Component.PropertiesForm
+                                           f.Show()
+                                           Assert.Equal("Estimated Close Date", CType(CType(f.Controls.Find("cboDateField", True)(0), ComboBox).SelectedItem, ACTField).DisplayName)
+                                           CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                       End Using
+                                       Assert.Equal({"Lobby lamps"}, Panel(Component, New ACTUltraListControl).Data.Cast(Of Act.Framework.Opportunities.Opportunity).Select(Function(x) x.Name))
+                                   Finally
+                                       o.Delete()
+                                   End Try
+                               End Sub)
+    End Sub
+
 End Class
