@@ -221,4 +221,43 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Job6_ReportUpload_ThroughItsDialog_WritesTheReport()
+        ActSetup.EnsureInstalled()
+        Dim Folder As String = IO.Path.Combine(ActSetup.Root, "Reports")
+        Dim Service As New Global.ReportService.ReportUploaderService("http://localhost:8731/", Folder)
+        Service.DefaultCategories.Add("Sales")
+        Service.Start()
+        Try
+            ' The dialog is answered once its checks are complete: a title, Upload, then closed.
+            Dim Upload As Integer = 0
+            ActSetup.RunOnUIThread(Sub()
+                                       Dim Dash = CType(Norreren.ActPanels.Globals.DashboardForm.Controls.Find("Dashboard1", True)(0), Dashboard)
+                                       CType(Dash.Controls.Find("DashboardGrid", True)(0), DashboardGrid).CellPanel(0, 0) = Panel(New CompanyInfo, New ACTUltraListControl)
+                                       ' What the Act! view sets as it opens the Dash.
+                                       Dash.CustomGlobalSettings("DatabaseName") = ActSetup.Framework.CurrentDatabase
+                                       Dash.CustomGlobalSettings("UserName") = ActSetup.Framework.CurrentUser.UserLogOn
+                                       Dash.CustomGlobalSettings("Company") = ActSetup.Framework.CurrentUser.Contact.Company
+                                       ' The upload button, past the edition check that hides it.
+                                       GetType(Dashboard).GetMethod("btnI1_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Dash, {Nothing, EventArgs.Empty})
+                                   End Sub, 60,
+                                   Function(f)
+                                       If Not TypeOf f Is ReportServicesOptions OrElse Upload = 2 Then Return False
+                                       If Upload = 0 AndAlso f.Controls.Find("lblStatus", True)(0).Text.EndsWith("Complete") Then
+                                           Upload = 1
+                                           f.Controls.Find("txtTitle", True)(0).Text = "Customers"
+                                           f.BeginInvoke(New Action(Sub()
+                                                                        CType(f.Controls.Find("btnUpload", True)(0), Button).PerformClick()
+                                                                        Upload = 2
+                                                                    End Sub))
+                                       End If
+                                       Return True
+                                   End Function)
+            Dim Html As String = IO.File.ReadAllText(IO.Directory.GetFiles(Folder, "report.html", IO.SearchOption.AllDirectories).Single())
+            Assert.Contains(ActSetup.Framework.Companies.GetCompanies(Nothing)(0).Name, Html)
+        Finally
+            Service.Stop()
+        End Try
+    End Sub
+
 End Class

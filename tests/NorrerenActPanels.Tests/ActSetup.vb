@@ -54,30 +54,46 @@ Public Module ActSetup
     End Property
 
     ''' <summary>
-    ''' Runs the action on its own STA thread, as the program's UI thread, and waits for it; modal
-    ''' dialogs it opens are closed as a user would close them, and an error window fails it.
+    ''' Runs the action on the program's UI thread, one STA thread with its message loop for the whole
+    ''' run as the program has (WinForms hands asynchronous results to the first UI thread), and waits
+    ''' for it; modal dialogs it opens are closed as a user would close them, unless Answer (given the
+    ''' dialog) says it dealt with it, and an error window fails it.
     ''' </summary>
-    Public Sub RunOnUIThread(ByVal Action As Action, Optional ByVal TimeoutSeconds As Integer = 120)
-        Dim Failure As Exception = Nothing
-        ErrorsShown.Clear()
-        Dim t As New Threading.Thread(Sub()
-                                          Try
+    Public Sub RunOnUIThread(ByVal Action As Action, Optional ByVal TimeoutSeconds As Integer = 120, Optional ByVal Answer As Func(Of Form, Boolean) = Nothing)
+        If UI Is Nothing Then
+            Dim Ready As New Threading.ManualResetEvent(False)
+            Dim t As New Threading.Thread(Sub()
                                               Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
-                                              Dim Closer As New Timer With {.Interval = 300}
-                                              AddHandler Closer.Tick, Sub() CloseDialogs()
-                                              Closer.Start()
-                                              Action()
-                                              Closer.Stop()
-                                          Catch ex As Exception
-                                              Failure = ex
-                                          End Try
-                                      End Sub)
-        t.SetApartmentState(Threading.ApartmentState.STA)
-        t.Start()
-        Assert.True(t.Join(TimeoutSeconds * 1000), "The UI thread did not finish.")
+                                              UI = New Control
+                                              UI.CreateControl()
+                                              Ready.Set()
+                                              Application.Run()
+                                          End Sub) With {.IsBackground = True}
+            t.SetApartmentState(Threading.ApartmentState.STA)
+            t.Start()
+            Ready.WaitOne()
+        End If
+        Dim Failure As Exception = Nothing
+        Dim Done As New Threading.ManualResetEvent(False)
+        ErrorsShown.Clear()
+        UI.BeginInvoke(New Action(Sub()
+                                      Dim Closer As New Timer With {.Interval = 300}
+                                      AddHandler Closer.Tick, Sub() CloseDialogs(Answer)
+                                      Closer.Start()
+                                      Try
+                                          Action()
+                                      Catch ex As Exception
+                                          Failure = ex
+                                      End Try
+                                      Closer.Dispose()
+                                      Done.Set()
+                                  End Sub))
+        Assert.True(Done.WaitOne(TimeoutSeconds * 1000), "The UI thread did not finish.")
         If Failure IsNot Nothing Then Throw New Exception("On the UI thread: " & Failure.ToString, Failure)
         Assert.True(ErrorsShown.Count = 0, String.Join(vbCrLf, ErrorsShown))
     End Sub
+
+    Private UI As Control
 
     ''' <summary>The details of the error windows closed while the last action ran.</summary>
     Public ReadOnly ErrorsShown As New List(Of String)
@@ -85,9 +101,9 @@ Public Module ActSetup
     ''' <summary>The titles of the modal dialogs closed while the actions ran, as the user would have closed them.</summary>
     Public ReadOnly DialogsClosed As New List(Of String)
 
-    Private Sub CloseDialogs()
+    Private Sub CloseDialogs(ByVal Answer As Func(Of Form, Boolean))
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If f.Modal Then
+            If f.Modal AndAlso Not (Answer IsNot Nothing AndAlso Answer(f)) Then
                 ' The licence stand-in's refusal is the one error window the program rightly shows.
                 If TypeOf f Is ErrorWindow AndAlso Not f.Controls.Find("txtDetails", True)(0).Text.Contains("Activation Error") Then ErrorsShown.Add(String.Join(vbCrLf, f.Controls.Find("txtDetails", True).Select(Function(c) c.Text)))
                 DialogsClosed.Add(f.Text & ": " & String.Join(" | ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
