@@ -33,6 +33,22 @@ public class LogsAndLayoutsTests
     }
 
     [Fact]
+    public async Task LinesLoggedAtOnceIntoANewStoreAreAllKept()
+    {
+        var folder = Path.GetDirectoryName(TestApp.Get<LogsDatabase>().Connection.DatabasePath);
+        DatabaseAbstract.Folder = Path.Combine(folder, "new-store");
+        var logs = new Logs(new LogsDatabase());
+        _ = logs.Database.Connection;
+        DatabaseAbstract.Folder = folder;
+
+        // The app logs without waiting (Extensions.Log), so two lines are written at the same time.
+        var written = await Task.Run(() => Task.WhenAll(logs.Insert(new Log("Sync", "first")), logs.Insert(new Log("Sync", "second"))));
+
+        Assert.All(written, w => Assert.True(w, w.ErrorMessage));
+        Assert.Equal(2, (await logs.All()).Data.Count);
+    }
+
+    [Fact]
     public async Task ALayoutEditedInTheLayoutEditorIsSavedOnTheServerAndKept()
     {
         using var server = new FakeServer();

@@ -36,8 +36,11 @@ namespace AlnoTro.MAUI7
             await tableLock.WaitAsync();
             try
             {
-                if (tables.Add(typeof(T)))
+                if (!tables.Contains(typeof(T)))
+                {
                     await Connection.CreateTableAsync<T>();
+                    tables.Add(typeof(T));
+                }
             }
             finally
             {
