@@ -50,6 +50,26 @@ public class ActQueueTests
     }
 
     [Fact]
+    public async Task AQueuedContactAndAQueuedCompanyOfOneStoreKeepTheirOwnChanges()
+    {
+        var contacts = TestApp.Get<Contacts>();
+        var companies = TestApp.Get<Companies>();
+        TestApp.Act.Handler = (m, p, q, b) => (500, "refused");
+        var contact = new Contact { fullName = "Ann Lee" };
+        await contacts.CreateAndPush(contact);
+        api.IsDown = true;
+        TestApp.Act.Handler = api.Handle;
+        // Both stores number their records from one: a company queued with the contact's number.
+        Company company;
+        do await companies.CreateAndPush(company = new Company { name = "Acme" });
+        while (company.Id < contact.Id);
+
+        var note = (await contacts.GetNotifications()).Single(n => n.Text.StartsWith("Ann Lee"));
+
+        Assert.Contains("500", note.Text);
+    }
+
+    [Fact]
     public async Task AFailedChangeIsRetriedOrClearedFromItsNotification()
     {
         var groups = TestApp.Get<Groups>();

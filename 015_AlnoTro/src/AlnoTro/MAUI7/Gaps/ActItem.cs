@@ -18,9 +18,12 @@ namespace AlnoTro.MAUI7
         DateTime IActQueuedItem.ErrorAt => ErrorAt ?? default;
     }
 
-    /// <summary>A queued change of a T, kept in the store of T.</summary>
+    /// <summary>A queued change of a T, kept in the store of T. The queues of the types that share a store
+    /// file share its table (QueuedItem`1), so each row names its type.</summary>
     public class QueuedItem<T> : ActQueuedItem<T> where T : ActItem, new()
     {
+        public string ItemType { get; set; } = typeof(T).Name;
+
         protected override DatabaseAbstract GetDatabase() => new T().Database;
     }
 

@@ -51,7 +51,7 @@ namespace AlnoTro.MAUI7
         {
             var queued = items.Where(i => i.QueueType != QueueTypes.None).ToList();
             if (queued.Count == 0) return;
-            var rows = await Database.Query<QueuedItem<T>>(null);
+            var rows = await Database.Query<QueuedItem<T>>("ItemType = ?", typeof(T).Name);
             foreach (var item in queued)
                 item.Queue = rows.LastOrDefault(r => r.ItemId == item.Id);
         }
