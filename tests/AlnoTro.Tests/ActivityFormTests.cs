@@ -1,4 +1,5 @@
 using AlnoTro.MAUI7;
+using Newtonsoft.Json.Linq;
 using Xunit;
 
 namespace AlnoTro.Tests;
@@ -33,6 +34,38 @@ public class ActivityFormTests
         var duration = (await form.Fields()).Single(f => f.Key == nameof(ActivityBase.DurationInMinutes));
         for (int i = 0; i < 100 && await duration.GetValue() != "15"; i++) await Task.Delay(20);
         Assert.Equal("15", await duration.GetValue());
+    }
+
+    [Fact]
+    public async Task AnActivitySavedFromItsFormIsSentToAct()
+    {
+        var api = new FakeActApi();
+        TestApp.Act.Handler = api.Handle;
+        var activity = await TestApp.Get<CreatableActivities>().GetCreatorItem();
+        var form = await Form(activity);
+        await (await form.Fields()).Single(f => f.Key == nameof(ActivityBase.subject)).SetValue("Lunch with Ann");
+
+        var saved = await form.SaveChanges();
+
+        Assert.True(saved, saved.ErrorMessage);
+        var sent = Assert.Single(api.Of("activities"));
+        Assert.Equal("Lunch with Ann", (string)sent["subject"]);
+        Assert.Equal((string)sent["id"], activity.id);
+    }
+
+    [Fact]
+    public async Task AnActivitySavedWhileActIsDownIsQueuedWithWhy()
+    {
+        TestApp.Act.Handler = new FakeActApi { IsDown = true }.Handle;
+        var activities = TestApp.Get<CreatableActivities>();
+        var activity = await activities.GetCreatorItem();
+        var form = await Form(activity);
+        await (await form.Fields()).Single(f => f.Key == nameof(ActivityBase.subject)).SetValue("Call Bob");
+
+        Assert.False(await form.SaveChanges());
+
+        var note = Assert.Single(await activities.GetNotifications(), n => n.Text.StartsWith("Call Bob"));
+        Assert.Contains("503", note.Text);
     }
 
     [Fact]

@@ -35,6 +35,9 @@ namespace AlnoTro.MAUI7
         [JsonIgnore]
         public string RecurSpecJson { get; set; }
 
+        /// <summary>Kept where CreatableActivities keeps it, with its queued changes.</summary>
+        protected override DatabaseAbstract GetDatabase() => MAUI7.Database.INSTANCE.Value;
+
         public void CopyFrom(Activity item)
         {
             subject = item.subject;

@@ -263,10 +263,12 @@ namespace AlnoTro.MAUI7
                 var value = await field.GetValue();
                 property.SetValue(Item, ConvertTo(value, property.PropertyType));
             }
-            var saved = !Item.IsStored ? await Master.Create(Item) : await Master.Update(Item);
+            var saved = await Save();
             if (saved) IsChanged = false;
             return saved;
         }
+
+        protected virtual Task<AsyncResult<T>> Save() => !Item.IsStored ? Master.Create(Item) : Master.Update(Item);
 
         private static object ConvertTo(string value, Type type)
         {
@@ -285,6 +287,8 @@ namespace AlnoTro.MAUI7
     public class ActItemForm<T>(ActItems<T> master, T item, FormContexts type) : ItemForm<T>(master, item, type) where T : ActItem, new()
     {
         public new ActItems<T> Master { get; } = master;
+
+        protected override Task<AsyncResult<T>> Save() => !Item.IsStored ? Master.CreateAndPush(Item) : Master.UpdateAndPush(Item);
     }
 
     public interface IFormField<T> : IFormField where T : Item
