@@ -2,6 +2,7 @@ using AlnoTro.MAUI7;
 using Champ.Module.Do;
 using CommunityToolkit.Maui.Alerts;
 using CommunityToolkit.Mvvm.Input;
+using Newtonsoft.Json.Linq;
 using Xunit;
 
 namespace AlnoTro.Tests;
@@ -61,6 +62,24 @@ public class ListPageTests
         Assert.Equal("golf", Assert.Single(saved.Filters).Value);
         Assert.Contains("Filter 'Golf deals' saved.", Toast.Shown);
         Assert.True(page.ContainsSavedFilters);
+    }
+
+    [Fact]
+    public async Task TheMenusSearchListsTheContactsHoldingTheWords()
+    {
+        var api = new FakeActApi();
+        api.Of("contacts").AddRange([new JObject { ["id"] = "s1", ["fullName"] = "Zelda Quist" }, new JObject { ["id"] = "s2", ["fullName"] = "Bob Plain" }]);
+        TestApp.Act.Handler = api.Handle;
+        Assert.True(await TestApp.Get<ActSyncServiceViewModel>().Sync());
+        var menu = TestApp.Get<MainFlyoutPage>().ViewModel;
+
+        menu.CurrentSearch = "Quist";
+        await ((IAsyncRelayCommand)menu.SearchCommand).ExecuteAsync(null);
+        var shown = (IMasterViewModel)menu.NavigationPage.CurrentPage.BindingContext;
+        // With no platform the page does not appear by itself: the test tells its view model, as the host does.
+        await ((ContentViewModel)shown).OnAppearing();
+
+        Assert.Equal("Zelda Quist", Assert.Single(shown.ItemsSource.Cast<ContactShort>()).Name);
     }
 
     private static Task Next(OpportunitiesTilePageViewModel page) => ((IAsyncRelayCommand)page.NextPageCommand).ExecuteAsync(null);

@@ -183,6 +183,8 @@ namespace AlnoTro.MAUI7
         {
             if (CurrentSearch.IsEmpty()) return;
             var page = new TilesPageViewModel<Contact, ContactShort>(Contacts);
+            // The list's first load restores its filters, so it runs before the search is set.
+            await page.OnAppearing();
             await page.WithExhaustiveSearch(CurrentSearch);
             await NavigationPage.Show(page);
         }
