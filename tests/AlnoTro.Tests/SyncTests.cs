@@ -63,9 +63,23 @@ public class SyncTests
         Assert.True(await splash.ActSyncServiceViewModel.Sync());
 
         Assert.Equal(1, splash.ActSyncServiceViewModel.Progress);
-        Assert.Equal(["Contact", "Group", "Opportunity"], titles);
+        Assert.Equal(["Contact", "Group", "Opportunity", "Note", "Activity"], titles);
         Assert.Null(splash.ActSyncServiceViewModel.CurrentMessage);
         Assert.True(await TestApp.Get<Groups>().GetByActId("g1"));
+    }
+
+    [Fact]
+    public async Task TheSyncPullsNotesAndActivities()
+    {
+        api.Of("notes").Add(new JObject { ["id"] = "n1", ["noteText"] = "Asked for a quote" });
+        api.Of("activities").Add(new JObject { ["id"] = "a1", ["subject"] = "Lunch with Zelda" });
+
+        Assert.True(await TestApp.Get<ActSyncServiceViewModel>().Sync());
+
+        var notesPage = TestApp.Get<NotesTilePageViewModel>();
+        await notesPage.OnAppearing();
+        Assert.Contains("Asked for a quote", notesPage.ItemsSource.Cast<NoteShort>().Select(n => n.Name));
+        Assert.Equal("Lunch with Zelda", (await TestApp.Get<Activities>().GetByActId("a1")).Data.subject);
     }
 
     [Fact]

@@ -109,9 +109,10 @@ namespace AlnoTro.MAUI7
     }
 
     /// <summary>Runs the parts of a sync one after the other, into the stores it is given.</summary>
-    public class ActSyncService(Contacts contacts, Groups groups, Opportunities opportunities)
+    public class ActSyncService(Contacts contacts, Groups groups, Opportunities opportunities, Notes notes, Activities activities)
     {
-        public List<ActSyncServiceProgressItem> Items { get; } = [new MultiContactsSync(), new ActSyncServiceProgressItemPullerMulti<Group>(), new ActSyncServiceProgressItemPullerMulti<Opportunity>()];
+        public List<ActSyncServiceProgressItem> Items { get; } = [new MultiContactsSync(), new ActSyncServiceProgressItemPullerMulti<Group>(), new ActSyncServiceProgressItemPullerMulti<Opportunity>(),
+            new ActSyncServiceProgressItemPullerMulti<Note>(), new ActSyncServiceProgressItemPullerMulti<Activity>()];
 
         public async Task<AsyncResult> Run(Action<ActSyncServiceProgressItem> onStarted = null)
         {
