@@ -1,8 +1,10 @@
 // Example host of the Contact Manager. MAUI has no Linux platform, so this does the host's part: it
-// builds the app through MauiProgram.CreateMauiApp, lets the app create its window and main page, and
-// opens each page of the main menu, printing what it shows. A dispatcher for this thread stands in for
-// the platform's UI thread.
+// builds the app through MauiProgram.CreateMauiApp, lets the app create its window and splash page,
+// taps the splash page's Sync now and Continue, and opens each page of the main menu, printing what it
+// shows. A dispatcher for this thread stands in for the platform's UI thread.
 using AlnoTro.MAUI7;
+using AlnoTro.MAUI7.Views;
+using CommunityToolkit.Mvvm.Input;
 using Microsoft.Maui.Dispatching;
 
 DispatcherProvider.SetCurrent(new HostDispatcherProvider());
@@ -10,7 +12,19 @@ if (args.Length > 0) DatabaseAbstract.Folder = args[0];
 
 var mauiApp = MauiProgram.CreateMauiApp();
 var app = (IApplication)mauiApp.Services.GetRequiredService<IApplication>();
+if (args.Length > 4)
+{
+    var act = mauiApp.Services.GetRequiredService<ActServerSettingsAll>();
+    (act.Url, act.Database, act.UserName, act.Password) = (args[1], args[2], args[3], args[4]);
+}
 var window = (Window)app.CreateWindow(null);
+var splash = (SplashPageViewModel)window.Page.BindingContext;
+Console.WriteLine($"Splash page: {splash.Text}");
+await ((IAsyncRelayCommand)splash.SyncNowCommand).ExecuteAsync(null);
+Console.WriteLine($"Sync now: {splash.Progress:P0}{(splash.CurrentMessage == null ? "" : ", " + splash.CurrentMessage)}");
+foreach (var part in splash.ActSyncServiceViewModel.Items)
+    Console.WriteLine($"  {part.Title}: {part.Done} of {part.Total}{(part.ErrorMessage == null ? "" : ", " + part.ErrorMessage)}");
+splash.ContinueCommand.Execute(null);
 var main = (MainFlyoutPage)window.Page;
 Console.WriteLine($"Main page: {main.GetType().Name}, menu: {main.Flyout.Title}");
 

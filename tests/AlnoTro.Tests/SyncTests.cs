@@ -1,5 +1,6 @@
 using AlnoTro.MAUI7;
 using AlnoTro.MAUI7.Views;
+using CommunityToolkit.Mvvm.Input;
 using Newtonsoft.Json.Linq;
 using Xunit;
 using Contacts = AlnoTro.MAUI7.Contacts;
@@ -48,24 +49,27 @@ public class SyncTests
     }
 
     [Fact]
-    public async Task SplashShowsTheProgressOfTheSync()
+    public async Task TheAppOpensOnTheSplashWhoseSyncNowPullsFromActAndContinueOpensTheMainPage()
     {
         AddContacts(3);
         api.Of("groups").Add(new JObject { ["id"] = "g1", ["name"] = "Golfers" });
-        var splash = new SplashPageViewModel { ActSyncServiceViewModel = TestApp.Get<ActSyncServiceViewModel>(), IsSyncProgressVisible = true };
+        var window = (Window)TestApp.Get<IApplication>().CreateWindow(null);
+        var splash = (SplashPageViewModel)Assert.IsType<SplashPage>(window.Page).BindingContext;
         var titles = new List<string>();
-        splash.ActSyncServiceViewModel.PropertyChanged += (s, e) =>
+        splash.PropertyChanged += (s, e) =>
         {
-            if (e.PropertyName == nameof(ActSyncServiceViewModel.CurrentMessage) && splash.ActSyncServiceViewModel.CurrentMessage != null)
-                titles.Add(splash.ActSyncServiceViewModel.CurrentMessage);
+            if (e.PropertyName == nameof(SplashPageViewModel.CurrentMessage) && splash.CurrentMessage != null)
+                titles.Add(splash.CurrentMessage);
         };
 
-        Assert.True(await splash.ActSyncServiceViewModel.Sync());
+        await ((IAsyncRelayCommand)splash.SyncNowCommand).ExecuteAsync(null);
 
-        Assert.Equal(1, splash.ActSyncServiceViewModel.Progress);
+        Assert.Equal(1, splash.Progress);
         Assert.Equal(["Contact", "Group", "Opportunity", "Note", "Activity"], titles);
-        Assert.Null(splash.ActSyncServiceViewModel.CurrentMessage);
+        Assert.Null(splash.CurrentMessage);
         Assert.True(await TestApp.Get<Groups>().GetByActId("g1"));
+        splash.ContinueCommand.Execute(null);
+        Assert.IsType<MainFlyoutPage>(window.Page);
     }
 
     [Fact]

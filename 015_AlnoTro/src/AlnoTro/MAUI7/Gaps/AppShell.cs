@@ -12,7 +12,8 @@ using CommunityToolkit.Mvvm.Input;
 
 namespace AlnoTro.MAUI7
 {
-    /// <summary>The application: it hands its services to the app's code and opens the main page.</summary>
+    /// <summary>The application: it hands its services to the app's code and opens the splash page, whose
+    /// Continue opens the main page.</summary>
     public partial class App : Application
     {
         private readonly IServiceProvider services;
@@ -24,8 +25,13 @@ namespace AlnoTro.MAUI7
             InitializeComponent();
         }
 
-        protected override Window CreateWindow(IActivationState activationState) =>
-            new(services.GetRequiredService<MainFlyoutPage>());
+        protected override Window CreateWindow(IActivationState activationState)
+        {
+            var splash = new SplashPage();
+            var window = new Window(splash);
+            ((SplashPageViewModel)splash.BindingContext).Start(services.GetRequiredService<ActSyncServiceViewModel>(), () => window.Page = services.GetRequiredService<MainFlyoutPage>());
+            return window;
+        }
     }
 
     /// <summary>The font files the app registers and their aliases.</summary>

@@ -166,3 +166,27 @@ namespace AlnoTro.MAUI7
         }
     }
 }
+
+namespace AlnoTro.MAUI7.Views
+{
+    /// <summary>The splash page's sync: Sync now runs it and shows its progress; Continue opens the main page.</summary>
+    public partial class SplashPageViewModel
+    {
+        public void Start(ActSyncServiceViewModel sync, Action openMainPage)
+        {
+            ActSyncServiceViewModel = sync;
+            sync.PropertyChanged += (s, e) => (Progress, CurrentMessage) = (sync.Progress, sync.CurrentMessage);
+            SyncNowCommand = new AsyncRelayCommand(SyncNow);
+            ContinueCommand = new RelayCommand(openMainPage);
+            IsSyncNowButtonVisible = IsContinueable = true;
+        }
+
+        private async Task SyncNow()
+        {
+            IsSyncNowButtonVisible = IsContinueable = false;
+            IsSyncProgressVisible = IsProgressBarVisible = true;
+            await ActSyncServiceViewModel.Sync();
+            IsSyncNowButtonVisible = IsContinueable = true;
+        }
+    }
+}
