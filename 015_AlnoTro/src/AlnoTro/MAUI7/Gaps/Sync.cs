@@ -109,9 +109,10 @@ namespace AlnoTro.MAUI7
     }
 
     /// <summary>Runs the parts of a sync one after the other, into the stores it is given.</summary>
-    public class ActSyncService(Contacts contacts, Groups groups, Opportunities opportunities)
+    public class ActSyncService(Contacts contacts, Groups groups, Opportunities opportunities, Notes notes, Activities activities)
     {
-        public List<ActSyncServiceProgressItem> Items { get; } = [new MultiContactsSync(), new ActSyncServiceProgressItemPullerMulti<Group>(), new ActSyncServiceProgressItemPullerMulti<Opportunity>()];
+        public List<ActSyncServiceProgressItem> Items { get; } = [new MultiContactsSync(), new ActSyncServiceProgressItemPullerMulti<Group>(), new ActSyncServiceProgressItemPullerMulti<Opportunity>(),
+            new ActSyncServiceProgressItemPullerMulti<Note>(), new ActSyncServiceProgressItemPullerMulti<Activity>()];
 
         public async Task<AsyncResult> Run(Action<ActSyncServiceProgressItem> onStarted = null)
         {
@@ -162,6 +163,30 @@ namespace AlnoTro.MAUI7
             CurrentMessage = result ? null : result.ErrorMessage;
             IsSyncing = false;
             return result;
+        }
+    }
+}
+
+namespace AlnoTro.MAUI7.Views
+{
+    /// <summary>The splash page's sync: Sync now runs it and shows its progress; Continue opens the main page.</summary>
+    public partial class SplashPageViewModel
+    {
+        public void Start(ActSyncServiceViewModel sync, Action openMainPage)
+        {
+            ActSyncServiceViewModel = sync;
+            sync.PropertyChanged += (s, e) => (Progress, CurrentMessage) = (sync.Progress, sync.CurrentMessage);
+            SyncNowCommand = new AsyncRelayCommand(SyncNow);
+            ContinueCommand = new RelayCommand(openMainPage);
+            IsSyncNowButtonVisible = IsContinueable = true;
+        }
+
+        private async Task SyncNow()
+        {
+            IsSyncNowButtonVisible = IsContinueable = false;
+            IsSyncProgressVisible = IsProgressBarVisible = true;
+            await ActSyncServiceViewModel.Sync();
+            IsSyncNowButtonVisible = IsContinueable = true;
         }
     }
 }
