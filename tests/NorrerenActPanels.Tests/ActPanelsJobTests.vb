@@ -260,4 +260,31 @@ Public Class ActPanelsJobTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Job1_ContactDetailsStyle_ShowsTheContactChosenInAList()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim c = ActSetup.Framework.Contacts.CreateContact()
+                                   c.Fields("NAME") = "Dora Fox"
+                                   c.Update()
+                                   FirstGroup().AddContacts(ActSetup.Framework.Contacts.GetContactsByID(Nothing, {c.ID}))
+                                   Try
+                                       Dim Cells = CType(Norreren.ActPanels.Globals.DashboardForm.Controls.Find("DashboardGrid", True)(0), DashboardGrid)
+                                       Cells.GetStrip(0).AddCell()
+                                       Dim Details As TestACTPanel = Panel(New ContactDetailsInfo, New ContactDetails)
+                                       Details.Title = "Contact Details"
+                                       Cells.CellPanel(0, 0) = Details
+                                       Dim List As TestACTPanel = Panel(New ContactByGroupInfo With {.GroupID = FirstGroup().ID.ToString}, New ACTUltraListControl)
+                                       Cells.CellPanel(0, 1) = List
+                                       ' The user picks Dora in the list.
+                                       Dim ListGrid = CType(List.DisplayStyle.Controls.Find("grdData", True)(0), DataGridView)
+                                       ListGrid.CurrentCell = ListGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(CType(r.Tag, Infragistics.Win.UltraWinGrid.UltraGridRow).ListObject, Act.Framework.Contacts.Contact).ID = c.ID).Cells(0)
+                                       Dim Fields = CType(Details.DisplayStyle.Controls.Find("Fields", True)(0), DataGridView).Rows.Cast(Of DataGridViewRow)
+                                       Assert.Equal("Dora Fox", Fields.First(Function(r) CStr(r.Cells(0).Value) = "Contact").Cells(1).Value)
+                                   Finally
+                                       c.Delete()
+                                   End Try
+                               End Sub)
+    End Sub
+
 End Class

@@ -24,6 +24,10 @@ Public Module ActSetup
         Directory.CreateDirectory(Install & "Plugins")
         File.Copy(GetType(ACTPanel).Assembly.Location, Install & "Plugins" & Path.DirectorySeparatorChar & "NorrerenActPanels.dll", True)
         Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Norreren\Dash").SetValue("InstallPath", Install)
+        ' Act!'s own install folder, where its installer records it: the host's.
+        Using Key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\ACT\Install")
+            Key.SetValue("InstallPath", Path.GetDirectoryName(New Uri(GetType(Act.UI.ActApplication).Assembly.CodeBase).LocalPath))
+        End Using
 
         RunOnUIThread(Sub()
                           App = New Act.UI.ActApplication
