@@ -203,8 +203,7 @@ Public Class DashJobTests
     <Fact>
     Public Sub Job8_HtmlReport_IsUploadedToTheReportService()
         Dim Folder As String = NewFile("-reports")
-        Dim Service As New Global.ReportService.ReportUploaderService("http://localhost:8731/", Folder)
-        Service.Start()
+        Dim Service As Global.ReportService.ReportUploaderService = DashSetup.StartReportService(Folder)
         Try
             Dim Uploader As New ReportUploader
             Dim Account As Account = Uploader.CreateAccount(New Account With {.CompanyName = "Acme", .SerialNumber = "S-1"})

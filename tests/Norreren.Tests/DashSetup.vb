@@ -32,6 +32,23 @@ Public Module DashSetup
     End Sub
 
     ''' <summary>
+    ''' Starts the report service where the Dash's setting points (this machine's port 8731), once the
+    ''' Dash plug-in's tests, which may run beside these, have let go of the port.
+    ''' </summary>
+    Public Function StartReportService(ByVal Folder As String) As Global.ReportService.ReportUploaderService
+        For Attempt As Integer = 1 To 100
+            Dim Service As New Global.ReportService.ReportUploaderService("http://localhost:8731/", Folder)
+            Try
+                Service.Start()
+                Return Service
+            Catch ex As Net.Sockets.SocketException
+                Threading.Thread.Sleep(300)
+            End Try
+        Next
+        Throw New TimeoutException("Port 8731 stayed in use.")
+    End Function
+
+    ''' <summary>
     ''' Runs the action on its own STA thread, as the program's UI thread, and waits for it.
     ''' </summary>
     Public Sub RunOnUIThread(ByVal Action As Action, Optional ByVal TimeoutSeconds As Integer = 120)

@@ -225,9 +225,7 @@ Public Class ActPanelsJobTests
     Public Sub Job6_ReportUpload_ThroughItsDialog_WritesTheReport()
         ActSetup.EnsureInstalled()
         Dim Folder As String = IO.Path.Combine(ActSetup.Root, "Reports")
-        Dim Service As New Global.ReportService.ReportUploaderService("http://localhost:8731/", Folder)
-        Service.DefaultCategories.Add("Sales")
-        Service.Start()
+        Dim Service As Global.ReportService.ReportUploaderService = ActSetup.StartReportService(Folder, "Sales")
         Try
             ' The dialog is answered once its checks are complete: a title, Upload, then closed.
             Dim Upload As Integer = 0

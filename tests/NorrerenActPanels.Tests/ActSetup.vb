@@ -58,6 +58,24 @@ Public Module ActSetup
     End Property
 
     ''' <summary>
+    ''' Starts the report service where the Dash's setting points (this machine's port 8731), once the
+    ''' Dash's other tests, which may run beside these, have let go of the port.
+    ''' </summary>
+    Public Function StartReportService(ByVal Folder As String, ByVal ParamArray Categories As String()) As Global.ReportService.ReportUploaderService
+        For Attempt As Integer = 1 To 100
+            Dim Service As New Global.ReportService.ReportUploaderService("http://localhost:8731/", Folder)
+            Service.DefaultCategories.AddRange(Categories)
+            Try
+                Service.Start()
+                Return Service
+            Catch ex As Net.Sockets.SocketException
+                Threading.Thread.Sleep(300)
+            End Try
+        Next
+        Throw New TimeoutException("Port 8731 stayed in use.")
+    End Function
+
+    ''' <summary>
     ''' Runs the action on the program's UI thread, one STA thread with its message loop for the whole
     ''' run as the program has (WinForms hands asynchronous results to the first UI thread), and waits
     ''' for it; modal dialogs it opens are closed as a user would close them, unless Answer (given the
