@@ -74,39 +74,35 @@ Public Class DesignerJobTests
     End Sub
 
     ''' <summary>
-    ''' The user scripts are Visual Basic, compiled at run time; Mono has no Visual Basic compiler,
-    ''' so the compile is followed to its error and the scripts' class is compiled here from C#,
-    ''' as CompileScripts would load it.
+    ''' The Act! script, written in the script editor and compiled on OK as Visual Basic (under Mono
+    ''' through stubs/vbnc), runs once on each change of the current contact.
     ''' </summary>
     <Fact>
-    Public Sub Scripting_RunsTheActScriptOnAnActEvent()
+    Public Sub ScriptEditor_CompilesAVbScriptThatRunsOnEachContactChange()
         Using s As New DesignerSetup
             Dim m As MetaDataManager = s.Start()
-            Dim script As New Scripting.Script(m)
-            script.Name = "Greeter"
-            script.TriggerEvent = Scripting.ScriptManager.Events.ACT
-            m.ScriptManager.AddScript(script)
-            Assert.Contains("Inherits ACTScriptBaseClass", script.SourceCode)
-            m.ScriptManager.CompileScripts()
-            Assert.True(File.Exists(Path.Combine(Globals.ScriptsFolder, "Greeter.vb")))
-
-            Dim cs As New Microsoft.CSharp.CSharpCodeProvider
-            Dim cp As New CodeDom.Compiler.CompilerParameters With {.GenerateInMemory = True}
-            For Each t As Type In {GetType(ACTScriptBaseClass), GetType(Act.Framework.ActFramework), GetType(Form), GetType(Component)}
-                cp.ReferencedAssemblies.Add(t.Assembly.Location)
-            Next
-            Dim compiled = cs.CompileAssemblyFromSource(cp,
-                "namespace TeldaFen { public class Greeter_Script : ACTScriptBaseClass {" &
-                " public static string Seen;" &
-                " public Greeter_Script(Act.Framework.ActFramework f, Act.UI.ActApplication u, MetaDataManager m, TeldaFen.Scripting.Script s) : base(f, u, m, s) { }" &
-                " public override void CurrentContactChanged(Act.Framework.Contacts.Contact c) { Seen = c == null ? null : c.FullName; } } }")
-            Assert.Empty(compiled.Errors)
-            GetType(Scripting.ScriptManager).GetField("_Assembly", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(m.ScriptManager, compiled.CompiledAssembly)
-
-            m.ScriptManager.RegisterGlobalScriptEvents()
-            Dim anna = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).First(Function(c) c.FullName = "Anna Berg")
-            s.App.UIContactManager.SetCurrentContact(anna)
-            Assert.Equal("Anna Berg", CStr(compiled.CompiledAssembly.GetType("TeldaFen.Greeter_Script").GetField("Seen").GetValue(Nothing)))
+            Dim seen As String = Path.Combine(s.Dir, "seen.txt")
+            s.OnDialog = Sub(d)
+                             If d.GetType() Is GetType(Form) Then d.Controls.OfType(Of TextBox)().First().Text = "Greeter"
+                             If TypeOf d Is ScriptEditor Then
+                                 Dim source = Part(Of QWhale.Editor.TextSource.TextSource)(d, "TextSource1")
+                                 source.Text = source.Text.Replace("Contact As Act.Framework.Contacts.Contact)",
+                                     "Contact As Act.Framework.Contacts.Contact)" & vbLf & "IO.File.AppendAllText(""" & seen & """, Contact.FullName & vbLf)")
+                                 Part(Of Button)(d, "btnOK").PerformClick()
+                             End If
+                         End Sub
+            Using f As New Form, panel As New ManageScripts(m)
+                f.Controls.Add(panel)
+                f.Show()
+                Dim link = Part(Of LinkLabel)(panel, "lnkAddGlobalScript")
+                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+            End Using
+            ' The script's name asked, the editor, then whether to run the logon script.
+            Assert.True(s.Dialogs.Count = 3, String.Join(vbLf, s.Dialogs))
+            Dim contacts = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).ToList()
+            s.App.UIContactManager.SetCurrentContact(contacts(1))
+            s.App.UIContactManager.SetCurrentContact(contacts(0))
+            Assert.Equal(contacts(1).FullName & vbLf & contacts(0).FullName & vbLf, File.ReadAllText(seen))
         End Using
     End Sub
 
@@ -191,23 +187,28 @@ Public Class DesignerJobTests
     End Sub
 
     <Fact>
-    Public Sub DesignScreens_OpensARecordOnItsScreen()
+    Public Sub TabGrid_AddsARecordWithTheValuesTypedOnItsScreen()
         Using s As New DesignerSetup
             Dim m As MetaDataManager = s.Start()
             Dim orders As CustomTable = CreateOrders(m)
-            Dim screen As Layout.Screen = orders.DefaultScreen
-            Assert.Equal(Layout.Screen.ScreenTypes.Ultra, screen.ScreenType)
-            Dim order As CustomSubEntity = orders.CreateRow()
-            order.SetContacts(m.ActFwk.Contacts.GetContacts(Nothing))
-            order.Update()
-
-            ' The host has shown a contact layout, as it does before any record is opened.
-            m.ContactLayoutLoaded = True
-            Dim result As DialogResult = DialogResult.None
-            Dim ui As New UIHelper(m)
-            ui.OpenRecord(orders, orders.GetRows(Nothing), 0, Sub(t, r, d, isNew) result = d)
-            Assert.Equal(DialogResult.OK, result)
+            ' The Amount field on the table's tabbed screen, as the screen designer places it.
+            Part(Of UltraScreen)(orders.DefaultScreen.UltraScreen, "UltraScreen1").Tabs(0).Sections(0)(0).AddField(orders.GetField("Amount"))
+            s.App.ShowView("Contacts")
+            Dim grid = CType(AllOf(Of ACTTabPage)(s.App).Single().Controls(0), CSEDataGrid)
+            ' On the screen the Add button opens: the amount typed, then OK clicked.
+            s.OnDialog = Sub(d)
+                             Dim box As TextBox = AllOf(Of TextBox)(d).Single()
+                             box.Focus()
+                             box.Text = "42"
+                             Dim ok = Part(Of Button)(Part(Of UltraScreen)(d, "UltraScreen1"), "btnOK")
+                             ok.Focus()
+                             ok.PerformClick()
+                         End Sub
+            Part(Of ToolStripButton)(grid, "btnAdd").PerformClick()
             Assert.Equal({"UltraScreenForm: Orders"}, s.Dialogs.Select(Function(d) d.Split("|"c)(0).Trim()).ToArray())
+            Dim order = Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity))
+            Assert.Equal(42D, CDec(orders.GetField("Amount").GetValue(order)))
+            Assert.Equal(1, grid.Grid.Rows.Count)
         End Using
     End Sub
 
@@ -225,22 +226,28 @@ Public Class DesignerJobTests
                 order.Update()
             Next
 
-            ' As ACTPlugin adds it to the contact layout for the contact relationship of the table.
-            Dim rel As Relationship = m.Relationships.Find(Function(r) r.ParentTableName = "Contact" AndAlso r.ChildTableName = "Orders")
-            Using tab As New ACTTabPage(m)
-                tab.Relationship = rel
-                tab.ParentEntity = ACTTabPage.EntityTypes.Contact
-                s.App.UIContactManager.SetCurrentContact(anna)
-                tab.UpdateGrid()
-                Dim grid = CType(tab.Controls(0), CSEDataGrid)
-                Assert.Equal(2, grid.Grid.Rows.Count)
-                s.App.UIContactManager.SetCurrentContact(other)
-                tab.UpdateGrid()
-                Assert.Equal(1, grid.Grid.Rows.Count)
-                Assert.Empty(s.Dialogs)
-            End Using
+            ' The contact detail view shown (its nav bar group clicked): the table's tab is on its layout.
+            s.App.ShowView("Contacts")
+            s.App.UIContactManager.SetCurrentContact(anna)
+            Dim tab As ACTTabPage = AllOf(Of ACTTabPage)(s.App).Single()
+            Assert.Equal("Orders", tab.Relationship.ChildTableName)
+            Dim grid = CType(tab.Controls(0), CSEDataGrid)
+            Assert.Equal(2, grid.Grid.Rows.Count)
+            s.App.UIContactManager.SetCurrentContact(other)
+            Assert.Equal(1, grid.Grid.Rows.Count)
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
         End Using
     End Sub
+
+    ''' <summary>The controls of a kind in a window, at any depth.</summary>
+    Friend Shared Function AllOf(Of T As Control)(ByVal c As Control) As IEnumerable(Of T)
+        Dim found As New List(Of T)
+        For Each child As Control In c.Controls
+            If TypeOf child Is T Then found.Add(CType(child, T))
+            found.AddRange(AllOf(Of T)(child))
+        Next
+        Return found
+    End Function
 
     ''' <summary>A control of a form that the form keeps to itself (its designer declares it Friend).</summary>
     Friend Shared Function Part(Of T)(ByVal owner As Object, ByVal name As String) As T

@@ -100,7 +100,7 @@ Public Class DesignerRuleTests
                 f.Field = amount
                 f.Show()
                 Application.DoEvents()
-                Dim readOnlyBox = AllOf(Of CheckBox)(f).First(Function(c) c.Text = "Read only")
+                Dim readOnlyBox = DesignerJobTests.AllOf(Of CheckBox)(f).First(Function(c) c.Text = "Read only")
                 readOnlyBox.Checked = True
                 f.Close()
             End Using
@@ -108,13 +108,4 @@ Public Class DesignerRuleTests
             Assert.Empty(s.Dialogs)
         End Using
     End Sub
-
-    Private Shared Function AllOf(Of T As Control)(ByVal c As Control) As IEnumerable(Of T)
-        Dim found As New List(Of T)
-        For Each child As Control In c.Controls
-            If TypeOf child Is T Then found.Add(CType(child, T))
-            found.AddRange(AllOf(Of T)(child))
-        Next
-        Return found
-    End Function
 End Class

@@ -58,28 +58,43 @@ Public Class DesignerSetup
         Assert.True(Manager.LoadMetaData(), String.Join(vbLf, Dialogs))
         Manager.LoadPersonalSettingsFromFile()
         Manager.SetPermissionsFlags()
+        Manager.ScriptManager.RegisterGlobalScriptEvents()
+        ' The plug-in's own handlers of the Act! events, subscribed as Startup does (they are private).
+        For Each handler In {Tuple.Create(CObj(App), "ViewLoaded", "ViewLoaded"), Tuple.Create(CObj(App), "ViewUnloaded", "ViewLoaded"),
+                             Tuple.Create(CObj(App.ApplicationState), "LayoutChanged", "LayoutChanged"), Tuple.Create(CObj(App.ApplicationState), "LayoutChanging", "LayoutChanging"),
+                             Tuple.Create(CObj(App), "CurrentContactChanged", "ACTUI_CurrentContactChanged")}
+            Dim ev As Reflection.EventInfo = handler.Item1.GetType().GetEvent(handler.Item2)
+            ev.AddEventHandler(handler.Item1, [Delegate].CreateDelegate(ev.EventHandlerType, Plugin, handler.Item3))
+        Next
         Assert.Empty(Dialogs)
         Return Manager
     End Function
 
     ''' <summary>
     ''' A modal window runs its own message loop on this thread, where this timer still ticks: each
-    ''' such window is written down and closed, so no test waits on a click.
+    ''' such window is written down and closed, so no test waits on a click. It is answered outside
+    ''' the tick (Mono doesn't tick a timer again inside its own tick), so the windows it opens in
+    ''' turn are answered too.
     ''' </summary>
     Private Sub Watchdog_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Watchdog.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If f IsNot App AndAlso f.Modal Then
-                Dim text As String = f.GetType().Name & ": " & f.Text
-                For Each t As TextBox In TextBoxes(f)
-                    text &= " | " & t.Text
-                Next
-                Dialogs.Add(text)
-                If OnDialog IsNot Nothing Then OnDialog(f)
-                f.DialogResult = Answer
-                f.Close()
+            If f IsNot App AndAlso f.Modal AndAlso Not Answering.Contains(f) Then
+                Answering.Add(f)
+                f.BeginInvoke(New Action(Sub()
+                                             Dim text As String = f.GetType().Name & ": " & f.Text
+                                             For Each t As TextBox In TextBoxes(f)
+                                                 text &= " | " & t.Text
+                                             Next
+                                             Dialogs.Add(text)
+                                             If OnDialog IsNot Nothing Then OnDialog(f)
+                                             f.DialogResult = Answer
+                                             f.Close()
+                                             Answering.Remove(f)
+                                         End Sub))
             End If
         Next
     End Sub
+    Private ReadOnly Answering As New List(Of Form)
 
     Private Shared Function TextBoxes(ByVal c As Control) As IEnumerable(Of TextBox)
         Dim all As New List(Of TextBox)
