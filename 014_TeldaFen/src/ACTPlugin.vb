@@ -302,7 +302,7 @@ Partial Public Class ACTPlugin
                         MetadataManager.ScriptManager.RegisterGlobalScriptEvents()
                         'Register for tab loading events
                         AddHandler MetadataManager.ActUI.ViewLoaded, AddressOf ViewLoaded
-                        AddHandler MetadataManager.ActUI.ViewUnloaded, AddressOf ViewLoaded
+                        AddHandler MetadataManager.ActUI.ViewUnloaded, AddressOf ViewUnloaded
                         AddHandler MetadataManager.ActUI.ApplicationState.LayoutChanged, AddressOf LayoutChanged
                         AddHandler MetadataManager.ActUI.ApplicationState.LayoutChanging, AddressOf LayoutChanging
                         'Register for the record changing events to update the tabs

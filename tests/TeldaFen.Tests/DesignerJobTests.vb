@@ -239,6 +239,30 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ListView_AddsARecordAfterWorkOnTheContactsTab()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Part(Of UltraScreen)(orders.DefaultScreen.UltraScreen, "UltraScreen1").Tabs(0).Sections(0)(0).AddField(orders.GetField("Amount"))
+            s.App.Show()
+            s.App.ShowView("Contacts")
+            ' The table's tab chosen and its grid clicked, then View > Orders List.
+            Dim tab As ACTTabPage = AllOf(Of ACTTabPage)(s.App).Single()
+            CType(tab.Parent, Windows.Forms.TabControl).SelectedTab = tab
+            CType(tab.Controls(0), CSEDataGrid).Grid.Focus()
+            Call New UIHelper(m).mnuCSEList("View/Orders")
+            Dim list As TableList = AllOf(Of TableList)(s.App).Single()
+            s.OnDialog = Sub(d)
+                             AllOf(Of TextBox)(d).Single().Text = "7"
+                             Part(Of Button)(Part(Of UltraScreen)(d, "UltraScreen1"), "btnOK").PerformClick()
+                         End Sub
+            Part(Of ToolStripButton)(Part(Of CSEDataGrid)(list, "grdList"), "btnAdd").PerformClick()
+            Assert.Equal({"UltraScreenForm: Orders"}, s.Dialogs.Select(Function(d) d.Split("|"c)(0).Trim()).ToArray())
+            Assert.Equal(1, Part(Of CSEDataGrid)(list, "grdList").Grid.Rows.Count)
+        End Using
+    End Sub
+
     ''' <summary>The controls of a kind in a window, at any depth.</summary>
     Friend Shared Function AllOf(Of T As Control)(ByVal c As Control) As IEnumerable(Of T)
         Dim found As New List(Of T)

@@ -60,7 +60,7 @@ Public Class DesignerSetup
         Manager.SetPermissionsFlags()
         Manager.ScriptManager.RegisterGlobalScriptEvents()
         ' The plug-in's own handlers of the Act! events, subscribed as Startup does (they are private).
-        For Each handler In {Tuple.Create(CObj(App), "ViewLoaded", "ViewLoaded"), Tuple.Create(CObj(App), "ViewUnloaded", "ViewLoaded"),
+        For Each handler In {Tuple.Create(CObj(App), "ViewLoaded", "ViewLoaded"), Tuple.Create(CObj(App), "ViewUnloaded", "ViewUnloaded"),
                              Tuple.Create(CObj(App.ApplicationState), "LayoutChanged", "LayoutChanged"), Tuple.Create(CObj(App.ApplicationState), "LayoutChanging", "LayoutChanging"),
                              Tuple.Create(CObj(App), "CurrentContactChanged", "ACTUI_CurrentContactChanged")}
             Dim ev As Reflection.EventInfo = handler.Item1.GetType().GetEvent(handler.Item2)
