@@ -635,6 +635,7 @@ namespace Norreren.SalesCloser.Loader
                 configMgr.SaveConfiguration();
                 salesCloserSettings = new AdminForm((ACTAddon)this.salesInstance);
                 salesCloserSettings.ShowDialog();
+                salesCloserSettings.Dispose();
                 Debug.WriteLine("SalesCloser: /LoadSalesCloserSettings", "SalesCloser");
             }
         }

@@ -85,7 +85,7 @@ namespace Norreren.SalesCloser.Tests
             foreach (Form f in forms) yield return f;
         }
 
-        private static string MessageText(Form f)
+        public static string MessageText(Form f)
         {
             FieldInfo field = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
             return field == null ? "" : (string)field.GetValue(f);

@@ -259,9 +259,10 @@ namespace Norreren.SalesCloser.WinUI.Forms
 				else
 					((SMStage)tvProcesses.SelectedNode.Tag).StageStepsList = (SMStep[])alSteps.ToArray(typeof(SMStep));
 
-				// The node's Tag is a copy, so the matching stage in the parent process is found
-				// by ID and given the same remaining steps.
-				SMProcess ParentProcess = (SMProcess)tvProcesses.SelectedNode.Parent.Tag;
+				// The node's Tag is a copy, and each save reloads the settings, so the matching
+				// stage in the current settings' process is found by ID and given the same
+				// remaining steps.
+				SMProcess ParentProcess = Array.Find(m_smAddon.ConfigManager.DataSettings.ProcessList, p => p.Equals(tvProcesses.SelectedNode.Parent.Tag));
 				SMStage s = null;
 				for (int ixCount = 0; ixCount < ParentProcess.ProcessStages.Length; ++ixCount)
 				{
@@ -314,6 +315,8 @@ namespace Norreren.SalesCloser.WinUI.Forms
 			{
 				components.Dispose();
 			}
+			if (disposing)
+				m_smAddon.ConfigurationUpdated -= new DelegateConfigurationUpdated(OnConfigurationUpdated);
 			base.Dispose(disposing);
 		}
 
