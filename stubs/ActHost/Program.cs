@@ -62,8 +62,16 @@ namespace ActHost
                 }
             }
 
-            // Logged on once the window shows, as the Act! program does, so a plug-in that ends the
-            // program at logon (Application.Exit) closes the window.
+            // A plug-in that ends the program at logon (Application.Exit) closes the window. On Windows the quit
+            // that Application.Exit posts ends every modal loop, so a box opened after it closes at once and the
+            // program ends when logon returns; under Mono such a box takes the quit, so the host closes it and quits.
+            var context = new ApplicationContext(app);
+            bool exiting = false;
+            app.FormClosing += (s, e) => exiting |= e.CloseReason == CloseReason.ApplicationExitCall;
+            EventHandler closeBoxes = (s, e) => { if (exiting) foreach (Form f in Application.OpenForms.Cast<Form>().ToArray()) f.Close(); };
+            Application.Idle += closeBoxes;
+
+            // Logged on once the window shows, as the Act! program does.
             app.Shown += (s, e) =>
             {
                 try { app.LogOn(dataFile, user, password); }
@@ -71,6 +79,15 @@ namespace ActHost
                 {
                     MessageBox.Show(app, ex.Message, "Log on");
                     app.Close();
+                    return;
+                }
+                if (exiting)
+                {
+                    // Mono posts the quit to the main window, which is closed: a new one (with a handle, never
+                    // shown) takes its place and closes, which ends the program.
+                    context.MainForm = new Form();
+                    context.MainForm.Handle.ToString();
+                    context.MainForm.Close();
                     return;
                 }
                 foreach (string[] spec in layoutControls)
@@ -88,7 +105,8 @@ namespace ActHost
                     app.AddLayoutControl(spec[0], control);
                 }
             };
-            Application.Run(app);
+            Application.Run(context);
+            Application.Idle -= closeBoxes;
             foreach (IPlugin p in plugins) p.OnUnLoad();
             return 0;
         }
