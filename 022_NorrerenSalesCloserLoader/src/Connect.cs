@@ -688,6 +688,13 @@ namespace Norreren.SalesCloser.Loader
                 displayStyle2 = CommandBarControl.ItemDisplayStyle.TextOnly;
             }
 
+            // The button on the opportunity detail toolbar brings the SalesCloser tab to the front.
+            toolbar = m_actApp.Explorer.CommandBarCollection[Constants.ACT_TOOLBAR_OPPORTUNITY_DETAIL];
+            menuItem = new CommandBarButton(m_settingsMenuName, m_settingsMenuName, m_settingsMenuName, Constants.ACT_TOOLBAR_SALESCLOSER_URN, settingsMenuItemIcon, displayStyle, true);
+            m_actApp.RegisterCommand(Constants.ACT_TOOLBAR_SALESCLOSER_URN, new CommandHandler(viewSalesCloserTab));
+            toolbar.AddControl(menuItem);
+            loadedTabs[ParentEntity.Opportunity] = menuItem;
+
             Debug.WriteLine("SalesCloser: /addMenuItem");
         }
 

@@ -24,5 +24,6 @@ namespace Norreren.SalesCloser.Loader
         public const string ACT_TOOLBAR_CONECTED_MENUS = "Connected Menus";
         public const string ACT_TOOLBAR_OPPORTUNITY_DETAIL = "Opportunity Detail Toolbar";
         public const string ACT_TOOLBAR_OPPORTUNITY_LIST = "Opportunity List Toolbar";
+        public const string ACT_TOOLBAR_SALESCLOSER_URN = "act-ui://com.act/application/toolbar/opportunitydetail/SalesCloser";
     }
 }

@@ -128,7 +128,9 @@ namespace Act.UI
 
         public void OnLoad(ActApplication actApp) { _app = actApp; }
         public void OnUnLoad() { }
-        public CommandBar[] GetCommandBarCollection() { return new CommandBar[0]; }
+        /// <summary>The view's toolbar, named after it ("Opportunity Detail Toolbar"); shown while the view is, once it holds a control.</summary>
+        public CommandBar[] GetCommandBarCollection() { return new[] { _toolbar ?? (_toolbar = new CommandBar(Title + " Toolbar")) }; }
+        private CommandBar _toolbar;
         public void Initialize(ViewAgent viewAgent) { }
         public string InterfaceDisplayName() { return Title; }
         public void OnViewActivate() { ShowRecord(); }

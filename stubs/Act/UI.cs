@@ -208,7 +208,8 @@ namespace Act.UI
             foreach (var kind in new[] { "Contacts", "Companies", "Groups", "Opportunities" })
             {
                 DetailView v = DetailView.For(kind);
-                LoadView(new ViewPacket(v, kind, new ViewAgent(this), new CommandBar[0], kind));
+                LoadView(new ViewPacket(v, kind, new ViewAgent(this), v.GetCommandBarCollection(), kind));
+                foreach (CommandBar bar in v.GetCommandBarCollection()) Explorer.CommandBarCollection.Add(bar);
             }
             RebuildBars();
         }
@@ -385,7 +386,9 @@ namespace Act.UI
             if (menus != null)
                 foreach (CommandBarControl c in menus.Root.SubItems) _menu.Items.Add(MenuItem(c));
             _toolbars.Controls.Clear();
-            var bars = Explorer.CommandBarCollection.Cast<CommandBar>().Where(b => b != menus).ToList();
+            // A view's own bars, which the command bars also hold by name, show only with that view.
+            var viewBars = ViewManagerField.views.Values.Cast<ActView>().SelectMany(p => p.CommandBars).ToList();
+            var bars = Explorer.CommandBarCollection.Cast<CommandBar>().Where(b => b != menus && !viewBars.Contains(b)).ToList();
             if (_shown != null) bars.AddRange(_shown.CommandBars.Where(b => b != null));
             foreach (CommandBar bar in bars.Where(b => b.Visible && b.Root.SubItems.Length > 0))
             {

@@ -17,7 +17,7 @@ namespace Norreren.SalesCloser.Tests
 
         /// <summary>
         /// The opportunity's process is in the settings; its stage gets a required step and an optional one with a file; then the
-        /// opportunity view is shown and its SalesCloser tab selected.
+        /// opportunity view is shown and its toolbar's SalesCloser button clicked.
         /// </summary>
         void ShowTab()
         {
@@ -42,8 +42,8 @@ namespace Norreren.SalesCloser.Tests
 
             App.Show();
             App.ShowView("Opportunities");
-            TabPage page = Ui.Field<TabPage>(Plugin, "page");
-            ((TabControl)page.Parent).SelectedTab = page;
+            Ui.Field<FlowLayoutPanel>(App, "_toolbars").Controls.OfType<ToolStrip>().SelectMany(t => t.Items.Cast<ToolStripItem>())
+                .First(i => i.Text == "SalesCloser").PerformClick();
             Ui.Pump();
             tab = Ui.Field<CustomSubEntityTabControl>(Plugin, "tabControl");
             grid = Ui.Field<DataGridView>(tab, "subEntityDataGridView");
@@ -60,6 +60,14 @@ namespace Norreren.SalesCloser.Tests
         {
             return grid.Rows.Cast<DataGridViewRow>().Where(r => r.Visible)
                 .Select(r => Convert.ToString(r.Cells[2].Value)).ToArray();
+        }
+
+        [Fact]
+        public void TheOpportunityToolbarsSalesCloserButtonShowsTheTab()
+        {
+            ShowTab();
+            TabPage page = Ui.Field<TabPage>(Plugin, "page");
+            Assert.Same(page, ((TabControl)page.Parent).SelectedTab);
         }
 
         [Fact]
