@@ -137,6 +137,9 @@ namespace Act.UI.PickList
             _textBox.Leave += (s, e) => { WriteValue(); editor.RaiseLeave(); };
         }
 
+        /// <summary>Keeps its width when a form sets AutoSize (its text would otherwise shrink to nothing).</summary>
+        public override bool AutoSize { get { return false; } set { } }
+
         public TextBox TextBox { get { return _textBox; } }
         public TextBoxBase TextBoxBase { get { return _textBox; } }
         public Control Editor { get; set; }

@@ -215,6 +215,7 @@ namespace Act.UI
         public LayoutFileInfo GetCurrentLayout(LayoutType type)
         {
             LayoutFileInfo current = GetCurrentLayout();
+            if (current != null && current.layoutType != type && GetAvailableLayouts(type)[0].layoutType == current.layoutType) return new LayoutFileInfo(type, current.Name);
             return current != null && current.layoutType == type ? current : GetAvailableLayouts(type)[0];
         }
 

@@ -35,7 +35,7 @@ namespace Act.UI
         {
             switch (kind)
             {
-                case "Contacts": return new ContactDetailView { Kind = typeof(Act.Framework.Contacts.Contact), Title = "Contact Detail", LayoutKind = LayoutType.Contact };
+                case "Contacts": return new ContactDetailView { Name = "ContactDetailView", Kind = typeof(Act.Framework.Contacts.Contact), Title = "Contact Detail", LayoutKind = LayoutType.Contact };
                 case "Companies": return new CompanyDetailView { Kind = typeof(Act.Framework.Companies.Company), Title = "Company Detail", LayoutKind = LayoutType.Company };
                 case "Groups": return new GroupDetailView { Kind = typeof(Act.Framework.Groups.Group), Title = "Group Detail", LayoutKind = LayoutType.Group };
                 default: return new OpportunityDetailView { Kind = typeof(Act.Framework.Opportunities.Opportunity), Title = "Opportunity Detail", LayoutKind = LayoutType.Opportunity };
@@ -47,7 +47,7 @@ namespace Act.UI
             _fields.Columns.Add("Field", "Field");
             _fields.Columns.Add("Value", "Value");
             _fields.Columns[0].ReadOnly = true;
-            var split = new SplitContainer { Dock = DockStyle.Fill, Orientation = Orientation.Horizontal, SplitterDistance = 250 };
+            var split = new SplitContainer { Name = "PanelDetail", Dock = DockStyle.Fill, Orientation = Orientation.Horizontal, SplitterDistance = 250 };
             split.Panel1.Controls.Add(_fields);
             split.Panel2.Controls.Add(Tabs);
             var historyTab = new TabPage("History");

@@ -311,9 +311,9 @@ namespace Act.UI
             _shown = p;
             RebuildBars();
             p.View.OnViewActivate();
+            if (p.View is DetailView dv && ActFramework != null && ActFramework.IsLoggedOn) dv.LoadLayout();
             CurrentViewChanged?.Invoke(this, EventArgs.Empty);
             ViewLoaded?.Invoke(this, new ViewEventArgs(p.View, p.Name));
-            if (p.View is DetailView dv && ActFramework != null && ActFramework.IsLoggedOn) dv.LoadLayout();
         }
 
         /// <summary>Adds a view to the nav bar (as plug-ins do through the view manager) and shows it.</summary>
