@@ -1,16 +1,26 @@
 Imports System.Data
+Imports System.Data.Common
 Imports System.Data.OleDb
 Imports Act.Framework
 
 ''' <summary>
-''' Reads the Act! database through Act!'s OLE DB reporting provider (views such as ACT_TABLES,
-''' ACT_COLUMNS, CONTACT), logged on as the framework's current user.
+''' Reads the Act! database through Act!'s reporting provider (views such as ACT_TABLES,
+''' ACT_COLUMNS, CONTACT), logged on as the framework's current user: through OLE DB where the
+''' provider is installed (its ProgID registered), else through the ADO.NET provider that the
+''' machine registers under its name (system.data's DbProviderFactories).
 ''' </summary>
 Public Class OLEDB
 
     Public Const Provider As String = "ACTOLEDB2.1"
 
     Public Property ActFwk As ActFramework
+
+    Public Shared ReadOnly Property Factory As DbProviderFactory
+        Get
+            If Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(Provider) IsNot Nothing Then Return OleDbFactory.Instance
+            Return DbProviderFactories.GetFactory(Provider)
+        End Get
+    End Property
 
     Public ReadOnly Property ConnectionString As String
         Get
@@ -28,20 +38,19 @@ Public Class OLEDB
     ''' UndefinedColumnNameException, SQL it cannot parse FailedToParseSQLException.
     ''' </summary>
     Public Function GetData(ByVal SQL As String) As DataTable
-        ' Mono has no OLE DB: its OleDbConnection throws from the constructor, and the half-made
-        ' object then ends the process from its finalizer. Fail the same way without making one.
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then
-            Throw New NotImplementedException("OLE DB is not available on Mono.")
-        End If
         Try
             Dim dt As New DataTable
-            Using Connection As New OleDbConnection(Me.ConnectionString)
-                Using da As New OleDbDataAdapter(SQL, Connection)
+            Using Connection As DbConnection = Factory.CreateConnection()
+                Connection.ConnectionString = Me.ConnectionString
+                Connection.Open()
+                Using da As DbDataAdapter = Factory.CreateDataAdapter()
+                    da.SelectCommand = Connection.CreateCommand()
+                    da.SelectCommand.CommandText = SQL
                     da.Fill(dt)
                 End Using
             End Using
             Return dt
-        Catch ex As OleDbException
+        Catch ex As DbException
             If ex.Message.IndexOf("undefined column", StringComparison.OrdinalIgnoreCase) <> -1 Then
                 Throw New UndefinedColumnNameException(ex.Message, ex)
             ElseIf ex.Message.IndexOf("parse", StringComparison.OrdinalIgnoreCase) <> -1 Then
