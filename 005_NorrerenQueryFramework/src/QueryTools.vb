@@ -100,7 +100,8 @@ Public Class QueryTools
     End Function
 
     ''' <summary>
-    ''' Writes each "TABLE.*" of the outer select list as that table's columns, one by one.
+    ''' Writes each "TABLE.*" of the outer select list as that table's columns, one by one, each
+    ''' column quoted ("TABLE"."CITY"), as the panels look them up when they trim the list.
     ''' </summary>
     Public Shared Function ConvertSelectStarFieldsToNormalFields(ByVal QueryEngine As QueryEngine, ByVal SQL As String) As String
         Dim Aliases As Dictionary(Of String, String) = GetAliases(SQL)
@@ -113,7 +114,7 @@ Public Class QueryTools
                 Dim tbl As Table = QueryEngine.TableController.GetTable(If(Aliases.ContainsKey(Name.ToUpper), Aliases(Name.ToUpper), Name))
                 If Not tbl Is Nothing AndAlso tbl.Fields.Count > 0 Then
                     For Each f As Field In tbl.Fields
-                        NewItems.Add(Prefix & "." & f.FunctionColumn)
+                        NewItems.Add(Prefix & ".""" & f.FunctionColumn & """")
                     Next
                     Changed = True
                     Continue For

@@ -2,8 +2,8 @@
 // (an XML DataSet with its schema at the .pad path). Each table of the file is a table TBL_<NAME>. Each entity and
 // custom table has a view named as the parts' SQL names it (CONTACT, "GROUP", PRODUCT_SERVICE, CUST_PROJECTS ...), with
 // its key <STEM>ID and a column per field, named after the field as shown ("Record Manager" is RECORD_MANAGER);
-// <VIEW>_<STEM> views hold the links between records. ACT_TABLES, ACT_COLUMNS and ACT_PRIMARY_KEYS describe the views,
-// INFORMATION_SCHEMA the tables' primary keys.
+// <VIEW>_<STEM> views hold the links between records by their two keys. ACT_TABLES, ACT_COLUMNS and ACT_PRIMARY_KEYS
+// describe the views, INFORMATION_SCHEMA the tables' primary keys.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -104,7 +104,10 @@ namespace ActOleDb
                         Execute(db, "CREATE VIEW " + Quote(LinkView(m, s)) + " AS SELECT m.ID AS " + Quote(m.Key) + ", s.ID AS " + Quote(s.Key) +
                                     " FROM " + Quote(Physical(links)) + " l INNER JOIN " + Quote(Physical(m.Table)) + " m ON m.ID IN (l.FROMID, l.TOID)" +
                                     " INNER JOIN " + Quote(Physical(s.Table)) + " s ON s.ID IN (l.FROMID, l.TOID)");
-                        Execute(db, "INSERT INTO ACT_TABLES VALUES (@p0, @p0, '', 'False')", LinkView(m, s));
+                        Execute(db, "INSERT INTO ACT_TABLES VALUES (@p0, @p0, '', 'True')", LinkView(m, s));
+                        foreach (View k in new[] { m, s })
+                            Execute(db, "INSERT INTO ACT_COLUMNS VALUES (@p0, @p0, @p1, @p2, @p3, 'KeyID', 'UNIQUEIDENTIFIER')",
+                                LinkView(m, s), k.DisplayName + " ID", k.Key, Physical(k.Table) + ".ID");
                     }
 
                 foreach (View v in views)

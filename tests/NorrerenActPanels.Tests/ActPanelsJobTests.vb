@@ -31,8 +31,31 @@ Public Class ActPanelsJobTests
                                        w.Close()
                                    End Using
                                    Assert.False(Dash.ShowGettingStartedWizard)
+
+                                   ' At logon the driver reads Act!'s tables through the reporting provider, then
+                                   ' adds View > "Norreren Dash" and, once the nav bar is there, its group.
+                                   ActSetup.App.OnAfterLogon()
+                                   Dim NavBar = CType(ActSetup.App.Controls.Find("ultraExplorerBar1", True)(0), Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)
+                                   Dim Until As Date = Now.AddSeconds(10)
+                                   Do Until NavBar.Groups.Exists("Norreren Dash") OrElse Now > Until
+                                       Application.DoEvents()
+                                       Threading.Thread.Sleep(50)
+                                   Loop
+                                   Assert.NotNull(DashMenu())
+                                   Assert.True(NavBar.Groups.Exists("Norreren Dash"))
+                                   Assert.Equal("Contact", Norreren.ActPanels.Globals.QueryEngine.TableController.GetTable("CONTACT").DisplayName)
+
+                                   ' Logoff takes both away; the other jobs go on logged on to a new copy.
+                                   ActSetup.App.LogOff()
+                                   Assert.Null(DashMenu())
+                                   Assert.Empty(NavBar.Controls.Find("Norreren Dash", False))
+                                   ActSetup.App.LogOn(ActSetup.NewSampleFile(), "Admin", "")
                                End Sub)
     End Sub
+
+    Private Shared Function DashMenu() As Act.UI.Core.CommandBarControl
+        Return ActSetup.App.Explorer.CommandBarCollection.Item("Connected Menus").ControlCollection.Item("act-ui://com.act/application/menu/View/EVTAVIKDashboard")
+    End Function
 
     Private Shared Function Panel(ByVal Component As IDataComponent, ByVal Style As BaseDisplayStyle) As TestACTPanel
         Dim p As New TestACTPanel
@@ -41,6 +64,44 @@ Public Class ActPanelsJobTests
         p.RefreshPastLicenceCheck()
         Return p
     End Function
+
+    <Fact>
+    Public Sub Job6_AdvancedQuery_ListAndKPI_ShowTheContactsOfOneCity()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   ' The contact query with one row, City equals Manchester, as its dialog gives it.
+                                   Dim Query As New ContactAdvancedQuery
+                                   Query.LoadQueries()
+                                   Query.QueryItems.BaseQuery = Query.DefaultQuery
+                                   Dim Engine = Norreren.ActPanels.Globals.QueryEngine
+                                   Dim City = Engine.TableController.GetTable("CONTACT").GetField("City")
+                                   Dim Row As New Norreren.QueryFramework.QueryItem With {.Field = City, .Value = "Manchester", .[Operator] = Engine.GetOperator(City, "Equals"),
+                                       .Table = New Norreren.QueryFramework.QueryTable With {.Table = City.Table, .TableAlias = "CONTACT"}}
+                                   Row.SetActFwk(ActSetup.Framework)
+                                   Query.QueryItems.Add(Row)
+                                   Dim Expected = ActSetup.Framework.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).
+                                       Where(Function(c) CStr(c.Fields("CITY")) = "Manchester").Select(Function(c) c.ID).OrderBy(Function(id) id).ToList()
+
+                                   Dim List As TestACTPanel = Panel(Query, New ACTUltraListControl)
+                                   Assert.Equal(Expected, List.Data.Cast(Of DataRow).Select(Function(r) CType(r(0), Guid)).OrderBy(Function(id) id))
+
+                                   ' The KPI counts them by city, set in its properties as a user sets it.
+                                   Dim KPI As New UltraACTAQKPI
+                                   Dim Counts As New TestACTPanel With {.Component = Query, .DisplayStyle = KPI}
+                                   Using f As New Form
+                                       Dim Properties = KPI.PropertiesControl
+                                       f.Controls.Add(Properties)
+                                       f.Show()
+                                       Dim Field1 = CType(Properties.Controls.Find("cboField1", True)(0), ComboBox)
+                                       Field1.SelectedItem = Field1.Items.OfType(Of OLEDBField).First(Function(i) i.DisplayName = "City")
+                                       f.Controls.Remove(Properties)
+                                   End Using
+                                   Counts.RefreshPastLicenceCheck()
+                                   Dim Grid = CType(KPI.Controls.Find("grdData", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                                   Dim Manchester = Grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Single(Function(r) String.Equals(CStr(r.Cells(0).Value), "Manchester", StringComparison.OrdinalIgnoreCase))
+                                   Assert.Equal(Expected.Count, CInt(Manchester.Cells(1).Value))
+                               End Sub)
+    End Sub
 
     Private Shared Function FirstGroup() As Act.Framework.Groups.Group
         Return ActSetup.Framework.Groups.GetGroups(Nothing)(0)

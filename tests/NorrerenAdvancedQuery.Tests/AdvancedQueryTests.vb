@@ -59,6 +59,35 @@ Public Class AdvancedQueryTests
     End Sub
 
     <Fact>
+    Public Sub PreviewListsTheRowsItsSqlSelects()
+        For Each Added As String() In {({"Zoe Quinn", "Oslo"}), ({"Olav Lie", "Oslo"}), ({"Ian Moss", "Leeds"})}
+            Dim c As Act.Framework.Contacts.Contact = fwk.Contacts.CreateContact()
+            c.Fields("NAME") = Added(0)
+            c.Fields("CITY") = Added(1)
+            c.Update()
+        Next
+        Dim reporting As New QueryEngine(fwk)
+        reporting.BaseQueries.Add(New BaseQuery With {.Name = "Contacts", .QuerySQL = "SELECT ""CONTACT"".CONTACTID FROM ""CONTACT""",
+            .ReturnSQL = "SELECT ""CONTACT"".CONTACTID, ""CONTACT"".* FROM ""CONTACT"" WHERE ""CONTACT"".CONTACTID IN ( {0})"})
+
+        Using dialog As New Norreren.AdvancedQuery.AdvancedQuery(reporting)
+            dialog.Show()
+            Ctl(Of ComboBox)(dialog, "cboQueries").SelectedItem = reporting.BaseQueries(0)
+            dialog.QueryItems.Add(NewItem(reporting, "CONTACT", "City", "Equals", "Oslo"))
+            Ctl(Of ToolStripButton)(dialog, "btnPreview").PerformClick()
+            Dim results As Infragistics.Win.UltraWinGrid.UltraGrid = Ctl(Of Infragistics.Win.UltraWinGrid.UltraGrid)(dialog, "grdResults")
+            Dim until As Date = Now.AddSeconds(30)
+            Do While results.DataSource Is Nothing AndAlso Now < until
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+
+            Dim rows As DataTable = CType(results.DataSource, DataTable)
+            Assert.Equal({"Olav Lie", "Zoe Quinn"}, rows.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("CONTACT"))).OrderBy(Function(n) n))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub QueryDialogGivesItsLookupAsXmlAndReadsItBack()
         Dim xml As String
         Using dialog As New Norreren.AdvancedQuery.QueryDialog(fwk, Norreren.AdvancedQuery.QueryDialog.LookupComponents.Contact)

@@ -86,7 +86,7 @@ Public Class QueryEngineTests
             .ReturnSQL = "SELECT ""CONTACT"".CONTACTID, ""CONTACT"".* FROM ""CONTACT"" WHERE ""CONTACT"".CONTACTID IN ( {0})"}
         Dim items As QueryItemsList = List(bq, NewItem(engine, "ACTIVITY", "Regarding", "Contains", "call"))
 
-        Assert.Equal("SELECT ""CONTACT"".CONTACTID, ""CONTACT"".CONTACTID, ""CONTACT"".FIRSTNAME, ""CONTACT"".LASTNAME, ""CONTACT"".AGE, ""CONTACT"".CREATEDATE, ""CONTACT"".MANAGEUSERID" &
+        Assert.Equal("SELECT ""CONTACT"".CONTACTID, ""CONTACT"".""CONTACTID"", ""CONTACT"".""FIRSTNAME"", ""CONTACT"".""LASTNAME"", ""CONTACT"".""AGE"", ""CONTACT"".""CREATEDATE"", ""CONTACT"".""MANAGEUSERID""" &
                      " FROM ""CONTACT"" WHERE ""CONTACT"".CONTACTID IN ( " & bq.QuerySQL.ToUpper() & " AND ((ACTIVITY.REGARDING LIKE '%call%')))",
                      engine.BuildSQLFromQueryItems(items))
     End Sub
@@ -96,6 +96,21 @@ Public Class QueryEngineTests
         Dim items As QueryItemsList = List(ContactsQuery(), NewItem(engine, "CONTACT", "Record Manager", "Equals", "[Current User]"))
 
         Assert.Equal(" WHERE (CONTACT.MANAGEUSERID = 'Chris Huffman')", engine.BuildSQLFromQueryItems(items, True))
+    End Sub
+
+    <Fact>
+    Public Sub TableControllerListsTheDataFilesTablesAndFields()
+        fwk.CustomEntities.CreateCustomSubEntity("Projects", "Projects", Act.Framework.CustomEntities.ParentEntity.Contact, False)
+        Dim tc As New TableController(fwk)
+
+        Dim contact As Table = tc.GetTable("CONTACT")
+        Assert.Equal({"Contact", "CONTACTID"}, {contact.DisplayName, contact.PrimaryKey})
+        Dim city As Field = contact.GetField("City")
+        Assert.Equal({"CITY", "Character", "NVARCHAR"}, {city.FunctionColumn, city.ActDataType, city.PhysicalDataType})
+        Assert.Equal("RECORD_MANAGER", contact.GetField("Record Manager").FunctionColumn)
+        Assert.Equal({"Projects", "PROJECTSID"}, {tc.GetTable("PROJECTS").DisplayName, tc.GetTable("PROJECTS").PrimaryKey})
+        ' A link table holds its two keys, so the query dialog leaves it out of its table list.
+        Assert.Equal({"CONTACTID", "PROJECTSID"}, tc.GetTable("CONTACT_PROJECTS").Fields.Select(Function(f) f.FunctionColumn).OrderBy(Function(n) n))
     End Sub
 
     <Fact>
