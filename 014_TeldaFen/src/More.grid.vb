@@ -186,7 +186,7 @@ Partial Public Class CustomTable
 
     ''' <summary>
     ''' The database tables that hold this table's fields (one per distinct table name), each with the primary
-    ''' key column read from INFORMATION_SCHEMA over the database's OLE DB connection; a table without a primary
+    ''' key column read from INFORMATION_SCHEMA over Act!'s reporting provider; a table without a primary
     ''' key takes its upper-cased name followed by IdSuffix. Read once, on first use.
     ''' </summary>
     Public ReadOnly Property TableInformation As HashSet(Of TableInformation)
@@ -201,14 +201,24 @@ Partial Public Class CustomTable
                 Names.Add(t)
             Next
             Dim Result As New HashSet(Of TableInformation)
-            Using Conn As New Data.OleDb.OleDbConnection(ATM.MetadataManager.ActFwk.CurrentACTOLEDB2)
+            ' The provider the connection string names: through OLE DB where it is installed (its ProgID registered),
+            ' else the ADO.NET provider the machine registers under that name (system.data's DbProviderFactories).
+            Dim ConnectionString As String = ATM.MetadataManager.ActFwk.CurrentACTOLEDB2
+            Dim Provider As String = CStr(New Data.Common.DbConnectionStringBuilder With {.ConnectionString = ConnectionString}("Provider"))
+            Dim Factory As Data.Common.DbProviderFactory = Data.OleDb.OleDbFactory.Instance
+            If Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(Provider) Is Nothing Then Factory = Data.Common.DbProviderFactories.GetFactory(Provider)
+            Using Conn As Data.Common.DbConnection = Factory.CreateConnection()
+                Conn.ConnectionString = ConnectionString
                 Conn.Open()
                 For Each TableName As String In Names
                     Dim ti As New TableInformation With {.TableName = TableName}
-                    Using cmd As New Data.OleDb.OleDbCommand("select o.column_name, o.table_name from INFORMATION_SCHEMA.TABLE_CONSTRAINTS t " &
-                        "inner join INFORMATION_SCHEMA.KEY_COLUMN_USAGE o on t.table_catalog=o.table_catalog and t.table_schema=o.table_schema and " &
-                        "t.constraint_name=o.constraint_name where t.constraint_type = 'PRIMARY KEY' and o.table_name = ?", Conn)
-                        cmd.Parameters.AddWithValue("@tableName", TableName)
+                    Using cmd As Data.Common.DbCommand = Conn.CreateCommand()
+                        cmd.CommandText = "select o.column_name, o.table_name from INFORMATION_SCHEMA.TABLE_CONSTRAINTS t " &
+                            "inner join INFORMATION_SCHEMA.KEY_COLUMN_USAGE o on t.table_catalog=o.table_catalog and t.table_schema=o.table_schema and " &
+                            "t.constraint_name=o.constraint_name where t.constraint_type = 'PRIMARY KEY' and o.table_name = ?"
+                        Dim Parameter As Data.Common.DbParameter = cmd.CreateParameter()
+                        Parameter.Value = TableName
+                        cmd.Parameters.Add(Parameter)
                         Using dtSchema As New DataTable
                             dtSchema.Load(cmd.ExecuteReader())
                             If dtSchema.Rows.Count = 0 Then

@@ -3,7 +3,8 @@
 // custom table has a view named as the parts' SQL names it (CONTACT, "GROUP", PRODUCT_SERVICE, CUST_PROJECTS ...), with
 // its key <STEM>ID and a column per field, named after the field as shown ("Record Manager" is RECORD_MANAGER);
 // <VIEW>_<STEM> views hold the links between records by their two keys. ACT_TABLES, ACT_COLUMNS and ACT_PRIMARY_KEYS
-// describe the views, INFORMATION_SCHEMA the tables' primary keys.
+// describe the views, INFORMATION_SCHEMA the primary keys of the file's tables (by their names in the file, as the
+// stand-in's field descriptors give them).
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -93,9 +94,9 @@ namespace ActOleDb
                     foreach (DataRow r in t.Rows) Execute(db, insert, r.ItemArray.Select(Value).ToArray());
                     if (!t.Columns.Contains("ID")) continue;
                     Execute(db, "INSERT INTO INFORMATION_SCHEMA.TABLE_CONSTRAINTS VALUES (@p0, 'dbo', @p1, @p2, 'PRIMARY KEY')",
-                        Path.GetFileNameWithoutExtension(file), "PK_" + Physical(t), Physical(t));
+                        Path.GetFileNameWithoutExtension(file), "PK_" + t.TableName, t.TableName);
                     Execute(db, "INSERT INTO INFORMATION_SCHEMA.KEY_COLUMN_USAGE VALUES (@p0, 'dbo', @p1, @p2, 'ID')",
-                        Path.GetFileNameWithoutExtension(file), "PK_" + Physical(t), Physical(t));
+                        Path.GetFileNameWithoutExtension(file), "PK_" + t.TableName, t.TableName);
                 }
 
                 foreach (View m in views.Where(v => LinkedViews.Contains(v.Name)))

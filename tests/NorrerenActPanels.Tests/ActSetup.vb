@@ -6,8 +6,8 @@ Imports System.IO
 ''' Sets the Dash up as its installer would, once per run (InstallPath in a registry store of its own,
 ''' the plug-in in the Plugins folder), then starts it inside Act! as the example host does, by the
 ''' add-in's OnLoad with the Act! window, whose framework is logged on to a copy of the stand-in's
-''' sample data file. (The host's AfterLogon is not raised here: the driver's handler first reads
-''' Act!'s tables through OLE DB, which Mono lacks; Job 5 follows it.)
+''' sample data file. (Job 5 raises the host's AfterLogon, whose handler reads Act!'s tables through
+''' the reporting provider.)
 ''' </summary>
 Public Module ActSetup
 
