@@ -15,7 +15,7 @@ Public Class OLEDB
 
     Public Property ActFwk As ActFramework
 
-    Public Shared ReadOnly Property Factory As DbProviderFactory
+    Private Shared ReadOnly Property Factory As DbProviderFactory
         Get
             If Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(Provider) IsNot Nothing Then Return OleDbFactory.Instance
             Return DbProviderFactories.GetFactory(Provider)
