@@ -291,12 +291,11 @@ Public Class ActPanelsJobTests
             ' The dialog is answered once its checks are complete: a title, Upload, then closed.
             Dim Upload As Integer = 0
             ActSetup.RunOnUIThread(Sub()
+                                       ' View > "Norreren Dash" opens the Dash in Act!.
+                                       Dim View = ActSetup.App.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&View")
+                                       View.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Norreren Dash").PerformClick()
                                        Dim Dash = CType(Norreren.ActPanels.Globals.DashboardForm.Controls.Find("Dashboard1", True)(0), Dashboard)
                                        CType(Dash.Controls.Find("DashboardGrid", True)(0), DashboardGrid).CellPanel(0, 0) = Panel(New CompanyInfo, New ACTUltraListControl)
-                                       ' What the Act! view sets as it opens the Dash.
-                                       Dash.CustomGlobalSettings("DatabaseName") = ActSetup.Framework.CurrentDatabase
-                                       Dash.CustomGlobalSettings("UserName") = ActSetup.Framework.CurrentUser.UserLogOn
-                                       Dash.CustomGlobalSettings("Company") = ActSetup.Framework.CurrentUser.Contact.Company
                                        ' The upload button, past the edition check that hides it.
                                        GetType(Dashboard).GetMethod("btnI1_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Dash, {Nothing, EventArgs.Empty})
                                    End Sub, 60,

@@ -5,9 +5,8 @@ Imports System.IO
 ''' <summary>
 ''' Sets the Dash up as its installer would, once per run (InstallPath in a registry store of its own,
 ''' the plug-in in the Plugins folder), then starts it inside Act! as the example host does, by the
-''' add-in's OnLoad with the Act! window, whose framework is logged on to a copy of the stand-in's
-''' sample data file. (Job 5 raises the host's AfterLogon, whose handler reads Act!'s tables through
-''' the reporting provider.)
+''' add-in's OnLoad with the Act! window, which logs on to a copy of the stand-in's sample data file
+''' and raises AfterLogon, whose handler reads Act!'s tables through the reporting provider.
 ''' </summary>
 Public Module ActSetup
 
@@ -32,8 +31,7 @@ Public Module ActSetup
         RunOnUIThread(Sub()
                           App = New Act.UI.ActApplication
                           Call New DashPlugin().OnLoad(App)
-                          App.ActFramework = New Act.Framework.ActFramework
-                          App.ActFramework.LogOn(NewSampleFile(), "Admin", "")
+                          App.LogOn(NewSampleFile(), "Admin", "")
                       End Sub)
         _Framework = App.ActFramework
     End Sub
@@ -126,8 +124,10 @@ Public Module ActSetup
     Private Sub CloseDialogs(ByVal Answer As Func(Of Form, Boolean))
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.Modal AndAlso Not (Answer IsNot Nothing AndAlso Answer(f)) Then
-                ' The licence stand-in's refusal is the one error window the program rightly shows.
-                If TypeOf f Is ErrorWindow AndAlso Not f.Controls.Find("txtDetails", True)(0).Text.Contains("Activation Error") Then ErrorsShown.Add(String.Join(vbCrLf, f.Controls.Find("txtDetails", True).Select(Function(c) c.Text)))
+                ' An error window of the Dash or the Designer; the licence stand-in's refusal is the one
+                ' the program rightly shows.
+                Dim Details As String = String.Join(vbCrLf, f.Controls.Find("txtDetails", True).Select(Function(c) c.Text))
+                If f.GetType.Name = "ErrorWindow" AndAlso Not Details.Contains("Activation Error") Then ErrorsShown.Add(f.GetType.FullName & ": " & Details)
                 DialogsClosed.Add(f.Text & ": " & String.Join(" | ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
                 f.Close()
             End If
