@@ -261,6 +261,8 @@ namespace Act.UI
             ActFramework.LogOff();
             _current.Clear();
             _lists.Clear();
+            // The nav-bar groups plug-ins added go with their panels; plug-ins add them again at the next logon.
+            foreach (var g in _nav.Groups.All.Where(g => !(g.Tag is ActView))) { if (g.Container != null) _nav.Controls.Remove(g.Container); _nav.Groups.Remove(g); }
         }
 
         protected override void OnFormClosing(FormClosingEventArgs e)
@@ -327,7 +329,7 @@ namespace Act.UI
             if (!_nav.Groups.Exists(packet.Name))
             {
                 var container = new Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl { Name = packet.Name, Height = 0 };
-                _nav.Groups.Add(new Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup(packet.Name) { Text = packet.DisplayName, Container = container });
+                _nav.Groups.Add(new Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup(packet.Name) { Text = packet.DisplayName, Container = container, Tag = packet });
             }
             if (_navManager.initialized && (ActFramework == null || !ActFramework.IsLoggedOn)) return;
             ShowView(packet.Name);

@@ -45,11 +45,19 @@ Public Class ActPanelsJobTests
                                    Assert.True(NavBar.Groups.Exists("Norreren Dash"))
                                    Assert.Equal("Contact", Norreren.ActPanels.Globals.QueryEngine.TableController.GetTable("CONTACT").DisplayName)
 
-                                   ' Logoff takes both away; the other jobs go on logged on to a new copy.
+                                   ' Logoff takes both away, and the next logon adds one group again; the other
+                                   ' jobs go on logged on to that new copy.
                                    ActSetup.App.LogOff()
                                    Assert.Null(DashMenu())
                                    Assert.Empty(NavBar.Controls.Find("Norreren Dash", False))
+                                   Assert.False(NavBar.Groups.Exists("Norreren Dash"))
                                    ActSetup.App.LogOn(ActSetup.NewSampleFile(), "Admin", "")
+                                   Until = Now.AddSeconds(10)
+                                   Do Until NavBar.Groups.Exists("Norreren Dash") OrElse Now > Until
+                                       Application.DoEvents()
+                                       Threading.Thread.Sleep(50)
+                                   Loop
+                                   Assert.Single(NavBar.Groups.All, Function(g) g.Key = "Norreren Dash")
                                End Sub)
     End Sub
 
