@@ -31,7 +31,7 @@ Public Class ActStartController
                 AddEntity(Saved, "Contact", GetType(ContactAdvancedQuery), {"Contact", "Record Manager", Multi}, {"Contact", "ID/Status", One}, {"Contact", "Create Date", One})
                 AddEntity(Saved, "Company", GetType(CompanyAdvancedQueryInfo), {"Company", "Record Manager", Multi}, {"Company", "Create Date", One})
                 AddEntity(Saved, "Group", GetType(GroupAdvancedQueryInfo), {"Group", "Record Manager", Multi})
-                AddEntity(Saved, "History", GetType(HistoryAdvancedQuery), {"History", "History Type", Multi}, {"History", "Record Manager", Multi}, {"History", "Date", One})
+                AddEntity(Saved, "History", GetType(HistoryAdvancedQuery), {"History", "History Type", Multi}, {"History", "Record Manager", Multi}, {"History", "Start Date/Time", One})
                 AddEntity(Saved, "Note", GetType(NoteAdvancedQueryInfo), {"Note", "Record Manager", Multi}, {"Note", "Create Date", One})
                 AddEntity(Saved, "Product", GetType(ProductAdvancedQuery))
                 Dim SubEntities = New CustomSubEntityAdvancedQueryInfo().MultiNames

@@ -44,12 +44,12 @@ namespace Act.Framework
         // Columns a data file's tables hold at least (more come from the file itself).
         private static readonly string[][] Schema =
         {
-            new[] { "Contact", "NAME:Contact", "FIRSTNAME:First Name", "LASTNAME:Last Name", "COMPANY:Company", "TITLE:Title", "PHONE:Phone", "EMAIL:Email 1", "CITY:City", "LINE1:Address 1", "STATE:State", "COUNTRY:Country", "CATEGORY:Category", "REFERREDBY:Referred By" },
-            new[] { "Company", "NAME:Name", "PHONE:Phone", "CITY:City", "WEBSITE:Web Site", "LINE1:Address 1", "STATE:State", "COUNTRY:Country", "CATEGORY:Category" },
-            new[] { "Group", "NAME:Name", "DESCRIPTION:Description" },
+            new[] { "Contact", "NAME:Contact", "FIRSTNAME:First Name", "LASTNAME:Last Name", "COMPANY:Company", "TITLE:Title", "PHONE:Phone", "EMAIL:E-mail", "IDSTATUS:ID/Status", "CITY:City", "LINE1:Address 1", "STATE:State", "COUNTRY:Country", "CATEGORY:Category", "REFERREDBY:Referred By" },
+            new[] { "Company", "NAME:Company", "IDSTATUS:ID/Status", "PHONE:Phone", "CITY:City", "WEBSITE:Web Site", "LINE1:Address 1", "STATE:State", "COUNTRY:Country", "CATEGORY:Category" },
+            new[] { "Group", "NAME:Group Name", "DESCRIPTION:Description" },
             new[] { "Opportunity", "NAME:Name", "STAGEID:Stage#Guid", "STATUS:Status#Int32", "TOTAL:Total#Decimal", "PROBABILITY:Probability#Int32", "CLOSEDATE:Estimated Close Date#DateTime", "OPENDATE:Open Date#DateTime", "ACTUALCLOSEDATE:Actual Close Date#DateTime", "USER5:User 5", "CONTACT:Contact", "COMPANY:Company", "COMPETITOR:Competitor", "PROCESS:Process", "STAGE:Stage" },
-            new[] { "History", "Regarding:Regarding", "Details:Details", "StartTime:Date#DateTime", "EndTime:End Time#DateTime", "OccurDate:Occur Date#DateTime", "Duration:Duration#Int32", "HistoryTypeID:Type#Int32", "ContactSummary:Regarding Contacts" },
-            new[] { "Note", "NoteText:Note", "ManageDate:Date#DateTime", "ContactSummary:Regarding Contacts" },
+            new[] { "History", "Regarding:Regarding", "Details:Details", "StartTime:Start Date/Time#DateTime", "EndTime:End Time#DateTime", "OccurDate:Occur Date#DateTime", "Duration:Duration#Int32", "HistoryTypeID:History Type#Int32", "ContactSummary:Regarding Contacts" },
+            new[] { "Note", "NoteText:Note", "ManageDate:Note Date#DateTime", "ContactSummary:Regarding Contacts" },
             new[] { "Activity", "Regarding:Regarding", "StartTime:Start Time#DateTime", "EndTime:End Time#DateTime", "Duration:Duration#Int32", "ActivityType:Type", "Priority:Priority", "Cleared:Cleared#Boolean", "Timeless:Timeless#Boolean", "Location:Location", "Details:Details" },
             new[] { "Product", "NAME:Name", "ITEMNUMBER:Item Number", "PRICE:Price#Decimal", "COST:Cost#Decimal" },
             new[] { "User", "NAME:Name", "PASSWORD:Password", "ROLE:Role", "STATUS:Status", "CONTACTID:Contact#Guid", "ALLOWDELETE:Allow Delete#Boolean" },
@@ -95,6 +95,9 @@ namespace Act.Framework
                     store.Table(table[0]).Columns[names[0]].ExtendedProperties["Name"] = names[1];
             DataColumn fullName = store.Table("Contact").Columns["NAME"];
             if (fullName.ExtendedProperties["Alias"] == null) fullName.ExtendedProperties["Alias"] = "FULLNAME";
+            // The e-mail field is also looked up as Email 1.
+            DataColumn email = store.Table("Contact").Columns["EMAIL"];
+            if (email.ExtendedProperties["Alias"] == null) email.ExtendedProperties["Alias"] = "Email 1";
             // An opportunity's stage is kept by its ID; its Stage and Process fields show their names.
             store.Table("Opportunity").Columns["STAGEID"].ExtendedProperties["DisplayName"] = "Stage ID";
             // Details and notes are memo fields.
@@ -103,6 +106,8 @@ namespace Act.Framework
             // An activity occurs at its start time.
             DataColumn start = store.Table("Activity").Columns["StartTime"];
             if (start.ExtendedProperties["Alias"] == null) start.ExtendedProperties["Alias"] = "OccurDate";
+            // The data file holds the database's whole schema, as the reporting views read it.
+            store.Save();
             Store = store;
             Contacts = new Act.Framework.Contacts.ContactManager(this);
             Companies = new Act.Framework.Companies.CompanyManager(this);

@@ -111,6 +111,19 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Job6_AdvancedQueryComponents_FindTheirDefaultColumnsAndChartFields()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   For Each Query As AdvancedQueryInfo In {New ContactAdvancedQuery, New CompanyAdvancedQueryInfo, New GroupAdvancedQueryInfo, New HistoryAdvancedQuery, New NoteAdvancedQueryInfo}
+                                       Query.LoadQueries()
+                                       Query.QueryItems.BaseQuery = Query.DefaultQuery
+                                       Assert.All(Query.DefaultFields.Cast(Of ListColumn), Sub(lc) Assert.NotNull(lc.Field))
+                                       Assert.All(Query.GraphShortFieldList.Cast(Of Object), Sub(f) Assert.NotNull(f))
+                                   Next
+                               End Sub)
+    End Sub
+
     Private Shared Function FirstGroup() As Act.Framework.Groups.Group
         Return ActSetup.Framework.Groups.GetGroups(Nothing)(0)
     End Function
@@ -211,8 +224,8 @@ Public Class ActPanelsJobTests
                                        Assert.NotNull(c.DateField.FieldDescriptor)
                                        Assert.NotNull(c.fdRecordManager)
                                    Next
-                                   Assert.Equal("Date", New HistoryInfo().DateField.DisplayName)
-                                   Assert.Equal("Date", New NoteInfo().DateField.DisplayName)
+                                   Assert.Equal("Start Date/Time", New HistoryInfo().DateField.DisplayName)
+                                   Assert.Equal("Note Date", New NoteInfo().DateField.DisplayName)
                                    Assert.Equal("Estimated Close Date", New OpportunityInfo().DateField.DisplayName)
                                    Assert.Equal("Start Time", New ActivityInfo().DateField.DisplayName)
                                    For Each c As IDataComponent In {New CompanyInfo, New ContactByGroupInfo}
