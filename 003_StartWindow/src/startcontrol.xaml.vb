@@ -15,7 +15,7 @@ Public Class StartControl
     Public Property Controller As ActStartController
     Public Owner As System.Windows.Forms.Form
 
-    Public Property NewPanel As New Norreren.BasePanel
+    Public Property NewPanel As New ACTPanel
 
     Private Selected As GeneralStartEntity
     Private SearchControls As New List(Of SearchFieldControl)

@@ -134,11 +134,15 @@ namespace Act.Framework
             Act.Framework.Users.User user = Users.GetUser(userName);
             if (user == null && Users.GetAllUsers().Length == 0)
             {
-                // A new data file gets its first user, an administrator.
-                user = Users.Create();
+                // A new data file gets its first user, an administrator, with the user's own contact record.
+                _currentUser = user = Users.Create();
                 user.Fields["NAME"] = userName;
                 user.Fields["PASSWORD"] = password ?? "";
                 user.Fields["ROLE"] = "Administrator";
+                Act.Framework.Contacts.Contact me = Contacts.CreateContact();
+                me.Fields["NAME"] = userName;
+                me.Update();
+                user.Fields["CONTACTID"] = me.ID;
                 user.Update();
             }
             if (user == null || Convert.ToString(user.Fields["PASSWORD"]) != (password ?? ""))

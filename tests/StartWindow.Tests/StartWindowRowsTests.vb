@@ -11,8 +11,6 @@ Partial Public Class StartWindowTests
             c.Fields("NAME") = Name
             c.Update()
         Next
-        ' The Act! driver reads the tables at logon.
-        Globals.QueryEngine.TableController = New TableController(fwk)
         Dim Controller As New ActStartController
         Dim Rows As IEnumerable(Of DataRow) = Nothing
         Start(Controller, "List",
@@ -24,7 +22,7 @@ Partial Public Class StartWindowTests
                   Rows = CType(s.NewPanel.Component, ContactAdvancedQuery).Components.Cast(Of DataRow)().ToList()
               End Sub)
 
-        Assert.Equal({"Olav Lie", "Zoe Quinn"}, Rows.Select(Function(r) CStr(r("CONTACT"))).OrderBy(Function(n) n))
+        Assert.Equal({"Chris Huffman", "Olav Lie", "Zoe Quinn"}, Rows.Select(Function(r) CStr(r("CONTACT"))).OrderBy(Function(n) n))
     End Sub
 
 End Class

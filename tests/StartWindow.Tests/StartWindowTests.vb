@@ -26,7 +26,7 @@ Public Class StartWindowTests
     ''' </summary>
     Private Sub Start(ByVal Click As Action, ByVal Play As Action(Of StartControl))
         Dim Failure As Exception = Nothing
-        RunOnUIThread(Sub()
+        ActSetup.RunOnUIThread(Sub()
                           Dim Played As Boolean = False
                           Dim OnIdle As EventHandler = Sub()
                                                            Dim f = Application.OpenForms.OfType(Of StartForm).FirstOrDefault()
@@ -42,7 +42,7 @@ Public Class StartWindowTests
                           AddHandler Application.Idle, OnIdle
                           Click()
                           RemoveHandler Application.Idle, OnIdle
-                      End Sub)
+                      End Sub, 120, Function(f) TypeOf f Is StartForm)
         If Failure IsNot Nothing Then Throw New Exception("In the start window: " & Failure.ToString, Failure)
     End Sub
 
@@ -85,32 +85,40 @@ Public Class StartWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job3_TheListTileOfAnEmptyCell_PutsTheBuiltPanelInTheCell()
-        LogOn()
-        ' The Dash has found this plug-in's start controller in its Plugins folder.
-        Dim Plugins As New PluginController
-        CType(Member(Plugins, "StartControllers"), ArrayList).Add(GetType(ActStartController))
-        GetType(Norreren.Globals).GetField("_PluginController", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Plugins)
-        Dim Built As System.Windows.Forms.Control = Nothing
-        ' The click on the list tile; in the start window, an entity and Next.
+    Public Sub Job3_TheListTileOfAnEmptyCell_PutsTheBuiltPanelInTheCell_WhichShowsItsRows()
+        Dim fwk = LogOn()
+        For Each Name As String In {"Nordlys AS", "Fjord Ltd"}
+            Dim c As Act.Framework.Companies.Company = fwk.Companies.CreateCompany()
+            c.Fields("NAME") = Name
+            c.Update()
+        Next
+        Dim Built As BasePanel = Nothing
+        ' View > "Norreren Dash", the list tile of its first empty cell; in the start window, an entity and Next.
         Start(Sub()
-                  Dim Cell As New System.Windows.Forms.Panel
-                  Dim Blank As New BlankPanel
-                  Cell.Controls.Add(Blank)
+                  Dim View = ActSetup.App.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&View")
+                  View.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Norreren Dash").PerformClick()
+                  Dim Dash = CType(Norreren.ActPanels.Globals.DashboardForm.Controls.Find("Dashboard1", True)(0), Dashboard)
+                  Dim Blank = CType(CType(Dash.Controls.Find("DashboardGrid", True)(0), DashboardGrid).CellPanel(0, 0), BlankPanel)
+                  Dim Cell As System.Windows.Forms.Panel = Blank.HostCell
+                  ' What the cell's paint hands its start tiles.
                   Dim Tiles = CType(Member(Blank, "BlankPanelWPF1"), BlankPanelWPF)
                   Tiles.ParentPanel = Blank
                   Tiles.HostCell = Cell
                   GetType(BlankPanelWPF).GetMethod("imgList_MouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tiles, {Nothing, Nothing})
-                  Built = Cell.Controls.Cast(Of System.Windows.Forms.Control).Single()
+                  Built = CType(Cell.Controls.Cast(Of System.Windows.Forms.Control).Single(), BasePanel)
+                  ' The refresh the cell starts once the licence allows it.
+                  For Each Name In {"RefreshData", "RefreshDisplay"}
+                      GetType(BasePanel).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Built, Nothing)
+                  Next
               End Sub,
               Sub(s)
                   s.SearchEntitySelected(s.Controller.Entities.First(Function(e) e.Name = "Company"))
                   s.CreateDashboardPanel()
               End Sub)
 
-        Dim Panel = Assert.IsAssignableFrom(Of BasePanel)(Built)
-        Assert.IsType(Of CompanyAdvancedQueryInfo)(Panel.Component)
-        Assert.IsType(Of ACTUltraListControl)(Panel.DisplayStyle)
+        Assert.IsType(Of CompanyAdvancedQueryInfo)(Built.Component)
+        Dim Grid = CType(Built.DisplayStyle.Controls.Find("grdData", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+        Assert.Equal({"Fjord Ltd", "Nordlys AS"}, Grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Select(Function(r) CStr(r.Cells("Company").Value)).OrderBy(Function(n) n))
     End Sub
 
     <Fact>
