@@ -65,14 +65,17 @@ namespace Act.UI
 
         internal UIEntityManager(ActApplication app, string view, Type kind) { App = app; _view = view; _kind = kind; }
 
-        public void ShowListView() { App.ShowView(_view); }
-        public void ShowDetailView() { App.ShowView(_view); }
+        public void ShowListView() { ShowView(); }
+        public void ShowDetailView() { ShowView(); }
 
         internal void Show(MutableEntity record)
         {
             App.SetCurrent(record, _kind);
-            App.ShowView(_view);
+            ShowView();
         }
+
+        // A view already shown stays as it is; only its record moves.
+        private void ShowView() { if (App.CurrentView != (App.ViewManager.views[_view] as ActView)?.View) App.ShowView(_view); }
     }
 
 

@@ -240,6 +240,32 @@ Public Class DesignerJobTests
     End Sub
 
     <Fact>
+    Public Sub TabGrid_ContactLink_ShowsThatContactInTheViewAlreadyShown()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim anna = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).First(Function(c) c.FullName = "Anna Berg")
+            Dim order As CustomSubEntity = orders.CreateRow()
+            order.SetContacts(m.ActFwk.Contacts.GetContactAsContactList(anna))
+            order.Update()
+            s.App.Show()
+            s.App.ShowView("Contacts")
+            s.App.UIContactManager.SetCurrentContact(anna)
+            ' The record's Contact link clicked in the tab's grid.
+            Dim tab As ACTTabPage = AllOf(Of ACTTabPage)(s.App).Single()
+            CType(tab.Parent, Windows.Forms.TabControl).SelectedTab = tab
+            Dim grid = CType(tab.Controls(0), CSEDataGrid).Grid
+            grid.Focus()
+            Dim link = grid.DisplayLayout.Bands(0).Columns.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridColumn).First(Function(c) TypeOf c.PropertyDescriptor Is Field AndAlso CType(c.PropertyDescriptor, Field).IsContactField)
+            GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(grid.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.Tag Is link).Index, 0)})
+            Assert.Same(tab, AllOf(Of ACTTabPage)(s.App).Single())
+            Assert.False(tab.IsDisposed)
+            Assert.Equal(anna.ID, s.App.ApplicationState.CurrentContact.ID)
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ListView_AddsARecordAfterWorkOnTheContactsTab()
         Using s As New DesignerSetup
             Dim m As MetaDataManager = s.Start()
