@@ -24,15 +24,16 @@ Public Class DesignerSetup
     Public OnDialog As Action(Of Form)
     Private WithEvents Watchdog As New Timer With {.Interval = 200}
 
+    ''' <summary>The Designer's per-user folders (its scripts among them) are this run's own, apart from other runs beside it.</summary>
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(Path.GetTempPath(), "designer-data" & Process.GetCurrentProcess().Id))
+    End Sub
+
     Public Sub New()
         Watchdog.Start()
         Directory.CreateDirectory(Dir)
         Dim pad As String = Path.Combine(Dir, "Sample.pad")
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sample.pad"), pad)
-        ' The folders an Act! install keeps in the database's workgroup folder.
-        For Each folder As String In New String() {"Layouts", "Reports", "Templates"}
-            Directory.CreateDirectory(Path.Combine(Dir, "Sample-database files", "Workgroup", folder))
-        Next
         Plugin.OnLoad(App)
         App.LogOn(pad, "Admin", "")
     End Sub
