@@ -129,7 +129,10 @@ namespace ActOleDb
                             phy = "UNIQUEIDENTIFIER";
                         }
                         else if (target != null && target.Columns.Contains("NAME"))
-                            expression = "(SELECT r.NAME FROM " + Quote(Physical(target)) + " r WHERE r.ID = t." + Quote(Physical(c)) + ")";
+                            expression = "(SELECT r.NAME FROM " + Quote(Physical(target)) + " r WHERE r.ID = t." + Quote(Physical(c)) + ") COLLATE NOCASE";
+                        // A history's type is shown by its name, as in the history type table. Names compare as the tables' text does.
+                        else if (c.ColumnName == "HistoryTypeID" && data.Tables.Contains("HistoryType"))
+                            expression = "(SELECT r.NAME FROM " + Quote(Physical(data.Tables["HistoryType"])) + " r WHERE r.NUMBER = t." + Quote(Physical(c)) + ") COLLATE NOCASE";
                         else
                             ActTypes(c, out act, out phy);
                         if (function.Length == 0 || !names.Add(function)) continue;

@@ -112,6 +112,24 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
+    Public Sub Job6_HistoryQuery_FindsTheHistoriesOfATypeByItsName()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Query As New HistoryAdvancedQuery
+                                   Query.LoadQueries()
+                                   Query.QueryItems.BaseQuery = Query.DefaultQuery
+                                   Dim Engine = Norreren.ActPanels.Globals.QueryEngine
+                                   Dim Type = Engine.TableController.GetTable("HISTORY").GetField("History Type")
+                                   Dim Row As New Norreren.QueryFramework.QueryItem With {.Field = Type, .Value = "Meeting Held", .[Operator] = Engine.GetOperator(Type, "Equals"),
+                                       .Table = New Norreren.QueryFramework.QueryTable With {.Table = Type.Table, .TableAlias = "HISTORY"}}
+                                   Row.SetActFwk(ActSetup.Framework)
+                                   Query.QueryItems.Add(Row)
+                                   Dim List As TestACTPanel = Panel(Query, New ACTUltraListControl)
+                                   Assert.Equal({"Meeting held"}, List.Data.Cast(Of DataRow).Select(Function(r) CStr(r("REGARDING"))))
+                               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Job6_AdvancedQueryComponents_FindTheirDefaultColumnsAndChartFields()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
