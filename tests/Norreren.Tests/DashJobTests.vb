@@ -10,37 +10,38 @@ Imports Norreren.ReportService
 Public Class DashJobTests
 
     Private Shared Function NewFile(ByVal Name As String) As String
-        DashSetup.EnsureInstalled()
-        Dim p As String = Path.Combine(DashSetup.Root, Guid.NewGuid().ToString("N") & Name)
-        Return p
+        ActSetup.InstallDash()
+        Return Path.Combine(ActSetup.Root, Guid.NewGuid().ToString("N") & Name)
     End Function
 
     Friend Shared Function SaveSalesDash(ByVal Style As BaseDisplayStyle) As String
         Dim DashFile As String = NewFile(".dash")
-        DashSetup.RunOnUIThread(Sub()
-                                    Dim p As TestPanel = Nothing
-                                    Using f As Form1 = DashSetup.NewDashWithPanel(Style, p)
-                                        DashSetup.Dash(f).Title = "Regions"
-                                        DashSetup.Dash(f).PrintOptions.ReportTitle = "Regional sales"
-                                        DashSetup.Dash(f).SaveDashboard(DashFile)
-                                    End Using
-                                End Sub)
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim p As ACTPanel = Nothing
+                                   Using f As Form1 = DashSetup.NewDashWithPanel(Style, p)
+                                       DashSetup.Dash(f).Title = "Regions"
+                                       DashSetup.Dash(f).PrintOptions.ReportTitle = "Regional sales"
+                                       DashSetup.Dash(f).SaveDashboard(DashFile)
+                                   End Using
+                               End Sub)
         Return DashFile
     End Function
 
     ''' <summary>
-    ''' With the edition "None" the loaded panel refuses to refresh, so it has no columns to write and
-    ''' the run exits without a CSV.
+    ''' With the edition "None" the loaded panel refuses to refresh, so it has no columns to write: the
+    ''' export's error window says so and the run exits without a CSV.
     ''' </summary>
     <Fact>
     Public Sub Job1_UnattendedRun_ParsesSwitches_LoadsTheDash_AndExits()
-        Dim DashFile As String = SaveSalesDash(New UltraList)
+        Dim DashFile As String = SaveSalesDash(New ACTUltraListControl)
         Dim Csv As String = NewFile(".csv")
-        Dim Args As Hashtable = ProgramRun.Start({"/excel", "/o" & Csv, "/d" & DashFile, "/uAnna", "/psecret", "/fsales.pad"})
+        Dim Pad As String = ActSetup.NewSampleFile()
+        Dim Args As Hashtable = ProgramRun.Start({"/excel", "/o" & Csv, "/d" & DashFile, "/uChris Seller", "/psales", "/f" & Pad})
         Assert.False(File.Exists(Csv))
-        Assert.Equal("Anna", Args("Username"))
-        Assert.Equal("secret", Args("Password"))
-        Assert.Equal("sales.pad", Args("DatabasePath"))
+        Assert.Contains("CSVPrintProvider.BeginPrint", Assert.Single(CType(Args("Errors"), String())))
+        Assert.Equal("Chris Seller", Args("Username"))
+        Assert.Equal("sales", Args("Password"))
+        Assert.Equal(Pad, Args("DatabasePath"))
         Assert.Equal(DashFile, Args("StartupDash"))
         ' The print settings are the loaded dashboard's, not Form1's defaults.
         Assert.Equal("Regional sales", Args("ReportTitle"))
@@ -48,137 +49,146 @@ Public Class DashJobTests
 
     <Fact>
     Public Sub Job2_SavedDashboard_OpensAgainWithItsPanelAndTitle()
-        Dim DashFile As String = SaveSalesDash(New UltraList)
-        DashSetup.RunOnUIThread(Sub()
-                                    Using f As New Form1
-                                        DashSetup.Dash(f).StartupDash = DashFile
-                                        f.Show()
-                                        Application.DoEvents()
-                                        Assert.Equal("Regions", DashSetup.Dash(f).Title)
-                                        Assert.Equal(DashFile, DashSetup.Dash(f).FileName)
-                                        Dim Panels = DashSetup.Grid(f).GetAllPanels()
-                                        Assert.Single(Panels)
-                                        Assert.Equal("Sales", Panels(0).Title)
-                                        Assert.IsType(Of UltraList)(Panels(0).DisplayStyle)
-                                    End Using
-                                End Sub)
+        Dim DashFile As String = SaveSalesDash(New ACTUltraListControl)
+        ActSetup.RunOnUIThread(Sub()
+                                   Using f As New Form1
+                                       DashSetup.Dash(f).StartupDash = DashFile
+                                       f.Show()
+                                       Application.DoEvents()
+                                       Assert.Equal("Regions", DashSetup.Dash(f).Title)
+                                       Assert.Equal(DashFile, DashSetup.Dash(f).FileName)
+                                       Dim Panels = DashSetup.Grid(f).GetAllPanels()
+                                       Assert.Single(Panels)
+                                       Assert.Equal("Sales", Panels(0).Title)
+                                       Assert.IsType(Of ACTUltraListControl)(Panels(0).DisplayStyle)
+                                   End Using
+                               End Sub)
     End Sub
 
     <Fact>
     Public Sub Job2_DashboardOpenedThroughTheDialog_IsTheOneSaveWritesTo()
-        Dim DashFile As String = SaveSalesDash(New UltraList)
-        DashSetup.RunOnUIThread(Sub()
-                                    Using f As New Form1
-                                        f.Show()
-                                        Application.DoEvents()
-                                        ' The open dialog is answered as a user would: the file's name typed in, then Open.
-                                        DashSetup.AnswerNextDialog(Sub(d)
-                                                                       Dim All As New List(Of Control)
-                                                                       Dim Walk As Action(Of Control) = Sub(c)
-                                                                                                            All.Add(c)
-                                                                                                            For Each k As Control In c.Controls
-                                                                                                                Walk(k)
-                                                                                                            Next
-                                                                                                        End Sub
-                                                                       Walk(d)
-                                                                       All.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = DashFile
-                                                                       All.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
-                                                                   End Sub)
-                                        CType(f.Controls.Find("toolStripMainMenu", True)(0), ToolStrip).Items("btnLoad").PerformClick()
-                                        Assert.Equal(DashFile, DashSetup.Dash(f).FileName)
-                                    End Using
-                                End Sub)
+        Dim DashFile As String = SaveSalesDash(New ACTUltraListControl)
+        ActSetup.RunOnUIThread(Sub()
+                                   Using f As New Form1
+                                       f.Show()
+                                       Application.DoEvents()
+                                       CType(f.Controls.Find("toolStripMainMenu", True)(0), ToolStrip).Items("btnLoad").PerformClick()
+                                       Assert.Equal(DashFile, DashSetup.Dash(f).FileName)
+                                   End Using
+                               End Sub, 120,
+                               Function(d)
+                                   ' The open dialog is answered as a user would: the file's name typed in, then Open.
+                                   Dim All As New List(Of Control)
+                                   Dim Walk As Action(Of Control) = Sub(c)
+                                                                        All.Add(c)
+                                                                        For Each k As Control In c.Controls
+                                                                            Walk(k)
+                                                                        Next
+                                                                    End Sub
+                                   Walk(d)
+                                   Dim Open As Button = All.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Open")
+                                   If Open Is Nothing Then Return False
+                                   All.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = DashFile
+                                   Open.PerformClick()
+                                   Return True
+                               End Function)
     End Sub
 
     <Fact>
     Public Sub Job3_Preferences_AreKeptForTheNextStart()
-        DashSetup.RunOnUIThread(Sub()
-                                    Using f As New Form1
-                                        DashSetup.Dash(f).RefreshInterval = 15
-                                        DashSetup.Dash(f).StartupDash = "Weekly"
-                                        DashSetup.Dash(f).SerializeGlobalSettings()
-                                    End Using
-                                    Using f As New Form1
-                                        Assert.Equal(15, DashSetup.Dash(f).RefreshInterval)
-                                        Assert.Equal("Weekly", DashSetup.Dash(f).StartupDash)
-                                        DashSetup.Dash(f).StartupDash = "Last"
-                                        DashSetup.Dash(f).RefreshInterval = 0
-                                        DashSetup.Dash(f).SerializeGlobalSettings()
-                                    End Using
-                                End Sub)
+        ActSetup.RunOnUIThread(Sub()
+                                   Using f As New Form1
+                                       DashSetup.Dash(f).RefreshInterval = 15
+                                       DashSetup.Dash(f).StartupDash = "Weekly"
+                                       DashSetup.Dash(f).SerializeGlobalSettings()
+                                   End Using
+                                   Using f As New Form1
+                                       Assert.Equal(15, DashSetup.Dash(f).RefreshInterval)
+                                       Assert.Equal("Weekly", DashSetup.Dash(f).StartupDash)
+                                       DashSetup.Dash(f).StartupDash = "Last"
+                                       DashSetup.Dash(f).RefreshInterval = 0
+                                       DashSetup.Dash(f).SerializeGlobalSettings()
+                                   End Using
+                               End Sub)
     End Sub
 
     <Fact>
     Public Sub Job4_Panels_SwapCellsAndClose()
-        DashSetup.RunOnUIThread(Sub()
-                                    Dim First As TestPanel = Nothing
-                                    Using f As Form1 = DashSetup.NewDashWithPanel(New UltraList, First)
-                                        Dim g As DashboardGrid = DashSetup.Grid(f)
-                                        g.GetStrip(0).AddCell()
-                                        Dim Second As TestPanel = CType(PanelFactory.CreateNewPanel(GetType(TestPanel)), TestPanel)
-                                        Second.Title = "Second"
-                                        g.CellPanel(0, 1) = Second
-                                        ' A drag of the first panel onto the second swaps them.
-                                        g.RemovePanel(0, 1)
-                                        g.RemovePanel(0, 0)
-                                        g.CellPanel(0, 1) = First
-                                        g.CellPanel(0, 0) = Second
-                                        Assert.Equal({"Second", "Sales"}, g.GetAllPanels().Select(Function(p) p.Title).ToArray())
-                                        ' Closing a panel removes its cell.
-                                        g.RemoveCell(0, 0)
-                                        Assert.Equal(1, g.GetStrip(0).NumCells)
-                                        Assert.Equal("Sales", g.GetAllPanels().Single().Title)
-                                    End Using
-                                End Sub)
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim First As ACTPanel = Nothing
+                                   Using f As Form1 = DashSetup.NewDashWithPanel(New ACTUltraListControl, First)
+                                       Dim g As DashboardGrid = DashSetup.Grid(f)
+                                       g.GetStrip(0).AddCell()
+                                       Dim Second As BasePanel = PanelFactory.CreateNewPanel(GetType(ACTPanel))
+                                       Second.Title = "Second"
+                                       g.CellPanel(0, 1) = Second
+                                       ' A drag of the first panel onto the second swaps them.
+                                       g.RemovePanel(0, 1)
+                                       g.RemovePanel(0, 0)
+                                       g.CellPanel(0, 1) = First
+                                       g.CellPanel(0, 0) = Second
+                                       Assert.Equal({"Second", "Sales"}, g.GetAllPanels().Select(Function(p) p.Title).ToArray())
+                                       ' Closing a panel removes its cell.
+                                       g.RemoveCell(0, 0)
+                                       Assert.Equal(1, g.GetStrip(0).NumCells)
+                                       Assert.Equal("Sales", g.GetAllPanels().Single().Title)
+                                   End Using
+                               End Sub)
     End Sub
 
     <Fact>
     Public Sub Job5_DisplayStyles_ShowTheComponentsData()
-        DashSetup.RunOnUIThread(Sub()
-                                    Dim p As TestPanel = Nothing
-                                    Using f As Form1 = DashSetup.NewDashWithPanel(New UltraList, p)
-                                        Assert.Equal(2, CType(p.DisplayStyle, UltraList).List.Rows.Count)
-                                        Dim Kpi As New UltraKPIControl
-                                        Kpi.KPIs.AddRange(p.Component.KPIs)
-                                        p.DisplayStyle = Kpi
-                                        Assert.Equal(2, Kpi.List.Rows.Count)
-                                        Assert.NotNull(Kpi.PropertiesControl)
-                                        Dim Graph As New GraphControl
-                                        p.DisplayStyle = Graph
-                                        ' The chart's properties open its colour selector.
-                                        Using Host As New Form
-                                            Dim Props As Control = Graph.PropertiesControl
-                                            Host.Controls.Add(Props)
-                                            Host.Show()
-                                            Dim Shown As String = Nothing
-                                            DashSetup.AnswerNextDialog(Sub(d)
-                                                                           Shown = d.Text
-                                                                           d.Close()
-                                                                       End Sub)
-                                            CType(Props.Controls.Find("btnSelectColors", True)(0), Button).PerformClick()
-                                            Assert.Equal("Color Selector", Shown)
-                                        End Using
-                                        Assert.Equal(2, Graph.Chart.SeriesCollection.Cast(Of dotnetCHARTING.WinForms.Series)().Sum(Function(sr) sr.Elements.Count))
-                                    End Using
-                                End Sub)
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim p As ACTPanel = Nothing
+                                   Using f As Form1 = DashSetup.NewDashWithPanel(New ACTUltraListControl, p)
+                                       Assert.Equal(2, CType(p.DisplayStyle, UltraList).List.Rows.Count)
+                                       Dim Kpi As New ACTUltraKPI
+                                       Kpi.KPIs.AddRange(p.Component.KPIs)
+                                       p.DisplayStyle = Kpi
+                                       ' The number of opportunities per record manager.
+                                       Assert.Equal(1, Kpi.List.Rows.Count)
+                                       Assert.Equal({"Admin", "2"}, {CStr(Kpi.List.Rows(0).Cells(0).Value), CStr(Kpi.List.Rows(0).Cells(1).Value)})
+                                       Assert.NotNull(Kpi.PropertiesControl)
+                                       Dim Graph As New ACTGraphControl
+                                       p.DisplayStyle = Graph
+                                       ' The chart's properties open its colour selector.
+                                       Using Host As New Form
+                                           Dim Props As Control = Graph.PropertiesControl
+                                           Host.Controls.Add(Props)
+                                           Host.Show()
+                                           CType(Props.Controls.Find("btnSelectColors", True)(0), Button).PerformClick()
+                                       End Using
+                                       Assert.StartsWith("Color Selector:", ActSetup.DialogsClosed.Last())
+                                       ' A series per record manager, counting the opportunities.
+                                       Dim Series = Graph.Chart.SeriesCollection.Cast(Of dotnetCHARTING.WinForms.Series)().Single()
+                                       Assert.Equal("ADMIN", Series.Name)
+                                       Assert.Equal(2.0, Series.Elements.Cast(Of dotnetCHARTING.WinForms.Element)().Sum(Function(e) e.YValue))
+                                   End Using
+                               End Sub)
     End Sub
 
     <Fact>
     Public Sub Job6_CsvExport_WritesHeaderAndQuotedRows()
         Dim Csv As String = NewFile(".csv")
-        DashSetup.RunOnUIThread(Sub()
-                                    Dim p As TestPanel = Nothing
-                                    Using f As Form1 = DashSetup.NewDashWithPanel(New UltraList, p)
-                                        Dim Provider As New CSVPrintProvider(DashSetup.Grid(f))
-                                        Provider.Filename = Csv
-                                        Provider.AddPrintItem(p)
-                                        Provider.Print()
-                                    End Using
-                                End Sub)
+        ActSetup.RunOnUIThread(Sub()
+                                   ' Clara's company, as her opportunity shows it, with quotes in its name.
+                                   Dim Clara = ActPanels.Globals.ACTApp.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).Single(Function(c) CStr(c.Fields("NAME")) = "Clara Diaz")
+                                   Clara.Fields("COMPANY") = "Northwind ""Tiles"""
+                                   Clara.Update()
+                                   Dim p As ACTPanel = Nothing
+                                   Using f As Form1 = DashSetup.NewDashWithPanel(New ACTUltraListControl, p)
+                                       Dim Provider As New CSVPrintProvider(DashSetup.Grid(f))
+                                       Provider.Filename = Csv
+                                       Provider.AddPrintItem(p)
+                                       Provider.Print()
+                                   End Using
+                                   Clara.Fields("COMPANY") = "Northwind Tiles"
+                                   Clara.Update()
+                               End Sub)
         Dim Lines() As String = File.ReadAllLines(Csv).Where(Function(l) l.Trim() <> "").ToArray()
-        Assert.StartsWith("""Name"",""Amount""", Lines(0))
-        Assert.Contains(Lines, Function(l) l.StartsWith("""North"","))
-        Assert.Contains(Lines, Function(l) l.StartsWith("""South """"Bay"""""","))
+        Assert.Equal("""Estimated Close Date"",""Company"",""Contact"",""Stage"",""Total"",""Category"",""Record Manager""", Lines(0))
+        Assert.Contains(Lines, Function(l) l.EndsWith(",""Bright Lamps Ltd"",""Anna Berg"",""Proposal"",""12500"","""",""Admin"""))
+        Assert.Contains(Lines, Function(l) l.Contains(",""Northwind """"Tiles"""""",""Clara Diaz"","))
     End Sub
 
     <Fact>
@@ -203,26 +213,26 @@ Public Class DashJobTests
     <Fact>
     Public Sub Job8_HtmlReport_IsUploadedToTheReportService()
         Dim Folder As String = NewFile("-reports")
-        Dim Service As Global.ReportService.ReportUploaderService = DashSetup.StartReportService(Folder)
+        Dim Service As Global.ReportService.ReportUploaderService = ActSetup.StartReportService(Folder)
         Try
             Dim Uploader As New ReportUploader
             Dim Account As Account = Uploader.CreateAccount(New Account With {.CompanyName = "Acme", .SerialNumber = "S-1"})
             Dim User As User = Uploader.CreateUser(New User With {.AccountId = Account.AccountId, .Name = "Anna"})
-            DashSetup.RunOnUIThread(Sub()
-                                        Dim p As TestPanel = Nothing
-                                        Using f As Form1 = DashSetup.NewDashWithPanel(New UltraList, p)
-                                            DashSetup.Dash(f).PrintOptions.ReportTitle = "Regional sales"
-                                            Dim Provider As New HTMLPrintProvider(DashSetup.Grid(f))
-                                            Provider.AccountId = Account.AccountId
-                                            Provider.UserId = User.UserId
-                                            Provider.UserName = "Anna"
-                                            Provider.Category = "Sales"
-                                            Provider.AddPrintItem(p)
-                                            Provider.Print()
-                                        End Using
-                                    End Sub)
+            ActSetup.RunOnUIThread(Sub()
+                                       Dim p As ACTPanel = Nothing
+                                       Using f As Form1 = DashSetup.NewDashWithPanel(New ACTUltraListControl, p)
+                                           DashSetup.Dash(f).PrintOptions.ReportTitle = "Regional sales"
+                                           Dim Provider As New HTMLPrintProvider(DashSetup.Grid(f))
+                                           Provider.AccountId = Account.AccountId
+                                           Provider.UserId = User.UserId
+                                           Provider.UserName = "Anna"
+                                           Provider.Category = "Sales"
+                                           Provider.AddPrintItem(p)
+                                           Provider.Print()
+                                       End Using
+                                   End Sub)
             Dim Html As String = File.ReadAllText(Directory.GetFiles(Folder, "report.html", SearchOption.AllDirectories).Single())
-            Assert.Contains("North", Html)
+            Assert.Contains("Bright Lamps Ltd", Html)
             Assert.Contains("Sales", Html)
             Assert.Equal({"Sales"}, Uploader.GetCategoriesByAccountId(Account.AccountId))
         Finally
@@ -232,19 +242,19 @@ Public Class DashJobTests
 
     <Fact>
     Public Sub Job9_Error_ShowsOnTheStatusBar_AndGoesIntoTheReport()
-        DashSetup.RunOnUIThread(Sub()
-                                    Using f As New Form1
-                                        f.Show()
-                                        Application.DoEvents()
-                                        Dim ex As New InvalidOperationException("Query timed out")
-                                        ErrorController.HandleError(ex, "Could not refresh", False)
-                                        Assert.Equal("Could not refresh", DashSetup.Dash(f).StatusText)
-                                        Using Collector As New ErrorInformationCollector(ex)
-                                            Assert.Contains("Query timed out", Collector.ReportText())
-                                            Assert.Contains("None", Collector.ReportText())
-                                        End Using
-                                    End Using
-                                End Sub)
+        ActSetup.RunOnUIThread(Sub()
+                                   Using f As New Form1
+                                       f.Show()
+                                       Application.DoEvents()
+                                       Dim ex As New InvalidOperationException("Query timed out")
+                                       ErrorController.HandleError(ex, "Could not refresh", False)
+                                       Assert.Equal("Could not refresh", DashSetup.Dash(f).StatusText)
+                                       Using Collector As New ErrorInformationCollector(ex)
+                                           Assert.Contains("Query timed out", Collector.ReportText())
+                                           Assert.Contains("None", Collector.ReportText())
+                                       End Using
+                                   End Using
+                               End Sub)
     End Sub
 
 End Class

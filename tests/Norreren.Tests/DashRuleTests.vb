@@ -8,67 +8,65 @@ Public Class DashRuleTests
 
     <Fact>
     Public Sub Switches_PrintIsNotReadAsAPassword_AndAShortSwitchFails()
-        DashSetup.EnsureInstalled()
-        Dim DashFile As String = DashJobTests.SaveSalesDash(New UltraList)
+        Dim DashFile As String = DashJobTests.SaveSalesDash(New ACTUltraListControl)
         Dim Pdf As String = Path.ChangeExtension(DashFile, ".pdf")
-        Dim Args As Hashtable = ProgramRun.Start({"/print", "/o" & Pdf, "/d" & DashFile})
+        Dim Args As Hashtable = ProgramRun.Start({"/print", "/o" & Pdf, "/d" & DashFile, "/f" & ActSetup.NewSampleFile(), "/uAdmin"})
         Assert.True(CBool(Args("PrintAtStartup")))
         Assert.False(Args.ContainsKey("Password"))
         ' The run ends; the PDF itself needs a printer's paper sizes, which this machine lacks.
+        Assert.Contains("No printers are installed", Assert.Single(CType(Args("Errors"), String())))
         ' A switch shorter than two characters cannot be read.
         Assert.ThrowsAny(Of ArgumentOutOfRangeException)(Sub() Driver.Main({"x"}))
     End Sub
 
     <Fact>
     Public Sub Dashboard_SaveKeepsLayoutColoursAndPanel()
-        Dim File1 As String = Path.Combine(DashSetup.Root, Guid.NewGuid().ToString("N") & ".dash")
+        Dim File1 As String = Path.Combine(ActSetup.Root, Guid.NewGuid().ToString("N") & ".dash")
         Dim File2 As String = Path.ChangeExtension(File1, ".2.dash")
-        DashSetup.RunOnUIThread(Sub()
-                                    Dim p As TestPanel = Nothing
-                                    Using f As Form1 = DashSetup.NewDashWithPanel(New UltraList, p)
-                                        DashSetup.Grid(f).Color1 = Color.Red
-                                        DashSetup.Grid(f).AddStrip()
-                                        DashSetup.Dash(f).SaveDashboard(File1)
-                                    End Using
-                                    Using f As New Form1
-                                        DashSetup.Dash(f).StartupDash = File1
-                                        f.Show()
-                                        Application.DoEvents()
-                                        Dim g As DashboardGrid = DashSetup.Grid(f)
-                                        Assert.Equal(Color.Red.ToArgb, g.Color1.ToArgb)
-                                        Assert.Equal(2, g.NumStrips)
-                                        Assert.Equal(TestPanel.PanelName, Globals.PluginController.GetPanelName(g.GetAllPanels().Single().GetType))
-                                        DashSetup.Dash(f).SaveDashboard(File2)
-                                    End Using
-                                End Sub)
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim p As ACTPanel = Nothing
+                                   Using f As Form1 = DashSetup.NewDashWithPanel(New ACTUltraListControl, p)
+                                       DashSetup.Grid(f).Color1 = Color.Red
+                                       DashSetup.Grid(f).AddStrip()
+                                       DashSetup.Dash(f).SaveDashboard(File1)
+                                   End Using
+                                   Using f As New Form1
+                                       DashSetup.Dash(f).StartupDash = File1
+                                       f.Show()
+                                       Application.DoEvents()
+                                       Dim g As DashboardGrid = DashSetup.Grid(f)
+                                       Assert.Equal(Color.Red.ToArgb, g.Color1.ToArgb)
+                                       Assert.Equal(2, g.NumStrips)
+                                       Assert.Equal(ACTPanel.PanelName, Globals.PluginController.GetPanelName(g.GetAllPanels().Single().GetType))
+                                       DashSetup.Dash(f).SaveDashboard(File2)
+                                   End Using
+                               End Sub)
         ' Saving what was loaded gives the same structure again.
         Dim Structure1 As String = File.ReadAllText(File1).Substring(File.ReadAllText(File1).IndexOf("<Structure"))
         Dim Structure2 As String = File.ReadAllText(File2).Substring(File.ReadAllText(File2).IndexOf("<Structure"))
         Assert.Equal(Structure1.Split(New String() {"ID="}, StringSplitOptions.None).Length, Structure2.Split(New String() {"ID="}, StringSplitOptions.None).Length)
-        Assert.Contains("PanelType=""Test Panel""", Structure2)
+        Assert.Contains("PanelType=""ACT Panel""", Structure2)
     End Sub
 
     <Fact>
     Public Sub EditionNone_PanelsRefuseToRefresh()
-        DashSetup.RunOnUIThread(Sub()
-                                    Dim p As TestPanel = Nothing
-                                    Using f As Form1 = DashSetup.NewDashWithPanel(New UltraList, p)
-                                        Assert.Equal("None", Globals.Edition)
-                                        p.Data = Nothing
-                                        p.BeginRefreshData(True)
-                                        Threading.Thread.Sleep(200)
-                                        Assert.Null(p.Data)
-                                        Assert.False(p.Refreshing)
-                                    End Using
-                                End Sub)
+        ActSetup.RunOnUIThread(Sub()
+                                   DashSetup.EnsureInstalled()
+                                   Dim p As New ACTPanel With {.Component = New OpportunityInfo}
+                                   Assert.Equal("None", Globals.Edition)
+                                   p.BeginRefreshData(True)
+                                   Threading.Thread.Sleep(200)
+                                   Assert.Null(p.Data)
+                                   Assert.False(p.Refreshing)
+                               End Sub)
     End Sub
 
     <Fact>
     Public Sub EditionNone_AllowsEveryPanelType_ButNoHigherEdition()
-        DashSetup.EnsureInstalled()
-        Assert.Equal(Of Object)(GetType(TestPanel), Globals.PluginController.GetPanelType(TestPanel.PanelName))
-        Assert.Contains(GetType(TestComponent), Globals.PluginController.GetComponentTypes().Cast(Of Type)())
-        Assert.True(Globals.PluginController.IsAllowed(GetType(TestPanel)))
+        ActSetup.RunOnUIThread(AddressOf DashSetup.EnsureInstalled)
+        Assert.Equal(Of Object)(GetType(ACTPanel), Globals.PluginController.GetPanelType(ACTPanel.PanelName))
+        Assert.Contains(GetType(OpportunityInfo), Globals.PluginController.GetComponentTypes().Cast(Of Type)())
+        Assert.True(Globals.PluginController.IsAllowed(GetType(ACTPanel)))
         Assert.True(Globals.IsInReducedMode)
         Assert.True(Globals.IsExpressEdition)
         Assert.False(Globals.IsPersonalEdition)

@@ -4,17 +4,20 @@ Imports System.IO
 
 ''' <summary>
 ''' Sets the Dash up as its installer would, once per run (InstallPath in a registry store of its own,
-''' the plug-in in the Plugins folder), then starts it inside Act! as the example host does, by the
-''' add-in's OnLoad with the Act! window, which logs on to a copy of the stand-in's sample data file
-''' and raises AfterLogon, whose handler reads Act!'s tables through the reporting provider.
+''' the plug-in in the Plugins folder). The Dash's tests start it from there as NorrerenDash.exe does;
+''' these start it inside Act! as the example host does, by the add-in's OnLoad with the Act! window,
+''' which logs on to a copy of the stand-in's sample data file and raises AfterLogon, whose handler
+''' reads Act!'s tables through the reporting provider.
 ''' </summary>
 Public Module ActSetup
 
-    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "ActPanelsTests" & Process.GetCurrentProcess().Id)
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), GetType(ActSetup).Assembly.GetName().Name & Process.GetCurrentProcess().Id)
     Private _Framework As Act.Framework.ActFramework
+    Private Installed As Boolean
 
-    Public Sub EnsureInstalled()
-        If _Framework IsNot Nothing Then Return
+    Public Sub InstallDash()
+        If Installed Then Return
+        Installed = True
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "Config"))
         Directory.CreateDirectory(Path.Combine(Root, "Registry"))
@@ -23,6 +26,11 @@ Public Module ActSetup
         Directory.CreateDirectory(Install & "Plugins")
         File.Copy(GetType(ACTPanel).Assembly.Location, Install & "Plugins" & Path.DirectorySeparatorChar & "NorrerenActPanels.dll", True)
         Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Norreren\Dash").SetValue("InstallPath", Install)
+    End Sub
+
+    Public Sub EnsureInstalled()
+        If _Framework IsNot Nothing Then Return
+        InstallDash()
         ' Act!'s own install folder, where its installer records it: the host's.
         Using Key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\ACT\Install")
             Key.SetValue("InstallPath", Path.GetDirectoryName(New Uri(GetType(Act.UI.ActApplication).Assembly.CodeBase).LocalPath))
