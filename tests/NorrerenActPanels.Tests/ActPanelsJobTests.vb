@@ -45,11 +45,19 @@ Public Class ActPanelsJobTests
                                    Assert.True(NavBar.Groups.Exists("Norreren Dash"))
                                    Assert.Equal("Contact", Norreren.ActPanels.Globals.QueryEngine.TableController.GetTable("CONTACT").DisplayName)
 
-                                   ' Logoff takes both away; the other jobs go on logged on to a new copy.
+                                   ' Logoff takes both away, and the next logon adds one group again; the other
+                                   ' jobs go on logged on to that new copy.
                                    ActSetup.App.LogOff()
                                    Assert.Null(DashMenu())
                                    Assert.Empty(NavBar.Controls.Find("Norreren Dash", False))
+                                   Assert.False(NavBar.Groups.Exists("Norreren Dash"))
                                    ActSetup.App.LogOn(ActSetup.NewSampleFile(), "Admin", "")
+                                   Until = Now.AddSeconds(10)
+                                   Do Until NavBar.Groups.Exists("Norreren Dash") OrElse Now > Until
+                                       Application.DoEvents()
+                                       Threading.Thread.Sleep(50)
+                                   Loop
+                                   Assert.Single(NavBar.Groups.All, Function(g) g.Key = "Norreren Dash")
                                End Sub)
     End Sub
 
@@ -100,6 +108,19 @@ Public Class ActPanelsJobTests
                                    Dim Grid = CType(KPI.Controls.Find("grdData", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
                                    Dim Manchester = Grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Single(Function(r) String.Equals(CStr(r.Cells(0).Value), "Manchester", StringComparison.OrdinalIgnoreCase))
                                    Assert.Equal(Expected.Count, CInt(Manchester.Cells(1).Value))
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Job6_AdvancedQueryComponents_FindTheirDefaultColumnsAndChartFields()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   For Each Query As AdvancedQueryInfo In {New ContactAdvancedQuery, New CompanyAdvancedQueryInfo, New GroupAdvancedQueryInfo, New HistoryAdvancedQuery, New NoteAdvancedQueryInfo}
+                                       Query.LoadQueries()
+                                       Query.QueryItems.BaseQuery = Query.DefaultQuery
+                                       Assert.All(Query.DefaultFields.Cast(Of ListColumn), Sub(lc) Assert.NotNull(lc.Field))
+                                       Assert.All(Query.GraphShortFieldList.Cast(Of Object), Sub(f) Assert.NotNull(f))
+                                   Next
                                End Sub)
     End Sub
 
@@ -203,8 +224,8 @@ Public Class ActPanelsJobTests
                                        Assert.NotNull(c.DateField.FieldDescriptor)
                                        Assert.NotNull(c.fdRecordManager)
                                    Next
-                                   Assert.Equal("Date", New HistoryInfo().DateField.DisplayName)
-                                   Assert.Equal("Date", New NoteInfo().DateField.DisplayName)
+                                   Assert.Equal("Start Date/Time", New HistoryInfo().DateField.DisplayName)
+                                   Assert.Equal("Note Date", New NoteInfo().DateField.DisplayName)
                                    Assert.Equal("Estimated Close Date", New OpportunityInfo().DateField.DisplayName)
                                    Assert.Equal("Start Time", New ActivityInfo().DateField.DisplayName)
                                    For Each c As IDataComponent In {New CompanyInfo, New ContactByGroupInfo}
