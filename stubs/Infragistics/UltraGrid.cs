@@ -519,6 +519,13 @@ namespace Infragistics.Win.UltraWinGrid
             DoubleClickRow?.Invoke(this, new DoubleClickRowEventArgs(r, e.ColumnIndex < 0 ? RowArea.RowSelector : RowArea.Cells));
         }
 
+        /// <summary>The grid fills its rows itself: the row DataGridView selects when it is moved to another parent is no user's selection.</summary>
+        protected override void OnBindingContextChanged(EventArgs e)
+        {
+            _filling = true;
+            try { base.OnBindingContextChanged(e); } finally { _filling = false; }
+        }
+
         protected override void OnSelectionChanged(EventArgs e)
         {
             base.OnSelectionChanged(e);
