@@ -73,20 +73,25 @@ Public Class ActPanelsJobTests
         Return p
     End Function
 
+    ''' <summary>The component's default query with one row, the field equal to the value, as its dialog gives it.</summary>
+    Private Shared Function OneRowQuery(ByVal Query As AdvancedQueryInfo, ByVal Table As String, ByVal FieldName As String, ByVal Value As String) As AdvancedQueryInfo
+        Query.LoadQueries()
+        Query.QueryItems.BaseQuery = Query.DefaultQuery
+        Dim Engine = Norreren.ActPanels.Globals.QueryEngine
+        Dim Field = Engine.TableController.GetTable(Table).GetField(FieldName)
+        Dim Row As New Norreren.QueryFramework.QueryItem With {.Field = Field, .Value = Value, .[Operator] = Engine.GetOperator(Field, "Equals"),
+            .Table = New Norreren.QueryFramework.QueryTable With {.Table = Field.Table, .TableAlias = Table}}
+        Row.SetActFwk(ActSetup.Framework)
+        Query.QueryItems.Add(Row)
+        Return Query
+    End Function
+
     <Fact>
     Public Sub Job6_AdvancedQuery_ListAndKPI_ShowTheContactsOfOneCity()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    ' The contact query with one row, City equals Manchester, as its dialog gives it.
-                                   Dim Query As New ContactAdvancedQuery
-                                   Query.LoadQueries()
-                                   Query.QueryItems.BaseQuery = Query.DefaultQuery
-                                   Dim Engine = Norreren.ActPanels.Globals.QueryEngine
-                                   Dim City = Engine.TableController.GetTable("CONTACT").GetField("City")
-                                   Dim Row As New Norreren.QueryFramework.QueryItem With {.Field = City, .Value = "Manchester", .[Operator] = Engine.GetOperator(City, "Equals"),
-                                       .Table = New Norreren.QueryFramework.QueryTable With {.Table = City.Table, .TableAlias = "CONTACT"}}
-                                   Row.SetActFwk(ActSetup.Framework)
-                                   Query.QueryItems.Add(Row)
+                                   Dim Query As AdvancedQueryInfo = OneRowQuery(New ContactAdvancedQuery, "CONTACT", "City", "Manchester")
                                    Dim Expected = ActSetup.Framework.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).
                                        Where(Function(c) CStr(c.Fields("CITY")) = "Manchester").Select(Function(c) c.ID).OrderBy(Function(id) id).ToList()
 
@@ -115,16 +120,7 @@ Public Class ActPanelsJobTests
     Public Sub Job6_HistoryQuery_FindsTheHistoriesOfATypeByItsName()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
-                                   Dim Query As New HistoryAdvancedQuery
-                                   Query.LoadQueries()
-                                   Query.QueryItems.BaseQuery = Query.DefaultQuery
-                                   Dim Engine = Norreren.ActPanels.Globals.QueryEngine
-                                   Dim Type = Engine.TableController.GetTable("HISTORY").GetField("History Type")
-                                   Dim Row As New Norreren.QueryFramework.QueryItem With {.Field = Type, .Value = "Meeting Held", .[Operator] = Engine.GetOperator(Type, "Equals"),
-                                       .Table = New Norreren.QueryFramework.QueryTable With {.Table = Type.Table, .TableAlias = "HISTORY"}}
-                                   Row.SetActFwk(ActSetup.Framework)
-                                   Query.QueryItems.Add(Row)
-                                   Dim List As TestACTPanel = Panel(Query, New ACTUltraListControl)
+                                   Dim List As TestACTPanel = Panel(OneRowQuery(New HistoryAdvancedQuery, "HISTORY", "History Type", "Meeting Held"), New ACTUltraListControl)
                                    Assert.Equal({"Meeting held"}, List.Data.Cast(Of DataRow).Select(Function(r) CStr(r("REGARDING"))))
                                End Sub)
     End Sub
