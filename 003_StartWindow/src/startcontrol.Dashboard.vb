@@ -22,6 +22,9 @@ Partial Public Class StartControl
             CType(Style, GraphControl).CategoryField = TryCast(SelectChartControl.SelectedItem, IField)
         ElseIf TypeOf Style Is UltraACTAQKPI AndAlso TypeOf SelectKPIControl.SelectedItem Is StartField Then
             CType(Style, UltraACTAQKPI).GroupByFields.Add(CType(SelectKPIControl.SelectedItem, StartField).OLEDBField)
+            CType(Style, UltraACTAQKPI).Columns = New List(Of ListColumn) From {New ListColumn(CType(SelectKPIControl.SelectedItem, StartField).OLEDBField, 100)}
+            CType(Style, UltraACTAQKPI).NumKPIFields = 1
+            CType(Style, UltraACTAQKPI).FunctionType = "Count"
         End If
         NewPanel.DisplayStyle = Style
         NewPanel.Title = Selected.Name & " " & Style.StyleType

@@ -122,6 +122,34 @@ Public Class StartWindowTests
     End Sub
 
     <Fact>
+    Public Sub TheKPITile_BuildsAKPIThatCountsTheRecordsByTheChosenField()
+        Dim fwk = LogOn()
+        For Each City As String In {"Oslo", "Oslo", "Bergen"}
+            Dim c As Act.Framework.Contacts.Contact = fwk.Contacts.CreateContact()
+            c.Fields("CITY") = City
+            c.Update()
+        Next
+        Dim Controller As New ActStartController
+        Dim Panel = Start(Controller, "KPI",
+                          Sub(s)
+                              s.SearchEntitySelected(Controller.Entities.First(Function(e) e.Name = "Contact"))
+                              Dim KPI = CType(Member(s, "SelectKPIControl"), KPIOptionsControl)
+                              KPI.SelectedItem = KPI.Items.OfType(Of StartField).First(Function(f) f.DisplayName = "City")
+                              s.CreateDashboardPanel()
+                          End Sub)
+        Dim Counts As String() = Nothing
+        ' The refresh the cell starts once the licence allows it.
+        ActSetup.RunOnUIThread(Sub()
+                                   For Each Name In {"RefreshData", "RefreshDisplay"}
+                                       GetType(BasePanel).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Panel, Nothing)
+                                   Next
+                                   Dim Grid = CType(Panel.DisplayStyle.Controls.Find("grdData", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                                   Counts = Grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Select(Function(r) CStr(r.Cells(0).Value) & " " & CStr(r.Cells(1).Value)).ToArray()
+                               End Sub)
+        Assert.Equal({"Bergen 1", "Blank 1", "Oslo 2"}, Counts)
+    End Sub
+
+    <Fact>
     Public Sub SearchValues_SeveralTickedAreEitherOr_ADateWordIsItsRange_BlankAddsNothing()
         Dim fwk = LogOn()
         ' A second user, made as the framework makes the first.
