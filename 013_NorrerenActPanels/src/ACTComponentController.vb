@@ -586,11 +586,11 @@ Public Class ACTComponentController
     Private Shared Function dfScheduledContacts(ByVal Name As String, ByVal Obj As Object) As Object
         Dim Result As String = ""
         Dim oActivity As Act.Framework.Activities.Activity = CType(Obj, Act.Framework.Activities.Activity)
-        ' Names are joined with ";" and the trailing one is cut. With no scheduled contacts
-        ' Result is empty, and Substring(0, -1) throws ArgumentOutOfRangeException.
+        ' Names are joined with ";" and the trailing one is cut; no scheduled contacts give "".
         For Each ac As Act.Framework.Activities.ActivityContact In oActivity.ActivityContacts
             Result &= ac.DisplayName & ";"
         Next
+        If Result = "" Then Return ""
         Return Result.Substring(0, Result.Length - 1)
     End Function
 

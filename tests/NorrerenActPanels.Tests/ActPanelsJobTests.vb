@@ -275,18 +275,18 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job1_ActivityList_ShowsAnActivityWithoutDetails()
+    Public Sub Job1_ActivityList_ShowsAnActivityWithoutDetailsOrContacts()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Dim Activities = ActSetup.Framework.Activities
                                    Dim a = Activities.CreateActivity(Activities.GetActivityType("Call"), #1/20/2027 9:00#, #1/20/2027 9:30#, ActSetup.Framework.CurrentUser.ID)
-                                   a.ActivityContacts.Add(ActSetup.Framework.Contacts.GetContacts(Nothing)(0))
                                    a.Update()
                                    Try
                                        Dim p As TestACTPanel = Panel(New ActivityInfo With {.DateFrom = "1/20/2027", .DateTo = "1/21/2027"}, New ACTUltraListControl)
                                        Dim Grid = CType(p.DisplayStyle.Controls.Find("grdData", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
                                        Assert.Equal(1, Grid.Rows.Count)
                                        Assert.Equal("", Grid.Rows(0).Cells("Details").Text)
+                                       Assert.Equal("", Grid.Rows(0).Cells("ScheduledContacts").Text)
                                    Finally
                                        a.Delete()
                                    End Try
