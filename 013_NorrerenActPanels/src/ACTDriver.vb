@@ -189,9 +189,9 @@ Public Class ACTDriver
 
             Try
                 ' A failure here is logged and does not stop the view from opening.
-                DashForm.Dashboard1.CustomGlobalSettings.Add("DatabaseName", Globals.ACTApp.CurrentDatabase)
-                DashForm.Dashboard1.CustomGlobalSettings.Add("UserName", Globals.ACTApp.CurrentUser.UserLogOn)
-                DashForm.Dashboard1.CustomGlobalSettings.Add("Company", Globals.ACTApp.CurrentUser.Contact.Company)
+                DashForm.Dashboard1.CustomGlobalSettings.Item("DatabaseName") = Globals.ACTApp.CurrentDatabase
+                DashForm.Dashboard1.CustomGlobalSettings.Item("UserName") = Globals.ACTApp.CurrentUser.UserLogOn
+                DashForm.Dashboard1.CustomGlobalSettings.Item("Company") = Globals.ACTApp.CurrentUser.Contact.Company
 
             Catch ex As Exception
                 Logging.WriteToLog("There was a problem setting the custom settings.", Logging.DiagnosticLevel.ErrorLog, ex, True)

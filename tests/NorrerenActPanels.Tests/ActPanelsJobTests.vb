@@ -61,6 +61,19 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Job5_ViewNorrerenDash_OpenedTwiceInOneSession_SetsTheDashsSettingsAgain()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim View = ActSetup.App.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&View")
+                                   For i As Integer = 1 To 2
+                                       View.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Norreren Dash").PerformClick()
+                                   Next
+                                   Dim Dash = CType(Norreren.ActPanels.Globals.DashboardForm.Controls.Find("Dashboard1", True)(0), Dashboard)
+                                   Assert.Equal(ActSetup.Framework.CurrentDatabase, Dash.CustomGlobalSettings("DatabaseName"))
+                               End Sub)
+    End Sub
+
     Private Shared Function DashMenu() As Act.UI.Core.CommandBarControl
         Return ActSetup.App.Explorer.CommandBarCollection.Item("Connected Menus").ControlCollection.Item("act-ui://com.act/application/menu/View/EVTAVIKDashboard")
     End Function
