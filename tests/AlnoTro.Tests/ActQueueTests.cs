@@ -1,4 +1,5 @@
 using AlnoTro.MAUI7;
+using Champ.Core;
 using CommunityToolkit.Mvvm.Input;
 using Newtonsoft.Json.Linq;
 using Xunit;
@@ -47,6 +48,30 @@ public class ActQueueTests
         Assert.True(await groups.DeleteAndPush(stored));
         Assert.Empty(api.Of("groups"));
         Assert.False(await groups.Get(group.Id));
+    }
+
+    [Fact]
+    public async Task AChangeOfARecordReadFromTheStoreReplacesItsQueuedChange()
+    {
+        var groups = TestApp.Get<Groups>();
+        var group = new Group { name = "Darts" };
+        await groups.CreateAndPush(group);
+        api.IsDown = true;
+        Func<Task<AsyncResult<Group>>>[] reads = [() => groups.GetByActId(group.id), () => groups.Get(group.Id), () => groups.GetByActId(group.id)];
+        foreach (var read in reads)
+        {
+            var stored = (await read()).Data;
+            stored.description += "+";
+            await groups.UpdateAndPush(stored);
+        }
+        Task<List<QueuedItem<Group>>> Rows() => groups.Database.Query<QueuedItem<Group>>("ItemType = ? AND ItemId = ?", "Group", group.Id);
+
+        Assert.Single(await Rows());
+        api.IsDown = false;
+        await groups.PushQueues();
+        Assert.Empty(await Rows());
+        Assert.Equal("+++", (string)api.Of("groups").Single()["description"]);
+        await groups.DeleteAndPush((await groups.Get(group.Id)).Data);
     }
 
     [Fact]

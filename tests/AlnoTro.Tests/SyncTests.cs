@@ -87,6 +87,26 @@ public class SyncTests
     }
 
     [Fact]
+    public async Task TheSyncSendsQueuedChangesFirstAndARecordWithAChangeStillQueuedKeepsIt()
+    {
+        api.Of("groups").Add(new JObject { ["id"] = "g3", ["name"] = "Chess club" });
+        var sync = TestApp.Get<ActSyncServiceViewModel>();
+        var groups = TestApp.Get<Groups>();
+        await sync.Sync();
+        var group = (await groups.GetByActId("g3")).Data;
+        group.description = "Mondays";
+        TestApp.Act.Handler = (m, p, q, b) => m == "PATCH" ? (500, "refused") : api.Handle(m, p, q, b);
+        await groups.UpdateAndPush(group);
+
+        await sync.Sync();
+        Assert.Equal("Mondays", (await groups.GetByActId("g3")).Data.description);
+
+        TestApp.Act.Handler = api.Handle;
+        await sync.Sync();
+        Assert.Equal("Mondays", (string)api.Of("groups").Single(g => (string)g["id"] == "g3")["description"]);
+    }
+
+    [Fact]
     public async Task AFailedPullIsShownAndTheOtherPartsStillRun()
     {
         api.Of("groups").Add(new JObject { ["id"] = "g2", ["name"] = "Bowlers" });

@@ -96,8 +96,6 @@ namespace AlnoTro.MAUI7
     /// <summary>What a sync is asked to do.</summary>
     public class SyncContext
     {
-        public bool IsIncremental { get; set; }
-        public bool DeleteAfter { get; set; }
         public CancellationToken Token { get; set; }
     }
 
@@ -126,32 +124,6 @@ namespace AlnoTro.MAUI7
         public ActQueuedItems<T> Queue { get; } = queue;
     }
 
-    /// <summary>Pulls all T from the Act! Web API into the store.</summary>
-    public class ActItemsSyncer<T>(IActItems<T> master, string endPoint, bool isIncremental, bool deleteAfter) where T : ActItem
-    {
-        public async Task<AsyncResult> Run()
-        {
-            var pulled = await ActAPIRestService.Instance.Value.GetAllFromEndPointAsync<T>(new ActAPIRequest(endPoint));
-            if (!pulled) return pulled;
-            var stored = await master.All();
-            if (!stored) return stored;
-            var byActId = stored.Data.Where(i => !string.IsNullOrEmpty(i.id)).ToDictionary(i => i.id);
-            foreach (var fresh in pulled.Data)
-            {
-                if (byActId.Remove(fresh.id, out var existing))
-                {
-                    // A record with a change queued keeps the local change.
-                    if (existing.IsPushable) continue;
-                    master.CopyInternalFields(existing, fresh);
-                    await master.Update(fresh);
-                }
-                else
-                    await master.Insert(fresh);
-            }
-            if (deleteAfter && !isIncremental)
-                foreach (var gone in byActId.Values.Where(i => !i.IsPushable))
-                    await master.Delete(gone);
-            return new AsyncResult(true);
-        }
-    }
+    /// <summary>A sync of T with the Act! Web API (ActSyncServiceProgressItemPullerMulti).</summary>
+    public abstract class ActItemsSyncer<T> : ActSyncServiceProgressItem where T : ActItem { }
 }

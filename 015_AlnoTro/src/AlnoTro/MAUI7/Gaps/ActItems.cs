@@ -47,6 +47,13 @@ namespace AlnoTro.MAUI7
             return result;
         }
 
+        public override async Task<AsyncResult<T>> Get(int id)
+        {
+            var result = await base.Get(id);
+            if (result) await LoadQueues([result.Data]);
+            return result;
+        }
+
         private async Task LoadQueues(List<T> items)
         {
             var queued = items.Where(i => i.QueueType != QueueTypes.None).ToList();
@@ -60,6 +67,7 @@ namespace AlnoTro.MAUI7
         {
             var db = await Database.For<T>();
             var found = await db.QueryAsync<T>("SELECT * FROM [" + Database.TableName<T>() + "] WHERE ActId = ?", actId);
+            await LoadQueues(found);
             return found.Count == 0 ? new AsyncResult<T>(typeof(T).Name + " " + actId + " not found") : new AsyncResult<T>(found[0]);
         }
 
@@ -91,6 +99,8 @@ namespace AlnoTro.MAUI7
                 AsyncResult result;
                 if (existing != null && existing)
                 {
+                    // A record with a change queued keeps the local change.
+                    if (existing.Data.IsPushable) continue;
                     CopyInternalFields(existing.Data, item);
                     result = await Update(item);
                 }
@@ -164,7 +174,8 @@ namespace AlnoTro.MAUI7
             return await Update(fresh.Data);
         }
 
-        public ActItemsSyncer<T> GetSyncer(bool isIncremental, bool deleteAfter) => new(this, EndPoint, isIncremental, deleteAfter);
+        /// <summary>The splash's sync of T: a full pull (no incremental pull, no deletes after).</summary>
+        public ActItemsSyncer<T> GetSyncer(bool isIncremental, bool deleteAfter) => new ActSyncServiceProgressItemPullerMulti<T>();
 
         public async Task StartSync(SyncContext syncContext) => await Sync(syncContext);
 
@@ -174,8 +185,7 @@ namespace AlnoTro.MAUI7
             IsSyncInProgress = true;
             try
             {
-                await PushQueues();
-                var result = await GetSyncer(syncContext?.IsIncremental ?? false, syncContext?.DeleteAfter ?? false).Run();
+                var result = await GetSyncer(false, false).Run();
                 if (result) await OnSyncCompleted(syncContext);
                 return result;
             }

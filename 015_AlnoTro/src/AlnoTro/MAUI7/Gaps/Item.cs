@@ -137,7 +137,7 @@ namespace AlnoTro.MAUI7
             }
         }
 
-        public async Task<AsyncResult<T>> Get(int id)
+        public virtual async Task<AsyncResult<T>> Get(int id)
         {
             var item = await Database.Get<T>(id);
             return item == null ? new AsyncResult<T>(typeof(T).Name + " " + id + " not found") : new AsyncResult<T>(item);

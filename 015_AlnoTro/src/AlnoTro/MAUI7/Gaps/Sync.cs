@@ -73,8 +73,8 @@ namespace AlnoTro.MAUI7
         protected abstract Task<AsyncResult> Pull();
     }
 
-    /// <summary>Pulls every T, page by page on as many threads as set, into the store of T.</summary>
-    public class ActSyncServiceProgressItemPullerMulti<T> : ActSyncServiceProgressItem where T : ActItem, new()
+    /// <summary>Sends the queued changes of T, then pulls every T, page by page on as many threads as set, into the store of T.</summary>
+    public class ActSyncServiceProgressItemPullerMulti<T> : ActItemsSyncer<T> where T : ActItem, new()
     {
         public ActSyncServiceProgressItemPullerMulti()
         {
@@ -87,6 +87,7 @@ namespace AlnoTro.MAUI7
         {
             var api = ActAPIRestService.Instance.Value;
             EndPoint ??= Master.EndPoint;
+            await Master.PushQueues();
             var total = await api.GetTotal(this);
             if (!total) return total;
             Total = total.Data;
