@@ -32,8 +32,13 @@ foreach (var item in main.ViewModel.MenuItems)
 {
     await item.OnClicked();
     var shown = main.ViewModel.NavigationPage.CurrentPage;
-    // With no platform the page does not appear by itself: the host tells its view model.
-    if (shown.BindingContext is ContentViewModel viewModel) await viewModel.OnAppearing();
+    // The window shows the page, which starts its load; the host tells its view model it appears
+    // (a refresh, where the store changed) and waits for the load to end.
+    if (shown.BindingContext is ContentViewModel viewModel)
+    {
+        await viewModel.OnAppearing();
+        while (viewModel.IsLoading) await Task.Delay(10);
+    }
     var items = (shown.BindingContext as IMasterViewModel)?.ItemsSource.Count;
     Console.WriteLine($"Menu '{item.Title}' opened {shown.GetType().Name} ({shown.Title}){(items == null ? "" : $", {items} items")}");
 }
