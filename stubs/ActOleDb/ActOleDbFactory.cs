@@ -3,7 +3,9 @@
 // in memory, with the reporting views over its records, and runs the SQL there.
 using System;
 using System.Data;
+using System.Collections.Generic;
 using System.Data.Common;
+using System.Text.RegularExpressions;
 using Mono.Data.Sqlite;
 
 namespace ActOleDb
@@ -13,8 +15,25 @@ namespace ActOleDb
         public static readonly ActOleDbFactory Instance = new ActOleDbFactory();
 
         public override DbConnection CreateConnection() { return new ActOleDbConnection(); }
-        public override DbDataAdapter CreateDataAdapter() { return new SqliteDataAdapter(); }
+        public override DbDataAdapter CreateDataAdapter() { return new ActOleDbDataAdapter(); }
         public override DbParameter CreateParameter() { return new SqliteParameter(); }
+    }
+
+    /// <summary>Fills tables through the SQLite database, taking SQL Server's date functions as Act!'s provider does:
+    /// DATEPART(d|m|yy|hh|mi|s, date) as the number of that part, GETUTCDATE() as now in UTC and GETUTCDATE() - n or
+    /// + n as n days before or after it, in the form the dates are kept in.</summary>
+    public sealed class ActOleDbDataAdapter : DbDataAdapter
+    {
+        private static readonly Dictionary<string, string> Parts = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase)
+            { { "d", "%d" }, { "m", "%m" }, { "yy", "%Y" }, { "hh", "%H" }, { "mi", "%M" }, { "s", "%S" } };
+
+        protected override int Fill(DataTable[] dataTables, int startRecord, int maxRecords, IDbCommand command, CommandBehavior behavior)
+        {
+            string sql = Regex.Replace(command.CommandText, @"\bDATEPART\(\s*(d|m|yy|hh|mi|s)\s*,", m => "0+strftime('" + Parts[m.Groups[1].Value] + "',", RegexOptions.IgnoreCase);
+            sql = Regex.Replace(sql, @"\bGETUTCDATE\(\)\s*([-+])\s*([0-9.]+)", "datetime('now', '$1$2 days')", RegexOptions.IgnoreCase);
+            command.CommandText = Regex.Replace(sql, @"\bGETUTCDATE\(\)", "datetime('now')", RegexOptions.IgnoreCase);
+            return base.Fill(dataTables, startRecord, maxRecords, command, behavior);
+        }
     }
 
     /// <summary>A connection to one data file; each Open reads the file as it is then, so a record saved to it is found.

@@ -73,13 +73,13 @@ Public Class ActPanelsJobTests
         Return p
     End Function
 
-    ''' <summary>The component's default query with one row, the field equal to the value, as its dialog gives it.</summary>
-    Private Shared Function OneRowQuery(ByVal Query As AdvancedQueryInfo, ByVal Table As String, ByVal FieldName As String, ByVal Value As String) As AdvancedQueryInfo
+    ''' <summary>The component's default query with one row, the field equal (or the operator) to the value, as its dialog gives it.</summary>
+    Private Shared Function OneRowQuery(ByVal Query As AdvancedQueryInfo, ByVal Table As String, ByVal FieldName As String, ByVal Value As String, Optional ByVal OperatorName As String = "Equals") As AdvancedQueryInfo
         Query.LoadQueries()
         Query.QueryItems.BaseQuery = Query.DefaultQuery
         Dim Engine = Norreren.ActPanels.Globals.QueryEngine
         Dim Field = Engine.TableController.GetTable(Table).GetField(FieldName)
-        Dim Row As New Norreren.QueryFramework.QueryItem With {.Field = Field, .Value = Value, .[Operator] = Engine.GetOperator(Field, "Equals"),
+        Dim Row As New Norreren.QueryFramework.QueryItem With {.Field = Field, .Value = Value, .[Operator] = Engine.GetOperator(Field, OperatorName),
             .Table = New Norreren.QueryFramework.QueryTable With {.Table = Field.Table, .TableAlias = Table}}
         Row.SetActFwk(ActSetup.Framework)
         Query.QueryItems.Add(Row)
@@ -122,6 +122,38 @@ Public Class ActPanelsJobTests
         ActSetup.RunOnUIThread(Sub()
                                    Dim List As TestACTPanel = Panel(OneRowQuery(New HistoryAdvancedQuery, "HISTORY", "History Type", "Meeting Held"), New ACTUltraListControl)
                                    Assert.Equal({"Meeting held"}, List.Data.Cast(Of DataRow).Select(Function(r) CStr(r("REGARDING"))))
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Job6_HistoryQuery_DateOperators_FindTheHistoriesTheyName()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   ' Histories about a contact dated (UTC) in 2021, two days ago and in three days.
+                                   Dim Today As Date = Date.UtcNow
+                                   Dim Dates As Date() = {New Date(2021, 3, 14, 15, 9, 26, DateTimeKind.Utc), Today.AddDays(-2), Today.AddDays(3)}
+                                   Dim Made = Dates.Select(Function(d)
+                                                               Dim h = ActSetup.Framework.Histories.CreateHistory(ActSetup.Framework.Contacts.GetContacts(Nothing)(0), "Dated " & d.ToString("s"), "")
+                                                               h.StartTime = d.ToLocalTime()
+                                                               h.Update()
+                                                               Return h
+                                                           End Function).ToList()
+                                   Try
+                                       Dim Cases As (Name As String, Value As String, Finds As Func(Of Date, Boolean))() = {
+                                           ("Day Equals", "14", Function(d) d.Day = 14), ("Month Equals", "3", Function(d) d.Month = 3),
+                                           ("Year Equals", "2021", Function(d) d.Year = 2021), ("Hour Equals", "15", Function(d) d.Hour = 15),
+                                           ("Minute Equals", "9", Function(d) d.Minute = 9), ("Second Equals", "26", Function(d) d.Second = 26),
+                                           ("Within Last (Days)", "5", Function(d) d <= Today AndAlso d >= Today.AddDays(-5)),
+                                           ("Within Next (Days)", "5", Function(d) d >= Today AndAlso d <= Today.AddDays(5)),
+                                           ("Older Than (Days)", "30", Function(d) d <= Today.AddDays(-30)), ("Newer Than (Days)", "30", Function(d) d >= Today.AddDays(-30))}
+                                       For Each c In Cases
+                                           Dim List As TestACTPanel = Panel(OneRowQuery(New HistoryAdvancedQuery, "HISTORY", "Start Date/Time", c.Value, c.Name), New ACTUltraListControl)
+                                           Assert.Equal(Dates.Where(c.Finds).Select(Function(d) "Dated " & d.ToString("s")).OrderBy(Function(r) r),
+                                                        List.Data.Cast(Of DataRow).Select(Function(r) CStr(r("REGARDING"))).Where(Function(r) r.StartsWith("Dated ")).OrderBy(Function(r) r))
+                                       Next
+                                   Finally
+                                       Made.ForEach(Sub(h) h.Delete())
+                                   End Try
                                End Sub)
     End Sub
 
