@@ -581,18 +581,21 @@ namespace Infragistics.Win.UltraWinGrid
                 if (dr.Tag == row && col >= 0 && col < dr.Cells.Count) { CurrentCell = dr.Cells[col]; BeginEdit(true); return; }
         }
 
-        /// <summary>Edits a cell through the column's combo editor: a list of its items over the cell.</summary>
+        /// <summary>Edits a cell through the column's combo editor: a list of its items over the cell, in the editor's style
+        /// (an editable drop-down takes the text typed, on Enter or on leaving it).</summary>
         private void ShowDropDown(UltraGridCell cell, int rowIndex, int colIndex, Infragistics.Win.UltraWinEditors.UltraComboEditor editor)
         {
             if (_dropDown == null)
             {
                 _dropDown = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Visible = false };
                 _dropDown.SelectionChangeCommitted += (s, ev) => CommitDropDown();
-                _dropDown.Leave += (s, ev) => _dropDown.Visible = false;
+                _dropDown.Leave += (s, ev) => CommitText();
                 Controls.Add(_dropDown);
             }
             _dropDown.Tag = cell;
             _dropDown.Items.Clear();
+            _dropDown.DropDownStyle = ((ComboBox)editor).DropDownStyle;
+            _dropDown.Text = Convert.ToString(cell.Value);
             var items = new List<ValueListItem>(editor.Items);
             if (editor.SortStyle == ValueListSortStyle.Ascending) items.Sort((a, b) => string.Compare(editor.TextOf(a), editor.TextOf(b), StringComparison.CurrentCultureIgnoreCase));
             foreach (var i in items) _dropDown.Items.Add(new DropDownEntry(editor, i));
@@ -620,6 +623,27 @@ namespace Infragistics.Win.UltraWinGrid
             _dropDown.Visible = false;
             if (cell == null || entry == null) return;
             UpdateCell(cell, entry.Item.DataValue);
+        }
+
+        protected override bool ProcessDialogKey(Keys keyData)
+        {
+            if (keyData == Keys.Enter && _dropDown != null && _dropDown.ContainsFocus) { CommitText(); return true; }
+            return base.ProcessDialogKey(keyData);
+        }
+
+        /// <summary>The text typed into an editable drop-down: the item shown by it, else (unless limited to the list) the text.</summary>
+        private void CommitText()
+        {
+            var cell = _dropDown.Tag as UltraGridCell;
+            bool shown = _dropDown.Visible;
+            _dropDown.Visible = false;
+            var editor = cell?.Column.EditorControl as Infragistics.Win.UltraWinEditors.UltraComboEditor;
+            if (!shown || editor == null || _dropDown.DropDownStyle != ComboBoxStyle.DropDown) return;
+            DropDownEntry entry = null;
+            foreach (DropDownEntry i in _dropDown.Items) if (i.ToString() == _dropDown.Text) entry = i;
+            if (entry == null && (editor.LimitToList || _dropDown.Text == Convert.ToString(cell.Value))) return;
+            object value = entry != null ? entry.Item.DataValue : _dropDown.Text;
+            if (!Equals(value, cell.Value)) UpdateCell(cell, value);
         }
 
         /// <summary>Writes a value the user chose into a cell, with the update events around it.</summary>

@@ -59,6 +59,24 @@ Public Class AdvancedQueryTests
     End Sub
 
     <Fact>
+    Public Sub ValueCellTakesATypedDate_AndOffersItsList()
+        Using dialog As New Norreren.AdvancedQuery.AdvancedQuery(engine)
+            dialog.Show()
+            Ctl(Of ComboBox)(dialog, "cboQueries").SelectedItem = engine.BaseQueries(0)
+            dialog.QueryItems.Add(NewItem(engine, "CONTACT", "Create Date", "Equals", "Today"))
+            Application.DoEvents()
+            Dim grid As DataGridView = Ctl(Of Infragistics.Win.UltraWinGrid.UltraGrid)(dialog, "grdQuery")
+            grid.CurrentCell = grid.Rows(grid.Rows.Count - 1).Cells(grid.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.HeaderText = "Value").Index)
+            grid.BeginEdit(True)
+            Dim list As ComboBox = grid.Controls.OfType(Of ComboBox).Single(Function(c) c.Visible)
+            Assert.Contains("Yesterday", list.Items.Cast(Of Object).Select(Function(i) i.ToString()))
+            list.Text = "3/14/2021"
+            Ctl(Of ComboBox)(dialog, "cboQueries").Focus()
+            Assert.Equal("3/14/2021", dialog.QueryItems(0).Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PreviewListsTheRowsItsSqlSelects()
         For Each Added As String() In {({"Zoe Quinn", "Oslo"}), ({"Olav Lie", "Oslo"}), ({"Ian Moss", "Leeds"})}
             Dim c As Act.Framework.Contacts.Contact = fwk.Contacts.CreateContact()
