@@ -550,7 +550,6 @@ namespace Norreren.SalesCloser.CustomEntity {
                             salesMgrEntitiesList = getSMEntitiesByStage(selectedFilterIndex, manager, currentStage);
 
                             if (salesMgrEntitiesList != null && salesMgrEntitiesList.Count > 0) {
-                                initSMEntityList(salesMgrEntitiesList.Count);
                                 salesMgrEntitiesList.FieldDescriptors.Add(manager.GetCustomEntityFieldDescriptor("IS_STEP_COMPLETED"));
                                 salesMgrEntitiesList.FieldDescriptors.Add(manager.GetCustomEntityFieldDescriptor("IS_STEP_REQUIRED"));
                                 salesMgrEntitiesList.FieldDescriptors.Add(manager.GetCustomEntityFieldDescriptor("STEP_TITLE"));
@@ -563,6 +562,7 @@ namespace Norreren.SalesCloser.CustomEntity {
 
                                 this.bindingSource1.DataSource = salesMgrEntitiesList;
                                 this.subEntityDataGridView.DataSource = bindingSource1;
+                                if (selectedFilterIndex == 0) initSMEntityList(salesMgrEntitiesList.Count);
 
                                 if (subEntityDataGridView.Columns.Count > 0) {
                                     subEntityDataGridView.Columns[4].DefaultCellStyle.WrapMode = DataGridViewTriState.True;
@@ -892,7 +892,7 @@ namespace Norreren.SalesCloser.CustomEntity {
                                     for (int k = 0; k < smStage.StageStepsList.Length; k++) {
                                         smStep = smStage.StageStepsList[k];
                                         if (smStep != null) {
-                                            if (k == subEntityDataGridView.CurrentCell.RowIndex) {
+                                            if (smStep.StepOrderNumber == Convert.ToInt32(salesMgrEntitiesList[subEntityDataGridView.CurrentCell.RowIndex].Fields["STEP_ORDER_NUMBER"])) {
                                                 if (smStep.AssetList != null && smStep.AssetList.Length != 0)
                                                     assets = smStep.AssetList;
                                             }
@@ -939,7 +939,7 @@ namespace Norreren.SalesCloser.CustomEntity {
                                     for (int k = 0; k < smStage.StageStepsList.Length; k++) {
                                         smStep = smStage.StageStepsList[k];
                                         if (smStep != null) {
-                                            if (k == subEntityDataGridView.CurrentCell.RowIndex) {
+                                            if (smStep.StepOrderNumber == Convert.ToInt32(salesMgrEntitiesList[subEntityDataGridView.CurrentCell.RowIndex].Fields["STEP_ORDER_NUMBER"])) {
                                                 if (smStep.TipList != null && smStep.TipList.Length != 0)
                                                     tips = smStep.TipList;
                                             }

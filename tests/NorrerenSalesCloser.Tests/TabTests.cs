@@ -125,6 +125,31 @@ namespace Norreren.SalesCloser.Tests
             Assert.Equal(2, ShownTitles().Length);
         }
 
+        [Fact]
+        public void TheFilterLeavesTheStepRecordsAsTheyAre()
+        {
+            ShowTab();
+            grid.CurrentCell = grid.Rows[0].Cells[0];
+            grid.Rows[0].Cells[0].Value = true;
+            Ui.Pump();
+            ToolStripComboBox filter = Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter");
+            filter.SelectedIndex = 1;
+            filter.SelectedIndex = 0;
+            Assert.Equal(new[] { "Send the quote", "Show the demo" },
+                SavedSteps().Cast<SalesCloserSubEntity>().Select(s => (string)s.Fields["STEP_TITLE"]).OrderBy(t => t).ToArray());
+        }
+
+        [Fact]
+        public void InAFilteredViewARowsFilesAreItsOwnStepsFiles()
+        {
+            ShowTab();
+            grid.CurrentCell = grid.Rows[0].Cells[0];
+            grid.Rows[0].Cells[0].Value = true;
+            Ui.Pump();
+            Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter").SelectedIndex = 2;
+            Assert.StartsWith("OpenAssetForm", ClickCell(0, "ASSETS"));
+        }
+
         string MoveToNextStage(bool completeRequiredStep)
         {
             if (completeRequiredStep)
