@@ -562,7 +562,7 @@ namespace Norreren.SalesCloser.CustomEntity {
 
                                 this.bindingSource1.DataSource = salesMgrEntitiesList;
                                 this.subEntityDataGridView.DataSource = bindingSource1;
-                                if (selectedFilterIndex == 0) initSMEntityList(salesMgrEntitiesList.Count);
+                                if (selectedFilterIndex == 0) { bindingSource1.MoveFirst(); initSMEntityList(salesMgrEntitiesList.Count); }
 
                                 if (subEntityDataGridView.Columns.Count > 0) {
                                     subEntityDataGridView.Columns[4].DefaultCellStyle.WrapMode = DataGridViewTriState.True;

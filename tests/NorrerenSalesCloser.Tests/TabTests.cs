@@ -16,10 +16,10 @@ namespace Norreren.SalesCloser.Tests
         DataGridView grid;
 
         /// <summary>
-        /// The opportunity's process is in the settings; its stage gets a required step and an optional one with a file; then the
+        /// The opportunity's process is in the settings; its stage gets a required step, an optional one with a file and any more given; then the
         /// opportunity view is shown and its toolbar's SalesCloser button clicked.
         /// </summary>
-        void ShowTab()
+        void ShowTab(params SMStep[] moreSteps)
         {
             using (LogOn(DialogResult.Yes)) { }
             opportunity = App.ApplicationState.CurrentOpportunity;
@@ -31,7 +31,7 @@ namespace Norreren.SalesCloser.Tests
                     TipList = new[] { new SMTip { ID = "t1", TipDetails = "Ask for the budget first" } } },
                 new SMStep { ID = "s2", StepTitle = "Show the demo", IsRequired = false, StepOrderNumber = 1,
                     AssetList = new[] { new SMAsset { ID = "a1", AssetFileName = "demo.pdf", AssetLocation = "/tmp/demo.pdf" } } },
-            };
+            }.Concat(moreSteps).ToArray();
             Addon.ConfigManager.DataSettings.ProcessList = new[]
             {
                 new SMProcess { ID = stage.Process.ID.ToString(), ProcessName = stage.Process.Name,
@@ -128,14 +128,16 @@ namespace Norreren.SalesCloser.Tests
         [Fact]
         public void TheFilterLeavesTheStepRecordsAsTheyAre()
         {
-            ShowTab();
+            ShowTab(new SMStep { ID = "s3", StepTitle = "Call back", StepOrderNumber = 2 });
             grid.CurrentCell = grid.Rows[0].Cells[0];
             grid.Rows[0].Cells[0].Value = true;
             Ui.Pump();
             ToolStripComboBox filter = Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter");
-            filter.SelectedIndex = 1;
+            grid.CurrentCell = grid.Rows[1].Cells[2];
+            filter.SelectedIndex = 2;
             filter.SelectedIndex = 0;
-            Assert.Equal(new[] { "Send the quote", "Show the demo" },
+            filter.SelectedIndex = 2;
+            Assert.Equal(new[] { "Call back", "Send the quote", "Show the demo" },
                 SavedSteps().Cast<SalesCloserSubEntity>().Select(s => (string)s.Fields["STEP_TITLE"]).OrderBy(t => t).ToArray());
         }
 
