@@ -400,6 +400,8 @@ namespace Act.Framework
             if (entity is Act.Framework.Histories.History h && FieldDescriptor.ColumnName == "HistoryTypeID" && Values is string[]) v = h.HistoryType?.Name;
             // The record manager is kept by name; Act! filters it by the user's ID too.
             if (v is string user && FieldDescriptor.ColumnName == "RECORDMANAGER" && Values is Guid[]) v = entity.Mgr.Framework.Users.GetUser(user)?.ID;
+            // An activity's type and priority are kept by name; Act! filters them by their numbers.
+            if (entity is Act.Framework.Activities.Activity a && Values is int[]) v = FieldDescriptor.ColumnName == "ActivityType" ? a.Type?.ID : FieldDescriptor.ColumnName == "Priority" ? a.Priority?.ID : v;
             if (Values == null) return false;
             foreach (object o in Values)
                 if (FieldCompare.Compare(v, o) == 0) return true;

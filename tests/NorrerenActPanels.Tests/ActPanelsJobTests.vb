@@ -294,6 +294,20 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
+    Public Sub Job1_ActivityProperties_EveryTypeAndPriority_ListTheActivities()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   ' The Panel Wizard's properties step, every type and priority checked as it shows them, then OK.
+                                   Dim Component As New ActivityInfo With {.DateFrom = "1/1/2000", .DateTo = "1/1/2100"}
+                                   Using f As Form = Component.PropertiesForm
+                                       f.Show()
+                                       CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                   End Using
+                                   Assert.Equal(3, Panel(Component, New ACTUltraListControl).Data.Count)
+                               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Job1_OpportunityProperties_OfferTheDateFields_AndTheListShowsTheOpportunity()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
