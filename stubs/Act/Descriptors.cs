@@ -127,6 +127,8 @@ namespace Act.Framework.Database
         public override object GetValue(object component)
         {
             var e = component as Act.Framework.MutableEntities.MutableEntity;
+            // A history's type is kept by its number and shown by its name.
+            if (e is Act.Framework.Histories.History h && ColumnName == "HistoryTypeID") return h.HistoryType?.Name;
             return e == null ? null : e.Fields[this];
         }
 

@@ -308,6 +308,17 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
+    Public Sub Job1_HistoryList_ShowsTheTypesName()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim p As TestACTPanel = Panel(New HistoryInfo With {.DateFrom = "1/1/2000", .DateTo = "1/1/2100"}, New ACTUltraListControl)
+                                   Dim Grid = CType(p.DisplayStyle.Controls.Find("grdData", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                                   Assert.All(Grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow),
+                                              Sub(r) Assert.Equal(CType(r.ListObject, Act.Framework.Histories.History).HistoryType.Name, r.Cells("$HistoryType").Text))
+                               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Job1_OpportunityProperties_OfferTheDateFields_AndTheListShowsTheOpportunity()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
