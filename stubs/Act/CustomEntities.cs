@@ -42,21 +42,23 @@ namespace Act.Framework.CustomEntities
 
         public CustomSubEntity() { }
 
-        private void SetParents(IEnumerable<MutableEntity> parents)
+        /// <summary>Replaces the parents of one kind (those now linked are given); the other kinds stay.</summary>
+        private void SetParents(IEnumerable<MutableEntity> parents, IEnumerable<MutableEntity> ofKind)
         {
             List<Guid> ids = parents == null ? new List<Guid>() : parents.Select(p => p.ID).ToList();
-            if (IsNew) { _newParents.Clear(); _newParents.AddRange(ids); return; }
-            foreach (Guid old in Mgr.Framework.Store.Linked("SubEntityParent", ID)) Mgr.Framework.Store.Unlink("SubEntityParent", ID, old);
+            List<Guid> olds = ofKind.Select(p => p.ID).ToList();
+            if (IsNew) { _newParents.RemoveAll(olds.Contains); _newParents.AddRange(ids); return; }
+            foreach (Guid old in olds) Mgr.Framework.Store.Unlink("SubEntityParent", ID, old);
             foreach (Guid id in ids) Mgr.Framework.Store.Link("SubEntityParent", ID, id);
             Mgr.Framework.Store.Save();
         }
 
         internal void AddParent(Guid id) { if (IsNew) _newParents.Add(id); else Mgr.Framework.Store.Link("SubEntityParent", ID, id); }
 
-        public void SetOpportunities(Act.Framework.Opportunities.OpportunityList list) { SetParents(list); }
-        public void SetContacts(Act.Framework.Contacts.ContactList list) { SetParents(list); }
-        public void SetCompanies(Act.Framework.Companies.CompanyList list) { SetParents(list); }
-        public void SetGroups(Act.Framework.Groups.GroupList list) { SetParents(list); }
+        public void SetOpportunities(Act.Framework.Opportunities.OpportunityList list) { SetParents(list, GetOpportunities(null)); }
+        public void SetContacts(Act.Framework.Contacts.ContactList list) { SetParents(list, GetContacts(null)); }
+        public void SetCompanies(Act.Framework.Companies.CompanyList list) { SetParents(list, GetCompanies(null)); }
+        public void SetGroups(Act.Framework.Groups.GroupList list) { SetParents(list, GetGroups(null)); }
 
         internal List<Guid> ParentIds { get { return IsNew ? _newParents : Mgr.Framework.Store.Linked("SubEntityParent", ID); } }
 

@@ -19,8 +19,8 @@ Public Class DesignerJobTests
     End Sub
 
     ''' <summary>Creates the table Orders on contacts with a field Amount, as TableWizard and FieldWizard do.</summary>
-    Friend Shared Function CreateOrders(ByVal m As MetaDataManager) As CustomTable
-        Dim t As CustomTable = m.CTM.CreateNewTable("Orders", "Orders", ParentEntity.Contact)
+    Friend Shared Function CreateOrders(ByVal m As MetaDataManager, Optional ByVal Parents As ParentEntity = ParentEntity.Contact) As CustomTable
+        Dim t As CustomTable = m.CTM.CreateNewTable("Orders", "Orders", Parents)
         ' A tab on the contact's detail view: its relationship and default screen.
         t.ShowContactTab = True
         Dim fd As FieldDescriptor = t.AddField("Amount", "Amount", "Amount", FieldDataType.Decimal, False)
@@ -209,6 +209,24 @@ Public Class DesignerJobTests
             Dim order = Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity))
             Assert.Equal(42D, CDec(orders.GetField("Amount").GetValue(order)))
             Assert.Equal(1, grid.Grid.Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TabGrid_AddsARecordLinkedToTheContactAndItsCompany()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            ' Linked to all four kinds, as the Table Wizard makes a table by default.
+            Dim orders As CustomTable = CreateOrders(m, ParentEntity.Contact Or ParentEntity.Company Or ParentEntity.Group Or ParentEntity.Opportunity)
+            Dim anna = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).First(Function(c) c.FullName = "Anna Berg")
+            s.App.ShowView("Contacts")
+            s.App.UIContactManager.SetCurrentContact(anna)
+            Dim grid = CType(AllOf(Of ACTTabPage)(s.App).Single().Controls(0), CSEDataGrid)
+            s.OnDialog = Sub(d) Part(Of Button)(Part(Of UltraScreen)(d, "UltraScreen1"), "btnOK").PerformClick()
+            Part(Of ToolStripButton)(grid, "btnAdd").PerformClick()
+            Dim order = Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity))
+            Assert.Equal({anna.ID}, order.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.ID))
+            Assert.Equal({anna.CompanyID}, order.GetCompanies(Nothing).Cast(Of Act.Framework.Companies.Company).Select(Function(c) c.ID))
         End Using
     End Sub
 
