@@ -18,7 +18,7 @@ namespace Act.UI
         private readonly ToolStripLabel _position = new ToolStripLabel();
         private readonly DataGridView _fields = new DataGridView
         {
-            Dock = DockStyle.Fill, AllowUserToAddRows = false, AllowUserToDeleteRows = false, RowHeadersVisible = false,
+            Name = "Fields", Dock = DockStyle.Fill, AllowUserToAddRows = false, AllowUserToDeleteRows = false, RowHeadersVisible = false,
             AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill, BackgroundColor = Color.White
         };
         private readonly DataGridView _history = new DataGridView { Dock = DockStyle.Fill, ReadOnly = true, AllowUserToAddRows = false, RowHeadersVisible = false, AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill, BackgroundColor = Color.White };
@@ -86,6 +86,8 @@ namespace Act.UI
                 var fd = (Act.Framework.Database.FieldDescriptor)r.Tag;
                 if (r.Cells[1].ReadOnly) continue;
                 object now = r.Cells[1].Value;
+                // The stage picked (the list gives its name) is kept by its ID.
+                if (r.Cells[1] is DataGridViewComboBoxCell pick) now = pick.Items.Cast<Act.Framework.Opportunities.Stage>().First(st => st.ToString() == Convert.ToString(now)).ID;
                 if (!Equals(Convert.ToString(now), Convert.ToString(_shown.Fields[fd]))) _shown.Fields[fd] = now;
             }
             _shown.Update();
@@ -109,7 +111,9 @@ namespace Act.UI
                 if (isLink && fd.ColumnName == "STAGEID") v = _app.ActFramework.StageManager.GetStage((Guid)v);
                 int i = _fields.Rows.Add(fd.DisplayName, v);
                 _fields.Rows[i].Tag = fd;
-                _fields.Rows[i].Cells[1].ReadOnly = fd.IsReadOnly || isLink;
+                // The stage is chosen from its process's stages.
+                if (v is Act.Framework.Opportunities.Stage stage) { var pick = new DataGridViewComboBoxCell(); pick.Items.AddRange(stage.Process.Stages); _fields.Rows[i].Cells[1] = pick; pick.Value = stage; }
+                _fields.Rows[i].Cells[1].ReadOnly = fd.IsReadOnly || isLink && !(v is Act.Framework.Opportunities.Stage);
             }
             var h = _app.ActFramework.Histories;
             var list = h.GetHistories(new[] { new Act.Shared.Collections.SortCriteria(h.GetFieldDescriptor("StartTime"), ListSortDirection.Descending) }, _shown, null, true);

@@ -134,10 +134,12 @@ namespace Norreren.SalesCloser.Tests
                 Ui.Pump();
             }
             Stage next = opportunity.Stage.Process.Stages.OrderBy(s => s.Number).First(s => s.Number > opportunity.Stage.Number);
+            // The next stage chosen in the opportunity's detail view, then its Save clicked.
+            DataGridView fields = (DataGridView)App.Controls.Find("Fields", true).Single(c => c.Visible);
             using (DialogCloser closer = new DialogCloser(App))
             {
-                opportunity.Stage = next;
-                opportunity.Update();
+                fields.Rows.Cast<DataGridViewRow>().Single(r => (string)r.Cells[0].Value == "Stage ID").Cells[1].Value = next.Name;
+                fields.Parent.Parent.Parent.Controls.OfType<ToolStrip>().Single().Items.Cast<ToolStripItem>().Single(i => i.Text == "Save").PerformClick();
                 Ui.Pump();
                 return string.Join("|", closer.Closed);
             }
