@@ -42,7 +42,7 @@ namespace Act.Framework.CustomEntities
 
         public CustomSubEntity() { }
 
-        /// <summary>Replaces the parents of one kind (those now linked are given); the other kinds stay.</summary>
+        /// <summary>Replaces the parents of one kind (ofKind: those linked now); the other kinds stay linked.</summary>
         private void SetParents(IEnumerable<MutableEntity> parents, IEnumerable<MutableEntity> ofKind)
         {
             List<Guid> ids = parents == null ? new List<Guid>() : parents.Select(p => p.ID).ToList();
