@@ -326,6 +326,31 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
+    Public Sub Job1_ActivityProperties_EveryTypeAndPriority_ListTheActivities()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   ' The Panel Wizard's properties step, every type and priority checked as it shows them, then OK.
+                                   Dim Component As New ActivityInfo With {.DateFrom = "1/1/2000", .DateTo = "1/1/2100"}
+                                   Using f As Form = Component.PropertiesForm
+                                       f.Show()
+                                       CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                   End Using
+                                   Assert.Equal(3, Panel(Component, New ACTUltraListControl).Data.Count)
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Job1_HistoryList_ShowsTheTypesName()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim p As TestACTPanel = Panel(New HistoryInfo With {.DateFrom = "1/1/2000", .DateTo = "1/1/2100"}, New ACTUltraListControl)
+                                   Dim Grid = CType(p.DisplayStyle.Controls.Find("grdData", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                                   Assert.All(Grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow),
+                                              Sub(r) Assert.Equal(CType(r.ListObject, Act.Framework.Histories.History).HistoryType.Name, r.Cells("$HistoryType").Text))
+                               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Job1_OpportunityProperties_OfferTheDateFields_AndTheListShowsTheOpportunity()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
