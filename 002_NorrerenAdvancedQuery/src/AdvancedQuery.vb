@@ -810,11 +810,11 @@ Public Class AdvancedQuery
 
   Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
     ' Validate query
+    ' Only a valid query closes the dialog with OK; otherwise it stays open.
     If QueryItems.IsQueryValid = False Then
-      ' Setting None cancels the close that btnOK's DialogResult.OK would otherwise cause, keeping
-      ' the dialog open.
-      Me.DialogResult = Windows.Forms.DialogResult.None
       MsgBox("Your query is invalid.  You must fix your query before attempting to click OK.")
+    Else
+      Me.DialogResult = Windows.Forms.DialogResult.OK
     End If
   End Sub
 

@@ -24,6 +24,8 @@ Public Class SelectGroup
     InitializeComponent()
     Me.GroupID = GroupID
     ' Add any initialization after the InitializeComponent() call.
+    ' OK closes the dialog once its Click has taken the group chosen.
+    btnOK.DialogResult = DialogResult.None
 
   End Sub
 
@@ -53,6 +55,7 @@ Public Class SelectGroup
       GroupName = DirectCast(lstGroups.SelectedItem, Group).GroupName
       GroupID = DirectCast(lstGroups.SelectedItem, Group).GroupID
     End If
+    DialogResult = DialogResult.OK
   End Sub
 
   Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click

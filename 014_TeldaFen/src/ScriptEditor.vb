@@ -12,6 +12,8 @@ Public Class ScriptEditor
 
         ' Add any initialization after the InitializeComponent() call.
         _MetadataManager = MetadataManager
+        ' OK closes the editor once its Click has compiled the script.
+        btnOK.DialogResult = DialogResult.None
 
     End Sub
 
@@ -173,9 +175,6 @@ Public Class ScriptEditor
                 Me.Script.SourceCode = oldCode
 
 
-                ' The base click handler has already run, so DialogResult is reset here to keep
-                ' the dialog open.
-                DialogResult = Windows.Forms.DialogResult.None
                 'Bail out of this sub, leaving the dialog open for the user to fix their code
                 Exit Sub
             Else
@@ -196,6 +195,7 @@ Public Class ScriptEditor
             ' The logon handler is called with Nothing for both sender and args.
             If MsgBox("The script has been changed.  Would you like to run the AfterLogon script to simulate restarting Act!?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then Me.MetadataManager.ScriptManager.ACTApp_Logon(Nothing, Nothing)
         End If
+        DialogResult = Windows.Forms.DialogResult.OK
 
     End Sub
 

@@ -47,6 +47,10 @@ Public Class SubEntityForm
         InitializeComponent()
 
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        ' OK and Cancel close the screen once their Click has run the close script (and OK the
+        ' field checks).
+        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.None
+        Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.None
 
         Me._MetadataManager = MetadataManager
         Me._CustomTable = CustomTable
@@ -956,7 +960,7 @@ Public Class SubEntityForm
 
             ' The form also closes when SubEntity is Nothing and for browse users, without saving
             ' anything.
-            If blnHasErrors = False Then Close()
+            If blnHasErrors = False Then Me.DialogResult = System.Windows.Forms.DialogResult.OK : Close()
 
         Catch ex As Exception
             ' Any error escaping the steps above is shown to the user instead of being logged.

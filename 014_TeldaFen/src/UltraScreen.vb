@@ -646,6 +646,8 @@ Public Class UltraScreen
 
     Friend Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
         'Save this record... change to an entity save later
+        ' The screen closes with OK at the end, unless the script or a field check keeps it open.
+        Dim Result As DialogResult = DialogResult.OK
         If EditMode = False Then
             ' The record is written before the script and validation run, so a close that is
             ' cancelled afterwards keeps this update.
@@ -660,7 +662,7 @@ Public Class UltraScreen
                         ScreenScript.OnBeforeClose(e1)
 
                         'If the script wants to cancel this, then don't close the screen
-                        If e1.Cancel Then Me.Form.DialogResult = DialogResult.None
+                        If e1.Cancel Then Result = DialogResult.None
                     Catch ex As Exception
                         Log.WriteToLog("There was an error running a script.", ex, Log.DiagnosticLevel.ErrorLog)
                     End Try
@@ -671,17 +673,17 @@ Public Class UltraScreen
                 ' True from ValidateMe marks an error. The message box appears once for each
                 ' failing control.
                 If designerControl1.ValidateMe() Then
-                    Me.Form.DialogResult = DialogResult.None
+                    Result = DialogResult.None
                     MsgBox("You cannot save this record until you fix all errors.  Look for the red circle next to fields.", MsgBoxStyle.Information, "Data Validation")
                 End If
             Next
         End If
 
-        ' In edit mode nothing above runs, so the button's own DialogResult closes the form
-        ' unsaved.
-        If Me.Form.DialogResult <> DialogResult.None Then
+        ' In edit mode nothing above runs, so the form closes unsaved.
+        If Result <> DialogResult.None Then
             CloseButtonClicked = True
             If ScreenScript IsNot Nothing Then ScreenScript.OnUnload()
+            Me.Form.DialogResult = Result
         End If
 
     End Sub
@@ -689,6 +691,7 @@ Public Class UltraScreen
     Public CloseButtonClicked As Boolean = False
     Friend Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         'Cancel this record... change to an entity save later
+        Dim Result As DialogResult = DialogResult.Cancel
         If EditMode = False Then
             ' Pending changes are discarded before the script is asked, even if the script then
             ' keeps the screen open.
@@ -703,7 +706,7 @@ Public Class UltraScreen
 
                         'If the script wants to cancel this, then don't close the screen
                         If e1.Cancel Then
-                            Me.Form.DialogResult = DialogResult.None
+                            Result = DialogResult.None
                         Else
                             'Call OnUnload to clean up scripts
                             ScreenScript.OnUnload()
@@ -716,8 +719,10 @@ Public Class UltraScreen
             End If
         End If
 
-        If Me.Form.DialogResult <> DialogResult.None Then
+        If Result <> DialogResult.None Then
             CloseButtonClicked = True
+            ' Called by the form's own close (no sender), the form's result stays as it is.
+            If sender IsNot Nothing Then Me.Form.DialogResult = Result
         End If
 
     End Sub

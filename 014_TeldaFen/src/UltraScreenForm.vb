@@ -100,13 +100,11 @@ Public Class UltraScreenForm
 
     End Sub
     ''' <summary>
-    ''' Any close other than through the screen's buttons or with OK runs the cancel handler (Mono
-    ''' closes the form as soon as the OK button sets its result, before the button's Click runs:
-    ''' the release of the list below then saves the record). The field chooser is disposed and the
-    ''' list references are released.
+    ''' Any close other than through the screen's close button runs the cancel handler. The field
+    ''' chooser is disposed and the list references are released.
     ''' </summary>
     Private Sub Form1_Close(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
-        If Not UltraScreen1.CloseButtonClicked AndAlso DialogResult <> DialogResult.OK Then UltraScreen1.btnCancel_Click(Nothing, Nothing)
+        If Not UltraScreen1.CloseButtonClicked Then UltraScreen1.btnCancel_Click(Nothing, Nothing)
         If Not _FieldChooser Is Nothing Then
             _FieldChooser.Close()
             _FieldChooser.Dispose()

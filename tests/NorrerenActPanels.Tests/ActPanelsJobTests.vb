@@ -116,6 +116,39 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
+    ''' <summary>The panel's query button: the panel's own preferences picture, clicked.</summary>
+    Private Shared Sub ClickPreferences(ByVal p As TestACTPanel)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p.Controls.Find("picPreferences", True)(0), {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub Job6_AdvancedQueryDialog_OKOnARowWithNoOperator_StaysOpenAndTheQueryIsNotTaken()
+        ActSetup.EnsureInstalled()
+        Dim Query As AdvancedQueryInfo = Nothing, Closed As Boolean = True, Asked As Boolean
+        ActSetup.RunOnUIThread(Sub()
+                                   Query = OneRowQuery(New ContactAdvancedQuery, "CONTACT", "City", "Manchester")
+                                   ClickPreferences(Panel(Query, New ACTUltraListControl))
+                               End Sub, 60,
+                               Function(f)
+                                   If Not TypeOf f Is Norreren.AdvancedQuery.AdvancedQuery Then Return False
+                                   If Asked Then Return True
+                                   Asked = True
+                                   Dim Dialog = CType(f, Norreren.AdvancedQuery.AdvancedQuery)
+                                   ' A second row, its operator not chosen.
+                                   Dialog.QueryItems.Add(New Norreren.QueryFramework.QueryItem With {.Field = Dialog.QueryItems(0).Field, .Table = Dialog.QueryItems(0).Table, .Value = "Leeds"})
+                                   Dim IsClosed As Boolean
+                                   AddHandler f.FormClosed, Sub() IsClosed = True
+                                   f.BeginInvoke(New Action(Sub()
+                                                                CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                                                Closed = IsClosed
+                                                                CType(f.Controls.Find("btnCancel", True)(0), Button).PerformClick()
+                                                            End Sub))
+                                   Return True
+                               End Function)
+        Assert.False(Closed)
+        Assert.Single(Query.QueryItems)
+    End Sub
+
     <Fact>
     Public Sub Job6_HistoryQuery_FindsTheHistoriesOfATypeByItsName()
         ActSetup.EnsureInstalled()
@@ -351,6 +384,25 @@ Public Class ActPanelsJobTests
         Finally
             Service.Stop()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub Job1_ContactsByGroup_TheGroupPickedInItsDialogIsListed()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim p As TestACTPanel = Panel(New ContactByGroupInfo, New ACTUltraListControl)
+                                   ClickPreferences(p)
+                                   p.RefreshPastLicenceCheck()
+                                   Assert.Equal(FirstGroup().ID.ToString, CType(p.Component, ContactByGroupInfo).GroupID)
+                                   Assert.Equal(FirstGroup().GetContacts(Nothing).Count, CType(p.DisplayStyle.Controls.Find("grdData", True)(0), DataGridView).Rows.Count)
+                               End Sub, 60,
+                               Function(f)
+                                   If Not TypeOf f Is SelectGroup Then Return False
+                                   Dim Groups = CType(f.Controls.Find("lstGroups", True)(0), ListBox)
+                                   Groups.SelectedIndex = Groups.FindStringExact(FirstGroup().Name)
+                                   CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                   Return True
+                               End Function)
     End Sub
 
     <Fact>

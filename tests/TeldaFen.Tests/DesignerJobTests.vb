@@ -106,6 +106,34 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>A script with an error, on the editor's OK: the editor stays open, listing the error.</summary>
+    <Fact>
+    Public Sub ScriptEditor_OKOnAScriptWithAnError_KeepsTheEditorOpenWithTheError()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim closed As Boolean = True, errors As Integer
+            s.OnDialog = Sub(d)
+                             If d.GetType() Is GetType(Form) Then d.Controls.OfType(Of TextBox)().First().Text = "Broken"
+                             If TypeOf d Is ScriptEditor Then
+                                 Dim isClosed As Boolean
+                                 AddHandler d.FormClosed, Sub() isClosed = True
+                                 Part(Of QWhale.Editor.TextSource.TextSource)(d, "TextSource1").Text &= vbLf & "Not Visual Basic"
+                                 Part(Of Button)(d, "btnOK").PerformClick()
+                                 closed = isClosed
+                                 errors = Part(Of ListView)(d, "ListView1").Items.Count
+                             End If
+                         End Sub
+            Using f As New Form, panel As New ManageScripts(m)
+                f.Controls.Add(panel)
+                f.Show()
+                Dim link = Part(Of LinkLabel)(panel, "lnkAddGlobalScript")
+                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+            End Using
+            Assert.False(closed)
+            Assert.NotEqual(0, errors)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Schema_ExportedAndAppliedToAnotherDatabase_CreatesItsTablesAndFields()
         Dim schema As String
@@ -209,6 +237,69 @@ Public Class DesignerJobTests
             Dim order = Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity))
             Assert.Equal(42D, CDec(orders.GetField("Amount").GetValue(order)))
             Assert.Equal(1, grid.Grid.Rows.Count)
+        End Using
+    End Sub
+
+    ''' <summary>A record screen whose script cancels the first OK: the screen stays open, and the next OK saves the value typed.</summary>
+    <Fact>
+    Public Sub TabGrid_RecordScreenStaysOpenWhenItsScriptCancelsTheClose()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Part(Of UltraScreen)(orders.DefaultScreen.UltraScreen, "UltraScreen1").Tabs(0).Sections(0)(0).AddField(orders.GetField("Amount"))
+            ' The screen's script, as its script button registers it and the editor's OK compiles it.
+            Dim script As New Scripting.Script(m) With {.TriggerEvent = Scripting.ScriptManager.Events.Ultra, .Screen = orders.DefaultScreen}
+            m.ScriptManager.AddScript(script)
+            script.SourceCode = script.SourceCode.Replace("ScriptUltraOnBeforeCloseEventArgs)", "ScriptUltraOnBeforeCloseEventArgs)" & vbLf & "Tries += 1 : e.Cancel = Tries = 1").Replace("End Class", "Private Tries As Integer" & vbLf & "End Class")
+            Assert.Empty(m.ScriptManager.CompileScripts().Errors)
+            s.App.ShowView("Contacts")
+            Dim grid = CType(AllOf(Of ACTTabPage)(s.App).Single().Controls(0), CSEDataGrid)
+            Dim stayed As Boolean
+            s.OnDialog = Sub(d)
+                             Dim closed As Boolean
+                             AddHandler d.FormClosed, Sub() closed = True
+                             Dim box As TextBox = AllOf(Of TextBox)(d).Single()
+                             box.Focus()
+                             box.Text = "42"
+                             Dim ok = Part(Of Button)(Part(Of UltraScreen)(d, "UltraScreen1"), "btnOK")
+                             ok.Focus()
+                             ok.PerformClick()
+                             stayed = Not closed
+                             ok.PerformClick()
+                         End Sub
+            Part(Of ToolStripButton)(grid, "btnAdd").PerformClick()
+            Assert.True(stayed)
+            Assert.Equal(42D, CDec(orders.GetField("Amount").GetValue(Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity)))))
+        End Using
+    End Sub
+
+    ''' <summary>The same through a classic record screen, made the table's default as the screen list's link does.</summary>
+    <Fact>
+    Public Sub TabGrid_ClassicRecordScreenStaysOpenWhenItsScriptCancelsTheClose()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim screen As Layout.Screen = m.LayoutManager.AddScreen("Classic")
+            screen.Table = orders
+            For Each r As Relationship In m.Relationships.Where(Function(x) x.ChildTable Is orders)
+                r.ScreenName = screen.Name
+            Next
+            Dim script As New Scripting.Script(m) With {.Screen = screen}
+            m.ScriptManager.AddScript(script)
+            script.SourceCode = script.SourceCode.Replace("ScriptOnBeforeCloseEventArgs)", "ScriptOnBeforeCloseEventArgs)" & vbLf & "Tries += 1 : e.Cancel = Tries = 1").Replace("End Class", "Private Tries As Integer" & vbLf & "End Class")
+            Assert.Empty(m.ScriptManager.CompileScripts().Errors)
+            s.App.ShowView("Contacts")
+            Dim stayed As Boolean
+            s.OnDialog = Sub(d)
+                             Dim closed As Boolean
+                             AddHandler d.FormClosed, Sub() closed = True
+                             Part(Of Button)(d, "btnOK").PerformClick()
+                             stayed = Not closed
+                             Part(Of Button)(d, "btnOK").PerformClick()
+                         End Sub
+            Part(Of ToolStripButton)(CType(AllOf(Of ACTTabPage)(s.App).Single().Controls(0), CSEDataGrid), "btnAdd").PerformClick()
+            Assert.True(stayed, String.Join(vbLf, s.Dialogs))
+            Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity))
         End Using
     End Sub
 

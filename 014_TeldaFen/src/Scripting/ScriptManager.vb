@@ -425,6 +425,9 @@ Namespace Scripting
         Public Sub DeleteDLLFiles()
             If IO.Directory.Exists(Globals.ScriptsFolder) Then
                 For Each Filename As String In IO.Directory.GetFiles(Globals.ScriptsFolder)
+                    ' A library already loaded stays, as Windows keeps it locked: under Mono its
+                    ' name would be reused and the next compile would get the loaded one back.
+                    If AppDomain.CurrentDomain.GetAssemblies().Any(Function(a) Not a.IsDynamic AndAlso String.Equals(IO.Path.GetFileName(a.Location), IO.Path.GetFileName(Filename), StringComparison.OrdinalIgnoreCase)) Then Continue For
                     Try
                         IO.File.Delete(Filename)
                     Catch
