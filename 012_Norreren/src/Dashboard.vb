@@ -53,15 +53,16 @@ Public Class Dashboard
                 ' Global settings must be read before LoadSaveList, because they set
                 ' Globals.SavesFolder, which the list is built from.
                 Me.DeserializeGlobalSettings()
-                LoadSaveList()
-                ' The Alerts button appears only when the alerts application is installed.
-                btnAlerts.Visible = Globals.IsAlertsInstalled
                 'Start another dash if a startup dash has been requested
                 If Globals.Args IsNot Nothing Then
                     ' This runs after DeserializeGlobalSettings, so a StartupDash given on the
-                    ' command line replaces the saved one.
+                    ' command line replaces the saved one, and before LoadSaveList, whose
+                    ' CreateGraphics can raise Load (under Mono), which opens the startup dash.
                     If Globals.Args.ContainsKey("StartupDash") Then StartupDash = Globals.Args("StartupDash")
                 End If
+                LoadSaveList()
+                ' The Alerts button appears only when the alerts application is installed.
+                btnAlerts.Visible = Globals.IsAlertsInstalled
                 ToolTip1.SetToolTip(picSelectColors, "Select the titlebar colors for your dashboard.")
 
                 Try

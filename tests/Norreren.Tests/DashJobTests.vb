@@ -65,6 +65,25 @@ Public Class DashJobTests
                                End Sub)
     End Sub
 
+    ''' <summary>/d opens its dashboard also when the saves folder holds the one opened last.</summary>
+    <Fact>
+    Public Sub Job2_DashboardNamedAtStart_OpensInsteadOfTheLastOne()
+        Dim DashFile As String = SaveSalesDash(New ACTUltraListControl)
+        Dim Last As String = Path.Combine(Globals.SavesFolder, "Last.dash")
+        File.WriteAllText(Last, File.ReadAllText(DashFile).Replace("Regional sales", "Last week"))
+        Try
+            ' As a session that opened it last leaves the settings.
+            ActSetup.RunOnUIThread(Sub()
+                                       Using f As New Form1
+                                           DashSetup.Dash(f).LastOpenedDash = Last
+                                       End Using
+                                   End Sub)
+            Assert.Equal("Regional sales", ProgramRun.Start({"/d" & DashFile})("ReportTitle"))
+        Finally
+            File.Delete(Last)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Job2_DashboardOpenedThroughTheDialog_IsTheOneSaveWritesTo()
         Dim DashFile As String = SaveSalesDash(New ACTUltraListControl)
