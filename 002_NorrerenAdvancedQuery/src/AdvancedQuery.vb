@@ -754,6 +754,8 @@ Public Class AdvancedQuery
 			System.Threading.Thread.Sleep(100)
 			Application.DoEvents()
 		Loop While Me.ShowUpdatingForm
+		' Closed here: Windows drops a thread's windows when it ends, Mono keeps them.
+		frmUpdating.Close()
 
 	End Sub
 

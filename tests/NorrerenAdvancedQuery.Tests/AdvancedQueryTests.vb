@@ -84,6 +84,13 @@ Public Class AdvancedQueryTests
 
             Dim rows As DataTable = CType(results.DataSource, DataTable)
             Assert.Equal({"Olav Lie", "Zoe Quinn"}, rows.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("CONTACT"))).OrderBy(Function(n) n))
+
+            ' The "Retrieving data" window shown during the read goes with it.
+            until = Now.AddSeconds(5)
+            Do While Application.OpenForms.OfType(Of Norreren.AdvancedQuery.Updating).Any() AndAlso Now < until
+                Threading.Thread.Sleep(50)
+            Loop
+            Assert.Empty(Application.OpenForms.OfType(Of Norreren.AdvancedQuery.Updating))
         End Using
     End Sub
 
