@@ -70,14 +70,14 @@ Public Class DashJobTests
     Public Sub Job2_DashboardNamedAtStart_OpensInsteadOfTheLastOne()
         Dim DashFile As String = SaveSalesDash(New ACTUltraListControl)
         Dim Last As String = Path.Combine(Globals.SavesFolder, "Last.dash")
+        ' As a session that opened it last leaves the settings.
+        ActSetup.RunOnUIThread(Sub()
+                                   Using f As New Form1
+                                       DashSetup.Dash(f).LastOpenedDash = Last
+                                   End Using
+                               End Sub)
         File.WriteAllText(Last, File.ReadAllText(DashFile).Replace("Regional sales", "Last week"))
         Try
-            ' As a session that opened it last leaves the settings.
-            ActSetup.RunOnUIThread(Sub()
-                                       Using f As New Form1
-                                           DashSetup.Dash(f).LastOpenedDash = Last
-                                       End Using
-                                   End Sub)
             Assert.Equal("Regional sales", ProgramRun.Start({"/d" & DashFile})("ReportTitle"))
         Finally
             File.Delete(Last)
