@@ -323,8 +323,16 @@ Public Class ActPanelsJobTests
         Dim Folder As String = IO.Path.Combine(ActSetup.Root, "Reports")
         Dim Service As Global.ReportService.ReportUploaderService = ActSetup.StartReportService(Folder, "Sales")
         Try
-            ' The dialog is answered once its checks are complete: a title, Upload, then closed.
-            Dim Upload As Integer = 0
+            ' Pool threads on which a control was made (a panel's error box, say) keep, under Mono, the
+            ' WinForms SynchronizationContext that posts to the UI thread.
+            Dim MakeControl As New Action(Sub()
+                                              Call New Control().Dispose()
+                                              Threading.Thread.Sleep(30)
+                                          End Sub)
+            For Each r As IAsyncResult In Enumerable.Range(1, 40).Select(Function(i) MakeControl.BeginInvoke(Nothing, Nothing)).ToList()
+                MakeControl.EndInvoke(r)
+            Next
+            ' The dialog is answered once its checks are complete: a title, Upload, then closed; three times.
             ActSetup.RunOnUIThread(Sub()
                                        ' View > "Norreren Dash" opens the Dash in Act!.
                                        Dim View = ActSetup.App.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&View")
@@ -332,22 +340,25 @@ Public Class ActPanelsJobTests
                                        Dim Dash = CType(Norreren.ActPanels.Globals.DashboardForm.Controls.Find("Dashboard1", True)(0), Dashboard)
                                        CType(Dash.Controls.Find("DashboardGrid", True)(0), DashboardGrid).CellPanel(0, 0) = Panel(New CompanyInfo, New ACTUltraListControl)
                                        ' The upload button, past the edition check that hides it.
-                                       GetType(Dashboard).GetMethod("btnI1_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Dash, {Nothing, EventArgs.Empty})
+                                       For i As Integer = 1 To 3
+                                           GetType(Dashboard).GetMethod("btnI1_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Dash, {Nothing, EventArgs.Empty})
+                                       Next
                                    End Sub, 60,
                                    Function(f)
-                                       If Not TypeOf f Is ReportServicesOptions OrElse Upload = 2 Then Return False
-                                       If Upload = 0 AndAlso f.Controls.Find("lblStatus", True)(0).Text.EndsWith("Complete") Then
-                                           Upload = 1
+                                       If Not TypeOf f Is ReportServicesOptions OrElse Equals(f.Tag, 2) Then Return False
+                                       If f.Tag Is Nothing AndAlso f.Controls.Find("lblStatus", True)(0).Text.EndsWith("Complete") Then
+                                           f.Tag = 1
                                            f.Controls.Find("txtTitle", True)(0).Text = "Customers"
                                            f.BeginInvoke(New Action(Sub()
                                                                         CType(f.Controls.Find("btnUpload", True)(0), Button).PerformClick()
-                                                                        Upload = 2
+                                                                        f.Tag = 2
                                                                     End Sub))
                                        End If
                                        Return True
                                    End Function)
-            Dim Html As String = IO.File.ReadAllText(IO.Directory.GetFiles(Folder, "report.html", IO.SearchOption.AllDirectories).Single())
-            Assert.Contains(ActSetup.Framework.Companies.GetCompanies(Nothing)(0).Name, Html)
+            Dim Reports As String() = IO.Directory.GetFiles(Folder, "report.html", IO.SearchOption.AllDirectories)
+            Assert.Equal(3, Reports.Length)
+            Assert.Contains(ActSetup.Framework.Companies.GetCompanies(Nothing)(0).Name, IO.File.ReadAllText(Reports(0)))
         Finally
             Service.Stop()
         End Try

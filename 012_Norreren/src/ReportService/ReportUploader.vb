@@ -93,6 +93,20 @@ Namespace ReportService
         End Property
         
         ''' <summary>
+        ''' Every blocking call waits here, pumping the calling thread's messages. Under Mono a pool
+        ''' thread on which a control was once made keeps the WinForms SynchronizationContext, and
+        ''' HttpWebRequest's awaits on such a thread post the rest of the request to the UI thread,
+        ''' which would otherwise wait here for it until the request times out.
+        ''' </summary>
+        Protected Overrides Function GetWebResponse(ByVal request As System.Net.WebRequest) As System.Net.WebResponse
+            Dim Result As IAsyncResult = request.BeginGetResponse(Nothing, Nothing)
+            Do Until Result.AsyncWaitHandle.WaitOne(10)
+                System.Windows.Forms.Application.DoEvents()
+            Loop
+            Return MyBase.GetWebResponse(request, Result)
+        End Function
+        
+        ''' <summary>
         ''' Any assignment, even of the current value, marks the choice as explicit, so the Url
         ''' setter stops overriding it.
         ''' </summary>
