@@ -426,8 +426,10 @@ Public Class ActPanelsJobTests
         Dim Folder As String = IO.Path.Combine(ActSetup.Root, "Reports")
         Dim Service As Global.ReportService.ReportUploaderService = ActSetup.StartReportService(Folder, "Sales")
         Try
-            ' Pool threads on which a control was made (a panel's error box, say) keep, under Mono, the
-            ' WinForms SynchronizationContext that posts to the UI thread.
+            ' A licensed Dash refreshes its panels on pool threads, where a failed refresh shows its
+            ' error box (BasePanel.StartRefreshData); under Mono such a thread keeps the WinForms
+            ' SynchronizationContext that posts to the UI thread. The licence stops those refreshes
+            ' here and an error box fails a test, so the threads make the controls the boxes would.
             Dim MakeControl As New Action(Sub()
                                               Call New Control().Dispose()
                                               Threading.Thread.Sleep(30)
