@@ -47,6 +47,7 @@ public class FormTests
         await Enter(form, "discount", "5");
 
         Assert.Equal("Widget", await Value(form, "name", "Widget"));
+        Assert.Equal("W-1", await Value(form, "itemNumber", "W-1"));
         Assert.Equal("15.00", await Value(form, "adjustedPrice", "15.00"));
         Assert.Equal("45.00", await Value(form, "total", "45.00"));
         Assert.True(form.IsChanged);
