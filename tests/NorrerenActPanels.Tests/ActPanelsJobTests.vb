@@ -61,15 +61,19 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
+    ''' <summary>View > "Norreren Dash" clicked, which opens the Dash in Act!; its dashboard.</summary>
+    Private Shared Function OpenDashFromView() As Dashboard
+        Dim View = ActSetup.App.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&View")
+        View.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Norreren Dash").PerformClick()
+        Return CType(Norreren.ActPanels.Globals.DashboardForm.Controls.Find("Dashboard1", True)(0), Dashboard)
+    End Function
+
     <Fact>
     Public Sub Job5_ViewNorrerenDash_OpenedTwiceInOneSession_SetsTheDashsSettingsAgain()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
-                                   Dim View = ActSetup.App.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&View")
-                                   For i As Integer = 1 To 2
-                                       View.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Norreren Dash").PerformClick()
-                                   Next
-                                   Dim Dash = CType(Norreren.ActPanels.Globals.DashboardForm.Controls.Find("Dashboard1", True)(0), Dashboard)
+                                   OpenDashFromView()
+                                   Dim Dash As Dashboard = OpenDashFromView()
                                    Assert.Equal(ActSetup.Framework.CurrentDatabase, Dash.CustomGlobalSettings("DatabaseName"))
                                End Sub)
     End Sub
@@ -439,10 +443,7 @@ Public Class ActPanelsJobTests
             Next
             ' The dialog is answered once its checks are complete: a title, Upload, then closed; three times.
             ActSetup.RunOnUIThread(Sub()
-                                       ' View > "Norreren Dash" opens the Dash in Act!.
-                                       Dim View = ActSetup.App.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&View")
-                                       View.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Norreren Dash").PerformClick()
-                                       Dim Dash = CType(Norreren.ActPanels.Globals.DashboardForm.Controls.Find("Dashboard1", True)(0), Dashboard)
+                                       Dim Dash As Dashboard = OpenDashFromView()
                                        CType(Dash.Controls.Find("DashboardGrid", True)(0), DashboardGrid).CellPanel(0, 0) = Panel(New CompanyInfo, New ACTUltraListControl)
                                        ' The upload button, past the edition check that hides it.
                                        For i As Integer = 1 To 3

@@ -77,9 +77,7 @@ namespace Norreren.SalesCloser.Tests
             Assert.Equal(new[] { "Send the quote", "Show the demo" }, ShownTitles());
             Assert.Equal(2, SavedSteps().Count);
 
-            grid.CurrentCell = grid.Rows[0].Cells[0];
-            grid.Rows[0].Cells[0].Value = true;
-            Ui.Pump();
+            TickFirstStep();
 
             SalesCloserSubEntity saved = SavedSteps().Cast<SalesCloserSubEntity>().Single(s => (string)s.Fields["STEP_TITLE"] == "Send the quote");
             Assert.Equal(true, saved.Fields["IS_STEP_COMPLETED"]);
@@ -110,9 +108,7 @@ namespace Norreren.SalesCloser.Tests
         public void TheFilterShowsCompletedIncompleteOrStepsWithFiles()
         {
             ShowTab();
-            grid.CurrentCell = grid.Rows[0].Cells[0];
-            grid.Rows[0].Cells[0].Value = true;
-            Ui.Pump();
+            TickFirstStep();
             ToolStripComboBox filter = Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter");
 
             filter.SelectedIndex = 1;
@@ -129,9 +125,7 @@ namespace Norreren.SalesCloser.Tests
         public void TheFilterLeavesTheStepRecordsAsTheyAre()
         {
             ShowTab(new SMStep { ID = "s3", StepTitle = "Call back", StepOrderNumber = 2 });
-            grid.CurrentCell = grid.Rows[0].Cells[0];
-            grid.Rows[0].Cells[0].Value = true;
-            Ui.Pump();
+            TickFirstStep();
             ToolStripComboBox filter = Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter");
             grid.CurrentCell = grid.Rows[1].Cells[2];
             filter.SelectedIndex = 2;
@@ -145,21 +139,22 @@ namespace Norreren.SalesCloser.Tests
         public void InAFilteredViewARowsFilesAreItsOwnStepsFiles()
         {
             ShowTab();
-            grid.CurrentCell = grid.Rows[0].Cells[0];
-            grid.Rows[0].Cells[0].Value = true;
-            Ui.Pump();
+            TickFirstStep();
             Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter").SelectedIndex = 2;
             Assert.StartsWith("OpenAssetForm", ClickCell(0, "ASSETS"));
         }
 
+        /// <summary>The first row's step ticked as done in the grid.</summary>
+        void TickFirstStep()
+        {
+            grid.CurrentCell = grid.Rows[0].Cells[0];
+            grid.Rows[0].Cells[0].Value = true;
+            Ui.Pump();
+        }
+
         string MoveToNextStage(bool completeRequiredStep)
         {
-            if (completeRequiredStep)
-            {
-                grid.CurrentCell = grid.Rows[0].Cells[0];
-                grid.Rows[0].Cells[0].Value = true;
-                Ui.Pump();
-            }
+            if (completeRequiredStep) TickFirstStep();
             Stage next = opportunity.Stage.Process.Stages.OrderBy(s => s.Number).First(s => s.Number > opportunity.Stage.Number);
             // The next stage chosen in the opportunity's detail view, then its Save clicked.
             DataGridView fields = (DataGridView)App.Controls.Find("Fields", true).Single(c => c.Visible);

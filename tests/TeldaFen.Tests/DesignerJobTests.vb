@@ -91,12 +91,7 @@ Public Class DesignerJobTests
                                  Part(Of Button)(d, "btnOK").PerformClick()
                              End If
                          End Sub
-            Using f As New Form, panel As New ManageScripts(m)
-                f.Controls.Add(panel)
-                f.Show()
-                Dim link = Part(Of LinkLabel)(panel, "lnkAddGlobalScript")
-                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
-            End Using
+            AddGlobalScript(m)
             ' The script's name asked, the editor, then whether to run the logon script.
             Assert.True(s.Dialogs.Count = 3, String.Join(vbLf, s.Dialogs))
             Dim contacts = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).ToList()
@@ -123,12 +118,7 @@ Public Class DesignerJobTests
                                  errors = Part(Of ListView)(d, "ListView1").Items.Count
                              End If
                          End Sub
-            Using f As New Form, panel As New ManageScripts(m)
-                f.Controls.Add(panel)
-                f.Show()
-                Dim link = Part(Of LinkLabel)(panel, "lnkAddGlobalScript")
-                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
-            End Using
+            AddGlobalScript(m)
             Assert.False(closed)
             Assert.NotEqual(0, errors)
         End Using
@@ -222,7 +212,7 @@ Public Class DesignerJobTests
             ' The Amount field on the table's tabbed screen, as the screen designer places it.
             Part(Of UltraScreen)(orders.DefaultScreen.UltraScreen, "UltraScreen1").Tabs(0).Sections(0)(0).AddField(orders.GetField("Amount"))
             s.App.ShowView("Contacts")
-            Dim grid = CType(AllOf(Of ACTTabPage)(s.App).Single().Controls(0), CSEDataGrid)
+            Dim grid = ContactTabGrid(s)
             ' On the screen the Add button opens: the amount typed, then OK clicked.
             s.OnDialog = Sub(d)
                              Dim box As TextBox = AllOf(Of TextBox)(d).Single()
@@ -250,10 +240,10 @@ Public Class DesignerJobTests
             ' The screen's script, as its script button registers it and the editor's OK compiles it.
             Dim script As New Scripting.Script(m) With {.TriggerEvent = Scripting.ScriptManager.Events.Ultra, .Screen = orders.DefaultScreen}
             m.ScriptManager.AddScript(script)
-            script.SourceCode = script.SourceCode.Replace("ScriptUltraOnBeforeCloseEventArgs)", "ScriptUltraOnBeforeCloseEventArgs)" & vbLf & "Tries += 1 : e.Cancel = Tries = 1").Replace("End Class", "Private Tries As Integer" & vbLf & "End Class")
+            CancelTheFirstClose(script, "ScriptUltraOnBeforeCloseEventArgs")
             Assert.Empty(m.ScriptManager.CompileScripts().Errors)
             s.App.ShowView("Contacts")
-            Dim grid = CType(AllOf(Of ACTTabPage)(s.App).Single().Controls(0), CSEDataGrid)
+            Dim grid = ContactTabGrid(s)
             Dim stayed As Boolean
             s.OnDialog = Sub(d)
                              Dim closed As Boolean
@@ -286,7 +276,7 @@ Public Class DesignerJobTests
             Next
             Dim script As New Scripting.Script(m) With {.Screen = screen}
             m.ScriptManager.AddScript(script)
-            script.SourceCode = script.SourceCode.Replace("ScriptOnBeforeCloseEventArgs)", "ScriptOnBeforeCloseEventArgs)" & vbLf & "Tries += 1 : e.Cancel = Tries = 1").Replace("End Class", "Private Tries As Integer" & vbLf & "End Class")
+            CancelTheFirstClose(script, "ScriptOnBeforeCloseEventArgs")
             Assert.Empty(m.ScriptManager.CompileScripts().Errors)
             s.App.ShowView("Contacts")
             Dim stayed As Boolean
@@ -297,7 +287,7 @@ Public Class DesignerJobTests
                              stayed = Not closed
                              Part(Of Button)(d, "btnOK").PerformClick()
                          End Sub
-            Part(Of ToolStripButton)(CType(AllOf(Of ACTTabPage)(s.App).Single().Controls(0), CSEDataGrid), "btnAdd").PerformClick()
+            Part(Of ToolStripButton)(ContactTabGrid(s), "btnAdd").PerformClick()
             Assert.True(stayed, String.Join(vbLf, s.Dialogs))
             Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity))
         End Using
@@ -312,7 +302,7 @@ Public Class DesignerJobTests
             Dim anna = m.ActFwk.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).First(Function(c) c.FullName = "Anna Berg")
             s.App.ShowView("Contacts")
             s.App.UIContactManager.SetCurrentContact(anna)
-            Dim grid = CType(AllOf(Of ACTTabPage)(s.App).Single().Controls(0), CSEDataGrid)
+            Dim grid = ContactTabGrid(s)
             s.OnDialog = Sub(d) Part(Of Button)(Part(Of UltraScreen)(d, "UltraScreen1"), "btnOK").PerformClick()
             Part(Of ToolStripButton)(grid, "btnAdd").PerformClick()
             Dim order = Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity))
@@ -397,6 +387,27 @@ Public Class DesignerJobTests
             Assert.Equal(1, Part(Of CSEDataGrid)(list, "grdList").Grid.Rows.Count)
         End Using
     End Sub
+
+    ''' <summary>The Add link of the scripts panel: the new script is named in the box the panel asks, then opened in the editor.</summary>
+    Private Shared Sub AddGlobalScript(ByVal m As MetaDataManager)
+        Using f As New Form, panel As New ManageScripts(m)
+            f.Controls.Add(panel)
+            f.Show()
+            Application.DoEvents()
+            Dim link = Part(Of LinkLabel)(panel, "lnkAddGlobalScript")
+            GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+        End Using
+    End Sub
+
+    ''' <summary>A screen script's source, made to cancel the first close it is asked about (its handler takes Args).</summary>
+    Private Shared Sub CancelTheFirstClose(ByVal script As Scripting.Script, ByVal Args As String)
+        script.SourceCode = script.SourceCode.Replace(Args & ")", Args & ")" & vbLf & "Tries += 1 : e.Cancel = Tries = 1").Replace("End Class", "Private Tries As Integer" & vbLf & "End Class")
+    End Sub
+
+    ''' <summary>The grid of the one table tab on the contact's detail view.</summary>
+    Private Shared Function ContactTabGrid(ByVal s As DesignerSetup) As CSEDataGrid
+        Return CType(AllOf(Of ACTTabPage)(s.App).Single().Controls(0), CSEDataGrid)
+    End Function
 
     ''' <summary>The controls of a kind in a window, at any depth.</summary>
     Friend Shared Function AllOf(Of T As Control)(ByVal c As Control) As IEnumerable(Of T)
@@ -671,14 +682,7 @@ Public Class DesignerJobTests
                                  Part(Of Button)(d, "btnCancel").PerformClick()
                              End If
                          End Sub
-            Using f As New Form, panel As New ManageScripts(m)
-                f.Controls.Add(panel)
-                f.Show()
-                Application.DoEvents()
-                ' The new script is named in the box the panel asks, then opened in the editor.
-                Dim link = Part(Of LinkLabel)(panel, "lnkAddGlobalScript")
-                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
-            End Using
+            AddGlobalScript(m)
             Assert.Contains("Inherits ACTScriptBaseClass", source)
             Assert.Contains("Orders", tables)
             ' The panel opened again lists the script; a double click opens it in the editor.
