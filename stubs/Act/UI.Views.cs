@@ -36,9 +36,9 @@ namespace Act.UI
             switch (kind)
             {
                 case "Contacts": return new ContactDetailView { Name = "ContactDetailView", Kind = typeof(Act.Framework.Contacts.Contact), Title = "Contact Detail", LayoutKind = LayoutType.Contact };
-                case "Companies": return new CompanyDetailView { Kind = typeof(Act.Framework.Companies.Company), Title = "Company Detail", LayoutKind = LayoutType.Company };
-                case "Groups": return new GroupDetailView { Kind = typeof(Act.Framework.Groups.Group), Title = "Group Detail", LayoutKind = LayoutType.Group };
-                default: return new OpportunityDetailView { Kind = typeof(Act.Framework.Opportunities.Opportunity), Title = "Opportunity Detail", LayoutKind = LayoutType.Opportunity };
+                case "Companies": return new CompanyDetailView { Name = "CompanyDetailView", Kind = typeof(Act.Framework.Companies.Company), Title = "Company Detail", LayoutKind = LayoutType.Company };
+                case "Groups": return new GroupDetailView { Name = "GroupDetailView", Kind = typeof(Act.Framework.Groups.Group), Title = "Group Detail", LayoutKind = LayoutType.Group };
+                default: return new OpportunityDetailView { Name = "OpportunityDetailView", Kind = typeof(Act.Framework.Opportunities.Opportunity), Title = "Opportunity Detail", LayoutKind = LayoutType.Opportunity };
             }
         }
 

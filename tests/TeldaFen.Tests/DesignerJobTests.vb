@@ -339,6 +339,30 @@ Public Class DesignerJobTests
     End Sub
 
     <Fact>
+    Public Sub DetailViewTab_ListsTheRecordsOfTheCurrentCompanyGroupAndOpportunity()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            ' Linked to all four kinds with a tab on each, as the Table Wizard makes a table by default; one order of the first company, group and opportunity.
+            Dim orders As CustomTable = CreateOrders(m, ParentEntity.Contact Or ParentEntity.Company Or ParentEntity.Group Or ParentEntity.Opportunity)
+            orders.ShowCompanyTab = True : orders.ShowGroupTab = True : orders.ShowOpportunityTab = True
+            Dim fw = m.ActFwk
+            Dim order As CustomSubEntity = orders.CreateRow()
+            order.SetCompanies(fw.Companies.GetCompanyAsCompanyList(CType(fw.Companies.GetCompanies(Nothing)(0), Act.Framework.Companies.Company)))
+            order.SetGroups(fw.Groups.GetGroupAsGroupList(CType(fw.Groups.GetGroups(Nothing)(0), Act.Framework.Groups.Group)))
+            order.SetOpportunities(fw.Opportunities.GetOpportunityAsOpportunityList(CType(fw.Opportunities.GetOpportunities(Nothing)(0), Act.Framework.Opportunities.Opportunity)))
+            order.Update()
+
+            ' Each view chosen in the nav bar shows the table's tab with the order of its first record.
+            For Each view In {"Companies", "Groups", "Opportunities"}
+                s.App.ShowView(view)
+                Dim tab As ACTTabPage = AllOf(Of ACTTabPage)(CType(s.App.CurrentView, Control)).Single()
+                Assert.Equal(1, CType(tab.Controls(0), CSEDataGrid).Grid.Rows.Count)
+            Next
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TabGrid_ContactLink_ShowsThatContactInTheViewAlreadyShown()
         Using s As New DesignerSetup
             Dim m As MetaDataManager = s.Start()
