@@ -63,7 +63,7 @@ namespace Act.UI
 
         private IList List { get { return _app == null ? null : (IList)typeof(ActApplication).GetMethod("CurrentList", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).MakeGenericMethod(Kind).Invoke(_app, null); } }
 
-        private MutableEntity CurrentRecord
+        internal MutableEntity CurrentRecord
         {
             get { return (MutableEntity)typeof(ActApplication).GetMethod("Current", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).MakeGenericMethod(Kind).Invoke(_app, null); }
         }

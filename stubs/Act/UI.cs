@@ -313,7 +313,12 @@ namespace Act.UI
             _shown = p;
             RebuildBars();
             p.View.OnViewActivate();
-            if (p.View is DetailView dv && ActFramework != null && ActFramework.IsLoggedOn) dv.LoadLayout();
+            if (p.View is DetailView dv && ActFramework != null && ActFramework.IsLoggedOn)
+            {
+                dv.LoadLayout();
+                // The record the view first shows becomes current as any later one does, with its events.
+                if (!_current.ContainsKey(dv.Kind) && dv.CurrentRecord != null) SetCurrent(dv.CurrentRecord, dv.Kind);
+            }
             CurrentViewChanged?.Invoke(this, EventArgs.Empty);
             ViewLoaded?.Invoke(this, new ViewEventArgs(p.View, p.Name));
         }

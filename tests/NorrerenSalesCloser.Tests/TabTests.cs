@@ -17,9 +17,11 @@ namespace Norreren.SalesCloser.Tests
 
         /// <summary>
         /// The opportunity's process is in the settings; its stage gets a required step, an optional one with a file and any more given; then the
-        /// opportunity view is shown and its toolbar's SalesCloser button clicked.
+        /// opportunity view is shown and (unless told not to) its toolbar's SalesCloser button clicked.
         /// </summary>
-        void ShowTab(params SMStep[] moreSteps)
+        void ShowTab(params SMStep[] moreSteps) { ShowTab(true, moreSteps); }
+
+        void ShowTab(bool clickSalesCloser, params SMStep[] moreSteps)
         {
             using (LogOn(DialogResult.Yes)) { }
             opportunity = App.ApplicationState.CurrentOpportunity;
@@ -42,7 +44,7 @@ namespace Norreren.SalesCloser.Tests
 
             App.Show();
             App.ShowView("Opportunities");
-            Ui.Field<FlowLayoutPanel>(App, "_toolbars").Controls.OfType<ToolStrip>().SelectMany(t => t.Items.Cast<ToolStripItem>())
+            if (clickSalesCloser) Ui.Field<FlowLayoutPanel>(App, "_toolbars").Controls.OfType<ToolStrip>().SelectMany(t => t.Items.Cast<ToolStripItem>())
                 .First(i => i.Text == "SalesCloser").PerformClick();
             Ui.Pump();
             tab = Ui.Field<CustomSubEntityTabControl>(Plugin, "tabControl");
@@ -180,6 +182,15 @@ namespace Norreren.SalesCloser.Tests
             string shown = MoveToNextStage(false);
             Assert.Contains("Not all required SalesCloser steps are completed", shown);
             Assert.EndsWith("SalesCloser: This stage was updated without the required steps completed.", LatestStageHistory());
+        }
+
+        [Fact]
+        public void MovingTheFirstOpportunityShownOnBringsItsTabToTheFront()
+        {
+            ShowTab(false);
+            TabPage page = Ui.Field<TabPage>(Plugin, "page");
+            MoveToNextStage(false);
+            Assert.Same(page, ((TabControl)page.Parent).SelectedTab);
         }
 
         [Fact]
