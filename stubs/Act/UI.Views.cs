@@ -47,6 +47,8 @@ namespace Act.UI
             _fields.Columns.Add("Field", "Field");
             _fields.Columns.Add("Value", "Value");
             _fields.Columns[0].ReadOnly = true;
+            // A list (the stage's) opens on the value chosen.
+            _fields.EditingControlShowing += (s, e) => { if (e.Control is ComboBox list) list.SelectedIndex = list.FindStringExact(Convert.ToString(_fields.CurrentCell.Value)); };
             var split = new SplitContainer { Name = "PanelDetail", Dock = DockStyle.Fill, Orientation = Orientation.Horizontal, SplitterDistance = 250 };
             split.Panel1.Controls.Add(_fields);
             split.Panel2.Controls.Add(Tabs);

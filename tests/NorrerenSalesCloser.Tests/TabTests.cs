@@ -158,11 +158,16 @@ namespace Norreren.SalesCloser.Tests
         {
             if (completeRequiredStep) TickFirstStep();
             Stage next = opportunity.Stage.Process.Stages.OrderBy(s => s.Number).First(s => s.Number > opportunity.Stage.Number);
-            // The next stage chosen in the opportunity's detail view, then its Save clicked.
+            return SaveStage(cell => cell.Value = next.Name);
+        }
+
+        /// <summary>The Stage ID of the opportunity's detail view chosen as told, then its Save clicked; returns the windows shown.</summary>
+        string SaveStage(Action<DataGridViewCell> choose)
+        {
             DataGridView fields = (DataGridView)App.Controls.Find("Fields", true).Single(c => c.Visible);
             using (DialogCloser closer = new DialogCloser(App))
             {
-                fields.Rows.Cast<DataGridViewRow>().Single(r => (string)r.Cells[0].Value == "Stage ID").Cells[1].Value = next.Name;
+                choose(fields.Rows.Cast<DataGridViewRow>().Single(r => (string)r.Cells[0].Value == "Stage ID").Cells[1]);
                 fields.Parent.Parent.Parent.Controls.OfType<ToolStrip>().Single().Items.Cast<ToolStripItem>().Single(i => i.Text == "Save").PerformClick();
                 Ui.Pump();
                 return string.Join("|", closer.Closed);
@@ -182,6 +187,25 @@ namespace Norreren.SalesCloser.Tests
             string shown = MoveToNextStage(false);
             Assert.Contains("Not all required SalesCloser steps are completed", shown);
             Assert.EndsWith("SalesCloser: This stage was updated without the required steps completed.", LatestStageHistory());
+        }
+
+        [Fact]
+        public void TheStageListOpensOnTheStageAndSavingWithoutAPickKeepsIt()
+        {
+            ShowTab(false);
+            Guid stage = opportunity.Stage.ID;
+            string opened = null;
+            SaveStage(cell =>
+            {
+                cell.DataGridView.CurrentCell = cell;
+                cell.DataGridView.BeginEdit(true);
+                ComboBox list = (ComboBox)cell.DataGridView.EditingControl;
+                list.DroppedDown = true;
+                opened = list.Text;
+                list.DroppedDown = false;
+            });
+            Assert.Equal(opportunity.Stage.Name, opened);
+            Assert.Equal(stage, opportunity.Stage.ID);
         }
 
         [Fact]
