@@ -208,6 +208,37 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
+    Public Sub Job6_ContactsWithActivities_DateOperators_FindTheContactsTheyName()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   ' Calls with two contacts, two days ago and in three days.
+                                   Dim Activities = ActSetup.Framework.Activities
+                                   Dim Contacts = ActSetup.Framework.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).Take(2).ToList()
+                                   Dim Made = {Date.Now.AddDays(-2), Date.Now.AddDays(3)}.Select(Function(d, i)
+                                                                                                    Dim a = Activities.CreateActivity(Activities.GetActivityType("Call"), d, d.AddMinutes(30), ActSetup.Framework.CurrentUser.ID)
+                                                                                                    a.ActivityContacts.Add(Contacts(i))
+                                                                                                    a.Update()
+                                                                                                    Return a
+                                                                                                End Function).ToList()
+                                   Try
+                                       For Each c In {("Within Last (Days)", Contacts(0), New Func(Of Date, Boolean)(Function(d) d <= Date.Now AndAlso d >= Date.Now.AddDays(-5))),
+                                                      ("Within Next (Days)", Contacts(1), New Func(Of Date, Boolean)(Function(d) d >= Date.Now AndAlso d <= Date.Now.AddDays(5)))}
+                                           ' The contact query on "Contacts with Activities", one row on the activity's start, as its dialog gives it.
+                                           Dim Query As AdvancedQueryInfo = OneRowQuery(New ContactAdvancedQuery, "ACTIVITY", "Start Time", "5", c.Item1)
+                                           Query.QueryItems.BaseQuery = Norreren.ActPanels.Globals.QueryEngine.BaseQueries.First(Function(b) b.Name = "Contacts with Activities")
+                                           Dim Expected = Activities.GetActivities(Nothing, Nothing).Cast(Of Act.Framework.Activities.Activity).Where(Function(a) c.Item3(a.StartTime)).
+                                               SelectMany(Function(a) a.ActivityContacts.Select(Function(k) k.Contact.ID)).Distinct().OrderBy(Function(id) id)
+                                           Dim Found = Panel(Query, New ACTUltraListControl).Data.Cast(Of DataRow).Select(Function(r) CType(r(0), Guid)).Distinct().OrderBy(Function(id) id)
+                                           Assert.Contains(c.Item2.ID, Found)
+                                           Assert.Equal(Expected, Found)
+                                       Next
+                                   Finally
+                                       Made.ForEach(Sub(a) a.Delete())
+                                   End Try
+                               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Job6_AdvancedQueryComponents_FindTheirDefaultColumnsAndChartFields()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
