@@ -754,8 +754,9 @@ Public Class AdvancedQuery
 			System.Threading.Thread.Sleep(100)
 			Application.DoEvents()
 		Loop While Me.ShowUpdatingForm
-		' Closed here: Windows drops a thread's windows when it ends, Mono keeps them.
-		frmUpdating.Close()
+		' Disposed here: Windows drops a thread's windows when it ends, Mono keeps them, and Mono ignores
+		' a Close while another modal form (this dialog, shown with ShowDialog) is the active form.
+		frmUpdating.Dispose()
 
 	End Sub
 

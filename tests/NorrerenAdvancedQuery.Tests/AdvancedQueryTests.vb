@@ -23,6 +23,72 @@ Public Class AdvancedQueryTests
         Return CType(Dialog.GetType().GetProperty(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Dialog), T)
     End Function
 
+    ''' <summary>Clicks into the Value cell of the last row: the list laid over it, for typing.</summary>
+    Private Shared Function EditValueCell(ByVal Dialog As Form) As ComboBox
+        Application.DoEvents()
+        Dim grid As DataGridView = Ctl(Of Infragistics.Win.UltraWinGrid.UltraGrid)(Dialog, "grdQuery")
+        grid.CurrentCell = grid.Rows(grid.Rows.Count - 1).Cells(grid.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.HeaderText = "Value").Index)
+        grid.BeginEdit(True)
+        Return grid.Controls.OfType(Of ComboBox).Single(Function(c) c.Visible)
+    End Function
+
+    ''' <summary>
+    ''' Shows the dialog as the program does, modal and active, takes the steps once it is shown, then
+    ''' closes it. Xvfb runs no window manager, which on a desktop makes a shown dialog the active window
+    ''' (the one with the input focus): here the input focus is given to it as the window manager gives it.
+    ''' </summary>
+    Private Shared Sub ShowModally(ByVal Dialog As Form, ByVal Steps As Action)
+        Dim Failure As Runtime.ExceptionServices.ExceptionDispatchInfo = Nothing
+        AddHandler Dialog.Shown, Sub()
+                                     Application.DoEvents()
+                                     Dim Display As IntPtr = XOpenDisplay(IntPtr.Zero)
+                                     XSetInputFocus(Display, Dialog.Handle, 1, IntPtr.Zero)
+                                     XCloseDisplay(Display)
+                                     Try
+                                         Assert.Same(Dialog, Form.ActiveForm)
+                                         Steps()
+                                     Catch ex As Exception
+                                         Failure = Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex)
+                                     End Try
+                                     Dialog.Close()
+                                 End Sub
+        Dialog.ShowDialog()
+        If Failure IsNot Nothing Then Failure.Throw()
+    End Sub
+
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XOpenDisplay(ByVal Name As IntPtr) As IntPtr
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XSetInputFocus(ByVal Display As IntPtr, ByVal Window As IntPtr, ByVal RevertTo As Integer, ByVal Time As IntPtr) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XCloseDisplay(ByVal Display As IntPtr) As Integer
+    End Function
+
+    ''' <summary>A query engine with the Contacts base query, over three contacts added to the data file: two in Oslo, one in Leeds.</summary>
+    Private Function ReportingEngine() As QueryEngine
+        For Each Added As String() In {({"Zoe Quinn", "Oslo"}), ({"Olav Lie", "Oslo"}), ({"Ian Moss", "Leeds"})}
+            Dim c As Act.Framework.Contacts.Contact = fwk.Contacts.CreateContact()
+            c.Fields("NAME") = Added(0)
+            c.Fields("CITY") = Added(1)
+            c.Update()
+        Next
+        Dim reporting As New QueryEngine(fwk)
+        reporting.BaseQueries.Add(New BaseQuery With {.Name = "Contacts", .QuerySQL = "SELECT ""CONTACT"".CONTACTID FROM ""CONTACT""",
+            .ReturnSQL = "SELECT ""CONTACT"".CONTACTID, ""CONTACT"".* FROM ""CONTACT"" WHERE ""CONTACT"".CONTACTID IN ( {0})"})
+        Return reporting
+    End Function
+
+    ''' <summary>Clicks Preview and waits for the rows it lists: their contact names, sorted.</summary>
+    Private Shared Function Preview(ByVal Dialog As Form) As IEnumerable(Of String)
+        Ctl(Of ToolStripButton)(Dialog, "btnPreview").PerformClick()
+        Dim results As Infragistics.Win.UltraWinGrid.UltraGrid = Ctl(Of Infragistics.Win.UltraWinGrid.UltraGrid)(Dialog, "grdResults")
+        Dim until As Date = Now.AddSeconds(30)
+        Do While results.DataSource Is Nothing AndAlso Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return CType(results.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("CONTACT"))).OrderBy(Function(n) n).ToList()
+    End Function
+
     <Fact>
     Public Sub DialogSavesAndLoadsAQuery()
         Using dialog As New Norreren.AdvancedQuery.AdvancedQuery(engine)
@@ -64,11 +130,7 @@ Public Class AdvancedQueryTests
             dialog.Show()
             Ctl(Of ComboBox)(dialog, "cboQueries").SelectedItem = engine.BaseQueries(0)
             dialog.QueryItems.Add(NewItem(engine, "CONTACT", "Create Date", "Equals", "Today"))
-            Application.DoEvents()
-            Dim grid As DataGridView = Ctl(Of Infragistics.Win.UltraWinGrid.UltraGrid)(dialog, "grdQuery")
-            grid.CurrentCell = grid.Rows(grid.Rows.Count - 1).Cells(grid.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.HeaderText = "Value").Index)
-            grid.BeginEdit(True)
-            Dim list As ComboBox = grid.Controls.OfType(Of ComboBox).Single(Function(c) c.Visible)
+            Dim list As ComboBox = EditValueCell(dialog)
             Assert.Contains("Yesterday", list.Items.Cast(Of Object).Select(Function(i) i.ToString()))
             list.Text = "3/14/2021"
             Ctl(Of ComboBox)(dialog, "cboQueries").Focus()
@@ -78,37 +140,20 @@ Public Class AdvancedQueryTests
 
     <Fact>
     Public Sub PreviewListsTheRowsItsSqlSelects()
-        For Each Added As String() In {({"Zoe Quinn", "Oslo"}), ({"Olav Lie", "Oslo"}), ({"Ian Moss", "Leeds"})}
-            Dim c As Act.Framework.Contacts.Contact = fwk.Contacts.CreateContact()
-            c.Fields("NAME") = Added(0)
-            c.Fields("CITY") = Added(1)
-            c.Update()
-        Next
-        Dim reporting As New QueryEngine(fwk)
-        reporting.BaseQueries.Add(New BaseQuery With {.Name = "Contacts", .QuerySQL = "SELECT ""CONTACT"".CONTACTID FROM ""CONTACT""",
-            .ReturnSQL = "SELECT ""CONTACT"".CONTACTID, ""CONTACT"".* FROM ""CONTACT"" WHERE ""CONTACT"".CONTACTID IN ( {0})"})
-
+        Dim reporting As QueryEngine = ReportingEngine()
         Using dialog As New Norreren.AdvancedQuery.AdvancedQuery(reporting)
-            dialog.Show()
-            Ctl(Of ComboBox)(dialog, "cboQueries").SelectedItem = reporting.BaseQueries(0)
-            dialog.QueryItems.Add(NewItem(reporting, "CONTACT", "City", "Equals", "Oslo"))
-            Ctl(Of ToolStripButton)(dialog, "btnPreview").PerformClick()
-            Dim results As Infragistics.Win.UltraWinGrid.UltraGrid = Ctl(Of Infragistics.Win.UltraWinGrid.UltraGrid)(dialog, "grdResults")
-            Dim until As Date = Now.AddSeconds(30)
-            Do While results.DataSource Is Nothing AndAlso Now < until
-                Application.DoEvents()
-                Threading.Thread.Sleep(20)
-            Loop
+            ShowModally(dialog, Sub()
+                                    Ctl(Of ComboBox)(dialog, "cboQueries").SelectedItem = reporting.BaseQueries(0)
+                                    dialog.QueryItems.Add(NewItem(reporting, "CONTACT", "City", "Equals", "Oslo"))
+                                    Assert.Equal({"Olav Lie", "Zoe Quinn"}, Preview(dialog))
 
-            Dim rows As DataTable = CType(results.DataSource, DataTable)
-            Assert.Equal({"Olav Lie", "Zoe Quinn"}, rows.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("CONTACT"))).OrderBy(Function(n) n))
-
-            ' The "Retrieving data" window shown during the read goes with it.
-            until = Now.AddSeconds(5)
-            Do While Application.OpenForms.OfType(Of Norreren.AdvancedQuery.Updating).Any() AndAlso Now < until
-                Threading.Thread.Sleep(50)
-            Loop
-            Assert.Empty(Application.OpenForms.OfType(Of Norreren.AdvancedQuery.Updating))
+                                    ' The "Retrieving data" window shown during the read goes with it, while the dialog is modal and active.
+                                    Dim until As Date = Now.AddSeconds(5)
+                                    Do While Application.OpenForms.OfType(Of Norreren.AdvancedQuery.Updating).Any() AndAlso Now < until
+                                        Threading.Thread.Sleep(50)
+                                    Loop
+                                    Assert.Empty(Application.OpenForms.OfType(Of Norreren.AdvancedQuery.Updating))
+                                End Sub)
         End Using
     End Sub
 
