@@ -745,7 +745,8 @@ namespace Infragistics.Win.UltraWinGrid
             return row;
         }
 
-        public void UpdateData() { if (IsCurrentCellInEditMode) EndEdit(); }
+        /// <summary>Commits the cell under edit, the text typed into its drop-down too (as Enter does).</summary>
+        public void UpdateData() { if (_dropDown != null) CommitText(); if (IsCurrentCellInEditMode) EndEdit(); }
 
 
         /// <summary>Sets a column as wide as its header and the texts of the rows shown.</summary>

@@ -158,6 +158,20 @@ Public Class AdvancedQueryTests
     End Sub
 
     <Fact>
+    Public Sub PreviewTakesTheValueStillBeingTyped()
+        Dim reporting As QueryEngine = ReportingEngine()
+        Using dialog As New Norreren.AdvancedQuery.AdvancedQuery(reporting)
+            ShowModally(dialog, Sub()
+                                    Ctl(Of ComboBox)(dialog, "cboQueries").SelectedItem = reporting.BaseQueries(0)
+                                    dialog.QueryItems.Add(NewItem(reporting, "CONTACT", "City", "Equals", "Leeds"))
+                                    ' Typed without Enter, then Preview clicked on the tool strip, which takes no focus.
+                                    EditValueCell(dialog).Text = "Oslo"
+                                    Assert.Equal({"Olav Lie", "Zoe Quinn"}, Preview(dialog))
+                                End Sub)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub QueryDialogGivesItsLookupAsXmlAndReadsItBack()
         Dim xml As String
         Using dialog As New Norreren.AdvancedQuery.QueryDialog(fwk, Norreren.AdvancedQuery.QueryDialog.LookupComponents.Contact)
