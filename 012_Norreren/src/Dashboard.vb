@@ -53,16 +53,14 @@ Public Class Dashboard
                 ' Global settings must be read before LoadSaveList, because they set
                 ' Globals.SavesFolder, which the list is built from.
                 Me.DeserializeGlobalSettings()
+                ' The Alerts button appears only when the alerts application is installed.
+                btnAlerts.Visible = Globals.IsAlertsInstalled
                 'Start another dash if a startup dash has been requested
                 If Globals.Args IsNot Nothing Then
                     ' This runs after DeserializeGlobalSettings, so a StartupDash given on the
-                    ' command line replaces the saved one, and before LoadSaveList, whose
-                    ' CreateGraphics can raise Load (under Mono), which opens the startup dash.
+                    ' command line replaces the saved one.
                     If Globals.Args.ContainsKey("StartupDash") Then StartupDash = Globals.Args("StartupDash")
                 End If
-                LoadSaveList()
-                ' The Alerts button appears only when the alerts application is installed.
-                btnAlerts.Visible = Globals.IsAlertsInstalled
                 ToolTip1.SetToolTip(picSelectColors, "Select the titlebar colors for your dashboard.")
 
                 Try
@@ -173,6 +171,9 @@ Public Class Dashboard
     End Function
     Private Sub Dashboard_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         WriteToLog("Dashboard Loaded", DiagnosticLevel.InfoLog)
+        ' Built here, not in the constructor: its CreateGraphics makes the handle, which under Mono
+        ' raises Load while the form that holds the dashboard is still being made.
+        LoadSaveList()
 
         ' This is the inverse of the unattended-export test in the constructor. Only interactive
         ' runs load the startup dashboard here.

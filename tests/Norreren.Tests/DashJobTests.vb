@@ -84,6 +84,19 @@ Public Class DashJobTests
         End Try
     End Sub
 
+    ''' <summary>A dashboard opened at start keeps its own title, as when it is opened by its button.</summary>
+    <Fact>
+    Public Sub Job2_DashboardOpenedAtStart_ShowsItsOwnTitle()
+        Dim Saved As String = SaveSalesDash(New ACTUltraListControl)
+        Dim DashFile As String = Path.Combine(Globals.SavesFolder, "Regions.dash")
+        File.Move(Saved, DashFile)
+        Try
+            Assert.Equal("Regions", ProgramRun.Start({"/d" & DashFile})("Title"))
+        Finally
+            File.Delete(DashFile)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Job2_DashboardOpenedThroughTheDialog_IsTheOneSaveWritesTo()
         Dim DashFile As String = SaveSalesDash(New ACTUltraListControl)

@@ -68,8 +68,9 @@ Public Class ProgramRun
     End Function
 
     ''' <summary>
-    ''' Returns the switches as the program read them, the report title of the dashboard it loaded and
-    ''' the details of the error windows it showed past the licence refusal, closed as OK closes them.
+    ''' Returns the switches as the program read them, the report title and title of the dashboard it
+    ''' loaded and the details of the error windows it showed past the licence refusal, closed as OK
+    ''' closes them.
     ''' </summary>
     Public Function Main(ByVal Args() As String) As Hashtable
         ActSetup.InstallDash()
@@ -84,6 +85,7 @@ Public Class ProgramRun
                                End Function)
         Dim Result As New Hashtable(Globals.Args)
         If ErrorController.Dashboard IsNot Nothing Then Result("ReportTitle") = ErrorController.Dashboard.PrintOptions.ReportTitle
+        If ErrorController.Dashboard IsNot Nothing Then Result("Title") = ErrorController.Dashboard.Title
         Result("Errors") = Errors.ToArray()
         Return Result
     End Function
