@@ -844,10 +844,12 @@ Public Class BasePanel
                 ' Height is one text line times the number of lines the title wraps to, at most
                 ' three. Example: line height 16, title 700 wide, label 300 wide gives 700 \ 300 =
                 ' 2, so 16 * 3 = 48. A title exactly as wide as the label counts as two lines.
+                ' That is the label's; the header also holds what lies under it (a label shorter
+                ' than its text shows none under Mono).
                 Ratio2 = Ratio1 * (1 + (g.MeasureString(Me.Title, lblName.Font).Width \ lblName.Width))
                 If Ratio2 > Ratio1 * 3 Then Ratio2 = Ratio1 * 3
 
-                If CInt(Ratio2) <> pnlHeader.Height Then pnlHeader.Height = CInt(Ratio2)
+                If CInt(Ratio2) <> lblName.Height Then pnlHeader.Height += CInt(Ratio2) - lblName.Height
 
             ElseIf lblName.Width <= 0 Then
 
