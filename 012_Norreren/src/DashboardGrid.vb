@@ -243,12 +243,12 @@ Public Class DashboardGrid
     End Property
 
     ''' <summary>
-    ''' The first panel whose title or panel type name is Name, or Nothing.
+    ''' The first panel whose display style is named Name, whatever its title, or Nothing.
     ''' </summary>
     Public ReadOnly Property CellPanel(ByVal Name As String) As BasePanel
         Get
             For Each p As BasePanel In GetAllPanels()
-                If p.Title = Name OrElse Globals.PluginController.GetPanelName(p.GetType) = Name Then Return p
+                If p.DisplayStyle IsNot Nothing AndAlso p.DisplayStyle.StyleName = Name Then Return p
             Next
             Return Nothing
         End Get

@@ -135,7 +135,12 @@ Public Class ActPanelsJobTests
 
     ''' <summary>The panel's query button: the panel's own preferences picture, clicked.</summary>
     Private Shared Sub ClickPreferences(ByVal p As TestACTPanel)
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p.Controls.Find("picPreferences", True)(0), {EventArgs.Empty})
+        Click(p.Controls.Find("picPreferences", True)(0))
+    End Sub
+
+    ''' <summary>A control clicked (a picture or label, which has no PerformClick).</summary>
+    Private Shared Sub Click(ByVal c As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
     <Fact>
@@ -489,31 +494,66 @@ Public Class ActPanelsJobTests
                                End Function)
     End Sub
 
+    ''' <summary>
+    ''' The contact that the Contact Details panel in the first cell shows once the user picks Dora Fox
+    ''' (added to the first group) in a list of that group in the second cell.
+    ''' </summary>
+    Private Shared Function ContactShownOnPickInAList(ByVal Cells As DashboardGrid) As Object
+        Dim c = ActSetup.Framework.Contacts.CreateContact()
+        c.Fields("NAME") = "Dora Fox"
+        c.Update()
+        FirstGroup().AddContacts(ActSetup.Framework.Contacts.GetContactsByID(Nothing, {c.ID}))
+        Try
+            Dim List As TestACTPanel = Panel(New ContactByGroupInfo With {.GroupID = FirstGroup().ID.ToString}, New ACTUltraListControl)
+            Cells.CellPanel(0, 1) = List
+            ' The user picks Dora in the list.
+            Dim ListGrid = CType(List.DisplayStyle.Controls.Find("grdData", True)(0), DataGridView)
+            ListGrid.CurrentCell = ListGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(CType(r.Tag, Infragistics.Win.UltraWinGrid.UltraGridRow).ListObject, Act.Framework.Contacts.Contact).ID = c.ID).Cells(0)
+            Dim Fields = CType(Cells.CellPanel(0, 0).DisplayStyle.Controls.Find("Fields", True)(0), DataGridView).Rows.Cast(Of DataGridViewRow)
+            Return Fields.First(Function(r) CStr(r.Cells(0).Value) = "Contact").Cells(1).Value
+        Finally
+            c.Delete()
+        End Try
+    End Function
+
     <Fact>
     Public Sub Job1_ContactDetailsStyle_ShowsTheContactChosenInAList()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
-                                   Dim c = ActSetup.Framework.Contacts.CreateContact()
-                                   c.Fields("NAME") = "Dora Fox"
-                                   c.Update()
-                                   FirstGroup().AddContacts(ActSetup.Framework.Contacts.GetContactsByID(Nothing, {c.ID}))
-                                   Try
-                                       Dim Cells = CType(Norreren.ActPanels.Globals.DashboardForm.Controls.Find("DashboardGrid", True)(0), DashboardGrid)
-                                       Cells.GetStrip(0).AddCell()
-                                       Dim Details As TestACTPanel = Panel(New ContactDetailsInfo, New ContactDetails)
-                                       Details.Title = "Contact Details"
-                                       Cells.CellPanel(0, 0) = Details
-                                       Dim List As TestACTPanel = Panel(New ContactByGroupInfo With {.GroupID = FirstGroup().ID.ToString}, New ACTUltraListControl)
-                                       Cells.CellPanel(0, 1) = List
-                                       ' The user picks Dora in the list.
-                                       Dim ListGrid = CType(List.DisplayStyle.Controls.Find("grdData", True)(0), DataGridView)
-                                       ListGrid.CurrentCell = ListGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(CType(r.Tag, Infragistics.Win.UltraWinGrid.UltraGridRow).ListObject, Act.Framework.Contacts.Contact).ID = c.ID).Cells(0)
-                                       Dim Fields = CType(Details.DisplayStyle.Controls.Find("Fields", True)(0), DataGridView).Rows.Cast(Of DataGridViewRow)
-                                       Assert.Equal("Dora Fox", Fields.First(Function(r) CStr(r.Cells(0).Value) = "Contact").Cells(1).Value)
-                                   Finally
-                                       c.Delete()
-                                   End Try
+                                   Dim Cells = CType(Norreren.ActPanels.Globals.DashboardForm.Controls.Find("DashboardGrid", True)(0), DashboardGrid)
+                                   Cells.GetStrip(0).AddCell()
+                                   Dim Details As TestACTPanel = Panel(New ContactDetailsInfo, New ContactDetails)
+                                   Details.Title = "Contact Details"
+                                   Cells.CellPanel(0, 0) = Details
+                                   Assert.Equal("Dora Fox", ContactShownOnPickInAList(Cells))
                                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Job1_ContactDetailsPanelMadeInThePanelWizard_ShowsTheContactChosenInAList()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Dash As Dashboard = OpenDashFromView()
+                                   CType(Dash.Controls.Find("toolStripMainMenu", True)(0), ToolStrip).Items("btnNew").PerformClick()
+                                   Dim Cells = CType(Dash.Controls.Find("DashboardGrid", True)(0), DashboardGrid)
+                                   ' The empty cell's panel button opens the Panel Wizard, answered below.
+                                   Click(Cells.CellPanel(0, 0).Controls.Find("picSelectPanel", True)(0))
+                                   Cells.GetStrip(0).AddCell()
+                                   Assert.Equal("Dora Fox", ContactShownOnPickInAList(Cells))
+                               End Sub, 120,
+                               Function(f)
+                                   ' The user goes past the welcome page, picks the Contact Details component
+                                   ' and display style, and finishes.
+                                   If Not TypeOf f Is PanelWizard Then Return False
+                                   Dim NextButton = CType(f.Controls.Find("btnNext", True)(0), Button)
+                                   If CType(f.Controls.Find("TabControl", True)(0), TabControl).SelectedIndex = 0 Then NextButton.PerformClick()
+                                   Click(f.Controls.Find("lstComponents", True)(0).Controls.OfType(Of Label).First(Function(l) l.Text = "Contact Details"))
+                                   NextButton.PerformClick()
+                                   f.Controls.Find("pnlDisplayTypes", True)(0).Controls.OfType(Of RadioButton).First(Function(r) r.Text = "Contact Details").PerformClick()
+                                   NextButton.PerformClick()
+                                   CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                   Return True
+                               End Function)
     End Sub
 
 End Class
