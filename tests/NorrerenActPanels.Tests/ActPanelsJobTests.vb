@@ -536,8 +536,13 @@ Public Class ActPanelsJobTests
                                    Dim Dash As Dashboard = OpenDashFromView()
                                    CType(Dash.Controls.Find("toolStripMainMenu", True)(0), ToolStrip).Items("btnNew").PerformClick()
                                    Dim Cells = CType(Dash.Controls.Find("DashboardGrid", True)(0), DashboardGrid)
-                                   ' The empty cell's panel button opens the Panel Wizard, answered below.
-                                   Click(Cells.CellPanel(0, 0).Controls.Find("picSelectPanel", True)(0))
+                                   ' The empty cell's wizard tile, given the panel and cell as the cell's paint
+                                   ' gives them, clicked; the Panel Wizard it opens is answered below.
+                                   Dim Blank = CType(Cells.CellPanel(0, 0), BlankPanel)
+                                   Dim Tiles As Object = GetType(BlankPanel).GetField("BlankPanelWPF1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Blank)
+                                   Tiles.ParentPanel = Blank
+                                   Tiles.HostCell = Blank.HostCell
+                                   Tiles.GetType().GetMethod("imgWizard_MouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tiles, {Nothing, Nothing})
                                    Cells.GetStrip(0).AddCell()
                                    Assert.Equal("Dora Fox", ContactShownOnPickInAList(Cells))
                                End Sub, 120,
