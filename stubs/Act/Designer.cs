@@ -107,7 +107,10 @@ namespace Act.Framework.Database
 
     public partial class FieldDescriptor
     {
-        public bool AllowEmpty { get { return Column == null || Column.AllowDBNull; } set { if (Column != null) Column.AllowDBNull = value; } }
+        /// <summary>Whether the field may be left empty: the field's own setting, which screens check (its column takes
+        /// empty values either way); set before the field is saved, it is kept until Fields.Save gives it its column.</summary>
+        public bool AllowEmpty { get { return Column == null ? _allowEmpty : Column.ExtendedProperties["Required"] as string != "true"; } set { if (Column != null) Column.ExtendedProperties["Required"] = value ? "false" : "true"; else _allowEmpty = value; } }
+        private bool _allowEmpty = true;
         public bool IsTracked { get { return ACTFieldType == FieldDataType.TrackedDateTime || ACTFieldType == FieldDataType.TrackedCharacter || (Column != null && Column.ExtendedProperties["Tracked"] as string == "true"); } set { if (Column != null) Column.ExtendedProperties["Tracked"] = value ? "true" : "false"; } }
         public bool IsRelatedEntityField { get { return Column != null && Column.ExtendedProperties["Related"] as string == "true"; } }
 

@@ -192,7 +192,9 @@ namespace Act.UI.PickList
         {
             MutableEntity e = Current;
             if (e == null || _descriptor == null || _descriptor.IsReadOnly) return;
-            if (Convert.ToString(_descriptor.GetValue(e)) != _textBox.Text) _descriptor.SetValue(e, _textBox.Text);
+            // Text its field can't hold (letters in a number) stays out of the record; the Designer's own check tells of it.
+            if (Convert.ToString(_descriptor.GetValue(e)) != _textBox.Text)
+                try { _descriptor.SetValue(e, _textBox.Text); } catch (FormatException) { }
         }
 
         public void AddBinder(IPropertyEditorBinder binder) { binders[binder.BinderKey] = binder; }
@@ -290,11 +292,12 @@ namespace Act.Framework.Database
 
         internal readonly Dictionary<FieldProperty, Attribute> PendingAttributes = new Dictionary<FieldProperty, Attribute>();
 
-        /// <summary>Writes the attributes set before the field was saved into its new column.</summary>
+        /// <summary>Writes the attributes and required setting given before the field was saved into its new column.</summary>
         internal void ApplyPendingAttributes()
         {
             foreach (KeyValuePair<FieldProperty, Attribute> kv in PendingAttributes.ToList()) Attributes[kv.Key] = kv.Value;
             PendingAttributes.Clear();
+            AllowEmpty = _allowEmpty;
         }
 
         /// <summary>The record type the field security page works on (set through reflection).</summary>

@@ -87,7 +87,12 @@ Public Class DesignerSetup
                                                  text &= " | " & t.Text
                                              Next
                                              Dialogs.Add(text)
-                                             If OnDialog IsNot Nothing Then OnDialog(f)
+                                             ' What the test does there failing is written down too, and the window still closed.
+                                             Try
+                                                 If OnDialog IsNot Nothing Then OnDialog(f)
+                                             Catch ex As Exception
+                                                 Dialogs.Add(ex.GetType().Name & ": " & ex.Message)
+                                             End Try
                                              f.DialogResult = Answer
                                              f.Close()
                                              Answering.Remove(f)
