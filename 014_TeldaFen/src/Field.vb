@@ -216,6 +216,9 @@ Public Class Field
 
                 fieldInfo = Me.GetType.BaseType.BaseType.GetField("nameHash", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.IgnoreCase)
                 fieldInfo.SetValue(Me, value.Name.GetHashCode)
+
+                ' Act!'s own column of a table's field: its access and whether it may be left empty.
+                If Not Me.CustomTable Is Nothing Then ColumnRestriction = ActFwk.Lookups.GetCriteriaColumn(value).Column
             End If
         End Set
     End Property
@@ -270,8 +273,8 @@ Public Class Field
     End Function
 
     ''' <summary>
-    ''' The column security that applies to this field for the current user; Nothing when the
-    ''' field has no restriction.
+    ''' Act!'s column of this field (its access for the current user, whether it may be left
+    ''' empty), which the field controls check; Nothing until a table's field gets its Act! field.
     ''' </summary>
     Public Property ColumnRestriction() As Act.Framework.MetaData.Column
 

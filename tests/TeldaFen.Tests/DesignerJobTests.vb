@@ -230,6 +230,75 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>Letters typed into the amount stay out of the record; the amount typed over them is saved on OK.</summary>
+    <Fact>
+    Public Sub TabGrid_LettersTypedIntoANumberFieldStayOutOfTheRecord()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Part(Of UltraScreen)(orders.DefaultScreen.UltraScreen, "UltraScreen1").Tabs(0).Sections(0)(0).AddField(orders.GetField("Amount"))
+            s.App.ShowView("Contacts")
+            s.OnDialog = Sub(d)
+                             Dim box As TextBox = AllOf(Of TextBox)(d).Single()
+                             Dim ok = Part(Of Button)(Part(Of UltraScreen)(d, "UltraScreen1"), "btnOK")
+                             For Each typed In {"abc", "42"}
+                                 box.Focus()
+                                 box.Text = typed
+                                 ok.Focus()
+                             Next
+                             ok.PerformClick()
+                         End Sub
+            Part(Of ToolStripButton)(ContactTabGrid(s), "btnAdd").PerformClick()
+            Assert.Equal({"UltraScreenForm: Orders"}, s.Dialogs.Select(Function(d) d.Split("|"c)(0).Trim()).ToArray())
+            Assert.Equal(42D, CDec(orders.GetField("Amount").GetValue(Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity)))))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A required field left blank and letters in the amount: OK keeps the record screen open with
+    ''' each field's error shown; mended, OK saves.
+    ''' </summary>
+    <Fact>
+    Public Sub TabGrid_RecordScreenStaysOpenUntilItsFieldChecksPass()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            ' A required text field, as the Field Wizard adds it.
+            Dim reference As FieldDescriptor = orders.AddField("Reference", "Reference", "Reference", FieldDataType.Character, False)
+            m.CTM.SetRequired(reference, True)
+            m.ActFwk.Fields.Save(reference)
+            orders.AddFieldToList(reference)
+            Dim section = Part(Of UltraScreen)(orders.DefaultScreen.UltraScreen, "UltraScreen1").Tabs(0).Sections(0)(0)
+            section.AddField(orders.GetField("Amount"))
+            section.AddField(orders.GetField("Reference"))
+            s.App.ShowView("Contacts")
+            Dim errors As String() = Nothing
+            s.OnDialog = Sub(d)
+                             If Not TypeOf d Is UltraScreenForm Then Return
+                             Dim closed As Boolean
+                             AddHandler d.FormClosed, Sub() closed = True
+                             Dim ok = Part(Of Button)(Part(Of UltraScreen)(d, "UltraScreen1"), "btnOK")
+                             Dim boxes = AllOf(Of TextBox)(d).ToList()
+                             For Each typed In {({"abc", ""}), ({"42", "R-7"})}
+                                 If closed Then Exit For
+                                 For i As Integer = 0 To 1
+                                     boxes(i).Focus()
+                                     boxes(i).Text = typed(i)
+                                 Next
+                                 ok.Focus()
+                                 ok.PerformClick()
+                                 If errors Is Nothing Then errors = AllOf(Of TextBoxFieldControl)(d).Select(Function(c) Part(Of ErrorProvider)(c, "ErrorProvider").GetError(c.InputControl)).ToArray()
+                             Next
+                         End Sub
+            Part(Of ToolStripButton)(ContactTabGrid(s), "btnAdd").PerformClick()
+            Assert.Equal({"The value you typed must be a number.", "Field cannot be blank"}, errors)
+            Assert.Equal({"UltraScreenForm", "MessageBoxForm", "MessageBoxForm"}, s.Dialogs.Select(Function(d) d.Split(":"c)(0)).ToArray())
+            Dim order = Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity))
+            Assert.Equal(42D, CDec(orders.GetField("Amount").GetValue(order)))
+            Assert.Equal("R-7", orders.GetField("Reference").GetValue(order))
+        End Using
+    End Sub
+
     ''' <summary>A record screen whose script cancels the first OK: the screen stays open, and the next OK saves the value typed.</summary>
     <Fact>
     Public Sub TabGrid_RecordScreenStaysOpenWhenItsScriptCancelsTheClose()
@@ -479,6 +548,29 @@ Public Class DesignerJobTests
             Assert.NotNull(field)
             Assert.Equal(MetaDataManager.FieldDataTypes.Character, field.ACTFieldType)
             Assert.Equal(20, field.MaxLength)
+        End Using
+    End Sub
+
+    ''' <summary>A field the Field Wizard adds as required stays required, and the table's Add still opens a new record.</summary>
+    <Fact>
+    Public Sub FieldWizard_AddsARequiredFieldAndRecordsAreStillAdded()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Using f As New FieldWizard(m)
+                f.CustomTable = orders
+                f.Show()
+                Application.DoEvents()
+                Part(Of TextBox)(f, "txtFieldName").Text = "Reference"
+                Part(Of ComboBox)(f, "cboFieldType").SelectedItem = MetaDataManager.FieldDataTypes.Character
+                Part(Of CheckBox)(f, "chkAllowEmpty").Checked = False
+                Part(Of Button)(f, "btnOK").PerformClick()
+            End Using
+            Assert.False(orders.GetField("Reference").AllowBlank)
+            s.App.ShowView("Contacts")
+            Part(Of ToolStripButton)(ContactTabGrid(s), "btnAdd").PerformClick()
+            Assert.Equal({"UltraScreenForm: Orders"}, s.Dialogs.Select(Function(d) d.Split("|"c)(0).Trim()).ToArray())
+            Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity))
         End Using
     End Sub
 
