@@ -155,6 +155,7 @@ namespace Norreren.SalesCloser.CustomEntity {
             this.subEntityDataGridView.CellClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.subEntityDataGridView_CellClick);
             this.subEntityDataGridView.CellValueChanged += new System.Windows.Forms.DataGridViewCellEventHandler(this.subEntityDataGridView_CellValueChanged);
             this.subEntityDataGridView.CurrentCellDirtyStateChanged += new System.EventHandler(this.subEntityDataGridView_CurrentCellDirtyStateChanged);
+            this.subEntityDataGridView.CellContentClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.subEntityDataGridView_CellContentClick);
             // 
             // panel1
             // 
@@ -990,6 +991,13 @@ namespace Norreren.SalesCloser.CustomEntity {
         private void subEntityDataGridView_CurrentCellDirtyStateChanged(object sender, EventArgs e) {
             log.Debug("subEntityDataGridView_CurrentCellDirtyStateChanged");
             subEntityDataGridView.CommitEdit(DataGridViewDataErrorContexts.Commit);
+        }
+
+        /// <summary>
+        /// End a check box cell's edit at its click: Mono raises no dirty state change for it
+        /// </summary>
+        private void subEntityDataGridView_CellContentClick(object sender, DataGridViewCellEventArgs e) {
+            subEntityDataGridView.EndEdit();
         }
 
         /// <summary>

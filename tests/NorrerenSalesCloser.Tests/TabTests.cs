@@ -144,12 +144,24 @@ namespace Norreren.SalesCloser.Tests
             Assert.StartsWith("OpenAssetForm", ClickCell(0, "ASSETS"));
         }
 
-        /// <summary>The first row's step ticked as done in the grid.</summary>
+        /// <summary>The first row's step ticked as done in the grid: its check box clicked, as the grid's window gets the click.</summary>
         void TickFirstStep()
         {
-            grid.CurrentCell = grid.Rows[0].Cells[0];
-            grid.Rows[0].Cells[0].Value = true;
+            System.Drawing.Rectangle r = grid.GetCellDisplayRectangle(0, 0, false);
+            IntPtr at = (IntPtr)(((r.Y + r.Height / 2) << 16) | (r.X + r.Width / 2));
+            var wndProc = typeof(DataGridView).GetMethod("WndProc", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
+            wndProc.Invoke(grid, new object[] { Message.Create(grid.Handle, 0x201, (IntPtr)1, at) });
+            wndProc.Invoke(grid, new object[] { Message.Create(grid.Handle, 0x202, IntPtr.Zero, at) });
             Ui.Pump();
+        }
+
+        [Fact]
+        public void RefreshRightAfterATickKeepsIt()
+        {
+            ShowTab();
+            TickFirstStep();
+            Ui.Field<ToolStripButton>(tab, "toolStripBtnRefresh").PerformClick();
+            Assert.Equal(true, grid.Rows[0].Cells[0].Value);
         }
 
         string MoveToNextStage(bool completeRequiredStep)
