@@ -435,7 +435,7 @@ namespace Norreren.SalesCloser.CustomEntity {
                     string isStepRequired = "", isStepCompleted = "";
                     CustomSubEntity customSubEntity = null;
                     CustomSubEntityManager<SalesCloserSubEntity> manager = actApplication.ActFramework.CustomEntities.GetSubEntityManager<SalesCloserSubEntity>(this.descriptor);
-                    CustomEntityList<SalesCloserSubEntity> salesMgrStagesList = getSMEntitiesByStage(selectedFilterIndex, manager, initialStage);
+                    CustomEntityList<SalesCloserSubEntity> salesMgrStagesList = getSMEntitiesByStage(0, manager, initialStage);
                     for (int x = 0; x < salesMgrStagesList.Count; x++) {
                         customSubEntity = salesMgrStagesList[x];
                         if (customSubEntity != null)

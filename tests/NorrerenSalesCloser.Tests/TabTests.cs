@@ -195,6 +195,14 @@ namespace Norreren.SalesCloser.Tests
         }
 
         [Fact]
+        public void InTheCompletedStepsViewMovingOnWithARequiredStepOpenStillWarns()
+        {
+            ShowTab();
+            Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter").SelectedIndex = 1;
+            Assert.Contains("Not all required SalesCloser steps are completed", MoveToNextStage(false));
+        }
+
+        [Fact]
         public void MovingOnWithTheRequiredStepsCompletedNeitherWarnsNorNotes()
         {
             ShowTab();
