@@ -655,13 +655,19 @@ namespace Norreren.SalesCloser.CustomEntity {
         /// </summary>
         private void setRowsVisible() {
             SalesCloserSubEntity customSubEntity = null;
+            ArrayList rowsWithoutAssets = new ArrayList();
             for (int i = 0; i < subEntityDataGridView.RowCount; i++) {
                 customSubEntity = salesMgrEntitiesList[i];
                 if (customSubEntity != null) {
                     if (customSubEntity.Fields["ASSETS"] == null || customSubEntity.Fields["ASSETS"].ToString() == "")
-                        subEntityDataGridView.Rows[i].Visible = false;
+                        rowsWithoutAssets.Add(subEntityDataGridView.Rows[i]);
+                    else
+                        bindingSource1.Position = i;
                 }
             }
+            // A bound grid cannot hide its current row: the current row is one with assets, if any
+            foreach (DataGridViewRow row in rowsWithoutAssets)
+                if (row.Index != bindingSource1.Position) row.Visible = false;
         }
 
         /// <summary>

@@ -122,6 +122,20 @@ namespace Norreren.SalesCloser.Tests
         }
 
         [Fact]
+        public void TheAssetsViewListsTheStepsWithFilesWithoutAnErrorBox()
+        {
+            ShowTab();
+            grid.CurrentCell = grid.Rows[0].Cells[2];
+            using (DialogCloser closer = new DialogCloser(App))
+            {
+                Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter").SelectedIndex = 3;
+                Ui.Pump();
+                Assert.Empty(closer.Closed);
+            }
+            Assert.Equal(new[] { "Show the demo" }, ShownTitles());
+        }
+
+        [Fact]
         public void TheFilterLeavesTheStepRecordsAsTheyAre()
         {
             ShowTab(new SMStep { ID = "s3", StepTitle = "Call back", StepOrderNumber = 2 });
