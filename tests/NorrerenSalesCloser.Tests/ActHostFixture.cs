@@ -6,6 +6,7 @@ using System.Windows.Forms;
 using Act.UI;
 using Norreren.SalesCloser.Loader;
 using Norreren.SalesCloser.Shared;
+using Norreren.SalesCloser.WinUI.Forms;
 
 namespace Norreren.SalesCloser.Tests
 {
@@ -44,6 +45,50 @@ namespace Norreren.SalesCloser.Tests
             App.LogOn(DataFile, "Admin", "");
             Ui.Pump();
             return closer;
+        }
+
+        /// <summary>
+        /// Works the admin console as a user would: picks the stage named (else the first), then (a tick later, once the
+        /// console has enabled Add step for it) does the clicks and closes the console. A new step is
+        /// "Call the buyer", required; a step's deletion is confirmed.
+        /// </summary>
+        public Func<Form, bool> Console(Action<Form> clicks, string stage = null)
+        {
+            int adminTicks = 0;
+            return f =>
+            {
+                if (f is AdminForm)
+                {
+                    if (++adminTicks == 1)
+                    {
+                        TreeView tree = Ui.Field<TreeView>(f, "tvProcesses");
+                        tree.SelectedNode = tree.Nodes[0].Nodes.Cast<TreeNode>().First(n => stage == null || n.Text == stage);
+                    }
+                    else if (adminTicks == 2)
+                    {
+                        // The clicks run after this tick, in the console's own modal loop.
+                        f.BeginInvoke((MethodInvoker)delegate
+                        {
+                            try { clicks(f); }
+                            finally { f.Close(); }
+                        });
+                    }
+                    return true;
+                }
+                if (f is StepForm)
+                {
+                    Ui.Field<TextBox>(f, "tbTitle").Text = "Call the buyer";
+                    Ui.Field<CheckBox>(f, "cbRequired").Checked = true;
+                    Ui.Field<Button>(f, "btnOKNext").PerformClick();
+                    return true;
+                }
+                if (DialogCloser.MessageText(f) == GlobalUtils.getResourceString("warn.delete.step"))
+                {
+                    f.DialogResult = DialogResult.OK;
+                    return true;
+                }
+                return false;
+            };
         }
 
         public string SettingsFolder

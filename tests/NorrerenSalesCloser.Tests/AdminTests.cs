@@ -11,50 +11,6 @@ namespace Norreren.SalesCloser.Tests
 {
     public class AdminTests : ActHostFixture
     {
-        /// <summary>
-        /// Works the admin console as a user would: picks the first stage, then (a tick later, once the
-        /// console has enabled Add step for it) does the clicks and closes the console. A new step is
-        /// "Call the buyer", required; a step's deletion is confirmed.
-        /// </summary>
-        Func<Form, bool> Console(Action<Form> clicks)
-        {
-            int adminTicks = 0;
-            return f =>
-            {
-                if (f is AdminForm)
-                {
-                    if (++adminTicks == 1)
-                    {
-                        TreeView tree = Ui.Field<TreeView>(f, "tvProcesses");
-                        tree.SelectedNode = tree.Nodes[0].Nodes[0];
-                    }
-                    else if (adminTicks == 2)
-                    {
-                        // The clicks run after this tick, in the console's own modal loop.
-                        f.BeginInvoke((MethodInvoker)delegate
-                        {
-                            try { clicks(f); }
-                            finally { f.Close(); }
-                        });
-                    }
-                    return true;
-                }
-                if (f is StepForm)
-                {
-                    Ui.Field<TextBox>(f, "tbTitle").Text = "Call the buyer";
-                    Ui.Field<CheckBox>(f, "cbRequired").Checked = true;
-                    Ui.Field<Button>(f, "btnOKNext").PerformClick();
-                    return true;
-                }
-                if (DialogCloser.MessageText(f) == GlobalUtils.getResourceString("warn.delete.step"))
-                {
-                    f.DialogResult = DialogResult.OK;
-                    return true;
-                }
-                return false;
-            };
-        }
-
         SMStage SavedFirstStage()
         {
             var actProcess = App.ActFramework.StageManager.Processes[0];

@@ -105,6 +105,27 @@ namespace Norreren.SalesCloser.Tests
         }
 
         [Fact]
+        public void AfterTheConsoleDeletesAStepAndAddsOneEachRowOpensItsOwnStepsTips()
+        {
+            ShowTab(new SMStep { ID = "s3", StepTitle = "Call back", StepOrderNumber = 2,
+                TipList = new[] { new SMTip { ID = "t3", TipDetails = "Ask when to call" } } });
+            using (DialogCloser closer = new DialogCloser(App))
+            {
+                closer.Handle = Console(f =>
+                {
+                    Control shownStep = Ui.Field<TableLayoutPanel>(f, "tlpStageSteps").Controls[0];
+                    Ui.Field<Button>(shownStep, "btnDeleteStep").PerformClick();
+                    Ui.Field<Button>(f, "btnAddStep").PerformClick();
+                }, opportunity.Stage.Name);
+                ToolsMenuItem("SalesCloser").PerformClick();
+            }
+            Ui.Field<ToolStripButton>(tab, "toolStripBtnRefresh").PerformClick();
+            Assert.Equal(new[] { "Show the demo", "Call back", "Call the buyer" }, ShownTitles());
+            Assert.StartsWith("OpenTipsForm", ClickCell(1, "TIPS"));
+            Assert.Equal("", ClickCell(2, "TIPS"));
+        }
+
+        [Fact]
         public void TheFilterShowsCompletedIncompleteOrStepsWithFiles()
         {
             ShowTab();

@@ -244,6 +244,9 @@ namespace Norreren.SalesCloser.WinUI.Forms
 				// alone.
 				if (alSteps.Contains(smStep))
 					alSteps.Remove(smStep);
+				// The remaining steps are numbered again from 0, so a step added next gets a number of its own.
+				for (int ixCount = 0; ixCount < alSteps.Count; ++ixCount)
+					((SMStep)alSteps[ixCount]).StepOrderNumber = ixCount;
 				// Deleting the last step leaves the copy with a null list and switches the icon to
 				// index 2, the not-completed image.
 				if (alSteps.Count == 0)
