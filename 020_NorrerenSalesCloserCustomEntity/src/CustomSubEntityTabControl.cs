@@ -155,6 +155,7 @@ namespace Norreren.SalesCloser.CustomEntity {
             this.subEntityDataGridView.CellClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.subEntityDataGridView_CellClick);
             this.subEntityDataGridView.CellValueChanged += new System.Windows.Forms.DataGridViewCellEventHandler(this.subEntityDataGridView_CellValueChanged);
             this.subEntityDataGridView.CurrentCellDirtyStateChanged += new System.EventHandler(this.subEntityDataGridView_CurrentCellDirtyStateChanged);
+            this.subEntityDataGridView.CellContentClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.subEntityDataGridView_CellContentClick);
             // 
             // panel1
             // 
@@ -434,7 +435,7 @@ namespace Norreren.SalesCloser.CustomEntity {
                     string isStepRequired = "", isStepCompleted = "";
                     CustomSubEntity customSubEntity = null;
                     CustomSubEntityManager<SalesCloserSubEntity> manager = actApplication.ActFramework.CustomEntities.GetSubEntityManager<SalesCloserSubEntity>(this.descriptor);
-                    CustomEntityList<SalesCloserSubEntity> salesMgrStagesList = getSMEntitiesByStage(selectedFilterIndex, manager, initialStage);
+                    CustomEntityList<SalesCloserSubEntity> salesMgrStagesList = getSMEntitiesByStage(0, manager, initialStage);
                     for (int x = 0; x < salesMgrStagesList.Count; x++) {
                         customSubEntity = salesMgrStagesList[x];
                         if (customSubEntity != null)
@@ -654,13 +655,19 @@ namespace Norreren.SalesCloser.CustomEntity {
         /// </summary>
         private void setRowsVisible() {
             SalesCloserSubEntity customSubEntity = null;
+            ArrayList rowsWithoutAssets = new ArrayList();
             for (int i = 0; i < subEntityDataGridView.RowCount; i++) {
                 customSubEntity = salesMgrEntitiesList[i];
                 if (customSubEntity != null) {
                     if (customSubEntity.Fields["ASSETS"] == null || customSubEntity.Fields["ASSETS"].ToString() == "")
-                        subEntityDataGridView.Rows[i].Visible = false;
+                        rowsWithoutAssets.Add(subEntityDataGridView.Rows[i]);
+                    else
+                        bindingSource1.Position = i;
                 }
             }
+            // A bound grid cannot hide its current row: the current row is one with assets, if any
+            foreach (DataGridViewRow row in rowsWithoutAssets)
+                if (row.Index != bindingSource1.Position) row.Visible = false;
         }
 
         /// <summary>
@@ -990,6 +997,13 @@ namespace Norreren.SalesCloser.CustomEntity {
         private void subEntityDataGridView_CurrentCellDirtyStateChanged(object sender, EventArgs e) {
             log.Debug("subEntityDataGridView_CurrentCellDirtyStateChanged");
             subEntityDataGridView.CommitEdit(DataGridViewDataErrorContexts.Commit);
+        }
+
+        /// <summary>
+        /// End a check box cell's edit at its click: Mono raises no dirty state change for it
+        /// </summary>
+        private void subEntityDataGridView_CellContentClick(object sender, DataGridViewCellEventArgs e) {
+            subEntityDataGridView.EndEdit();
         }
 
         /// <summary>

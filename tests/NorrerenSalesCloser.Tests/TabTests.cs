@@ -107,6 +107,27 @@ namespace Norreren.SalesCloser.Tests
         }
 
         [Fact]
+        public void AfterTheConsoleDeletesAStepAndAddsOneEachRowOpensItsOwnStepsTips()
+        {
+            ShowTab(new SMStep { ID = "s3", StepTitle = "Call back", StepOrderNumber = 2,
+                TipList = new[] { new SMTip { ID = "t3", TipDetails = "Ask when to call" } } });
+            using (DialogCloser closer = new DialogCloser(App))
+            {
+                closer.Handle = Console(f =>
+                {
+                    Control shownStep = Ui.Field<TableLayoutPanel>(f, "tlpStageSteps").Controls[0];
+                    Ui.Field<Button>(shownStep, "btnDeleteStep").PerformClick();
+                    Ui.Field<Button>(f, "btnAddStep").PerformClick();
+                }, opportunity.Stage.Name);
+                ToolsMenuItem("SalesCloser").PerformClick();
+            }
+            Ui.Field<ToolStripButton>(tab, "toolStripBtnRefresh").PerformClick();
+            Assert.Equal(new[] { "Show the demo", "Call back", "Call the buyer" }, ShownTitles());
+            Assert.StartsWith("OpenTipsForm", ClickCell(1, "TIPS"));
+            Assert.Equal("", ClickCell(2, "TIPS"));
+        }
+
+        [Fact]
         public void TheFilterShowsCompletedIncompleteOrStepsWithFiles()
         {
             ShowTab();
@@ -121,6 +142,20 @@ namespace Norreren.SalesCloser.Tests
             Assert.Equal(new[] { "Show the demo" }, ShownTitles());
             filter.SelectedIndex = 0;
             Assert.Equal(2, ShownTitles().Length);
+        }
+
+        [Fact]
+        public void TheAssetsViewListsTheStepsWithFilesWithoutAnErrorBox()
+        {
+            ShowTab();
+            grid.CurrentCell = grid.Rows[0].Cells[2];
+            using (DialogCloser closer = new DialogCloser(App))
+            {
+                Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter").SelectedIndex = 3;
+                Ui.Pump();
+                Assert.Empty(closer.Closed);
+            }
+            Assert.Equal(new[] { "Show the demo" }, ShownTitles());
         }
 
         [Fact]
@@ -146,12 +181,24 @@ namespace Norreren.SalesCloser.Tests
             Assert.StartsWith("OpenAssetForm", ClickCell(0, "ASSETS"));
         }
 
-        /// <summary>The first row's step ticked as done in the grid.</summary>
+        /// <summary>The first row's step ticked as done in the grid: its check box clicked, as the grid's window gets the click.</summary>
         void TickFirstStep()
         {
-            grid.CurrentCell = grid.Rows[0].Cells[0];
-            grid.Rows[0].Cells[0].Value = true;
+            System.Drawing.Rectangle r = grid.GetCellDisplayRectangle(0, 0, false);
+            IntPtr at = (IntPtr)(((r.Y + r.Height / 2) << 16) | (r.X + r.Width / 2));
+            var wndProc = typeof(DataGridView).GetMethod("WndProc", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
+            wndProc.Invoke(grid, new object[] { Message.Create(grid.Handle, 0x201, (IntPtr)1, at) });
+            wndProc.Invoke(grid, new object[] { Message.Create(grid.Handle, 0x202, IntPtr.Zero, at) });
             Ui.Pump();
+        }
+
+        [Fact]
+        public void RefreshRightAfterATickKeepsIt()
+        {
+            ShowTab();
+            TickFirstStep();
+            Ui.Field<ToolStripButton>(tab, "toolStripBtnRefresh").PerformClick();
+            Assert.Equal(true, grid.Rows[0].Cells[0].Value);
         }
 
         string MoveToNextStage(bool completeRequiredStep)
@@ -215,6 +262,14 @@ namespace Norreren.SalesCloser.Tests
             TabPage page = Ui.Field<TabPage>(Plugin, "page");
             MoveToNextStage(false);
             Assert.Same(page, ((TabControl)page.Parent).SelectedTab);
+        }
+
+        [Fact]
+        public void InTheCompletedStepsViewMovingOnWithARequiredStepOpenStillWarns()
+        {
+            ShowTab();
+            Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter").SelectedIndex = 1;
+            Assert.Contains("Not all required SalesCloser steps are completed", MoveToNextStage(false));
         }
 
         [Fact]
