@@ -41,6 +41,8 @@ foreach (var item in main.ViewModel.MenuItems)
     }
     var items = (shown.BindingContext as IMasterViewModel)?.ItemsSource.Count;
     Console.WriteLine($"Menu '{item.Title}' opened {shown.GetType().Name} ({shown.Title}){(items == null ? "" : $", {items} items")}");
+    if (shown is AlnoTro.MAUI7.Views.Pages.Calendar.TelerikCalendar.CalendarPage calendar)
+        foreach (var entry in calendar.ViewModel.Scheduler.LoadedAppointments) Console.WriteLine($"  {entry.Start:g}-{entry.End:t} {entry.Subject}");
 }
 
 /// <summary>Runs dispatched work on the calling thread (the host has one thread).</summary>

@@ -38,6 +38,8 @@ namespace Telerik.Maui.Controls
                 foreach (var view in e.NewItems?.OfType<ViewDefinitionBase>() ?? [])
                     view.Owner = this;
             };
+            // Shown on its page, it asks for the range it shows.
+            Loaded += (s, e) => Load();
         }
 
         public IEnumerable AppointmentsSource { get => (IEnumerable)GetValue(AppointmentsSourceProperty); set => SetValue(AppointmentsSourceProperty, value); }

@@ -107,6 +107,23 @@ public class SyncTests
     }
 
     [Fact]
+    public async Task SyncNowSendsQueuedCompaniesAndNewActivitiesToo()
+    {
+        api.IsDown = true;
+        await TestApp.Get<Companies>().CreateAndPush(new Company { name = "Initech" });
+        var activities = TestApp.Get<CreatableActivities>();
+        var activity = await activities.GetCreatorItem();
+        activity.subject = "Demo at Initech";
+        await activities.CreateAndPush(activity);
+        api.IsDown = false;
+
+        Assert.True(await TestApp.Get<ActSyncServiceViewModel>().Sync());
+
+        Assert.Contains("Initech", api.Of("companies").Select(c => (string)c["name"]));
+        Assert.Contains("Demo at Initech", api.Of("activities").Select(a => (string)a["subject"]));
+    }
+
+    [Fact]
     public async Task AFailedPullIsShownAndTheOtherPartsStillRun()
     {
         api.Of("groups").Add(new JObject { ["id"] = "g2", ["name"] = "Bowlers" });

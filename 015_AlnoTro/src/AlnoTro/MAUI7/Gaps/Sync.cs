@@ -110,7 +110,7 @@ namespace AlnoTro.MAUI7
     }
 
     /// <summary>Runs the parts of a sync one after the other, into the stores it is given.</summary>
-    public class ActSyncService(Contacts contacts, Groups groups, Opportunities opportunities, Notes notes, Activities activities)
+    public class ActSyncService(Contacts contacts, Groups groups, Opportunities opportunities, Notes notes, Activities activities, Companies companies, CreatableActivities creatableActivities)
     {
         public List<ActSyncServiceProgressItem> Items { get; } = [new MultiContactsSync(), new ActSyncServiceProgressItemPullerMulti<Group>(), new ActSyncServiceProgressItemPullerMulti<Opportunity>(),
             new ActSyncServiceProgressItemPullerMulti<Note>(), new ActSyncServiceProgressItemPullerMulti<Activity>()];
@@ -118,6 +118,9 @@ namespace AlnoTro.MAUI7
         public async Task<AsyncResult> Run(Action<ActSyncServiceProgressItem> onStarted = null)
         {
             AsyncResult failed = null;
+            // The stores no part pulls send their queued changes first.
+            await companies.PushQueues();
+            await creatableActivities.PushQueues();
             foreach (var item in Items)
             {
                 onStarted?.Invoke(item);
