@@ -110,7 +110,8 @@ namespace AlnoTro.MAUI7
     }
 
     /// <summary>Runs the parts of a sync one after the other, into the stores it is given.</summary>
-    public class ActSyncService(Contacts contacts, Groups groups, Opportunities opportunities, Notes notes, Activities activities, Companies companies, CreatableActivities creatableActivities)
+    public class ActSyncService(Contacts contacts, Groups groups, Opportunities opportunities, Notes notes, Activities activities, Companies companies, CreatableActivities creatableActivities,
+        Products products, OpportunitiesProducts opportunitiesProducts, TaskTypes taskTypes)
     {
         public List<ActSyncServiceProgressItem> Items { get; } = [new MultiContactsSync(), new ActSyncServiceProgressItemPullerMulti<Group>(), new ActSyncServiceProgressItemPullerMulti<Opportunity>(),
             new ActSyncServiceProgressItemPullerMulti<Note>(), new ActSyncServiceProgressItemPullerMulti<Activity>()];
@@ -121,6 +122,9 @@ namespace AlnoTro.MAUI7
             // The stores no part pulls send their queued changes first.
             await companies.PushQueues();
             await creatableActivities.PushQueues();
+            await products.PushQueues();
+            await opportunitiesProducts.PushQueues();
+            await taskTypes.PushQueues();
             foreach (var item in Items)
             {
                 onStarted?.Invoke(item);
