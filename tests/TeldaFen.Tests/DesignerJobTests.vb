@@ -263,11 +263,7 @@ Public Class DesignerJobTests
         Using s As New DesignerSetup
             Dim m As MetaDataManager = s.Start()
             Dim orders As CustomTable = CreateOrders(m)
-            ' A required text field, as the Field Wizard adds it.
-            Dim reference As FieldDescriptor = orders.AddField("Reference", "Reference", "Reference", FieldDataType.Character, False)
-            m.CTM.SetRequired(reference, True)
-            m.ActFwk.Fields.Save(reference)
-            orders.AddFieldToList(reference)
+            AddReferenceInTheFieldWizard(m, orders, Sub(f) Part(Of CheckBox)(f, "chkAllowEmpty").Checked = False)
             Dim section = Part(Of UltraScreen)(orders.DefaultScreen.UltraScreen, "UltraScreen1").Tabs(0).Sections(0)(0)
             section.AddField(orders.GetField("Amount"))
             section.AddField(orders.GetField("Reference"))
@@ -481,6 +477,19 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>The Field Wizard on the table: a text field named Reference, with the option the test sets, then OK.</summary>
+    Private Shared Sub AddReferenceInTheFieldWizard(ByVal m As MetaDataManager, ByVal orders As CustomTable, ByVal setOption As Action(Of FieldWizard))
+        Using f As New FieldWizard(m)
+            f.CustomTable = orders
+            f.Show()
+            Application.DoEvents()
+            Part(Of TextBox)(f, "txtFieldName").Text = "Reference"
+            Part(Of ComboBox)(f, "cboFieldType").SelectedItem = MetaDataManager.FieldDataTypes.Character
+            setOption(f)
+            Part(Of Button)(f, "btnOK").PerformClick()
+        End Using
+    End Sub
+
     ''' <summary>The Add link of the scripts panel: the new script is named in the box the panel asks, then opened in the editor.</summary>
     Private Shared Sub AddGlobalScript(ByVal m As MetaDataManager)
         Using f As New Form, panel As New ManageScripts(m)
@@ -558,15 +567,7 @@ Public Class DesignerJobTests
         Using s As New DesignerSetup
             Dim m As MetaDataManager = s.Start()
             Dim orders As CustomTable = CreateOrders(m)
-            Using f As New FieldWizard(m)
-                f.CustomTable = orders
-                f.Show()
-                Application.DoEvents()
-                Part(Of TextBox)(f, "txtFieldName").Text = "Reference"
-                Part(Of ComboBox)(f, "cboFieldType").SelectedItem = MetaDataManager.FieldDataTypes.Character
-                Part(Of TextBox)(f, "txtFieldLength").Text = "20"
-                Part(Of Button)(f, "btnOK").PerformClick()
-            End Using
+            AddReferenceInTheFieldWizard(m, orders, Sub(f) Part(Of TextBox)(f, "txtFieldLength").Text = "20")
             Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
             Dim field As Field = orders.GetField("Reference")
             Assert.NotNull(field)
@@ -581,15 +582,7 @@ Public Class DesignerJobTests
         Using s As New DesignerSetup
             Dim m As MetaDataManager = s.Start()
             Dim orders As CustomTable = CreateOrders(m)
-            Using f As New FieldWizard(m)
-                f.CustomTable = orders
-                f.Show()
-                Application.DoEvents()
-                Part(Of TextBox)(f, "txtFieldName").Text = "Reference"
-                Part(Of ComboBox)(f, "cboFieldType").SelectedItem = MetaDataManager.FieldDataTypes.Character
-                Part(Of CheckBox)(f, "chkAllowEmpty").Checked = False
-                Part(Of Button)(f, "btnOK").PerformClick()
-            End Using
+            AddReferenceInTheFieldWizard(m, orders, Sub(f) Part(Of CheckBox)(f, "chkAllowEmpty").Checked = False)
             Assert.False(orders.GetField("Reference").AllowBlank)
             s.App.ShowView("Contacts")
             Part(Of ToolStripButton)(ContactTabGrid(s), "btnAdd").PerformClick()
