@@ -27,12 +27,17 @@ namespace AlnoTro.MAUI.Resources.Styles
                 label.SetBinding(Label.TextProperty, new Binding("TitleLocalized"));
                 label.TextColor = FindResource<Color>("HHCGray400");
                 // Text decorations bind to the enclosing AppointmentNode's Model.IsResolve rather
-                // than to this label's own context, so the value arrives as a bool and needs a
-                // converter or style elsewhere to become a decoration.
-                label.SetBinding(Label.TextDecorationsProperty, new Binding
+                // than to this label's own context, so the value arrives as a bool and a trigger
+                // turns a true value into a strike-through.
+                label.Triggers.Add(new DataTrigger(typeof(Label))
                 {
-                    Source = new RelativeBindingSource(RelativeBindingSourceMode.FindAncestorBindingContext, typeof(AppointmentNode)),
-                    Path = "Model.IsResolve"
+                    Binding = new Binding
+                    {
+                        Source = new RelativeBindingSource(RelativeBindingSourceMode.FindAncestorBindingContext, typeof(AppointmentNode)),
+                        Path = "Model.IsResolve"
+                    },
+                    Value = true,
+                    Setters = { new Setter { Property = Label.TextDecorationsProperty, Value = TextDecorations.Strikethrough } }
                 });
                 label.FontSize = 10d;
                 // Matching line height to font size keeps the small box compact.
