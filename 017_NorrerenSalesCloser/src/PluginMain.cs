@@ -323,7 +323,7 @@ namespace Norreren.SalesCloser
 			{
 				string sTmp = (string)GlobalUtils.getRegistryValue("Software\\ACT\\Install", "InstallPath", "Software\\Wow6432Node\\ACT\\Install");
 				// The plugin folder is stored under the CRM install path read just above.
-				GlobalUtils.setRegistryValue("Software\\Norreren\\SalesCloser", "InstallDir", (object)(sTmp + "Plugins\\SalesCloser\\"));
+				GlobalUtils.setRegistryValue("Software\\Norreren\\SalesCloser", "InstallDir", sTmp + "Plugins\\SalesCloser\\");
 
 				// Both modes start at 0, the first member of each enum.
 				GlobalUtils.setRegistryValue("Software\\Norreren\\SalesCloser", "UserMode", (object)0);

@@ -78,7 +78,7 @@ namespace Norreren.SalesCloser.CustomEntity
 
                 // Font is immutable, so underlining means building a new one with the same family
                 // and point size.
-                Font font = new Font(lblControl.Font.FontFamily, (float)lblControl.Font.SizeInPoints, FontStyle.Underline, GraphicsUnit.Point);
+                Font font = new Font(lblControl.Font.FontFamily, lblControl.Font.SizeInPoints, FontStyle.Underline, GraphicsUnit.Point);
                 lblControl.Font = font;
 
                 lblControl.Click += new EventHandler(lblAsset_Click);

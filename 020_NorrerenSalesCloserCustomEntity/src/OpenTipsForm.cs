@@ -72,7 +72,7 @@ namespace Norreren.SalesCloser.CustomEntity
                 lblControl.Width = flpTips.Width - 10;
                 if (result != m_tipList[i].TipDetails)
                 {
-                    Font font = new Font(lblControl.Font.FontFamily, (float)lblControl.Font.SizeInPoints, FontStyle.Underline, GraphicsUnit.Point);
+                    Font font = new Font(lblControl.Font.FontFamily, lblControl.Font.SizeInPoints, FontStyle.Underline, GraphicsUnit.Point);
                     lblControl.Font = font;
                     // Tag is set only on link tips. A null Tag marks a plain tip, which the click,
                     // hover and leave handlers all ignore.

@@ -65,7 +65,7 @@ namespace Norreren.SalesCloser.WinUI.Forms
 			StepForm oStepForm = new StepForm((SMStage)tvProcesses.SelectedNode.Tag, m_smAddon.ConfigManager.DataSettings, false, null, (SMProcess)tvProcesses.SelectedNode.Parent.Tag);
 			if (oStepForm.ShowDialog() == DialogResult.OK)
 			{
-				m_smAddon.OnConfigurationUpdated(new ConfigurationDataUpdatedArgs("AddStep", (object)(m_smAddon.ConfigManager.DataSettings)));
+				m_smAddon.OnConfigurationUpdated(new ConfigurationDataUpdatedArgs("AddStep", m_smAddon.ConfigManager.DataSettings));
 				InitStagePanel();
 				// Index 2 marks a stage with no steps; once a step is added the stage counts as
 				// completed and shows index 1.
