@@ -321,9 +321,9 @@ namespace Norreren.SalesCloser
 		{
 			try
 			{
-				string sTmp = (string)GlobalUtils.getRegistryValue("Software\\ACT\\Install", "InstallPath", "Software\\Wow6432Node\\ACT\\Install");
+				string actInstallPath = (string)GlobalUtils.getRegistryValue("Software\\ACT\\Install", "InstallPath", "Software\\Wow6432Node\\ACT\\Install");
 				// The plugin folder is stored under the CRM install path read just above.
-				GlobalUtils.setRegistryValue("Software\\Norreren\\SalesCloser", "InstallDir", sTmp + "Plugins\\SalesCloser\\");
+				GlobalUtils.setRegistryValue("Software\\Norreren\\SalesCloser", "InstallDir", actInstallPath + "Plugins\\SalesCloser\\");
 
 				// Both modes start at 0, the first member of each enum.
 				GlobalUtils.setRegistryValue("Software\\Norreren\\SalesCloser", "UserMode", (object)0);

@@ -77,16 +77,16 @@ namespace Norreren.SalesCloser.DomainModel
 		/// </summary>
 		public object Clone()
 		{
-			SMProcess m_objProcess = new SMProcess();
+			SMProcess clone = new SMProcess();
 			if(this.ProcessStages != null)
 			{
-				m_objProcess.ProcessStages = new SMStage[this.ProcessStages.Length];
-				Array.Copy(this.ProcessStages,m_objProcess.ProcessStages,this.ProcessStages.Length);       
+				clone.ProcessStages = new SMStage[this.ProcessStages.Length];
+				Array.Copy(this.ProcessStages,clone.ProcessStages,this.ProcessStages.Length);       
 			}
-			m_objProcess.ProcessName = new String(this.ProcessName.ToCharArray());
-			m_objProcess.ProcessDescription = new String(this.ProcessDescription.ToCharArray());
-			m_objProcess.ID = new String(this.ID.ToCharArray());
-			return m_objProcess;
+			clone.ProcessName = new String(this.ProcessName.ToCharArray());
+			clone.ProcessDescription = new String(this.ProcessDescription.ToCharArray());
+			clone.ID = new String(this.ID.ToCharArray());
+			return clone;
 		}
 	}
 }

@@ -105,21 +105,21 @@ namespace Norreren.SalesCloser.DomainModel
 		/// </summary>
 		public object Clone()
 		{
-			SMStage m_objStage = new SMStage();
-			m_objStage.StageName = new String(this.StageName.ToCharArray());
-			m_objStage.StageDescription = new String(this.StageDescription.ToCharArray());
-			m_objStage.ID = new String(this.ID.ToCharArray());
-			m_objStage.StageProcessID = new String(this.StageProcessID.ToCharArray());
+			SMStage clone = new SMStage();
+			clone.StageName = new String(this.StageName.ToCharArray());
+			clone.StageDescription = new String(this.StageDescription.ToCharArray());
+			clone.ID = new String(this.ID.ToCharArray());
+			clone.StageProcessID = new String(this.StageProcessID.ToCharArray());
 			
 			if(this.StageStepsList != null)
 			{
-				m_objStage.StageStepsList = new SMStep[this.StageStepsList.Length];
-				Array.Copy(this.StageStepsList,m_objStage.StageStepsList,this.StageStepsList.Length);
+				clone.StageStepsList = new SMStep[this.StageStepsList.Length];
+				Array.Copy(this.StageStepsList,clone.StageStepsList,this.StageStepsList.Length);
                
 			}
 			
 
-			return m_objStage;
+			return clone;
 		}
 
 	}

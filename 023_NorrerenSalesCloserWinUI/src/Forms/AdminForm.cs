@@ -155,26 +155,26 @@ namespace Norreren.SalesCloser.WinUI.Forms
 
 		private void InitStagePanel()
 		{
-			SMStage m_selectedStage = null;
+			SMStage selectedStage = null;
 			// Only the node type is read from m_selectedNode; the stage itself comes from the
 			// tree's current selection.
 			if (m_selectedNode != null && m_selectedNode.NodeType.Equals(SMNodeType.Stage))
 			{
-				m_selectedStage = (SMStage)this.tvProcesses.SelectedNode.Tag;
+				selectedStage = (SMStage)this.tvProcesses.SelectedNode.Tag;
 			}
 			this.tlpStageSteps.RowStyles.Clear();
 			this.tlpStageSteps.Controls.Clear();
 			this.tlpStageSteps.RowCount = 0;
 			// Clearing comes before this check, so a stage with no steps leaves an empty panel.
-			if (m_selectedStage == null || m_selectedStage.StageStepsList == null)
+			if (selectedStage == null || selectedStage.StageStepsList == null)
 				return;
 
 			ViewStepControl viewControl = null;
 			SMStep smStep = null;
-			for (int ixCount = 0; ixCount < m_selectedStage.StageStepsList.Length; ++ixCount)
+			for (int ixCount = 0; ixCount < selectedStage.StageStepsList.Length; ++ixCount)
 			{
-				smStep = m_selectedStage.StageStepsList[ixCount];
-				viewControl = new ViewStepControl(smStep, m_smAddon, m_selectedStage, (SMProcess)tvProcesses.SelectedNode.Parent.Tag);
+				smStep = selectedStage.StageStepsList[ixCount];
+				viewControl = new ViewStepControl(smStep, m_smAddon, selectedStage, (SMProcess)tvProcesses.SelectedNode.Parent.Tag);
 				viewControl.Tag = smStep;
 				// Tip and asset areas are hidden when their lists are null or empty.
 				if (smStep.TipList == null || smStep.TipList.Length == 0)
