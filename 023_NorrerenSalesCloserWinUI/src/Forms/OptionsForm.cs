@@ -6,7 +6,6 @@ using Norreren.Logging;
 using Norreren.SalesCloser.Shared;
 using Norreren.SalesCloser.ConfigurationManager;
 using Norreren.SalesCloser.WinUI.BaseForms;
-using Norreren.SalesCloser.CommunicationManager;
 
 namespace Norreren.SalesCloser.WinUI.Forms
 {
