@@ -384,7 +384,7 @@ namespace Act.Framework.Histories
         public HistoryType HistoryType
         {
             get { return ((HistoryManager)Mgr).GetHistoryTypes().FirstOrDefault(t => Fields["HistoryTypeID"] is int i && t.ID == i); }
-            set { Fields["HistoryTypeID"] = value == null ? (object)null : value.ID; }
+            set { Fields["HistoryTypeID"] = value == null ? null : value.ID; }
         }
 
         private List<Guid> About { get { return Act.Framework.Regarding.Of(this, "HistoryOf"); } }

@@ -178,7 +178,7 @@ namespace Act.Framework.Opportunities
         public Stage Stage
         {
             get { return Fields["STAGEID"] is Guid g ? Mgr.Framework.StageManager.GetStage(g) : null; }
-            set { Fields["STAGEID"] = value == null ? (object)null : value.ID; }
+            set { Fields["STAGEID"] = value == null ? null : value.ID; }
         }
 
         public Process Process { get { return Stage == null ? null : Stage.Process; } }

@@ -102,7 +102,7 @@ namespace Act.Framework.Preferences
             DataTable t = _fwk.Store.Table("Preference");
             DataRow r = t.Rows.Cast<DataRow>().FirstOrDefault(x => string.Equals(Convert.ToString(x["NAME"]), name, StringComparison.OrdinalIgnoreCase));
             if (r == null) { r = t.NewRow(); r["ID"] = Guid.NewGuid(); r["NAME"] = name; t.Rows.Add(r); }
-            r["VALUE"] = value == null ? (object)DBNull.Value : value.ToString();
+            r["VALUE"] = value == null ? DBNull.Value : value.ToString();
             _fwk.Store.Save();
         }
     }

@@ -85,7 +85,7 @@ namespace Act.Framework.Lookups
             string s = v == null ? "" : v.ToString();
             string val = Value == null ? "" : Value.ToString();
             DateTime today = DateTime.Today;
-            DateTime? d = v is DateTime dt ? dt.Date : (DateTime?)null;
+            DateTime? d = v is DateTime dt ? dt.Date : null;
             switch (Operator)
             {
                 case OperatorEnum.None: return true;

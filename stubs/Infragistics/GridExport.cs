@@ -199,7 +199,7 @@ namespace Infragistics.Win.UltraWinGrid.ExcelExport
                 for (int i = 0; i < cols.Count; i++)
                 {
                     var v = r.GetCellValue(cols[i]);
-                    ws.Rows[row].Cells[startColumn + i].Value = v == DBNull.Value ? null : (cols[i].EditorControl != null ? (object)cols[i].FormatValue(v) : v);
+                    ws.Rows[row].Cells[startColumn + i].Value = v == DBNull.Value ? null : (cols[i].EditorControl != null ? cols[i].FormatValue(v) : v);
                     CellExported?.Invoke(this, new CellExportedEventArgs(ws, row, startColumn + i, r, cols[i]));
                 }
                 row++;
@@ -218,7 +218,7 @@ namespace Infragistics.Excel
     public partial class WorkbookFont
     {
         private bool? _bold;
-        public object Bold { get { return _bold; } set { _bold = value is bool b ? b : value is ExcelDefaultableBoolean d ? (d == ExcelDefaultableBoolean.True ? true : d == ExcelDefaultableBoolean.False ? (bool?)false : null) : null; } }
+        public object Bold { get { return _bold; } set { _bold = value is bool b ? b : value is ExcelDefaultableBoolean d ? (d == ExcelDefaultableBoolean.True ? true : d == ExcelDefaultableBoolean.False ? false : null) : null; } }
         internal bool IsBold { get { return _bold == true; } }
         public Color Color { get; set; } = Color.Empty;
         public string Name { get; set; }

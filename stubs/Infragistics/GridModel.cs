@@ -489,7 +489,7 @@ namespace Infragistics.Win.UltraWinGrid
             {
                 case SummaryType.Count: return count;
                 case SummaryType.Sum: return sum;
-                case SummaryType.Average: return numeric == 0 ? (object)0m : sum / numeric;
+                case SummaryType.Average: return numeric == 0 ? 0m : sum / numeric;
                 case SummaryType.Minimum: return min;
                 case SummaryType.Maximum: return max;
                 default: return null;

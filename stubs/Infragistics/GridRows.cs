@@ -71,7 +71,7 @@ namespace Infragistics.Win.UltraWinGrid
                 var nt = System.Nullable.GetUnderlyingType(t) ?? t;
                 if (v != null && v != DBNull.Value && !nt.IsInstanceOfType(v))
                 {
-                    if (v is string && ((string)v).Length == 0 && (nt.IsValueType || t == typeof(object))) v = t == nt && nt.IsValueType ? (ListObject is System.Data.DataRowView ? (object)DBNull.Value : Activator.CreateInstance(nt)) : null;
+                    if (v is string && ((string)v).Length == 0 && (nt.IsValueType || t == typeof(object))) v = t == nt && nt.IsValueType ? (ListObject is System.Data.DataRowView ? DBNull.Value : Activator.CreateInstance(nt)) : null;
                     else v = nt.IsEnum ? Enum.Parse(nt, v.ToString()) : Convert.ChangeType(v, nt, CultureInfo.CurrentCulture);
                 }
                 if (v == null && ListObject is System.Data.DataRowView) v = DBNull.Value;

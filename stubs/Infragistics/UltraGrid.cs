@@ -344,7 +344,7 @@ namespace Infragistics.Win.UltraWinGrid
                 bool anyEdit = false;
                 foreach (var c in _shown)
                 {
-                    DataGridViewColumn dc = (c.DataType == typeof(bool) || c.Style == ColumnStyle.CheckBox) ? (DataGridViewColumn)new DataGridViewCheckBoxColumn() : new DataGridViewTextBoxColumn();
+                    DataGridViewColumn dc = (c.DataType == typeof(bool) || c.Style == ColumnStyle.CheckBox) ? new DataGridViewCheckBoxColumn() : new DataGridViewTextBoxColumn();
                     dc.Name = c.Key;
                     dc.HeaderText = c.Header.Caption ?? c.Key;
                     dc.Width = Math.Max(c.Width, 5);
@@ -420,7 +420,7 @@ namespace Infragistics.Win.UltraWinGrid
                     if (base.Columns[i] is DataGridViewCheckBoxColumn)
                     {
                         var v = r.GetCellValue(c);
-                        dr.Cells[i].Value = v is bool ? v : (object)false;
+                        dr.Cells[i].Value = v is bool ? v : false;
                     }
                     else dr.Cells[i].Value = r.GetCellText(c);
                     var cell = r.Cells[c];
