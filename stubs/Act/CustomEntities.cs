@@ -144,7 +144,7 @@ namespace Act.Framework.CustomEntities
         internal CustomEntityManager(ActFramework fwk)
         {
             _fwk = fwk;
-            DataTable t = Meta;
+            _ = Meta;
         }
 
         private DataTable Meta

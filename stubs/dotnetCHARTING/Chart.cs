@@ -404,9 +404,6 @@ namespace dotnetCHARTING.WinForms
         {
             int n = s.Elements.Count;
             if (n == 0 || cell.Height < n) return;
-            double max = 0;
-            foreach (Element e in s.Elements) max = Math.Max(max, Math.Abs(e.YValue));
-            if (max == 0) max = 1;
             float h = (float)cell.Height / n, cx = cell.Left + cell.Width / 2f;
             float nozzle = cell.Width * FunnelNozzleWidthPercentage / 100f;
             for (int i = 0; i < n; i++)
