@@ -332,7 +332,7 @@ namespace Microsoft.Office.Interop.Word
             set
             {
                 string text = value ?? "";
-                if (IsCell) text = text.TrimEnd('\a').TrimEnd('\r');
+                if (IsCell) text = text.TrimEnd(Marks.CellEnd).TrimEnd(Marks.Paragraph);
                 int start = Start;
                 Document.Replace(Start, End, text);
                 Start = start;
