@@ -786,7 +786,7 @@ namespace Infragistics.Win.UltraWinGrid
                     var l = list as IList;
                     object owner = l != null ? (l.Count > 0 ? l[0] : null) : list;
                     list = owner == null ? null : pd.GetValue(owner);
-                    var s2 = list as IListSource; if (s2 != null && !(list is IList)) list = s2.GetList();
+                    var listSource = list as IListSource; if (listSource != null && !(list is IList)) list = listSource.GetList();
                 }
             }
             return list;
