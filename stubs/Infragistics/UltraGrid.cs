@@ -344,7 +344,7 @@ namespace Infragistics.Win.UltraWinGrid
                 bool anyEdit = false;
                 foreach (var c in _shown)
                 {
-                    DataGridViewColumn dc = (c.DataType == typeof(bool) || c.Style == ColumnStyle.CheckBox) ? (DataGridViewColumn)new DataGridViewCheckBoxColumn() : new DataGridViewTextBoxColumn();
+                    DataGridViewColumn dc = (c.DataType == typeof(bool) || c.Style == ColumnStyle.CheckBox) ? new DataGridViewCheckBoxColumn() : new DataGridViewTextBoxColumn();
                     dc.Name = c.Key;
                     dc.HeaderText = c.Header.Caption ?? c.Key;
                     dc.Width = Math.Max(c.Width, 5);
@@ -420,7 +420,7 @@ namespace Infragistics.Win.UltraWinGrid
                     if (base.Columns[i] is DataGridViewCheckBoxColumn)
                     {
                         var v = r.GetCellValue(c);
-                        dr.Cells[i].Value = v is bool ? v : (object)false;
+                        dr.Cells[i].Value = v is bool ? v : false;
                     }
                     else dr.Cells[i].Value = r.GetCellText(c);
                     var cell = r.Cells[c];
@@ -786,7 +786,7 @@ namespace Infragistics.Win.UltraWinGrid
                     var l = list as IList;
                     object owner = l != null ? (l.Count > 0 ? l[0] : null) : list;
                     list = owner == null ? null : pd.GetValue(owner);
-                    var s2 = list as IListSource; if (s2 != null && !(list is IList)) list = s2.GetList();
+                    var listSource = list as IListSource; if (listSource != null && !(list is IList)) list = listSource.GetList();
                 }
             }
             return list;
