@@ -556,7 +556,7 @@ Public Class CustomTable
 	Public Function GetFields() As FieldDescriptorCollection
 		Try
 			Return Me.MetaDataManager.ActFwk.Fields.GetFields(Me.Descriptor)
-		Catch ex As Act.Framework.MetaData.SchemaLoadException   ' Issue 1321
+		Catch ex As Act.Framework.MetaData.SchemaLoadException
 			If ex.Message.Contains("Timeout Expired") Then
 				MsgBox("Act! took too long to perform a query.  This could indicate that your database is not fully optimised or you have insufficient hardware.  Please try again later.", MsgBoxStyle.Information)
 				Log.WriteToLog("Act! took too long to perform a query.  Please try again later.", Log.DiagnosticLevel.ErrorLog, False)
@@ -834,7 +834,6 @@ Public Class CustomTable
 		End If
 		If Me.CustomTableManager.MetadataManager.UserCanDelete Then
 			Try
-				' Issue 30
 				Dim Calculations As List(Of Calculation) = ATM.MetadataManager.GetCalculations(Me)
 
 				' Calculations on relationships where this table is the child run against the
@@ -1069,7 +1068,6 @@ Public Class CustomTable
 				 Relationship.ParentTable.FieldDescriptors IsNot Nothing Then
 					For Each Field As Field In Relationship.ParentTable.FieldDescriptors
 						If Not Field.IsRelatedEntityField AndAlso Not Field.DisplayName = "" Then
-							' Issue 373
 							Dim fd As New Field(Field.CustomTable)
 							Dim rfd As New RelatedEntityFieldDescriptor("", Nothing)
 							rfd.Relationship = Relationship
