@@ -358,7 +358,7 @@ Public Class CustomTable
 					screen = Me.CustomTableManager.MetadataManager.LayoutManager.CreateNewUltraScreen(Me.Name, Me)
 				End If
 
-				Dim flag As Boolean = False
+				Dim mainLinkFound As Boolean = False
 
 				For Each Relationship As Relationship In Me.Relationships
 					' Main-entity links are the relationships with no ChildTableField.
@@ -367,13 +367,13 @@ Public Class CustomTable
 					If LCase(Relationship.ParentTableName) = "contact" AndAlso Relationship.ChildTableField Is Nothing Then
 						Relationship.ShowLayoutTab = value
 						Me.MetadataManager.MoveRelationshipToEnd(Relationship)
-						flag = True
+						mainLinkFound = True
 					End If
 				Next
 
 				' A relationship is created only when no main link matched. The new one uses
 				' the contact last-name field and this table's first screen.
-				If flag = False Then
+				If mainLinkFound = False Then
 					Dim rel As Relationship
 					rel = New Relationship(Me.CustomTableManager.MetadataManager, "Contact - " & Me.Name, "Contact", Me.Name, ATM(MetaDataManager.EntityTypes.Contact).FieldDescriptor("TBL_CONTACT.LASTNAME"), Me.Screens(0).Name)
 					rel.ShowLayoutTab = value
@@ -407,17 +407,17 @@ Public Class CustomTable
 					screen = Me.CustomTableManager.MetadataManager.LayoutManager.CreateNewUltraScreen(Me.Name, Me)
 				End If
 
-				Dim flag As Boolean = False
+				Dim mainLinkFound As Boolean = False
 
 				For Each Relationship As Relationship In Me.Relationships
 					If LCase(Relationship.ParentTableName) = "company" AndAlso Relationship.ChildTableField Is Nothing Then
 						Relationship.ShowLayoutTab = value
 						Me.MetadataManager.MoveRelationshipToEnd(Relationship)
-						flag = True
+						mainLinkFound = True
 					End If
 				Next
 
-				If flag = False Then
+				If mainLinkFound = False Then
 					Dim rel As Relationship
 					rel = New Relationship(Me.CustomTableManager.MetadataManager, "Company - " & Me.Name, "Company", Me.Name, ATM(MetaDataManager.EntityTypes.Company).FieldDescriptor("TBL_COMPANY.NAME"), Me.Screens(0).Name)
 					rel.ShowLayoutTab = value
@@ -451,17 +451,17 @@ Public Class CustomTable
 					screen = Me.CustomTableManager.MetadataManager.LayoutManager.CreateNewUltraScreen(Me.Name, Me)
 				End If
 
-				Dim flag As Boolean = False
+				Dim mainLinkFound As Boolean = False
 
 				For Each Relationship As Relationship In Me.Relationships
 					If LCase(Relationship.ParentTableName) = "group" AndAlso Relationship.ChildTableField Is Nothing Then
 						Relationship.ShowLayoutTab = value
 						Me.MetadataManager.MoveRelationshipToEnd(Relationship)
-						flag = True
+						mainLinkFound = True
 					End If
 				Next
 
-				If flag = False Then
+				If mainLinkFound = False Then
 					Dim rel As Relationship
 					rel = New Relationship(Me.CustomTableManager.MetadataManager, "Group - " & Me.Name, "Group", Me.Name, ATM(MetaDataManager.EntityTypes.Group).FieldDescriptor("TBL_GROUP.NAME"), Me.Screens(0).Name)
 					rel.ShowLayoutTab = value
@@ -496,17 +496,17 @@ Public Class CustomTable
 					screen = Me.CustomTableManager.MetadataManager.LayoutManager.CreateNewUltraScreen(Me.Name, Me)
 				End If
 
-				Dim flag As Boolean = False
+				Dim mainLinkFound As Boolean = False
 
 				For Each Relationship As Relationship In Me.Relationships
 					If LCase(Relationship.ParentTableName) = "opportunity" AndAlso Relationship.ChildTableField Is Nothing Then
 						Relationship.ShowLayoutTab = value
 						Me.MetadataManager.MoveRelationshipToEnd(Relationship)
-						flag = True
+						mainLinkFound = True
 					End If
 				Next
 
-				If flag = False Then
+				If mainLinkFound = False Then
 					Dim rel As Relationship
 					rel = New Relationship(Me.CustomTableManager.MetadataManager, "Opportunity - " & Me.Name, "Opportunity", Me.Name, ATM(MetaDataManager.EntityTypes.Opportunity).FieldDescriptor("TBL_OPPORTUNITY.NAME"), Me.Screens(0).Name)
 					rel.ShowLayoutTab = value
@@ -710,12 +710,12 @@ Public Class CustomTable
 					Dim GroupList As Groups.GroupList = parent.GetGroups(Nothing)
 					Dim OpportunityList As Opportunities.OpportunityList = parent.GetOpportunities(Nothing)
 
-					Dim flag As Boolean = False
+					Dim linked As Boolean = False
 
 					'Set Priority according to option - only allow single linking
 					If Me.AllowedLinkToContact AndAlso Not ContactList Is Nothing Then
 						CustomSubEntity.SetContacts(ContactList)
-						flag = True
+						linked = True
 
 						If Me.AllowedLinkToCompany AndAlso CompanyList Is Nothing Then
 							If ContactList(0).CompanyID.ToString <> Guid.Empty.ToString Then
@@ -726,23 +726,23 @@ Public Class CustomTable
 
 					If Me.AllowedLinkToCompany AndAlso Not CompanyList Is Nothing Then
 						CustomSubEntity.SetCompanies(CompanyList)
-						flag = True
+						linked = True
 					End If
 
 					If Me.AllowedLinkToGroup AndAlso Not GroupList Is Nothing Then
 						CustomSubEntity.SetGroups(GroupList)
-						flag = True
+						linked = True
 					End If
 
 					If Me.AllowedLinkToOpportunity AndAlso Not OpportunityList Is Nothing Then
 						CustomSubEntity.SetOpportunities(OpportunityList)
-						flag = True
+						linked = True
 					End If
 
 					' No link was copied. As a fallback, a company-only parent asks the user
 					' to pick a contact, and a contact-only parent gets that contact's
 					' company.
-					If flag = False Then
+					If linked = False Then
 						'This is the actual parent record being passed. We still verify that this is a valid relationship.
 						If Not CompanyList Is Nothing AndAlso Me.AllowedLinkToContact Then
 							'Get a contact for this company
@@ -780,7 +780,7 @@ Public Class CustomTable
 					' Without a parent record, links come from the current contact, company
 					' and group in the UI. The current company is applied after the contact's
 					' own company.
-					Dim flag As Boolean = False
+					Dim linked As Boolean = False
 
 					'priority
 
@@ -793,7 +793,7 @@ Public Class CustomTable
 									CustomSubEntity.SetCompanies(Me.MetaDataManager.ActFwk.Companies.GetCompaniesByID(Nothing, Me.MetaDataManager.ActUI.ApplicationState.CurrentContact.CompanyID))
 								End If
 							End If
-							flag = True
+							linked = True
 						End If
 
 					End If
@@ -801,16 +801,16 @@ Public Class CustomTable
 					If AllowedLinkToCompany Then
 						If Not Me.MetaDataManager.ActUI.ApplicationState.CurrentCompany Is Nothing Then
 							CustomSubEntity.SetCompanies(Me.MetaDataManager.ActFwk.Companies.GetCompanyAsCompanyList(Me.MetaDataManager.ActUI.ApplicationState.CurrentCompany))
-							flag = True
+							linked = True
 						End If
 					End If
 					If AllowedLinkToGroup Then
 						If Not Me.MetaDataManager.ActUI.ApplicationState.CurrentGroup Is Nothing Then
 							CustomSubEntity.SetGroups(Me.MetaDataManager.ActFwk.Groups.GetGroupAsGroupList(Me.MetaDataManager.ActUI.ApplicationState.CurrentGroup))
-							flag = True
+							linked = True
 						End If
 					End If
-					If flag = False Then
+					If linked = False Then
 						MsgBox("There are no valid contact, company or groups that can be attached.", MsgBoxStyle.Information)
 						Return Nothing
 					End If
