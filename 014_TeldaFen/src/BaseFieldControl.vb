@@ -233,14 +233,14 @@ Public Class BaseFieldControl
 
     Public Overridable ReadOnly Property TotalWidth() As Integer
         Get
-            Return 150
+            Return Constants.DEFAULTFIELDCONTROLWIDTH
         End Get
     End Property
 
     Public Overridable ReadOnly Property TotalHeight() As Integer
         Get
             ' 29 is used only when there is no input control.
-            If Not InputControl Is Nothing Then Return InputControl.Height Else Return 29
+            If Not InputControl Is Nothing Then Return InputControl.Height Else Return Constants.DEFAULTFIELDCONTROLHEIGHT
         End Get
     End Property
 

@@ -638,7 +638,7 @@ Partial Public Class CSEDataGrid
                     End If
                     ' At most 12 default columns are built. The list is stored on the table so
                     ' later loads reuse it.
-                    If i >= 12 Then Exit For
+                    If i >= Constants.DEFAULTNUMBERCOLUMNSINGRID Then Exit For
                 Next
                 Me.CustomTable.GridColumns = Columns
             Else

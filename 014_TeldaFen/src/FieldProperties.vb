@@ -82,7 +82,7 @@ Public Class FieldProperties
         ' Height maps to lines as 29 px for the first line and 28 px for each more; an 85 px field
         ' shows (85 - 29) / 28 + 1 = 3 lines. The result must fall within txtNumLines' range, or
         ' setting Value throws.
-        txtNumLines.Value = CInt((ControlItem.FieldControlHeight - 29) / 28) + 1
+        txtNumLines.Value = CInt((ControlItem.FieldControlHeight - Constants.DEFAULTFIELDCONTROLHEIGHT) / 28) + 1
         ' LayoutPosition must be a TableLayoutPosition here, or CType throws InvalidCastException.
         txtRowSpan.Value = CType(ControlItem.LayoutPosition, Layout.TableLayoutPosition).RowSpan
         txtColumnSpan.Value = CType(ControlItem.LayoutPosition, Layout.TableLayoutPosition).ColumnSpan
@@ -119,7 +119,7 @@ Public Class FieldProperties
 
     Private Sub txtNumLines_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtNumLines.ValueChanged
         If Not ControlItem Is Nothing AndAlso IsNumeric(txtColumnSpan.Text) Then
-            ControlItem.FieldControlHeight = ((txtNumLines.Value - 1) * 28) + 29
+            ControlItem.FieldControlHeight = ((txtNumLines.Value - 1) * 28) + Constants.DEFAULTFIELDCONTROLHEIGHT
         End If
 
     End Sub

@@ -158,8 +158,8 @@ Public Class ScreenWizard
                 Else
 
                     ' Puts back the designer minimums of 10 rows and 6 columns for a new screen.
-                    txtRows.Minimum = 10
-                    txtColumns.Minimum = 6
+                    txtRows.Minimum = Constants.MINIMUMFORMROWS
+                    txtColumns.Minimum = Constants.MINIMUMFORMCOLUMNS
 
                 End If
 

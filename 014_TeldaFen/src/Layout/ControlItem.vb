@@ -108,7 +108,7 @@ Namespace Layout
             End If
             _Screen = Screen
             FieldControlWidth = 200
-            FieldControlHeight = 29
+            FieldControlHeight = Constants.DEFAULTFIELDCONTROLHEIGHT
             FieldBackColor = Color.Transparent
         End Sub
 
@@ -201,7 +201,7 @@ Namespace Layout
         Public Property FieldControlWidth() As Integer
             Get
                 ' 0 means unset: the default 150 is stored and returned.
-                If _FieldControlWidth = 0 Then _FieldControlWidth = 150
+                If _FieldControlWidth = 0 Then _FieldControlWidth = Constants.DEFAULTFIELDCONTROLWIDTH
                 Return _FieldControlWidth
             End Get
             Set(ByVal value As Integer)
@@ -213,21 +213,21 @@ Namespace Layout
         Public Property FieldControlHeight() As Integer
             Get
                 ' 0 means unset: the default 29 is stored and returned.
-                If _FieldControlHeight = 0 Then _FieldControlHeight = 29
+                If _FieldControlHeight = 0 Then _FieldControlHeight = Constants.DEFAULTFIELDCONTROLHEIGHT
                 Return _FieldControlHeight
             End Get
             Set(ByVal value As Integer)
                 ' Non-positive heights become 29. An item with no memo field, no label flag and no
                 ' Relationship never stores a new height. Memo fields and labels accept only 29 or
                 ' more; smaller values are dropped without error.
-                If value <= 0 Then value = 29
+                If value <= 0 Then value = Constants.DEFAULTFIELDCONTROLHEIGHT
                 If (Me.Field Is Nothing OrElse Me.Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Memo) AndAlso Not IsLabel Then
                     If Me.Relationship IsNot Nothing Then
                         _FieldControlHeight = value
                         If FieldControl IsNot Nothing Then FieldControl.InputControl.Height = value
                     End If
                 Else
-                    If value >= 29 Then
+                    If value >= Constants.DEFAULTFIELDCONTROLHEIGHT Then
                         _FieldControlHeight = value
                         If FieldControl IsNot Nothing Then FieldControl.InputControl.Height = value
                     End If
