@@ -1554,11 +1554,11 @@ Public Class CustomTable
 					Select Case reader.LocalName
 						Case "Picture"
 							ret = True
-							Dim str As String
+							Dim pictureBase64 As String
 							Dim buffer As Byte()
 							Try
-								str = reader.ReadElementString("Picture")
-								buffer = System.Convert.FromBase64String(str)
+								pictureBase64 = reader.ReadElementString("Picture")
+								buffer = System.Convert.FromBase64String(pictureBase64)
 								Me.Image = System.Drawing.Image.FromStream(New IO.MemoryStream(buffer))
 							Catch ex As Exception
 								Log.WriteToLog("Unable to load picture.", ex, Log.DiagnosticLevel.ErrorLog)

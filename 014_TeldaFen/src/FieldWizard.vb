@@ -130,17 +130,17 @@ Public Class FieldWizard
         If cboFieldType.SelectedItem Is Nothing Then Return
         Dim t As FieldDataTypes = CType(cboFieldType.SelectedItem, FieldDataTypes)
         Dim related As Boolean = CInt(t) >= 100
-        Dim text As Boolean = t = FieldDataTypes.Character OrElse t = FieldDataTypes.Email OrElse t = FieldDataTypes.InitalCaps OrElse t = FieldDataTypes.Phone OrElse t = FieldDataTypes.Lowercase OrElse t = FieldDataTypes.Uppercase
+        Dim isText As Boolean = t = FieldDataTypes.Character OrElse t = FieldDataTypes.Email OrElse t = FieldDataTypes.InitalCaps OrElse t = FieldDataTypes.Phone OrElse t = FieldDataTypes.Lowercase OrElse t = FieldDataTypes.Uppercase
         Dim precision As Boolean = t = FieldDataTypes.Currency OrElse t = FieldDataTypes.Decimal
-        txtFieldLength.Enabled = text
+        txtFieldLength.Enabled = isText
         txtDefaultValue.Enabled = Not related
         txtLeftPrecision.Enabled = precision
         txtRightPrecision.Enabled = precision
-        chkUseDropdown.Enabled = text
-        If Not text Then chkUseDropdown.Checked = False
+        chkUseDropdown.Enabled = isText
+        If Not isText Then chkUseDropdown.Checked = False
         cboRelatedTable.Enabled = t = FieldDataTypes.Lookup
         cboRelatedField.Enabled = t = FieldDataTypes.Lookup OrElse t = FieldDataTypes.Activity OrElse t = FieldDataTypes.Opportunity
-        If text AndAlso txtFieldLength.Text = "" Then txtFieldLength.Text = "50"
+        If isText AndAlso txtFieldLength.Text = "" Then txtFieldLength.Text = "50"
     End Sub
 
     Private Sub chkUseDropdown_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkUseDropdown.CheckedChanged

@@ -35,9 +35,9 @@ Public Class RelatedEntityFieldControl
         txtText.BorderStyle = BorderStyle.Fixed3D
 
         ' A Nothing value leaves the text box empty. Field must not be Nothing.
-        Dim obj As Object = Field.GetValue(CustomEntity)
-        If obj IsNot Nothing Then
-            Me.txtText.Text = obj.ToString()
+        Dim fieldValue As Object = Field.GetValue(CustomEntity)
+        If fieldValue IsNot Nothing Then
+            Me.txtText.Text = fieldValue.ToString()
         End If
 
         ' Always disabled, whatever the access rights. txtText_EnabledChanged keeps it that way.
@@ -149,9 +149,9 @@ Public Class RelatedEntityFieldControl
     ''' </summary>
     Public Overrides Sub RefreshValue(ByVal CSE As Act.Framework.CustomEntities.CustomSubEntity)
         MyBase.RefreshValue(CSE)
-        Dim obj As Object = Field.GetValue(CustomEntity)
-        If obj IsNot Nothing Then
-            txtText.Text = obj.ToString()
+        Dim fieldValue As Object = Field.GetValue(CustomEntity)
+        If fieldValue IsNot Nothing Then
+            txtText.Text = fieldValue.ToString()
         Else
             txtText.Text = Nothing
         End If

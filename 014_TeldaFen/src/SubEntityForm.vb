@@ -1413,14 +1413,14 @@ Public Class SubEntityForm
                         Dim ctrl As Object = Table.GetControlFromPosition(Column, i)
                         If Not ctrl Is Nothing AndAlso ctrl.GetType Is GetType(ACTFieldControl) Then
 
-                            Dim obj As ACTFieldControl = Table.GetControlFromPosition(Column, i)
+                            Dim fieldControl As ACTFieldControl = Table.GetControlFromPosition(Column, i)
                             Try
                                 ' Label items are not measured, but the loop below still gives
                                 ' them the width when LabelVisible is set.
-                                If Not obj Is Nothing AndAlso Not obj.IsDisposed AndAlso Not obj.ControlItem.IsLabel Then
-                                    If CType(obj.ControlItem.LayoutPosition, TableLayoutPosition).Column = Column And obj.LabelVisible Then
-                                        If g.MeasureString(obj.LabelText, obj.LabelFont).Width > intMaxLabelWidth Then
-                                            intMaxLabelWidth = Me.CreateGraphics.MeasureString(obj.LabelText, obj.LabelFont).Width
+                                If Not fieldControl Is Nothing AndAlso Not fieldControl.IsDisposed AndAlso Not fieldControl.ControlItem.IsLabel Then
+                                    If CType(fieldControl.ControlItem.LayoutPosition, TableLayoutPosition).Column = Column And fieldControl.LabelVisible Then
+                                        If g.MeasureString(fieldControl.LabelText, fieldControl.LabelFont).Width > intMaxLabelWidth Then
+                                            intMaxLabelWidth = Me.CreateGraphics.MeasureString(fieldControl.LabelText, fieldControl.LabelFont).Width
                                         End If
                                     End If
                                 End If
@@ -1435,10 +1435,10 @@ Public Class SubEntityForm
                         Dim ctrl As Object = Table.GetControlFromPosition(Column, i)
                         If Not ctrl Is Nothing AndAlso ctrl.GetType Is GetType(ACTFieldControl) Then
 
-                            Dim obj As ACTFieldControl = Table.GetControlFromPosition(Column, i)
-                            If Not obj Is Nothing AndAlso Not obj.IsDisposed Then
-                                If CType(obj.ControlItem.LayoutPosition, TableLayoutPosition).Column = Column AndAlso obj.LabelVisible Then
-                                    obj.LabelWidth = intMaxLabelWidth + 2
+                            Dim fieldControl As ACTFieldControl = Table.GetControlFromPosition(Column, i)
+                            If Not fieldControl Is Nothing AndAlso Not fieldControl.IsDisposed Then
+                                If CType(fieldControl.ControlItem.LayoutPosition, TableLayoutPosition).Column = Column AndAlso fieldControl.LabelVisible Then
+                                    fieldControl.LabelWidth = intMaxLabelWidth + 2
                                 End If
                             End If
                         End If
