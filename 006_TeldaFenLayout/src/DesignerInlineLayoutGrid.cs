@@ -15,7 +15,7 @@ namespace TeldaFen.Layout
     [CustomControlAttribute(true)]
     public class DesignerInlineLayoutGrid : UserControl
     {
-        private ActApplication _applicationManager = (ActApplication)ActApplication.Instance;
+        private ActApplication _applicationManager = ActApplication.Instance;
         private DesignerGridView _designerGridView;
         private System.ComponentModel.IContainer components;
 
@@ -38,18 +38,14 @@ namespace TeldaFen.Layout
         /// </summary>
         public void InitializeGrid()
         {
-            GridLinkType gridLinkType;
-
             if (this.DesignMode)
                 return;
-
-            gridLinkType = GridLinkType.DesignerInLineLayout;
 
             // Matching ignores case. If nothing matches, tab is null and is passed on as is. A
             // null CustomTableName throws here, and OnLoad reports it.
             var tab = TeldaFen.MetaDataManager.Instance.CTM.CustomTables.FirstOrDefault(o => o.Name.ToLower() == CustomTableName.ToLower());
 
-            _designerGridView = new DesignerGridView(tab, TeldaFen.MetaDataManager.Instance, gridLinkType, LayoutType)
+            _designerGridView = new DesignerGridView(tab, TeldaFen.MetaDataManager.Instance, GridLinkType.DesignerInLineLayout, LayoutType)
             {
                 Dock = DockStyle.Fill
             };
@@ -82,10 +78,7 @@ namespace TeldaFen.Layout
             {
                 // Any load failure is shown with the full exception text rather than propagated to
                 // the host.
-                string message;
-
-                message = error.ToString();
-                MessageBox.Show(message, TeldaFen.Constants.COMPANYNAME, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(error.ToString(), TeldaFen.Constants.COMPANYNAME, MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
 
 
