@@ -430,8 +430,7 @@ Public Class ACTScriptBaseClass
             ' and the first result is used.
             Dim Results = CType(MetadataManager.ActUI, Control).Controls.Find(Me.CurrentView & "DetailView", True)
             If Results.Length > 0 Then
-                Dim DetailControl0 As Control = Results(0)
-                Return DetailControl0
+                Return Results(0)
             End If
             Return Nothing
         End Get
@@ -444,8 +443,7 @@ Public Class ACTScriptBaseClass
                 ' PanelDetail is searched only inside the first detail view found.
                 Dim Results2 = DetailControl0.Controls.Find("PanelDetail", True)
                 If Results2.Length > 0 Then
-                    Dim PanelDetail As Control = Results2(0)
-                    Return PanelDetail
+                    Return Results2(0)
                 End If
             End If
             Return Nothing

@@ -929,8 +929,7 @@ Public Class Field
 
         ' Also reached after a cache miss in the branch above, which reads the descriptor a second
         ' time here.
-        Dim fieldvalue As Object = FieldDescriptor.GetValue(component)
-        Return fieldvalue
+        Return FieldDescriptor.GetValue(component)
     End Function
 
     Public Overrides Sub SetValue(ByVal component As Object, ByVal value As Object)
