@@ -1,8 +1,0 @@
-using Champ.Module.Do;
-
-namespace AlnoTro.MAUI7
-{
-	public partial class DataTemplates : ResourceDictionary
-	{
-	}
-}
