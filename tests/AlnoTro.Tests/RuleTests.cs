@@ -9,7 +9,7 @@ using Layout = AlnoTro.MAUI7.Layout;
 
 namespace AlnoTro.Tests;
 
-/// <summary>The rules and error paths the jobs rest on.</summary>
+/// <summary>The rules and error paths of Merge Admin's matching, the sync's push, logging, layouts and export.</summary>
 [Collection("app")]
 public class RuleTests
 {
