@@ -179,15 +179,15 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
             this.Log(aa.aop.족졍() + item.Variable + aa.aop.졄() + item.SelectedValueLabel);
         }
 
-        ItemFilter<T>? _search = filters.FirstOrDefault(a => a is SearchFilter<T>);
-        if (_search is not null)
+        ItemFilter<T>? search = filters.FirstOrDefault(a => a is SearchFilter<T>);
+        if (search is not null)
         {
-            if (_search is SearchFilter<T> __search)
+            if (search is SearchFilter<T> searchFilter)
             {
                 // The search text is only pushed into the search bar here; the filtered search
                 // itself starts once, at the end, after every filter is in place.
-                SearchBar().SetText(__search.Text);
-                this.Log(aa.aop.족졑() + __search.Text);
+                SearchBar().SetText(searchFilter.Text);
+                this.Log(aa.aop.족졑() + searchFilter.Text);
             }
         }
 

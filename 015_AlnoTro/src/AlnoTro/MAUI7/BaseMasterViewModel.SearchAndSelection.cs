@@ -87,17 +87,17 @@ where TShort : ShortItem
         // A copy is built and assigned once at the end, so listeners see a single collection
         // replacement instead of one event per item.
         List<TShort> list = SelectedItems.Select(x => (TShort)x).ToList();
-        bool flag = false;
+        bool anyAdded = false;
         foreach (T x in xitems.ToArray())
         {
-            TShort val = await x.ToShort();
-            if (SelectedMap().TryAdd(x.Id, val))
+            TShort shortItem = await x.ToShort();
+            if (SelectedMap().TryAdd(x.Id, shortItem))
             {
-                list.Add(val);
-                flag = true;
+                list.Add(shortItem);
+                anyAdded = true;
             }
         }
-        if (flag)
+        if (anyAdded)
         {
             SelectedItems = new ObservableCollection<object>(list);
             await OnSelectedItemsChanged();
@@ -107,17 +107,17 @@ where TShort : ShortItem
     protected async Task SelectShortItems(IEnumerable<TShort> xitems)
     {
         List<TShort> list = SelectedItems.Select(x => (TShort)x).ToList();
-        bool flag = false;
+        bool anyAdded = false;
         foreach (TShort x in xitems.ToArray())
         {
             if (SelectedMap().TryAdd(x.Id(), x))
             {
                 x.__IsSelected = true;
                 list.Add(x);
-                flag = true;
+                anyAdded = true;
             }
         }
-        if (flag)
+        if (anyAdded)
         {
             SelectedItems = new ObservableCollection<object>(list);
             await OnSelectedItemsChanged();

@@ -7,7 +7,7 @@ namespace AlnoTro.MAUI7.Resources.Styles
 	public partial class ControlTemplates : global::Microsoft.Maui.Controls.ResourceDictionary {
 
 		private object CreateCustomDownloadPageTemplateContent () {
-			var __g = new Grid () {
+			var grid = new Grid () {
 				ColumnDefinitions = { new ColumnDefinition (GridLength.Star) },
 				RowDefinitions = { new RowDefinition (GridLength.Star) },
 				VerticalOptions = LayoutOptions.Center,
@@ -16,36 +16,36 @@ namespace AlnoTro.MAUI7.Resources.Styles
 			// The grid's context is taken from the templated parent's Parent, so the bindings
 			// below resolve against the page's download state rather than the control hosting the
 			// template.
-			__g.SetBinding (BindableObject.BindingContextProperty, new Binding ("Parent.BindingContext", source: RelativeBindingSource.TemplatedParent));
+			grid.SetBinding (BindableObject.BindingContextProperty, new Binding ("Parent.BindingContext", source: RelativeBindingSource.TemplatedParent));
 
-			var __a = new VerticalStackLayout () {HorizontalOptions = LayoutOptions.Center, WidthRequest = 500D, Spacing = 15D};
+			var stack = new VerticalStackLayout () {HorizontalOptions = LayoutOptions.Center, WidthRequest = 500D, Spacing = 15D};
 
-			var __c = new Label () {Text = "Download Complete ...", FontSize = 20D, HorizontalOptions = LayoutOptions.Fill, HorizontalTextAlignment = TextAlignment.Center};
-			__a.Children.Add (__c);
+			var title = new Label () {Text = "Download Complete ...", FontSize = 20D, HorizontalOptions = LayoutOptions.Fill, HorizontalTextAlignment = TextAlignment.Center};
+			stack.Children.Add (title);
 
-			var __d = new Label ();
-			__d.SetBinding (Label.TextProperty, new Binding ("DownloadSize"));
-			__d.FontSize = 14D;
-			__d.HorizontalOptions = LayoutOptions.Fill;
-			__d.HorizontalTextAlignment = TextAlignment.Center;
-			__a.Children.Add (__d);
+			var size = new Label ();
+			size.SetBinding (Label.TextProperty, new Binding ("DownloadSize"));
+			size.FontSize = 14D;
+			size.HorizontalOptions = LayoutOptions.Fill;
+			size.HorizontalTextAlignment = TextAlignment.Center;
+			stack.Children.Add (size);
 
-			var __b = new Button () {Text = "OK"};
+			var okButton = new Button () {Text = "OK"};
 			// Returns null when the key exists in neither dictionary, and "as Style" also yields
 			// null for a non-Style value, leaving the button unstyled instead of throwing.
-			__b.Style = FindResource ("ButtonStyle") as Style;
-			__b.SetBinding (Button.CommandProperty, new Binding ("DownloadCommand"));
+			okButton.Style = FindResource ("ButtonStyle") as Style;
+			okButton.SetBinding (Button.CommandProperty, new Binding ("DownloadCommand"));
 			// The OK button is shown only while IsDownloading is true.
-			__b.SetBinding (VisualElement.IsVisibleProperty, new Binding ("IsDownloading"));
-			__a.Children.Add (__b);
+			okButton.SetBinding (VisualElement.IsVisibleProperty, new Binding ("IsDownloading"));
+			stack.Children.Add (okButton);
 
-			var __p = new ProgressBar () {HorizontalOptions = LayoutOptions.FillAndExpand};
-			__p.ProgressColor = FindResource ("ProgressColor") as Color;
-			__p.SetBinding (ProgressBar.ProgressProperty, new Binding ("DownloadProgress"));
-			__a.Children.Add (__p);
+			var progress = new ProgressBar () {HorizontalOptions = LayoutOptions.FillAndExpand};
+			progress.ProgressColor = FindResource ("ProgressColor") as Color;
+			progress.SetBinding (ProgressBar.ProgressProperty, new Binding ("DownloadProgress"));
+			stack.Children.Add (progress);
 
-			__g.Children.Add (__a);
-			return __g;
+			grid.Children.Add (stack);
+			return grid;
 		}
 
 		/// <summary>
