@@ -29,7 +29,7 @@ namespace AlnoTro.MAUI7 {
         a => 
         {
             var __item = a?.FormViewModel;
-            return __item is not null ? new global::System.ValueTuple<global::System.Collections.ObjectModel.ObservableCollection<global::AlnoTro.MAUI7.FormCategory>, bool>(((global::AlnoTro.MAUI7.ItemFormViewModel)__item).Categories, true) : default;
+            return __item is not null ? new global::System.ValueTuple<global::System.Collections.ObjectModel.ObservableCollection<global::AlnoTro.MAUI7.FormCategory>, bool>(__item.Categories, true) : default;
         };
         /// <summary>
         /// Writes back only when FormViewModel is present; a null FormViewModel drops the value
@@ -41,7 +41,7 @@ namespace AlnoTro.MAUI7 {
             var __item = a?.FormViewModel;
             if (__item is not null)
             {
-                ((global::AlnoTro.MAUI7.ItemFormViewModel)__item).Categories = b;
+                __item.Categories = b;
                 return;
             }
         };
