@@ -13,8 +13,8 @@ namespace AlnoTro.MAUI7 {
         static global::System.Func<global::AlnoTro.MAUI7.Views.ItemViewViewModel2, global::System.ValueTuple<global::AlnoTro.MAUI7.Controls.LoaderViewModel, bool>> LoaderGetter = 
         a => 
         {
-            var __item = a as global::AlnoTro.MAUI7.Views.ItemViewViewModel2;
-            return __item is not null ? new global::System.ValueTuple<global::AlnoTro.MAUI7.Controls.LoaderViewModel, bool>(__item.Loader, true) : default;
+            var viewModel = a as global::AlnoTro.MAUI7.Views.ItemViewViewModel2;
+            return viewModel is not null ? new global::System.ValueTuple<global::AlnoTro.MAUI7.Controls.LoaderViewModel, bool>(viewModel.Loader, true) : default;
         };
         /// <summary>
         /// Watches Loader on the page view model, so that replacing it rebinds the overlay.
@@ -28,8 +28,8 @@ namespace AlnoTro.MAUI7 {
         static global::System.Func<global::AlnoTro.MAUI7.Views.ItemViewViewModel2, global::System.ValueTuple<global::System.Collections.ObjectModel.ObservableCollection<global::AlnoTro.MAUI7.FormCategory>, bool>> CategoriesGetter = 
         a => 
         {
-            var __item = a?.FormViewModel;
-            return __item is not null ? new global::System.ValueTuple<global::System.Collections.ObjectModel.ObservableCollection<global::AlnoTro.MAUI7.FormCategory>, bool>(__item.Categories, true) : default;
+            var form = a?.FormViewModel;
+            return form is not null ? new global::System.ValueTuple<global::System.Collections.ObjectModel.ObservableCollection<global::AlnoTro.MAUI7.FormCategory>, bool>(form.Categories, true) : default;
         };
         /// <summary>
         /// Writes back only when FormViewModel is present; a null FormViewModel drops the value
@@ -38,10 +38,10 @@ namespace AlnoTro.MAUI7 {
         static global::System.Action<global::AlnoTro.MAUI7.Views.ItemViewViewModel2, global::System.Collections.ObjectModel.ObservableCollection<global::AlnoTro.MAUI7.FormCategory>> CategoriesSetter = 
         (a, b) => 
         {
-            var __item = a?.FormViewModel;
-            if (__item is not null)
+            var form = a?.FormViewModel;
+            if (form is not null)
             {
-                __item.Categories = b;
+                form.Categories = b;
                 return;
             }
         };
