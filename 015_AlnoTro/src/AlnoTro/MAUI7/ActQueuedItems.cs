@@ -60,8 +60,7 @@ public class ActQueuedItems<T> : ActItemsCategory<T>
    /// </summary>
    public async Task<AsyncResult<List<T>>> AllPushable()
    {
-      AsyncResult<List<T>> all = await Query("spQueuedNoDataLossAndNoConflicts");
-      return all;
+      return await Query("spQueuedNoDataLossAndNoConflicts");
    }
 
    internal async Task UpdateQueuedCount()

@@ -64,8 +64,7 @@ public class ActivityBaseFormBehaviour<T>(ItemForm<T> form) : ItemFormBehaviour<
         var recurrence = await GetField<RecurrenceFieldPicker>("recurrence");
         if (!recurrence) return false;
 
-        var value = await recurrence.Data.IsSet();
-        return value;
+        return await recurrence.Data.IsSet();
     }
 
     protected async Task<bool> IsTimelessEnabled()
