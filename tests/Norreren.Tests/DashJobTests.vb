@@ -32,7 +32,7 @@ Public Class DashJobTests
     ''' export's error window says so and the run exits without a CSV.
     ''' </summary>
     <Fact>
-    Public Sub Job1_UnattendedRun_ParsesSwitches_LoadsTheDash_AndExits()
+    Public Sub UnattendedRun_ParsesSwitches_LoadsTheDash_AndExits()
         Dim DashFile As String = SaveSalesDash(New ACTUltraListControl)
         Dim Csv As String = NewFile(".csv")
         Dim Pad As String = ActSetup.NewSampleFile()
@@ -48,7 +48,7 @@ Public Class DashJobTests
     End Sub
 
     <Fact>
-    Public Sub Job2_SavedDashboard_OpensAgainWithItsPanelAndTitle()
+    Public Sub SavedDashboard_OpensAgainWithItsPanelAndTitle()
         Dim DashFile As String = SaveSalesDash(New ACTUltraListControl)
         ActSetup.RunOnUIThread(Sub()
                                    Using f As New Form1
@@ -67,7 +67,7 @@ Public Class DashJobTests
 
     ''' <summary>/d opens its dashboard also when the saves folder holds the one opened last.</summary>
     <Fact>
-    Public Sub Job2_DashboardNamedAtStart_OpensInsteadOfTheLastOne()
+    Public Sub DashboardNamedAtStart_OpensInsteadOfTheLastOne()
         Dim DashFile As String = SaveSalesDash(New ACTUltraListControl)
         Dim Last As String = Path.Combine(Globals.SavesFolder, "Last.dash")
         ' As a session that opened it last leaves the settings.
@@ -86,7 +86,7 @@ Public Class DashJobTests
 
     ''' <summary>A dashboard opened at start keeps its own title, as when it is opened by its button.</summary>
     <Fact>
-    Public Sub Job2_DashboardOpenedAtStart_ShowsItsOwnTitle()
+    Public Sub DashboardOpenedAtStart_ShowsItsOwnTitle()
         Dim Saved As String = SaveSalesDash(New ACTUltraListControl)
         Dim DashFile As String = Path.Combine(Globals.SavesFolder, "Regions.dash")
         File.Move(Saved, DashFile)
@@ -98,7 +98,7 @@ Public Class DashJobTests
     End Sub
 
     <Fact>
-    Public Sub Job2_DashboardOpenedThroughTheDialog_IsTheOneSaveWritesTo()
+    Public Sub DashboardOpenedThroughTheDialog_IsTheOneSaveWritesTo()
         Dim DashFile As String = SaveSalesDash(New ACTUltraListControl)
         ActSetup.RunOnUIThread(Sub()
                                    Using f As New Form1
@@ -127,7 +127,7 @@ Public Class DashJobTests
     End Sub
 
     <Fact>
-    Public Sub Job3_Preferences_AreKeptForTheNextStart()
+    Public Sub Preferences_AreKeptForTheNextStart()
         ActSetup.RunOnUIThread(Sub()
                                    Using f As New Form1
                                        DashSetup.Dash(f).RefreshInterval = 15
@@ -145,7 +145,7 @@ Public Class DashJobTests
     End Sub
 
     <Fact>
-    Public Sub Job4_Panels_SwapCellsAndClose()
+    Public Sub Panels_SwapCellsAndClose()
         ActSetup.RunOnUIThread(Sub()
                                    Dim First As ACTPanel = Nothing
                                    Using f As Form1 = DashSetup.NewDashWithPanel(New ACTUltraListControl, First)
@@ -169,7 +169,7 @@ Public Class DashJobTests
     End Sub
 
     <Fact>
-    Public Sub Job5_DisplayStyles_ShowTheComponentsData()
+    Public Sub DisplayStyles_ShowTheComponentsData()
         ActSetup.RunOnUIThread(Sub()
                                    Dim p As ACTPanel = Nothing
                                    Using f As Form1 = DashSetup.NewDashWithPanel(New ACTUltraListControl, p)
@@ -200,7 +200,7 @@ Public Class DashJobTests
     End Sub
 
     <Fact>
-    Public Sub Job6_CsvExport_WritesHeaderAndQuotedRows()
+    Public Sub CsvExport_WritesHeaderAndQuotedRows()
         Dim Csv As String = NewFile(".csv")
         ActSetup.RunOnUIThread(Sub()
                                    ' Clara's company, as her opportunity shows it, with quotes in its name.
@@ -224,7 +224,7 @@ Public Class DashJobTests
     End Sub
 
     <Fact>
-    Public Sub Job7_EmailReport_IsSentOverSmtpWithItsAttachment()
+    Public Sub EmailReport_IsSentOverSmtpWithItsAttachment()
         Dim Attachment As String = NewFile(".pdf")
         File.WriteAllText(Attachment, "%PDF-1.4 report")
         Using Server As New SmtpSink
@@ -243,7 +243,7 @@ Public Class DashJobTests
     End Sub
 
     <Fact>
-    Public Sub Job8_HtmlReport_IsUploadedToTheReportService()
+    Public Sub HtmlReport_IsUploadedToTheReportService()
         Dim Folder As String = NewFile("-reports")
         Dim Service As Global.ReportService.ReportUploaderService = ActSetup.StartReportService(Folder)
         Try
@@ -273,7 +273,7 @@ Public Class DashJobTests
     End Sub
 
     <Fact>
-    Public Sub Job9_Error_ShowsOnTheStatusBar_AndGoesIntoTheReport()
+    Public Sub Error_ShowsOnTheStatusBar_AndGoesIntoTheReport()
         ActSetup.RunOnUIThread(Sub()
                                    Using f As New Form1
                                        f.Show()
