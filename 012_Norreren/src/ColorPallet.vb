@@ -311,7 +311,7 @@ Public Class ColorPallet
             ' Show the color change.
             Me.colorDialog.FullOpen = True
             ' The dialog opens with the box's current color.
-            colorDialog.Color = CType(CType(Boxes(BoxIndex), Panel).BackColor, Color)
+            colorDialog.Color = CType(Boxes(BoxIndex), Panel).BackColor
             If Me.colorDialog.ShowDialog() = DialogResult.OK Then
                 SetColor(BoxIndex, colorDialog.Color)
                 IsDirty = True

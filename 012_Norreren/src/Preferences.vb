@@ -127,7 +127,7 @@ Public Class Preferences
     End Sub
 
     Private Sub chkGettingStarted_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkGettingStarted.CheckedChanged
-        ShowGettingStartedWizard = CBool(CType(sender, CheckBox).Checked)
+        ShowGettingStartedWizard = CType(sender, CheckBox).Checked
     End Sub
     Private Sub txtDashSavesPath_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDashSavesPath.TextChanged
         DashSavesPath = txtDashSavesPath.Text
