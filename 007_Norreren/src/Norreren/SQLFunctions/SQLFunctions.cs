@@ -233,7 +233,6 @@ namespace Norreren.SQLFunctions
         public SqlConnection GetSQLConnection(string sqlServer, string sqlDatabase, string sqlUserID, string sqlPassword)
         {
 
-            SqlConnection sqlConn = new SqlConnection();
             //Build connection string
             string sqlConnectString =
                 string.Format(@"Data Source={0};Initial Catalog={1};Persist Security Info=True;User ID={2};Password={3}",
@@ -257,7 +256,6 @@ namespace Norreren.SQLFunctions
         /// <param name="sqlPassword">Password for a user account that is setup in Microsoft SQL Server Enterprise Manager or for a terminal services instance of ACT!</param>
         public SqlConnection GetSQLConnection(string sqlServer, string sqlDatabase, string sqlUserID, string sqlPassword, Guid userID)
         {
-            SqlConnection sqlConn = new SqlConnection();
             //Build connection string
             string sqlConnectString =
                 string.Format(@"Data Source={0};Initial Catalog={1};Persist Security Info=True;User ID={2};Password={3};Application Name={4}",
