@@ -839,24 +839,24 @@ Public Class BasePanel
 
             If lblName.Width > 0 And lblName.Height > 0 Then
 
-                Dim Ratio1, Ratio2 As Single
-                Ratio1 = g.MeasureString(Me.Title, lblName.Font).Height
+                Dim LineHeight, TitleHeight As Single
+                LineHeight = g.MeasureString(Me.Title, lblName.Font).Height
                 ' Height is one text line times the number of lines the title wraps to, at most
                 ' three. Example: line height 16, title 700 wide, label 300 wide gives 700 \ 300 =
                 ' 2, so 16 * 3 = 48. A title exactly as wide as the label counts as two lines.
                 ' That is the label's; the header also holds what lies under it (a label shorter
                 ' than its text shows none under Mono).
-                Ratio2 = Ratio1 * (1 + (g.MeasureString(Me.Title, lblName.Font).Width \ lblName.Width))
-                If Ratio2 > Ratio1 * 3 Then Ratio2 = Ratio1 * 3
+                TitleHeight = LineHeight * (1 + (g.MeasureString(Me.Title, lblName.Font).Width \ lblName.Width))
+                If TitleHeight > LineHeight * 3 Then TitleHeight = LineHeight * 3
 
-                If CInt(Ratio2) <> lblName.Height Then pnlHeader.Height += CInt(Ratio2) - lblName.Height
+                If CInt(TitleHeight) <> lblName.Height Then pnlHeader.Height += CInt(TitleHeight) - lblName.Height
 
             ElseIf lblName.Width <= 0 Then
 
-                Dim Ratio As Single
-                Ratio = g.MeasureString(Me.Title, lblName.Font).Height
+                Dim LineHeight As Single
+                LineHeight = g.MeasureString(Me.Title, lblName.Font).Height
 
-                pnlHeader.Height = CInt(Ratio)
+                pnlHeader.Height = CInt(LineHeight)
 
             End If
 

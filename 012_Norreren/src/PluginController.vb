@@ -237,8 +237,8 @@ Public Class PluginController
                                             ' namespace is not checked. A type that implements
                                             ' several of these interfaces is handled once for
                                             ' each.
-                                            For Each i1 As Type In t.GetInterfaces
-                                                If i1.Name = "IPluginDriver" Then
+                                            For Each ImplementedInterface As Type In t.GetInterfaces
+                                                If ImplementedInterface.Name = "IPluginDriver" Then
                                                     ' This needs a public parameterless constructor.
                                                     ' Without one, the exception skips Init and the rest
                                                     ' of this type's interfaces and is logged by the
@@ -257,15 +257,15 @@ Public Class PluginController
                                                         'Assume we just loaded versions of the dll, ignore
 
                                                     End Try
-                                                ElseIf i1.Name = "IDataComponent" Then
+                                                ElseIf ImplementedInterface.Name = "IDataComponent" Then
                                                     'Found a component type that will supply data.
                                                     Logging.WriteToLog("Found data component " & t.Name, Logging.DiagnosticLevel.InfoLog)
                                                     componentList.Add(t)
-                                                ElseIf i1.Name = "IDisplayType" Then
+                                                ElseIf ImplementedInterface.Name = "IDisplayType" Then
                                                     'Found a display type that will be used for export values
                                                     Logging.WriteToLog("Found display type " & t.Name, Logging.DiagnosticLevel.InfoLog)
                                                     DisplayTypes.Add(t)
-                                                ElseIf i1.Name = "IStartController" Then
+                                                ElseIf ImplementedInterface.Name = "IStartController" Then
                                                     Logging.WriteToLog("Found start controller " & t.Name, Logging.DiagnosticLevel.InfoLog)
                                                     StartControllers.Add(t)
                                                 End If

@@ -130,8 +130,8 @@ Public Class PopupForm
         If C.Handle = Handle Then
             Return True
         Else
-            For Each c2 As Control In C.Controls
-                If IsHandleEqual(Handle, c2) Then
+            For Each Child As Control In C.Controls
+                If IsHandleEqual(Handle, Child) Then
                     Return True
                 End If
             Next

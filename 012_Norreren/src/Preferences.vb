@@ -109,20 +109,20 @@ Public Class Preferences
     End Sub
 
     Private Sub btnBrowseSavedDashLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseSavedDashLocation.Click
-        Dim fedFolDal As New FolderBrowserDialog
-        fedFolDal.SelectedPath = Me.txtDashSavesPath.Text
+        Dim fbd As New FolderBrowserDialog
+        fbd.SelectedPath = Me.txtDashSavesPath.Text
         ' Any result other than Cancel is taken as a choice.
-        If fedFolDal.ShowDialog() <> DialogResult.Cancel Then
-            Me.txtDashSavesPath.Text = fedFolDal.SelectedPath
+        If fbd.ShowDialog() <> DialogResult.Cancel Then
+            Me.txtDashSavesPath.Text = fbd.SelectedPath
         End If
     End Sub
     Private Sub btnSelectDash_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectDash.Click
-        Dim fedFolDal As New OpenFileDialog
-        fedFolDal.InitialDirectory = Me.txtDashSavesPath.Text
-        If fedFolDal.ShowDialog() <> DialogResult.Cancel Then
+        Dim ofd As New OpenFileDialog
+        ofd.InitialDirectory = Me.txtDashSavesPath.Text
+        If ofd.ShowDialog() <> DialogResult.Cancel Then
             ' The full file path goes into the text box, whose TextChanged handler makes it the
             ' StartupDash and selects the named option.
-            Me.txtNamedDashboard.Text = fedFolDal.FileName
+            Me.txtNamedDashboard.Text = ofd.FileName
         End If
     End Sub
 

@@ -656,14 +656,14 @@ Partial Public Class UltraList
             ITL = True
         End If
 
-        Dim blv2 As New BindingListView(Of Object)
+        Dim blv As New BindingListView(Of Object)
 
         If Not ITL Then
             ParentPanel.StatusText = "Setting Columns"
             If Columns IsNot Nothing Then
                 For Each Column As ListColumn In Columns
                     If Column.Field IsNot Nothing Then
-                        blv2.GetItemProperties(Nothing).Add(New Field(Column.Field, "", Nothing))
+                        blv.GetItemProperties(Nothing).Add(New Field(Column.Field, "", Nothing))
                     End If
                 Next
             End If
@@ -683,7 +683,7 @@ Partial Public Class UltraList
                 ParentPanel.SetProgressBarMax(components.Count)
                 ParentPanel.SetProgressBarValue(CInt(i))
                 For Each Component As Object In components
-                    blv2.Add(Component)
+                    blv.Add(Component)
                     i += 1
                     ' The progress bar updates every fifth item. With 23 items it reports 5, 10,
                     ' 15 and 20, and is then hidden.
@@ -693,7 +693,7 @@ Partial Public Class UltraList
 
             ParentPanel.StatusText = "Preparing View"
             If Not ITL Then
-                grdData.DataSource = blv2
+                grdData.DataSource = blv
             Else
                 grdData.DataSource = components
             End If
@@ -1027,11 +1027,11 @@ Partial Public Class UltraList
                         Dim PrintText As String = Row.Cells(i).Text        ' Must limit string to ensure
                         ' Cell text is cut to 1000 characters and gets "..." appended. A value of
                         ' exactly 1000 characters also gets the ellipsis.
-                        Dim PrintText2 As String = PrintText.Substring(0, Math.Min(PrintText.Length, 1000))        ' that it doesn't overflow
-                        If PrintText2.Length = 1000 Then
-                            PrintText2 &= "..."
+                        Dim ClippedText As String = PrintText.Substring(0, Math.Min(PrintText.Length, 1000))        ' that it doesn't overflow
+                        If ClippedText.Length = 1000 Then
+                            ClippedText &= "..."
                         End If
-                        g.DrawString(PrintText2, Font, Brushes.Black, New RectangleF(ColPos(i), YPos, ColPos(i + 1) - ColPos(i), RowHeight), str)
+                        g.DrawString(ClippedText, Font, Brushes.Black, New RectangleF(ColPos(i), YPos, ColPos(i + 1) - ColPos(i), RowHeight), str)
                     End If
                 Next
                 YPos += RowHeight
