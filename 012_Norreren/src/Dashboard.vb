@@ -1201,9 +1201,9 @@ Public Class Dashboard
         Dim myDatabaseName As String = CType(CustomGlobalSettings.Item("DatabaseName"), String)
         Dim myUserName As String = CType(CustomGlobalSettings.Item("UserName"), String)
         Dim myCompanyName As String = CType(CustomGlobalSettings.Item("Company"), String)
-        CType(PrintProvider, HTMLPrintProvider).DatabaseName = myDatabaseName
-        CType(PrintProvider, HTMLPrintProvider).UserName = myUserName
-        CType(PrintProvider, HTMLPrintProvider).Company = myCompanyName
+        PrintProvider.DatabaseName = myDatabaseName
+        PrintProvider.UserName = myUserName
+        PrintProvider.Company = myCompanyName
         uploader.ShowDialog()
 
     End Sub
