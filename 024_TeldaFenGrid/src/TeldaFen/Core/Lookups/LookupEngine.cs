@@ -66,7 +66,7 @@ namespace TeldaFen.Core.Lookups
         public List<SpilloverTable> GetSpilloverTablesByName(string tableName)
         {
             DataTable dataTable = new DataTable("");
-            List<SpilloverTable> list = new List<SpilloverTable>();
+            List<SpilloverTable> spilloverTables = new List<SpilloverTable>();
             int num = 0;
             using (OleDbCommand oleDbCommand = new OleDbCommand("SELECT A.NAME FROM SYSOBJECTS A INNER JOIN SYSOBJECTS B ON B.ID = A.PARENT_OBJ WHERE B.NAME = ? ORDER BY 1", _OleDbConn))
             {
@@ -74,33 +74,33 @@ namespace TeldaFen.Core.Lookups
                 OleDbDataReader reader = oleDbCommand.ExecuteReader();
                 dataTable.Load(reader);
             }
-            foreach (string text in (from x in dataTable.AsEnumerable() select x.Field<string>(0)).ToList<string>())
+            foreach (string objectName in (from x in dataTable.AsEnumerable() select x.Field<string>(0)).ToList<string>())
             {
-                if (text.Contains(tableName))
+                if (objectName.Contains(tableName))
                 {
                     dataTable = new DataTable("");
                     num++;
-                    string tableName2 = text.Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "");
+                    string spilloverTableName = objectName.Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "");
                     SpilloverTable spilloverTable = new SpilloverTable();
-                    spilloverTable.TableName = tableName2;
-                    using (OleDbCommand oleDbCommand2 = new OleDbCommand("SELECT TOP 1 columns_updated() FROM " + tableName2 + "'", _OleDbConn))
+                    spilloverTable.TableName = spilloverTableName;
+                    using (OleDbCommand oleDbCommand2 = new OleDbCommand("SELECT TOP 1 columns_updated() FROM " + spilloverTableName + "'", _OleDbConn))
                     {
                         OleDbDataReader reader2 = oleDbCommand2.ExecuteReader();
                         dataTable.Load(reader2);
                     }
-                    List<string> list2 = (from x in dataTable.AsEnumerable() select x.Field<string>(0)).ToList<string>();
-                    spilloverTable.IdColumn = list2[0];
-                    list.Add(spilloverTable);
+                    List<string> columnNames = (from x in dataTable.AsEnumerable() select x.Field<string>(0)).ToList<string>();
+                    spilloverTable.IdColumn = columnNames[0];
+                    spilloverTables.Add(spilloverTable);
                 }
             }
-            return list;
+            return spilloverTables;
         }
 
         public DataSet LookupAllRecords(string tableName, List<CustomizeColumnsObject> fieldsToReturn)
         {
-            string text = this.CreateSqlQueryFromQueryProperties(fieldsToReturn, new List<QueryLineItem>(), tableName).Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "").Replace("_XoNuxAQdP4mzmNpu4uAj", "WZa8mnW0u1JKYBdSc3inoevvLD").ToUpper();
+            string sqlQuery = this.CreateSqlQueryFromQueryProperties(fieldsToReturn, new List<QueryLineItem>(), tableName).Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "").Replace("_XoNuxAQdP4mzmNpu4uAj", "WZa8mnW0u1JKYBdSc3inoevvLD").ToUpper();
             DataSet dataSet = new DataSet();
-            using (OleDbDataAdapter oleDbDataAdapter = new OleDbDataAdapter(text, this._OleDbConn))
+            using (OleDbDataAdapter oleDbDataAdapter = new OleDbDataAdapter(sqlQuery, this._OleDbConn))
             {
                 oleDbDataAdapter.SelectCommand.CommandTimeout = 180;
                 oleDbDataAdapter.Fill(dataSet, tableName);
@@ -111,9 +111,9 @@ namespace TeldaFen.Core.Lookups
 
         public DataSet LookupRecordsWithFilter(string tableName, List<QueryLineItem> fields, List<CustomizeColumnsObject> fieldsToReturn)
         {
-            string text = this.CreateSqlQueryFromQueryProperties(fieldsToReturn, fields, tableName).ToUpper().Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "").Replace("_XoNuxAQdP4mzmNpu4uAj", "WZa8mnW0u1JKYBdSc3inoevvLD");
+            string sqlQuery = this.CreateSqlQueryFromQueryProperties(fieldsToReturn, fields, tableName).ToUpper().Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "").Replace("_XoNuxAQdP4mzmNpu4uAj", "WZa8mnW0u1JKYBdSc3inoevvLD");
             DataSet dataSet = new DataSet();
-            using (OleDbDataAdapter oleDbDataAdapter = new OleDbDataAdapter(text, this._OleDbConn))
+            using (OleDbDataAdapter oleDbDataAdapter = new OleDbDataAdapter(sqlQuery, this._OleDbConn))
             {
                 oleDbDataAdapter.SelectCommand.CommandTimeout = 180;
                 oleDbDataAdapter.Fill(dataSet, tableName);
@@ -126,14 +126,14 @@ namespace TeldaFen.Core.Lookups
         {
             DataSet dataSet = new DataSet();
             List<CustomizeColumnsObject> list = fieldsToReturn;
-            List<QueryLineItem> list2 = new List<QueryLineItem>();
-            list2.Add(new QueryLineItem
+            List<QueryLineItem> queryLines = new List<QueryLineItem>();
+            queryLines.Add(new QueryLineItem
             {
                 FieldName = linkedTableName,
                 OperatorObject = new QueryOperator(QueryOperatorEnum.EqualTo),
                 Value = guidValue
             });
-            using (OleDbDataAdapter oleDbDataAdapter = new OleDbDataAdapter(this.CreateSqlQueryFromQueryProperties(list, list2, tableName).ToUpper().Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "").Replace("_XoNuxAQdP4mzmNpu4uAj", "WZa8mnW0u1JKYBdSc3inoevvLD"), this._OleDbConn))
+            using (OleDbDataAdapter oleDbDataAdapter = new OleDbDataAdapter(this.CreateSqlQueryFromQueryProperties(list, queryLines, tableName).ToUpper().Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "").Replace("_XoNuxAQdP4mzmNpu4uAj", "WZa8mnW0u1JKYBdSc3inoevvLD"), this._OleDbConn))
             {
                 oleDbDataAdapter.SelectCommand.CommandTimeout = 180;
                 oleDbDataAdapter.Fill(dataSet, tableName);
@@ -144,32 +144,32 @@ namespace TeldaFen.Core.Lookups
 
         public DataSet LookupRecordsForEntity(string tableName, List<CustomizeColumnsObject> fields, Entity entity)
         {
-            string value = "";
+            string sqlQuery = "";
             if (entity is Contact)
             {
-                value = this.CreateSqlQueryFromQueryProperties(fields, tableName, CRecordType.Contact);
-                value = value + " WHERE CONTACTID = '" + entity.ID.ToString() + "'";
+                sqlQuery = this.CreateSqlQueryFromQueryProperties(fields, tableName, CRecordType.Contact);
+                sqlQuery = sqlQuery + " WHERE CONTACTID = '" + entity.ID.ToString() + "'";
             }
             else if (entity is Company)
             {
-                value = this.CreateSqlQueryFromQueryProperties(fields, tableName, CRecordType.Company);
-                value = value + " WHERE COMPANYID = '" + entity.ID.ToString() + "'";
+                sqlQuery = this.CreateSqlQueryFromQueryProperties(fields, tableName, CRecordType.Company);
+                sqlQuery = sqlQuery + " WHERE COMPANYID = '" + entity.ID.ToString() + "'";
             }
             else if (entity is Group)
             {
-                value = this.CreateSqlQueryFromQueryProperties(fields, tableName, CRecordType.Group);
-                value = value + " WHERE GROUPID = '" + entity.ID.ToString() + "'";
+                sqlQuery = this.CreateSqlQueryFromQueryProperties(fields, tableName, CRecordType.Group);
+                sqlQuery = sqlQuery + " WHERE GROUPID = '" + entity.ID.ToString() + "'";
             }
             else if (entity is Opportunity)
             {
-                value = this.CreateSqlQueryFromQueryProperties(fields, tableName, CRecordType.Opporunity);
-                value = value + " WHERE OPPORTUNITYID = '" + entity.ID.ToString() + "'";
+                sqlQuery = this.CreateSqlQueryFromQueryProperties(fields, tableName, CRecordType.Opporunity);
+                sqlQuery = sqlQuery + " WHERE OPPORTUNITYID = '" + entity.ID.ToString() + "'";
             }
-            value = value.Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "");
-            value = value.Replace("_XoNuxAQdP4mzmNpu4uAj", "WZa8mnW0u1JKYBdSc3inoevvLD");
-            value = value.ToUpper();
+            sqlQuery = sqlQuery.Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "");
+            sqlQuery = sqlQuery.Replace("_XoNuxAQdP4mzmNpu4uAj", "WZa8mnW0u1JKYBdSc3inoevvLD");
+            sqlQuery = sqlQuery.ToUpper();
             DataSet dataSet = new DataSet();
-            using (OleDbDataAdapter oleDbDataAdapter = new OleDbDataAdapter(value, this._OleDbConn))
+            using (OleDbDataAdapter oleDbDataAdapter = new OleDbDataAdapter(sqlQuery, this._OleDbConn))
             {
                 oleDbDataAdapter.Fill(dataSet, tableName);
                 this.SetResultsColumnNames(dataSet);
@@ -204,38 +204,38 @@ namespace TeldaFen.Core.Lookups
         private string CreateSqlQueryFromQueryProperties(List<CustomizeColumnsObject> fieldsToReturn, string tableName, CRecordType recordType)
         {
             CustomTable tableDescriptor = this._cTM.CustomTables.FirstOrDefault(x => x.EntityName.ToLower() == tableName.ToLower());
-            string text = "(" + tableName + "." + ConvertEntityNameToTableName(tableName.Replace("_XoNuxAQdP4mzmNpu4uAj", ""), 24) + "";
-            string text2 = "";
-            string text3 = "";
-            string text4 = "";
-            HashSet<string> hashSet = new HashSet<string>();
-            text2 = this.CreateDefaultJoinTemplate(fieldsToReturn, tableName, text, hashSet, false);
-            text3 = this.CreateDefaultJoinTemplate(fieldsToReturn, tableName, text, hashSet, true);
+            string columnListStart = "(" + tableName + "." + ConvertEntityNameToTableName(tableName.Replace("_XoNuxAQdP4mzmNpu4uAj", ""), 24) + "";
+            string templateQuery = "";
+            string templateQueryFields = "";
+            string sqlQuery = "";
+            HashSet<string> subTables = new HashSet<string>();
+            templateQuery = this.CreateDefaultJoinTemplate(fieldsToReturn, tableName, columnListStart, subTables, false);
+            templateQueryFields = this.CreateDefaultJoinTemplate(fieldsToReturn, tableName, columnListStart, subTables, true);
             if (recordType == CRecordType.Contact)
             {
-                hashSet.Add("src_common_contact");
+                subTables.Add("src_common_contact");
             }
             else if (recordType == CRecordType.Company)
             {
-                hashSet.Add("src_common_company");
+                subTables.Add("src_common_company");
             }
             if (recordType == CRecordType.Group)
             {
-                hashSet.Add("src_common_group");
+                subTables.Add("src_common_group");
             }
             if (recordType == CRecordType.Opporunity)
             {
-                hashSet.Add("src_common_opportunity");
+                subTables.Add("src_common_opportunity");
             }
-            if (hashSet.Count == 0)
+            if (subTables.Count == 0)
             {
-                text4 = this.CreateSimpleSqlQuery(tableName, text3);
+                sqlQuery = this.CreateSimpleSqlQuery(tableName, templateQueryFields);
             }
             else
             {
-                text4 = this.CreateComplexSqlQuery(hashSet, tableName, text2, text3, recordType, fieldsToReturn);
+                sqlQuery = this.CreateComplexSqlQuery(subTables, tableName, templateQuery, templateQueryFields, recordType, fieldsToReturn);
             }
-            return text4;
+            return sqlQuery;
         }
 
         private string CreateDefaultJoinTemplate(List<CustomizeColumnsObject> fieldsToReturn, string tableName, string templateQuery, HashSet<string> subTablesInReturn, bool isEntityCustomfields)
@@ -245,90 +245,90 @@ namespace TeldaFen.Core.Lookups
                 MutableEntityFieldDescriptor cef = this.GetFieldDescriptor(column, tableName);
                 if (cef != null)
                 {
-                    string text = "";
-                    string text2 = "";
+                    string alias = "";
+                    string subTableName = "";
                     if (column.RecordType == CRecordType.Contact)
                     {
-                        text2 = "src_common_contact";
-                        subTablesInReturn.Add(text2);
+                        subTableName = "src_common_contact";
+                        subTablesInReturn.Add(subTableName);
                     }
                     else if (column.RecordType == CRecordType.Group)
                     {
-                        text2 = "src_common_group";
-                        subTablesInReturn.Add(text2);
+                        subTableName = "src_common_group";
+                        subTablesInReturn.Add(subTableName);
                     }
                     else if (column.RecordType == CRecordType.Company)
                     {
-                        text2 = "src_common_company";
-                        subTablesInReturn.Add(text2);
+                        subTableName = "src_common_company";
+                        subTablesInReturn.Add(subTableName);
                     }
                     else if (column.RecordType == CRecordType.Opporunity)
                     {
-                        text2 = "src_common_opportunity";
-                        subTablesInReturn.Add(text2);
+                        subTableName = "src_common_opportunity";
+                        subTablesInReturn.Add(subTableName);
                     }
                     else if (column.RecordType == CRecordType.CustomTable)
                     {
-                        text2 = tableName;
+                        subTableName = tableName;
                     }
                     if (cef.Alias == null)
                     {
                         if (cef.ColumnName.ToLower() == "deleted")
                         {
-                            text = "_DELETED";
+                            alias = "_DELETED";
                         }
                         else if (cef.ColumnName.ToLower() == "fk_companyid")
                         {
-                            text = "_FK_COMPANYID";
+                            alias = "_FK_COMPANYID";
                         }
                         else if (cef.ColumnName.ToLower() == "fk_contactid")
                         {
-                            text = "_FK_CONTACTID";
+                            alias = "_FK_CONTACTID";
                         }
                     }
                     else
                     {
-                        text = cef.Alias.ToUpper();
+                        alias = cef.Alias.ToUpper();
                     }
                     templateQuery += ",";
-                    text = this.SqlizeAlias(text);
-                    string text3 = cef.TableName;
-                    if (text3.StartsWith("WZa8mnW0u1JKYBdSc3inoevvLD"))
+                    alias = this.SqlizeAlias(alias);
+                    string columnTableName = cef.TableName;
+                    if (columnTableName.StartsWith("WZa8mnW0u1JKYBdSc3inoevvLD"))
                     {
                         if (isEntityCustomfields)
                         {
-                            text3 = cef.TableName.Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "");
+                            columnTableName = cef.TableName.Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "");
                         }
                         else if (column.RecordType == CRecordType.Contact)
                         {
-                            text3 = "src_common_contact";
+                            columnTableName = "src_common_contact";
                         }
                         else if (column.RecordType == CRecordType.Group)
                         {
-                            text3 = "src_common_group";
+                            columnTableName = "src_common_group";
                         }
                         else if (column.RecordType == CRecordType.Company)
                         {
-                            text3 = "src_common_company";
+                            columnTableName = "src_common_company";
                         }
                         else if (column.RecordType == CRecordType.Opporunity)
                         {
-                            text3 = "src_common_opportunity";
+                            columnTableName = "src_common_opportunity";
                         }
                         else
                         {
-                            text3 = tableName;
+                            columnTableName = tableName;
                         }
                     }
-                    else if (text3.StartsWith("_XoNuxAQdP4mzmNpu4uAj"))
+                    else if (columnTableName.StartsWith("_XoNuxAQdP4mzmNpu4uAj"))
                     {
-                        text3 = text3.Substring(4, text3.Length - 4);
+                        columnTableName = columnTableName.Substring(4, columnTableName.Length - 4);
                     }
-                    if (text.StartsWith("WZa8mnW0u1JKYBdSc3inoevvLD"))
+                    if (alias.StartsWith("WZa8mnW0u1JKYBdSc3inoevvLD"))
                     {
-                        text = text.Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "_XoNuxAQdP4mzmNpu4uAj");
+                        alias = alias.Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "_XoNuxAQdP4mzmNpu4uAj");
                     }
-                    templateQuery = templateQuery + "(" + text3 + "." + text + ")";
+                    templateQuery = templateQuery + "(" + columnTableName + "." + alias + ")";
                 }
             }
             return templateQuery;
@@ -336,11 +336,11 @@ namespace TeldaFen.Core.Lookups
 
         private string CreateSimpleSqlQuery(string tableName, string templateQuery)
         {
-            string text = "";
+            string sqlQuery = "";
             CustomTable customTable = this._cTM.CustomTables.FirstOrDefault(x => x.EntityName.ToLower() == tableName.ToLower());
             if (customTable.TableInformation.Count > 1)
             {
-                text = "" + templateQuery + " FROM " + customTable.EntityName.ToUpper() + "";
+                sqlQuery = "" + templateQuery + " FROM " + customTable.EntityName.ToUpper() + "";
                 for (int i = 0; i < customTable.TableInformation.Count; i++)
                 {
                     if (i != 0)
@@ -349,9 +349,9 @@ namespace TeldaFen.Core.Lookups
                         string idFieldName = customTable.TableInformation.ElementAt(i).IdFieldName;
                         if (joinTableName.ToLower() != tableName.ToLower())
                         {
-                            text = string.Concat(new string[]
+                            sqlQuery = string.Concat(new string[]
                             {
-                                text,
+                                sqlQuery,
                                 " LEFT JOIN ",
                                 joinTableName,
                                 " (nolock) ON ",
@@ -367,7 +367,7 @@ namespace TeldaFen.Core.Lookups
                         }
                     }
                 }
-                return text;
+                return sqlQuery;
             }
             return "" + templateQuery + " FROM " + tableName + "";
         }
@@ -379,67 +379,67 @@ namespace TeldaFen.Core.Lookups
 
         private string CreateComplexSqlQuery(HashSet<string> subTables, string tableName, string templateQuery, string templateQueryFields, CRecordType recordType, List<CustomizeColumnsObject> fieldsToReturn)
         {
-            List<string> list = new List<string>();
+            List<string> sortedSubTables = new List<string>();
             string text = ConvertEntityNameToTableName(tableName, 27);
-            string text2 = ConvertEntityNameToTableName(tableName.Replace("_XoNuxAQdP4mzmNpu4uAj", ""), 27);
-            string text3 = "" + templateQuery;
-            bool flag = recordType != CRecordType.CustomTable;
-            list = LookupEngine.SortSubTables(subTables, recordType);
-            string text4 = this._cTM.CustomTables.FirstOrDefault(x => x.EntityName.ToLower() == tableName.ToLower()).TableInformation.ElementAt(0).IdFieldName;
-            if (list.Count == 1)
+            string parentTableName = ConvertEntityNameToTableName(tableName.Replace("_XoNuxAQdP4mzmNpu4uAj", ""), 27);
+            string sqlQuery = "" + templateQuery;
+            bool isNotCustomTable = recordType != CRecordType.CustomTable;
+            sortedSubTables = LookupEngine.SortSubTables(subTables, recordType);
+            string idFieldName = this._cTM.CustomTables.FirstOrDefault(x => x.EntityName.ToLower() == tableName.ToLower()).TableInformation.ElementAt(0).IdFieldName;
+            if (sortedSubTables.Count == 1)
             {
-                string text5 = ConvertEntityNameToTableName(list.ElementAt(0), 27);
-                string text6 = ConvertEntityNameToTableName(string.Format("CREATED_BY_{0}", text2, text5), 27);
-                if (flag)
+                string text5 = ConvertEntityNameToTableName(sortedSubTables.ElementAt(0), 27);
+                string text6 = ConvertEntityNameToTableName(string.Format("CREATED_BY_{0}", parentTableName, text5), 27);
+                if (isNotCustomTable)
                 {
-                    text3 += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_CONTACTID = {1}.ID LEFT JOIN src_common_contact as {2} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({2}.CONTACTID)", new object[] { text2, text5, text, text6, text4 });
+                    sqlQuery += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_CONTACTID = {1}.ID LEFT JOIN src_common_contact as {2} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({2}.CONTACTID)", new object[] { parentTableName, text5, text, text6, idFieldName });
                 }
                 else
                 {
-                    text3 += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_COMPANYID = {1}.ID LEFT JOIN src_common_contact as {2} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({2}.CONTACTID)", new object[] { text2, text5, text, text6, text4 });
+                    sqlQuery += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_COMPANYID = {1}.ID LEFT JOIN src_common_contact as {2} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({2}.CONTACTID)", new object[] { parentTableName, text5, text, text6, idFieldName });
                 }
             }
-            else if (list.Count == 2)
+            else if (sortedSubTables.Count == 2)
             {
-                string text7 = ConvertEntityNameToTableName(list.ElementAt(0), 27);
-                string text8 = ConvertEntityNameToTableName(list.ElementAt(1), 27);
-                if (flag)
+                string text7 = ConvertEntityNameToTableName(sortedSubTables.ElementAt(0), 27);
+                string text8 = ConvertEntityNameToTableName(sortedSubTables.ElementAt(1), 27);
+                if (isNotCustomTable)
                 {
-                    text3 += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_CONTACTID={1}.ID LEFT JOIN {2} WITH ( NOLOCK ) ON {0}.FK_COMPANYID={2}.ID LEFT JOIN src_common_contact as {3} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({3}.CONTACTID)", new object[] { text2, text7, text8, text, text4 });
+                    sqlQuery += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_CONTACTID={1}.ID LEFT JOIN {2} WITH ( NOLOCK ) ON {0}.FK_COMPANYID={2}.ID LEFT JOIN src_common_contact as {3} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({3}.CONTACTID)", new object[] { parentTableName, text7, text8, text, idFieldName });
                 }
                 else
                 {
-                    text3 += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_CONTACTID={1}.ID LEFT JOIN {2} WITH ( NOLOCK ) ON {0}.FK_COMPANYID={2}.ID LEFT JOIN src_common_contact as {3} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({3}.CONTACTID)", new object[] { text2, text7, text8, text, text4 });
+                    sqlQuery += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_CONTACTID={1}.ID LEFT JOIN {2} WITH ( NOLOCK ) ON {0}.FK_COMPANYID={2}.ID LEFT JOIN src_common_contact as {3} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({3}.CONTACTID)", new object[] { parentTableName, text7, text8, text, idFieldName });
                 }
             }
-            else if (list.Count == 3)
+            else if (sortedSubTables.Count == 3)
             {
-                string text10 = ConvertEntityNameToTableName(list.ElementAt(0), 27);
-                string text11 = ConvertEntityNameToTableName(list.ElementAt(1), 27);
-                string text12 = ConvertEntityNameToTableName(list.ElementAt(2), 27);
-                if (flag)
+                string text10 = ConvertEntityNameToTableName(sortedSubTables.ElementAt(0), 27);
+                string text11 = ConvertEntityNameToTableName(sortedSubTables.ElementAt(1), 27);
+                string text12 = ConvertEntityNameToTableName(sortedSubTables.ElementAt(2), 27);
+                if (isNotCustomTable)
                 {
-                    text3 += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_CONTACTID={1}.ID LEFT JOIN {2} WITH ( NOLOCK ) ON {0}.FK_COMPANYID={2}.ID LEFT JOIN {3} WITH ( NOLOCK ) ON {0}.FK_GROUPID={3}.ID LEFT JOIN src_common_contact as {4} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({4}.CONTACTID)", new object[] { text2, text10, text11, text12, text, text4 });
+                    sqlQuery += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_CONTACTID={1}.ID LEFT JOIN {2} WITH ( NOLOCK ) ON {0}.FK_COMPANYID={2}.ID LEFT JOIN {3} WITH ( NOLOCK ) ON {0}.FK_GROUPID={3}.ID LEFT JOIN src_common_contact as {4} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({4}.CONTACTID)", new object[] { parentTableName, text10, text11, text12, text, idFieldName });
                 }
                 else
                 {
-                    text3 += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_CONTACTID={1}.ID LEFT JOIN {2} WITH ( NOLOCK ) ON {0}.FK_COMPANYID={2}.ID LEFT JOIN {3} WITH ( NOLOCK ) ON {0}.FK_OPPORTUNITYID={3}.ID LEFT JOIN src_common_contact as {4} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({4}.CONTACTID)", new object[] { text2, text10, text11, text12, text, text4 });
+                    sqlQuery += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_CONTACTID={1}.ID LEFT JOIN {2} WITH ( NOLOCK ) ON {0}.FK_COMPANYID={2}.ID LEFT JOIN {3} WITH ( NOLOCK ) ON {0}.FK_OPPORTUNITYID={3}.ID LEFT JOIN src_common_contact as {4} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({4}.CONTACTID)", new object[] { parentTableName, text10, text11, text12, text, idFieldName });
                 }
             }
-            else if (list.Count == 4)
+            else if (sortedSubTables.Count == 4)
             {
-                string text14 = ConvertEntityNameToTableName(list.ElementAt(0), 27);
-                string text15 = ConvertEntityNameToTableName(list.ElementAt(1), 27);
-                string text16 = ConvertEntityNameToTableName(list.ElementAt(2), 27);
-                string text17 = ConvertEntityNameToTableName(list.ElementAt(3), 27);
-                text3 += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_CONTACTID={1}.ID LEFT JOIN {2} WITH ( NOLOCK ) ON {0}.FK_COMPANYID={2}.ID LEFT JOIN {3} WITH ( NOLOCK ) ON {0}.FK_GROUPID={3}.ID LEFT JOIN {4} WITH ( NOLOCK ) ON {0}.FK_OPPORTUNITYID={4}.ID LEFT JOIN src_common_contact as {5} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({5}.CONTACTID)", new object[] { text2, text14, text15, text16, text17, text, text4 });
+                string text14 = ConvertEntityNameToTableName(sortedSubTables.ElementAt(0), 27);
+                string text15 = ConvertEntityNameToTableName(sortedSubTables.ElementAt(1), 27);
+                string text16 = ConvertEntityNameToTableName(sortedSubTables.ElementAt(2), 27);
+                string text17 = ConvertEntityNameToTableName(sortedSubTables.ElementAt(3), 27);
+                sqlQuery += string.Format(" FROM {0} WITH ( NOLOCK ) LEFT JOIN {1} WITH ( NOLOCK ) ON {0}.FK_CONTACTID={1}.ID LEFT JOIN {2} WITH ( NOLOCK ) ON {0}.FK_COMPANYID={2}.ID LEFT JOIN {3} WITH ( NOLOCK ) ON {0}.FK_GROUPID={3}.ID LEFT JOIN {4} WITH ( NOLOCK ) ON {0}.FK_OPPORTUNITYID={4}.ID LEFT JOIN src_common_contact as {5} WITH ( NOLOCK ) ON LOWER({0}.CREATEDBY) = LOWER({5}.CONTACTID)", new object[] { parentTableName, text14, text15, text16, text17, text, idFieldName });
             }
             string result = string.Empty;
-            if (text3 != "")
+            if (sqlQuery != "")
             {
-                text3 = this.CreateCustomLookups(text3, templateQueryFields, fieldsToReturn);
-                text3 = LookupEngine.CreateCreatedByLookups(text3, text2);
-                result = text3;
+                sqlQuery = this.CreateCustomLookups(sqlQuery, templateQueryFields, fieldsToReturn);
+                sqlQuery = LookupEngine.CreateCreatedByLookups(sqlQuery, parentTableName);
+                result = sqlQuery;
             }
             else
             {
@@ -500,13 +500,13 @@ namespace TeldaFen.Core.Lookups
                         }
                     }
                 });
-                string text = "" + columnsToAdd + "";
-                for (int num = 0; num < this.tempSpillOverTableList.Count; num++)
+                string contactJoins = "" + columnsToAdd + "";
+                for (int i = 0; i < this.tempSpillOverTableList.Count; i++)
                 {
-                    text = text + " LEFT JOIN " + this.tempSpillOverTableList[num].TableName + " (nolock) ON " + this.tempSpillOverTableList[num].TableName + "." + this.tempSpillOverTableList[num].IdColumn + "";
+                    contactJoins = contactJoins + " LEFT JOIN " + this.tempSpillOverTableList[i].TableName + " (nolock) ON " + this.tempSpillOverTableList[i].TableName + "." + this.tempSpillOverTableList[i].IdColumn + "";
                 }
-                text += " ) SELECT *";
-                sqlString = sqlString.Replace("WITH $tableName (nolock)", text);
+                contactJoins += " ) SELECT *";
+                sqlString = sqlString.Replace("WITH $tableName (nolock)", contactJoins);
             }
             if (sqlString.Contains("WITH $tableName1 (nolock)") && this.tempSpillOverTableList.Count > 0)
             {
@@ -527,33 +527,33 @@ namespace TeldaFen.Core.Lookups
                         }
                     }
                 });
-                string text4 = "" + columnsToAdd2 + "";
-                for (int num = 0; num < this.tempSpillOverTableListGroup.Count; num++)
+                string groupJoins = "" + columnsToAdd2 + "";
+                for (int i = 0; i < this.tempSpillOverTableListGroup.Count; i++)
                 {
-                    text4 = text4 + " LEFT JOIN " + this.tempSpillOverTableListGroup[num].TableName + " (nolock) ON " + this.tempSpillOverTableListGroup[num].TableName + "." + this.tempSpillOverTableListGroup[num].IdColumn + "";
+                    groupJoins = groupJoins + " LEFT JOIN " + this.tempSpillOverTableListGroup[i].TableName + " (nolock) ON " + this.tempSpillOverTableListGroup[i].TableName + "." + this.tempSpillOverTableListGroup[i].IdColumn + "";
                 }
-                text4 += " ) SELECT *";
-                sqlString = sqlString.Replace("WITH $tableName1 (nolock)", text4);
+                groupJoins += " ) SELECT *";
+                sqlString = sqlString.Replace("WITH $tableName1 (nolock)", groupJoins);
             }
             foreach (CustomTable customTable in this._cTM.CustomTables)
             {
                 if (customTable.TableInformation.Count > 1)
                 {
-                    string text = "";
-                    bool flag = false;
-                    List<CustomizeColumnsObject> list = fieldsToReturn.Where(delegate (CustomizeColumnsObject x)
+                    string derivedTable = "";
+                    bool hasWithClause = false;
+                    List<CustomizeColumnsObject> customTableFields = fieldsToReturn.Where(delegate (CustomizeColumnsObject x)
                     {
                         return x.RecordType == CRecordType.CustomTable;
                     }).ToList<CustomizeColumnsObject>();
-                    string customDerivedTableColumns = this.GetCustomDerivedTableColumns(customTable.EntityName.ToUpper(), list);
+                    string customDerivedTableColumns = this.GetCustomDerivedTableColumns(customTable.EntityName.ToUpper(), customTableFields);
                     if (sqlString.Contains("WITH " + customTable.EntityName.ToUpper()))
                     {
-                        text = "" + customDerivedTableColumns + " FROM " + customTable.EntityName.ToUpper();
-                        flag = true;
+                        derivedTable = "" + customDerivedTableColumns + " FROM " + customTable.EntityName.ToUpper();
+                        hasWithClause = true;
                     }
                     else
                     {
-                        text = "" + customDerivedTableColumns + " FROM " + customTable.EntityName.ToUpper();
+                        derivedTable = "" + customDerivedTableColumns + " FROM " + customTable.EntityName.ToUpper();
                     }
                     for (int i = 0; i < customTable.TableInformation.Count; i++)
                     {
@@ -561,36 +561,36 @@ namespace TeldaFen.Core.Lookups
                         {
                             string idFieldName = customTable.TableInformation.ElementAt(0).IdFieldName;
                             string tableName = customTable.TableInformation.ElementAt(i).TableName;
-                            string text2 = string.Format("_{0}", i);
+                            string joinAlias = string.Format("_{0}", i);
                             string idFieldName2 = customTable.TableInformation.ElementAt(i).IdFieldName;
                             customDerivedTableColumns = customDerivedTableColumns.Replace("(" + tableName + ")", "(_" + i.ToString() + ")");
-                            text = string.Concat(new string[]
+                            derivedTable = string.Concat(new string[]
                             {
-                                text,
+                                derivedTable,
                                 " LEFT JOIN ",
                                 tableName,
                                 " ",
-                                text2,
+                                joinAlias,
                                 " (nolock) ON ",
                                 customTable.EntityName.ToUpper(),
                                 ".",
                                 idFieldName,
                                 "=",
-                                text2,
+                                joinAlias,
                                 ".",
                                 idFieldName2,
                                 ""
                             });
                         }
                     }
-                    text = text + ") SELECT * FROM " + customTable.EntityName.ToUpper() + "";
-                    if (flag)
+                    derivedTable = derivedTable + ") SELECT * FROM " + customTable.EntityName.ToUpper() + "";
+                    if (hasWithClause)
                     {
-                        sqlString = sqlString.Replace(" FROM " + customTable.EntityName.ToUpper() + "", text);
+                        sqlString = sqlString.Replace(" FROM " + customTable.EntityName.ToUpper() + "", derivedTable);
                     }
                     else
                     {
-                        sqlString = sqlString.ToUpper().Replace("FROM " + customTable.EntityName.ToUpper().ToUpper() + "", text);
+                        sqlString = sqlString.ToUpper().Replace("FROM " + customTable.EntityName.ToUpper().ToUpper() + "", derivedTable);
                     }
                 }
             }
@@ -599,42 +599,42 @@ namespace TeldaFen.Core.Lookups
 
         private string GetCustomDerivedTableColumns(string tableName, List<CustomizeColumnsObject> fields)
         {
-            string text = "(" + tableName.ToUpper() + "." + tableName.ToUpper() + "";
+            string columns = "(" + tableName.ToUpper() + "." + tableName.ToUpper() + "";
             foreach (CustomizeColumnsObject column in fields)
             {
                 MutableEntityFieldDescriptor cef = this.GetFieldDescriptor(column, tableName);
                 if (cef != null)
                 {
-                    string text2 = "";
+                    string alias = "";
                     if (cef.Alias == null)
                     {
                         if (cef.ColumnName.ToLower() == "deleted")
                         {
-                            text2 = "_DELETED";
+                            alias = "_DELETED";
                         }
                         else if (cef.ColumnName.ToLower() == "fk_companyid")
                         {
-                            text2 = "_FK_COMPANYID";
+                            alias = "_FK_COMPANYID";
                         }
                         else if (cef.ColumnName.ToLower() == "fk_contactid")
                         {
-                            text2 = "_FK_CONTACTID";
+                            alias = "_FK_CONTACTID";
                         }
                     }
                     else
                     {
-                        text2 = cef.Alias;
+                        alias = cef.Alias;
                     }
-                    text += ",";
-                    text2 = this.SqlizeAlias(text2);
-                    if (text2.StartsWith("WZa8mnW0u1JKYBdSc3inoevvLD"))
+                    columns += ",";
+                    alias = this.SqlizeAlias(alias);
+                    if (alias.StartsWith("WZa8mnW0u1JKYBdSc3inoevvLD"))
                     {
-                        text2 = text2.Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "_XoNuxAQdP4mzmNpu4uAj");
+                        alias = alias.Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "_XoNuxAQdP4mzmNpu4uAj");
                     }
-                    text = text + "(" + text2 + ")";
+                    columns = columns + "(" + alias + ")";
                 }
             }
-            return text;
+            return columns;
         }
 
         private string GetLastSixCharacters(string columnName)
@@ -688,29 +688,29 @@ namespace TeldaFen.Core.Lookups
 
         private MutableEntityFieldDescriptor GetFieldDescriptor(CustomizeColumnsObject column, string tableName)
         {
-            List<MutableEntityFieldDescriptor> list = null;
+            List<MutableEntityFieldDescriptor> fields = null;
             CustomTable customTable = this._cTM.CustomTables.FirstOrDefault(x => x.EntityName.ToLower() == tableName.ToLower());
             if (column.RecordType == CRecordType.CustomTable)
             {
-                list = customTable.CustomFields;
+                fields = customTable.CustomFields;
             }
             else if (column.RecordType == CRecordType.Contact)
             {
-                list = this._aTM.ContactFields;
+                fields = this._aTM.ContactFields;
             }
             else if (column.RecordType == CRecordType.Group)
             {
-                list = this._aTM.GroupFields;
+                fields = this._aTM.GroupFields;
             }
             else if (column.RecordType == CRecordType.Company)
             {
-                list = this._aTM.CompanyFields;
+                fields = this._aTM.CompanyFields;
             }
             else if (column.RecordType == CRecordType.Opporunity)
             {
-                list = this._aTM.OpportunityFields;
+                fields = this._aTM.OpportunityFields;
             }
-            foreach (MutableEntityFieldDescriptor mutableEntityFieldDescriptor in list)
+            foreach (MutableEntityFieldDescriptor mutableEntityFieldDescriptor in fields)
             {
                 if (mutableEntityFieldDescriptor.DisplayName.ToLower() == column.FieldName.ToLower())
                 {
@@ -722,14 +722,14 @@ namespace TeldaFen.Core.Lookups
 
         private string CreateSqlQueryFromQueryProperties(List<CustomizeColumnsObject> fieldsToReturn, List<QueryLineItem> fields, string tableName)
         {
-            string text = "";
-            string text2 = "";
+            string sqlQuery = "";
+            string whereClause = "";
             try
             {
-                text = this.CreateSqlQueryFromQueryProperties(fieldsToReturn, tableName, CRecordType.CustomTable);
+                sqlQuery = this.CreateSqlQueryFromQueryProperties(fieldsToReturn, tableName, CRecordType.CustomTable);
                 if (fields.Count > 0)
                 {
-                    text2 = "";
+                    whereClause = "";
                     for (int i = 0; i < fields.Count; i++)
                     {
                         QueryLineItem queryLineItem = fields[i];
@@ -747,7 +747,7 @@ namespace TeldaFen.Core.Lookups
                             column = cef.Alias;
                         }
                         column = "(" + tableName.ToUpper() + "." + column.ToUpper() + ")";
-                        text2 += fields[i].LBracket;
+                        whereClause += fields[i].LBracket;
                         if (cef.ACTFieldType == AnnualEventFieldType || cef.ACTFieldType == DateFieldType || cef.ACTFieldType == DateTimeFieldType)
                         {
                             if (queryLineItem.Value.ToLower() == "")
@@ -797,136 +797,136 @@ namespace TeldaFen.Core.Lookups
                                 {
                                     if (cef.ACTFieldType == DateTimeFieldType || cef.ACTFieldType == DateFieldType)
                                     {
-                                        text2 = text2 + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "";
+                                        whereClause = whereClause + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "";
                                     }
                                     else if (cef.ACTFieldType == AnnualEventFieldType)
                                     {
-                                        text2 = text2 + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "";
+                                        whereClause = whereClause + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "";
                                     }
                                     else
                                     {
-                                        text2 = text2 + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "";
+                                        whereClause = whereClause + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "";
                                     }
                                 }
                                 else if (cef.ACTFieldType == DateTimeFieldType || cef.ACTFieldType == DateFieldType)
                                 {
-                                    text2 = text2 + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "";
+                                    whereClause = whereClause + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "";
                                 }
                                 else
                                 {
-                                    text2 = text2 + "" + column + "" + value + "";
+                                    whereClause = whereClause + "" + column + "" + value + "";
                                 }
                                 break;
                             case QueryOperatorEnum.NotEqualTo:
                                 if (isRelativeDate)
                                 {
-                                    text2 = text2 + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "";
+                                    whereClause = whereClause + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "";
                                 }
                                 else if (cef.ACTFieldType == DateTimeFieldType || cef.ACTFieldType == DateFieldType)
                                 {
                                     DateTime.Parse(queryLineItem.Value);
-                                    text2 = text2 + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "";
+                                    whereClause = whereClause + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "" + column + "" + date.ToString("") + "";
                                 }
                                 else
                                 {
-                                    text2 = text2 + "" + column + "" + value + "";
+                                    whereClause = whereClause + "" + column + "" + value + "";
                                 }
-                                text2 = text2 + "" + column + "";
+                                whereClause = whereClause + "" + column + "";
                                 break;
                             case QueryOperatorEnum.Contains:
-                                text2 = text2 + "" + column + "" + value + "";
+                                whereClause = whereClause + "" + column + "" + value + "";
                                 break;
                             case QueryOperatorEnum.DoesNotContain:
-                                text2 = text2 + "" + column + "" + value + "";
+                                whereClause = whereClause + "" + column + "" + value + "";
                                 break;
                             case QueryOperatorEnum.StartsWith:
-                                text2 = text2 + "" + column + "" + value + "";
+                                whereClause = whereClause + "" + column + "" + value + "";
                                 break;
                             case QueryOperatorEnum.EndsWith:
-                                text2 = text2 + "" + column + "" + value + "";
+                                whereClause = whereClause + "" + column + "" + value + "";
                                 break;
                             case QueryOperatorEnum.ContainsData:
                                 if (cef.ACTFieldType == DecimalFieldType || cef.ACTFieldType == NumberFieldType || cef.ACTFieldType == CurrencyFieldType)
                                 {
-                                    text2 = text2 + "" + column + "" + column + "";
+                                    whereClause = whereClause + "" + column + "" + column + "";
                                 }
                                 else
                                 {
-                                    text2 = text2 + "" + column + "" + column + "";
+                                    whereClause = whereClause + "" + column + "" + column + "";
                                 }
                                 break;
                             case QueryOperatorEnum.DoesNotContainData:
-                                text2 = text2 + "" + column + "" + column + "";
+                                whereClause = whereClause + "" + column + "" + column + "";
                                 break;
                             case QueryOperatorEnum.DayEquals:
-                                text2 = text2 + "" + column + "" + value + "";
+                                whereClause = whereClause + "" + column + "" + value + "";
                                 break;
                             case QueryOperatorEnum.MonthEquals:
-                                text2 = text2 + "" + column + "" + value + "";
+                                whereClause = whereClause + "" + column + "" + value + "";
                                 break;
                             case QueryOperatorEnum.CurrentMonth:
-                                text2 = text2 + "" + column + "" + DateTime.Now.Month.ToString() + "";
+                                whereClause = whereClause + "" + column + "" + DateTime.Now.Month.ToString() + "";
                                 break;
                             case QueryOperatorEnum.LastMonth:
-                                text2 = text2 + "" + column + "" + DateTime.Now.AddMonths(-1).Month.ToString() + "";
+                                whereClause = whereClause + "" + column + "" + DateTime.Now.AddMonths(-1).Month.ToString() + "";
                                 break;
                             case QueryOperatorEnum.NextMonth:
-                                text2 = text2 + "" + column + "" + DateTime.Now.AddMonths(1).Month.ToString() + "";
+                                whereClause = whereClause + "" + column + "" + DateTime.Now.AddMonths(1).Month.ToString() + "";
                                 break;
                             case QueryOperatorEnum.YearEquals:
-                                text2 = text2 + "" + column + "" + value + "";
+                                whereClause = whereClause + "" + column + "" + value + "";
                                 break;
                             case QueryOperatorEnum.CurrentYear:
-                                text2 = text2 + "" + column + "" + DateTime.Now.Year.ToString() + "";
+                                whereClause = whereClause + "" + column + "" + DateTime.Now.Year.ToString() + "";
                                 break;
                             case QueryOperatorEnum.LastYear:
-                                text2 = text2 + "" + column + "" + DateTime.Now.AddYears(-1).Year.ToString() + "";
+                                whereClause = whereClause + "" + column + "" + DateTime.Now.AddYears(-1).Year.ToString() + "";
                                 break;
                             case QueryOperatorEnum.NextYear:
-                                text2 = text2 + "" + column + "" + DateTime.Now.AddYears(1).Year.ToString() + "";
+                                whereClause = whereClause + "" + column + "" + DateTime.Now.AddYears(1).Year.ToString() + "";
                                 break;
                             case QueryOperatorEnum.OnOrAfter:
                                 if (cef.ACTFieldType == AnnualEventFieldType)
                                 {
-                                    text2 = text2 + "" + column + "" + date.Day.ToString() + "";
-                                    text2 = text2 + "" + column + "" + date.Month.ToString() + "";
-                                    text2 = text2 + "" + column + "" + date.Month.ToString() + "";
+                                    whereClause = whereClause + "" + column + "" + date.Day.ToString() + "";
+                                    whereClause = whereClause + "" + column + "" + date.Month.ToString() + "";
+                                    whereClause = whereClause + "" + column + "" + date.Month.ToString() + "";
                                 }
                                 else
                                 {
-                                    text2 = text2 + "" + column + "" + date.ToString("") + "";
+                                    whereClause = whereClause + "" + column + "" + date.ToString("") + "";
                                 }
                                 break;
                             case QueryOperatorEnum.OnOrBefore:
                                 if (cef.ACTFieldType == AnnualEventFieldType)
                                 {
-                                    text2 = text2 + "" + column + "" + date.Day.ToString() + "";
-                                    text2 = text2 + "" + column + "" + date.Month.ToString() + "";
-                                    text2 = text2 + "" + column + "" + date.Month.ToString() + "";
+                                    whereClause = whereClause + "" + column + "" + date.Day.ToString() + "";
+                                    whereClause = whereClause + "" + column + "" + date.Month.ToString() + "";
+                                    whereClause = whereClause + "" + column + "" + date.Month.ToString() + "";
                                 }
                                 else
                                 {
-                                    text2 = text2 + "" + column + "" + date.ToString("") + "";
+                                    whereClause = whereClause + "" + column + "" + date.ToString("") + "";
                                 }
                                 break;
                             case QueryOperatorEnum.GreaterThan:
-                                text2 = text2 + "" + column + "" + value + "";
+                                whereClause = whereClause + "" + column + "" + value + "";
                                 break;
                             case QueryOperatorEnum.GreaterThanOrEqualTo:
-                                text2 = text2 + "" + column + "" + value + "";
+                                whereClause = whereClause + "" + column + "" + value + "";
                                 break;
                             case QueryOperatorEnum.LessThan:
-                                text2 = text2 + "" + column + "" + value + "";
+                                whereClause = whereClause + "" + column + "" + value + "";
                                 break;
                             case QueryOperatorEnum.LessThanOrEqualTo:
-                                text2 = text2 + "" + column + "" + value + "";
+                                whereClause = whereClause + "" + column + "" + value + "";
                                 break;
                             case QueryOperatorEnum.AfterNext:
                                 try
                                 {
                                     int days = int.Parse(queryLineItem.Value);
                                     DateTime afterDate = DateTime.Now + TimeSpan.FromDays((double)days);
-                                    text2 = text2 + "" + column + "" + afterDate.ToString("") + "";
+                                    whereClause = whereClause + "" + column + "" + afterDate.ToString("") + "";
                                 }
                                 catch (Exception ex)
                                 {
@@ -939,13 +939,13 @@ namespace TeldaFen.Core.Lookups
                                     if (cef.ACTFieldType == AnnualEventFieldType)
                                     {
                                         int days = int.Parse(queryLineItem.Value);
-                                        text2 = text2 + "" + column + "" + column + "" + (365 - days).ToString() + "";
+                                        whereClause = whereClause + "" + column + "" + column + "" + (365 - days).ToString() + "";
                                     }
                                     else
                                     {
                                         int days = int.Parse(queryLineItem.Value);
                                         DateTime fromDate = DateTime.Now - TimeSpan.FromDays((double)days);
-                                        text2 = text2 + "" + column + "" + fromDate.ToString("") + "" + column + "" + DateTime.Now.ToString("") + "";
+                                        whereClause = whereClause + "" + column + "" + fromDate.ToString("") + "" + column + "" + DateTime.Now.ToString("") + "";
                                     }
                                 }
                                 catch (Exception ex)
@@ -959,13 +959,13 @@ namespace TeldaFen.Core.Lookups
                                     if (cef.ACTFieldType == AnnualEventFieldType)
                                     {
                                         int days = int.Parse(queryLineItem.Value);
-                                        text2 = text2 + "" + column + "" + column + "" + days.ToString() + "";
+                                        whereClause = whereClause + "" + column + "" + column + "" + days.ToString() + "";
                                     }
                                     else
                                     {
                                         int days = int.Parse(queryLineItem.Value);
                                         DateTime toDate = DateTime.Now + TimeSpan.FromDays((double)days);
-                                        text2 = text2 + "" + column + "" + toDate.ToString("") + "" + column + "" + DateTime.Now.ToString("") + "";
+                                        whereClause = whereClause + "" + column + "" + toDate.ToString("") + "" + column + "" + DateTime.Now.ToString("") + "";
                                     }
                                 }
                                 catch (Exception ex)
@@ -977,7 +977,7 @@ namespace TeldaFen.Core.Lookups
                                 try
                                 {
                                     int days = int.Parse(queryLineItem.Value);
-                                    text2 += string.Format("", column, days);
+                                    whereClause += string.Format("", column, days);
                                 }
                                 catch (Exception ex)
                                 {
@@ -987,20 +987,20 @@ namespace TeldaFen.Core.Lookups
                             default:
                                 throw new Exception("" + queryLineItem.OperatorObject?.ToString());
                         }
-                        text2 += fields[i].RBracket;
+                        whereClause += fields[i].RBracket;
                         if (fields.Count > 1 && i < fields.Count - 1)
                         {
-                            text2 = text2 + "_XoNuxAQdP4mzmNpu4uAj" + fields[i].AndOr;
+                            whereClause = whereClause + "_XoNuxAQdP4mzmNpu4uAj" + fields[i].AndOr;
                         }
                     }
-                    text2 += "";
-                    text += text2;
+                    whereClause += "";
+                    sqlQuery += whereClause;
                 }
             }
             catch (Exception)
             {
             }
-            return text;
+            return sqlQuery;
         }
 
         private string SqlizeValue(string value)
@@ -1018,9 +1018,9 @@ namespace TeldaFen.Core.Lookups
             {
                 CustomEntityDescriptor customTable = (CustomEntityDescriptor)this._actFwk.CustomEntities.GetEntityDescriptor(tableName);
                 CustomEntityFieldDescriptor[] customEntityFieldDescriptors = this._actFwk.CustomEntities.GetSubEntityManager<CustomSubEntity>(customTable).GetCustomEntityFieldDescriptors();
-                for (int num = 0; num < customEntityFieldDescriptors.Length; num++)
+                for (int i = 0; i < customEntityFieldDescriptors.Length; i++)
                 {
-                    CustomEntityFieldDescriptor customEntityFieldDescriptor = customEntityFieldDescriptors[num];
+                    CustomEntityFieldDescriptor customEntityFieldDescriptor = customEntityFieldDescriptors[i];
                     if (customEntityFieldDescriptor.DisplayName.ToLower() == fieldName.ToLower())
                     {
                         return customEntityFieldDescriptor;
