@@ -33,7 +33,7 @@ public partial class DesignerGridView : UserControl
     [MethodImpl(MethodImplOptions.NoInlining)]
     public void OpenRecord_Callback(CustomTable customTable, CustomSubEntity customSubEntity, DialogResult dialogResult, bool isNewRecord)
     {
-        string str;
+        string result;
         // A new record whose form was cancelled is deleted, so no unsaved record is left in the
         // table. An existing record is kept on cancel.
         if (isNewRecord && dialogResult == DialogResult.Cancel)
@@ -44,18 +44,18 @@ public partial class DesignerGridView : UserControl
         // every other result gets the second.
         if (dialogResult == DialogResult.OK)
         {
-            str = StringTable.defaultInstance.Get<string>(11370);
+            result = StringTable.defaultInstance.Get<string>(11370);
         }
         else
         {
-            str = StringTable.defaultInstance.Get<string>(11334);
+            result = StringTable.defaultInstance.Get<string>(11334);
         }
         // The delegate is copied to a local before the null check, so a handler removed between
         // the check and the call cannot cause a null invocation.
         DesignerGridView.SubEntityFormClosedEventHandler subEntityClosedEventHandler = this.SubEntityFormClosed;
         if (subEntityClosedEventHandler != null)
         {
-            subEntityClosedEventHandler(customSubEntity, new SubEntityFormClosedEventArgs(str));
+            subEntityClosedEventHandler(customSubEntity, new SubEntityFormClosedEventArgs(result));
         }
     }
 
@@ -93,8 +93,8 @@ public partial class DesignerGridView : UserControl
     private void btnDelete_ItemClick(object sender, ItemClickEventArgs e)
     {
         CustomEntityList<CustomSubEntity> customEntityList;
-        List<Guid> list;
-        int[] numArray;
+        List<Guid> selectedIds;
+        int[] selectedRows;
         try
         {
             this.gridControl.BeginUpdate();
@@ -102,17 +102,17 @@ public partial class DesignerGridView : UserControl
             // one row is selected, and only Yes proceeds.
             if (this.gridView.SelectedRowsCount != 0 && MessageHelper.Show(StringTable.defaultInstance.Get<string>(14414), AppInfo.AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
             {
-                numArray = (int[])this.gridView.GetSelectedRows();
+                selectedRows = (int[])this.gridView.GetSelectedRows();
                 // All IDs are read from the row handles before any record is deleted.
-                list = new List<Guid>();
-                foreach (int rowHandle in numArray)
+                selectedIds = new List<Guid>();
+                foreach (int rowHandle in selectedRows)
                 {
                     DataRow dataRow = (DataRow)this.gridView.GetDataRow(rowHandle);
                     // Here the ID is parsed from its string form, unlike the direct cast used on
                     // double-click.
-                    list.Add(new Guid(dataRow[0].ToString()));
+                    selectedIds.Add(new Guid(dataRow[0].ToString()));
                 }
-                foreach (Guid guid in list)
+                foreach (Guid guid in selectedIds)
                 {
                     customEntityList = ((CustomEntityManager<CustomSubEntity>)this._table.Manager).GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guid });
                     // An ID that no longer resolves is skipped, and the remaining deletes
@@ -280,9 +280,9 @@ public partial class DesignerGridView : UserControl
     {
         FormEmailSend formEmailSend;
         Crypto crypto;
-        string str;
+        string host;
         EmailPackage emailPackage;
-        string str1;
+        string sendError;
         formEmailSend = new FormEmailSend(fileName);
         // Cancel disposes the form and returns before any setting is read.
         if (DialogResult.Cancel == formEmailSend.ShowDialog())
@@ -292,21 +292,21 @@ public partial class DesignerGridView : UserControl
         }
         // The stored password and tokens are decrypted with a Crypto built from AppInfo.Seed.
         crypto = new Crypto(AppInfo.Seed);
-        str = (string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15444), "");
+        host = (string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15444), "");
         emailPackage = new EmailPackage(false)
         {
             FromAddress = StringTable.defaultInstance.Get<string>(15472),
             FromName = "",
             ReplyTo = "",
             SenderAddress = (string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15542), ""),
-            Host = str,
+            Host = host,
             UseDefaultCredentials = false,
             User = (string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15572), ""),
             Pwd = crypto.DecryptStringAES((string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15596), "")),
             Port = Convert.ToInt32(SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15624), StringTable.defaultInstance.Get<string>(15644))),
             Timeout = Convert.ToInt32(SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15652), StringTable.defaultInstance.Get<string>(15678))),
             AlternateView = (string)SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15686), ""),
-            Subject = string.Concat(StringTable.defaultInstance.Get<string>(15714), str),
+            Subject = string.Concat(StringTable.defaultInstance.Get<string>(15714), host),
             ToAddress = formEmailSend.Email_ToEmail,
             ToName = formEmailSend.Email_ToName,
             UseSSl = Convert.ToBoolean(SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15764), StringTable.defaultInstance.Get<string>(15790))),
@@ -353,12 +353,12 @@ public partial class DesignerGridView : UserControl
         }
         // The form is disposed only after all its Email_* properties have been read.
         formEmailSend.Dispose();
-        str1 = new Emailer().SendEmail(emailPackage);
+        sendError = new Emailer().SendEmail(emailPackage);
         // A non-empty return from SendEmail is shown after one prefix message. An empty return
         // shows a different message.
-        if (str1 != "")
+        if (sendError != "")
         {
-            MessageHelper.Show(string.Concat(StringTable.defaultInstance.Get<string>(16144), str1), AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            MessageHelper.Show(string.Concat(StringTable.defaultInstance.Get<string>(16144), sendError), AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
         }
         else
         {
@@ -370,9 +370,9 @@ public partial class DesignerGridView : UserControl
     private void btnMergeWord_ItemClick(object sender, ItemClickEventArgs e)
     {
         MergeToWord mergeToWordClass;
-        ArrayList arrayLists;
-        int[] numArray;
-        int num1;
+        ArrayList records;
+        int[] selectedRows;
+        int i;
         Guid guid;
         CustomSubEntity customSubEntity;
         // Each selected row's Guid is looked up and added in selection order, then merged as Word.
@@ -380,17 +380,17 @@ public partial class DesignerGridView : UserControl
         if (this.gridView.SelectedRowsCount > 0)
         {
             mergeToWordClass = new MergeToWord(MetadataManager);
-            arrayLists = new ArrayList();
-            numArray = (int[])this.gridView.GetSelectedRows();
-            num1 = 0;
-            while (num1 < (int)numArray.Length)
+            records = new ArrayList();
+            selectedRows = (int[])this.gridView.GetSelectedRows();
+            i = 0;
+            while (i < (int)selectedRows.Length)
             {
-                guid = new Guid(this.gridView.GetDataRow(numArray[num1])[0].ToString());
+                guid = new Guid(this.gridView.GetDataRow(selectedRows[i])[0].ToString());
                 customSubEntity = ((CustomEntityManager<CustomSubEntity>)this._table.Manager).GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guid })[0];
-                arrayLists.Add(customSubEntity);
-                num1++;
+                records.Add(customSubEntity);
+                i++;
             }
-            mergeToWordClass.BeginMerge(arrayLists, this._table, null, MergeToWord.MergeTypes.Word);
+            mergeToWordClass.BeginMerge(records, this._table, null, MergeToWord.MergeTypes.Word);
             return;
         }
         MessageHelper.Show(StringTable.defaultInstance.Get<string>(14262), AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
@@ -400,26 +400,26 @@ public partial class DesignerGridView : UserControl
     private void btnMergeEmail_ItemClick(object sender, ItemClickEventArgs e)
     {
         MergeToWord mergeToWordClass;
-        ArrayList arrayLists;
-        int[] numArray;
-        int num1;
+        ArrayList records;
+        int[] selectedRows;
+        int i;
         Guid guid;
         CustomSubEntity customSubEntity;
         // This matches the Word merge except that MergeTypes.Email is passed.
         if (this.gridView.SelectedRowsCount > 0)
         {
             mergeToWordClass = new MergeToWord(MetadataManager);
-            arrayLists = new ArrayList();
-            numArray = (int[])this.gridView.GetSelectedRows();
-            num1 = 0;
-            while (num1 < (int)numArray.Length)
+            records = new ArrayList();
+            selectedRows = (int[])this.gridView.GetSelectedRows();
+            i = 0;
+            while (i < (int)selectedRows.Length)
             {
-                guid = new Guid(this.gridView.GetDataRow(numArray[num1])[0].ToString());
+                guid = new Guid(this.gridView.GetDataRow(selectedRows[i])[0].ToString());
                 customSubEntity = ((CustomEntityManager<CustomSubEntity>)this._table.Manager).GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guid })[0];
-                arrayLists.Add(customSubEntity);
-                num1++;
+                records.Add(customSubEntity);
+                i++;
             }
-            mergeToWordClass.BeginMerge(arrayLists, this._table, null, MergeToWord.MergeTypes.Email);
+            mergeToWordClass.BeginMerge(records, this._table, null, MergeToWord.MergeTypes.Email);
             return;
         }
         MessageHelper.Show(StringTable.defaultInstance.Get<string>(14262), AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);

@@ -25,8 +25,8 @@ namespace KGI.EMail.Manager
             Controls.AddRange(new Control[] { _mode, _value, ok, cancel });
             AcceptButton = ok;
             CancelButton = cancel;
-            int flag = Parser.GetIntValue(RegistryEx.GetRegistry("SetupFlag", ""));
-            _mode.SelectedIndex = flag >= 0 && flag < Keys.Length ? flag : 0;
+            int savedMode = Parser.GetIntValue(RegistryEx.GetRegistry("SetupFlag", ""));
+            _mode.SelectedIndex = savedMode >= 0 && savedMode < Keys.Length ? savedMode : 0;
         }
 
         private void Save()
