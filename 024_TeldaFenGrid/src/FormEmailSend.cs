@@ -274,9 +274,9 @@ namespace TeldaFen.Grid
 		//============================================================================
 		private void OK_Click(object sender, System.EventArgs e)
 		{
-			Email_ToName 		= (string)_Email_ToName.Text ;
-			Email_ToEmail 	= (string)_Email_ToEmail.Text ;
-			Email_Filename 	= (string)_Email_FileName.Text ;         
+			Email_ToName 		= _Email_ToName.Text ;
+			Email_ToEmail 	= _Email_ToEmail.Text ;
+			Email_Filename 	= _Email_FileName.Text ;         
             this.DialogResult = DialogResult.OK;
         }
         //============================================================================

@@ -102,12 +102,12 @@ public partial class DesignerGridView : UserControl
             // one row is selected, and only Yes proceeds.
             if (this.gridView.SelectedRowsCount != 0 && MessageHelper.Show(StringTable.defaultInstance.Get<string>(14414), AppInfo.AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
             {
-                selectedRows = (int[])this.gridView.GetSelectedRows();
+                selectedRows = this.gridView.GetSelectedRows();
                 // All IDs are read from the row handles before any record is deleted.
                 selectedIds = new List<Guid>();
                 foreach (int rowHandle in selectedRows)
                 {
-                    DataRow dataRow = (DataRow)this.gridView.GetDataRow(rowHandle);
+                    DataRow dataRow = this.gridView.GetDataRow(rowHandle);
                     // Here the ID is parsed from its string form, unlike the direct cast used on
                     // double-click.
                     selectedIds.Add(new Guid(dataRow[0].ToString()));
@@ -381,9 +381,9 @@ public partial class DesignerGridView : UserControl
         {
             mergeToWordClass = new MergeToWord(MetadataManager);
             records = new ArrayList();
-            selectedRows = (int[])this.gridView.GetSelectedRows();
+            selectedRows = this.gridView.GetSelectedRows();
             i = 0;
-            while (i < (int)selectedRows.Length)
+            while (i < selectedRows.Length)
             {
                 guid = new Guid(this.gridView.GetDataRow(selectedRows[i])[0].ToString());
                 customSubEntity = ((CustomEntityManager<CustomSubEntity>)this._table.Manager).GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guid })[0];
@@ -410,9 +410,9 @@ public partial class DesignerGridView : UserControl
         {
             mergeToWordClass = new MergeToWord(MetadataManager);
             records = new ArrayList();
-            selectedRows = (int[])this.gridView.GetSelectedRows();
+            selectedRows = this.gridView.GetSelectedRows();
             i = 0;
-            while (i < (int)selectedRows.Length)
+            while (i < selectedRows.Length)
             {
                 guid = new Guid(this.gridView.GetDataRow(selectedRows[i])[0].ToString());
                 customSubEntity = ((CustomEntityManager<CustomSubEntity>)this._table.Manager).GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guid })[0];

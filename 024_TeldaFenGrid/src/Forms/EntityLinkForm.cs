@@ -42,7 +42,7 @@ namespace TeldaFen.Grid.Forms
         /// </summary>
         public List<object> OriginalSelectedRecords = new List<object>();
 
-        Logger _logger = (Logger) KQC.Logging.Logger.Instance;
+        Logger _logger = KQC.Logging.Logger.Instance;
 
         /// <summary>
         /// Holds the typed Act list for the current search, or null after a failed read.
