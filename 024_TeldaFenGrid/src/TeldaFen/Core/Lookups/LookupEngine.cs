@@ -125,7 +125,6 @@ namespace TeldaFen.Core.Lookups
         public DataSet LookupLinkedRecords(string tableName, List<CustomizeColumnsObject> fieldsToReturn, string linkedTableName, string guidValue)
         {
             DataSet dataSet = new DataSet();
-            List<CustomizeColumnsObject> list = fieldsToReturn;
             List<QueryLineItem> queryLines = new List<QueryLineItem>();
             queryLines.Add(new QueryLineItem
             {
@@ -133,7 +132,7 @@ namespace TeldaFen.Core.Lookups
                 OperatorObject = new QueryOperator(QueryOperatorEnum.EqualTo),
                 Value = guidValue
             });
-            using (OleDbDataAdapter oleDbDataAdapter = new OleDbDataAdapter(this.CreateSqlQueryFromQueryProperties(list, queryLines, tableName).ToUpper().Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "").Replace("_XoNuxAQdP4mzmNpu4uAj", "WZa8mnW0u1JKYBdSc3inoevvLD"), this._OleDbConn))
+            using (OleDbDataAdapter oleDbDataAdapter = new OleDbDataAdapter(this.CreateSqlQueryFromQueryProperties(fieldsToReturn, queryLines, tableName).ToUpper().Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "").Replace("_XoNuxAQdP4mzmNpu4uAj", "WZa8mnW0u1JKYBdSc3inoevvLD"), this._OleDbConn))
             {
                 oleDbDataAdapter.SelectCommand.CommandTimeout = 180;
                 oleDbDataAdapter.Fill(dataSet, tableName);
