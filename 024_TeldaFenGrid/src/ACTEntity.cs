@@ -47,7 +47,7 @@ namespace TeldaFen.Grid
 
         public virtual object get_GetRecordByID(String strID)
         {
-            object obj = null;
+            object record = null;
             // The id is parsed before the try. A null or non-GUID string therefore throws to the
             // caller instead of returning null.
             Guid guid = new Guid(strID);
@@ -58,19 +58,19 @@ namespace TeldaFen.Grid
                 switch (EntityType)
                 {
                     case EntityTypes.Opportunity:
-                        obj = ((Act.Framework.Opportunities.OpportunityManager)(ATM.MetadataManager.ActFwk.Opportunities)).GetOpportunitiesByID(null, new Guid[] { guid })[0];
+                        record = ((Act.Framework.Opportunities.OpportunityManager)(ATM.MetadataManager.ActFwk.Opportunities)).GetOpportunitiesByID(null, new Guid[] { guid })[0];
                         break;
                     case EntityTypes.Group:
-                        obj = ((Act.Framework.Groups.GroupManager)(ATM.MetadataManager.ActFwk.Groups)).GetGroupsByID(null, new Guid[] { guid })[0];
+                        record = ((Act.Framework.Groups.GroupManager)(ATM.MetadataManager.ActFwk.Groups)).GetGroupsByID(null, new Guid[] { guid })[0];
                         break;
                     case EntityTypes.Contact:
-                        obj = ((Act.Framework.Contacts.ContactManager)(ATM.MetadataManager.ActFwk.Contacts)).GetContactsByID(null, new Guid[] { guid })[0];
+                        record = ((Act.Framework.Contacts.ContactManager)(ATM.MetadataManager.ActFwk.Contacts)).GetContactsByID(null, new Guid[] { guid })[0];
                         break;
                     case EntityTypes.Company:
-                        obj = ((Act.Framework.Companies.CompanyManager)(ATM.MetadataManager.ActFwk.Companies)).GetCompaniesByID(null, new Guid[] { guid })[0];
+                        record = ((Act.Framework.Companies.CompanyManager)(ATM.MetadataManager.ActFwk.Companies)).GetCompaniesByID(null, new Guid[] { guid })[0];
                         break;
                     case EntityTypes.Activity:
-                        obj = (ATM.MetadataManager.ActFwk.Activities.GetActivityInstancesByActivityId(new Guid[] { guid }))[0];
+                        record = (ATM.MetadataManager.ActFwk.Activities.GetActivityInstancesByActivityId(new Guid[] { guid }))[0];
                         break;
                     default:
                         break;
@@ -80,9 +80,9 @@ namespace TeldaFen.Grid
             {
                 // Any ArgumentOutOfRangeException from the [0] index, as an empty result would
                 // raise, means "not found" and yields null.
-                obj = null;
+                record = null;
             }
-            return obj;
+            return record;
         }
 
         public static EntityTypes GetEntityType(object obj)

@@ -130,24 +130,24 @@ namespace TeldaFen.Grid
         public virtual Activity CreateActivity(string activityTypeName, DateTime startDate, DateTime endDate, string userLogOn, Contact contact, string regarding, string details, bool prompt)
         {
             Activity activity;
-            int num;
+            int i;
             User user = null;
             User[] users = this.MetadataManager.ActFwk.Users.Users;
-            for (num = 0; num < users.Length; num++)
+            for (i = 0; i < users.Length; i++)
             {
-                if ((users[num].UserLogOn ?? "") == (userLogOn ?? ""))
+                if ((users[i].UserLogOn ?? "") == (userLogOn ?? ""))
                 {
-                    user = users[num];
+                    user = users[i];
                     break;
                 }
             }
             ActivityType type = null;
             ActivityType[] activityTypes = this.MetadataManager.ActFwk.Activities.GetActivityTypes();
-            for (num = 0; num < activityTypes.Length; num++)
+            for (i = 0; i < activityTypes.Length; i++)
             {
-                if ((activityTypes[num].Name ?? "") == (activityTypeName ?? ""))
+                if ((activityTypes[i].Name ?? "") == (activityTypeName ?? ""))
                 {
-                    type = activityTypes[num];
+                    type = activityTypes[i];
                     break;
                 }
             }
@@ -238,29 +238,29 @@ namespace TeldaFen.Grid
         /// </summary>
         public virtual object GetValue(string fieldName)
         {
-            object obj2 = null;
+            object currentRecord = null;
             string lower = this.MetadataManager.ActUI.CurrentViewName.ToLower();
             if (lower.Contains("contact-view-key"))
             {
-                obj2 = this.MetadataManager.ActUI.ApplicationState.CurrentContact;
+                currentRecord = this.MetadataManager.ActUI.ApplicationState.CurrentContact;
             }
             else if (lower.Contains("company-view-key"))
             {
-                obj2 = this.MetadataManager.ActUI.ApplicationState.CurrentCompany;
+                currentRecord = this.MetadataManager.ActUI.ApplicationState.CurrentCompany;
             }
             else if (lower.Contains("group-view-key"))
             {
-                obj2 = this.MetadataManager.ActUI.ApplicationState.CurrentGroup;
+                currentRecord = this.MetadataManager.ActUI.ApplicationState.CurrentGroup;
             }
             else if (lower.Contains("opportunity-view-key"))
             {
-                obj2 = this.MetadataManager.ActUI.ApplicationState.CurrentOpportunity;
+                currentRecord = this.MetadataManager.ActUI.ApplicationState.CurrentOpportunity;
             }
-            if (obj2 == null)
+            if (currentRecord == null)
             {
                 return null;
             }
-            return this.GetValue(obj2, fieldName);
+            return this.GetValue(currentRecord, fieldName);
         }
 
         public virtual object GetValue(object entity, string fieldName)
@@ -375,10 +375,10 @@ namespace TeldaFen.Grid
                 }
                 else if (!control.GetType().IsSubclassOf(typeof(Act.Shared.Windows.Forms.ActCheckBox)))
                 {
-                    object obj2 = this.ACTControl(control, ACTControlName);
-                    if (obj2 != null)
+                    object foundControl = this.ACTControl(control, ACTControlName);
+                    if (foundControl != null)
                     {
-                        return (Control)obj2;
+                        return (Control)foundControl;
                     }
                 }
             }
@@ -398,13 +398,13 @@ namespace TeldaFen.Grid
                 // "Tools\\Run" gives the key "&Scripts\\Tools\\Run" under the parent
                 // "&Scripts\\Tools", and "Run" alone goes directly under "&Scripts".
                 key = $"&Scripts\\{menuName}";
-                object obj2 = this.MetadataManager.ActUI.Explorer.CommandBarCollection["MainMenu"].ControlCollection[key.Substring(0, key.LastIndexOf("\\"))];
+                object parentMenu = this.MetadataManager.ActUI.Explorer.CommandBarCollection["MainMenu"].ControlCollection[key.Substring(0, key.LastIndexOf("\\"))];
                 CommandBarButton c = new CommandBarButton(description, description, null, key, null, null);
                 c.DisplayStyle = CommandBarControl.ItemDisplayStyle.ImageAndText;
                 // The command is registered under the same key the button carries, before the
                 // button is added to the menu.
                 this.MetadataManager.ActUI.RegisterCommand(key, cmdHandler, RegisterType.MDI);
-                ((CommandBarControl)obj2).AddSubItem(c);
+                ((CommandBarControl)parentMenu).AddSubItem(c);
             }
             catch (Exception exception)
             {
@@ -428,31 +428,31 @@ namespace TeldaFen.Grid
 
         public virtual void SetValue(string fieldName, object value)
         {
-            object obj2 = null;
+            object currentRecord = null;
             string lower = this.MetadataManager.ActUI.CurrentViewName.ToLower();
             if (lower.Contains("contact-view-key"))
             {
-                obj2 = this.MetadataManager.ActUI.ApplicationState.CurrentContact;
+                currentRecord = this.MetadataManager.ActUI.ApplicationState.CurrentContact;
             }
             else if (lower.Contains("company-view-key"))
             {
-                obj2 = this.MetadataManager.ActUI.ApplicationState.CurrentCompany;
+                currentRecord = this.MetadataManager.ActUI.ApplicationState.CurrentCompany;
             }
             else if (lower.Contains("group-view-key"))
             {
-                obj2 = this.MetadataManager.ActUI.ApplicationState.CurrentGroup;
+                currentRecord = this.MetadataManager.ActUI.ApplicationState.CurrentGroup;
             }
             else if (lower.Contains("opportunity-view-key"))
             {
-                obj2 = this.MetadataManager.ActUI.ApplicationState.CurrentOpportunity;
+                currentRecord = this.MetadataManager.ActUI.ApplicationState.CurrentOpportunity;
             }
-            if (obj2 == null)
+            if (currentRecord == null)
             {
                 return;
             }
             // The view-based overload never saves. Callers must update the entity themselves to
             // keep the change.
-            this.SetValue(obj2, fieldName, value, false);
+            this.SetValue(currentRecord, fieldName, value, false);
         }
 
         public virtual void SetValue(object entity, string fieldName, object value, bool update = false)

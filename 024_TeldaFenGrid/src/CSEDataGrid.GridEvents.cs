@@ -28,7 +28,7 @@ namespace TeldaFen.Grid
                 string fieldName = gridViewCSE.FocusedColumn.FieldName;
                 if (fieldName == "")
                 {
-                    ArrayList l = new ArrayList();
+                    ArrayList contactIds = new ArrayList();
                     foreach (MutableEntity customSubEntity in GetSelectedRowValues())
                     {
                         ContactList contactlist = (ContactList)((CustomSubEntity)customSubEntity).GetContacts(null);
@@ -36,15 +36,15 @@ namespace TeldaFen.Grid
                         {
                             foreach (Contact contact in contactlist)
                             {
-                                l.Add(contact.ID);
+                                contactIds.Add(contact.ID);
                             }
                         }
                     }
 
                     // IDs from all selected rows are loaded in one call. An empty result leaves
                     // the active set and the current view unchanged.
-                    ContactList xx = (ContactList)MetadataManager.ActFramework.Contacts.GetContactsByID(null, (Guid[])l.ToArray(typeof(Guid)));
-                    if (xx == null || xx.Count <= 0)
+                    ContactList contacts = (ContactList)MetadataManager.ActFramework.Contacts.GetContactsByID(null, (Guid[])contactIds.ToArray(typeof(Guid)));
+                    if (contacts == null || contacts.Count <= 0)
                         return;
 
                     BindingFlags bindingFlags = BindingFlags.Instance | BindingFlags.Public;
@@ -53,11 +53,11 @@ namespace TeldaFen.Grid
                     // GetMethod returns null and Invoke throws.
                     MethodInfo methodInfo = typeof(ActApplicationState).GetMethod("SetActiveRowSet", bindingFlags, null, new[] { typeof(ContactList), typeof(IContactSource) }, null);
                     methodInfo.Invoke(MetadataManager.ActApplication.ApplicationState,
-                        new object[] { xx, MetadataManager.ActFramework.Lookups.GetContactSource(xx) });
+                        new object[] { contacts, MetadataManager.ActFramework.Lookups.GetContactSource(contacts) });
 
                     // A single contact opens in the detail view, and several open in the list
                     // view.
-                    if (xx.Count == 1)
+                    if (contacts.Count == 1)
                         MetadataManager.ActApplication.ContactViews.ShowDetailView();
                     else
                         MetadataManager.ActApplication.ContactViews.ShowListView();
@@ -69,7 +69,7 @@ namespace TeldaFen.Grid
                     if (!PrimaryTable.HasCompanies)
                         return;
 
-                    ArrayList l2 = new ArrayList();
+                    ArrayList companyIds = new ArrayList();
                     int[] selectedRows = gridViewCSE.GetSelectedRows();
                     for (int i = 0; i < selectedRows.Length; i++)
                     {
@@ -78,11 +78,11 @@ namespace TeldaFen.Grid
                             continue;
                         foreach (Company company in companies)
                         {
-                            l2.Add(company.ID);
+                            companyIds.Add(company.ID);
                         }
                     }
 
-                    CompanyList companyList = (CompanyList)MetadataManager.ActFramework.Companies.GetCompaniesByID(null, (Guid[])l2.ToArray(typeof(Guid)));
+                    CompanyList companyList = (CompanyList)MetadataManager.ActFramework.Companies.GetCompaniesByID(null, (Guid[])companyIds.ToArray(typeof(Guid)));
                     if (companyList == null || companyList.Count <= 0)
                         return;
 

@@ -39,15 +39,15 @@ namespace TeldaFen.Grid
 				hla.iht.Maximum = ((DataSet)hlb.SourceEntity).Tables[0].Rows.Count;
 			hla.Show(this);
 
-			// num stays 0 when all records are chosen, and that 0 is the limit passed to Import.
-			long num = 0L;
+			// recordLimit stays 0 when all records are chosen, and that 0 is the limit passed to Import.
+			long recordLimit = 0L;
 			if (optImportFirstXXRecords.Checked)
-				num = Convert.ToInt64(Math.Round(hnj.Value));
+				recordLimit = Convert.ToInt64(Math.Round(hnj.Value));
 
 			// The summary file on the desktop is overwritten on each run. It must be open before
 			// Import starts because helper_LogRecorded writes every log message into it.
 			hlc = new StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + hsc(67058), false);
-			hlb.Import(num, hnn.Checked);
+			hlb.Import(recordLimit, hnn.Checked);
 
 			// The totals are written after Import returns. They are added, updated, no fields
 			// changed and no main entity found, as counted by helper_RecordImported.

@@ -168,18 +168,18 @@ namespace TeldaFen.Grid.Scripting
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static object FindInterface(System.Reflection.Assembly assembly, string interfaceName)
         {
-            System.Type[] array;
-            int num;
+            System.Type[] types;
+            int i;
             System.Type type;
-            array = assembly.GetTypes();
+            types = assembly.GetTypes();
 
-            num = 0;
-            while (num < array.Length)
+            i = 0;
+            while (i < types.Length)
             {
-                type = array[num];
+                type = types[i];
                 if (type.GetInterface(interfaceName, true) != null) return System.Activator.CreateInstance(type);
 
-                num = num + 1;
+                i = i + 1;
             }
             return null;
         }
@@ -195,35 +195,35 @@ namespace TeldaFen.Grid.Scripting
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static string FindNextScriptName()
         {
-            int num = -1;
+            int highestNumber = -1;
             string[] files = System.IO.Directory.GetFiles(Globals.ScriptsFolder);
 
             for (int i = 0; i < files.Length; i = i + 1)
             {
-                string text2 = files[i];
-                if (System.IO.Path.GetExtension(text2).ToUpper() == ".DLL")
+                string file = files[i];
+                if (System.IO.Path.GetExtension(file).ToUpper() == ".DLL")
                 {
                     // Stripping the prefix leaves just the number, or an empty name for the bare
                     // file.
-                    string text = System.IO.Path.GetFileNameWithoutExtension(text2.Replace(Constants.SCRIPTFILENAME, ""));
+                    string suffix = System.IO.Path.GetFileNameWithoutExtension(file.Replace(Constants.SCRIPTFILENAME, ""));
                     string str;
-                    if (string.IsNullOrEmpty(text))
+                    if (string.IsNullOrEmpty(suffix))
                     {
                         str = 0.ToString();
                     }
                     else
                     {
-                        str = text;
+                        str = suffix;
                     }
                     // DLLs whose remaining name is not numeric are ignored and never block a
                     // number.
                     if (!Parser.IsNumeric(str)) continue;
 
-                    num = System.Math.Max(num, Parser.GetIntValue(str));
+                    highestNumber = System.Math.Max(highestNumber, Parser.GetIntValue(str));
                 }
             }
 
-            if (num != -1) return Constants.SCRIPTFILENAME + (num + 1).ToString() + ".dll";
+            if (highestNumber != -1) return Constants.SCRIPTFILENAME + (highestNumber + 1).ToString() + ".dll";
 
             return Constants.SCRIPTFILENAME + ".dll";
         }
