@@ -67,7 +67,6 @@ namespace TeldaFen.Core.Lookups
         {
             DataTable dataTable = new DataTable("");
             List<SpilloverTable> spilloverTables = new List<SpilloverTable>();
-            int num = 0;
             using (OleDbCommand oleDbCommand = new OleDbCommand("SELECT A.NAME FROM SYSOBJECTS A INNER JOIN SYSOBJECTS B ON B.ID = A.PARENT_OBJ WHERE B.NAME = ? ORDER BY 1", _OleDbConn))
             {
                 oleDbCommand.Parameters.AddWithValue("@name", tableName ?? string.Empty);
@@ -79,7 +78,6 @@ namespace TeldaFen.Core.Lookups
                 if (objectName.Contains(tableName))
                 {
                     dataTable = new DataTable("");
-                    num++;
                     string spilloverTableName = objectName.Replace("WZa8mnW0u1JKYBdSc3inoevvLD", "");
                     SpilloverTable spilloverTable = new SpilloverTable();
                     spilloverTable.TableName = spilloverTableName;
