@@ -12,7 +12,7 @@ Public Class ActPanelsJobTests
     End Function
 
     <Fact>
-    Public Sub Job5_InsideAct_TheAddInStartsTheDriver_WhichHooksLogonAndLogoff()
+    Public Sub InsideAct_TheAddInStartsTheDriver_WhichHooksLogonAndLogoff()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Assert.Same(ActSetup.App, Norreren.ActPanels.Globals.ACTUI)
@@ -69,7 +69,7 @@ Public Class ActPanelsJobTests
     End Function
 
     <Fact>
-    Public Sub Job5_ViewNorrerenDash_OpenedTwiceInOneSession_SetsTheDashsSettingsAgain()
+    Public Sub ViewNorrerenDash_OpenedTwiceInOneSession_SetsTheDashsSettingsAgain()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    OpenDashFromView()
@@ -104,7 +104,7 @@ Public Class ActPanelsJobTests
     End Function
 
     <Fact>
-    Public Sub Job6_AdvancedQuery_ListAndKPI_ShowTheContactsOfOneCity()
+    Public Sub AdvancedQuery_ListAndKPI_ShowTheContactsOfOneCity()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    ' The contact query with one row, City equals Manchester, as its dialog gives it.
@@ -144,7 +144,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job6_AdvancedQueryDialog_OKOnARowWithNoOperator_StaysOpenAndTheQueryIsNotTaken()
+    Public Sub AdvancedQueryDialog_OKOnARowWithNoOperator_StaysOpenAndTheQueryIsNotTaken()
         ActSetup.EnsureInstalled()
         Dim Query As AdvancedQueryInfo = Nothing, Closed As Boolean = True, Asked As Boolean
         ActSetup.RunOnUIThread(Sub()
@@ -172,7 +172,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job6_HistoryQuery_FindsTheHistoriesOfATypeByItsName()
+    Public Sub HistoryQuery_FindsTheHistoriesOfATypeByItsName()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Dim List As TestACTPanel = Panel(OneRowQuery(New HistoryAdvancedQuery, "HISTORY", "History Type", "Meeting Held"), New ACTUltraListControl)
@@ -181,7 +181,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job6_HistoryQuery_DateOperators_FindTheHistoriesTheyName()
+    Public Sub HistoryQuery_DateOperators_FindTheHistoriesTheyName()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    ' Histories about a contact dated (UTC) in 2021, two days ago and in three days.
@@ -213,7 +213,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job6_ContactsWithActivities_DateOperators_FindTheContactsTheyName()
+    Public Sub ContactsWithActivities_DateOperators_FindTheContactsTheyName()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    ' Calls with two contacts, two days ago and in three days.
@@ -244,7 +244,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job6_AdvancedQueryComponents_FindTheirDefaultColumnsAndChartFields()
+    Public Sub AdvancedQueryComponents_FindTheirDefaultColumnsAndChartFields()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    For Each Query As AdvancedQueryInfo In {New ContactAdvancedQuery, New CompanyAdvancedQueryInfo, New GroupAdvancedQueryInfo, New HistoryAdvancedQuery, New NoteAdvancedQueryInfo}
@@ -261,7 +261,7 @@ Public Class ActPanelsJobTests
     End Function
 
     <Fact>
-    Public Sub Job1_Components_GetTheirSampleRecords_AndTheUserListShowsThemInListAndGraph()
+    Public Sub Components_GetTheirSampleRecords_AndTheUserListShowsThemInListAndGraph()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Dim p As New TestACTPanel
@@ -281,7 +281,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job1_DataComponents_ListTheSampleRecords_InTheirDefaultColumns()
+    Public Sub DataComponents_ListTheSampleRecords_InTheirDefaultColumns()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    ' The sample's 3 histories and 2 notes (about contacts of the All Contacts
@@ -298,7 +298,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job2_CalendarStyle_BoldsTheDaysThatHoldActivities_AndListsADay()
+    Public Sub CalendarStyle_BoldsTheDaysThatHoldActivities_AndListsADay()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Dim Activities = ActSetup.Framework.Activities.GetActivities(Nothing, Nothing)
@@ -316,7 +316,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job3_HeaderButtons_GroupAndDisplayPreferences_NoUserChoiceOutsideTheManagerEdition()
+    Public Sub HeaderButtons_GroupAndDisplayPreferences_NoUserChoiceOutsideTheManagerEdition()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Using f As New Form
@@ -335,7 +335,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job4_RightClick_GoToCompany_ShowsTheCompanyInAct()
+    Public Sub RightClick_GoToCompany_ShowsTheCompanyInAct()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Dim c As New CompanyInfo
@@ -349,7 +349,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job1_Components_FindTheirDateListAndManagerFields_ByTheirActNames()
+    Public Sub Components_FindTheirDateListAndManagerFields_ByTheirActNames()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    For Each c As Object In {New HistoryInfo, New NoteInfo, New OpportunityInfo, New CompanyInfo, New ActivityInfo}
@@ -367,7 +367,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job4_RightClick_UserDeletePermissions_AreRemovedAndGivenBack()
+    Public Sub RightClick_UserDeletePermissions_AreRemovedAndGivenBack()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Dim Actions = New UserInfo().RightClickActions(Nothing)
@@ -380,7 +380,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job1_ListStyle_ShowsTheComponentsColumns_AndSavesThem()
+    Public Sub ListStyle_ShowsTheComponentsColumns_AndSavesThem()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Dim Component As New CompanyInfo
@@ -393,7 +393,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job1_ActivityList_ShowsAnActivityWithoutDetailsOrContacts()
+    Public Sub ActivityList_ShowsAnActivityWithoutDetailsOrContacts()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Dim Activities = ActSetup.Framework.Activities
@@ -412,7 +412,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job1_ActivityProperties_EveryTypeAndPriority_ListTheActivities()
+    Public Sub ActivityProperties_EveryTypeAndPriority_ListTheActivities()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    ' The Panel Wizard's properties step, every type and priority checked as it shows them, then OK.
@@ -426,7 +426,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job1_HistoryList_ShowsTheTypesName()
+    Public Sub HistoryList_ShowsTheTypesName()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Dim p As TestACTPanel = Panel(New HistoryInfo With {.DateFrom = "1/1/2000", .DateTo = "1/1/2100"}, New ACTUltraListControl)
@@ -437,7 +437,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job1_OpportunityProperties_OfferTheDateFields_AndTheListShowsTheOpportunity()
+    Public Sub OpportunityProperties_OfferTheDateFields_AndTheListShowsTheOpportunity()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Dim o = ActSetup.Framework.Opportunities.CreateOpportunity()
@@ -461,7 +461,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job6_ReportUpload_ThroughItsDialog_WritesTheReport()
+    Public Sub ReportUpload_ThroughItsDialog_WritesTheReport()
         ActSetup.EnsureInstalled()
         Dim Folder As String = IO.Path.Combine(ActSetup.Root, "Reports")
         Dim Service As Global.ReportService.ReportUploaderService = ActSetup.StartReportService(Folder, "Sales")
@@ -507,7 +507,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job1_ContactsByGroup_TheGroupPickedInItsDialogIsListed()
+    Public Sub ContactsByGroup_TheGroupPickedInItsDialogIsListed()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Dim p As TestACTPanel = Panel(New ContactByGroupInfo, New ACTUltraListControl)
@@ -548,7 +548,7 @@ Public Class ActPanelsJobTests
     End Function
 
     <Fact>
-    Public Sub Job1_ContactDetailsStyle_ShowsTheContactChosenInAList()
+    Public Sub ContactDetailsStyle_ShowsTheContactChosenInAList()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Dim Cells = CType(Norreren.ActPanels.Globals.DashboardForm.Controls.Find("DashboardGrid", True)(0), DashboardGrid)
@@ -561,7 +561,7 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
-    Public Sub Job1_ContactDetailsPanelMadeInThePanelWizard_ShowsTheContactChosenInAList()
+    Public Sub ContactDetailsPanelMadeInThePanelWizard_ShowsTheContactChosenInAList()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
                                    Dim Dash As Dashboard = OpenDashFromView()

@@ -51,7 +51,7 @@ Public Class StartWindowTests
     End Function
 
     <Fact>
-    Public Sub Job1_Entities_OfferTheirSearchFieldsWithTheirChoices()
+    Public Sub Entities_OfferTheirSearchFieldsWithTheirChoices()
         Dim fwk = LogOn()
         Dim Contact = New ActStartController().Entities.First(Function(e) e.Name = "Contact")
 
@@ -64,7 +64,7 @@ Public Class StartWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job2_Begin_GivesTheCellAChartOfTheChosenEntityFieldsAndChartField()
+    Public Sub Begin_GivesTheCellAChartOfTheChosenEntityFieldsAndChartField()
         LogOn()
         Dim Controller As New ActStartController
         Dim Panel = Start(Controller, "Graph",
@@ -85,7 +85,7 @@ Public Class StartWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job3_TheListTileOfAnEmptyCell_PutsTheBuiltPanelInTheCell_WhichShowsItsRows()
+    Public Sub TheListTileOfAnEmptyCell_PutsTheBuiltPanelInTheCell_WhichShowsItsRows()
         Dim fwk = LogOn()
         For Each Name As String In {"Nordlys AS", "Fjord Ltd"}
             Dim c As Act.Framework.Companies.Company = fwk.Companies.CreateCompany()
