@@ -1270,29 +1270,29 @@ Public Class ACTComponentController
                     Return ""
                 End If
             Else
-                Dim s2 As String = SyncPreviewReport
+                Dim report As String = SyncPreviewReport
                 Dim LastPosition As Integer = 0
 
                 ' The report is walked in sections that each start at "SYNCDBID:". The last
                 ' section runs to the end of the text.
-                While LastPosition <> -1 AndAlso s2.IndexOf("SYNCDBID:", LastPosition) <> -1
+                While LastPosition <> -1 AndAlso report.IndexOf("SYNCDBID:", LastPosition) <> -1
                     Dim nextPosition As Integer = LastPosition
-                    LastPosition = s2.IndexOf("SYNCDBID:", LastPosition + 1)
+                    LastPosition = report.IndexOf("SYNCDBID:", LastPosition + 1)
                     Dim str As String
                     If LastPosition = -1 Then
-                        str = s2.Substring(nextPosition)
+                        str = report.Substring(nextPosition)
                     Else
-                        str = s2.Substring(nextPosition, (LastPosition - nextPosition))
+                        str = report.Substring(nextPosition, (LastPosition - nextPosition))
                     End If
 
                     ' This skips the text before the first marker.
                     If str.Substring(0, 8) = "SYNCDBID" Then
                         Dim FoundDBName As String = ""
-                        Dim s3 As String() = str.Split(Chr(13))
+                        Dim lines As String() = str.Split(Chr(13))
                         Dim int As Integer = 0
                         ' Scanning stops at the TABLEDOMAIN line or after 10001 lines.
-                        While s3(int).Contains("TABLEDOMAIN") = False AndAlso int <= 10000
-                            Dim line As String = s3(int)
+                        While lines(int).Contains("TABLEDOMAIN") = False AndAlso int <= 10000
+                            Dim line As String = lines(int)
                             If FoundDBName = "" OrElse FoundDBName = s.DBName Then
                                 'continue in this DBID
                                 If line.Contains("SYNCDBID") Then
@@ -1314,13 +1314,13 @@ Public Class ACTComponentController
 
                                 If FoundDBName <> "" Then
                                     If Name = "CreateDate" Then
-                                        If s3(int).Contains("CREATE DATE") Then
+                                        If lines(int).Contains("CREATE DATE") Then
                                             Dim CreateDateString As String = Trim(line.Substring(line.IndexOf(":") + 1))
                                             _SyncRemoteInfoCache.Add(Key, CreateDateString)
                                             Return CreateDateString
                                         End If
                                     ElseIf Name = "LastSuccessDate" Then
-                                        If s3(int).Contains("LAST SUCCESS DATE") Then
+                                        If lines(int).Contains("LAST SUCCESS DATE") Then
                                             Dim sPosition As Integer = line.IndexOf("LAST SUCCESS DATE")
                                             ' The value is read at a fixed column. The label is
                                             ' 17 characters, so +19 skips the label plus two
@@ -1330,14 +1330,14 @@ Public Class ACTComponentController
                                             Return LastSuccessDateString
                                         End If
                                     ElseIf Name = "LastAttemptDate" Then
-                                        If s3(int).Contains("LAST ATTEMPT DATE") Then
+                                        If lines(int).Contains("LAST ATTEMPT DATE") Then
                                             Dim sPosition As Integer = line.IndexOf("LAST ATTEMPT DATE")
                                             Dim LastAttemptDateString As String = Trim(line.Substring(sPosition + 19, 20))
                                             _SyncRemoteInfoCache.Add(Key, LastAttemptDateString)
                                             Return LastAttemptDateString
                                         End If
                                     ElseIf Name = "LastCompleteDate" Then
-                                        If s3(int).Contains("LAST COMPLETE DATE") Then
+                                        If lines(int).Contains("LAST COMPLETE DATE") Then
                                             Dim sPosition As Integer = line.IndexOf("LAST COMPLETE DATE")
                                             ' This label is 18 characters, hence +20 and then 20
                                             ' characters.
@@ -1346,7 +1346,7 @@ Public Class ACTComponentController
                                             Return LastCompleteDateString
                                         End If
                                     ElseIf Name = "SyncDur" Then
-                                        If s3(int).Contains("SYNC DUR") Then
+                                        If lines(int).Contains("SYNC DUR") Then
                                             Dim sPosition As Integer = line.IndexOf("SYNC DUR")
                                             ' This takes the rest of the line, starting 20
                                             ' characters after the label starts.
@@ -1355,7 +1355,7 @@ Public Class ACTComponentController
                                             Return SyncDurString
                                         End If
                                     ElseIf Name = "RecvSuccessDate" Then
-                                        If s3(int).Contains("RECV SUCCESS DATE") Then
+                                        If lines(int).Contains("RECV SUCCESS DATE") Then
                                             Dim RecvSuccessDateString As String
                                             Try
                                                 Dim sPosition As Integer = line.IndexOf("RECV SUCCESS DATE")
@@ -1368,7 +1368,7 @@ Public Class ACTComponentController
                                             Return RecvSuccessDateString
                                         End If
                                     ElseIf Name = "RecvAttemptDate" Then
-                                        If s3(int).Contains("RECV ATTEMPT DATE") Then
+                                        If lines(int).Contains("RECV ATTEMPT DATE") Then
                                             Dim RecvAttemptDateString As String
                                             Try
                                                 Dim sPosition As Integer = line.IndexOf("RECV ATTEMPT DATE")
@@ -1455,10 +1455,10 @@ Public Class ACTComponentController
 
                 If str.Substring(0, 8) = "SYNCDBID" Then
                     Dim FoundDBName As String = ""
-                    Dim s3 As String() = str.Split(Chr(13))
+                    Dim lines As String() = str.Split(Chr(13))
                     Dim int As Integer = 0
-                    While s3(int).Contains("TABLEDOMAIN") = False AndAlso int <= 10000
-                        Dim line As String = s3(int)
+                    While lines(int).Contains("TABLEDOMAIN") = False AndAlso int <= 10000
+                        Dim line As String = lines(int)
 
                         If line.Contains("SYNCDBID") Then
                             Dim SyncDBID As String = Trim(line.Substring(line.IndexOf(":") + 1, 5))
@@ -1468,31 +1468,31 @@ Public Class ACTComponentController
                             Dim DBName As String = Trim(line.Substring(line.IndexOf(":") + 1))
                         End If
 
-                        If s3(int).Contains("CREATE DATE") Then
+                        If lines(int).Contains("CREATE DATE") Then
                             Dim LastSuccessDateString As String = Trim(line.Substring(line.IndexOf(":") + 1))
                         End If
 
-                        If s3(int).Contains("LAST SUCCESS DATE") Then
+                        If lines(int).Contains("LAST SUCCESS DATE") Then
                             Dim sPosition As Integer = line.IndexOf("LAST SUCCESS DATE")
                             Dim LastSuccessDateString As String = Trim(line.Substring(sPosition + 19, 20))
                         End If
 
-                        If s3(int).Contains("LAST ATTEMPT DATE") Then
+                        If lines(int).Contains("LAST ATTEMPT DATE") Then
                             Dim sPosition As Integer = line.IndexOf("LAST ATTEMPT DATE")
                             Dim LastAttemptDateString As String = Trim(line.Substring(sPosition + 19, 20))
                         End If
 
-                        If s3(int).Contains("LAST COMPLETE DATE") Then
+                        If lines(int).Contains("LAST COMPLETE DATE") Then
                             Dim sPosition As Integer = line.IndexOf("LAST COMPLETE DATE")
                             Dim LastcompleteDateString As String = Trim(line.Substring(sPosition + 20, 20))
                         End If
 
-                        If s3(int).Contains("SYNC DUR") Then
+                        If lines(int).Contains("SYNC DUR") Then
                             Dim sPosition As Integer = line.IndexOf("SYNC DUR")
                             Dim SynCDURString As String = Trim(line.Substring(sPosition + 10))
                         End If
 
-                        If s3(int).Contains("RECV SUCCESS DATE") Then
+                        If lines(int).Contains("RECV SUCCESS DATE") Then
                             Try
                                 Dim sPosition As Integer = line.IndexOf("RECV SUCCESS DATE")
                                 Dim RecvSuccessDateString As String = Trim(line.Substring(sPosition + 19, 20))
@@ -1500,7 +1500,7 @@ Public Class ACTComponentController
                             End Try
                         End If
 
-                        If s3(int).Contains("RECV ATTEMPT DATE") Then
+                        If lines(int).Contains("RECV ATTEMPT DATE") Then
                             Dim RecvAttemptDateString As String
                             Try
                                 Dim sPosition As Integer = line.IndexOf("RECV ATTEMPT DATE")

@@ -628,8 +628,8 @@ Public Class CustomSubEntityAdvancedQueryInfo
         ' The copy is created from the runtime type, so subclasses clone as themselves. That type
         ' needs a public parameterless constructor.
         Dim x As IDataComponent = CType(System.Activator.CreateInstance(Me.GetType()), IDataComponent)
-        Dim s2 As New Xml.XmlReaderSettings()
-        Dim reader As Xml.XmlReader = Xml.XmlReader.Create(New System.IO.StringReader(b.ToString()), s2)
+        Dim readerSettings As New Xml.XmlReaderSettings()
+        Dim reader As Xml.XmlReader = Xml.XmlReader.Create(New System.IO.StringReader(b.ToString()), readerSettings)
         x.Deserialize(reader)
         Return x
     End Function

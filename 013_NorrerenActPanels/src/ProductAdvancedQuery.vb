@@ -152,22 +152,22 @@ Public Class ProductAdvancedQuery
     ''' as ToString on Nothing, returns 0.
     ''' </summary>
     Private Shared Function sStageSort(ByVal Component As IDataComponent, ByVal Field As IField, ByVal First As Object, ByVal Second As Object) As Integer
-        Dim i1 As Integer = -1
-        Dim i2 As Integer = -1
+        Dim firstStage As Integer = -1
+        Dim secondStage As Integer = -1
 
         Try
             For Each process As Act.Framework.Opportunities.Process In Globals.ACTApp.StageManager.Processes
                 For Each stage As Act.Framework.Opportunities.Stage In process.Stages
                     If stage.Name.ToUpper = First.ToString.ToUpper Then
-                        i1 = stage.Number
+                        firstStage = stage.Number
                     ElseIf stage.Name.ToUpper = Second.ToString.ToUpper Then
-                        i2 = stage.Number
+                        secondStage = stage.Number
                     End If
 
                     ' Both loops exit as soon as both values are resolved.
-                    If i1 <> -1 AndAlso i2 <> -1 Then Exit For
+                    If firstStage <> -1 AndAlso secondStage <> -1 Then Exit For
                 Next
-                If i1 <> -1 AndAlso i2 <> -1 Then Exit For
+                If firstStage <> -1 AndAlso secondStage <> -1 Then Exit For
             Next
         Catch
             Return 0
@@ -175,11 +175,11 @@ Public Class ProductAdvancedQuery
 
         ' Names that match no stage keep -1, so they sort ahead of every known stage, and two
         ' unknown names compare equal.
-        If i1 > i2 Then
+        If firstStage > secondStage Then
             Return 1
-        ElseIf i2 > i1 Then
+        ElseIf secondStage > firstStage Then
             Return -1
-        ElseIf i1 = i2 Then
+        ElseIf firstStage = secondStage Then
             Return 0
         End If
     End Function
