@@ -167,8 +167,7 @@ Public Class QueryItem
         Set(ByVal Value As String)
             Dim c As Char
             With Value
-                Dim strTemp As String = CType(Value, String)
-                For Each c In strTemp
+                For Each c In Value
                     ' Every character must be "(". An empty string has no characters, so it passes
                     ' and clears the brackets.
                     If CType(c, String) <> "(" Then
@@ -195,8 +194,7 @@ Public Class QueryItem
         Set(ByVal Value As String)
             Dim c As Char
             With Value
-                Dim strTemp As String = CType(Value, String)
-                For Each c In strTemp
+                For Each c In Value
                     ' Every character must be ")". An empty string passes and clears the brackets.
                     If CType(c, String) <> ")" Then
                         Throw New ArgumentException("You must type one or more right parenthesis.")

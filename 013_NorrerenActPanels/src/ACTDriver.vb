@@ -138,11 +138,9 @@ Public Class ACTDriver
             ' and the catch below ends the cleanup.
             Dim NavBar As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar = CType(Globals.ACTUI.Controls.Find("ultraExplorerBar1", True)(0), Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)
 
-            Dim MC As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl = Nothing
-
             ' The group lets go of its container before the container leaves the nav bar. Both
             ' fields are then cleared so the next logon builds fresh ones.
-            barGroup.Container = MC
+            barGroup.Container = Nothing
 
             NavBar.Controls.Remove(CC)
 

@@ -693,10 +693,8 @@ Public Class AdvancedQueryInfo
     End Function
 
     Public Overridable Function GetComponent(ByVal ID As Guid) As Object
-        Dim c As Object = Nothing
-
         ' This always returns Nothing here. Subclasses that can look up a record override it.
-        Return c
+        Return Nothing
     End Function
 
     ''' <summary>

@@ -47,9 +47,7 @@ Public Class GroupAdvancedQueryInfo
 
     Public Overrides ReadOnly Property IsAllowed As Boolean
         Get
-            Dim allowed As Boolean = True
-
-            Return allowed
+            Return True
         End Get
     End Property
 
