@@ -30,7 +30,7 @@ Public Class CustomTextField
         ' Skips nodes until a SQLFieldDescriptor, an end element, or XmlNodeType.None, which the
         ' reader reports at end of input, so the loop cannot run past the data.
         While reader.LocalName <> "SQLFieldDescriptor" AndAlso _
-          (reader.NodeType <> XmlNodeType.EndElement AndAlso reader.NodeType <> CType(0, XmlNodeType))
+          (reader.NodeType <> XmlNodeType.EndElement AndAlso reader.NodeType <> XmlNodeType.None)
             reader.Read()
         End While
 
