@@ -25,14 +25,14 @@ Public Class GeneralStartEntity
         If Image IsNot Nothing Then
 
             Dim stream As New System.IO.MemoryStream()
-            Dim Image2 As New System.Windows.Media.Imaging.BitmapImage
+            Dim wpfImage As New System.Windows.Media.Imaging.BitmapImage
 
-            Image2.BeginInit()
+            wpfImage.BeginInit()
             Image.Save(stream, Image.RawFormat)
             stream.Seek(0, System.IO.SeekOrigin.Begin)
-            Image2.StreamSource = stream
-            Image2.EndInit()
-            Me.Image = Image2
+            wpfImage.StreamSource = stream
+            wpfImage.EndInit()
+            Me.Image = wpfImage
 
         End If
     End Sub

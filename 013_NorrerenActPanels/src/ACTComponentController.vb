@@ -1571,15 +1571,15 @@ Public Class ACTComponentController
     ''' Nothing".
     ''' </summary>
     Private Shared Function GetDRValueDate(ByVal dr As DataRow, ByVal Column As String) As Date
-        Dim something As Object = dr.Item(Column)
-        If IsDBNull(something) Then
+        Dim value As Object = dr.Item(Column)
+        If IsDBNull(value) Then
             Return Nothing
         Else
-            If something.GetType Is GetType(Date) Then
-                Return something
+            If value.GetType Is GetType(Date) Then
+                Return value
             Else
                 Dim d As Date
-                Date.TryParse(CType(something, String), d)
+                Date.TryParse(CType(value, String), d)
                 Return d
             End If
         End If
