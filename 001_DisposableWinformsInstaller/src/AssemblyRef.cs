@@ -10,20 +10,20 @@ namespace Disposable.Winforms.Installer
 	{
 		/// <summary>The base resources file name (without the directory prefix and the file extension).</summary>
 		public const string BaseResourceName = "Infragistics.Win.UltraWinGrid.strings";
-		private const string AssemblyPrefix = "Pelvalio";
+		private const string AssemblyPrefix = "Infragistics";
 		/// <summary><para>This reference string can be used to Load this assembly and its Design assembly (Infragistics.Win.Design).</para></summary>
-		public const string Design = "Pelvalio.Win.v9.1.Design, Version=9.1.20091.1000, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
+		public const string Design = "Infragistics.Win.v9.1.Design, Version=9.1.20091.1000, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
 		/// <summary><para>This reference string can be used to Load this assembly's Formula Builder design assembly.</para></summary>
-		public const string FormulaBuilderDesign = "Pelvalio.Win.UltraWinCalcManager.v9.1.FormulaBuilder, Version=9.1.20091.1000, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
+		public const string FormulaBuilderDesign = "Infragistics.Win.UltraWinCalcManager.v9.1.FormulaBuilder, Version=9.1.20091.1000, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
 
 		/// <summary>
 		/// Holds the same value as AssemblyName; change both together if the binder is expected to
 		/// match this assembly.
 		/// </summary>
-		internal const string BinderAssemblyName = "Pelvalio.Win.UltraWinGrid.v9.1";
+		internal const string BinderAssemblyName = "Infragistics.Win.UltraWinGrid.v9.1";
 
-		internal const string AssemblyName = "Pelvalio.Win.UltraWinGrid.v9.1";
-		internal const string AssemblyProduct = "Pelvalio.Win.UltraWinGrid";
+		internal const string AssemblyName = "Infragistics.Win.UltraWinGrid.v9.1";
+		internal const string AssemblyProduct = "Infragistics.Win.UltraWinGrid";
 		internal const string AssemblyDescriptionBase = "Infragistics UltraGrid control class library";
 		internal const string Configuration = "Release";
 
