@@ -713,18 +713,26 @@ namespace Norreren.SQLFunctions
             }
             catch (SqlException)
             {
-                //if we get an error on the first one we are creating the index, so run it twice
-                command.ExecuteNonQuery();
-                // The shrink runs only after a first-pass SqlException; 10 is the percent of free
-                // space left after shrinking.
-                SQL = command.CommandText = "DBCC SHRINKDATABASE([" + safeDatabaseName + "], 10)";
-                command.ExecuteNonQuery();
+                try
+                {
+                    //if we get an error on the first one we are creating the index, so run it twice
+                    command.ExecuteNonQuery();
+                    // The shrink runs only after a first-pass SqlException; 10 is the percent of free
+                    // space left after shrinking.
+                    SQL = command.CommandText = "DBCC SHRINKDATABASE([" + safeDatabaseName + "], 10)";
+                    command.ExecuteNonQuery();
+                }
+                catch (Exception ex)
+                {
+                    myError = ex.Message;
+                    noErrors = false;
+                }
             }
 
             catch (Exception ex)
             {
-                // Only non-Sql exceptions land here; a SqlException from the retry or shrink
-                // propagates to the caller.
+                // Only non-Sql exceptions from the first pass land here; the retry and shrink
+                // report their own errors above.
                 myError = ex.Message;
                 noErrors = false;
             }
