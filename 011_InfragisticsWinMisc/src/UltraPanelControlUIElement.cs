@@ -190,6 +190,7 @@ namespace Infragistics.Win.Misc
 				// Without custom bars the client area fills the whole inside-border rect and no
 				// scrollbar elements are added.
 				cliParea.InternalSetSize( workRect.Size );
+				cliParea.InternalSetLocation( workRect.Location );
 				return;
 			}
 
