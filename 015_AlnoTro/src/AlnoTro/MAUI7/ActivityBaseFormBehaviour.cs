@@ -218,7 +218,7 @@ public class ActivityBaseFormBehaviour<T>(ItemForm<T> form) : ItemFormBehaviour<
 
     private async Task OnIsAlarmedChanged(bool isAlarmed)
     {
-        var recurrenceField = await GetField<Field>(nameof(Item.isAlarmed));
+        var recurrenceField = await GetRecurrenceField();
         if (!recurrenceField)
         {
             this.Log("Activityform: No recurrenceField found");
