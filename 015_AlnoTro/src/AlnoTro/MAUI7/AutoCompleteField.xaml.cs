@@ -178,8 +178,8 @@ public partial class AutoCompleteField : ContentView
     public bool HasComment
     {
         get { return (bool)GetValue(HasCommentProperty); }
-        // Bindings and styles call SetValue directly and skip this setter, so the glyph update
-        // below runs only when HasComment is assigned through this property.
+        // Bindings and styles call SetValue directly and skip this setter, so the property changed
+        // callback also refreshes the glyph for those paths.
         set { 
             SetValue(HasCommentProperty, value);
             OnPropertyChanged(nameof(HasComment));
@@ -196,7 +196,17 @@ public partial class AutoCompleteField : ContentView
     }
     public static readonly BindableProperty HasCommentProperty = BindableProperty.Create(nameof(HasComment),
                                                                                 typeof(bool),
-                                                                                typeof(AutoCompleteField), false);
+                                                                                typeof(AutoCompleteField), false,
+                                                                                propertyChanged: OnHasCommentChanged);
+    private static void OnHasCommentChanged(BindableObject bindable, object oldValue, object newValue)
+    {
+        var control = (AutoCompleteField)bindable;
+        bool value = (bool)newValue;
+        if (control.ahasComment != null)
+            control.ahasComment.Glyph = Controls.FontAwesomeHelpers.GetIcon(value ? MaterialDesignHelpers.Info_Circle : MaterialDesignHelpers.Add);
+        if (control.ahasComment2 != null)
+            control.ahasComment2.Glyph = Controls.FontAwesomeHelpers.GetIcon(value ? MaterialDesignHelpers.Info_Circle : MaterialDesignHelpers.Add);
+    }
     /// <summary>
     /// Indicates there is a relationship between the controls
     /// </summary>
