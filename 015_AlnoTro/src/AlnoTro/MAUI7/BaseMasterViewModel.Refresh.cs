@@ -32,64 +32,77 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
         await OnRefreshBefore();
 
         // This waits on the doorman only after IsLoading is set, so overlapping calls return early
-        // and never queue here. Both exit paths must release it, or the next refresh waits
+        // and never queue here. Every exit path must release it, or the next refresh waits
         // forever.
         await _refreshDoorman.WaitAsync();
 
-        await Loader.LoaderStart($"Loading {Master.Views.GetTitlePlural()}…");
-
-        await DelayRefresh();
-
-        var result = await GetItems(CurrentPage);
-
-        // On failure the existing items and list are left as they were. Only the doorman,
-        // IsLoading and the loader are reset.
-        if (!result)
+        try
         {
-            this.Log($"Refresh Result: {result.ErrorMessage}");
-            this.Log("Refresh Finished.");
+            await Loader.LoaderStart($"Loading {Master.Views.GetTitlePlural()}…");
 
+            await DelayRefresh();
+
+            var result = await GetItems(CurrentPage);
+
+            // On failure the existing items and list are left as they were. Only the doorman,
+            // IsLoading and the loader are reset.
+            if (!result)
+            {
+                this.Log($"Refresh Result: {result.ErrorMessage}");
+                this.Log("Refresh Finished.");
+
+                _refreshDoorman.Release();
+
+                IsLoading = false;
+
+                await Loader.LoaderFinish();
+            
+                return;
+            }
+
+            // A new dictionary replaces the old one, so records from the last page never remain. With
+            // duplicate Ids, TryAdd keeps the first.
+            CurrentItems = new ConcurrentDictionary<int, T>();
+
+            foreach (var item in result.Data)
+                CurrentItems.TryAdd(item.Id, item);
+
+            IsLoadListEnabled = await Buckets.INSTANCE.Value.Contains<T>();
+
+            var list = new List<TShort>();
+
+            foreach (var item in result.Data)
+                list.Add(await item.ToShort());
+
+            var items = list.ToArray();
+
+            ItemsSource = new System.Collections.ObjectModel.ObservableCollection<object>(items);
+            
+            // ToDictionary throws if two summaries share an Id.
+            SetCurrentItems(items.ToDictionary(i => i.Id));
+
+            SetPageItem();
+            
+            SetButtonEnablement();
+
+            await Master.SetRefreshRequired(false);
+
+            await RefreshBuckets();
+
+            await RefreshSavedFilters();
+            
+            await SetSyncStatuses();
+        }
+        catch when (IsLoading)
+        {
             _refreshDoorman.Release();
 
             IsLoading = false;
 
             await Loader.LoaderFinish();
-        
-            return;
+
+            throw;
         }
-
-        // A new dictionary replaces the old one, so records from the last page never remain. With
-        // duplicate Ids, TryAdd keeps the first.
-        CurrentItems = new ConcurrentDictionary<int, T>();
-
-        foreach (var item in result.Data)
-            CurrentItems.TryAdd(item.Id, item);
-
-        IsLoadListEnabled = await Buckets.INSTANCE.Value.Contains<T>();
-
-        var list = new List<TShort>();
-
-        foreach (var item in result.Data)
-            list.Add(await item.ToShort());
-
-        var items = list.ToArray();
-
-        ItemsSource = new System.Collections.ObjectModel.ObservableCollection<object>(items);
-        
-        // ToDictionary throws if two summaries share an Id.
-        SetCurrentItems(items.ToDictionary(i => i.Id));
-
-        SetPageItem();
-        
-        SetButtonEnablement();
-
-        await Master.SetRefreshRequired(false);
-
-        await RefreshBuckets();
-
-        await RefreshSavedFilters();
-        
-        await SetSyncStatuses();
         
         this.Log("Refresh Finished.");
 
@@ -172,7 +185,7 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
 
     public async Task ToggleSyncing(string title)
     {
-        var cts = new CancellationTokenSource();
+        var cts = _syncingToken;
         
         if (!_syncing)
         {
@@ -192,6 +205,8 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
             await Task.Delay(250);
             
             cts.Cancel();
+
+            _syncingToken = new CancellationTokenSource();
 
             _syncing = false;
         }
