@@ -193,14 +193,13 @@ namespace AlnoTro.MAUI7
         #region CorrectPagerAsync
         /// <summary>
         /// Call this after records are removed. When the current page has fallen past the end, it
-        /// moves back exactly one page. If the last page shrank by more than one page, a single
-        /// call will not reach it.
+        /// moves to the last page.
         /// </summary>
         public async Task CorrectPagerAsync()
         {
             if (CurrentPage > LastPage)
             {
-                await Pager(CurrentPage - 1);
+                await Pager(LastPage);
             }
         }
         #endregion CorrectPagerAsync
