@@ -27,7 +27,7 @@ namespace AlnoTro.MAUI7
 					RowHeight = 80,
 					ItemTemplate = this.configTemplate,
 					HasUnevenRows = false
-				};
+				}.Bind(ListView.ItemsSourceProperty, nameof(vm.DataObjects), source: vm);
 				// Add sends the picker's selected item as the command parameter and stays disabled
 				// while nothing is selected.
 				var addButton = new Button
@@ -68,8 +68,7 @@ namespace AlnoTro.MAUI7
 						addButton.Column(1),
 						removeButton.Column(2),
 					}
-				}.Bind(BindableLayout.ItemsSourceProperty, nameof(vm.DataObjects))
-				 .Bind(ListView.ItemsSourceProperty, nameof(vm.DataObjects));
+				};
 			});
 
 			// The template is assigned before the binding context, so rows created from it resolve
