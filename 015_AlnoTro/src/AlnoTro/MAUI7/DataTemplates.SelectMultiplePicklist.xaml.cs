@@ -1,3 +1,5 @@
+using System;
+using System.Globalization;
 using Microsoft.Maui.Controls;
 using Telerik.Maui.Controls;
 
@@ -34,10 +36,20 @@ namespace AlnoTro.MAUI7
                 comboBox.SetBinding(RadComboBox.SelectedItemsProperty,
                     new Binding(nameof(SelectMultiplePicklistField.SelectedItems)));
                 comboBox.SetBinding(VisualElement.IsEnabledProperty,
-                    new Binding(nameof(SelectMultiplePicklistField.IsReadOnly)));
+                    new Binding(nameof(SelectMultiplePicklistField.IsReadOnly),
+                        converter: new InvertedReadOnlyConverter()));
 
                 view.SetValue(ContentView.ContentProperty, comboBox);
                 return view;
+            }
+
+            private sealed class InvertedReadOnlyConverter : IValueConverter
+            {
+                public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
+                    => !(value is bool b && b);
+
+                public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
+                    => !(value is bool b && b);
             }
         }
     }
