@@ -109,15 +109,14 @@ public class Criteria
 		}
 		if (property.PropertyType.IsNumeric())
 		{
-			// This unboxes straight to double, so it only succeeds when the property is actually
-			// declared as double.
-			double number = (double)data;
+			// The boxed value is converted to double, whatever numeric type the property declares.
+			double number = Convert.ToDouble(data);
 			// A value of zero is treated as "no value supplied" and rejected.
 			if (number == 0.0)
 			{
 				return new AsyncResult<ItemFilter<T>>("The filtering process failed as the property '" + PropertyName + "' has a zero value. Filtering requires a non-zero value supplied.");
 			}
-			return new AsyncResult<ItemFilter<T>>(new PropertyNumericalOperatorFilter<T>(property, PropertyName, (double)data, LogicalOperator.ToTelerikNumericalOperator()));
+			return new AsyncResult<ItemFilter<T>>(new PropertyNumericalOperatorFilter<T>(property, PropertyName, number, LogicalOperator.ToTelerikNumericalOperator()));
 		}
 		if (property.PropertyType == typeof(DateTime))
 		{
@@ -186,10 +185,10 @@ public class Criteria
 		case OperatorEnum.Contains:
 			return $"Instr({PropertyName},'{a}') > 0";
 		case OperatorEnum.StartsWith:
-			// Starts with Instr(1, …), which matches anywhere, the same as Contains.
-			return $"Instr(1, {PropertyName},'{a}') > 0";
+			// Matches only when the text is found at the first position.
+			return $"Instr(1, {PropertyName},'{a}') = 1";
 		case OperatorEnum.EndsWith:
-			return $"InstrRev({PropertyName},'{a}') > 0";
+			return $"Right({PropertyName}, Len('{a}')) = '{a}'";
 		case OperatorEnum.EqualTo:
 			return PropertyName + "='" + a + "'";
 		case OperatorEnum.NotEqualTo:
