@@ -49,7 +49,7 @@ namespace AlnoTro.MAUI7.MergeAdmin
         {
             try
             {
-                using var stream = File.OpenWrite(fileSave.FullName);
+                using var stream = File.Create(fileSave.FullName);
                 using var exporter = SpreadExporter.CreateWorkbookExporter(SpreadDocumentFormat.Xlsx, stream);
 
                 using var worksheetExporter1 = exporter.CreateWorksheetExporter(SAM.AdminPanel.Resources.Strings.AppResources_Exporter_Excel_WorksheetName);
