@@ -113,8 +113,11 @@ namespace AlnoTro.MAUI7
         {
             string key = map.Key();
 
-            // Unlike ToForm, a null customFields is not replaced here, so callers must pass an
-            // item whose dictionary is set.
+            // As in ToForm, a null customFields is replaced with an empty one.
+            if (contact.customFields == null)
+            {
+                contact.customFields = new Dictionary<string, string>();
+            }
             contact.customFields.TryGetValue(key, out string value);
             
             CustomFieldField2<T> field2 = new CustomFieldField2<T>(contact, map, key, value.OrDefault());
