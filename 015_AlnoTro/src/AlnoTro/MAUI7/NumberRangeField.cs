@@ -16,12 +16,14 @@ public class NumberRangeField<T> : Field<RadRangeSlider> where T : Item
 
     private NumberRangeInputField<T> Data() => _data;
 
+    private RadRangeSlider _input;
+
     /// <summary>
-    /// Each call builds a new slider bounded by the question's Minimum and Maximum; Range drag mode
+    /// The first call builds the slider bounded by the question's Minimum and Maximum; Range drag mode
     /// lets the user move the whole selected range at once.
     /// </summary>
     public override Task<RadRangeSlider> GetInput()
-        => Task.FromResult(new RadRangeSlider()
+        => Task.FromResult(_input ??= new RadRangeSlider()
         {
             Minimum = this.Data().Minimum,
             Maximum = this.Data().Maximum,
