@@ -32,7 +32,7 @@ namespace AlnoTro.MAUI7.PlatformServices.Google
             }
 
             var configBuilder = new ConfigurationBuilder();
-            var secrets = configBuilder.Build();
+            var secrets = new ConfigurationBuilder().AddJsonFile(secretsFile, optional: false, reloadOnChange: false).Build();
 
             configBuilder.AddJsonFile($"/gsConfig.json");
             // Added after gsConfig.json, so a key present in both files takes its value from the
