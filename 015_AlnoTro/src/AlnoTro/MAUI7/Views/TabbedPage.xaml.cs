@@ -83,6 +83,7 @@ public partial class TabbedPage : ContentPage
     public TabbedPage()
     {
         InitializeComponent();
+        _tabNavigationService = IPlatformApplication.Current?.Services.GetService<ITabNavigationService>()!;
 
         // Ensure clean tab state before any operations
         AppDataService.DeleteTabTaskState();
