@@ -16,21 +16,21 @@ namespace AlnoTro.MAUI7
 
 
         /// <summary>
-        /// Windows only. Relaunches, then installs the package at the installer address.
+        /// Windows only. Starts installing the package at the installer address, then relaunches.
         /// </summary>
         public static async Task<AsyncResult> Update()
         {
             Windows.Management.Deployment.PackageManager packageManager = new Windows.Management.Deployment.PackageManager();
-            // The relaunch is started before the install begins, because the install shuts this
+            // The relaunch is started once the install has begun, because the install shuts this
             // process down; the new instance picks up the installed package.
-            AlnoTro.MAUI7.Platforms.Windows.Updater.RelaunchHelper.LaunchSelfAndExit(null,
-                                      AlnoTro.MAUI7.Platforms.Windows.Updater.RelaunchHelper.RelaunchMode.SplashThenWrapper);
-
             try
             {
                 // ForceTargetApplicationShutdown lets the install proceed by closing the running
                 // app, so code after this await may never run on success.
-                await packageManager.AddPackageAsync(new Uri(BusinessObjects.ApplicationPath.Instance.Get_InstallerUrl()), null, Windows.Management.Deployment.DeploymentOptions.ForceTargetApplicationShutdown);
+                var installOperation = packageManager.AddPackageAsync(new Uri(BusinessObjects.ApplicationPath.Instance.Get_InstallerUrl()), null, Windows.Management.Deployment.DeploymentOptions.ForceTargetApplicationShutdown);
+                AlnoTro.MAUI7.Platforms.Windows.Updater.RelaunchHelper.LaunchSelfAndExit(null,
+                                          AlnoTro.MAUI7.Platforms.Windows.Updater.RelaunchHelper.RelaunchMode.SplashThenWrapper);
+                await installOperation;
                 return new AsyncResult(true);
             }
             catch (Exception ex)
