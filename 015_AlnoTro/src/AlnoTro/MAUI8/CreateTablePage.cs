@@ -22,13 +22,13 @@ namespace AlnoTro.MAUI8
 					RowHeight = 80,
 					ItemTemplate = this.configTemplate,
 					HasUnevenRows = false
-				};
+				}.Bind(ListView.ItemsSourceProperty, nameof(vm.DataObjects), source: vm);
 				// Add passes the picker's selection to AddCommand and is disabled while that
 				// selection is null.
 				var addButton = new Button
 				{
 					Text = "Add",
-				}.Bind(Button.CommandProperty, nameof(CreateTableVM.AddCommand))
+				}.Bind(Button.CommandProperty, nameof(CreateTableVM.AddCommand), source: vm)
 				 .Bind(Button.CommandParameterProperty, source: this.pickerSelectTable, path: nameof(Picker.SelectedItem))
 				 .Bind(IsEnabledProperty, source: this.pickerSelectTable, path: nameof(Picker.SelectedItem), converter: FuncConverter.Create<object>(value => value != null));
 				// Remove passes the list's selected entry to RemoveCommand and is disabled when no
@@ -37,7 +37,7 @@ namespace AlnoTro.MAUI8
 				{
 					Text = "Remove",
 					TextColor = Colors.Red
-				}.Bind(Button.CommandProperty, nameof(CreateTableVM.RemoveCommand))
+				}.Bind(Button.CommandProperty, nameof(CreateTableVM.RemoveCommand), source: vm)
 				 .Bind(Button.CommandParameterProperty, path: nameof(ListView.SelectedItem), source: listview)
 				 .Bind(IsEnabledProperty, path: nameof(ListView.SelectedItem), source: listview, converter: FuncConverter.Create<object>(value => value != null));
 				// The star column takes whatever width the two fixed 80-unit button columns leave.
@@ -61,8 +61,7 @@ namespace AlnoTro.MAUI8
 						addButton.Column(1),
 						removeButton.Column(2),
 					}
-				}.Bind(BindableLayout.ItemsSourceProperty, nameof(vm.DataObjects))
-				 .Bind(ListView.ItemsSourceProperty, nameof(vm.DataObjects));
+				};
 			});
 
 			// The template is set before BindingContext, so rows are bound to the view model once
