@@ -37,6 +37,11 @@ namespace Norreren.NET8.MAUI.Models
 
                 if (response.IsSuccessStatusCode)
                 {
+                    responseObject ??= new ResponseObject()
+                    {
+                        IsSuccess = true,
+                        Message = response.ReasonPhrase
+                    };
                     if (returnContent)
                     {
                         var item = Newtonsoft.Json.JsonConvert.DeserializeObject<T>(result);
