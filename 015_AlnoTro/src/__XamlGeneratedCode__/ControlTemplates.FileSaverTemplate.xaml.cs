@@ -142,9 +142,9 @@ namespace __XamlGeneratedCode__ {
                         {
                             fileNameEntry.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 0);
                             fileNameEntry.SetValue(global::Microsoft.Maui.Controls.View.HorizontalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.FillAndExpand);
-                            // The binding is OneWay, so the entry shows CurrentFilePath but text
-                            // the user types is never written back to the view model.
-                            fileNameEntry.SetBinding(global::Microsoft.Maui.Controls.Entry.TextProperty, new global::Microsoft.Maui.Controls.Binding("CurrentFilePath", global::Microsoft.Maui.Controls.BindingMode.OneWay));
+                            // The binding is TwoWay, so the entry shows CurrentFilePath and text
+                            // the user types is written back to the view model.
+                            fileNameEntry.SetBinding(global::Microsoft.Maui.Controls.Entry.TextProperty, new global::Microsoft.Maui.Controls.Binding("CurrentFilePath", global::Microsoft.Maui.Controls.BindingMode.TwoWay));
                             footerGrid.Children.Add(fileNameEntry);
                         }
                         {
