@@ -80,7 +80,7 @@ namespace __XamlGeneratedCode__ {
                 var logoSource = new FontImageSource {
                     FontFamily = FontNames.Font_Awesome_6_Free___Regular_400
                 };
-                logoSource.Glyph = (string)FindStaticResource("primary");
+                logoSource.Glyph = FindStaticResource("primary") as string;
                 logoSource.Color = (Color)FindStaticResource("primary");
                 logoSource.Size = 100D;
                 logo.Source = logoSource;
