@@ -82,7 +82,7 @@ namespace __XamlGeneratedCode__
 
                 // Import content
                 lblImport.Text = "Import Content database";
-                lblImport.SetBinding(VisualElement.IsVisibleProperty, new Binding("IsCloseVisible", converter: (IValueConverter)FindResource(ConverterKey)));
+                lblImport.SetBinding(VisualElement.IsVisibleProperty, "IsCloseVisible");
                 var tapGestureRecognizer = new TapGestureRecognizer();
                 tapGestureRecognizer.SetBinding(TapGestureRecognizer.CommandProperty, "FolderSelectedCommand");
                 lblImport.GestureRecognizers.Add(tapGestureRecognizer);
