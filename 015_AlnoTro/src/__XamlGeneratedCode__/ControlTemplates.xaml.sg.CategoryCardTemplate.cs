@@ -25,9 +25,9 @@ namespace __XamlGeneratedCode__
                 border.SetValue(Microsoft.Maui.Controls.Compatibility.Layout.PaddingProperty, new Thickness(15));
                 border.SetValue(RadBorder.BorderThicknessProperty, new Thickness(1));
                 border.SetValue(RadBorder.CornerRadiusProperty, new Thickness(7));
-                // Width follows "Level", so the card's requested width changes with the category's
-                // depth.
-                border.SetBinding(VisualElement.WidthRequestProperty, new Binding("Level"));
+                // Width is left to layout, so the card's requested width does not change with the
+                // category's depth.
+                border.SetValue(VisualElement.WidthRequestProperty, -1d);
                 // The border's context is the templated parent, so "Level" in the bindings here,
                 // including the label bindings inside, resolves on that control rather than on the
                 // list item.
