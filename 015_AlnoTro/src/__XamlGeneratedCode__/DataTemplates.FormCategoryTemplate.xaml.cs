@@ -41,9 +41,9 @@ namespace __XamlGeneratedCode__
 					졣,
 					new[] { new Tuple<Func<global::AlnoTro.MAUI7.FormCategory, object>, string>(젏, aa.aop.졠젾()) });
 				border.SetBinding(VisualElement.WidthRequestProperty, widthBinding);
-				// The border binds its context to itself, so bindings set later on the caption and
-				// the wrap panel resolve against the border's own context.
-				border.SetBinding(BindableObject.BindingContextProperty, new Binding(Binding.SelfPath, source: RelativeBindingSource.Self));
+				// The border binds its context to the inherited item, so bindings set later on the
+				// caption and the wrap panel resolve against the category.
+				border.SetBinding(BindableObject.BindingContextProperty, new Binding(Binding.SelfPath));
 
 				// A single star column lets the caption and the wrap panel take the full inner
 				// width of the card.
