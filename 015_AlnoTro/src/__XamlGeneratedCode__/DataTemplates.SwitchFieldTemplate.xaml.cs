@@ -19,9 +19,9 @@ namespace __XamlGeneratedCode__
                 // the container itself.
                 container.SetBinding(BindableObject.BindingContextProperty, new Binding(Binding.SelfPath, source: RelativeBindingSource.TemplatedParent));
 
-                // OneWay: flipping the switch never writes back to the source value; the bound
-                // value only drives the display.
-                toggle.SetBinding(Switch.IsToggledProperty, new Binding(aa.aop.젞(), BindingMode.OneWay));
+                // TwoWay: flipping the switch writes back to the source value, and the bound
+                // value drives the display.
+                toggle.SetBinding(Switch.IsToggledProperty, new Binding(aa.aop.젞(), BindingMode.TwoWay));
                 toggle.SetValue(CursorBehavior.CursorProperty, CursorIcon.Hand);
                 toggle.SetBinding(VisualElement.IsEnabledProperty, new Binding(aa.aop.젉쟶()));
 
