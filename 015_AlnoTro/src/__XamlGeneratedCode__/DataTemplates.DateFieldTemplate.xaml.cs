@@ -27,9 +27,9 @@ namespace __XamlGeneratedCode__
                 datePicker.SetBinding(RadDatePicker.MaximumDateProperty, new Binding(nameof(DateField.MaximumDate)));
                 datePicker.SpinnerFormat = "MM/d/yyyy";
                 datePicker.IsClearButtonVisible = true;
-                // OneWay means a date picked or cleared in the picker is never written back to
-                // DateField.DateTime; only changes on the field reach the picker.
-                datePicker.SetBinding(RadDatePicker.DateProperty, new Binding(nameof(DateField.DateTime), BindingMode.OneWay));
+                // TwoWay means a date picked or cleared in the picker is written back to
+                // DateField.DateTime, and changes on the field reach the picker.
+                datePicker.SetBinding(RadDatePicker.DateProperty, new Binding(nameof(DateField.DateTime), BindingMode.TwoWay));
                 datePicker.SetBinding(VisualElement.IsEnabledProperty, new Binding(nameof(DateField.IsFieldEnabled)));
 
                 contentView.Content = datePicker;
