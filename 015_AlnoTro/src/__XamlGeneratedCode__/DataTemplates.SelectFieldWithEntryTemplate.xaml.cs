@@ -19,9 +19,9 @@ namespace __XamlGeneratedCode__
 				// "RowDataTemplate" resource does not reach this view. A missing key throws here
 				// rather than yielding a view with no template.
 				view.ControlTemplate = (ControlTemplate)FindStaticResource(view, "RowDataTemplate");
-				// Binding the view's context to itself lets the child bindings below resolve
-				// InputValue, FieldOptions and FieldOption against the hosting control.
-				view.SetBinding(BindableObject.BindingContextProperty, new Binding { Source = RelativeBindingSource.Self });
+				// Binding the view's context to the inherited field lets the child bindings below
+				// resolve InputValue, FieldOptions and FieldOption against the hosted field.
+				view.SetBinding(BindableObject.BindingContextProperty, new Binding("."));
 
 				var grid = new Grid
 				{
