@@ -30,9 +30,11 @@ namespace __XamlGeneratedCode__ {
                 };
 
                 var initialsCircle = new global::Microsoft.Maui.Controls.Shapes.Ellipse {
-                    // The PrimaryColor resource must be a Brush for this cast to succeed, while
+                    // The PrimaryColor resource may be a Color or a Brush, while
                     // WhiteColor below must be a Color.
-                    Fill = (global::Microsoft.Maui.Controls.Brush)global::Microsoft.Maui.Controls.Application.Current.Resources["PrimaryColor"], 
+                    Fill = global::Microsoft.Maui.Controls.Application.Current.Resources["PrimaryColor"] is global::Microsoft.Maui.Controls.Brush primaryBrush
+                        ? primaryBrush
+                        : new global::Microsoft.Maui.Controls.SolidColorBrush((global::Microsoft.Maui.Graphics.Color)global::Microsoft.Maui.Controls.Application.Current.Resources["PrimaryColor"]), 
                     WidthRequest = 50, 
                     HeightRequest = 50
                 };
