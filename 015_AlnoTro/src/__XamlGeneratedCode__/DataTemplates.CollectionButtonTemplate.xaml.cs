@@ -103,7 +103,7 @@ namespace __XamlGeneratedCode__ {
                 // The upper-case transform applies only to what is displayed; the bound Name value
                 // is not changed.
                 nameLabel.SetValue(global::Microsoft.Maui.Controls.Label.TextTransformProperty, global::Microsoft.Maui.TextTransform.Uppercase);
-                nameLabel.TextColor = (global::Microsoft.Maui.Graphics.Color)FindResource("SmallFontSize");
+                nameLabel.SetValue(global::Microsoft.Maui.Controls.Label.FontSizeProperty, FindResource("SmallFontSize"));
                 textStack.Children.Add(nameLabel);
 
                 var hoursLabel = new global::Microsoft.Maui.Controls.Label();
