@@ -19,10 +19,10 @@ namespace __XamlGeneratedCode__
 		{
 			var view = new ContentView();
 			view.ControlTemplate = (ControlTemplate)FindResource(XamlStrings.EmailSendingProviderFieldControlTemplateKey());
-			// Binding the view's context to the view itself lets the control template and the
-			// paths below resolve against this ContentView, so the view has to expose the
+			// Binding the view's context to the inherited data item lets the control template and the
+			// paths below resolve against that item, so the item has to expose the
 			// field-button list, the commands and the visibility flags.
-			view.SetBinding(BindableObject.BindingContextProperty, new Binding { Source = RelativeBindingSource.Self });
+			view.SetBinding(BindableObject.BindingContextProperty, new Binding("."));
 
 			var stack = new VerticalStackLayout { Spacing = 15d };
 
