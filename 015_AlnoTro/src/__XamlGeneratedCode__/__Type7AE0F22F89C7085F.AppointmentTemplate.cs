@@ -27,9 +27,9 @@ namespace __XamlGeneratedCode__ {
                         global::Microsoft.Maui.Controls.RelativeBindingSourceMode.FindAncestorBindingContext,
                         typeof(global::Telerik.Maui.Controls.Scheduler.AppointmentNode))));
                 label.FontSize = 10d;
-                // Line height equal to the font size keeps the single line tight inside the 4-unit
+                // A line height multiplier of one keeps the single line tight inside the 4-unit
                 // padding.
-                label.LineHeight = 10d;
+                label.LineHeight = 1d;
                 label.LineBreakMode = global::Microsoft.Maui.LineBreakMode.MiddleTruncation;
 
                 grid.Children.Add(label);
