@@ -328,7 +328,7 @@ namespace Norreren.SalesCloser.ConfigurationManager
 			{
 				if (!File.Exists(startFileName)) return "";
 				FileInfo fInfo = new FileInfo(startFileName);
-				fInfo.CopyTo(destFileName);
+				fInfo.CopyTo(destFileName, true);
 				return destFileName;
 			}
 			catch(Exception)
@@ -460,7 +460,7 @@ namespace Norreren.SalesCloser.ConfigurationManager
             {//in case of the file being corrupted, load the backup file instead.
                 try
                 {
-                    if (File.Exists(backupSettingsFilePath))
+                    if (File.Exists(backupSettingsFilePath) && !fullFileName.Equals(backupSettingsFilePath))
                     {
                         returnObj = loadConfigurationFromXML(backupSettingsFilePath);
                     }
