@@ -105,8 +105,9 @@ namespace Norreren.SalesCloser.CustomEntity
             if (tip != null)
             {
                 Uri link;
-                // A tip marked as a link opens only when its whole trimmed text is one absolute
-                // link. Otherwise the user is told and nothing is started.
+                // A tip marked as a link opens its whole trimmed text if that is one absolute
+                // link, or else the first word that is one. Otherwise the user is told and
+                // nothing is started.
                 if (!tryGetWebLink(tip.TipDetails, out link))
                 {
                     log.Debug("Unable to open the link... " + tip.TipDetails);
@@ -133,18 +134,29 @@ namespace Norreren.SalesCloser.CustomEntity
         /// <summary>Parses the tip text as an absolute web or mail link.</summary>
         /// <param name="text">The tip text.</param>
         /// <param name="link">The parsed link.</param>
-        /// <returns><c>true</c> if the text is such a link; otherwise, <c>false</c>.</returns>
+        /// <returns><c>true</c> if the text is or holds such a link; otherwise, <c>false</c>.</returns>
         private static bool tryGetWebLink(string text, out Uri link)
         {
             link = null;
             if (string.IsNullOrWhiteSpace(text)) return false;
             // Surrounding spaces are ignored. A bare host name with no scheme fails to parse as
-            // absolute.
-            if (!Uri.TryCreate(text.Trim(), UriKind.Absolute, out link)) return false;
-            // Only http, https, ftp and mailto pass. A local path such as C:\temp parses with the
-            // file scheme and is rejected, so tips never launch local files.
-            return link.Scheme == Uri.UriSchemeHttp || link.Scheme == Uri.UriSchemeHttps
-                || link.Scheme == Uri.UriSchemeFtp || link.Scheme == Uri.UriSchemeMailto;
+            // absolute, unless it starts with www., which GlobalUtils.Linkify makes a web link.
+            string trimmed = text.Trim();
+            string[] words = text.Split((char[])null, StringSplitOptions.RemoveEmptyEntries);
+            for (int i = -1; i < words.Length; i++)
+            {
+                string candidate = (i < 0) ? trimmed : words[i];
+                if (candidate.StartsWith("www.", StringComparison.OrdinalIgnoreCase))
+                    candidate = "http://" + candidate;
+                // Only http, https, ftp and mailto pass. A local path such as C:\temp parses with the
+                // file scheme and is rejected, so tips never launch local files.
+                if (Uri.TryCreate(candidate, UriKind.Absolute, out link)
+                    && (link.Scheme == Uri.UriSchemeHttp || link.Scheme == Uri.UriSchemeHttps
+                    || link.Scheme == Uri.UriSchemeFtp || link.Scheme == Uri.UriSchemeMailto))
+                    return true;
+            }
+            link = null;
+            return false;
         }
 
         /// <summary>Handles the MouseHover event of the lblAsset control.</summary>
