@@ -47,7 +47,7 @@ namespace Norreren.SalesCloser.DomainModel
 		/// <returns></returns>
 		public override bool Equals(object process)
 		{
-		 if (process == null) return false;
+		 if (!(process is SMProcess)) return false;
 		 
 		 else if(((SMProcess)process).ID == this.ID)
 		  return true;
