@@ -76,7 +76,7 @@ namespace Norreren.SalesCloser.DomainModel
 		{
 		 if (stage == null) return false;
 		 
-		 else if(((SMStage)stage).ID == this.ID)
+		 else if(stage is SMStage && ((SMStage)stage).ID == this.ID)
 		  return true;
 		 else return false;
 		}
