@@ -216,6 +216,7 @@ namespace Norreren.SalesCloser.Loader
         /// </summary>
         private void createSalesCloserEntity()
         {
+            entityExists = false;
             createSalesCloserUI();
             if (m_actApp.ActFramework.CustomEntities.GetCustomEntityDescriptor("NORRERENSALESCLOSER") == null)
             {
@@ -303,12 +304,16 @@ namespace Norreren.SalesCloser.Loader
                 {
                     // The database is locked while the custom entity is deleted.
                     m_actApp.ActFramework.Database.LockDatabase(DatabaseLockReason.SaveActDatabase);
+                    try
+                    {
+                        CustomEntityDescriptor salesCloserEntity = m_actApp.ActFramework.CustomEntities.GetCustomEntityDescriptor("NORRERENSALESCLOSER");
 
-                    CustomEntityDescriptor salesCloserEntity = m_actApp.ActFramework.CustomEntities.GetCustomEntityDescriptor("NORRERENSALESCLOSER");
-
-                    m_actApp.ActFramework.CustomEntities.DeleteCustomEntity(salesCloserEntity);
-
-                    m_actApp.ActFramework.Database.UnlockDatabase();
+                        m_actApp.ActFramework.CustomEntities.DeleteCustomEntity(salesCloserEntity);
+                    }
+                    finally
+                    {
+                        m_actApp.ActFramework.Database.UnlockDatabase();
+                    }
 
                     configMgr.AppSettings.DeleteSMTables = false;
                     configMgr.SaveConfiguration();
@@ -494,7 +499,7 @@ namespace Norreren.SalesCloser.Loader
             else
             {
 
-                SMProcess[] processes = GetProcessesFromAct();
+                SMProcess[] processes = GetProcessesFromAct() ?? new SMProcess[0];
                 AdminForm salesCloserSettings;
 
                 ArrayList list = new ArrayList();
@@ -508,7 +513,7 @@ namespace Norreren.SalesCloser.Loader
                     xmlProcessList.Add(configMgr.DataSettings.ProcessList[i].ID, configMgr.DataSettings.ProcessList[i]);
                 }
 
-                // An empty saved list is replaced outright by the Act! list. That list is null
+                // An empty saved list is replaced outright by the Act! list, which is empty
                 // when Act! has no processes.
                 if (configMgr.DataSettings.ProcessList.Length == 0)
                 {
