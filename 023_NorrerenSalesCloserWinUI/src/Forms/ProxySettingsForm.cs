@@ -128,9 +128,9 @@ namespace Norreren.SalesCloser.WinUI.Forms
           WebProxy proxyObject;
           if(ValidateProxyAddressData())
           {
-            // A numeric port above 32767 overflows Int16; the OverflowException is caught below
+            // A port that does not convert or is out of range throws; the exception is caught below
             // and reported as a failed test.
-            proxyObject = new WebProxy(tbAddress.Text, Convert.ToInt16(tbPort.Text));
+            proxyObject = new WebProxy(tbAddress.Text, Convert.ToInt32(tbPort.Text));
             // The else belongs to the inner if, so only a failed credential check returns false
             // here.
             if(cbAuthenticationRequired.Checked) 
@@ -415,6 +415,7 @@ namespace Norreren.SalesCloser.WinUI.Forms
       // 
       tbPassword.Location = new System.Drawing.Point(114, 115);
       tbPassword.Name = "tbPassword";
+      tbPassword.UseSystemPasswordChar = true;
       tbPassword.Size = new System.Drawing.Size(256, 21);
       tbPassword.TabIndex = 10;
       // 
