@@ -206,6 +206,8 @@ namespace Norreren.SalesCloser.WinUI.Forms
 
             // Get the FlowLayoutPanel that was dropped on
             FlowLayoutPanel target = (FlowLayoutPanel)sender;
+            if (tc == null)
+                return;
             FlowLayoutPanel current = (FlowLayoutPanel)tc.Parent;
 
             // If different panel then move item and insert into postion
