@@ -411,8 +411,8 @@ namespace TeldaFen.Grid
             if (relationship == null)
             {
 
-                // Each field is tried inside its own try. A field whose alias is null throws on
-                // ToUpper and is skipped, even if its name would match.
+                // Each field is tried inside its own try. A field that throws is skipped. A null
+                // alias compares as an empty string.
                 foreach (FieldClass currFC in this.FieldDescriptors)
                 {
                     try
@@ -422,7 +422,7 @@ namespace TeldaFen.Grid
                         if (currFC == null || currFC.FieldDescriptor == null)
                             continue;
 
-                        if ((currFC.FieldAlias.ToUpper() ?? "") == strFieldName)
+                        if ((currFC.FieldAlias ?? "").ToUpper() == strFieldName)
                         {
                             fc = currFC;
                             break;
@@ -465,7 +465,7 @@ namespace TeldaFen.Grid
                             if ((fieldRelationship.RelationshipName ?? "") != (relationship.RelationshipName ?? ""))
                                 continue;
 
-                            if ((currFC.FieldAlias.ToUpper() ?? "") == strFieldName)
+                            if ((currFC.FieldAlias ?? "").ToUpper() == strFieldName)
                             {
                                 fc = currFC;
                                 break;
