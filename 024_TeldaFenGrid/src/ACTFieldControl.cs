@@ -112,6 +112,9 @@ namespace TeldaFen.Grid
             foreach (BaseFieldControl.ExitFieldEventHandler eventHandler_ExitField in eventHandlers_ExitField)
             {
                 FieldControl.ExitField -= eventHandler_ExitField;
+            }
+            if (eventHandlers_ExitField.Count > 0)
+            {
                 CleanUp();
             }
             eventHandlers_ExitField.Clear();
@@ -436,6 +439,16 @@ namespace TeldaFen.Grid
                 else if (ControlItem != null && ControlItem.IsPicture)
                 {
                     return;
+                }
+                if (_fieldControl != null)
+                {
+                    _fieldControl.CleanUp();
+                    _fieldControl.Clicked -= FieldControl_Clicked;
+                    _fieldControl.MouseMoved -= FieldControl_MouseMove;
+                    _fieldControl.Resized -= FieldControl_Resized;
+                    _fieldControl.ExitField -= FieldControl_ExitField;
+                    base.Controls.Remove(_fieldControl);
+                    _fieldControl.Dispose();
                 }
                 _fieldControl = new StaticTextFieldControl(value, ControlItem);
                 _fieldControl.BorderStyle = BorderStyle.None;
