@@ -118,7 +118,7 @@ namespace TeldaFen.Grid
             {
                 if (tempACTTable.EntityType == type)
                 {
-                    TempFoundTable = tempACTTable;
+                    TempFoundTable = tempACTTable as ACTTable;
                     break;
                 }
                 else
