@@ -54,7 +54,7 @@ namespace TeldaFen.Grid
             ep.Attachments.Add(oEmailForm.Email_Filename);
 
             // A mode other than 0, 1 or 2 leaves EmailMode unset by this method.
-            switch (Convert.ToInt32(AppInfo.GetSetting("EMAIL_SEND_MODE", "")))
+            switch (Convert.ToInt32(AppInfo.GetSetting("EMAIL_SEND_MODE", "0")))
             {
                 case 0:
                     ep.EmailMode = EmailSendMode.Smtp;
