@@ -167,12 +167,17 @@ namespace TeldaFen.Grid
                                 Contact selectedContact = contactList[0];
 
                                 // get linked company
-                                Company selectedCompany = (Company)MetadataManager.ActFramework.Companies.GetCompaniesByID(null, new Guid[] { selectedContact.ID })[0];
+                                CompanyList linkedCompanies = (CompanyList)selectedContact.GetCompanies(null);
 
-                                // Get Access                            
-                                childRecordCollection = Relationship.GetPotentialParentList(selectedCompany);
-                                foreach (CustomSubEntity foundChildRecord in childRecordCollection)
-                                    GUIDList.Add(foundChildRecord.ID);
+                                if (linkedCompanies != null && linkedCompanies.Count > 0)
+                                {
+                                    Company selectedCompany = linkedCompanies[0];
+
+                                    // Get Access                            
+                                    childRecordCollection = Relationship.GetPotentialParentList(selectedCompany);
+                                    foreach (CustomSubEntity foundChildRecord in childRecordCollection)
+                                        GUIDList.Add(foundChildRecord.ID);
+                                }
                             }
                         }
 
