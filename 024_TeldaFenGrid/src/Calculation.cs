@@ -140,6 +140,11 @@ namespace TeldaFen.Grid
                     {
                         parentEntity = (Act.Framework.MutableEntities.MutableEntity)this.Relationship.GetParentRecord(SubEntity);
 
+                        if (parentEntity != null)
+                        {
+                            ResultCell = (string)Parser.GetString(this.ResultField.FieldDescriptor.GetValue(parentEntity));
+                        }
+
                         // Other parent record types leave childRecords null, so nothing is
                         // computed or saved.
                         switch (parentTable.ACTRecordType)
