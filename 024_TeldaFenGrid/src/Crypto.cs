@@ -16,7 +16,7 @@ namespace TeldaFen.Grid
         public Crypto(string s)
         {
             if (string.IsNullOrEmpty(s))
-                _secret = "PLACEHOLDER_SECRET";
+                _secret = null;
             else
                 _secret = s;
             _salt = Encoding.ASCII.GetBytes("PLACEHOLDER_SALT");
