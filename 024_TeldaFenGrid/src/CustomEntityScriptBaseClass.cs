@@ -941,12 +941,12 @@ namespace TeldaFen.Grid
         /// <param name="pickListValue">Pick List Value</param>
         public virtual void AddPickListItem(String pickListFieldName, String pickListValue)
         {
-            // The loop casts every control in the table, so any control of another type throws
-            // InvalidCastException. These pick list methods assume the table holds only field
-            // controls. Only the first matching field is changed.
-            foreach (ACTFieldControl h in SubEntityForm.Table.Controls)
+            // Controls of other types in the table are skipped. The other pick list methods assume
+            // the table holds only field controls. Only the first matching field is changed.
+            foreach (Control c in SubEntityForm.Table.Controls)
             {
-                if (h.FieldDescriptor == null)
+                ACTFieldControl h = c as ACTFieldControl;
+                if (h == null || h.FieldDescriptor == null)
                     continue;
 
                 if ((h.FieldDescriptor.DisplayName ?? string.Empty) == (pickListFieldName ?? string.Empty))
