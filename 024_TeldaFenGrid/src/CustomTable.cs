@@ -1129,7 +1129,7 @@ namespace TeldaFen.Grid
 
                 var newField = new Act.Framework.Database.FieldDescriptor(fieldName, alias, customEntityDescriptor, fieldDataType);
 
-                newField.Name = defaultValue;
+                newField.DefaultValue = defaultValue;
 
                 // The field is saved to the framework only when renameObject is true. Otherwise
                 // the descriptor is returned unsaved.
@@ -1581,7 +1581,9 @@ namespace TeldaFen.Grid
                         ComparisonFilterCriteria fdRelatedEntityFilter = new ComparisonFilterCriteria(fdChildTableField,
                             ComparisonFilterCriteria.Operation.Equals, (contact.ID).ToString());
 
-                        foreach (CustomSubEntity entityRecord in get_GetRows(null, new IFilterCriteria[] { fdRelatedEntityFilter }))
+                        var relatedRows = get_GetRows(null, new IFilterCriteria[] { fdRelatedEntityFilter });
+                        if (relatedRows != null)
+                        foreach (CustomSubEntity entityRecord in relatedRows)
                         {
                             arInstances.Add(entityRecord.ID);
                         }
