@@ -135,9 +135,9 @@ namespace TeldaFen.Grid
 				{
 					Relationship relationship = tableToDelete.Relationships[0];
 					int lastCalculation = MetadataManager.Calculations.Count - 1;
-					for (int j = 0; j <= lastCalculation; j++)
+					for (int j = lastCalculation; j >= 0; j--)
 					{
-						Calculation calculation = MetadataManager.Calculations[0];
+						Calculation calculation = MetadataManager.Calculations[j];
 						// Null names compare as empty, so two unnamed relationships are treated as
 						// the same one.
 						if ((calculation.Relationship.RelationshipName ?? "") == (relationship.RelationshipName ?? ""))
