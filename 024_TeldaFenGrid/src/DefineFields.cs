@@ -579,8 +579,8 @@ namespace TeldaFen.Grid
         private void lnkDefineRelationships_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
         {
             var oRels = new DefineRelationships(this.MetadataManager);
-            // This casts to CustomTable without a type check, unlike lnkDesignScreens_LinkClicked.
-            if (this.cboTable.SelectedItem != null)
+            // Sets the table only for a CustomTable, as lnkDesignScreens_LinkClicked does.
+            if (this.cboTable.SelectedItem != null && this.cboTable.SelectedItem.GetType() == typeof(CustomTable))
                 oRels.SetTable(((CustomTable)this.cboTable.SelectedItem).Name);
             oRels.ShowDialog(this);
             this.cboTable_SelectedIndexChanged(null, null);
