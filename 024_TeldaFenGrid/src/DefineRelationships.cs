@@ -109,8 +109,8 @@ namespace TeldaFen.Grid
             {
                 return;
             }
-            lnkDeleteRelationship.Enabled = CustomTable.CanI(EntityPermissions.DeleteRelationship);
-            lnkEditRelationship.Enabled = CustomTable.CanI(EntityPermissions.EditRelationship);
+            lnkDeleteRelationship.Enabled = grdRelationships.Selected.Rows.Count > 0 && CustomTable.CanI(EntityPermissions.DeleteRelationship);
+            lnkEditRelationship.Enabled = grdRelationships.Selected.Rows.Count > 0 && CustomTable.CanI(EntityPermissions.EditRelationship);
 
             // Add needs only the permission, not a selected row.
             lnkAddRelationship.Enabled = CustomTable.CanI(EntityPermissions.CreateRelationship);
