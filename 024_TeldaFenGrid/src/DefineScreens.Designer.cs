@@ -596,7 +596,7 @@ namespace TeldaFen.Grid
 			}
 			else
 			{
-				lnkAddScreen.Enabled = false;
+				lnkAddScreen.Enabled = CustomTable != null && this.CustomTable.CanI(EntityPermissions.CreateScreen);
 				lnkScreenProperties.Enabled = false;
 				lnkDesignScreen.Enabled = false;
 				lnkDeleteScreen.Enabled = false;
