@@ -540,7 +540,7 @@ namespace TeldaFen.Grid
 		{
 			if (this.EditMode)
 			{
-				if (ContainsFormat((string[])e.Data.GetFormats(), "DesignerControl"))
+				if (ContainsFormat((string[])e.Data.GetFormats(), typeof(DesignerControl).FullName))
 					e.Effect = DragDropEffects.Move;
 				else if (ContainsFormat((string[])e.Data.GetFormats(), "FieldClass"))
 					e.Effect = DragDropEffects.Move;
@@ -558,7 +558,7 @@ namespace TeldaFen.Grid
 
 			if (this.EditMode)
 			{
-				if (ContainsFormat((string[])e.Data.GetFormats(), "DesignerControl"))
+				if (ContainsFormat((string[])e.Data.GetFormats(), typeof(DesignerControl).FullName))
 				{
 					dcSource = (DesignerControl)e.Data.GetData(typeof(DesignerControl));
 					// The sender is the field control that was dropped on, and its parent is the
