@@ -354,7 +354,7 @@ namespace TeldaFen.Grid
             Node = treeNav.GetNodeFromPoint(e.X, e.Y);
             if (Node == null)
                 return;
-            if (Node.Key.Contains("Table"))
+            if (Node.Key.Contains("Table") && !Node.Key.Contains("TableNode"))
             {
                 treeNav.SelectedNodes.Clear();
                 Node.Selected = true;
