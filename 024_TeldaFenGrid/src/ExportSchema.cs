@@ -170,7 +170,10 @@ namespace TeldaFen.Grid
             {
                 // Answering No skips the save.
                 if (MessageBox.Show("", AppInfo.AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.No)
+                {
+                    this.DialogResult = DialogResult.None;
                     return;
+                }
             }
             #endregion
 
