@@ -54,7 +54,7 @@ namespace TeldaFen.Grid
 		    // order.
 		    foreach (FieldClass f in Table.FieldDescriptors)
 		    {
-		        if (!Screen.ContainsField(f))
+		        if (Screen == null || !Screen.ContainsField(f))
 		        {
 		            lstFields.Items.Add(f);
 		        }
@@ -62,7 +62,7 @@ namespace TeldaFen.Grid
 		    lstGrids.DisplayMember = "GridName";
 			foreach (Relationship g in Table.Relationships)
 			{
-                if (!Screen.ContainsGrid(g))
+                if (Screen == null || !Screen.ContainsGrid(g))
 				{
 					// The three excluded parent names must match exactly. The match to this table
 					// ignores case, and a null table name counts as empty.
