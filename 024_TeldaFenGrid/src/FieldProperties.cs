@@ -113,7 +113,6 @@ namespace TeldaFen.Grid
             {
                 this.fpLabelText.Enabled = false;
                 this.fpWidth.Enabled = true;
-                this.fpNumLines.Enabled = true;
                 this.fpRowSpan.Enabled = true;
                 this.fpColumnSpan.Enabled = true;
                 this.fpLabelFont.Enabled = false;
@@ -126,7 +125,6 @@ namespace TeldaFen.Grid
             {
                 this.fpLabelText.Enabled = true;
                 this.fpWidth.Enabled = true;
-                this.fpNumLines.Enabled = true;
                 this.fpRowSpan.Enabled = true;
                 this.fpColumnSpan.Enabled = true;
                 this.fpLabelFont.Enabled = true;
