@@ -201,11 +201,13 @@ namespace TeldaFen.Grid
                 ValidateTab(this.tabController.SelectedTab.Text);
 
                 // ValidateTab can rerun SetWizardButtons, and for types with no further tab that
-                // leaves NextTab null. The field is then saved and the wizard closed from here.
+                // leaves NextTab null. The field is then saved and, when the save succeeds, the
+                // wizard closed from here.
                 if (NextTab == null)
                 {
                     this.SaveField();
-                    this.Close();
+                    if (!CancelChangeTab)
+                        this.Close();
                     return;
                 }
 
@@ -225,12 +227,14 @@ namespace TeldaFen.Grid
                     return;
 
                 this.SaveField();
-                this.Close();
+                if (!CancelChangeTab)
+                    this.Close();
                 return;
             }
 
             this.SaveField();
-            this.Close();
+            if (!CancelChangeTab)
+                this.Close();
         }
 
         private void btnPrevious_Click(object sender, EventArgs e)
@@ -677,6 +681,8 @@ namespace TeldaFen.Grid
         /// </summary>
         private void SaveField()
         {
+            CancelChangeTab = false;
+
             if (this.CustomTable == null)
                 return;
 
@@ -698,6 +704,7 @@ namespace TeldaFen.Grid
                     if (this.txtFieldName.Text.ToLower() == f.Field.Name.ToLower())
                     {
                         MessageBox.Show("A field with this name already exists on this table. Please enter another field name.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                        CancelChangeTab = true;
                         Globals.ShowUpdatingForm = false;
                         this.Enabled = true;
                         return;
@@ -741,6 +748,7 @@ namespace TeldaFen.Grid
                         if (this.txtDefaultValue.Text.Length > Parser.GetIntValue(this.txtFieldLength.Text))
                         {
                             MessageBox.Show("The default value is longer than the field length.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                            CancelChangeTab = true;
                             Globals.ShowUpdatingForm = false;
                             this.Enabled = true;
                             return;
@@ -748,7 +756,7 @@ namespace TeldaFen.Grid
 
                         ((CustomTableManager)this.MetadataManager.CTM).SetMaxLength(descriptor, Parser.GetIntValue(this.txtFieldLength.Text), false);
 
-                        if (!string.IsNullOrEmpty(cboPickList.Text))
+                        if (chkUseDropdown.Checked && !string.IsNullOrEmpty(cboPickList.Text))
                             ((CustomTableManager)this.MetadataManager.CTM).AssignPicklist(descriptor, cboPickList.Text, chkLimitPickList.Checked, chkAllowMultiSelect.Checked, chkTypeAheadDropdown.Checked, chkShowDescription.Checked, false);
 
                         if (!string.IsNullOrEmpty(this.txtDefaultValue.Text))
@@ -810,15 +818,25 @@ namespace TeldaFen.Grid
                 catch (ArgumentException error)
                 {
                     Globals.ShowUpdatingForm = false;
+                    CancelChangeTab = true;
                     if (error.Message.Contains("already exists"))
                         MessageBox.Show("A field with this Name already exists. Please enter another field name.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                    else
+                    {
+                        Log.WriteToLog("--> There was an error when trying to save this new field.", error, Act.Shared.Diagnostics.Log.DiagnosticLevel.ErrorLog);
+                        MessageBox.Show("The field could not be saved.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                    }
                 }
                 catch (IndexOutOfRangeException error)
                 {
                     Globals.ShowUpdatingForm = false;
-                    // This exception is recognised by text in its stack trace and is only logged;
-                    // no message is shown.
-                    if (error.StackTrace.Contains("Decimal separator"))
+                    CancelChangeTab = true;
+                    MessageBox.Show("The field could not be saved.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                    // Separator problems are recognised by text in the stack trace and logged with
+                    // their own note; any other occurrence is logged as a general error.
+                    if (!error.StackTrace.Contains("Decimal separator"))
+                        Log.WriteToLog("--> There was an unknown error when trying to save this new field.", error, Act.Shared.Diagnostics.Log.DiagnosticLevel.ErrorLog);
+                    else
                     {
                         if (error.StackTrace.Contains("'0'"))
                         {
@@ -834,6 +852,8 @@ namespace TeldaFen.Grid
                 {
                     Globals.ShowUpdatingForm = false;
                     Log.WriteToLog("--> There was an unknown error when trying to save this new field.", error, Act.Shared.Diagnostics.Log.DiagnosticLevel.ErrorLog);
+                    CancelChangeTab = true;
+                    MessageBox.Show("The field could not be saved.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 }
                 finally
                 {
@@ -907,6 +927,8 @@ namespace TeldaFen.Grid
                 {
                     Globals.ShowUpdatingForm = false;
                     Log.WriteToLog("--> There was an error when trying to edit field in FieldWizard.SaveField", error, Act.Shared.Diagnostics.Log.DiagnosticLevel.ErrorLog);
+                    CancelChangeTab = true;
+                    MessageBox.Show("The field could not be saved.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 }
                 finally
                 {
