@@ -75,6 +75,10 @@ namespace TeldaFen.Grid
 
         public override void CleanUp()
         {
+            if (this.CustomEntity != null)
+            {
+                this.CustomEntity.Fields.FieldChanged -= new MutableEntity.FieldCollection.FieldChangedHandler(Fields_FieldChanged);
+            }
             base.CleanUp();
             this.txtText.Editor.Leave -= new EventHandler(txtText_Leave);
             this.CtrlActivator.Click -= new CtrlActivator.ClickEventHandler(CtrlActivator_Click);
