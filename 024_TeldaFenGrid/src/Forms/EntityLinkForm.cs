@@ -579,17 +579,18 @@ namespace TeldaFen.Grid.Forms
         {
             // The caller gets a new list built from the selected grid's row objects, not the list
             // it passed in. OriginalSelectedRecords still holds the incoming items.
-            SelectedRecords = new List<object>();
             DataGridViewRowCollection rows = _dgvSelectedItemsList.Rows;
+            // With LimitToSingleRecord set and more than one row, this returns without setting
+            // DialogResult, so the dialog stays open after the warning.
+            if (rows != null && rows.Count > 1 && LimitToSingleRecord)
+            {
+                MessageBox.Show("Smart value tool does not support other datasources", Constants.PRODUCTNAME, MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                return;
+            }
+
+            SelectedRecords = new List<object>();
             if (rows != null && rows.Count > 0)
             {
-                // With LimitToSingleRecord set and more than one row, this returns without setting
-                // DialogResult, so the dialog stays open after the warning.
-                if (rows.Count > 1 && LimitToSingleRecord)
-                {
-                    MessageBox.Show("Smart value tool does not support other datasources", Constants.PRODUCTNAME, MessageBoxButtons.OK, MessageBoxIcon.Warning);
-                    return;
-                }
 
                 foreach (DataGridViewRow selected in rows)
                 {
