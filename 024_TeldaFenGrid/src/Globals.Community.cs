@@ -255,7 +255,14 @@ namespace TeldaFen.Grid
         /// <param name="updateText">The update text.</param>
         public static void UpdatingFormUpdateText (string updateText)
         {
-            m_UpdatingForm.lblProgress.Text = updateText;
+            var form = m_UpdatingForm;
+            if ( form == null || !form.IsHandleCreated )
+                return;
+
+            if ( form.InvokeRequired )
+                form.BeginInvoke (new MethodInvoker (() => form.lblProgress.Text = updateText));
+            else
+                form.lblProgress.Text = updateText;
         }
 
         /// <summary>
