@@ -54,9 +54,14 @@ namespace TeldaFen.Grid
         private void lnkGettingStarted_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
         {
             this.MetadataManager.ActFwk.Database.LockDatabase(DatabaseLockReason.ReImportSchema);
-            new UIHelper(this.MetadataManager).ImportSchema();
-
-            ref_tables();
+            try
+            {
+                new UIHelper(this.MetadataManager).ImportSchema();
+            }
+            finally
+            {
+                ref_tables();
+            }
         }
 
         /// <summary>
