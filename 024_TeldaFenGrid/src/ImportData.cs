@@ -73,7 +73,7 @@ namespace TeldaFen.Grid
 			}
 			else if (tabName == "tabContactMatch")
 			{
-				PreviousTab = null;
+				PreviousTab = this.hli.Tabs["tabCompanyMatch"];
 
 				NextTab = this.hli.Tabs["tabGroupMatch"];
 
