@@ -732,7 +732,7 @@ namespace TeldaFen.Grid
 												}
 											}
 										} catch (Exception xx) {
-											LogToFile(lLogFile, Resources.Text(387) + lDataMapItem.ACTField.DisplayName + Resources.Text(388) + lRow[lDataMapItem.SourceField].ToString() + Resources.Text(361) + xx.ToString(), -1, -1);
+											LogToFile(lLogFile, Resources.Text(387) + lDataMapItem.ACTField.DisplayName + Resources.Text(388) + (lRow.Table.Columns.Contains(lDataMapItem.SourceField) ? lRow[lDataMapItem.SourceField].ToString() : "") + Resources.Text(361) + xx.ToString(), -1, -1);
 										}
 									}
 									// Update is called only when at least one field differed. The
