@@ -60,7 +60,7 @@ namespace TeldaFen.Grid
             this.btnSaveLog.Enabled = false;
             // Strips the last extension and then any ".mdesx" left in the name, e.g.
             // "Sales.mdesx.bak" becomes "Sales".
-            txtFile.Text = Path.GetFileNameWithoutExtension(ImportFile).Replace(".mdesx", "");
+            txtFile.Text = Path.GetFileNameWithoutExtension(ImportFile ?? "").Replace(".mdesx", "");
             if (!string.IsNullOrEmpty(ImportFile))
             {
                 // A file passed in by the caller is loaded before the template tree is built.
