@@ -174,7 +174,7 @@ namespace TeldaFen.Grid.Layout
 				}
 				else
 				{
-					if (Relationship == null)
+					if (Relationship == null && !IsPicture)
 					{
 						return;
 					}
@@ -275,7 +275,10 @@ namespace TeldaFen.Grid.Layout
 			{
 				FieldControlWidth = Constants.DEFAULTFIELDCONTROLWIDTH * 2;
 				FieldControlHeight = 28 + Constants.DEFAULTFIELDCONTROLHEIGHT;
-				((TableLayoutPosition)e).ColumnSpan = 2;
+				if (e != null)
+				{
+					((TableLayoutPosition)e).ColumnSpan = 2;
+				}
 			}
 			else if (c.IsBooleanField)
 			{
@@ -553,7 +556,7 @@ namespace TeldaFen.Grid.Layout
 
 			if (fieldName.Contains("LabelTitle."))
 			{
-				fieldName = fieldName.Substring(fieldName.IndexOf("LabelTitle.") + 1);
+				fieldName = fieldName.Substring(fieldName.IndexOf("LabelTitle.") + "LabelTitle.".Length);
 			}
 
 			foreach (FieldClass fcItem in ((ACTEntity)relationship.ParentTable).FieldDescriptors)
