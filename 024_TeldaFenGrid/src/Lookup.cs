@@ -321,6 +321,11 @@ namespace TeldaFen.Grid
 					MetadataManager.ActUI.ApplicationState.CurrentCompanyList = MetadataManager.ActFwk.Companies.GetCompaniesByID((SortCriteria[])null, (Guid[])ids.ToArray(typeof(Guid)));
 					MetadataManager.ActUI.UICompanyManager.ShowListView();
 				}
+				else if (foundTarget == "Groups")
+				{
+					MetadataManager.ActUI.ApplicationState.CurrentGroupList = MetadataManager.ActFwk.Groups.GetGroupsByID((SortCriteria[])null, (Guid[])ids.ToArray(typeof(Guid)));
+					MetadataManager.ActUI.UIGroupManager.ShowListView();
+				}
 				Close();
 				return;
 			}
