@@ -1269,12 +1269,13 @@ namespace TeldaFen.Grid
 				return;
 			}
 
-			// Relationship types drop all their links and write only when some existed. Every
-			// other type, including activity and opportunity, just empties the stored value.
+			// Relationship fields drop all their links and write only when some existed. Every
+			// other field, including activity and opportunity, just empties the stored value.
 			switch (this.FieldType)
 			{
 				case FieldTypes.Contact:
 				{
+					if (!this.Field.IsContactField) goto default;
 					ContactList contacts = this.CustomEntity.GetContacts(null);
 					if (contacts != null && contacts.Count > 0)
 					{
@@ -1286,6 +1287,7 @@ namespace TeldaFen.Grid
 				}
 				case FieldTypes.Company:
 				{
+					if (!this.Field.IsCompanyField) goto default;
 					CompanyList companies = this.CustomEntity.GetCompanies(null);
 					if (companies != null && companies.Count > 0)
 					{
@@ -1297,6 +1299,7 @@ namespace TeldaFen.Grid
 				}
 				case FieldTypes.Group:
 				{
+					if (!this.Field.IsGroupField) goto default;
 					GroupList groups = this.CustomEntity.GetGroups(null);
 					if (groups != null && groups.Count > 0)
 					{
