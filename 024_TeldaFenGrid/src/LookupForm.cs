@@ -239,7 +239,6 @@ namespace TeldaFen.Grid
         {
             if (this.grdLookup.gridViewCSE.SelectedRowsCount > 0)
             {
-                MessageBox.Show("You must select one row before closing this form. There is a specific row with a small black box next to it please click on that one, if you don't see it then select the first row in the gird.", "Error", MessageBoxButtons.OK);
                 this.selectedItem = this.grdLookup.gridViewCSE.GetFocusedRow();
                 e.DoNotOpen = true;
 
@@ -247,6 +246,10 @@ namespace TeldaFen.Grid
                 // DialogResult.Cancel.
                 this.DialogResult = DialogResult.OK;
                 this.Close();
+            }
+            else
+            {
+                MessageBox.Show("You must select one row before closing this form. There is a specific row with a small black box next to it please click on that one, if you don't see it then select the first row in the gird.", "Error", MessageBoxButtons.OK);
             }
 
         }
