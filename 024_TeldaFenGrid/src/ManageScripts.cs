@@ -84,6 +84,8 @@ namespace TeldaFen.Grid
 			// belongs to the same list.
 			newScript.TriggerEvent = TeldaFen.Grid.Scripting.ScriptManager.Events.ACT;
 			((MetaDataManager)MetadataManager).ScriptManager.AddScript(newScript);
+			grdScripts.DataSource = null;
+			grdScripts.DataSource = ((MetaDataManager)MetadataManager).ScriptManager.get_Scripts(TeldaFen.Grid.Scripting.ScriptManager.Events.ACT);
 
 			ScriptEditor f = new ScriptEditor(MetadataManager);
 			f.Script = newScript;
