@@ -176,7 +176,7 @@ namespace TeldaFen.Grid
                 // Without a field or a record the value is an empty string.
                 if (this.Field != null && this.CustomEntity != null)
                 {
-                    return this.Field.GetValue(this.CustomEntity).ToString();
+                    return Convert.ToString(this.Field.GetValue(this.CustomEntity));
                 }
                 else
                 {
