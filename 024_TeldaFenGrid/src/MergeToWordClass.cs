@@ -771,17 +771,17 @@ namespace TeldaFen.Grid
                             case EntityTypes.Opportunity:
                                 switch (relationshipName)
                                 {
-                                    case "TContact":
+                                    case "tcontact":
                                         {
                                             relatedItems = ((Opportunity)c).GetContacts(sortCriteria);
                                             break;
                                         }
-                                    case "TCompany":
+                                    case "tcompany":
                                         {
                                             relatedItems = ((Opportunity)c).GetCompanies(sortCriteria);
                                             break;
                                         }
-                                    case "TGroup":
+                                    case "tgroup":
                                         {
                                             relatedItems = ((Opportunity)c).GetGroups(sortCriteria);
                                             break;
@@ -791,17 +791,17 @@ namespace TeldaFen.Grid
                             case EntityTypes.Contact:
                                 switch (relationshipName)
                                 {
-                                    case "TCompany":
+                                    case "tcompany":
                                         {
                                             relatedItems = MetadataManager.ActFwk.Companies.GetCompaniesByID(sortCriteria, new System.Guid[] { ((Contact)c).CompanyID });
                                             break;
                                         }
-                                    case "TGroup":
+                                    case "tgroup":
                                         {
                                             relatedItems = MetadataManager.ActFwk.Groups.GetGroupsByStaticContact((Contact)c, sortCriteria);
                                             break;
                                         }
-                                    case "TOpportunity":
+                                    case "topportunity":
                                         {
                                             relatedItems = ((Contact)c).GetOpportunities(sortCriteria, null);
                                             break;
@@ -811,12 +811,12 @@ namespace TeldaFen.Grid
                             case EntityTypes.Company:
                                 switch (relationshipName)
                                 {
-                                    case "TContact":
+                                    case "tcontact":
                                         {
                                             relatedItems = ((Company)c).GetContacts(sortCriteria);
                                             break;
                                         }
-                                    case "TOpportunity":
+                                    case "topportunity":
                                         {
                                             relatedItems = ((Company)c).GetOpportunities(sortCriteria);
                                             break;
@@ -826,12 +826,12 @@ namespace TeldaFen.Grid
                             case EntityTypes.Group:
                                 switch (relationshipName)
                                 {
-                                    case "TContact":
+                                    case "tcontact":
                                         {
                                             relatedItems = ((Group)c).GetContacts(sortCriteria);
                                             break;
                                         }
-                                    case "TOpportunity":
+                                    case "topportunity":
                                         {
                                             relatedItems = ((Group)c).GetOpportunities(sortCriteria);
                                             break;
@@ -1089,8 +1089,9 @@ namespace TeldaFen.Grid
                 mergeField.Code.Delete();
             }
             Hashtable variableRanges = new Hashtable();
-            foreach (Word.Field field in document.Fields)
+            for (int fieldIndex = document.Fields.Count; fieldIndex >= 1; fieldIndex--)
             {
+                Word.Field field = document.Fields[fieldIndex];
                 if (field.Type != Word.WdFieldType.wdFieldDocVariable)
                 {
                     continue;
