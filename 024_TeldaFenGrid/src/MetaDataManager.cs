@@ -484,7 +484,14 @@ namespace TeldaFen.Grid
         private void SavePlain(string fileName, string description, bool saveCustomEntities, bool saveMainEntities, bool saveGlobalScripts, ArrayList customEntities, ArrayList binaryFiles, ArrayList textFiles, ArrayList scripts)
         {
             XmlTextWriter writer = new XmlTextWriter(fileName, Encoding.UTF8);
-            WriteMetaData(writer, description, saveCustomEntities, saveMainEntities, saveGlobalScripts, customEntities, binaryFiles, textFiles, scripts);
+            try
+            {
+                WriteMetaData(writer, description, saveCustomEntities, saveMainEntities, saveGlobalScripts, customEntities, binaryFiles, textFiles, scripts);
+            }
+            finally
+            {
+                writer.Close();
+            }
         }
 
         /// <summary>
@@ -542,10 +549,11 @@ namespace TeldaFen.Grid
                     // both as stored and upper-cased. A calculation is written when either end of
                     // its relationship is selected.
                     if (customEntities.Count == 0
-                        || customEntities.Contains(calculation.Relationship.ParentTableName)
+                        || (calculation.Relationship != null
+                        && (customEntities.Contains(calculation.Relationship.ParentTableName)
                         || customEntities.Contains(calculation.Relationship.ChildTableName)
                         || customEntities.Contains(calculation.Relationship.ParentTableName.ToUpper())
-                        || customEntities.Contains(calculation.Relationship.ChildTableName.ToUpper()))
+                        || customEntities.Contains(calculation.Relationship.ChildTableName.ToUpper()))))
                     {
                         calculation.Serialize(writer);
                     }
@@ -746,6 +754,7 @@ namespace TeldaFen.Grid
                         {
                             string latestFile = "";
                             DateTime latestDate = DateTime.MinValue;
+                            bool recovered = false;
                             foreach (string file in backupFiles.Keys)
                             {
                                 if (DateTime.Parse(backupFiles[file].ToString()) > latestDate)
@@ -757,23 +766,27 @@ namespace TeldaFen.Grid
 
                             if (latestFile.Length > 0)
                             {
-                                // A failed copy or load is ignored so the cleanup below still
-                                // runs.
+                                // A failed copy or load is ignored, and the matched files are
+                                // then kept.
                                 try
                                 {
                                     File.Copy(latestFile, folder + "", true);
                                     LoadFromFile(MetadataFile);
+                                    recovered = true;
                                 }
                                 catch
                                 {
                                 }
                             }
 
-                            // Every matched file is deleted, including the one just copied from,
-                            // even if that copy or load failed.
-                            foreach (string file in backupFiles.Keys)
+                            // Every matched file, including the one just copied from, is deleted
+                            // only after the copy and load succeeded.
+                            if (recovered)
                             {
-                                File.Delete(file);
+                                foreach (string file in backupFiles.Keys)
+                                {
+                                    File.Delete(file);
+                                }
                             }
                         }
                     }
