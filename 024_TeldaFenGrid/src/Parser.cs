@@ -37,7 +37,7 @@ namespace TeldaFen.Grid
         // remove junk 
         internal static string GetStringValue(object aInput)
         {
-            if((string)aInput == "") { return "";  }
+            if(aInput == null || aInput.ToString() == "") { return "";  }
             return (Regex.Replace(aInput.ToString(), RSEngine.cObnxlyc(116816), RSEngine.cObnxlyc(854))).Trim();
         }
 
