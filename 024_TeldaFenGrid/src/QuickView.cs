@@ -100,7 +100,8 @@ namespace TeldaFen.Grid
             }
             // A column without a tag is treated as empty and matches none of the format names, so
             // only the grid refresh below runs.
-            var formatName = (string)(this.GetColumnTag(e.Header.Column) ?? "");
+            // With no custom tables there is nothing to toggle, so the format name is left empty.
+            var formatName = this.MetadataManager.CustomTableManager.CustomTables.Count == 0 ? "" : (string)(this.GetColumnTag(e.Header.Column) ?? "");
             if (formatName == "PreFormatted")
             {
                 // The first table's current state decides the new value for every table. If the
