@@ -12,7 +12,7 @@ namespace TeldaFen.Grid
     private CustomEntityList<CustomSubEntity> _CustomEntityList;
     /// <summary>
     /// This stays -1 unless the second constructor supplies a value. It is passed to SetPosition on
-    /// every refresh.
+    /// refresh when it is not -1.
     /// </summary>
     public int Position = -1;
 
@@ -160,7 +160,10 @@ namespace TeldaFen.Grid
       base.RefreshValue(currentRow);
 
       ((RecordManagerControl)InputControl).CustomEntityList = this.CustomEntityList;
-      ((RecordManagerControl)InputControl).SetPosition(currentRow, Position);
+      if (Position < 0)
+        ((RecordManagerControl)InputControl).SetPosition(currentRow);
+      else
+        ((RecordManagerControl)InputControl).SetPosition(currentRow, Position);
     }
 
     private void cboRecordManager_Resize(object sender, EventArgs e)
