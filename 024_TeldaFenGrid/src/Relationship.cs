@@ -288,7 +288,7 @@ namespace TeldaFen.Grid {
         public string ScreenName{
             // A name that is not a key in the layout manager's screens reads back as an empty
             // string, not as the stored value.
-            get{ return ( ((LayoutManager)(MetadataManager.LayoutManager)).Screens.ContainsKey(screenName) ) ? screenName : string.Empty; }
+            get{ return ( screenName != null && ((LayoutManager)(MetadataManager.LayoutManager)).Screens.ContainsKey(screenName) ) ? screenName : string.Empty; }
             set{ screenName = value; }
         }
 
@@ -393,6 +393,9 @@ namespace TeldaFen.Grid {
             {
                 FieldClass sortBy1 = childTable.GetField(sortField1);
                 FieldClass sortBy2 = childTable.GetField(sortField2);
+
+                // An unknown sort field falls back to ordering by the ID field.
+                if (sortBy1 == null || sortBy2 == null) return GetChildRecords(id);
 
                 ComparisonFilterCriteria parentidCriteria = new ComparisonFilterCriteria(ChildTableField.FieldDescriptor.FieldDescriptor, ComparisonFilterCriteria.Operation.EqualTo, id);
 
@@ -534,7 +537,6 @@ namespace TeldaFen.Grid {
                 if (ParentTableDisplayField != null)
                 {
                     writer.WriteAttributeString("ParentTableDisplayField", ParentTableDisplayField.Name);
-                    writer.WriteAttributeString("ParentTableDisplayField", ParentTableDisplayField.DisplayName);
                 }
 
                 // ScreenName gives an empty string for a screen the layout manager does not know,
