@@ -330,8 +330,9 @@ namespace TeldaFen.Grid
                         txtRelationshipName.Text = cboParentTable.Text + "_" + cboChildTable.Text;
                     // IsAssignableFrom is true only when the selected item's runtime type is
                     // ACTEntity itself or one of its base types. An instance of a subclass gives
-                    // false, and then a new parent field may be entered.
-                    if (cboParentTable.SelectedItem.GetType().IsAssignableFrom(typeof(ACTEntity)))
+                    // false, and then a new parent field may be entered. In edit mode the box stays
+                    // locked.
+                    if (Relationship != null || cboParentTable.SelectedItem.GetType().IsAssignableFrom(typeof(ACTEntity)))
                         txtNewParentTableField.Enabled = false;
                     else
                         txtNewParentTableField.Enabled = true;
@@ -342,7 +343,7 @@ namespace TeldaFen.Grid
                         txtChildTableField.Enabled = false;
                         txtChildTableField.Text = "ID";
                     }
-                    else
+                    else if (Relationship == null)
                         txtChildTableField.Enabled = true;
                     break;
                 case "Field Mapping":
@@ -529,7 +530,7 @@ namespace TeldaFen.Grid
             }
             else if (!String.IsNullOrEmpty(txtNewParentTableField.Text))
             {
-                MetadataManager.CreateNewRelationship(txtRelationshipName.Text, EntityTypes.CustomEntity, cboParentTable.Text, cboChildTable.Text, txtChildTableField.Text, txtNewParentTableField.Text, screenName);
+                MetadataManager.CreateNewRelationship(txtRelationshipName.Text, ((ACTEntity)cboParentTable.SelectedItem).EntityType, cboParentTable.Text, cboChildTable.Text, txtChildTableField.Text, txtNewParentTableField.Text, screenName);
             }
             else if (cboParentTable.SelectedItem.GetType().IsAssignableFrom(typeof(ACTTable)))
             {
