@@ -146,9 +146,8 @@ namespace TeldaFen.Grid
 				{
 					records = EntityList;
 				}
-				// In record-manager mode the value list holds only users, so a selection is
-				// required.
-				if (cboValue.SelectedItem == null)
+				// In record-manager mode a user must be selected from the value list.
+				if (!(cboValue.SelectedItem is User))
 				{
 					MessageBox.Show(ContentText.TCON_SELECT_RECORD_MANAGER, AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 					return;
@@ -226,7 +225,7 @@ namespace TeldaFen.Grid
 					}
 					if (cboReplaceAppend.SelectedItem.ToString() == AppConstants.AppendReplace)
 					{
-						fieldClass.SetValue(customSubEntity, fieldClass.GetValue(customSubEntity).ToString() + str);
+						fieldClass.SetValue(customSubEntity, Convert.ToString(fieldClass.GetValue(customSubEntity)) + str);
 					}
 					else if (fieldClass.ACTFieldType == FieldDataTypes.Date || fieldClass.ACTFieldType == FieldDataTypes.DateTime || fieldClass.ACTFieldType == FieldDataTypes.Time)
 					{
