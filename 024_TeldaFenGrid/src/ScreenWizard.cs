@@ -188,13 +188,12 @@ namespace TeldaFen.Grid
 						MessageBox.Show("Please enter a proper screen name.");
 					}
 
-					// Only new screens are checked for duplicate names, case-insensitively. An
+					// Screen names are checked for duplicates, case-insensitively. An
 					// edited screen may keep its own name.
-					if (Screen == null)
 					{
 						foreach (Screen buildScreen in ((LayoutManager)MetadataManager.LayoutManager).GetScreens)
 						{
-							if (txtScreenName.Text.ToLower() == buildScreen.Name.ToLower())
+							if (!ReferenceEquals(buildScreen, Screen) && txtScreenName.Text.ToLower() == buildScreen.Name.ToLower())
 							{
 								cancel = true;
 								MessageBox.Show("A screen with this name already exists.");
