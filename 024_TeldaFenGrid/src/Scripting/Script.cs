@@ -306,7 +306,7 @@ namespace TeldaFen.Grid.Scripting {
                 if(line == "//Screen script start" || line == "//Screen script end" || line == "//Field script start" || line == "//Field script end" || line == "//enter code here")
                     continue;
 
-                body += "]]>" + line + "\r\n";
+                body += line + "\r\n";
             }
 
             // The whole source is rebuilt from these lines. For a trigger event other than Click,
