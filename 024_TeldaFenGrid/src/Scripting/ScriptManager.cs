@@ -506,7 +506,7 @@ namespace TeldaFen.Grid.Scripting
 				// The assembly is replaced only on a compile without errors. With errors the
 				// results are still returned so the caller can report them, and the previous
 				// assembly stays in use.
-				if (results.Errors.Count == 0)
+				if (!results.Errors.HasErrors)
 					this.scriptAssembly = results.CompiledAssembly;
 				else
 				{
