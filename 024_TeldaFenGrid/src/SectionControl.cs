@@ -235,7 +235,7 @@ namespace TeldaFen.Grid
             // Get tallest column in this section and set the height to that
             foreach (SectionColumn column in Columns)
             {
-                maxColumn = Math.Max(maxColumn, column.GetTotalHeight());
+                maxColumn = Math.Max(maxColumn, Convert.ToInt32(column.GetTotalHeight()));
             }
             // Tallest column plus header, padding and 6 px. For example, a 200 px column with a 30
             // px header and 4 px bottom padding gives 240.
@@ -283,9 +283,9 @@ namespace TeldaFen.Grid
 
         private void lblHeader_DragDrop(object sender, DragEventArgs e)
         {
-            // A drop is accepted only when the data formats include "Section"; anything else is
+            // A drop is accepted only when the data holds a SectionControl; anything else is
             // ignored.
-            if (e.Data.GetFormats().Contains("Section") == false) return;
+            if (e.Data.GetDataPresent(typeof(SectionControl)) == false) return;
 
             var soucrce = (SectionControl)e.Data.GetData(typeof(SectionControl));
             var destination = (SectionControl)((Label)sender).Parent.Parent;
@@ -320,7 +320,7 @@ namespace TeldaFen.Grid
 
         private void lblHeader_DragEnter(object sender, DragEventArgs e)
         {
-            if (e.Data.GetFormats().Contains("Section"))
+            if (e.Data.GetDataPresent(typeof(SectionControl)))
             {
                 e.Effect = DragDropEffects.Move;
             }
