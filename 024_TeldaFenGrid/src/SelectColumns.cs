@@ -138,7 +138,7 @@ namespace TeldaFen.Grid
                     FieldClass field = (FieldClass)item.Tag;
 
                     // Check the current filter to see if it has the widths, sorts, etc for the columns
-                    foreach (GridColumn gridColumn in this.fields)
+                    foreach (GridColumn gridColumn in this.fields ?? new List<GridColumn>())
                     {
                         // If it matches, just add the gridcolumn from the filter view because it has all of the valid details
                         if ((object)field == (object)gridColumn.Field)
