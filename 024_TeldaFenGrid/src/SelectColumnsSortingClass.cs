@@ -29,11 +29,11 @@ namespace TeldaFen.Grid
                 // Cast the second object to a field class
                 FieldClass secondField = (FieldClass)secondObject;
 
-                // Matching display names go after
+                // Matching display names are equal
                 if (firstField.DisplayName == secondField.DisplayName)
                 {
-                    // Equal names, including two nulls, return 1 here rather than 0.
-                    return 1;
+                    // Equal names, including two nulls, return 0.
+                    return 0;
                 }
 
                 // A missing display name matches an empty one
@@ -46,8 +46,8 @@ namespace TeldaFen.Grid
 
                 if (firstField.DisplayName != secondField.DisplayName)
                 {
-                    // Every pair of different names returns -1, whatever their alphabetical order.
-                    return -1;
+                    // Different names are ordered alphabetically.
+                    return string.Compare(firstField.DisplayName, secondField.DisplayName);
                 }
 
                 return 0;
