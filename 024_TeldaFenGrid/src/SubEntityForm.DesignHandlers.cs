@@ -119,6 +119,7 @@ namespace TeldaFen.Grid
             item = e.Control;
             
             tlp = (TableLayoutPosition) item.LayoutPosition;
+            if (tlp == null || item.FieldControl == null) { return; }
             tlp.RowSpanChanged -= new TableLayoutPosition.RowSpanChangedEventHandler(this.ControlItem_RowSpanChanged);
             tlp.ColumnSpanChanged -= new TableLayoutPosition.ColumnSpanChangedEventHandler(this.ControlItem_ColumnSpanChanged);
             item.FieldControl.MouseDown -= new MouseEventHandler(this.ScreenControl_MouseDown);
@@ -292,7 +293,7 @@ namespace TeldaFen.Grid
 
             if (GetGridFieldViewSelectedCellActiveControl() == null) { return; }
 
-            if (((TableLayoutPosition)GetGridFieldViewSelectedCellActiveControlItem().LayoutPosition).ColumnNumber >= Screen.ColumnCount) { return; }
+            if (((TableLayoutPosition)GetGridFieldViewSelectedCellActiveControlItem().LayoutPosition).ColumnNumber >= Screen.ColumnCount - 1) { return; }
 
             column = GetGridFieldViewSelectedCellActiveColumn(GetGridFieldViewSelectedCellActiveControl());
             row = GetGridFieldViewSelectedCellActiveRow(GetGridFieldViewSelectedCellActiveControl());
