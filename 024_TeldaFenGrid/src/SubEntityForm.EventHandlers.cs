@@ -192,6 +192,9 @@ namespace TeldaFen.Grid
                         catch (Exception ex)
                         {
                             Log.Write(Globals.TABLELAYOUTERROR, ex, Log.DiagnosticLevel.ErrorLog);
+                            isBreak = true;
+                            DialogResult = DialogResult.None;
+                            MessageBox.Show(ex.Message, AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Error);
                         }
                     }
                     else
@@ -345,23 +348,17 @@ namespace TeldaFen.Grid
 
             var point = GetCellFromPoint(e.X, e.Y);
             ACTFieldControl fieldControl = Table.GetControlFromPosition(point.X, point.Y) as ACTFieldControl;
-            Control otherControl = null;
 
-            // otherControl keeps only the last control that is not an ACTFieldControl, so each
-            // DragOver call removes at most one such control.
+            // Controls that are not an ACTFieldControl are left in place.
             foreach (Control control in Table.Controls)
             {
                 if (control.GetType() != typeof(ACTFieldControl))
                 {
-                    otherControl = control;
                     continue;
                 }
                 ((ACTFieldControl)control).Focusable = false;
                 ((ACTFieldControl)control).LabelWidth = UpdateLabelWidth(((ACTFieldControl)control).LabelWidth);
             }
-
-            if (otherControl != null)
-                Table.Controls.Remove(otherControl);
 
             if (fieldControl != null)
                 fieldControl.LabelWidth = UpdateLabelWidth();
