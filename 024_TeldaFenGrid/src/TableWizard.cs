@@ -32,6 +32,7 @@ namespace TeldaFen.Grid
         private bool showOpportunityTab;
         private bool showInLookupMenu;
         private bool showListView;
+        private bool saveFailed;
 
         public string InitialTab;
 
@@ -240,6 +241,12 @@ namespace TeldaFen.Grid
             else if (key == FinishTabKey)
             {
                 SaveTable();
+                if (saveFailed)
+                {
+                    MessageBox.Show("The custom table could not be saved.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    cancel = true;
+                    return;
+                }
                 this.DialogResult = DialogResult.OK;
                 // Cancelling here stops btnNext_Click from moving on after the close. On this page
                 // NextTab is null, so there is no tab to move to.
@@ -303,6 +310,7 @@ namespace TeldaFen.Grid
         {
             // The updating flag stays set for the whole save and is cleared on every exit path.
             Globals.ShowUpdatingForm = true;
+            saveFailed = false;
             txtName.Text = txtName.Text.Trim();
 
             if (this.CustomTable == null)
@@ -325,6 +333,7 @@ namespace TeldaFen.Grid
                     // to be cleared here as well.
                     Globals.ShowUpdatingForm = false;
                     Log.WriteToLog("Error creating the custom table", ex, Log.DiagnosticLevel.ErrorLog);
+                    saveFailed = true;
                     return;
                 }
             }
@@ -363,6 +372,7 @@ namespace TeldaFen.Grid
             catch (System.Exception ex) 
             {
                 Log.WriteToLog("Error saving the custom table settings", ex, Log.DiagnosticLevel.ErrorLog);
+                saveFailed = true;
                 return;
             }
             finally 
