@@ -65,7 +65,7 @@ namespace TeldaFen.Core.Lookups
 
         public override int GetHashCode()
         {
-            return this.ToString().GetHashCode();
+            return this.ToString().ToLower().GetHashCode();
         }
     }
 }
