@@ -230,13 +230,17 @@ namespace TeldaFen.Core.Lookups
 		}
 
 		/// <summary>
-		/// Compares this operator's enum member name with the other object's string form. Null is
-		/// never equal.
+		/// Compares enum values when the other object is an operator, otherwise this operator's enum
+		/// member name with the other object's string form. Null is never equal.
 		/// </summary>
 		public override bool Equals(object obj)
 		{
 			if (obj != null)
 			{
+				if (obj is QueryOperator)
+				{
+					return Operator == ((QueryOperator)obj).Operator;
+				}
 				return Operator.ToString().Equals(obj.ToString());
 			}
 			return false;
