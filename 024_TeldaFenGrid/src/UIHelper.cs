@@ -236,7 +236,7 @@ namespace TeldaFen.Grid
 
                 if (IsMenuItemRegistered(uniqueName))
                 {
-                    this.RemoveMenuItem(uniqueName);
+                    this.RemoveMenuItem(uniqueName.Substring("CSE_".Length));
                 }
 
                 // The parent context menu item is looked up before the command is registered, so a
@@ -270,6 +270,7 @@ namespace TeldaFen.Grid
                 }
 
                 contextMenu.AddSubItem(commandBarButton);
+                CommandBarControls.Add(commandBarButton);
             }
             catch (Exception exp)
             {
@@ -441,8 +442,20 @@ namespace TeldaFen.Grid
         public void OpenRecord(CustomTable formTable, CustomSubEntity sEntity)
         {
             // Reloads the record by ID and opens it as the first entry of a one-item list.
-            OpenRecord(formTable, ((CustomEntityManager<CustomSubEntity>)formTable.Manager).
-                GetCustomEntitiesByID(null, new Guid[] { sEntity.ID }),
+            CustomEntityList<CustomSubEntity> reloaded = ((CustomEntityManager<CustomSubEntity>)formTable.Manager).
+                GetCustomEntitiesByID(null, new Guid[] { sEntity.ID });
+
+            if (reloaded.Count == 0)
+            {
+                MessageBox.Show(Properties.Resources.RecordDeleted_msg,
+                    AppInfo.AppName,
+                    MessageBoxButtons.OK,
+                    MessageBoxIcon.Asterisk);
+
+                return;
+            }
+
+            OpenRecord(formTable, reloaded,
                 0);
         }
 
