@@ -198,7 +198,7 @@ namespace TeldaFen.Grid
 				SetLabel();
 
 				// save the record we are moving away from
-				if (oldIndex >= 0 && this.get_CSE(oldIndex).HasChanges)
+				if (oldIndex >= 0 && this.get_CSE(oldIndex) != null && this.get_CSE(oldIndex).HasChanges)
 					this.get_CSE(oldIndex).Update();
 
 				// An out-of-range value, including -1, only updates the index and label. The tab
@@ -858,7 +858,13 @@ namespace TeldaFen.Grid
 
 						cse.Update();
 					}
-					catch (Exception) {/* swallow errors with data access  */  }
+					catch (Exception err)
+					{
+						// Keep the form open so the changes are not lost.
+						Log.WriteToLog("Error saving the record.", err, Log.DiagnosticLevel.ErrorLog);
+						this.Form.DialogResult = DialogResult.None;
+						MessageBox.Show("The record could not be saved.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+					}
 				}
 
 				if (!bDesignMode && ScreenScript != null)
