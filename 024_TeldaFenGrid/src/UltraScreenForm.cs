@@ -52,6 +52,8 @@ namespace TeldaFen.Grid
                     Deserialize(ultraScreen1.Screen.UltraScreenXML);
                 }
             }
+            ultraScreen1.SubEntityList = subEntityList;
+            ultraScreen1.Index = index;
         }
 
         public FieldChooser FieldChooser
