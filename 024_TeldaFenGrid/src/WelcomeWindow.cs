@@ -103,14 +103,19 @@ namespace TeldaFen.Grid
 		private void lnkTemplate_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
 		{
 			// The database stays under an explicit lock for the whole template import and is
-			// released only after ImportSchema returns.
+			// released once ImportSchema returns or throws.
 			MetadataManager.ActFwk.Database.LockDatabase(Act.Framework.DatabaseLockReason.Explicit);
 
-			UIHelper uiHelper = new UIHelper(MetadataManager);
+			try
+			{
+				UIHelper uiHelper = new UIHelper(MetadataManager);
 
-			uiHelper.ImportSchema();
-
-			MetadataManager.ActFwk.Database.UnlockDatabase();
+				uiHelper.ImportSchema();
+			}
+			finally
+			{
+				MetadataManager.ActFwk.Database.UnlockDatabase();
+			}
 		}
 
 		/// <summary>
