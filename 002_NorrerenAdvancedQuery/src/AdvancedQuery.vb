@@ -72,7 +72,10 @@ Public Class AdvancedQuery
 		Me.txtQueryPlainText.Text = Me.QueryEngine.BuildPlainTextFromQuery(Me.QueryItems)
 
 		' Size the Plain Text Box accordingly
-		Dim size As SizeF = Me.CreateGraphics().MeasureString(Me.txtQueryPlainText.Text, Me.txtQueryPlainText.Font, New SizeF(Me.txtQueryPlainText.Width, 100), StringFormat.GenericDefault)
+		Dim size As SizeF
+		Using g As Graphics = Me.CreateGraphics()
+			size = g.MeasureString(Me.txtQueryPlainText.Text, Me.txtQueryPlainText.Font, New SizeF(Me.txtQueryPlainText.Width, 100), StringFormat.GenericDefault)
+		End Using
 		' The measurement is capped at 100 px high, so the box grows to at most 108 px. Example: a
 		' measured height of 26 gives a box of 34.
 		txtQueryPlainText.Height = CInt(size.Height + 8)
@@ -358,7 +361,8 @@ Public Class AdvancedQuery
 		Select Case Field.ActDataType
 			Case "Date", "Date Time", "Time", "Datetime", "smalldatetime"
 				' Check if an operator dependent value needs to be used, otherwise, use a laundry list of items
-				Dim op As QueryOperator = Me.grdQuery.ActiveRow.Cells(3).Value
+				Dim op As QueryOperator = TryCast(Me.grdQuery.ActiveRow.Cells(3).Value, QueryOperator)
+				If op Is Nothing Then Exit Select
 				If op.Name = "On or Before" OrElse op.Name = "On or After" Then
 					Me.cboValues.Items.Add("Today")
 					Me.cboValues.Items.Add("Yesterday")
@@ -652,6 +656,7 @@ Public Class AdvancedQuery
 
 	Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles GetDataBackgroundWorker.DoWork
 		Me.GetDataBackgroundWorker.ReportProgress(1)
+		Results = Nothing
 		Try
 			Dim SQL As String = e.Argument
 			Results = Me.QueryEngine.ExecuteSQL(SQL)
@@ -858,7 +863,10 @@ Public Class AdvancedQuery
 
   Private Function IsQueryDescriptionExpandable() As Boolean
     ' Measure the description text
-    Dim size As SizeF = Me.CreateGraphics().MeasureString(txtQueryDescription.Text, txtQueryDescription.Font, New SizeF(txtQueryDescription.Width, 1000))
+    Dim size As SizeF
+    Using g As Graphics = Me.CreateGraphics()
+      size = g.MeasureString(txtQueryDescription.Text, txtQueryDescription.Font, New SizeF(txtQueryDescription.Width, 1000))
+    End Using
     ' The description counts as expandable when the text measures more than 10 px taller than the
     ' box. At the normal height of 55, the text must measure over 65.
     If size.Height > Me.txtQueryDescription.Height + 10 Then
