@@ -182,11 +182,15 @@ Partial Public Class SearchFieldControl
             Return ""
         End Get
         Set(value As Object)
-            ' Picks the control by ActDataType, not DisplayType. Date types expect the combo
-            ' and Character expects the text box. Any other type is ignored.
+            ' Picks the control by ActDataType, not DisplayType. Date types set the combo, or the
+            ' text box when no options exist. Character expects the text box. Any other type is ignored.
             Select Case Field.QueryField.ActDataType
                 Case "smalldatetime", "Date"
-                    CType(Me.InputControl, ComboBox).SelectedValue = value
+                    If TypeOf Me.InputControl Is ComboBox Then
+                        CType(Me.InputControl, ComboBox).SelectedValue = value
+                    ElseIf TypeOf Me.InputControl Is TextBox Then
+                        CType(Me.InputControl, TextBox).Text = value
+                    End If
                 Case "Character"
                     CType(Me.InputControl, TextBox).Text = value
             End Select
