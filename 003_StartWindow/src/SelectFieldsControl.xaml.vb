@@ -15,7 +15,7 @@ Public Class SelectFieldsControl
                 ' Fields are resolved on the query's base table by display name, so a field must
                 ' exist there under that name to be shown.
                 Dim IFWKField = Globals.QueryEngine.TableController.GetTable(Component.BaseTable).GetField(Field.DisplayName)
-                If IFWKField Is Nothing Then Return
+                If IFWKField Is Nothing Then Continue For
                 ' A null descriptor here leaves the option list empty and the field gets no
                 ' pick-list values.
                 Dim desc = GetFieldDescriptor(IFWKField)
