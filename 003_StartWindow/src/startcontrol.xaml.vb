@@ -41,6 +41,9 @@ Public Class StartControl
     Public Sub SearchEntitySelected(SelectedItem As GeneralStartEntity)
         Selected = SelectedItem
         AllStartFields = New List(Of StartField)
+        Me.SelectSearchFieldsControl.pnlAllFields.Children.Clear()
+        SelectChartControl.Items.Clear()
+        SelectKPIControl.Items.Clear()
         ' DataComponentType must have a public parameterless constructor.
         Component = Activator.CreateInstance(Selected.DataComponentType)
         ' Only components that serve several record types need the entity's name selected.
@@ -78,7 +81,7 @@ Public Class StartControl
 
             ' The chart list takes every component field, including those without a StartField.
             SelectChartControl.Items.Add(f)
-            SelectKPIControl.Items.Add(sf)
+            If sf IsNot Nothing Then SelectKPIControl.Items.Add(sf)
 
         Next
 
@@ -104,7 +107,7 @@ Public Class StartControl
         Else
             ' Without a default graph field, both lists fall back to the record manager field.
             SelectChartControl.SelectedItem = Component.fdRecordManager
-            SelectKPIControl.SelectedItem = Component.fdRecordManager
+            SelectKPIControl.SelectedItem = AllStartFields.FirstOrDefault(Function(s) Object.Equals(s.OLEDBField, Component.fdRecordManager))
         End If
 
         ' Runs last, so the search list reflects every StartField gathered above.
