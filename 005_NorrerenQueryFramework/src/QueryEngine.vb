@@ -605,11 +605,11 @@ Public Class QueryEngine
 
             sb.Append("You are viewing " & QueryItems.BaseQuery.Name)
 
+            QueryItems.RemoveEmptyQueryItems()
+
             If QueryItems.Count > 0 Then
                 sb.Append(" where the ")
             End If
-
-            QueryItems.RemoveEmptyQueryItems()
 
             Dim PO As String = ""
 
