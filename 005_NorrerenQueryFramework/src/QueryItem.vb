@@ -568,11 +568,11 @@ Public Class QueryItem
             End Select
 
             If date1Mod <> "" Then
+                If Date2 >= Date1 Then Date2 = AdjustDate(Date2, date1Mod, CDbl(date1ModHowMuch), date1ModHowMuchqual)
                 Date1 = AdjustDate(Date1, date1Mod, CDbl(date1ModHowMuch), date1ModHowMuchqual)
                 ' The offset is applied to the resolved base date. For example, "Today+3bd"
                 ' resolves "Today" to today at 00:00:00, and AdjustDate then moves it forward
                 ' three weekdays.
-                Date2 = AdjustDate(Date1, date1Mod, CDbl(date1ModHowMuch), date1ModHowMuchqual)
             End If
 
             Date1 = Date1
