@@ -70,7 +70,7 @@ Public Class TableController
                                                      "ACT_TABLES.DISPLAYNAME, ACT_TABLES.[DESCRIPTION], Act_Primary_Keys.COLUMN_NAME " & _
                                                      "FROM ACT_TABLES LEFT JOIN ACT_PRIMARY_KEYS " & _
                                                      "ON ACT_TABLES.Provider_ViewName = ACT_PRIMARY_KEYS.Table_Name " & _
-                                                     "WHERE Ordinal Is Null Or Ordinal = 1 AND ACT_TABLES.IsDisplayed = 'True'")
+                                                     "WHERE (Ordinal Is Null Or Ordinal = 1) AND ACT_TABLES.IsDisplayed = 'True'")
                 ' A missing result is treated as a failed read from Act!, and no tables or
                 ' fields are built.
                 If DT IsNot Nothing Then
