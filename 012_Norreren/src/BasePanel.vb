@@ -131,7 +131,7 @@ Public Class BasePanel
             Return _Component
         End Get
         Set(ByVal Value As IDataComponent)
-            If Not Component Is Nothing Then
+            If Not Component Is Nothing AndAlso Not Value Is Component Then
                 RemoveHandler Component.RetrieveDataBegin, AddressOf Component_RefreshDataBegin
                 RemoveHandler Component.RetrieveDataComplete, AddressOf Component_RefreshDataComplete
             End If
@@ -142,7 +142,7 @@ Public Class BasePanel
                     AddHandler Component.RetrieveDataComplete, AddressOf Component_RefreshDataComplete
                 End If
                 If Not DisplayStyle Is Nothing Then DisplayStyle.Component = Value
-                Component.ParentPanel = Me
+                If Not Component Is Nothing Then Component.ParentPanel = Me
             End If
         End Set
     End Property
@@ -401,6 +401,7 @@ Public Class BasePanel
                 RemoveHandler button.MouseHover, AddressOf Me.picSelectPanel_MouseHover
                 RemoveHandler button.MouseLeave, AddressOf Me.toolbarButtons_MouseLeave
                 RemoveHandler button.Click, Handler
+                button.Dispose()
             Next
         End If
         If Me.HeaderButtons.ContainsKey(Name) Then Me.HeaderButtons.Remove(Name)
@@ -447,9 +448,10 @@ Public Class BasePanel
                 End If
             End If
 
-            Me.BeginRefreshData(True)
+            If Not Me.IsDisposed Then Me.BeginRefreshData(True)
 
         End If
+        pw.Dispose()
 
     End Sub
 
@@ -867,6 +869,7 @@ Public Class BasePanel
             ' or whatever you'd like for a default header size
 
         End If
+        g.Dispose()
     End Sub
 
     Private Sub lblName_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblName.DoubleClick
@@ -875,6 +878,7 @@ Public Class BasePanel
         If cpn.ShowDialog = Windows.Forms.DialogResult.OK Then
             Title = cpn.PanelTitle
         End If
+        cpn.Dispose()
     End Sub
 
     <DebuggerStepThrough()> _
