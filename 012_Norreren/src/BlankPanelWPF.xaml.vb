@@ -36,8 +36,8 @@ Public Partial Class BlankPanelWPF
         ' Nothing changes unless the wizard is confirmed and still holds a panel.
         If (Wizard.ShowDialog() = DialogResult.OK) AndAlso Wizard.Panel IsNot Nothing Then
             ' The cell's contents are replaced only when the wizard's panel is of a different type
-            ' than this control.
-            If Not Me.GetType Is Wizard.Panel.GetType Then
+            ' than the parent panel.
+            If ParentPanel Is Nothing OrElse Not ParentPanel.GetType Is Wizard.Panel.GetType Then
                 Wizard.Panel.Dock = DockStyle.Fill
                 HostCell.Controls.Clear()
                 HostCell.Controls.Add(Wizard.Panel)
