@@ -490,7 +490,7 @@ Public Class CellStrip
 
         ' update stuff
         _NumCells -= 1
-        CellSizes.Remove(0)
+        CellSizes.RemoveAt(Index)
 
         ' Shift cell indexes
         For i As Integer = Index + 1 To NumCells
@@ -521,7 +521,7 @@ Public Class CellStrip
     Public Sub Close()
 
         ' Remove handlers and dispose of all panels.
-        For Each Item As Control In Me.Controls
+        For Each Item As Control In Me.pnlCells.Controls
             If Item.GetType Is GetType(Splitter) Then
                 RemoveHandler DirectCast(Item, Splitter).SplitterMoved, AddressOf Splitter_SplitterMoved
             End If
@@ -576,6 +576,10 @@ Public Class PanelFactory
             ' Set the panel to a blank panel.
             Panel = New BlankPanel
 
+        End If
+
+        If ID <> "" Then
+            Panel.SetID(ID)
         End If
 
         Return Panel
