@@ -119,6 +119,7 @@ Public Class ColorPallet
         RemoveHandler CType(Boxes.Item(Index), Panel).Click, AddressOf Box_Click
         RemoveHandler CType(Boxes.Item(Index), Panel).MouseMove, AddressOf Box_MouseMove
         RemoveHandler CType(Boxes.Item(Index), Panel).MouseLeave, AddressOf Box_MouseLeave
+        If CType(Boxes.Item(Index), Panel).BackgroundImage IsNot Nothing Then CType(Boxes.Item(Index), Panel).BackgroundImage.Dispose()
         CType(Boxes.Item(Index), Panel).Dispose()
         Me.pnlBoxes.Controls.Remove(CType(Boxes.Item(Index), Panel))
         ' Later boxes shift down by one. The resize call that follows renumbers their Tags to
