@@ -267,7 +267,9 @@ Public Class Dashboard
                 mi.Height = 19
                 ' The button width is the measured text width plus 12 pixels. For example, text
                 ' measuring 40 pixels gives a 52 pixel button.
-                mi.Width = Me.CreateGraphics.MeasureString(Path.GetFileNameWithoutExtension(file), New Font("Microsoft Sans Serif", 7.5, FontStyle.Regular, GraphicsUnit.Point, 0)).Width + 12
+                Using g As Graphics = Me.CreateGraphics(), measureFont As New Font("Microsoft Sans Serif", 7.5, FontStyle.Regular, GraphicsUnit.Point, 0)
+                    mi.Width = g.MeasureString(Path.GetFileNameWithoutExtension(file), measureFont).Width + 12
+                End Using
                 mi.StayActiveAfterClick = False
                 mi.Margin = New Padding(2)
                 mi.CornerRadius = New Ascend.CornerRadius(8)
@@ -327,15 +329,15 @@ Public Class Dashboard
                     mnuMoveTo = Me.cmSaves.Items.Add("Move to Folder")
                     For Each subDir As String In subDirs
                         ' The Tag packs the source folder, the file name and the destination
-                        ' folder, joined by "|". The file name is rebuilt from the button text
-                        ' plus ".dash".
-                        mnuMoveTo.DropDownItems.Add(Path.GetFileName(subDir), Nothing, AddressOf Me.mnuMoveToFolder_Click).Tag = Globals.SavesFolder & "|" & CType(sender, Ascend.Windows.Forms.GradientNavigationButton).Text & ".dash" & "|" & subDir
+                        ' folder, joined by "|". The file name is taken from the button's Tag
+                        ' path.
+                        mnuMoveTo.DropDownItems.Add(Path.GetFileName(subDir), Nothing, AddressOf Me.mnuMoveToFolder_Click).Tag = Globals.SavesFolder & "|" & Path.GetFileName(CType(CType(sender, Ascend.Windows.Forms.GradientNavigationButton).Tag, String)) & "|" & subDir
                     Next
                 End If
             Else
                 Dim mnuMoveToParent As ToolStripMenuItem
                 mnuMoveToParent = Me.cmSaves.Items.Add("Move to Parent Folder", Nothing, AddressOf Me.mnuMoveToFolder_Click)
-                mnuMoveToParent.Tag = Me.CurrentSavesFolder & "|" & CType(sender, Ascend.Windows.Forms.GradientNavigationButton).Text & ".dash" & "|" & Globals.SavesFolder
+                mnuMoveToParent.Tag = Me.CurrentSavesFolder & "|" & Path.GetFileName(CType(CType(sender, Ascend.Windows.Forms.GradientNavigationButton).Tag, String)) & "|" & Globals.SavesFolder
             End If
         End If
     End Sub
@@ -381,7 +383,7 @@ Public Class Dashboard
         IO.File.SetAttributes(Me._ClickedGNB, IO.FileAttributes.ReadOnly)
         ' Save stays disabled while the file is read-only. LoadDashboard derives this state again
         ' whenever a file is opened.
-        Me.btnSave.Enabled = False
+        If String.Equals(Me._ClickedGNB, Me._FileName, StringComparison.OrdinalIgnoreCase) Then Me.btnSave.Enabled = False
     End Sub
     Private Sub mnuRemoveReadonly_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         MsgBox("Warning: Any changes you make from now on will be saved to disk as you make the changes")
@@ -479,8 +481,7 @@ Public Class Dashboard
         End Get
         Set(ByVal value As String)
             _LastOpenedDash = value
-            ' Every non-empty assignment rewrites the whole global settings file, including the
-            ' assignment made while reading that file in DeserializeGlobalSettings.
+            ' Every non-empty assignment rewrites the whole global settings file.
             If Not value = "" Then Me.SerializeGlobalSettings()
         End Set
     End Property
@@ -582,11 +583,10 @@ Public Class Dashboard
                             Globals.SavesFolder = xr("DashSavesPath")
                             Me.RefreshInterval = CInt(xr("RefreshInterval"))
                             Me.StartupDash = xr("StartupDash")
-                            ' This assignment writes the settings file straight away.
-                            ' ShowPanelWizardWelcome, ErrorName and ErrorEmail have not been read
-                            ' yet at this point, so the file gets their current in-memory values.
-                            Me.LastOpenedDash = xr("LastOpenedDash")
-                            Me.ShowPanelWizardWelcome = CBool(xr("ShowPanelWizardWelcome"))
+                            ' The fields are set directly, so reading the file does not write it
+                            ' back before ErrorName and ErrorEmail have been read.
+                            Me._LastOpenedDash = xr("LastOpenedDash")
+                            Me._ShowPanelWizardWelcome = CBool(xr("ShowPanelWizardWelcome"))
 
                             Globals.ErrorName = xr("ErrorName")
                             Globals.ErrorEmail = xr("ErrorEmail")
@@ -850,7 +850,7 @@ Public Class Dashboard
         If Globals.IsAlertsInstalled = True Then
             Dim KeyAlerts As Microsoft.Win32.RegistryKey
             'Read Installation Directory from Registry
-            KeyAlerts = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\Norreren\\NorrerenAlerts\\", True)
+            KeyAlerts = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\Norreren\\NorrerenAlerts\\", False)
             If Not KeyAlerts Is Nothing Then
                 Dim strNorrerenAlerts As String = CType(KeyAlerts.GetValue("InstallPath"), String)
                 If Directory.Exists(strNorrerenAlerts) = True Then
@@ -1015,9 +1015,9 @@ Public Class Dashboard
         ' dialog.
         Me.LoadSaveList()
         'Load this file as the last opened dashboard file
-        Me._FileName = Filename
+        If Not Filename = "" Then Me._FileName = Filename
         Me.LastOpenedDash = Filename
-        Me.HighlightOpenDash(Path.GetFileNameWithoutExtension(Filename))
+        Me.HighlightOpenDash(Path.GetFileNameWithoutExtension(Me._FileName))
     End Sub
     Private Sub lblTitle_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblTitle.DoubleClick
         Dim NewTitle As String = InputBox("Give this Dashboard a title", "Title", Me.Title)
@@ -1092,7 +1092,7 @@ Public Class Dashboard
                             Me.PrintProvider = New CSVPrintProvider(Me.DashboardGrid)
                             CType(Me.PrintProvider, CSVPrintProvider).Filename = Filename
                             Me.PrintProvider.Print()
-                            If System.IO.File.Exists(Globals.Args("OutputFile")) Then
+                            If System.IO.File.Exists(Filename) Then
                                 WriteToLog("Spreadsheet Created Sucessfully", DiagnosticLevel.InfoLog)
                             Else
                                 WriteToLog("Spreadsheet file does not exist", DiagnosticLevel.WarningLog)
@@ -1135,7 +1135,7 @@ Public Class Dashboard
         Me.DashboardGrid.Visible = True
     End Sub
     Public Function PanelExists(ByVal PanelType As String) As Boolean
-        If Me.DashboardGrid.CellPanel("Contact Details") Is Nothing Then Return False
+        If Me.DashboardGrid.CellPanel(PanelType) Is Nothing Then Return False
         Return True
     End Function
 
