@@ -84,5 +84,6 @@ Public Class DateField
       dlg.TopMost = True
       dlg.Location = btnCalendar.Location
       dlg.ShowDialog()
+      dlg.Dispose()
    End Sub
 End Class
