@@ -33,6 +33,8 @@ Public Class CSVPrintProvider
 
         WriteToLog("BeginPrint()", DiagnosticLevel.InfoLog, Nothing)
 
+        Dim appendToFile As Boolean = False
+
         Try
 
             For Each obj In CurrentPrintList
@@ -94,9 +96,10 @@ Public Class CSVPrintProvider
 
 
                         Try
-                            ' Passing False overwrites any existing file instead of appending
-                            ' to it.
-                            myWriter = New System.IO.StreamWriter(Filename, False)
+                            ' The first panel overwrites any existing file, and later panels
+                            ' append to it.
+                            myWriter = New System.IO.StreamWriter(Filename, appendToFile)
+                            appendToFile = True
                             myWriter.Write(dataBuilder.ToString)
                             dataBuilder.Clear()
                         Catch ex As Exception
@@ -119,9 +122,9 @@ Public Class CSVPrintProvider
                                     Dim val As String
 
                                     If col.DataType Is GetType(Int32) OrElse col.DataType Is GetType(Decimal) Then
-                                        ' Commas are stripped from numeric text, so a cell
+                                        ' Group separators are stripped from numeric text, so a cell
                                         ' shown as "1,234" is written as "1234".
-                                        val = row.Cells(col).Text.Replace(",", "").Replace("""", """""")
+                                        val = row.Cells(col).Text.Replace(System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator, "").Replace("""", """""")
                                     Else
                                         val = row.Cells(col).Text.Replace("""", """""")
                                     End If
@@ -176,6 +179,7 @@ Public Class CSVPrintProvider
 
             GC.Collect()
             GC.WaitForPendingFinalizers()
+            Return True
 
 
         Catch ex As Exception
@@ -308,10 +312,19 @@ Public Class ExcelPrintProvider
             excelExport = Nothing
             GC.Collect()
             GC.WaitForPendingFinalizers()
+            Return True
 
 
         Catch ex As Exception
             WriteToLog("There was an error printing to Excel.", DiagnosticLevel.errorLog, ex)
+            If excelExport IsNot Nothing Then
+                Try
+                    If Filename <> "" Then excelExport.CloseExcel()
+                    excelExport.Dispose()
+                Catch closeEx As Exception
+                    WriteToLog("", DiagnosticLevel.errorLog, closeEx)
+                End Try
+            End If
 
         End Try
     End Function
