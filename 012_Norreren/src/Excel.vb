@@ -43,8 +43,8 @@ Public Class Excel
     Private TotalsRows As New ArrayList
 
     Public Sub Save(ByVal Filename As String)
-        ' Everything from the last dot on is dropped, so the extension is always chosen below.
-        If (Filename.Contains(".")) Then
+        ' Everything from the last dot in the file name on is dropped, so the extension is always chosen below.
+        If (Filename.LastIndexOf(".") > Filename.LastIndexOfAny(New Char() {"\"c, "/"c})) Then
             Filename = Filename.Substring(0, Filename.LastIndexOf("."))
         End If
         ' Stops Excel prompts, such as overwrite confirmations, from blocking the save.
