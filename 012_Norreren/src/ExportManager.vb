@@ -213,7 +213,7 @@ Public Class InfragisticsPrintManager
 
     Private Sub PrintPage(ByVal sender As Object, ByVal ev As Printing.PrintPageEventArgs)
         ' _index is shared with QueryPageSettings, which runs before each PrintPage, so both
-        ' handlers see the same page. It is reset only in GenerateReport.
+        ' handlers see the same page. It is reset in GenerateReport and after the last page.
         Dim currentPage As Projection.IProjectionPage = Me._pages(Me._index)
         Dim g As Infragistics.Documents.Graphics.Graphics = New Infragistics.Documents.Graphics.Graphics(ev.Graphics)
         ' InfragisticsPrint always sets FitToMargins, so reports built by this class always take
@@ -251,6 +251,7 @@ Public Class InfragisticsPrintManager
             ev.HasMorePages = True
         Else
             ev.HasMorePages = False
+            Me._index = 0
         End If
     End Sub
 
@@ -377,10 +378,10 @@ Public Class InfragisticsPrintManager
                         Try
                             ' Without a valid printer, reading the default paper size throws
                             ' InvalidPrinterException. The fallback 850 x 1100 is Letter in
-                            ' hundredths of an inch.
-                            exporter.TargetPaperSize = New Infragistics.Documents.Report.PageSize(PrintDocument.PrinterSettings.DefaultPageSettings.PaperSize.Width, PrintDocument.PrinterSettings.DefaultPageSettings.PaperSize.Height)
+                            ' hundredths of an inch, converted to points like the printer size.
+                            exporter.TargetPaperSize = New Infragistics.Documents.Report.PageSize(PrintDocument.PrinterSettings.DefaultPageSettings.PaperSize.Width * 72.0! / 100.0!, PrintDocument.PrinterSettings.DefaultPageSettings.PaperSize.Height * 72.0! / 100.0!)
                         Catch ex As System.Drawing.Printing.InvalidPrinterException
-                            exporter.TargetPaperSize = New Infragistics.Documents.Report.PageSize(850, 1100)
+                            exporter.TargetPaperSize = New Infragistics.Documents.Report.PageSize(850 * 72.0! / 100.0!, 1100 * 72.0! / 100.0!)
                         End Try
 
                         exporter.TargetPaperOrientation = IIf(PrintOptions.IsLandscape, Infragistics.Documents.Report.PageOrientation.Landscape, Infragistics.Documents.Report.PageOrientation.Portrait)
@@ -436,7 +437,7 @@ Public Class InfragisticsPrintManager
                 'set font for header based on PrintOptions
                 Dim PrintFont As System.Drawing.Font
                 If PrintOptions.PrintFont Is Nothing Then
-                    PrintFont = New System.Drawing.Font(PrintOptions.PrintFont.FontFamily, 8.25, FontStyle.Regular, GraphicsUnit.Point)
+                    PrintFont = New System.Drawing.Font(System.Drawing.FontFamily.GenericSansSerif, 8.25, FontStyle.Regular, GraphicsUnit.Point)
                 Else
                     PrintFont = PrintOptions.PrintFont
                 End If
@@ -491,7 +492,7 @@ Public Class InfragisticsPrintManager
 
                 Dim footerHeight As Single = 0
                 Dim footer As ISectionFooter = reportSection.AddFooter()
-                Dim FooterFont As New System.Drawing.Font(PrintOptions.PrintFont.FontFamily, 8.25, FontStyle.Regular, GraphicsUnit.Point)
+                Dim FooterFont As New System.Drawing.Font(PrintFont.FontFamily, 8.25, FontStyle.Regular, GraphicsUnit.Point)
 
 
                 ' The footer repeats on every page of the section, not just the last.
