@@ -27,6 +27,7 @@ Public Class FormEmailSend
     Private Sub buttonEmailSetup_Click(sender As System.Object, e As System.EventArgs) Handles buttonEmailSetup.Click
         Dim emailsetup As New FormEmailSetup
         emailsetup.ShowDialog()
+        emailsetup.Dispose()
 
     End Sub
 
@@ -41,6 +42,8 @@ Public Class FormEmailSend
                 ' Setting DialogResult during Load closes this dialog at once, so its ShowDialog
                 ' returns Cancel.
                 Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+            Else
+                emailsetup.Dispose()
             End If
         End If
 
