@@ -88,7 +88,7 @@ Public Class FormEmailSetup
         If Equals(result, "") Then
             MessageBox.Show("No errors received sending a test e-mail.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
-            MessageBox.Show("Error sending test e-mail:" & String.Format(":{0}", result), AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("Error sending test e-mail:" & String.Format(":{0}", result), AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
     End Sub
 End Class
