@@ -279,15 +279,22 @@ Partial Public Class Globals
       Get
          Try
             Dim RegKey As Microsoft.Win32.RegistryKey
-            RegKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
-            RegKey = RegKey.OpenSubKey("Software\Norreren\Dash")
+            Dim BaseKey As Microsoft.Win32.RegistryKey
+            BaseKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
+            RegKey = BaseKey.OpenSubKey("Software\Norreren\Dash")
+            BaseKey.Close()
             If RegKey Is Nothing Then
-               RegKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry32)
-               RegKey = RegKey.OpenSubKey("Software\Norreren\Dash")
+               BaseKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry32)
+               RegKey = BaseKey.OpenSubKey("Software\Norreren\Dash")
+               BaseKey.Close()
             End If
 
             If RegKey Is Nothing Then Return "No Install Path"
-            Return RegKey.GetValue("InstallPath")
+            Try
+               Return RegKey.GetValue("InstallPath")
+            Finally
+               RegKey.Close()
+            End Try
          Catch
             Return "C:\Program Files (x86)\MineLia\Norreren Dash\"
          End Try
@@ -366,7 +373,7 @@ Partial Public Class Globals
          ElseIf d.Contains("-") Then
             d = Trim(BaseDate.Substring(0, BaseDate.IndexOf("-")))
             [Operator] = "-"
-            Value = Trim(BaseDate.Substring(BaseDate.IndexOf("-") + 1))
+            Value = Trim(BaseDate.Substring(BaseDate.IndexOf("-") + 1)).ToLower
          End If
          If String.IsNullOrEmpty(Value) = False AndAlso Value.Contains("bd") Then
             Options = "bd"
@@ -570,7 +577,7 @@ Partial Public Class Globals
    End Function
 
    Public Shared Function SendEmailViaOutlook(ByVal ToEmail As String, ByVal Subject As String, ByVal Message As String) As Boolean
-      SendEmailViaOutlook(ToEmail, Subject, Message, 1)
+      Return SendEmailViaOutlook(ToEmail, Subject, Message, 1)
    End Function
 
 
