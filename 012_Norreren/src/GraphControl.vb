@@ -192,7 +192,7 @@ Public Class GraphControl
         Set(ByVal value As LegendPositions)
             _LegendPosition = value
             If value = LegendPositions.Bottom Then
-                Me.Chart1.LegendBox.Orientation = dotnetCHARTING.WinForms.Orientation.Top
+                Me.Chart1.LegendBox.Orientation = dotnetCHARTING.WinForms.Orientation.Bottom
             ElseIf value = LegendPositions.TopRight Then
                 Me.Chart1.LegendBox.Orientation = dotnetCHARTING.WinForms.Orientation.Right
             End If
@@ -295,7 +295,7 @@ Public Class GraphControl
     End Enum
 
     Protected Overridable Function GetSortObject(ByVal Component As IDataComponent, ByVal Field As IField, ByVal SortOrder As System.Windows.Forms.SortOrder) As GraphSort
-        Return New GraphSort(Component, CategoryField, SortOrder)
+        Return New GraphSort(Component, Field, SortOrder)
     End Function
 
     ''' <summary>
@@ -611,6 +611,7 @@ Public Class GraphControl
             Me.Chart1.Height = intHeight
             Graph = Me.Chart1.GetChartBitmap
             e.Graphics.DrawImage(Graph, e.MarginBounds.Left, pa.PrintPosition, intWidth, intHeight)
+            Graph.Dispose()
             pa.PrintPosition += intHeight
             Me.Chart1.Visible = True
         Else
@@ -971,16 +972,15 @@ Public Class GraphControl
                 End If
 
                 If blnXDateTime Then
-                    Chart1.YAxis.TimeInterval = TimeInterval.Years
-                    Chart1.YAxis.Scale = dotnetCHARTING.WinForms.Scale.Time
-                Else
-                    Chart1.YAxis.Scale = dotnetCHARTING.WinForms.Scale.Normal
+                    Chart1.XAxis.TimeInterval = TimeInterval.Years
+                    Chart1.XAxis.Scale = dotnetCHARTING.WinForms.Scale.Time
                 End If
+                Chart1.YAxis.Scale = dotnetCHARTING.WinForms.Scale.Normal
 
                 If blnLegendDateTime Then
                     Chart1.XAxis.TimeInterval = TimeInterval.Years
                     Chart1.XAxis.Scale = dotnetCHARTING.WinForms.Scale.Time
-                Else
+                ElseIf Not blnXDateTime Then
                     Chart1.XAxis.Scale = dotnetCHARTING.WinForms.Scale.Normal
                 End If
 
@@ -1069,10 +1069,12 @@ Public Class GraphControl
                 ' No window opens when the click hit nothing that carries items.
                 If List.Count > 0 Then
                     bPanel.Component.Components = List
-                    ' The settings are captured before the shared instance is attached to the new
-                    ' panel and then reapplied to it.
+                    ' The settings are captured from the shared instance and applied to a new
+                    ' instance attached to the new panel.
                     Dim strDisplayStyle As String = DrilldownDisplayStyle.SerializeToString
-                    bPanel.DisplayStyle = DrilldownDisplayStyle
+                    Dim newStyle As BaseDisplayStyle = Activator.CreateInstance(Me.Component.DefaultListControl)
+                    newStyle.Component = Me.Component
+                    bPanel.DisplayStyle = newStyle
                     bPanel.DisplayStyle.DeserializeFromString(strDisplayStyle)
                     bPanel.HostDashboard = ParentPanel.HostDashboard
                     bPanel.Dock = DockStyle.Fill
@@ -1107,19 +1109,21 @@ Public Class GraphControl
 
     Private Sub DrillDown_Closing(sender As Object, e As CancelEventArgs)
         Dim frm As Form = sender
-        RemoveHandler CType(frm.Controls.Find("ap", True)(0), BasePanel).BeginningRefresh, AddressOf DrillDown_BeginningRefresh
+        Dim ap As BasePanel = CType(frm.Controls.Find("ap", True)(0), BasePanel)
+        RemoveHandler ap.BeginningRefresh, AddressOf DrillDown_BeginningRefresh
         RemoveHandler frm.Closing, AddressOf DrillDown_Closing
         CType(sender, Form).Controls.Clear()
+        ap.Dispose()
     End Sub
 
     Private Sub DrillDown_BeginningRefresh(sender As Object, e As EventArgs)
     End Sub
 
     Protected Overridable Sub GroupSort(ByVal list As ArrayList)
-        list.Sort(New GraphSort(Component, Me.GroupField, Windows.Forms.SortOrder.Ascending))
+        list.Sort(New GraphSort(Component, If(Me.GroupField, Component.DefaultGraphGroupField), Windows.Forms.SortOrder.Ascending))
     End Sub
 
     Protected Overridable Sub CategorySort(ByVal list As ArrayList)
-        list.Sort(New GraphSort(Component, Me.CategoryField, Windows.Forms.SortOrder.Ascending))
+        list.Sort(New GraphSort(Component, If(Me.CategoryField, Component.DefaultGraphCategoryField), Windows.Forms.SortOrder.Ascending))
     End Sub
 End Class
