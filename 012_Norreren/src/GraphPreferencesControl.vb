@@ -37,9 +37,9 @@ Public Class GraphPreferencesControl
     End Property
 
     Private Sub GraphPreferences_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        cboCategory.DisplayMember = "DiplayName"
-        cboGroup.DisplayMember = "DiplayName"
-        cboValue.DisplayMember = "DiplayName"
+        cboCategory.DisplayMember = "DisplayName"
+        cboGroup.DisplayMember = "DisplayName"
+        cboValue.DisplayMember = "DisplayName"
 
         ' Without a component nothing is loaded, as when the parameterless constructor was used.
         If Not Component Is Nothing Then
@@ -220,6 +220,9 @@ Public Class GraphPreferencesControl
     Private Sub GraphPreferences_ParentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ParentChanged
         If CType(sender, Control).Parent Is Nothing Then
             ' A selected item with an empty Name is stored on the chart as no field.
+            If Not cboCategory.SelectedItem Is Nothing Then
+                If CType(cboCategory.SelectedItem, IField).Name = "" Then cboCategory.SelectedItem = Nothing
+            End If
             If Not cboGroup.SelectedItem Is Nothing Then
                 If CType(cboGroup.SelectedItem, IField).Name = "" Then cboGroup.SelectedItem = Nothing
             End If
@@ -412,6 +415,7 @@ Public Class GraphPreferencesControl
                 SerializeColors()
             End If
         End If
+        dg.Dispose()
     End Sub
 
     ''' <summary>
