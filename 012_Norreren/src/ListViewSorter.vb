@@ -54,6 +54,8 @@ Public Class ListViewSorter
         ' With no sort column, all items compare equal.
         If col = -1 Then
             Return 0
+        ElseIf CType(x, ListViewItem).SubItems.Count <= col AndAlso CType(y, ListViewItem).SubItems.Count <= col Then
+            Return 0
         ElseIf CType(x, ListViewItem).SubItems.Count <= col Then
             'prefer ones with actual data over those without (to avoid changes for field changer)
             If Ascending = 1 Then
