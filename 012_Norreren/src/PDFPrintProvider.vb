@@ -85,6 +85,9 @@ Public Class PDFPrintProvider
             Catch ex As IOException
                 Call Logging.WriteToLog("Error printing to pdf: " & ex.ToString, Logging.DiagnosticLevel.ErrorLog, ex)
                 Exit Function
+            Catch ex As UnauthorizedAccessException
+                Call Logging.WriteToLog("Error printing to pdf: " & ex.ToString, Logging.DiagnosticLevel.ErrorLog, ex)
+                Exit Function
             End Try
 
         End If
@@ -115,10 +118,12 @@ Public Class PDFPrintProvider
             e = New PrintPageEventArgs(g, e.MarginBounds, e.PageBounds, New PageSettings())
 
             MyBase.PrintDoc_PrintPage(sender, e)
+            g.Dispose()
 
             Try
 
                 bm.Save(System.IO.Path.GetTempPath & "\dashprint" & CurrentPage & ".bmp", System.Drawing.Imaging.ImageFormat.Jpeg)
+                bm.Dispose()
 
                 Application.DoEvents()
 
