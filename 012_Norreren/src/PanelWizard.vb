@@ -125,7 +125,7 @@ Public Class PanelWizard
 						If Item.IsMulti Then
 							If Not Panel Is Nothing _
 								 AndAlso Not Panel.Component Is Nothing _
-								 AndAlso Panel.Component.Name = Item.Name _
+								 AndAlso Panel.Component.Name = Item.Component.Name _
 								 AndAlso (Panel.Component.SelectedMultiName Is Nothing OrElse (Not Panel.Component.SelectedMultiName Is Nothing AndAlso Panel.Component.SelectedMultiName.Name = Item.Name)) Then
 								curItem.Active = True
 								SelectedGroup = True
@@ -148,6 +148,10 @@ Public Class PanelWizard
 			Case 2
 				' Next stays disabled until a display style is checked.
 				btnNext.Enabled = False
+            ClearDisplayStyles()
+            Do While pnlDisplayTypes.Controls.Count > 0
+                pnlDisplayTypes.Controls(0).Dispose()
+            Loop
             pnlDisplayTypes.Controls.Clear()
             For Each displayType As Type In Globals.PluginController.DisplayTypes
                 Dim displayStyle As BaseDisplayStyle = CType(Activator.CreateInstance(displayType), BaseDisplayStyle)
@@ -224,11 +228,19 @@ Public Class PanelWizard
 							_Panel = PanelFactory.CreateNewPanel(Globals.PluginController.GetPanelType("ACT Panel"))
 						End If
 					End If
-					' Compared by reference before the new component is assigned; when the
+					' Compared before the new component is assigned; a selection of the same type
+					' and multi-name as the panel's component keeps the panel's instance; when the
 					' component changes, the old display style is cleared because it belonged to
 					' the previous component.
-					Dim ResetDisplay As Boolean = Not Me.Panel.Component Is Me.GetSelectedComponent.Component
-					Me.Panel.Component = Me.GetSelectedComponent.Component
+					Dim SelectedComponent As IDataComponent = Me.GetSelectedComponent.Component
+					Dim ResetDisplay As Boolean = Not Me.Panel.Component Is SelectedComponent
+					If ResetDisplay AndAlso Not Me.Panel.Component Is Nothing AndAlso Not SelectedComponent Is Nothing _
+						 AndAlso Me.Panel.Component.GetType Is SelectedComponent.GetType _
+						 AndAlso GetMultiNameText(Me.Panel.Component) = GetMultiNameText(SelectedComponent) Then
+						ResetDisplay = False
+						SelectedComponent = Me.Panel.Component
+					End If
+					Me.Panel.Component = SelectedComponent
                If Not Me.Panel.Component Is Nothing AndAlso Not Me.Panel.Component.PropertiesForm Is Nothing Then
                   Me.Panel.Component.PropertiesForm.StartPosition = FormStartPosition.CenterParent
                   Me.Panel.Component.PropertiesForm.TopMost = True
@@ -280,6 +292,10 @@ Public Class PanelWizard
 		Else
 			Return Nothing
 		End If
+	End Function
+	Private Function GetMultiNameText(ByVal Component As IDataComponent) As String
+		If Component.SelectedMultiName Is Nothing Then Return Nothing
+		Return Component.SelectedMultiName.Name
 	End Function
 	''' <summary>
 	''' Returns the first checked display style button, or Nothing.
