@@ -173,14 +173,20 @@ Public Class PluginController
                     PanelAssembly = Assembly.LoadFrom(FileList(i))
                     Dim types() As Type = Nothing
                     Try
-                        ' If any type in the dll fails to load, types stays Nothing and the whole
-                        ' dll adds nothing, with no log entry.
+                        ' If any type in the dll fails to load, the failures are logged and the
+                        ' types that did load are still scanned.
                         types = PanelAssembly.GetTypes
                     Catch rtle As ReflectionTypeLoadException
+                        types = rtle.Types
                         If Not rtle.LoaderExceptions Is Nothing Then
                             If rtle.LoaderExceptions(0).Message.Contains("Could not load file or assembly 'Act.Framework") Then
                                 'We are going to not show this error if we did not in the past.
                             End If
+                            For Each exSub As Exception In rtle.LoaderExceptions
+                                If exSub IsNot Nothing Then
+                                    Logging.WriteToLog("RTLE", Logging.DiagnosticLevel.ErrorLog, exSub, False)
+                                End If
+                            Next
                         End If
                     End Try
 
@@ -191,7 +197,7 @@ Public Class PluginController
                             Try
                                 ' IsPublic is False for nested types, so nested panels and
                                 ' components are never found.
-                                If t.IsPublic Then
+                                If t IsNot Nothing AndAlso t.IsPublic Then
                                     ' Abstract types are skipped. Interfaces count as abstract, so
                                     ' IsOfTypeBaseControl never sees a type whose BaseType is
                                     ' Nothing.
@@ -205,7 +211,7 @@ Public Class PluginController
                                                     ' LoadCondition member that returns True. If either
                                                     ' is False or LoadCondition is absent, the panel is
                                                     ' left out.
-                                                    If t.InvokeMember("AllowedToUse", BindingFlags.GetProperty, Nothing, Nothing, Nothing) = True AndAlso Array.Exists(t.GetMembers(), AddressOf predicateLoadCondition) AndAlso t.InvokeMember("LoadCondition", BindingFlags.Default, Nothing, Nothing, Nothing) = True Then
+                                                    If t.InvokeMember("AllowedToUse", BindingFlags.GetProperty, Nothing, Nothing, Nothing) = True AndAlso Array.Exists(t.GetMembers(), AddressOf predicateLoadCondition) AndAlso t.InvokeMember("LoadCondition", BindingFlags.InvokeMethod, Nothing, Nothing, Nothing) = True Then
                                                         Logging.WriteToLog("Found valid panel - " & t.InvokeMember("PanelName", BindingFlags.GetProperty, Nothing, Nothing, Nothing), Logging.DiagnosticLevel.InfoLog)
                                                         ' Hashtable.Add throws on a duplicate PanelName. The
                                                         ' catch below logs it, and the panel loaded first
