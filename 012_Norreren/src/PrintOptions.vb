@@ -218,6 +218,7 @@ Public Class PrintOptions
                     If reader.NodeType = XmlNodeType.Element Then
                         Select Case reader.LocalName
                             Case "PrintItems"
+                                If reader.IsEmptyElement Then Exit Select
                                 Do
                                     reader.Read()
                                     If reader.NodeType = XmlNodeType.Element Then
