@@ -33,8 +33,12 @@ Public Class PrintPreviewPrintProvider
                     PrintDoc.DefaultPageSettings.Landscape = PrintOptions.IsLandscape
                     PrintDoc.Print()
                 End If
+                Return True
             Catch ex As Exception
                 MsgBox(ex.ToString)
+            Finally
+                preview.Dispose()
+                PrintDoc.Dispose()
             End Try
 
         End If
