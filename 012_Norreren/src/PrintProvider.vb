@@ -140,9 +140,8 @@ Public MustInherit Class PrintProvider
 
       Try
 
-        Dim Format As New StringFormat()
+        Using Format As New StringFormat(), Font As New Font(If(PrintOptions.PrintFont Is Nothing, FontFamily.GenericSansSerif, PrintOptions.PrintFont.FontFamily), 8.25F, FontStyle.Regular, GraphicsUnit.Point)
         Dim Position As Single = e.MarginBounds.Top
-        Dim Font As New Font(PrintOptions.PrintFont.FontFamily, 8.25F, FontStyle.Regular, GraphicsUnit.Point)
 
         e.PageSettings.Landscape = .PrintOptions.IsLandscape
 
@@ -219,6 +218,7 @@ Public MustInherit Class PrintProvider
         ' Places the timestamp one text height plus 5 below the bottom margin.
         Position = e.MarginBounds.Bottom + (g.MeasureString(Now.ToString, Font).Height + 5)
         g.DrawString(Now.ToString, Font, Brushes.Black, New RectangleF(e.MarginBounds.Left, Position, e.MarginBounds.Width, g.MeasureString(Now.ToString, Font).Height), Format)
+        End Using
 
       Catch ex As Exception
       End Try
