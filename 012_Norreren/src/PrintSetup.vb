@@ -462,8 +462,9 @@ Public Class PrintSetup
 
     Private Sub btnHTMLSelectOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHTMLSelectOptions.Click
         ' The options dialog is given the current provider's PrintOptions.
-        Dim dlg As New HTMLPrintOptions(PrintProvider.PrintOptions)
-        dlg.ShowDialog(Me)
+        Using dlg As New HTMLPrintOptions(PrintProvider.PrintOptions)
+            dlg.ShowDialog(Me)
+        End Using
     End Sub
 
 End Class
