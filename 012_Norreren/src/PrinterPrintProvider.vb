@@ -30,6 +30,7 @@ Public Class PrinterPrintProvider
                     ' setting wins over any change made there.
                     PrintDoc.DefaultPageSettings.Landscape = PrintOptions.IsLandscape
                     PrintDoc.Print()
+                    Return True
 
 
                 End If
@@ -37,6 +38,7 @@ Public Class PrinterPrintProvider
                 MsgBox(ex.ToString)
             End Try
         End If
+        Return False
     End Function
 
     ''' <summary>
