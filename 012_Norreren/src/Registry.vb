@@ -14,9 +14,12 @@ Public Class Registry
     If regkey Is Nothing Then
       ' OpenSubKey returns Nothing for a missing key, so the path is rebuilt level by level
       ' below Software.
-      regkey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True)
-      regkey = regkey.CreateSubKey(AppInfo.RegPathCompany)
-      regkey = regkey.CreateSubKey(AppInfo.RegPathProduct)
+      Dim parentKey As Object = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True)
+      regkey = parentKey.CreateSubKey(AppInfo.RegPathCompany)
+      parentKey.Close()
+      parentKey = regkey
+      regkey = parentKey.CreateSubKey(AppInfo.RegPathProduct)
+      parentKey.Close()
     End If
     Try
       ' A missing value makes GetValue return Nothing and ToString throw, and the Catch then
@@ -24,6 +27,8 @@ Public Class Registry
       returnValue = regkey.GetValue(defString).ToString    ' get the Value from the registry
     Catch ex As Exception
       returnValue = defValue    ' On errors return the defaultValue as the requested stored value
+    Finally
+      regkey.Close()
     End Try
     Return returnValue
   End Function
@@ -37,16 +42,21 @@ Public Class Registry
     Dim regkey As Object
 
     regkey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(AppInfo.RegPath, False)
-    If regkey Is Nothing Then
-      regkey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software", True)
-      regkey = regkey.CreateSubKey(AppInfo.RegPathCompany)
-      regkey = regkey.CreateSubKey(AppInfo.RegPathProduct)
-    End If
     Try
+    If regkey Is Nothing Then
+      Dim parentKey As Object = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software", True)
+      regkey = parentKey.CreateSubKey(AppInfo.RegPathCompany)
+      parentKey.Close()
+      parentKey = regkey
+      regkey = parentKey.CreateSubKey(AppInfo.RegPathProduct)
+      parentKey.Close()
+    End If
       returnValue = regkey.GetValue(defString).ToString    ' get the Value from the registry
     Catch ex As Exception
       MessageBox.Show(ex.Message, AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
       returnValue = defValue    ' On errors return the defaultValue as the requested stored value
+    Finally
+      If regkey IsNot Nothing Then regkey.Close()
     End Try
     Return returnValue
   End Function
@@ -75,6 +85,8 @@ Public Class Registry
 
       Catch ex As Exception
         Return defaultValue
+      Finally
+        regkey.Close()
       End Try
     End If
   End Function
@@ -90,6 +102,8 @@ Public Class Registry
     Try
       regkey.SetValue(defString, defValue.ToString)    ' set the Value in the constants registry
     Catch ex As Exception
+    Finally
+      If regkey IsNot Nothing Then regkey.Close()
     End Try
   End Sub
 
