@@ -37,6 +37,7 @@ Public Class ReportServicesOptions
             AccountId = uploader.AccountExists(Globals.SerialNumber)
         Catch ex As Exception
             MsgBox("There was an error checking for your account.  Please try again later.  " & ex.ToString)
+            Return
         End Try
         'If account doesn't exist, create an account
         If String.IsNullOrEmpty(AccountId) Then
@@ -103,6 +104,10 @@ Public Class ReportServicesOptions
     End Sub
 
     Private Sub RU_GetCategoriesByAccountIdAsync(sender As Object, e As ReportService.GetCategoriesByAccountIdCompletedEventArgs)
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            SetStatus("There was an error getting categories.")
+            Return
+        End If
         Dim categories() As String = e.Result
         cboCategory.DataSource = categories
 
@@ -138,6 +143,7 @@ Public Class ReportServicesOptions
         PrintProvider.PrintOptions.ReportTitle = ReportTitle
         PrintProvider.Category = Category
         PrintProvider.Print()
+        RemoveHandler PrintProvider.StatusUpdate, AddressOf PrintProvider_StatusUpdate
 
         Dim URL As String = "http://reports.example/Norreren.act.particle/showhtml.aspx?WebPageId=" + PrintProvider.Id + "&AccountId=" + AccountId + "&UserId=" + UserId
 
