@@ -23,7 +23,7 @@ Public Class StyleOption
     sb.AppendLine("color:" & ColorTranslator.ToHtml(TextColor) & ";")
     sb.AppendLine("background-color:" & ColorTranslator.ToHtml(BackColor) & ";")
     sb.AppendLine("font-family: " & [Font].FontFamily.Name & ";")
-    sb.AppendLine("font-size: " & [Font].Size & "pt;")
+    sb.AppendLine("font-size: " & [Font].Size.ToString(System.Globalization.CultureInfo.InvariantCulture) & "pt;")
     If [Font].Bold Then sb.AppendLine("font-weight: bold;")
     If [Font].Italic Then sb.AppendLine("font-style: italic;")
     If [Font].Underline Then sb.AppendLine("text-decoration: underline;")
