@@ -109,7 +109,7 @@ Public Class UltraAQKPI
                     ' characters, so a precision of 2 gives "#,##0.00". Other pattern values leave
                     ' Format unchanged.
                     If formatInfo.CurrencyPositivePattern = 0 Then
-                        c.Format = formatInfo.CurrencySymbol + "#,###.".PadRight(6 + Fld.PrecisionRight, "0"c)
+                        c.Format = formatInfo.CurrencySymbol + "#,##0.".PadRight(6 + Fld.PrecisionRight, "0"c)
                     ElseIf formatInfo.CurrencyPositivePattern = 1 Then
                         c.Format = "#,##0.".PadRight(6 + Fld.PrecisionRight, "0"c) + formatInfo.CurrencySymbol
                     ElseIf formatInfo.CurrencyPositivePattern = 2 Then
