@@ -95,10 +95,14 @@ Public Class UltraKPIControl
         xw.WriteStartElement("KPI")
 
         'save the sort options
+        Dim sortedColumn As Infragistics.Win.UltraWinGrid.UltraGridColumn = Nothing
         For Each column As Infragistics.Win.UltraWinGrid.UltraGridColumn In grdList.DisplayLayout.Bands(0).SortedColumns
-            xw.WriteAttributeString("SortColumn", column.Header.Caption)
-            xw.WriteAttributeString("SortOrder", column.SortIndicator.ToString)
+            sortedColumn = column
         Next
+        If sortedColumn IsNot Nothing Then
+            xw.WriteAttributeString("SortColumn", sortedColumn.Header.Caption)
+            xw.WriteAttributeString("SortOrder", sortedColumn.SortIndicator.ToString)
+        End If
 
         'serialize each component that is displayed in this list
         For Each kpi As KPI In KPIs
@@ -229,10 +233,10 @@ Public Class UltraKPIControl
 
                             ' Pattern 0 puts the symbol before the number with no space, 1 after
                             ' it with no space, 2 before it with a space, and 3 after it with a
-                            ' space. For example, in en-US this gives "$#,###". None of these
+                            ' space. For example, in en-US this gives "$#,##0". None of these
                             ' formats shows decimal places.
                             If currencyFormat.CurrencyPositivePattern = 0 Then
-                                column.Format = currencyFormat.CurrencySymbol & "#,###"
+                                column.Format = currencyFormat.CurrencySymbol & "#,##0"
                             ElseIf currencyFormat.CurrencyPositivePattern = 1 Then
                                 column.Format = "#,##0" & currencyFormat.CurrencySymbol
                             ElseIf currencyFormat.CurrencyPositivePattern = 2 Then
@@ -277,7 +281,7 @@ Public Class UltraKPIControl
     Private Sub ExportToExcel_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         'Export this grid to excel
         Dim exporter As New Infragistics.Win.UltraWinGrid.ExcelExport.UltraGridExcelExporter
-        Dim filedialog As New SaveFileDialog
+        Using filedialog As New SaveFileDialog
         filedialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
         filedialog.FileName = Me.ParentPanel.Title & " Export.xls"
         filedialog.Filter = "(*.xls)|*.xls"
@@ -301,6 +305,7 @@ Public Class UltraKPIControl
                            Logging.DiagnosticLevel.ErrorLog, ex)
             End Try
         End If
+        End Using
     End Sub
 
     Public Overrides Sub Close()
