@@ -767,7 +767,7 @@ Partial Public Class UltraList
                     ' space, or after with a space. The pattern-2 string is seven characters long
                     ' because of the leading space, hence 7 + PrecisionRight.
                     If NFI.CurrencyPositivePattern = 0 Then
-                        col.Format = NFI.CurrencySymbol & "#,###.".PadRight(6 + colField.PrecisionRight, "0"c)
+                        col.Format = NFI.CurrencySymbol & "#,##0.".PadRight(6 + colField.PrecisionRight, "0"c)
                     ElseIf NFI.CurrencyPositivePattern = 1 Then
                         col.Format = "#,##0.".PadRight(6 + colField.PrecisionRight, "0"c) & NFI.CurrencySymbol
                     ElseIf NFI.CurrencyPositivePattern = 2 Then
@@ -789,7 +789,7 @@ Partial Public Class UltraList
                     col.Width = lc.Width
 
                     Dim st As String = lc.SummaryType
-                    If st Is Nothing OrElse st = "None" Then
+                    If st Is Nothing OrElse st = "None" OrElse st = "" Then
                         ' This moves on to the next ListColumn. The saved width has already been
                         ' applied.
                         Continue For
@@ -976,6 +976,7 @@ Partial Public Class UltraList
                 MsgBox(errmsg)
             End Try
 
+            HeaderFont.Dispose()
             Dim Font As Font = New Font(Me.Font.FontFamily, Me.Font.Size, FontStyle.Regular)
             str.Alignment = StringAlignment.Near
 
@@ -986,6 +987,7 @@ Partial Public Class UltraList
 
             ' ListPos is a field, not a local, so the next page resumes where this one stopped. It
             ' is reset to 0 only when every filtered-in, non-group-by row has been printed.
+            Try
             For ListPos = ListPos To grdData.DisplayLayout.Rows.GetFilteredInNonGroupByRows.Length - 1
                 Dim Row As UltraGridRow = grdData.DisplayLayout.Rows.GetFilteredInNonGroupByRows()(ListPos)
                 Dim RowHeight As Single = 0
@@ -1048,6 +1050,10 @@ Partial Public Class UltraList
                 End If
                 FirstRun = False
             Next
+            Finally
+                Font.Dispose()
+                str.Dispose()
+            End Try
             pa.PrintPosition = YPos
             ListPos = 0
             ReturnValue = False
