@@ -57,6 +57,7 @@ Public Class UltraListPropertiesControl
                 MsgBox("Your version of TeldaFen is out of date.  You must upgrade to the latest version for this to work.  https://www.vendor.example/en/shop/product/designer.html", MsgBoxStyle.Information)
                 Exit Sub
             End If
+            Throw
         End Try
         Dim NewItem As ListViewItem
         For Each field As IField In Fields
@@ -334,7 +335,7 @@ Public Class UltraListPropertiesControl
 
             newitem.Tag = field
             Try
-                lstAllColumns.Groups.Item(field.Table).Items.Remove(lstAllColumns.CheckedItem)
+                lstAllColumns.CheckedItem.Group.Items.Remove(lstAllColumns.CheckedItem)
             Catch ex As Exception
 
             End Try
@@ -371,7 +372,7 @@ Public Class UltraListPropertiesControl
     Private Sub txtMaxRowHeight_TextChanged(sender As Object, e As EventArgs) Handles txtMaxRowHeight.TextChanged
         ' IsNumeric accepts decimals. CInt rounds to even, so "12.6" stores 13 and "12.5" stores
         ' 12. Non-numeric text is ignored.
-        If IsNumeric(txtMaxRowHeight.Text) AndAlso CDbl(txtMaxRowHeight.Text) <> ParentControl.MaxRowHeight Then
+        If IsNumeric(txtMaxRowHeight.Text) AndAlso Math.Round(CDbl(txtMaxRowHeight.Text)) <= Integer.MaxValue AndAlso Math.Round(CDbl(txtMaxRowHeight.Text)) >= Integer.MinValue AndAlso CDbl(txtMaxRowHeight.Text) <> ParentControl.MaxRowHeight Then
             ParentControl.MaxRowHeight = CInt(txtMaxRowHeight.Text)
             SetHasChanged(True)
         End If
