@@ -88,6 +88,7 @@ Public Class ACTDriver
             End If
 
             AddMenuItem("View/EVTAVIKDashboard", "Norreren Dash", AddressOf MenuButton_Click)
+            RemoveHandler Globals.ACTUI.CurrentViewChanged, AddressOf OnViewChanged
             AddHandler Globals.ACTUI.CurrentViewChanged, AddressOf OnViewChanged
 
             Globals.PopulateUsers()
@@ -143,6 +144,7 @@ Public Class ACTDriver
             barGroup.Container = Nothing
 
             NavBar.Controls.Remove(CC)
+            NavBar.Groups.Remove(barGroup)
 
 
             barGroup = Nothing
