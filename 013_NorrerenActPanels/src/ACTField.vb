@@ -143,10 +143,10 @@ Public Class ACTField
                                 ' turned into plain text through a RichTextBox. Any failure in
                                 ' that conversion is swallowed and the raw value is kept.
                                 If b.ToString.Substring(0, Math.Min(b.ToString.Length, 5)) = "{\rtf" Then
-                                    Dim rtb As New RichTextBox
-                                    rtb.Rtf = b.ToString
-                                    b = rtb.Text
-                                    rtb.Dispose()
+                                    Using rtb As New RichTextBox
+                                        rtb.Rtf = b.ToString
+                                        b = rtb.Text
+                                    End Using
                                 End If
                             Catch
                             End Try
@@ -171,7 +171,7 @@ Public Class ACTField
                     Return GetNullValue(FieldDescriptor)
                 End If
             Else
-                Return GetNullValue(FieldDescriptor)
+                Return ""
             End If
         End Get
     End Property
