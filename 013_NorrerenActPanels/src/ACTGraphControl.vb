@@ -71,15 +71,15 @@ Partial Public Class ACTGraphControl
             Else
                 'Unable to find parent panel/component. Either way try to find the fields
                 'First try any ACT field without its component.
-                If reader.LocalName = "ACTFieldDescriptor" Then
+                If reader.LocalName = "ACTFieldDescriptor" AndAlso Me.Component IsNot Nothing Then
                     Field = ACTField.Deserialize(reader, Me.ComponentType, Nothing)
                 End If
             End If
 
             'Try the component directly if no parent panel
-            If Me.Component IsNot Nothing Then
-                ' This block runs even when a parent panel was used, so a field found here
-                ' replaces the one above. LocalName is tested again on whatever node the reader is
+            If Me.ParentPanel Is Nothing AndAlso Me.Component IsNot Nothing Then
+                ' This block runs only when no parent panel was used, so a field found here
+                ' replaces one found without its component. LocalName is tested again on whatever node the reader is
                 ' now on.
                 If reader.LocalName = "ACTFieldDescriptor" Then
                     Field = ACTField.Deserialize(reader, Me.ComponentType, Me.Component)
