@@ -9,8 +9,8 @@ Public Class ACTHelper
 
         Dim j As String = 0
         ' The array gets one slot per input name, so an empty list gives an empty array. Unknown
-        ' names are skipped without moving the index, so slots after the last match stay 0 and go
-        ' into the filter too.
+        ' names are skipped without moving the index, and the array is trimmed to the matched
+        ' count before it goes into the filter.
         Dim IntAppPriorities(Priorities.Length - 1) As Integer
 
         For Each Priority As String In Priorities
@@ -23,6 +23,7 @@ Public Class ACTHelper
                 j = j + 1
             End If
         Next
+        ReDim Preserve IntAppPriorities(CInt(j) - 1)
         Return New Act.Framework.Activities.ActivityInFilterCriteria( _
             New Act.Framework.Activities.ActivityFieldDescriptor(Act.Framework.Activities.ActivityField.Priority), IntAppPriorities)
     End Function
@@ -33,7 +34,7 @@ Public Class ACTHelper
                         As Act.Framework.Activities.ActivityInFilterCriteria
 
         Dim i As Long = 0
-        ' This uses the same sizing as the priority array, so unused trailing slots keep 0.
+        ' This uses the same sizing as the priority array and is trimmed the same way after the loop.
         Dim IntAppTypes(Types.Length - 1) As Integer
 
         For Each Type As String In Types
@@ -44,6 +45,7 @@ Public Class ACTHelper
                 i = i + 1
             End If
         Next
+        ReDim Preserve IntAppTypes(CInt(i) - 1)
         Return New Act.Framework.Activities.ActivityInFilterCriteria( _
             New Act.Framework.Activities.ActivityFieldDescriptor(Act.Framework.Activities.ActivityField.ActivityTypeId), IntAppTypes)
     End Function
