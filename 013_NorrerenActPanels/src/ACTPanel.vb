@@ -118,44 +118,36 @@ Public Class ACTPanel
 
                     Select Case reader.LocalName
                         Case "KPI"
-                            Me.DisplayStyle = New UltraKPIControl
-                            Me.DisplayStyle.Deserialize(reader)
+                            SetAndDeserializeDisplayStyle(New UltraKPIControl, reader)
 
                         Case "List"
-                            Me.DisplayStyle = New ACTUltraListControl
-                            Me.DisplayStyle.Deserialize(reader)
+                            SetAndDeserializeDisplayStyle(New ACTUltraListControl, reader)
 
                         Case "UltraList"
-                            Me.DisplayStyle = New ACTUltraListControl
-                            Me.DisplayStyle.Deserialize(reader)
+                            SetAndDeserializeDisplayStyle(New ACTUltraListControl, reader)
 
                         Case "CustomOLEDBList"
-                            Me.DisplayStyle = New CustomOLEDBListControl
-                            Me.DisplayStyle.Deserialize(reader)
+                            SetAndDeserializeDisplayStyle(New CustomOLEDBListControl, reader)
 
                         Case "Graph"
-                            Me.DisplayStyle = New ACTGraphControl
-                            Me.DisplayStyle.Deserialize(reader)
+                            SetAndDeserializeDisplayStyle(New ACTGraphControl, reader)
 
                         Case "ContactDetails"
                             ' Without the Act! UI host the embedded views cannot be built, so the
                             ' current style is kept.
                             If Globals.ACTUI Is Nothing Then Exit Select
-                            Me.DisplayStyle = New ContactDetails(True)
-                            Me.DisplayStyle.Deserialize(reader)
+                            SetAndDeserializeDisplayStyle(New ContactDetails(True), reader)
 
                         Case "Calendar"
                             If Globals.ACTUI Is Nothing Then Exit Select
-                            Me.DisplayStyle = New Calendar
-                            Me.DisplayStyle.Deserialize(reader)
+                            SetAndDeserializeDisplayStyle(New Calendar, reader)
 
                         Case "UpdateDBDates"
                             ' This style is created without reading any settings from the XML.
                             Me.DisplayStyle = New UpdateDBDates
 
                         Case "AQKPIList"
-                            Me.DisplayStyle = New UltraACTAQKPI
-                            Me.DisplayStyle.Deserialize(reader)
+                            SetAndDeserializeDisplayStyle(New UltraACTAQKPI, reader)
 
                     End Select
                 End If
@@ -163,6 +155,11 @@ Public Class ACTPanel
 
             If reader.NodeType = Xml.XmlNodeType.EndElement AndAlso reader.LocalName = "DisplayStyle" Then Exit Do
         Loop While Not reader.IsEmptyElement
+    End Sub
+    Private Sub SetAndDeserializeDisplayStyle(ByVal style As BaseDisplayStyle, ByVal reader As System.Xml.XmlReader)
+        Me.DisplayStyle = style
+        ' A refused style is not kept, so its element is skipped and the reader stays in step.
+        If Me.DisplayStyle Is style Then style.Deserialize(reader) Else reader.Skip()
     End Sub
     Protected Overrides Sub SerializeComponent(ByVal xw As System.Xml.XmlWriter)
         Call MyBase.SerializeComponent(xw)
