@@ -132,6 +132,7 @@ Public Class HistoryInfo
 		' it, so its Regardings attribute can be read.
 		reader.Read()
 		Regardings = reader.Item("Regardings")
+		If reader.IsEmptyElement Then Return
 
 		' Types keeps its current value when the saved XML has no Types element.
 		Do
@@ -254,8 +255,10 @@ Public Class HistoryInfo
 			Try
 				hlActivities = ACTApp.Histories.GetHistories(hstSort, Group, AggregationType.None, FilterCriteria, False)
 			Catch ex As SqlClient.SqlException
-				If Not IsErrorATimeoutMessage(ex) Then
+				If IsErrorATimeoutMessage(ex) Then
 					ShowTimeoutError(ex, "HistoryInfo")
+				Else
+					ErrorController.HandleError(ex, "There was an error retrieving history")
 				End If
 			Catch ex As OutOfMemoryException
 				Logging.WriteToLog("There was too much data for Act! to return.  Please refine your filters to show less data", Logging.DiagnosticLevel.ErrorLog, ex)
@@ -342,10 +345,12 @@ Public Class HistoryInfo
 							strBody &= GetFormattedDateString(tmpNote.StartTime) & " - " & tmpNote.Regarding & vbCrLf & tmpNote.Details & vbCrLf & vbCrLf
 						End If
 					Catch ex As Exception
+						Logging.WriteToLog("Could not add history to email.", Logging.DiagnosticLevel.ErrorLog, ex)
 
 					End Try
 				End If
 			Next
+			tmpRTB.Dispose()
 			' The recipient is left empty so the user fills it in before sending.
 			SendEmailViaOutlook("", "Act! Dashboard History", strBody)
 		End If
@@ -363,6 +368,7 @@ Public Class HistoryInfo
 		Dim uif As New UpdateFields With {.Objects = objects}
 
 		uif.ShowDialog()
+		uif.Dispose()
 	End Sub
 	Private Sub DeleteHistory(ByVal sender As System.Object, ByVal e As RightClickAction.RightClickActionEventArgs)
 		' AndAlso means the confirmation appears only when something is selected.
