@@ -221,17 +221,17 @@ Public Class ActivityInfo
         Dim usersInfo As New Dictionary(Of String, Act.Framework.Users.User)
 
         ' Every user is seeded with a count of zero so users with no matching activity still
-        ' appear. Display names are the dictionary keys, so two users sharing a display name make
-        ' Add throw.
+        ' appear. Display names are the dictionary keys, so two users sharing a display name share
+        ' one count.
         For Each the_user As Act.Framework.Users.User In Users
             'NOTE: We want every user in the returnValue dictionary in case there isn't an entry for everyone in the reportee.
-            returnValue.Add(the_user.DisplayName, 0)
+            returnValue(the_user.DisplayName) = 0
             usersInfo.Add(the_user.ID.ToString, the_user)
         Next
 
         ' Reading Components runs the full retrieval unless a collection is already set on the
         ' base class.
-        For Each activity As Act.Framework.Activities.Activity In Components
+        For Each activity As Act.Framework.Activities.Activity In If(Components, New ArrayList)
             ' KPIs names each KPI "# " plus the type name, so Substring(2) recovers the type name:
             ' "# Call" becomes "Call". Changing that prefix requires changing this offset.
             If activity.Type.Name = e.KPIName.Substring(2) Then
@@ -459,15 +459,18 @@ Public Class ActivityInfo
                 ' Each semicolon-separated phrase becomes its own LIKE test, and the tests are
                 ' joined with Or, so "demo;renewal" matches a Regarding containing either word.
                 ' Only single quotes are doubled, so % and _ inside a phrase still act as
-                ' wildcards. An empty segment, such as one after a trailing ";", yields '%%'.
+                ' wildcards. Empty segments, such as one after a trailing ";", are skipped.
                 For Each R As String In Regardings.Split(";")
+                    If R = "" Then Continue For
                     Dim ast As New Act.Framework.Activities.ActivityStaticTextFilterCriteria("A.Regarding like '%" & R.Replace("'", "''") & "%'")
                     acfc.Add(ast)
                 Next
 
-                Dim afc = New Act.Framework.Activities.ActivityFilterClause(acfc.ToArray(GetType(IActivityFilterCriteria)), FilterClause.LogicalConnector.Or)
+                If acfc.Count > 0 Then
+                    Dim afc = New Act.Framework.Activities.ActivityFilterClause(acfc.ToArray(GetType(IActivityFilterCriteria)), FilterClause.LogicalConnector.Or)
 
-                _FilterCriteria.Add(afc)
+                    _FilterCriteria.Add(afc)
+                End If
             End If
 
             'Scheduled By Owner filter
@@ -662,7 +665,7 @@ Public Class ActivityInfo
 
             Dim companyIds As New ArrayList
             For Each c As Act.Framework.Contacts.Contact In contacts
-                companyIds.Add(c.CompanyID)
+                If c.CompanyID <> Guid.Empty Then companyIds.Add(c.CompanyID)
             Next
 
             Dim companies = ACTApp.Companies.GetCompaniesByID(Nothing, companyIds.ToArray(GetType(Guid)))
