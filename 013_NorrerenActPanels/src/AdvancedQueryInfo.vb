@@ -496,7 +496,7 @@ Public Class AdvancedQueryInfo
                         'Get basic SQL
                         'For KPIs, the functions on the advanced query's columns
                         'are executed in SQL.
-                        If ParentPanel IsNot Nothing AndAlso _
+                        If ParentPanel Is Nothing OrElse _
                             (ParentPanel.DisplayStyle Is Nothing OrElse _
                             (ParentPanel.DisplayStyle IsNot Nothing AndAlso _
                              ParentPanel.DisplayStyle.StyleType <> "KPI")) Then
@@ -576,14 +576,15 @@ Public Class AdvancedQueryInfo
                                 al.Add(r)
                             Next
 
+                            onRetrieveDataComplete(Me, New EventArgs)
                             Return al
                         End If
 
 
                     End If
                 End If
-                ' This is reached only when no rows are returned. The path that returns rows exits
-                ' above without raising this.
+                ' This is reached only when no rows are returned. The path that returns rows raises
+                ' this above before it exits.
                 onRetrieveDataComplete(Me, New EventArgs)
                 Return Nothing
             Else
@@ -633,7 +634,7 @@ Public Class AdvancedQueryInfo
                         If c.Field IsNot Nothing Then
                             If f.ToUpper.Contains(String.Format("{0}", c.Field.Name.ToUpper)) Then
                                 newstr = newstr & f.Replace("ASD", "AS") & ", "
-
+                                Exit For
                             End If
                         End If
                     Next
