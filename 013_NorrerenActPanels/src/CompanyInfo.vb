@@ -139,7 +139,7 @@ Public Class CompanyInfo
             _FilterCriteria = New ArrayList
 
             Dim DateFilter As New Act.Framework.DateFilterCriteria(DateField.FieldDescriptor, CDate(DateFrom), CDate(DateTo))
-            Dim UserFilter As New Act.Framework.InFilterCriteria(New Act.Framework.Notes.NoteFieldDescriptor(CType(5, Act.Framework.Notes.NoteField)), UserNames)
+            Dim UserFilter As New Act.Framework.InFilterCriteria(Globals.ACTApp.Companies.GetFieldDescriptor("TBL_COMPANY.MANAGERUSERNAME", True), UserNames)
 
             _FilterCriteria.Add(DateFilter)
             _FilterCriteria.Add(UserFilter)
@@ -162,6 +162,8 @@ Public Class CompanyInfo
                 Catch ex As SqlClient.SqlException
                     If LCase(ex.Message).IndexOf("timeout") <> -1 Then
                         Globals.ShowTimeoutError(ex, "CompanyInfo")
+                    Else
+                        Logging.WriteToLog("Could not get companies.", Logging.DiagnosticLevel.ErrorLog, ex)
                     End If
                 End Try
                 ' This is raised after the Try, so a caught SQL error still ends the retrieval for
