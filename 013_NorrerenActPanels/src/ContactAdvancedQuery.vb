@@ -156,7 +156,7 @@ Public Class ContactAdvancedQuery
             ' Assumes QueryItems.BaseQuery is set. A query with this name gets columns from both
             ' related contacts and the relationship row; any other query gets the standard contact
             ' columns.
-            If QueryItems.BaseQuery.Name = "Contact Relationships" Then
+            If QueryItems.BaseQuery.Name = "Contacts with Relationships" Then
                 nc.Add(New ListColumn(GetField("RELATIONSHIP", "Relationship From"), 100))
                 nc.Add(New ListColumn(GetField("CONTACT1", "Company"), 100))
                 nc.Add(New ListColumn(GetField("CONTACT1", "Contact"), 100))
