@@ -109,7 +109,8 @@ Public Class ContactDetails
     Try
       LoadContactDetailsControl(False)
       ACTViews.GetContactDetailsView(False).RefreshView()
-    Catch
+    Catch ex As Exception
+      Call Logging.WriteToLog("There was an error refreshing the contact details view.", Logging.DiagnosticLevel.InfoLog, ex)
     End Try
   End Sub
 
@@ -191,11 +192,11 @@ Public Class ContactDetails
         End If
 
       Catch ex As Exception
-
+        Call Logging.WriteToLog("There was an error setting up the splitter for the contact details view.", Logging.DiagnosticLevel.InfoLog, ex)
       End Try
 
     Catch ex As Exception
-
+      Call Logging.WriteToLog("There was an error loading the contact details control.", Logging.DiagnosticLevel.InfoLog, ex)
     End Try
   End Sub
 
@@ -224,7 +225,8 @@ Public Class ContactDetails
     ' contact show even if the save fails.
     Try
       ACTViews.GetContactDetailsView(False).Save()
-    Catch
+    Catch ex As Exception
+      Call Norreren.ErrorController.HandleError(ex)
     End Try
 
     Try
@@ -251,7 +253,7 @@ Public Class ContactDetails
       ACTViews.GetContactDetailsView(False).Save()
       Controls.Remove(ACTViews.GetContactDetailsView(False))
     Catch ex As Exception
-
+      Call Norreren.ErrorController.HandleError(ex)
     End Try
 
     ' This is a separate Try so the header buttons are removed even when saving or detaching the
