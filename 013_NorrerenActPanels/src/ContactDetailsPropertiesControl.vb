@@ -66,7 +66,7 @@ Public Class ContactDetailsPropertiesControl
     ' The choice is committed when the page is detached from its container. Setting LayoutName
     ' makes the panel apply the new layout.
     If Parent Is Nothing AndAlso Not ParentControl Is Nothing Then
-      If Not ParentControl.LayoutName = lstLayouts.Text Then
+      If lstLayouts.SelectedIndex >= 0 AndAlso Not ParentControl.LayoutName = lstLayouts.Text Then
         ParentControl.LayoutName = lstLayouts.Text
       End If
     End If
