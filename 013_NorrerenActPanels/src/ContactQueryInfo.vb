@@ -60,6 +60,7 @@ Public Class ContactQueryInfo
     ''' </summary>
     Private Sub QL_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         RemoveHandler CType(sender, System.Windows.Forms.Form).Closing, AddressOf QL_Closing
+        If CType(sender, System.Windows.Forms.Form).DialogResult <> System.Windows.Forms.DialogResult.OK Then Return
         Criteria = DirectCast(CType(sender, QueryDialog).Lookup.ToArray(GetType(Act.Framework.Lookups.Criteria)), Act.Framework.Lookups.Criteria())
         XML = CType(sender, QueryDialog).SaveToXML
     End Sub
