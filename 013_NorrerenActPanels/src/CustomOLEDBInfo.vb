@@ -72,6 +72,10 @@ Public Class CustomOLEDBInfo
 
     Public Overrides ReadOnly Property fdRecordManager() As IField
         Get
+            If Fields Is Nothing Then
+                Return Nothing
+            End If
+
             For Each fd As OLEDBField In Fields
                 ' Substring match, so the first field whose name contains RECORD_MANAGER anywhere
                 ' is returned.
@@ -139,10 +143,8 @@ Public Class CustomOLEDBInfo
                 dt = Globals.QueryEngine.ExecuteSQL(SQL)
             Catch ex As QueryFramework.FailedToParseSQLException
                 ErrorController.HandleError(ex, "This dashboard cannot be shown because it contains fields that do not exist.  It may have been created using another database.", False)
-                onRetrieveDataComplete(Me, New EventArgs)
             Catch ex As Exception
                 ErrorController.HandleError(ex, "There was an error executing the SQL statement.", False)
-                onRetrieveDataComplete(Me, New EventArgs)
             End Try
 
             If Not dt Is Nothing Then
