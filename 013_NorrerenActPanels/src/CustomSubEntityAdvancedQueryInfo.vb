@@ -274,7 +274,7 @@ Public Class CustomSubEntityAdvancedQueryInfo
                     ' placeholder. The IDs selected by QuerySQL belong there, and NOT IN turns the
                     ' result into the records linked to the main entity that lack this parent
                     ' link.
-                    Dim R2 As String = String.Format("SELECT ""{0}"".""{3}ID"", ""{0}"".*, ""{2}"".* FROM ""{0}"" {1} WHERE ""{0}"".""{3}ID"" NOT IN ", BaseName, GetParentTableSQLJoin(MainEntity), MainEntity, BaseTableNoSpaces) & "({0})"
+                    Dim R2 As String = String.Format("SELECT ""{0}"".""{3}ID"", ""{0}"".*, ""{2}"".* FROM ""{0}"" {1} WHERE ""{0}"".""{3}ID"" NOT IN ", BaseName, GetParentTableSQLJoin(MainEntity), MainEntity & "1", BaseTableNoSpaces) & "({0})"
                     Globals.QueryEngine.BaseQueries.Add(New Norreren.QueryFramework.BaseQuery With {
                         .Name = String.Format("{0} linked to {1} and are not linked to a {2} record", CustomTable.DisplayName, MainEntityDisplayPlurl.ToLower, FieldName2),
                         .Description = Description,
@@ -291,7 +291,7 @@ Public Class CustomSubEntityAdvancedQueryInfo
                     ' This uses the same placeholder pattern as the "not linked" query, but with
                     ' IN. The result is the base records that have at least one child record
                     ' through this relationship.
-                    Dim r2 As String = String.Format("SELECT ""{0}"".""{3}ID"", ""{0}"".*, ""{2}"".* FROM ""{0}"" {1} WHERE ""{0}"".""{3}ID"" IN ", BaseName, GetParentTableSQLJoin(MainEntity), "X", BaseTableNoSpaces) & "({0})"
+                    Dim r2 As String = String.Format("SELECT ""{0}"".""{3}ID"", ""{0}"".*, ""{2}"".* FROM ""{0}"" {1} WHERE ""{0}"".""{3}ID"" IN ", BaseName, GetParentTableSQLJoin(MainEntity), MainEntity & "1", BaseTableNoSpaces) & "({0})"
                     Dim SQL As String = String.Format("SELECT ""{0}"".""{5}ID"" FROM ""{0}"" {1} {3}", BaseName, GetChildCustomTableSQLJoin(newR), LinkField, GetParentTableSQLJoin(MainEntity), MainEntity, BaseTableNoSpaces)
                     Globals.QueryEngine.BaseQueries.Add(New Norreren.QueryFramework.BaseQuery With {
                         .Name = String.Format("{0} linked to {1} and contains {2} records", CustomTable.DisplayName, MainEntityDisplayPlurl.ToLower, LinkField.ToLower),
