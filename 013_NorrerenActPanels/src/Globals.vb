@@ -56,12 +56,12 @@ Public Class Globals
     Private Shared _DesignerWarningDisplayed As Boolean = False
     Public Shared ReadOnly Property DashboardForm() As DashboardForm
         Get
-            ' Built from the first two characters of the schema version, e.g. "19..." gives 19 - 2
-            ' + 2000 = 2017. It is computed, and ACTApp touched, on every access but only used
-            ' when a new form is built. A non-numeric prefix throws.
-            Dim yearVersion As Integer = (Integer.Parse(ACTApp.ActDatabase.SchemaVersion.Substring(0, 2)) - 2 + 2000)
             ' A disposed form is replaced, so callers always get an undisposed instance.
             If (_DashboardForm Is Nothing) OrElse (_DashboardForm.IsDisposed) Then
+                ' Built from the first two characters of the schema version, e.g. "19..." gives 19 - 2
+                ' + 2000 = 2017. It is computed, and ACTApp touched, only when a new form is
+                ' built. A non-numeric prefix throws.
+                Dim yearVersion As Integer = (Integer.Parse(ACTApp.ActDatabase.SchemaVersion.Substring(0, 2)) - 2 + 2000)
                 _DashboardForm = New DashboardForm(yearVersion)
             End If
             Return _DashboardForm
@@ -275,6 +275,7 @@ Public Class Globals
                 ' A missing key leaves rk Nothing, which throws and yields an empty string.
                 rk = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\ACT\\INSTALL\\", False)
                 Path = CStr(rk.GetValue("InstallPath"))
+                rk.Close()
                 ' A missing value gives Nothing, which VB compares equal to "", so both cases fall
                 ' back here.
                 If Path = "" Then
@@ -425,8 +426,11 @@ Public Class Globals
             alog.Source = "DashAlerts"
 
             ' Code to handle the error.
-            System.Diagnostics.EventLog.WriteEntry("DashAlerts", "Error Writing to the Event Log: " & ex.ToString, System.Diagnostics.EventLogEntryType.Error)
-            System.Diagnostics.EventLog.WriteEntry("DashAlerts", "EventLog Cleared", System.Diagnostics.EventLogEntryType.Information)
+            Try
+                System.Diagnostics.EventLog.WriteEntry("DashAlerts", "Error Writing to the Event Log: " & ex.ToString, System.Diagnostics.EventLogEntryType.Error)
+                System.Diagnostics.EventLog.WriteEntry("DashAlerts", "EventLog Cleared", System.Diagnostics.EventLogEntryType.Information)
+            Catch
+            End Try
         End Try
     End Sub
 #End Region
