@@ -126,6 +126,10 @@ Public Class GroupAdvancedQueryInfo
             End If
         Next
 
+        If groupids.Count = 0 Then
+            Return
+        End If
+
         Dim groups As Act.Framework.Groups.GroupList = Globals.ACTApp.Groups.GetGroupsByID(Nothing, CType(groupids.ToArray(GetType(Guid)), Guid()))
 
         ' Binds to the public instance ShowGroup overload taking exactly one Group; only the first
@@ -170,7 +174,7 @@ Public Class GroupAdvancedQueryInfo
                 Globals.ACTUI.UIContactManager.ShowDetailView()
             End If
         Catch ex As Exception
-
+            ErrorController.HandleError(ex, "Could not go to the contacts")
         End Try
 
     End Sub
