@@ -592,4 +592,32 @@ Public Class ActPanelsJobTests
                                End Function)
     End Sub
 
+    <Fact>
+    Public Sub SavedPanel_WithAListItsComponentRefuses_LoadsItsComponent()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   ' A list with its columns, saved beside a Manual Query, which shows no such list.
+                                   Dim Saved As String = PanelXml(Panel(New CompanyInfo, New ACTUltraListControl))
+                                   Dim Query As New TestACTPanel With {.Component = New CustomOLEDBInfo With {.SQL = "SELECT NAME FROM CONTACT"}}
+                                   Dim Xml As String = PanelXml(Query).Replace("</Panel>", Saved.Substring(Saved.IndexOf("<DisplayStyle>")))
+                                   Dim Loaded As New TestACTPanel
+                                   Using Reader = System.Xml.XmlReader.Create(New IO.StringReader(Xml))
+                                       Reader.MoveToContent()
+                                       Loaded.Deserialize(Reader)
+                                   End Using
+                                   Assert.Equal("SELECT NAME FROM CONTACT", CType(Loaded.Component, CustomOLEDBInfo).SQL)
+                                   Assert.Null(Loaded.DisplayStyle)
+                               End Sub)
+    End Sub
+
+    Private Shared Function PanelXml(ByVal p As BasePanel) As String
+        Dim sb As New Text.StringBuilder
+        Using xw = System.Xml.XmlWriter.Create(sb, New System.Xml.XmlWriterSettings With {.OmitXmlDeclaration = True})
+            xw.WriteStartElement("Panel")
+            p.Serialize(xw)
+            xw.WriteEndElement()
+        End Using
+        Return sb.ToString()
+    End Function
+
 End Class
