@@ -86,13 +86,14 @@ Public Class CompanyQueryInfo
         End Get
     End Property
     ''' <summary>
-    ''' Runs on every close, whatever the dialog result, and overwrites both Criteria and XML with
-    ''' the dialog's current lookup.
+    ''' Runs on every close; only an OK result overwrites both Criteria and XML with the dialog's
+    ''' current lookup.
     ''' </summary>
     Private Sub QL_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         ' The handler detaches itself so a closed dialog never calls back into this component
         ' again.
         RemoveHandler DirectCast(sender, AdvancedQuery.QueryDialog).Closing, AddressOf QL_Closing
+        If DirectCast(sender, AdvancedQuery.QueryDialog).DialogResult <> System.Windows.Forms.DialogResult.OK Then Return
         Criteria = DirectCast(sender, AdvancedQuery.QueryDialog).Lookup.ToArray(GetType(Criteria))
         XML = DirectCast(sender, AdvancedQuery.QueryDialog).SaveToXML
     End Sub
