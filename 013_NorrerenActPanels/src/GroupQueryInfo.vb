@@ -72,8 +72,9 @@ Public Class GroupQueryInfo
 
         RemoveHandler CType(sender, Form).Closing, AddressOf QL_Closing
 
-        ' This runs on every close of the dialog, whatever closed it, and overwrites both Criteria
-        ' and XML.
+        ' This runs on every close of the dialog; only an OK close overwrites both Criteria and
+        ' XML.
+        If CType(sender, Form).DialogResult <> System.Windows.Forms.DialogResult.OK Then Return
         Criteria = CType(CType(sender, QueryDialog).Lookup.ToArray(GetType(Act.Framework.Lookups.Criteria)), Act.Framework.Lookups.Criteria())
 
         XML = CType(sender, QueryDialog).SaveToXML
