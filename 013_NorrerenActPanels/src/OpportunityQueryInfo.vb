@@ -64,6 +64,7 @@ Public Class OpportunityQueryInfo
 		' The handler is detached from this dialog instance, because PropertiesForm builds a new
 		' dialog on every read.
 		RemoveHandler CType(sender, QueryDialog).Closing, AddressOf QL_Closing
+		If CType(sender, QueryDialog).DialogResult <> System.Windows.Forms.DialogResult.OK Then Return
 		Criteria = CType(CType(sender, QueryDialog).Lookup.ToArray(GetType(Act.Framework.Lookups.Criteria)), Act.Framework.Lookups.Criteria())
 		' The XML is kept alongside Criteria so Serialize can persist the query and the next
 		' dialog can be reloaded from it.
@@ -227,6 +228,7 @@ Public Class OpportunityQueryInfo
         Dim f As New UpdateFields
         f.Objects = Opportunities
         f.ShowDialog()
+        f.Dispose()
     End Sub
 	Private Sub UpdateRecordManager(ByVal sender As Object, ByVal e As Norreren.RightClickAction.RightClickActionEventArgs)
 		Dim Opportunities As New ArrayList
@@ -239,6 +241,7 @@ Public Class OpportunityQueryInfo
 		f.Objects = Opportunities
 		f.DefaultFieldName = "Manager"
 		f.ShowDialog()
+		f.Dispose()
 	End Sub
 
 	Private Sub UpdateStage(ByVal sender As Object, ByVal e As Norreren.RightClickAction.RightClickActionEventArgs)
@@ -247,6 +250,7 @@ Public Class OpportunityQueryInfo
 		f.Objects = Opportunities
 		f.DefaultFieldName = "Stage"
 		f.ShowDialog()
+		f.Dispose()
 	End Sub
 
 	Private Sub UpdateStatus(ByVal sender As Object, ByVal e As Norreren.RightClickAction.RightClickActionEventArgs)
@@ -255,6 +259,7 @@ Public Class OpportunityQueryInfo
 		f.Objects = Opportunities
 		f.DefaultFieldName = "Status"
 		f.ShowDialog()
+		f.Dispose()
 	End Sub
 
 	Private Sub CreateFollowUp(ByVal sender As Object, ByVal e As Norreren.RightClickAction.RightClickActionEventArgs)
@@ -313,6 +318,7 @@ Public Class OpportunityQueryInfo
 					Next
 				End If
 			Next
+			If ContactIDs.Count = 0 Then Exit Sub
 			Dim CL As Act.Framework.Contacts.ContactList = Globals.ACTApp.Contacts.GetContactsByID(Nothing, CType(ContactIDs.ToArray(GetType(Guid)), Guid()))
 			Globals.ACTUI.ApplicationState.SetCurrentContactList(CL, Globals.ACTApp.Lookups.LookupContacts(CL))
 			' Contacts linked to more than one selected opportunity are counted once per
