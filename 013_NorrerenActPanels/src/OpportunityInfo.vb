@@ -388,12 +388,14 @@ Public Class OpportunityInfo
         ' The update dialogs differ only in the field they preselect.
         Dim frm As New UpdateFields With {.Objects = objects, .DefaultFieldName = "EstimatedCloseDate"}
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
     Private Sub UpdateRecordManager(ByVal sender As Object, ByVal e As RightClickAction.RightClickActionEventArgs)
 
         Dim objects As ArrayList = GetSelectedComponents(e.SelectedObjects)
         Dim frm As New UpdateFields With {.Objects = objects, .DefaultFieldName = "Manager"}
         frm.ShowDialog()
+        frm.Dispose()
 
     End Sub
 
@@ -401,12 +403,14 @@ Public Class OpportunityInfo
         Dim objects As ArrayList = GetSelectedComponents(e.SelectedObjects)
         Dim frm As New UpdateFields With {.Objects = objects, .DefaultFieldName = "Stage"}
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub UpdateStatus(ByVal sender As Object, ByVal e As RightClickAction.RightClickActionEventArgs)
         Dim objects As ArrayList = GetSelectedComponents(e.SelectedObjects)
         Dim frm As New UpdateFields With {.Objects = objects, .DefaultFieldName = "Status"}
         frm.ShowDialog()
+        frm.Dispose()
 
     End Sub
     Private Sub CreateFollowUp(ByVal sender As Object, ByVal e As RightClickAction.RightClickActionEventArgs)
