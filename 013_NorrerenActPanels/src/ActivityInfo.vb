@@ -582,6 +582,7 @@ Public Class ActivityInfo
         Dim uf As New UpdateFields
         uf.Objects = activities
         uf.ShowDialog()
+        uf.Dispose()
     End Sub
 
     Private Sub Reschedule(ByVal sender As Object, ByVal e As RightClickAction.RightClickActionEventArgs)
@@ -598,6 +599,7 @@ Public Class ActivityInfo
         ' the date.
         uf.DefaultFieldName = "OccurDate"
         uf.ShowDialog()
+        uf.Dispose()
 
     End Sub
 
@@ -699,6 +701,7 @@ Public Class ActivityInfo
                 End If
             Next
 
+            If contactIds.Count = 0 Then Exit Sub
             Dim contacts As ContactList = ACTApp.Contacts.GetContactsByID(Nothing, contactIds.ToArray(GetType(Guid)))
             ACTUI.ApplicationState.SetCurrentContactList(contacts, ACTApp.Lookups.LookupContacts(contacts))
             ' More than one contact ID, duplicates included, opens the list view; otherwise the
