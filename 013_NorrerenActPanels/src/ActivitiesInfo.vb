@@ -411,11 +411,12 @@ Public Class HistoryInfo
 					Next
 				End If
 			Next
+			If guidList.Count = 0 Then Exit Sub
 			Dim cl As Contacts.ContactList = ACTApp.Contacts.GetContactsByID(Nothing, CType(guidList.ToArray(GetType(System.Guid)), Guid()))
 			ACTUI.ApplicationState.SetCurrentContactList(cl, ACTApp.Lookups.LookupContacts(cl))
 
 			' The count is of collected IDs, not distinct contacts. With no linked contacts
-			' the list is empty and the detail view is shown.
+			' nothing changes.
 			If guidList.Count > 1 Then
 				ACTUI.UIContactManager.ShowListView()
 			Else
@@ -659,10 +660,11 @@ Public Class NoteInfo
 					Next
 				End If
 			Next
+               If guidList.Count = 0 Then Exit Sub
                Dim cl As Contacts.ContactList = ACTApp.Contacts.GetContactsByID(Nothing, CType(guidList.ToArray(GetType(System.Guid)), Guid()))
                ACTUI.ApplicationState.SetCurrentContactList(cl, ACTApp.Lookups.LookupContacts(cl))
 
-               ' With no linked contacts the list is empty and the detail view is shown.
+               ' With no linked contacts nothing changes.
                If guidList.Count > 1 Then
                    ACTUI.UIContactManager.ShowListView()
                Else
