@@ -256,6 +256,7 @@ Public Class ContactQueryInfo
                 End If
             Next
 
+            If IDList.Count = 0 Then Exit Sub
             Dim TempContacts As Act.Framework.Contacts.ContactList
             TempContacts = Globals.ACTApp.Contacts.GetContactsByID(Nothing, IDList.ToArray(GetType(Guid)))
 
