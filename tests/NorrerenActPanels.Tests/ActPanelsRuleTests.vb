@@ -94,4 +94,15 @@ Public Class ActPanelsRuleTests
                                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub HistoryProperties_WithNoTypeChosen_SavedAndLoaded()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim h As New HistoryInfo With {.Types = New String() {}, .Regardings = "demo"}
+                                   Dim Loading = Task.Run(Function() h.Clone())
+                                   Assert.True(Loading.Wait(30000), "Loading the saved history item did not end.")
+                                   Assert.Equal("demo", CType(Loading.Result, HistoryInfo).Regardings)
+                               End Sub)
+    End Sub
+
 End Class
