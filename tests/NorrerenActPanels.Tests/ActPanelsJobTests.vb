@@ -133,6 +133,22 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub AdvancedQuery_ListGetsItsRows_AndTheRetrievalEnds()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Query As AdvancedQueryInfo = OneRowQuery(New ContactAdvancedQuery, "CONTACT", "City", "Manchester")
+                                   Dim Begun As Integer = 0
+                                   Dim Ended As Integer = 0
+                                   AddHandler Query.RetrieveDataBegin, Sub() Begun += 1
+                                   AddHandler Query.RetrieveDataComplete, Sub() Ended += 1
+                                   Dim List As TestACTPanel = Panel(Query, New ACTUltraListControl)
+                                   Assert.NotEmpty(List.Data)
+                                   Assert.True(Begun > 0)
+                                   Assert.Equal(Begun, Ended)
+                               End Sub)
+    End Sub
+
     ''' <summary>The panel's query button: the panel's own preferences picture, clicked.</summary>
     Private Shared Sub ClickPreferences(ByVal p As TestACTPanel)
         Click(p.Controls.Find("picPreferences", True)(0))
