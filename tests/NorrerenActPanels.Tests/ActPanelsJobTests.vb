@@ -149,6 +149,23 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ContactQuery_EditedAndCancelled_KeepsTheSavedQuery()
+        ActSetup.EnsureInstalled()
+        Dim Query As New ContactQueryInfo
+        ActSetup.RunOnUIThread(Sub() Query.PropertiesForm.ShowDialog(),
+                               120,
+                               Function(f)
+                                   ' The user adds a row, City equal to Leeds, and cancels.
+                                   If Not TypeOf f Is Norreren.AdvancedQuery.QueryDialog Then Return False
+                                   f.Controls.OfType(Of DataGridView).First().Rows.Add(Nothing, "", "City", "EqualTo", "Leeds", "")
+                                   CType(f.CancelButton, Button).PerformClick()
+                                   Return True
+                               End Function)
+        Assert.Equal("", Query.XML)
+        Assert.Null(Query.Criteria)
+    End Sub
+
     ''' <summary>The panel's query button: the panel's own preferences picture, clicked.</summary>
     Private Shared Sub ClickPreferences(ByVal p As TestACTPanel)
         Click(p.Controls.Find("picPreferences", True)(0))
