@@ -1,3 +1,4 @@
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using Act.Framework.CustomEntities;
@@ -33,6 +34,35 @@ namespace Norreren.SalesCloser.Tests
 
             Assert.Null(Table);
             Assert.False(ConfigurationMgr.loadConfigurationFromXML().AppSettings.DeleteSMTables);
+        }
+
+        [Fact]
+        public void AfterADatabaseWithTheStepTableOneWhereEnablingIsDeclinedGetsNoSalesCloserButton()
+        {
+            string other = Path.Combine(Dir, "Other.pad");
+            File.Copy(DataFile, other);
+            using (LogOn(DialogResult.Yes)) { }
+            Assert.NotNull(Table);
+            App.LogOff();
+
+            using (DialogCloser closer = new DialogCloser())
+            {
+                closer.Handle = f =>
+                {
+                    if (f.GetType().Name != "EnableAddonForm") return false;
+                    f.DialogResult = DialogResult.No;
+                    return true;
+                };
+                App.LogOn(other, "Admin", "");
+                Ui.Pump();
+            }
+            Assert.Null(Table);
+
+            App.Show();
+            App.ShowView("Opportunities");
+            Ui.Pump();
+            Assert.DoesNotContain("SalesCloser", Ui.Field<FlowLayoutPanel>(App, "_toolbars").Controls.OfType<ToolStrip>()
+                .SelectMany(t => t.Items.Cast<ToolStripItem>()).Select(i => i.Text));
         }
     }
 }
