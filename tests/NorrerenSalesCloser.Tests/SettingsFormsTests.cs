@@ -56,7 +56,19 @@ namespace Norreren.SalesCloser.Tests
         [Fact]
         public void ProxyTestGoesThroughTheProxyOnThisMachineAndThenOKKeepsTheSettings()
         {
-            using (LocalProxy proxy = new LocalProxy(Dir))
+            TestTheProxyThenOK(20000);
+        }
+
+        [Fact]
+        public void AProxyOnAPortAbove32767PassesTheTestAndOKKeepsIt()
+        {
+            TestTheProxyThenOK(40000);
+        }
+
+        /// <summary>A proxy on this machine, on a port from the one given up, typed in, tested, then OK clicked.</summary>
+        void TestTheProxyThenOK(int firstPort)
+        {
+            using (LocalProxy proxy = new LocalProxy(Dir, firstPort))
             {
                 ProxySettings settings = new ProxySettings();
                 ProxySettingsForm form = new ProxySettingsForm(settings);
@@ -120,14 +132,13 @@ namespace Norreren.SalesCloser.Tests
         public string Request = "";
         public int Requests;
 
-        public LocalProxy(string dir)
+        public LocalProxy(string dir, int firstPort)
         {
             string key = Path.Combine(dir, "proxy.key"), pem = Path.Combine(dir, "proxy.pem"), pfx = Path.Combine(dir, "proxy.pfx");
             Run("req -x509 -newkey rsa:2048 -nodes -days 1 -subj /CN=www.secure-server.example -keyout " + key + " -out " + pem);
             Run("pkcs12 -export -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1 -passout pass:test -inkey " + key + " -in " + pem + " -out " + pfx);
             certificate = new X509Certificate2(pfx, "test");
-            // The proxy form takes ports that fit in 16 bits with a sign (up to 32767).
-            for (int port = 20000 + new Random().Next(10000); ; port++)
+            for (int port = firstPort + new Random().Next(10000); ; port++)
             {
                 listener = new TcpListener(IPAddress.Loopback, port);
                 try { listener.Start(); break; }
