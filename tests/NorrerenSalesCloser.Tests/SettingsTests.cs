@@ -58,5 +58,19 @@ namespace Norreren.SalesCloser.Tests
             File.Delete(Path.Combine(Dir, "settings.scl.bkp"));
             Assert.Throws<Norreren.SalesCloser.Shared.Exceptions.ConfigFileNotFoundException>(() => ConfigurationMgr.loadConfigurationFromXML());
         }
+
+        [Fact]
+        public void WhenTheSettingsFileAndItsBackupAreBothDamagedLoadingFailsWithAnError()
+        {
+            Sample(60).SaveConfiguration();
+            string file = ConfigurationMgr.GetSettingsFileName();
+            ConfigurationMgr.loadConfigurationFromXML();
+            string backup = Path.Combine(Dir, "settings.scl.bkp");
+            Assert.True(File.Exists(backup));
+
+            File.WriteAllText(file, "<ConfigurationMgr><broken");
+            File.WriteAllText(backup, "<ConfigurationMgr><broken");
+            Assert.Throws<Norreren.SalesCloser.Shared.Exceptions.ConfigLoadingFailedException>(() => ConfigurationMgr.loadConfigurationFromXML());
+        }
     }
 }
