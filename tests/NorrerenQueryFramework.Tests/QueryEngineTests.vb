@@ -92,6 +92,16 @@ Public Class QueryEngineTests
     End Sub
 
     <Fact>
+    Public Sub ADateKeywordWithAnOffsetEqualsTheWholeShiftedDay()
+        Dim items As QueryItemsList = List(ContactsQuery(), NewItem(engine, "CONTACT", "Create Date", "Equals", "Today+2"))
+        Dim day As Date = Date.Today.AddDays(2)
+        Dim first As String = day.ToUniversalTime().ToString("yyyy-MM-dd HH:mm:ss")
+        Dim last As String = day.AddDays(1).AddSeconds(-1).ToUniversalTime().ToString("yyyy-MM-dd HH:mm:ss")
+
+        Assert.Equal(" WHERE (CONTACT.CREATEDATE >= '" & first & "' AND CONTACT.CREATEDATE <= '" & last & "')", engine.BuildSQLFromQueryItems(items, True))
+    End Sub
+
+    <Fact>
     Public Sub CurrentUserStandsForTheLoggedOnUser()
         Dim items As QueryItemsList = List(ContactsQuery(), NewItem(engine, "CONTACT", "Record Manager", "Equals", "[Current User]"))
 
