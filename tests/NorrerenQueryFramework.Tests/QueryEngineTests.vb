@@ -102,6 +102,13 @@ Public Class QueryEngineTests
     End Sub
 
     <Fact>
+    Public Sub AQueryOfEmptyRowsOnlyTellsOfNoCondition()
+        Dim items As QueryItemsList = List(ContactsQuery(), New QueryItem())
+
+        Assert.Equal("You are viewing Contacts", engine.BuildPlainTextFromQuery(items))
+    End Sub
+
+    <Fact>
     Public Sub CurrentUserStandsForTheLoggedOnUser()
         Dim items As QueryItemsList = List(ContactsQuery(), NewItem(engine, "CONTACT", "Record Manager", "Equals", "[Current User]"))
 
