@@ -191,4 +191,28 @@ Public Class StartWindowTests
         Assert.Null(Closed.Component)
     End Sub
 
+    <Fact>
+    Public Sub ASecondEntityChosen_OffersOnlyItsOwnFields()
+        LogOn()
+        Dim Controller As New ActStartController
+        Dim Counts As New List(Of String)
+        Start(Controller, "Graph",
+              Sub(s)
+                  Dim Count = Sub()
+                                  Counts.Add(CType(Member(s, "SelectChartControl"), ChartOptionsControl).Items.Count & " " &
+                                             CType(Member(s, "SelectKPIControl"), KPIOptionsControl).Items.Count & " " &
+                                             CType(Member(Member(s, "SelectSearchFieldsControl"), "pnlAllFields"), StackPanel).Children.Count)
+                              End Sub
+                  s.SearchEntitySelected(Controller.Entities.First(Function(e) e.Name = "Company"))
+                  Count()
+                  s.SearchEntitySelected(Controller.Entities.First(Function(e) e.Name = "Contact"))
+                  s.SearchEntitySelected(Controller.Entities.First(Function(e) e.Name = "Company"))
+                  Count()
+                  s.Owner.Close()
+              End Sub)
+
+        Assert.Equal(2, Counts.Count)
+        Assert.Equal(Counts(0), Counts(1))
+    End Sub
+
 End Class
