@@ -139,6 +139,21 @@ Public Class AdvancedQueryTests
     End Sub
 
     <Fact>
+    Public Sub ValueCellOfADateFieldTakesATypedDateBeforeAnOperatorIsChosen()
+        Using dialog As New Norreren.AdvancedQuery.AdvancedQuery(engine)
+            dialog.Show()
+            Ctl(Of ComboBox)(dialog, "cboQueries").SelectedItem = engine.BaseQueries(0)
+            Dim item As QueryItem = NewItem(engine, "CONTACT", "Create Date", "Equals", "")
+            item.Operator = Nothing
+            dialog.QueryItems.Add(item)
+            Dim list As ComboBox = EditValueCell(dialog)
+            list.Text = "3/14/2021"
+            Ctl(Of ComboBox)(dialog, "cboQueries").Focus()
+            Assert.Equal("3/14/2021", dialog.QueryItems(0).Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PreviewListsTheRowsItsSqlSelects()
         Dim reporting As QueryEngine = ReportingEngine()
         Using dialog As New Norreren.AdvancedQuery.AdvancedQuery(reporting)
