@@ -72,5 +72,36 @@ namespace Norreren.SalesCloser.Tests
 
             Assert.Equal("Call the buyer", SavedFirstStage().StageStepsList.Single().StepTitle);
         }
+
+        [Fact]
+        public void AFileDroppedOnTheTipsOfAStepIsIgnored()
+        {
+            Exception dropFailure = null;
+            using (DialogCloser closer = LogOn(DialogResult.Yes))
+            {
+                Func<Form, bool> console = Console(f => Ui.Field<Button>(f, "btnAddStep").PerformClick());
+                bool dropped = false;
+                closer.Handle = f =>
+                {
+                    if (f is StepForm && !dropped)
+                    {
+                        dropped = true;
+                        FlowLayoutPanel tips = Ui.Field<FlowLayoutPanel>(f, "flpTips");
+                        DataObject file = new DataObject(DataFormats.FileDrop, new[] { "/tmp/notes.txt" });
+                        try
+                        {
+                            typeof(Control).GetMethod("OnDragDrop", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                                .Invoke(tips, new object[] { new DragEventArgs(file, 0, 10, 10, DragDropEffects.Move, DragDropEffects.Move) });
+                        }
+                        catch (System.Reflection.TargetInvocationException e) { dropFailure = e.InnerException; }
+                    }
+                    return console(f);
+                };
+                ToolsMenuItem("SalesCloser").PerformClick();
+            }
+
+            Assert.Null(dropFailure);
+            Assert.Equal("Call the buyer", SavedFirstStage().StageStepsList.Single().StepTitle);
+        }
     }
 }
