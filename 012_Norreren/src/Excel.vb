@@ -280,7 +280,7 @@ Public Class Excel
                                 ' Thousands separators are removed only for Integer and Decimal
                                 ' columns, so Excel reads "1,234" as the number 1234.
                                 If GridColumn.DataType Is GetType(Integer) OrElse GridColumn.DataType Is GetType(Decimal) Then
-                                    WorkSheet.Cells(YCount, Column).Value = Row.Cells(GridColumn).Text.Replace(",", "")
+                                    WorkSheet.Cells(YCount, Column).Value = Row.Cells(GridColumn).Text.Replace(System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator, "")
                                 Else
                                     WorkSheet.Cells(YCount, Column).Value = Row.Cells(GridColumn).Text
                                 End If
@@ -296,7 +296,7 @@ Public Class Excel
                                     Dim GridColumn As Infragistics.Win.UltraWinGrid.UltraGridColumn = ColumnEnumerator.Current
 
                                     If GridColumn.DataType Is GetType(Integer) OrElse GridColumn.DataType Is GetType(Decimal) Then
-                                        WorkSheet.Cells(YCount, Column).Value = ChildRow.Cells(GridColumn).Text.Replace(",", "")
+                                        WorkSheet.Cells(YCount, Column).Value = ChildRow.Cells(GridColumn).Text.Replace(System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator, "")
                                     Else
                                         WorkSheet.Cells(YCount, Column).Value = ChildRow.Cells(GridColumn).Text
                                     End If
