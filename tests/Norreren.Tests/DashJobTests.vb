@@ -144,6 +144,27 @@ Public Class DashJobTests
                                End Sub)
     End Sub
 
+    ''' <summary>A start reads the settings without writing them first: the error report's sender stays for the start after.</summary>
+    <Fact>
+    Public Sub Preferences_StartKeepsTheErrorReportSender()
+        ActSetup.RunOnUIThread(Sub()
+                                   Using f As New Form1
+                                       Globals.ErrorName = "Ann Lee"
+                                       Globals.ErrorEmail = "ann@example.com"
+                                       DashSetup.Dash(f).LastOpenedDash = Path.Combine(Globals.SavesFolder, "Weekly.dash")
+                                   End Using
+                                   ' Two starts of the program, each with nothing read yet.
+                                   For Start As Integer = 1 To 2
+                                       Globals.ErrorName = Nothing
+                                       Globals.ErrorEmail = Nothing
+                                       Using f As New Form1
+                                           Assert.Equal("Ann Lee", Globals.ErrorName)
+                                           Assert.Equal("ann@example.com", Globals.ErrorEmail)
+                                       End Using
+                                   Next
+                               End Sub)
+    End Sub
+
     <Fact>
     Public Sub Panels_SwapCellsAndClose()
         ActSetup.RunOnUIThread(Sub()
