@@ -245,6 +245,33 @@ Public Class DashJobTests
     End Sub
 
     <Fact>
+    Public Sub CsvExport_WritesEveryListPanel()
+        Dim Csv As String = NewFile(".csv")
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim p As ACTPanel = Nothing
+                                   Using f As Form1 = DashSetup.NewDashWithPanel(New ACTUltraListControl, p)
+                                       DashSetup.Grid(f).GetStrip(0).AddCell()
+                                       Dim Second As ACTPanel = CType(PanelFactory.CreateNewPanel(GetType(ACTPanel)), ACTPanel)
+                                       DashSetup.Grid(f).CellPanel(0, 1) = Second
+                                       Second.Component = New OpportunityInfo With {.DateFrom = "1/1/2027", .DateTo = "12/31/2027"}
+                                       Second.DisplayStyle = New ACTUltraListControl
+                                       For Each Name As String In {"RefreshData", "RefreshDisplay"}
+                                           GetType(ACTPanel).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Second, Nothing)
+                                       Next
+                                       Dim Provider As New CSVPrintProvider(DashSetup.Grid(f))
+                                       Provider.Filename = Csv
+                                       Provider.AddPrintItem(p)
+                                       Provider.AddPrintItem(Second)
+                                       Provider.Print()
+                                   End Using
+                               End Sub)
+        ' Each panel's header and rows, one after the other.
+        Dim Lines() As String = File.ReadAllLines(Csv)
+        Assert.Equal(2, Lines.Count(Function(l) l.StartsWith("""Estimated Close Date"",")))
+        Assert.Equal(2, Lines.Count(Function(l) l.Contains(",""Anna Berg"",")))
+    End Sub
+
+    <Fact>
     Public Sub EmailReport_IsSentOverSmtpWithItsAttachment()
         Dim Attachment As String = NewFile(".pdf")
         File.WriteAllText(Attachment, "%PDF-1.4 report")
