@@ -48,6 +48,26 @@ Public Class DashRuleTests
         Assert.Contains("PanelType=""ACT Panel""", Structure2)
     End Sub
 
+    ''' <summary>Print settings whose list holds only blank entries are written with an empty PrintItems element, and load again.</summary>
+    <Fact>
+    Public Sub PrintSettings_WithOnlyBlankItems_LoadAgain()
+        Dim Options As New PrintOptions With {.ReportTitle = "Weekly"}
+        Options.PrintItems.Add("")
+        Dim Saved As New Text.StringBuilder
+        Using xw As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(Saved)
+            Options.Serialize(xw)
+        End Using
+        Dim Loaded As New PrintOptions
+        Dim Read As Action = Sub()
+                                 Dim xr As System.Xml.XmlReader = System.Xml.XmlReader.Create(New StringReader(Saved.ToString()))
+                                 xr.MoveToContent()
+                                 Loaded.Deserialize(xr)
+                             End Sub
+        Assert.True(Threading.Tasks.Task.Run(Read).Wait(TimeSpan.FromSeconds(20)), "Loading the print settings does not end.")
+        Assert.Equal("Weekly", Loaded.ReportTitle)
+        Assert.Empty(Loaded.PrintItems)
+    End Sub
+
     <Fact>
     Public Sub EditionNone_PanelsRefuseToRefresh()
         ActSetup.RunOnUIThread(Sub()
