@@ -345,7 +345,7 @@ Public Class ACTEntity
                 Try
                     If ShowRelatedFields OrElse (Not ShowRelatedFields AndAlso Not f.IsRelatedEntityField) Then
                         If Not f Is Nothing AndAlso Not f.FieldDescriptor Is Nothing Then
-                            If f.FieldAlias.ToUpper = Name OrElse _
+                            If (f.FieldAlias & "").ToUpper = Name OrElse _
                                 f.Name.ToUpper = Name OrElse _
                                 f.DisplayName.ToUpper = Name Then
                                 Return f
@@ -366,7 +366,7 @@ Public Class ACTEntity
                     If Not r Is Nothing Then
                         If r.RelationshipName = Relationship.RelationshipName Then
                             If Not f Is Nothing AndAlso Not f.FieldDescriptor Is Nothing Then
-                                If f.FieldAlias.ToUpper = Name OrElse _
+                                If (f.FieldAlias & "").ToUpper = Name OrElse _
                                     f.Name.ToUpper = Name OrElse _
                                     f.DisplayName.ToUpper = Name Then
                                     Return f
