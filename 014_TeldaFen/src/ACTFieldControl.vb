@@ -289,6 +289,15 @@ Public Class ACTFieldControl
                 ' Pictures never gain a text control. Any other control without a label is given a
                 ' new static text control carrying this text.
                 If Not ControlItem Is Nothing AndAlso ControlItem.IsPicture Then Exit Property
+                If Not FieldControl Is Nothing Then
+                    FieldControl.CleanUp()
+                    RemoveHandler FieldControl.Clicked, AddressOf Me.FieldControl_Clicked
+                    RemoveHandler FieldControl.MouseMoved, AddressOf Me.FieldControl_MouseMoved
+                    RemoveHandler FieldControl.Resized, AddressOf Me.FieldControl_Resized
+                    RemoveHandler FieldControl.ExitField, AddressOf Me.FieldControl_ExitField
+                    Me.Controls.Remove(FieldControl)
+                    FieldControl.Dispose()
+                End If
                 _FieldControl = New StaticTextFieldControl(value, ControlItem)
                 FieldControl.Dock = System.Windows.Forms.DockStyle.Fill
                 FieldControl.BorderStyle = System.Windows.Forms.BorderStyle.None
