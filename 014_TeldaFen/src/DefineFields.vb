@@ -653,7 +653,7 @@ Public Class DefineFields
 	Private Sub lnkDefineRelationships_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkDefineRelationships.LinkClicked
 		Dim lDialog As New DefineRelationships(MetadataManager)
 
-		If cboTable.SelectedItem IsNot Nothing Then
+		If cboTable.SelectedItem IsNot Nothing AndAlso cboTable.SelectedItem.GetType Is GetType(CustomTable) Then
 			lDialog.SetTable(DirectCast(cboTable.SelectedItem, CustomTable).Name)
 		End If
 
