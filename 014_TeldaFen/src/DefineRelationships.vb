@@ -97,8 +97,8 @@ Public Class DefineRelationships
         If CustomTable IsNot Nothing Then
 
             lnkAddRelationship.Enabled = CustomTable.CanI(MetaDataManager.EntityPermissions.CreateRelationship)
-            lnkEditRelationship.Enabled = CustomTable.CanI(MetaDataManager.EntityPermissions.EditRelationship)
-            lnkDeleteRelationship.Enabled = CustomTable.CanI(MetaDataManager.EntityPermissions.DeleteRelationship)
+            lnkEditRelationship.Enabled = grdRelationships.Selected.Rows.Count > 0 AndAlso CustomTable.CanI(MetaDataManager.EntityPermissions.EditRelationship)
+            lnkDeleteRelationship.Enabled = grdRelationships.Selected.Rows.Count > 0 AndAlso CustomTable.CanI(MetaDataManager.EntityPermissions.DeleteRelationship)
 
         End If
 
