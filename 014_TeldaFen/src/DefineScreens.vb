@@ -139,7 +139,7 @@ Public Class DefineScreens
                 lnkSetDefault.Enabled = True
             End If
         Else
-            lnkAddScreen.Enabled = False
+            lnkAddScreen.Enabled = CustomTable IsNot Nothing AndAlso CustomTable.CanI(MetaDataManager.EntityPermissions.CreateScreen)
             lnkScreenProperties.Enabled = False
             lnkDesignScreen.Enabled = False
             lnkDeleteScreen.Enabled = False
