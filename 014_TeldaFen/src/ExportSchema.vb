@@ -192,6 +192,7 @@ Public Class ExportSchema
         If hasLockedItems Then
             ' Answering No skips the save.
             If MsgBox("You have selected some items which are locked.  If you import these items into a database that has not purchased those items from the Solution Place, they will not work.  Do you want to continue?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Question") = MsgBoxResult.No Then
+                Me.DialogResult = Windows.Forms.DialogResult.None
                 Return
             End If
         End If
