@@ -61,7 +61,6 @@ Public Class FieldProperties
         Else
             pnlLabelText.Enabled = True
             pnlFieldWidth.Enabled = True
-            pnlFieldHeight.Enabled = True
             pnlRowSpan.Enabled = True
             pnlColumnSpan.Enabled = True
             pnlLabelFont.Enabled = True
