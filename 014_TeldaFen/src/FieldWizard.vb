@@ -175,7 +175,10 @@ Public Class FieldWizard
             Me.DialogResult = DialogResult.None
             Return
         End If
-        SaveField()
+        If Not SaveField() Then
+            Me.DialogResult = DialogResult.None
+            Return
+        End If
         MyBase.btnOK_Click(sender, e)
     End Sub
 
@@ -211,15 +214,15 @@ Public Class FieldWizard
 
     ''' <summary>
     ''' Creates the field (and, for relationship types, its relationship) or saves the changes to
-    ''' the edited field.
+    ''' the edited field. Returns False when the field could not be saved, so the wizard stays open.
     ''' </summary>
-    Friend Sub SaveField()
-        If Me.CustomTable Is Nothing Then Return
+    Friend Function SaveField() As Boolean
+        If Me.CustomTable Is Nothing Then Return True
         txtFieldName.Text = txtFieldName.Text.Trim()
         Dim CTM As CustomTableManager = MetadataManager.CTM
         Dim SelectedType As FieldDataTypes = CType(cboFieldType.SelectedItem, FieldDataTypes)
         If Field Is Nothing Then
-            If FieldExists(txtFieldName.Text) Then Return
+            If FieldExists(txtFieldName.Text) Then Return False
             Dim FieldType As FieldDataType
             If CInt(SelectedType) >= 100 Then
                 ' Relationship fields hold the id of the related record as text.
@@ -237,7 +240,7 @@ Public Class FieldWizard
                     Case FieldDataTypes.Character, FieldDataTypes.Email, FieldDataTypes.InitalCaps
                         If txtDefaultValue.Text.Length > Length() Then
                             MessageBox.Show("The default value is longer than the field length.", "Field Wizard", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                            Return
+                            Return False
                         End If
                         CTM.SetMaxLength(Descriptor, Length(), False)
                         If chkUseDropdown.Checked AndAlso cboPickList.Text <> "" Then CTM.AssignPicklist(Descriptor, cboPickList.Text, chkLimitPickList.Checked, chkAllowMultiSelect.Checked, chkTypeAheadDropdown.Checked, chkShowDescription.Checked, False)
@@ -254,8 +257,10 @@ Public Class FieldWizard
                 CreateRelationship(SelectedType)
             Catch ex As ArgumentException When ex.Message.Contains("already exists")
                 MessageBox.Show("A field with this Name already exists. Please enter another field name.", "Field Wizard", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                Return False
             Catch ex As Exception
                 Log.WriteToLog("There was an unknown error when trying to save this new field.", ex, Log.DiagnosticLevel.ErrorLog)
+                Return False
             Finally
                 Globals.ShowUpdatingForm = False
             End Try
@@ -276,13 +281,16 @@ Public Class FieldWizard
                 Me.CustomTable.RefreshFieldsLists()
             Catch ex As NotSupportedException
                 MessageBox.Show("Unfortunately data type can not be changed once a tracked field has been created.", "Field Wizard", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                Return False
             Catch ex As Exception
                 Log.WriteToLog("There was an error when trying to edit field in FieldWizard.SaveField", ex, Log.DiagnosticLevel.ErrorLog)
+                Return False
             Finally
                 Globals.ShowUpdatingForm = False
             End Try
         End If
-    End Sub
+        Return True
+    End Function
 
     Private Sub CreateRelationship(ByVal DataType As FieldDataTypes)
         Dim Name As String = txtFieldName.Text
