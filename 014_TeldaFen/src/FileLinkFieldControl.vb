@@ -68,6 +68,9 @@ Public Class FileLinkFieldControl
     Public Overrides Sub CleanUp()
         MyBase.CleanUp()
 
+        If CustomEntity IsNot Nothing Then
+            RemoveHandler CustomEntity.Fields.FieldChanged, AddressOf Fields_FieldChanged
+        End If
         RemoveHandler txtText.Editor.Leave, AddressOf txtText_ILostFocus
 
         RemoveHandler Me.CtrlActivator.Click, AddressOf CtrlActivator_Clicked
