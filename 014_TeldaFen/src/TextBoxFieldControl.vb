@@ -63,6 +63,7 @@ Public Class TextBoxFieldControl : Inherits BaseFieldControl
         ' txtText.Editor.
         MyBase.CleanUp()
         ' Disconnect from events.
+        If CustomEntity IsNot Nothing Then RemoveHandler CustomEntity.Fields.FieldChanged, AddressOf Me.Fields_FieldChanged
         RemoveHandler Me.txtText.Editor.Leave, AddressOf txtText_ILostFocus
         RemoveHandler Me.CtrlActivator.Click, AddressOf CtrlActivator_Clicked
         RemoveHandler Me.CtrlActivator.MouseMove, AddressOf CtrlActivator_MouseMoved
