@@ -21,6 +21,8 @@ namespace TeldaFen.Grid
         public override void CleanUp()
         {
             base.CleanUp();
+            if( CustomEntity != null )
+                CustomEntity.Fields.FieldChanged -= new Act.Framework.MutableEntities.MutableEntity.FieldCollection.FieldChangedHandler(Fields_FieldChanged);
             txtText.Editor.Leave -= this.OnTextBoxExit;
             this.CtrlActivator.Click -= OnBaseFieldControlClick;
             this.CtrlActivator.MouseMove -= OnMouseMove;
