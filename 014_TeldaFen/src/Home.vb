@@ -58,11 +58,14 @@ Public Class Home
 
     Private Sub lnkGettingStarted_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkGettingStarted.LinkClicked
         ' The database stays locked for import while the template wizard runs, and is unlocked
-        ' only after ImportSchema returns.
+        ' when ImportSchema returns or throws.
         Me.MetadataManager.ActFwk.Database.LockDatabase(Act.Framework.DatabaseLockReason.Import)
         Dim ImportSchema As New UIHelper(Me.MetadataManager)
-        ImportSchema.ImportSchema()
-        Me.MetadataManager.ActFwk.Database.UnlockDatabase()
+        Try
+            ImportSchema.ImportSchema()
+        Finally
+            Me.MetadataManager.ActFwk.Database.UnlockDatabase()
+        End Try
     End Sub
 
     Private Sub lnkExportSchema_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
