@@ -617,7 +617,7 @@ Public Class ImportHelper
                                             End Select
                                         End If
                                     Catch ex As Exception
-                                        ImportTablesWriteToLog(RowLog, "ERROR updating field " & ImportItem.ACTField.DisplayName & " to " & dr.Item(ImportItem.SourceField).ToString & ".  " & ex.ToString, -1)
+                                        ImportTablesWriteToLog(RowLog, "ERROR updating field " & ImportItem.ACTField.DisplayName & " to " & If(dr.Table.Columns.Contains(ImportItem.SourceField), dr.Item(ImportItem.SourceField).ToString, "") & ".  " & ex.ToString, -1)
                                     End Try
                                 Next
                                 ' Each custom row reports Added (new) or Updated (duplicate) only
