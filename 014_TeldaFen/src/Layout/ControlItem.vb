@@ -49,7 +49,7 @@ Namespace Layout
 
         ''' <summary>
         ''' Field must not be Nothing. For a memo field, LayoutPosition must be a
-        ''' TableLayoutPosition that is not Nothing, or the ColumnSpan line fails.
+        ''' TableLayoutPosition or Nothing.
         ''' </summary>
         Public Sub New(ByVal Field As Field, ByVal LayoutPosition As LayoutPosition, ByVal Screen As Screen)
             _Field = Field
@@ -63,7 +63,7 @@ Namespace Layout
                 ' Memo fields start at 300 x 57 and span two columns.
                 FieldControlWidth = 300
                 FieldControlHeight = 57
-                CType(LayoutPosition, TableLayoutPosition).ColumnSpan = 2
+                If LayoutPosition IsNot Nothing Then CType(LayoutPosition, TableLayoutPosition).ColumnSpan = 2
             ElseIf Field.IsBooleanField Then
                 FieldBackColor = Color.Transparent
             ElseIf Field.IsLookupField OrElse Field.IsContactField OrElse Field.IsCompanyField OrElse Field.IsGroupField OrElse Field.IsOpportunityField Then
@@ -217,12 +217,12 @@ Namespace Layout
                 Return _FieldControlHeight
             End Get
             Set(ByVal value As Integer)
-                ' Non-positive heights become 29. An item with no memo field, no label flag and no
-                ' Relationship never stores a new height. Memo fields and labels accept only 29 or
-                ' more; smaller values are dropped without error.
+                ' Non-positive heights become 29. An item with no memo field, no label flag, no
+                ' Relationship and no picture never stores a new height. Memo fields and labels
+                ' accept only 29 or more; smaller values are dropped without error.
                 If value <= 0 Then value = Constants.DEFAULTFIELDCONTROLHEIGHT
                 If (Me.Field Is Nothing OrElse Me.Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Memo) AndAlso Not IsLabel Then
-                    If Me.Relationship IsNot Nothing Then
+                    If Me.Relationship IsNot Nothing OrElse IsPicture Then
                         _FieldControlHeight = value
                         If FieldControl IsNot Nothing Then FieldControl.InputControl.Height = value
                     End If
