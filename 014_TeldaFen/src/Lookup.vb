@@ -270,7 +270,8 @@ Public Class Lookup
                         MetadataManager.ActUI.ApplicationState.CurrentCompanyList = MetadataManager.ActFwk.Companies.GetCompaniesByID(Nothing, CType(ResultList.ToArray(GetType(Guid)), Guid()))
                         MetadataManager.ActUI.UICompanyManager.ShowListView()
                     Case "Groups"
-
+                        MetadataManager.ActUI.ApplicationState.CurrentGroupList = MetadataManager.ActFwk.Groups.GetGroupsByID(Nothing, CType(ResultList.ToArray(GetType(Guid)), Guid()))
+                        MetadataManager.ActUI.UIGroupManager.ShowListView()
                     Case Else
                 End Select
                 ' The dialog closes only after a non-empty result has been shown.
