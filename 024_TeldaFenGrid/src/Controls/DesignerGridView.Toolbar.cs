@@ -316,8 +316,8 @@ public partial class DesignerGridView : UserControl
         // The attachment path is taken from the form's Email_Filename.
         emailPackage.Attachments.Add(formEmailSend.Email_Filename);
         // Mode 0 is SMTP, 1 is Office 365 and 2 is Gmail. Any other number keeps EmailPackage's
-        // default mode. An empty stored value makes Convert.ToInt32 throw FormatException.
-        switch (Convert.ToInt32(SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15828), "")))
+        // default mode. A mode never stored counts as 0.
+        switch (Convert.ToInt32(SettingsStore.GetValue(StringTable.defaultInstance.Get<string>(15828), "0")))
         {
             case 0:
                 {
