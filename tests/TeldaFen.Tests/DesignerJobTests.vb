@@ -562,6 +562,38 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>A lookup for groups shows the groups of the matching records in the group list.</summary>
+    <Fact>
+    Public Sub Lookup_ShowsTheGroupsOfTheMatchingRecords()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m, ParentEntity.Contact Or ParentEntity.Group)
+            Dim groups = m.ActFwk.Groups.GetGroups(Nothing).Cast(Of Act.Framework.Groups.Group).ToList()
+            For Each pair In {Tuple.Create(groups(0), 42D), Tuple.Create(groups(1), 7D)}
+                Dim order As CustomSubEntity = orders.CreateRow()
+                order.SetGroups(m.ActFwk.Groups.GetGroupAsGroupList(pair.Item1))
+                orders.GetField("Amount").SetValue(order, pair.Item2)
+                order.Update()
+            Next
+
+            Using f As New Lookup(m)
+                f.CustomTable = orders
+                f.Show()
+                Application.DoEvents()
+                Dim field = Part(Of ComboBox)(f, "cboField")
+                field.SelectedItem = field.Items.Cast(Of Object).First(Function(i) i.ToString() = "Amount")
+                Part(Of RadioButton)(f, "optGreaterThan").Checked = True
+                Part(Of TextBox)(f, "txtGreaterThan").Text = "10"
+                Part(Of RadioButton)(f, "optReplace").Checked = True
+                Part(Of RadioButton)(f, "optGroups").Checked = True
+                Part(Of Button)(f, "btnOK").PerformClick()
+            End Using
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+            Dim found = s.App.ApplicationState.CurrentGroupList.Cast(Of Act.Framework.Groups.Group).Select(Function(g) g.ID).ToArray()
+            Assert.Equal({groups(0).ID}, found)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FieldWizard_AddsATextFieldWithItsLength()
         Using s As New DesignerSetup
