@@ -594,6 +594,28 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>A default value longer than the field is refused: the Field Wizard stays open and adds no field.</summary>
+    <Fact>
+    Public Sub FieldWizard_StaysOpenWhenTheDefaultValueIsTooLong()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Using f As New FieldWizard(m)
+                f.CustomTable = orders
+                f.Show()
+                Application.DoEvents()
+                Part(Of TextBox)(f, "txtFieldName").Text = "Reference"
+                Part(Of ComboBox)(f, "cboFieldType").SelectedItem = MetaDataManager.FieldDataTypes.Character
+                Part(Of TextBox)(f, "txtFieldLength").Text = "5"
+                Part(Of TextBox)(f, "txtDefaultValue").Text = "Longer than five"
+                Part(Of Button)(f, "btnOK").PerformClick()
+                Assert.Equal(DialogResult.None, f.DialogResult)
+            End Using
+            Assert.Single(s.Dialogs)
+            Assert.Null(orders.GetField("Reference"))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FieldWizard_AddsATextFieldWithItsLength()
         Using s As New DesignerSetup
