@@ -1298,9 +1298,9 @@ Public Class LookupFieldControl
             If MsgBox("Are you sure you want to remove this association?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Are you sure?") = MsgBoxResult.Yes Then
 
                 'Remove the association
-                Select Case Me.FieldType
-                    ' For Contact, Company and Group, the entity's whole link set of that kind is
-                    ' cleared.
+                ' Only relationship fields clear the entity's whole link set of that kind; a
+                ' Contact, Company or Group field that stores a single ID just empties its value.
+                Select Case If(Me.Field.IsContactField OrElse Me.Field.IsCompanyField OrElse Me.Field.IsGroupField, Me.FieldType, FieldTypes.Text)
                     Case FieldTypes.Contact
 
                         'Get all the contacts for this CSE 
@@ -1355,8 +1355,8 @@ Public Class LookupFieldControl
 
                         Me.SetLookupFieldValues()
 
-                    ' This covers Activity, Opportunity, Url and custom-record lookups. Only the
-                    ' stored value and the text are cleared. OnExitField is not called here.
+                    ' This covers Activity, Opportunity, Url, custom-record and single-ID lookups.
+                    ' Only the stored value and the text are cleared. OnExitField is not called here.
                     Case Else
 
                         'Set the lookup value to Nothing
