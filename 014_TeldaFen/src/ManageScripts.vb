@@ -66,6 +66,8 @@ Public Class ManageScripts
             script.TriggerEvent = Scripting.ScriptManager.Events.ACT
             ' The script joins the manager's list before the editor opens.
             MetadataManager.ScriptManager.AddScript(script)
+            grdScripts.DataSource = Nothing
+            grdScripts.DataSource = MetadataManager.ScriptManager.Scripts(Scripting.ScriptManager.Events.ACT)
             Dim frm As New ScriptEditor(MetadataManager)
             frm.Script = script
             frm.ShowDialog(Me)
