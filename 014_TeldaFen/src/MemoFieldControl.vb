@@ -154,7 +154,7 @@ Public Class MemoFieldControl
     Public Property Value() As Object
         Get
             If Field IsNot Nothing AndAlso CustomEntity IsNot Nothing Then
-                Return Field.GetValue(CustomEntity).ToString
+                Return Convert.ToString(Field.GetValue(CustomEntity))
             End If
             Return ""
         End Get
