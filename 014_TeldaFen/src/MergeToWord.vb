@@ -1070,7 +1070,9 @@ Partial Public Class MergeToWord
             Next
 
             Dim TableCells As New Hashtable
-            For Each ofie As Microsoft.Office.Interop.Word.Field In doc.Fields
+            ' Walked from the end, so deleting a field does not skip the one after it.
+            For FieldIndex As Integer = doc.Fields.Count To 1 Step -1
+                Dim ofie As Microsoft.Office.Interop.Word.Field = doc.Fields(FieldIndex)
                 If ofie.Type = Microsoft.Office.Interop.Word.WdFieldType.wdFieldDocVariable Then
                     If ofie.Result.Text.Contains(":") Then
                         Dim _f As String = ofie.Result.Text.ToString
