@@ -584,7 +584,9 @@ Public Class LLMergeToWord
 
             'Keep a list of all fields that were created
             Dim FieldNames As New Hashtable
-            For Each Field As Microsoft.Office.Interop.Word.Field In doc.Fields
+            ' Walked from the end, so deleting a field does not skip the one after it.
+            For FieldIndex As Integer = doc.Fields.Count To 1 Step -1
+                Dim Field As Microsoft.Office.Interop.Word.Field = doc.Fields(FieldIndex)
                 If Field.Type = Microsoft.Office.Interop.Word.WdFieldType.wdFieldDocVariable Then
                     ' DocVariable fields whose result contains ":" are treated as hot fields.
                     ' Other DocVariable fields stay as they are.
