@@ -354,7 +354,11 @@ Public Class MetaDataManager
 
         Dim xw As New XmlTextWriter(Filename, System.Text.Encoding.UTF8)
 
-        LoadXmlWriter(xw, Description, IncludeCustomEntities, IncludeMainEntities, IncludeGlobalACTScripts, CustomEntitiesToSave, TemplatesToSave, LayoutsToSave, ScriptsToSave)
+        Try
+            LoadXmlWriter(xw, Description, IncludeCustomEntities, IncludeMainEntities, IncludeGlobalACTScripts, CustomEntitiesToSave, TemplatesToSave, LayoutsToSave, ScriptsToSave)
+        Finally
+            xw.Close()
+        End Try
 
     End Sub
 
@@ -418,7 +422,7 @@ Public Class MetaDataManager
             Next
 
             For Each Calc As Calculation In Calculations
-                If CustomEntitiesToSave.Count = 0 OrElse (CustomEntitiesToSave.Contains(Calc.Relationship.ParentTableName) = True OrElse CustomEntitiesToSave.Contains(Calc.Relationship.ChildTableName) = True OrElse CustomEntitiesToSave.Contains(Calc.Relationship.ParentTableName.ToUpper) OrElse CustomEntitiesToSave.Contains(Calc.Relationship.ChildTableName.ToUpper)) Then
+                If CustomEntitiesToSave.Count = 0 OrElse (Calc.Relationship IsNot Nothing AndAlso (CustomEntitiesToSave.Contains(Calc.Relationship.ParentTableName) = True OrElse CustomEntitiesToSave.Contains(Calc.Relationship.ChildTableName) = True OrElse CustomEntitiesToSave.Contains(Calc.Relationship.ParentTableName.ToUpper) OrElse CustomEntitiesToSave.Contains(Calc.Relationship.ChildTableName.ToUpper))) Then
                     Calc.Serialize(xw)
                 End If
             Next
@@ -588,6 +592,7 @@ Public Class MetaDataManager
 
                             Next
 
+                            Dim Recovered As Boolean = False
                             If CandidateFile.Length > 0 Then
                                 'Backing up to primary file.  If we do not do this, we will never fully 
                                 'lock down a Runner.  We want to use all the faculties at our disposal
@@ -596,14 +601,18 @@ Public Class MetaDataManager
 
                                     'AND NOW THE PRIMARY FILE NAME SHOULD BE BACK IN ACTION!
                                     Load(MetadataFile)
+                                    Recovered = True
                                 Catch
                                     'Carry on.  We'll try to load and soon thereafter, our user will learn about a problem information
                                 End Try
                             End If
 
-                            For Each Filename As String In Files.Keys
-                                System.IO.File.Delete(Filename)
-                            Next
+                            ' The backups are deleted only once the copy and load succeeded.
+                            If Recovered Then
+                                For Each Filename As String In Files.Keys
+                                    System.IO.File.Delete(Filename)
+                                Next
+                            End If
 
                         End If
                     End If
