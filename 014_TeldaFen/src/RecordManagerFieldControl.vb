@@ -24,8 +24,8 @@ Public Class RecordManagerFieldControl
 
     Dim _CustomEntityList As CustomEntityList(Of CustomSubEntity)
     ''' <summary>
-    ''' -1 stays the value when the ControlItem constructor is used, and RefreshValue then passes -1
-    ''' to SetPosition.
+    ''' -1 stays the value when the ControlItem constructor is used, and RefreshValue then finds the
+    ''' position from the row.
     ''' </summary>
     Public Position As Integer = -1
 
@@ -157,7 +157,11 @@ Public Class RecordManagerFieldControl
 
         ' Finally refresh the value ( not changed in fields loop then ) 
         CType(Me.InputControl, RecordManagerControl).CustomEntityList = Me.CustomEntityList
-        CType(Me.InputControl, RecordManagerControl).SetPosition(CSE, Me.Position)
+        If Me.Position < 0 Then
+            CType(Me.InputControl, RecordManagerControl).SetPosition(CSE)
+        Else
+            CType(Me.InputControl, RecordManagerControl).SetPosition(CSE, Me.Position)
+        End If
 
     End Sub
 
