@@ -285,7 +285,7 @@ Public Class Relationship
         Get
             ' Returns "" rather than a stale name when the screen no longer exists in the layout
             ' manager.
-            If MetadataManager.LayoutManager.Screens.ContainsKey(_ScreenName) Then
+            If _ScreenName IsNot Nothing AndAlso MetadataManager.LayoutManager.Screens.ContainsKey(_ScreenName) Then
                 Return _ScreenName
             Else
                 Return ""
@@ -383,14 +383,17 @@ Public Class Relationship
         Return Nothing
     End Function
     ''' <summary>
-    ''' SortField is the primary order and SortField2 breaks ties. Unlike the single-field overload,
-    ''' an unknown name gets no fallback to CREATE_DATE.
+    ''' SortField is the primary order and SortField2 breaks ties. As in the single-field overload,
+    ''' an unknown name falls back to the CREATE_DATE ordering.
     ''' </summary>
     Public Function GetChildRecords(ByVal ParentTableID As String, ByVal SortField As String, ByVal SortField2 As String) As CustomEntityList(Of CustomSubEntity)
         Dim ct As CustomTable = MetadataManager.CTM.CustomTable(ChildTableName)
         If ct IsNot Nothing AndAlso ChildTableField IsNot Nothing Then
             Dim SortF As Field = ct.GetField(SortField)
             Dim SortF2 As Field = ct.GetField(SortField2)
+            If SortF Is Nothing OrElse SortF2 Is Nothing Then
+                Return GetChildRecords(ParentTableID)
+            End If
 
             Dim cfc As New ComparisonFilterCriteria(ChildTableField.FieldDescriptor, ComparisonFilterCriteria.Operation.Equal, ParentTableID)
             Dim scl As Act.Shared.Collections.SortCriteria() = {New Act.Shared.Collections.SortCriteria(SortF.FieldDescriptor, System.ComponentModel.ListSortDirection.Ascending), New Act.Shared.Collections.SortCriteria(SortF2.FieldDescriptor, System.ComponentModel.ListSortDirection.Ascending)}
@@ -398,6 +401,9 @@ Public Class Relationship
         ElseIf ct IsNot Nothing Then
             Dim SortF As Field = ct.GetField(SortField)
             Dim SortF2 As Field = ct.GetField(SortField2)
+            If SortF Is Nothing OrElse SortF2 Is Nothing Then
+                Return GetChildRecords(ParentTableID)
+            End If
             Try
                 Dim scl As Act.Shared.Collections.SortCriteria() = {New Act.Shared.Collections.SortCriteria(SortF.FieldDescriptor, System.ComponentModel.ListSortDirection.Ascending), New Act.Shared.Collections.SortCriteria(SortF2.FieldDescriptor, System.ComponentModel.ListSortDirection.Ascending)}
 
