@@ -181,8 +181,9 @@ Public Class RelationshipCreationWizard
 
 
                 ' This is true only when the item's runtime type is ACTEntity itself or one of its
-                ' base types. Items of a derived type keep the new-field box enabled.
-                If cboParentTable.SelectedItem.GetType.IsAssignableFrom(GetType(ACTEntity)) Then
+                ' base types. Items of a derived type keep the new-field box enabled. In edit mode
+                ' the box stays locked.
+                If Me.Relationship IsNot Nothing OrElse cboParentTable.SelectedItem.GetType.IsAssignableFrom(GetType(ACTEntity)) Then
                     txtNewPrimaryField.Enabled = False
                 Else
                     txtNewPrimaryField.Enabled = True
@@ -193,7 +194,7 @@ Public Class RelationshipCreationWizard
                 If cboParentTable.Text = "Contact" OrElse cboParentTable.Text = "Company" OrElse cboParentTable.Text = "Group" Then
                     txtForeignKey.Enabled = False
                     txtForeignKey.Text = "NOT USED"
-                Else
+                ElseIf Me.Relationship Is Nothing Then
                     txtForeignKey.Enabled = True
                 End If
 
