@@ -133,7 +133,7 @@ Public Class ReplaceField
 
 
                     Dim selectedUser As User = Nothing
-                    If (cboValue.SelectedItem IsNot Nothing) Then
+                    If (TypeOf cboValue.SelectedItem Is User) Then
                         selectedUser = CType(cboValue.SelectedItem, User)
                     Else
                         MsgBox("Nothing selected", MsgBoxStyle.Information)
@@ -191,7 +191,7 @@ Public Class ReplaceField
                                 If (cboReplaceAppend.SelectedItem.ToString() = "Append") Then
                                     ' Append joins the current value's text with the new text,
                                     ' e.g. "Acme" and " Ltd" give "Acme Ltd".
-                                    ThisILabel.SetValue(entity, ThisILabel.GetValue(entity).ToString() & tvalue)
+                                    ThisILabel.SetValue(entity, Convert.ToString(ThisILabel.GetValue(entity)) & tvalue)
                                 Else
                                     ' This is true for Date, DateTime and Time fields. Their text
                                     ' must parse as a date. If it does not, the field is left
