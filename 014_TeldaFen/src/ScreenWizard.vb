@@ -106,17 +106,15 @@ Public Class ScreenWizard
 
                 End If
 
-                ' Only new screens are checked for duplicate names, ignoring case. An edited
-                ' screen may keep its own name.
-                If Me.Screen Is Nothing Then
-                    For Each Screen As Layout.Screen In Me.MetadataManager.LayoutManager.GetScreens
-                        If txtScreenName.Text.ToLower = Screen.Name.ToLower Then
-                            Cancel = True
-                            MsgBox("Screen name already exists")
-                            Exit For
-                        End If
-                    Next
-                End If
+                ' Screen names are checked for duplicates, ignoring case. An edited screen may keep
+                ' its own name.
+                For Each Screen As Layout.Screen In Me.MetadataManager.LayoutManager.GetScreens
+                    If Screen IsNot Me.Screen AndAlso txtScreenName.Text.ToLower = Screen.Name.ToLower Then
+                        Cancel = True
+                        MsgBox("Screen name already exists")
+                        Exit For
+                    End If
+                Next
 
             Case "TabType"
 
