@@ -333,7 +333,7 @@ Namespace Scripting
                 Try
                     Log.WriteToLog("Compiling", Log.DiagnosticLevel.InfoLog)
                     Results = ScriptingHelper.CompileScript(ScriptsCode, "", ScriptingHelper.Languages.VB)
-                    If Results.Errors.Count = 0 Then
+                    If Not Results.Errors.HasErrors Then
                         ' _Assembly is replaced only on an error-free build. After a build with
                         ' errors, or an exception, the previous assembly stays in use. Results is
                         ' returned either way so callers can read Errors; it is Nothing if
