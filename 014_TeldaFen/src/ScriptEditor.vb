@@ -157,7 +157,7 @@ Public Class ScriptEditor
         If Not (System.Windows.Forms.Control.ModifierKeys = Keys.Control) Then
             Dim r As CompilerResults = MetadataManager.ScriptManager.CompileScripts
 
-            If r.Errors.Count > 0 Then
+            If r.Errors.HasErrors Then
                 'Populate the Listview
                 Me.ListView1.Items.Clear()
 
