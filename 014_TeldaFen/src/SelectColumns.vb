@@ -66,8 +66,8 @@ Public Class SelectColumns
 
     Public Property SelectedFields() As List(Of GridColumn)
         Get
-            ' OriginalList is assigned only by the setter, so SelectedFields must be set before it
-            ' is read.
+            ' OriginalList is assigned only by the setter; before that, every listed field becomes a
+            ' new column.
             Dim ChosenFields As New List(Of GridColumn)
             For Each i As ListViewItem In lstSelectedFields.Items
 
@@ -76,7 +76,7 @@ Public Class SelectColumns
                 ' Matching is by reference, so a field that is the same object as an original
                 ' column's field keeps that column and its settings; any other field becomes a new
                 ' column of width 100 with no sort.
-                For Each c As GridColumn In OriginalList
+                For Each c As GridColumn In If(OriginalList, New List(Of GridColumn))
                     If f Is c.Field Then
                         ChosenFields.Add(c)
                         IsOriginal = True
