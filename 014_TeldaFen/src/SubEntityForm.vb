@@ -565,6 +565,7 @@ Public Class SubEntityForm
 
         Dim ctrlItem As ControlItem = e.Control
         Dim pos As TableLayoutPosition = ctrlItem.LayoutPosition
+        If pos Is Nothing OrElse ctrlItem.FieldControl Is Nothing Then Return
 
         RemoveHandler pos.RowSpanChanged, AddressOf ControlItem_RowSpanChanged
         RemoveHandler pos.ColumnSpanChanged, AddressOf ControlItem_ColumnSpanChanged
@@ -945,6 +946,8 @@ Public Class SubEntityForm
                             SubEntity.Update()
                         Catch ex As Exception
                             Log.WriteToLog("There was an error saving the record.", ex, Log.DiagnosticLevel.ErrorLog)
+                            blnHasErrors = True
+                            Me.DialogResult = System.Windows.Forms.DialogResult.None
                         End Try
 
                     Else
