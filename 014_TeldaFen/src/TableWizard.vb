@@ -114,6 +114,7 @@ Public Class TableWizard
 
     Dim ShowInLookupMenu As Boolean
     Dim ShowInViewMenu As Boolean
+    Dim SaveFailed As Boolean
 
     Dim CreateRelationship As Boolean
     Dim OneToMany As Boolean
@@ -203,6 +204,10 @@ Public Class TableWizard
 
             Case "Finish"
                 CreateTable()
+                If SaveFailed Then
+                    Cancel = True
+                    Exit Sub
+                End If
                 Me.DialogResult = Windows.Forms.DialogResult.OK
                 ' Setting Cancel keeps btnNext_Click from moving to NextTab, which is Nothing on
                 ' this page, after the form has closed.
@@ -259,6 +264,7 @@ Public Class TableWizard
         ' Every exit path resets the updating form, through the first Catch or through the
         ' Finally.
         Globals.ShowUpdatingForm = True
+        SaveFailed = False
         txtTableName.Text = Trim(txtTableName.Text)
 
         If CustomTable Is Nothing Then
@@ -270,6 +276,7 @@ Public Class TableWizard
             Catch ex As Exception
                 Globals.ShowUpdatingForm = False
                 Log.WriteToLog("There was an unexpected error creating the table.  Table not created.", ex, Log.DiagnosticLevel.ErrorLog)
+                SaveFailed = True
                 Return
             End Try
         End If
@@ -309,6 +316,7 @@ Public Class TableWizard
         Catch ex As Exception
             ' Settings assigned before the failure remain on the table.
             Log.WriteToLog("There was an unexpected error creating the table.  Your table was created successfully, but not all settings were applied.", ex, Log.DiagnosticLevel.ErrorLog)
+            SaveFailed = True
         Finally
             Globals.ShowUpdatingForm = False
         End Try
