@@ -499,7 +499,12 @@ Public Class UIHelper
     ''' <param name="CSE">The record to open</param>
     Public Sub OpenRecord(ByVal CustomTable As CustomTable, ByVal CSE As CustomSubEntity)
         ' The record is fetched again by its ID, and the first entry of the result is opened.
-        OpenRecord(CustomTable, CustomTable.Manager.GetCustomEntitiesByID(Nothing, CSE.ID), 0)
+        Dim SEL As CustomEntityList(Of CustomSubEntity) = CustomTable.Manager.GetCustomEntitiesByID(Nothing, CSE.ID)
+        If SEL.Count = 0 Then
+            MsgBox("The selected record could not be found.  It may have been deleted", MsgBoxStyle.Information, "Could not find record")
+            Exit Sub
+        End If
+        OpenRecord(CustomTable, SEL, 0)
     End Sub
 
 
