@@ -139,7 +139,7 @@ Public Class UltraScreen
             If PreviousIndex >= 0 Then
                 ' Saves the record being left before another is shown, so paging does not drop
                 ' edits. Setting the same index again saves that record and then reloads it.
-                If CSE(PreviousIndex).HasChanges Then CSE(PreviousIndex).Update()
+                If CSE(PreviousIndex) IsNot Nothing AndAlso CSE(PreviousIndex).HasChanges Then CSE(PreviousIndex).Update()
             End If
 
 
