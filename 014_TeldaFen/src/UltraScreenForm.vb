@@ -16,7 +16,7 @@ Public Class UltraScreenForm
 
     ''' <summary>
     ''' Screen must not be Nothing, because its Name is read for the title. SubEntityList and Index
-    ''' are only stored here; SetSubEntityList and SetIndex also pass them to the control.
+    ''' are passed to the control after the layout is loaded, as SetSubEntityList and SetIndex do.
     ''' </summary>
     Sub New(ByVal MDM As MetaDataManager, ByVal Screen As TeldaFen.Layout.Screen, ByVal CustomTable As CustomTable, _
                             ByVal SubEntityList As Act.Framework.CustomEntities.CustomEntityList(Of Act.Framework.CustomEntities.CustomSubEntity), ByVal Index As Integer)
@@ -41,6 +41,8 @@ Public Class UltraScreenForm
         If Not IsDeserialized AndAlso Not UltraScreen1.Screen Is Nothing AndAlso Not UltraScreen1.Screen.UltraScreenXML Is Nothing Then
             Me.Deserialize(UltraScreen1.Screen.UltraScreenXML)
         End If
+        UltraScreen1.SubEntityList = SubEntityList
+        UltraScreen1.Index = Index
 
     End Sub
 
