@@ -39,11 +39,14 @@ Public Class WelcomeWindow
 
     Private Sub lnkTemplate_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkTemplate.LinkClicked
         ' The database stays locked for design while the template import runs, and is unlocked
-        ' only once ImportSchema returns.
+        ' once ImportSchema returns or throws.
         MetadataManager.ActFwk.Database.LockDatabase(Act.Framework.DatabaseLockReason.Design)
-        Dim uiHelper As New UIHelper(MetadataManager)
-        uiHelper.ImportSchema()
-        MetadataManager.ActFwk.Database.UnlockDatabase()
+        Try
+            Dim uiHelper As New UIHelper(MetadataManager)
+            uiHelper.ImportSchema()
+        Finally
+            MetadataManager.ActFwk.Database.UnlockDatabase()
+        End Try
     End Sub
 
     Private Sub chkDoNotShow_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDoNotShow.CheckedChanged
