@@ -863,6 +863,27 @@ Public Class DesignerJobTests
             Assert.Contains("Inherits ACTScriptBaseClass", source)
         End Using
     End Sub
+
+    ''' <summary>A script added on the open scripts panel is listed in its grid at once.</summary>
+    <Fact>
+    Public Sub ManageScripts_AddedScriptShowsInTheOpenPanelsGrid()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            s.OnDialog = Sub(d)
+                             If d.GetType() Is GetType(Form) Then d.Controls.OfType(Of TextBox)().First().Text = "Greeter"
+                             If TypeOf d Is ScriptEditor Then Part(Of Button)(d, "btnCancel").PerformClick()
+                         End Sub
+            Using f As New Form, panel As New ManageScripts(m)
+                f.Controls.Add(panel)
+                f.Show()
+                Application.DoEvents()
+                Dim link = Part(Of LinkLabel)(panel, "lnkAddGlobalScript")
+                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+                Dim grid = Part(Of Infragistics.Win.UltraWinGrid.UltraGrid)(panel, "grdScripts")
+                Assert.Equal("Greeter", CType(Assert.Single(grid.Rows).ListObject, Scripting.Script).Name)
+            End Using
+        End Using
+    End Sub
     <Fact>
     Public Sub WordTemplate_IsCreatedAndEditedWithItsMergeFields()
         Using s As New DesignerSetup
