@@ -54,6 +54,28 @@ Public Class DesignerRuleTests
         End Using
     End Sub
 
+    ''' <summary>A save of one table's metadata, as the schema export makes it, with a calculation whose relationship was deleted.</summary>
+    <Fact>
+    Public Sub Metadata_SavedForOneTable_WithACalculationWhoseRelationshipIsGone_IsWritten()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim customers As CustomTable = m.CTM.CreateNewTable("Customers", "Customers", ParentEntity.Contact)
+            Dim total As FieldDescriptor = customers.AddField("Total", "Total", "Total", FieldDataType.Decimal, False)
+            m.ActFwk.Fields.Save(total)
+            customers.AddFieldToList(total)
+            Dim orders As CustomTable = DesignerJobTests.CreateOrders(m)
+            Dim rel As Relationship = m.CreateNewRelationship("Customer - Orders", MetaDataManager.EntityTypes.CustomEntity, "Customers", "Orders", "CustomerID", "Total", "")
+            m.AddCalculation(New Calculation(m, "Total = Sum of Amount", rel, customers.GetField("Total"), orders.GetField("Amount"), Calculation.Operations.Sum))
+            m.DeleteRelationship(rel)
+            m.Save(m.MetadataFile, "relationship deleted")
+
+            Dim again As MetaDataManager = Reload(s)
+            again.Save(again.MetadataFile, "orders only", True, True, True, New ArrayList From {"Orders"}, New ArrayList, New ArrayList, New ArrayList)
+            Assert.Empty(s.Dialogs)
+            Assert.Contains("orders only", System.IO.File.ReadAllText(again.MetadataFile))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Calculation_SumsTheChildRecordsIntoTheParent()
         Using s As New DesignerSetup
