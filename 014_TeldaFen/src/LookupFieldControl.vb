@@ -206,7 +206,7 @@ Public Class LookupFieldControl
             ' on the entity. With no field or entity, the getter returns "".
             If Me.Field IsNot Nothing AndAlso Not CustomEntity Is Nothing Then
                 Me.Field.ClearCachedData()
-                Return Me.Field.GetValue(CustomEntity).ToString
+                Return Convert.ToString(Me.Field.GetValue(CustomEntity))
             Else
                 Return ""
             End If
