@@ -33,7 +33,7 @@ namespace AlnoTro.MAUI7
 				var addButton = new Button
 				{
 					Text = "Add",
-				}.Bind(Button.CommandProperty, nameof(CreateTableVM.AddCommand))
+				}.Bind(Button.CommandProperty, nameof(CreateTableVM.AddCommand), source: vm)
 				 .Bind(Button.CommandParameterProperty, source: pickerSelectTable, path: nameof(Picker.SelectedItem))
 				 .Bind(IsEnabledProperty, source: pickerSelectTable, path: nameof(Picker.SelectedItem), converter: FuncConverter.Create<object>(value => value != null));
 				// Remove takes the list's selected entry as its parameter, so it is enabled only
@@ -42,7 +42,7 @@ namespace AlnoTro.MAUI7
 				{
 					Text = "Remove",
 					TextColor = Colors.Red
-				}.Bind(Button.CommandProperty, nameof(CreateTableVM.RemoveCommand))
+				}.Bind(Button.CommandProperty, nameof(CreateTableVM.RemoveCommand), source: vm)
 				 .Bind(Button.CommandParameterProperty, path: nameof(ListView.SelectedItem), source: listview)
 				 .Bind(IsEnabledProperty, path: nameof(ListView.SelectedItem), source: listview, converter: FuncConverter.Create<object>(value => value != null));
 				// The list spans all three columns, and the picker and both buttons sit in the
