@@ -108,6 +108,11 @@ namespace Norreren.NET8.MAUI.Models
 
                 if (response.IsSuccessStatusCode)
                 {
+                    responseObject ??= new()
+                    {
+                        IsSuccess = true,
+                        Message = response.ReasonPhrase
+                    };
                     // With T left as object and the flag false, ResponseContent keeps whatever the
                     // envelope itself carried.
                     if (returnContentWhenFalse || typeof(T) != typeof(object)) // Check if T is not the default object type
