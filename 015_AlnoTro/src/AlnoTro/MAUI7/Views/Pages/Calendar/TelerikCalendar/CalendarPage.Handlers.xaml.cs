@@ -147,7 +147,7 @@ public partial class CalendarPage : ContentPage, INavigationListener
                         label.TextColor = (Color)Application.Current.Resources["Gray300"];
                         label.SetBinding(Label.TextDecorationsProperty, new Binding(nameof(ResourceEntryNode.Occurrence), source: new RelativeBindingSource(RelativeBindingSourceMode.FindAncestorBindingContext, typeof(AppointmentNode))));
 
-                        label.LineHeight = 10;
+                        label.LineHeight = 1;
                         // Middle truncation keeps both the start and the end of a long subject
                         // visible within the small 10-point line.
                         label.LineBreakMode = LineBreakMode.MiddleTruncation;
