@@ -37,6 +37,16 @@ public class RuleTests
     }
 
     [Fact]
+    public void ACriterionOnAWholeNumberBecomesAFilter()
+    {
+        var criteria = new Criteria { LogicalOperator = OperatorEnum.GreaterThan, PropertyName = nameof(Opportunity.status), ColumnName = "Status" };
+
+        var filter = criteria.ToFilter(new Opportunity { status = 2 });
+
+        Assert.True(filter, filter.ErrorMessage);
+    }
+
+    [Fact]
     public async Task AMatchWithAFailingCriterionSendsNoSearch()
     {
         var before = TestApp.Act.Requests.Count;
