@@ -62,4 +62,27 @@ public class MergeAdminTests
         Assert.Contains(">Export Me<", sheet);
         Assert.Equal(2, sheet.Split("<row ").Length - 1);
     }
+
+    [Fact]
+    public async Task ExportingAgainReplacesALargerEarlierWorkbook()
+    {
+        var contacts = TestApp.Get<Contacts>();
+        await contacts.Insert(new Contact { id = "x2", fullName = "Export Again", company = "Initech" });
+        var folder = Directory.CreateTempSubdirectory().FullName;
+        FolderPicker.PickedFolder = folder;
+        IItemFiltersRequest<Contact> Request() => new ItemFiltersRequest<Contact>(perPage: 1000)
+            .WithDownstreamFilter(new PropertySearchFilter<Contact>(typeof(Contact).GetProperty(nameof(Contact.company)), "company", "Initech", Telerik.Maui.Data.TextOperator.IsEqualTo));
+        Assert.True(await new ContactsExporter(Request()).Export());
+        var file = Assert.Single(Directory.GetFiles(folder));
+        var length = new FileInfo(file).Length;
+        File.AppendAllText(file, new string('x', 100_000));
+
+        var export = await new ContactsExporter(Request()).Export();
+
+        Assert.True(export, export.ErrorMessage);
+        Assert.Equal(length, new FileInfo(file).Length);
+        using var zip = ZipFile.OpenRead(file);
+        using var reader = new StreamReader(zip.GetEntry("xl/worksheets/sheet1.xml")!.Open());
+        Assert.Contains(">Export Again<", reader.ReadToEnd());
+    }
 }
