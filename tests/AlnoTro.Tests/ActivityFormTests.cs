@@ -37,6 +37,18 @@ public class ActivityFormTests
     }
 
     [Fact]
+    public async Task TheAlarmOptionStaysOnTheFormOfAnActivityWithoutAnAlarm()
+    {
+        var activity = await TestApp.Get<CreatableActivities>().GetCreatorItem();
+        var form = await Form(activity);
+
+        await form.StartListening();
+
+        var alarm = (await form.Fields()).Single(f => f.Key == nameof(ActivityBase.isAlarmed));
+        Assert.True(alarm.IsVisible);
+    }
+
+    [Fact]
     public async Task AnActivitySavedFromItsFormIsSentToAct()
     {
         var api = new FakeActApi();
