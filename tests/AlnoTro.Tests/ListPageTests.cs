@@ -82,5 +82,31 @@ public class ListPageTests
         Assert.Equal("Zelda Quist", Assert.Single(shown.ItemsSource.Cast<ContactShort>()).Name);
     }
 
+    /// <summary>A list whose first load fails, as when its store cannot be read for a moment.</summary>
+    private sealed class DealsFailingOnce(Opportunities master) : OpportunitiesTilePageViewModel(master)
+    {
+        private bool failed;
+
+        protected override async Task DelayRefresh()
+        {
+            await base.DelayRefresh();
+            if (failed) return;
+            failed = true;
+            throw new IOException("The store is busy.");
+        }
+    }
+
+    [Fact]
+    public async Task AListWhoseLoadFailedLoadsOnTheNextRefresh()
+    {
+        var page = new DealsFailingOnce(await Deals(3));
+        await Assert.ThrowsAsync<IOException>(() => page.OnAppearing());
+
+        await page.Refresh();
+
+        Assert.Equal(3, page.ItemsSource.Count);
+        Assert.False(page.IsLoading);
+    }
+
     private static Task Next(OpportunitiesTilePageViewModel page) => ((IAsyncRelayCommand)page.NextPageCommand).ExecuteAsync(null);
 }
