@@ -108,5 +108,22 @@ public class ListPageTests
         Assert.False(page.IsLoading);
     }
 
+    [Fact]
+    public async Task AfterManyRecordsAreRemovedThePagerMovesToTheLastPage()
+    {
+        var deals = await Deals(1001);
+        var page = new OpportunitiesTilePageViewModel(deals);
+        await page.OnAppearing();
+        await Next(page);
+        await Next(page);
+        foreach (var deal in (await deals.All()).Data.Take(600)) await deals.Delete(deal);
+        await page.Refresh();
+
+        await page.CorrectPagerAsync();
+
+        Assert.Equal(0, page.CurrentPage);
+        Assert.Equal(401, page.ItemsSource.Count);
+    }
+
     private static Task Next(OpportunitiesTilePageViewModel page) => ((IAsyncRelayCommand)page.NextPageCommand).ExecuteAsync(null);
 }
