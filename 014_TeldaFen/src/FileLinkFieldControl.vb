@@ -114,7 +114,7 @@ Public Class FileLinkFieldControl
     Public Property Value() As Object
         Get
             If Not Me.Field Is Nothing AndAlso Not Me.CustomEntity Is Nothing Then
-                Return Field.GetValue(CustomEntity).ToString
+                Return Convert.ToString(Field.GetValue(CustomEntity))
             Else
                 Return ""
             End If
