@@ -133,7 +133,7 @@ namespace TeldaFen.Grid
             {
                 if ((Field != null) && (CustomEntity != null))
                 {
-                    return Field.GetValue(CustomEntity).ToString();
+                    return Convert.ToString(Field.GetValue(CustomEntity));
                 }
                 else
                 {
