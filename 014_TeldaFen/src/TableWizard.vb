@@ -114,7 +114,6 @@ Public Class TableWizard
 
     Dim ShowInLookupMenu As Boolean
     Dim ShowInViewMenu As Boolean
-    Dim SaveFailed As Boolean
 
     Dim CreateRelationship As Boolean
     Dim OneToMany As Boolean
@@ -203,8 +202,7 @@ Public Class TableWizard
                 ShowInViewMenu = chkViewMenuYes.Checked
 
             Case "Finish"
-                CreateTable()
-                If SaveFailed Then
+                If Not CreateTable() Then
                     Cancel = True
                     Exit Sub
                 End If
@@ -259,12 +257,14 @@ Public Class TableWizard
         End If
     End Sub
 
-    Private Sub CreateTable()
+    ''' <summary>
+    ''' Returns False when the table or its settings could not be saved, so the wizard stays open.
+    ''' </summary>
+    Private Function CreateTable() As Boolean
 
         ' Every exit path resets the updating form, through the first Catch or through the
         ' Finally.
         Globals.ShowUpdatingForm = True
-        SaveFailed = False
         txtTableName.Text = Trim(txtTableName.Text)
 
         If CustomTable Is Nothing Then
@@ -276,8 +276,7 @@ Public Class TableWizard
             Catch ex As Exception
                 Globals.ShowUpdatingForm = False
                 Log.WriteToLog("There was an unexpected error creating the table.  Table not created.", ex, Log.DiagnosticLevel.ErrorLog)
-                SaveFailed = True
-                Return
+                Return False
             End Try
         End If
 
@@ -316,11 +315,12 @@ Public Class TableWizard
         Catch ex As Exception
             ' Settings assigned before the failure remain on the table.
             Log.WriteToLog("There was an unexpected error creating the table.  Your table was created successfully, but not all settings were applied.", ex, Log.DiagnosticLevel.ErrorLog)
-            SaveFailed = True
+            Return False
         Finally
             Globals.ShowUpdatingForm = False
         End Try
-    End Sub
+        Return True
+    End Function
 
 
     Private Sub CreateLookupMenu()

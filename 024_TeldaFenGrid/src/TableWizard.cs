@@ -32,7 +32,6 @@ namespace TeldaFen.Grid
         private bool showOpportunityTab;
         private bool showInLookupMenu;
         private bool showListView;
-        private bool saveFailed;
 
         public string InitialTab;
 
@@ -240,8 +239,7 @@ namespace TeldaFen.Grid
             }
             else if (key == FinishTabKey)
             {
-                SaveTable();
-                if (saveFailed)
+                if (!SaveTable())
                 {
                     MessageBox.Show("The custom table could not be saved.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Error);
                     cancel = true;
@@ -306,11 +304,10 @@ namespace TeldaFen.Grid
             this.Close();
         }
 
-        private void SaveTable()
+        private bool SaveTable()
         {
             // The updating flag stays set for the whole save and is cleared on every exit path.
             Globals.ShowUpdatingForm = true;
-            saveFailed = false;
             txtName.Text = txtName.Text.Trim();
 
             if (this.CustomTable == null)
@@ -333,8 +330,7 @@ namespace TeldaFen.Grid
                     // to be cleared here as well.
                     Globals.ShowUpdatingForm = false;
                     Log.WriteToLog("Error creating the custom table", ex, Log.DiagnosticLevel.ErrorLog);
-                    saveFailed = true;
-                    return;
+                    return false;
                 }
             }
 
@@ -367,13 +363,12 @@ namespace TeldaFen.Grid
                         new UIHelper(MetadataManager).RemoveMenuItem(ListMenuItemPrefix + this.CustomTable.Name);
                 }
 
-                return;
+                return true;
             }
             catch (System.Exception ex) 
             {
                 Log.WriteToLog("Error saving the custom table settings", ex, Log.DiagnosticLevel.ErrorLog);
-                saveFailed = true;
-                return;
+                return false;
             }
             finally 
             {
