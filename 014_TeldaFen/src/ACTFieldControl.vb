@@ -289,15 +289,7 @@ Public Class ACTFieldControl
                 ' Pictures never gain a text control. Any other control without a label is given a
                 ' new static text control carrying this text.
                 If Not ControlItem Is Nothing AndAlso ControlItem.IsPicture Then Exit Property
-                If Not FieldControl Is Nothing Then
-                    FieldControl.CleanUp()
-                    RemoveHandler FieldControl.Clicked, AddressOf Me.FieldControl_Clicked
-                    RemoveHandler FieldControl.MouseMoved, AddressOf Me.FieldControl_MouseMoved
-                    RemoveHandler FieldControl.Resized, AddressOf Me.FieldControl_Resized
-                    RemoveHandler FieldControl.ExitField, AddressOf Me.FieldControl_ExitField
-                    Me.Controls.Remove(FieldControl)
-                    FieldControl.Dispose()
-                End If
+                ReleaseFieldControl()
                 _FieldControl = New StaticTextFieldControl(value, ControlItem)
                 FieldControl.Dock = System.Windows.Forms.DockStyle.Fill
                 FieldControl.BorderStyle = System.Windows.Forms.BorderStyle.None
@@ -389,20 +381,25 @@ Public Class ACTFieldControl
     ''' exists.
     ''' </summary>
     Public Sub CleanUp()
-        If Not FieldControl Is Nothing Then
-            FieldControl.CleanUp()
-            RemoveHandler FieldControl.Clicked, AddressOf Me.FieldControl_Clicked
-            RemoveHandler FieldControl.MouseMoved, AddressOf Me.FieldControl_MouseMoved
-            RemoveHandler FieldControl.Resized, AddressOf Me.FieldControl_Resized
-            RemoveHandler FieldControl.ExitField, AddressOf Me.FieldControl_ExitField
-            FieldControl.Dispose()
-        End If
+        ReleaseFieldControl()
         _FieldControl = Nothing
         _Field = Nothing
         _Relationship = Nothing
         _Entity = Nothing
         _EntityList = Nothing
         _ControlItem = Nothing
+    End Sub
+
+    Private Sub ReleaseFieldControl()
+        If Not FieldControl Is Nothing Then
+            FieldControl.CleanUp()
+            RemoveHandler FieldControl.Clicked, AddressOf Me.FieldControl_Clicked
+            RemoveHandler FieldControl.MouseMoved, AddressOf Me.FieldControl_MouseMoved
+            RemoveHandler FieldControl.Resized, AddressOf Me.FieldControl_Resized
+            RemoveHandler FieldControl.ExitField, AddressOf Me.FieldControl_ExitField
+            Me.Controls.Remove(FieldControl)
+            FieldControl.Dispose()
+        End If
     End Sub
 
     Public Sub PerformValidation()

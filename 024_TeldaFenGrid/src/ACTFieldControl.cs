@@ -440,16 +440,7 @@ namespace TeldaFen.Grid
                 {
                     return;
                 }
-                if (_fieldControl != null)
-                {
-                    _fieldControl.CleanUp();
-                    _fieldControl.Clicked -= FieldControl_Clicked;
-                    _fieldControl.MouseMoved -= FieldControl_MouseMove;
-                    _fieldControl.Resized -= FieldControl_Resized;
-                    _fieldControl.ExitField -= FieldControl_ExitField;
-                    base.Controls.Remove(_fieldControl);
-                    _fieldControl.Dispose();
-                }
+                ReleaseFieldControl();
                 _fieldControl = new StaticTextFieldControl(value, ControlItem);
                 _fieldControl.BorderStyle = BorderStyle.None;
                 _fieldControl.Dock = DockStyle.Fill;
@@ -551,6 +542,19 @@ namespace TeldaFen.Grid
 
         public void CleanUp()
         {
+            ReleaseFieldControl();
+            // Every reference is cleared, so afterwards the getters return their defaults and
+            // Field returns null.
+            _fieldControl = null;
+            _field = null;
+            _relationship = null;
+            _entity = null;
+            _entitylist = null;
+            _controlItem = null;
+        }
+
+        private void ReleaseFieldControl()
+        {
             if (FieldControl != null)
             {
                 FieldControl.CleanUp();
@@ -560,16 +564,9 @@ namespace TeldaFen.Grid
                 _fieldControl.MouseMoved -= FieldControl_MouseMove;
                 _fieldControl.Resized -= FieldControl_Resized;
                 _fieldControl.ExitField -= FieldControl_ExitField;
+                base.Controls.Remove(_fieldControl);
                 _fieldControl.Dispose();
             }
-            // Every reference is cleared, so afterwards the getters return their defaults and
-            // Field returns null.
-            _fieldControl = null;
-            _field = null;
-            _relationship = null;
-            _entity = null;
-            _entitylist = null;
-            _controlItem = null;
         }
 
         public void PerformValidation()
