@@ -11,16 +11,7 @@ Public Class Registry
 
     regkey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey( _
              AppInfo.RegPath, True)
-    If regkey Is Nothing Then
-      ' OpenSubKey returns Nothing for a missing key, so the path is rebuilt level by level
-      ' below Software.
-      Dim parentKey As Object = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True)
-      regkey = parentKey.CreateSubKey(AppInfo.RegPathCompany)
-      parentKey.Close()
-      parentKey = regkey
-      regkey = parentKey.CreateSubKey(AppInfo.RegPathProduct)
-      parentKey.Close()
-    End If
+    If regkey Is Nothing Then regkey = CreateAppKey(Microsoft.Win32.Registry.CurrentUser)
     Try
       ' A missing value makes GetValue return Nothing and ToString throw, and the Catch then
       ' returns defValue.
@@ -34,6 +25,18 @@ Public Class Registry
   End Function
 
   ''' <summary>
+  ''' OpenSubKey returns Nothing for a missing key, so the path is rebuilt level by level below
+  ''' Software, each parent key closed once its child is made.
+  ''' </summary>
+  Private Shared Function CreateAppKey(ByVal root As Microsoft.Win32.RegistryKey) As Microsoft.Win32.RegistryKey
+    Dim softwareKey As Microsoft.Win32.RegistryKey = root.OpenSubKey("Software", True)
+    Dim companyKey As Microsoft.Win32.RegistryKey = softwareKey.CreateSubKey(AppInfo.RegPathCompany)
+    softwareKey.Close()
+    CreateAppKey = companyKey.CreateSubKey(AppInfo.RegPathProduct)
+    companyKey.Close()
+  End Function
+
+  ''' <summary>
   ''' Same lookup under HKEY_LOCAL_MACHINE, but every read failure, including a missing value, is
   ''' also shown in a message box.
   ''' </summary>
@@ -43,14 +46,7 @@ Public Class Registry
 
     regkey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(AppInfo.RegPath, False)
     Try
-    If regkey Is Nothing Then
-      Dim parentKey As Object = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software", True)
-      regkey = parentKey.CreateSubKey(AppInfo.RegPathCompany)
-      parentKey.Close()
-      parentKey = regkey
-      regkey = parentKey.CreateSubKey(AppInfo.RegPathProduct)
-      parentKey.Close()
-    End If
+      If regkey Is Nothing Then regkey = CreateAppKey(Microsoft.Win32.Registry.LocalMachine)
       returnValue = regkey.GetValue(defString).ToString    ' get the Value from the registry
     Catch ex As Exception
       MessageBox.Show(ex.Message, AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
