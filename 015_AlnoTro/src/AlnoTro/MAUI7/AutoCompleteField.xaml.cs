@@ -183,15 +183,7 @@ public partial class AutoCompleteField : ContentView
         set { 
             SetValue(HasCommentProperty, value);
             OnPropertyChanged(nameof(HasComment));
-            
-            // Named elements are null until InitializeComponent has run, so each one is checked
-            // before use.
-            if (ahasComment != null)
-                ahasComment.Glyph = Controls.FontAwesomeHelpers.GetIcon(value ? MaterialDesignHelpers.Info_Circle : MaterialDesignHelpers.Add);
-           
-            // Need this for refreshing parent control from VisualState trigger in xaml
-            if (ahasComment2 != null)
-                ahasComment2.Glyph = Controls.FontAwesomeHelpers.GetIcon(value ? MaterialDesignHelpers.Info_Circle : MaterialDesignHelpers.Add);
+            SetCommentGlyphs(value);
         }
     }
     public static readonly BindableProperty HasCommentProperty = BindableProperty.Create(nameof(HasComment),
@@ -199,13 +191,18 @@ public partial class AutoCompleteField : ContentView
                                                                                 typeof(AutoCompleteField), false,
                                                                                 propertyChanged: OnHasCommentChanged);
     private static void OnHasCommentChanged(BindableObject bindable, object oldValue, object newValue)
+        => ((AutoCompleteField)bindable).SetCommentGlyphs((bool)newValue);
+
+    private void SetCommentGlyphs(bool value)
     {
-        var control = (AutoCompleteField)bindable;
-        bool value = (bool)newValue;
-        if (control.ahasComment != null)
-            control.ahasComment.Glyph = Controls.FontAwesomeHelpers.GetIcon(value ? MaterialDesignHelpers.Info_Circle : MaterialDesignHelpers.Add);
-        if (control.ahasComment2 != null)
-            control.ahasComment2.Glyph = Controls.FontAwesomeHelpers.GetIcon(value ? MaterialDesignHelpers.Info_Circle : MaterialDesignHelpers.Add);
+        // Named elements are null until InitializeComponent has run, so each one is checked
+        // before use.
+        if (ahasComment != null)
+            ahasComment.Glyph = Controls.FontAwesomeHelpers.GetIcon(value ? MaterialDesignHelpers.Info_Circle : MaterialDesignHelpers.Add);
+
+        // Need this for refreshing parent control from VisualState trigger in xaml
+        if (ahasComment2 != null)
+            ahasComment2.Glyph = Controls.FontAwesomeHelpers.GetIcon(value ? MaterialDesignHelpers.Info_Circle : MaterialDesignHelpers.Add);
     }
     /// <summary>
     /// Indicates there is a relationship between the controls
