@@ -1,5 +1,3 @@
-using System;
-using System.Globalization;
 using Microsoft.Maui.Controls;
 using Telerik.Maui.Controls;
 
@@ -37,19 +35,10 @@ namespace AlnoTro.MAUI7
                     new Binding(nameof(SelectMultiplePicklistField.SelectedItems)));
                 comboBox.SetBinding(VisualElement.IsEnabledProperty,
                     new Binding(nameof(SelectMultiplePicklistField.IsReadOnly),
-                        converter: new InvertedReadOnlyConverter()));
+                        converter: new CommunityToolkit.Maui.Converters.InvertedBoolConverter()));
 
                 view.SetValue(ContentView.ContentProperty, comboBox);
                 return view;
-            }
-
-            private sealed class InvertedReadOnlyConverter : IValueConverter
-            {
-                public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
-                    => !(value is bool b && b);
-
-                public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
-                    => !(value is bool b && b);
             }
         }
     }
