@@ -29,6 +29,16 @@ Public Class DesignerJobTests
         Return t
     End Function
 
+    ''' <summary>Creates the table Customers on contacts with a field Total, and Orders, related by the orders' CustomerID.</summary>
+    Friend Shared Function CreateCustomerOrders(ByVal m As MetaDataManager) As Relationship
+        Dim customers As CustomTable = m.CTM.CreateNewTable("Customers", "Customers", ParentEntity.Contact)
+        Dim total As FieldDescriptor = customers.AddField("Total", "Total", "Total", FieldDataType.Decimal, False)
+        m.ActFwk.Fields.Save(total)
+        customers.AddFieldToList(total)
+        CreateOrders(m)
+        Return m.CreateNewRelationship("Customer - Orders", MetaDataManager.EntityTypes.CustomEntity, "Customers", "Orders", "CustomerID", "Total", "")
+    End Function
+
     <Fact>
     Public Sub DefineCustomTables_CreatesTableFieldAndRelationship()
         Using s As New DesignerSetup
@@ -544,18 +554,7 @@ Public Class DesignerJobTests
                 order.Update()
             Next
 
-            Using f As New Lookup(m)
-                f.CustomTable = orders
-                f.Show()
-                Application.DoEvents()
-                Dim field = Part(Of ComboBox)(f, "cboField")
-                field.SelectedItem = field.Items.Cast(Of Object).First(Function(i) i.ToString() = "Amount")
-                Part(Of RadioButton)(f, "optGreaterThan").Checked = True
-                Part(Of TextBox)(f, "txtGreaterThan").Text = "10"
-                Part(Of RadioButton)(f, "optReplace").Checked = True
-                Part(Of RadioButton)(f, "optContacts").Checked = True
-                Part(Of Button)(f, "btnOK").PerformClick()
-            End Using
+            LookUpOrdersOver10(m, orders, "optContacts")
             Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
             Dim found = s.App.ApplicationState.CurrentContactList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.FullName).ToArray()
             Assert.Equal({"Anna Berg"}, found)
@@ -576,21 +575,26 @@ Public Class DesignerJobTests
                 order.Update()
             Next
 
-            Using f As New Lookup(m)
-                f.CustomTable = orders
-                f.Show()
-                Application.DoEvents()
-                Dim field = Part(Of ComboBox)(f, "cboField")
-                field.SelectedItem = field.Items.Cast(Of Object).First(Function(i) i.ToString() = "Amount")
-                Part(Of RadioButton)(f, "optGreaterThan").Checked = True
-                Part(Of TextBox)(f, "txtGreaterThan").Text = "10"
-                Part(Of RadioButton)(f, "optReplace").Checked = True
-                Part(Of RadioButton)(f, "optGroups").Checked = True
-                Part(Of Button)(f, "btnOK").PerformClick()
-            End Using
+            LookUpOrdersOver10(m, orders, "optGroups")
             Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
             Dim found = s.App.ApplicationState.CurrentGroupList.Cast(Of Act.Framework.Groups.Group).Select(Function(g) g.ID).ToArray()
             Assert.Equal({groups(0).ID}, found)
+        End Using
+    End Sub
+
+    ''' <summary>A lookup of the orders whose Amount is greater than 10, replacing the list that the option <paramref name="Target"/> names.</summary>
+    Private Shared Sub LookUpOrdersOver10(ByVal m As MetaDataManager, ByVal orders As CustomTable, ByVal Target As String)
+        Using f As New Lookup(m)
+            f.CustomTable = orders
+            f.Show()
+            Application.DoEvents()
+            Dim field = Part(Of ComboBox)(f, "cboField")
+            field.SelectedItem = field.Items.Cast(Of Object).First(Function(i) i.ToString() = "Amount")
+            Part(Of RadioButton)(f, "optGreaterThan").Checked = True
+            Part(Of TextBox)(f, "txtGreaterThan").Text = "10"
+            Part(Of RadioButton)(f, "optReplace").Checked = True
+            Part(Of RadioButton)(f, Target).Checked = True
+            Part(Of Button)(f, "btnOK").PerformClick()
         End Using
     End Sub
 
@@ -649,12 +653,8 @@ Public Class DesignerJobTests
     Public Sub ManagerCalculationsPanel_AddsASumCalculation()
         Using s As New DesignerSetup
             Dim m As MetaDataManager = s.Start()
-            Dim customers As CustomTable = m.CTM.CreateNewTable("Customers", "Customers", ParentEntity.Contact)
-            Dim total As Act.Framework.Database.FieldDescriptor = customers.AddField("Total", "Total", "Total", Act.Framework.Database.FieldDataType.Decimal, False)
-            m.ActFwk.Fields.Save(total)
-            customers.AddFieldToList(total)
-            CreateOrders(m)
-            Dim rel As Relationship = m.CreateNewRelationship("Customer - Orders", MetaDataManager.EntityTypes.CustomEntity, "Customers", "Orders", "CustomerID", "Total", "")
+            Dim rel As Relationship = CreateCustomerOrders(m)
+            Dim customers As CustomTable = m.CTM.CustomTable("Customers")
             Using f As New Form, panel As New DesignCalculation(m)
                 f.Controls.Add(panel)
                 f.Show()
