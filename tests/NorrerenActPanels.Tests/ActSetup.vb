@@ -88,7 +88,9 @@ Public Module ActSetup
     ''' dialog) says it dealt with it, and an error window fails it.
     ''' </summary>
     Public Sub RunOnUIThread(ByVal Action As Action, Optional ByVal TimeoutSeconds As Integer = 120, Optional ByVal Answer As Func(Of Form, Boolean) = Nothing)
-        If UI Is Nothing Then
+        ' Under Mono, unloading the application domain of a program run (ProgramRun) at times aborts
+        ' this thread too; the next action then gets a new one.
+        If UI Is Nothing OrElse Not UIThread.IsAlive Then
             Dim Ready As New Threading.ManualResetEvent(False)
             Dim t As New Threading.Thread(Sub()
                                               Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
@@ -99,6 +101,7 @@ Public Module ActSetup
                                           End Sub) With {.IsBackground = True}
             t.SetApartmentState(Threading.ApartmentState.STA)
             t.Start()
+            UIThread = t
             Ready.WaitOne()
         End If
         Dim Failure As Exception = Nothing
@@ -122,6 +125,7 @@ Public Module ActSetup
     End Sub
 
     Private UI As Control
+    Private UIThread As Threading.Thread
 
     ''' <summary>The details of the error windows closed while the last action ran.</summary>
     Public ReadOnly ErrorsShown As New List(Of String)
