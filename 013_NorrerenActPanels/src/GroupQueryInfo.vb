@@ -264,7 +264,7 @@ Public Class GroupQueryInfo
                     Globals.ACTUI.ApplicationState.CurrentGroupList = grpl
 
                     Globals.ACTUI.UIGroupManager.ShowListView()
-                Else
+                ElseIf grpl IsNot Nothing AndAlso grpl.Count > 0 Then
                     Globals.ACTUI.UIGroupManager.ShowGroup(grpl(0))
                     Globals.ACTUI.UIGroupManager.ShowDetailView()
                 End If
