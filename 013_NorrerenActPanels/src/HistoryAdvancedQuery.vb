@@ -304,6 +304,7 @@ Public Class HistoryAdvancedQuery
         If response = MsgBoxResult.Yes Then
             Dim hids() As Guid = GetIDs(e.SelectedObjects).ToArray
             Dim ds() As Act.Shared.Collections.IData = GetHistory(hids)
+            If ds Is Nothing Then Exit Sub
             For Each d In ds
                 Dim h As Act.Framework.Histories.History = d
                 Globals.ACTApp.Histories.DeleteHistory(h)
@@ -319,6 +320,7 @@ Public Class HistoryAdvancedQuery
         Dim hids() As Guid = GetIDs(e.SelectedObjects).ToArray
         Dim cids As New List(Of Guid)
         Dim ds() As Act.Shared.Collections.IData = GetHistory(hids)
+        If ds Is Nothing Then Exit Sub
         For Each d In ds
             Dim h As Act.Framework.Histories.History = d
             If h.ContactList IsNot Nothing AndAlso h.ContactList.Count > 0 Then
@@ -349,6 +351,7 @@ Public Class HistoryAdvancedQuery
         Dim hids() As Guid = GetIDs(e.SelectedObjects).ToArray
         Dim cids As New List(Of Guid)
         Dim ds() As Act.Shared.Collections.IData = GetHistory(hids)
+        If ds Is Nothing Then Exit Sub
         For Each d In ds
             Dim h As Act.Framework.Histories.History = d
             If h.CompanyList IsNot Nothing AndAlso h.CompanyList.Count > 0 Then
@@ -375,6 +378,7 @@ Public Class HistoryAdvancedQuery
         Dim hids() As Guid = GetIDs(e.SelectedObjects).ToArray
         Dim cids As New List(Of Guid)
         Dim ds() As Act.Shared.Collections.IData = GetHistory(hids)
+        If ds Is Nothing Then Exit Sub
         For Each d In ds
             Dim h As Act.Framework.Histories.History = d
             If h.GroupList IsNot Nothing AndAlso h.GroupList.Count > 0 Then
@@ -403,6 +407,7 @@ Public Class HistoryAdvancedQuery
         ' that GetOpportunitiesByID takes.
         Dim cids As New ArrayList
         Dim ds() As Act.Shared.Collections.IData = GetHistory(hids)
+        If ds Is Nothing Then Exit Sub
         For Each d In ds
             Dim h As Act.Framework.Histories.History = d
             If h.OpportunityList IsNot Nothing AndAlso h.OpportunityList.Count > 0 Then
