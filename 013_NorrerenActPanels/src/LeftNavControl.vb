@@ -32,7 +32,9 @@ Public Class LeftNavControl
             Dim tipShortDesc As String = Tips.Tables(0).Rows(Position)("ShortDescription")
             Dim tipLongDesc As String = Tips.Tables(0).Rows(Position)("LongDescription")
             Dim tipLink As String = Tips.Tables(0).Rows(Position)("Link")
-            Dim strSize = Me.CreateGraphics.MeasureString(tipShortDesc, lblShortDesc.Font, New Size(lblShortDesc.Size.Width, 0))
+            Using g As Graphics = Me.CreateGraphics
+                Dim strSize = g.MeasureString(tipShortDesc, lblShortDesc.Font, New Size(lblShortDesc.Size.Width, 0))
+            End Using
 
             lblShortDesc.ForeColor = Color.Black
             lblName.Text = tipName
@@ -79,6 +81,8 @@ Public Class LeftNavControl
     End Sub
 
     Private Sub lnkMore_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkMore.LinkClicked
+        If Tips.Tables.Count = 0 Then Exit Sub
+
         Dim tipLink As String = Tips.Tables(0).Rows(Position)("Link")
 
         ' Links not starting with "http", including empty ones, are not opened.
