@@ -285,6 +285,7 @@ Public Class NoteAdvancedQueryInfo
             ' Deletion happens only after a Yes answer. Notes are loaded together but deleted
             ' one at a time.
             Dim notes() As Act.Shared.Collections.IData = Me.GetNote(ids.ToArray())
+            If notes Is Nothing Then Return
 
             For Each note As Act.Framework.Notes.Note In notes
                 Globals.ACTApp.Notes.DeleteNote(note)
@@ -296,6 +297,7 @@ Public Class NoteAdvancedQueryInfo
         Dim ids As List(Of Guid) = Me.GetIDs(e.SelectedObjects)
         Dim contactIds As New List(Of Guid)
         Dim notes() As Act.Shared.Collections.IData = Me.GetNote(ids.ToArray())
+        If notes Is Nothing Then Return
 
         For Each note As Act.Framework.Notes.Note In notes
             If note.ContactList IsNot Nothing AndAlso note.ContactList.Count > 0 Then
@@ -334,6 +336,7 @@ Public Class NoteAdvancedQueryInfo
         Dim ids As List(Of Guid) = Me.GetIDs(e.SelectedObjects)
         Dim companyIds As New List(Of Guid)
         Dim notes() As Act.Shared.Collections.IData = Me.GetNote(ids.ToArray())
+        If notes Is Nothing Then Return
 
         For Each note As Act.Framework.Notes.Note In notes
             If note.CompanyList IsNot Nothing AndAlso note.CompanyList.Count > 0 Then
@@ -362,6 +365,7 @@ Public Class NoteAdvancedQueryInfo
         Dim ids As List(Of Guid) = Me.GetIDs(e.SelectedObjects)
         Dim groupIds As New List(Of Guid)
         Dim notes() As Act.Shared.Collections.IData = Me.GetNote(ids.ToArray())
+        If notes Is Nothing Then Return
 
         For Each note As Act.Framework.Notes.Note In notes
             If note.GroupList IsNot Nothing AndAlso note.GroupList.Count > 0 Then
@@ -390,6 +394,7 @@ Public Class NoteAdvancedQueryInfo
         Dim ids As List(Of Guid) = Me.GetIDs(e.SelectedObjects)
         Dim opportunityIds As New ArrayList
         Dim notes() As Act.Shared.Collections.IData = Me.GetNote(ids.ToArray())
+        If notes Is Nothing Then Return
 
         For Each note As Act.Framework.Notes.Note In notes
             If note.OpportunityList IsNot Nothing AndAlso note.OpportunityList.Count > 0 Then
