@@ -188,13 +188,15 @@ Public Class OpportunityInfo
                         Dim stageList As New ArrayList
                         ' Collects every Stage name until the closing Process tag. Stages are
                         ' replaced even when none are found, leaving an empty array.
-                        Do
-                            reader.Read()
-                            Select Case reader.LocalName
-                                Case "Stage"
-                                    stageList.Add(reader("Name"))
-                            End Select
-                        Loop Until reader.NodeType = Xml.XmlNodeType.EndElement AndAlso reader.LocalName = "Process"
+                        If Not reader.IsEmptyElement Then
+                            Do
+                                reader.Read()
+                                Select Case reader.LocalName
+                                    Case "Stage"
+                                        stageList.Add(reader("Name"))
+                                End Select
+                            Loop Until reader.NodeType = Xml.XmlNodeType.EndElement AndAlso reader.LocalName = "Process"
+                        End If
                         Stages = stageList.ToArray(GetType(String))
                 End Select
             End If
@@ -333,6 +335,7 @@ Public Class OpportunityInfo
                 Catch exOpp As InvalidOperationException
                     ' The list changed during the query, so the property is read again to retry.
                     If exOpp.Message.Contains("Collection was modified") Then
+                        onRetrieveDataComplete(Me, New EventArgs)
                         Return Me.Components
                     End If
 
