@@ -420,10 +420,12 @@ Public Class OpportunityQueryInfo
             Dim User As String = MyEntity.Manager
 			If Not Won.ContainsKey(User) Then
 				Dim u1 As Act.Framework.Users.User = Globals.ACTApp.Users.GetUser(User)
-				Won.Add(u1.DisplayName, 0)
-				Lost.Add(u1.DisplayName, 0)
-				R.Add(u1.DisplayName, 0)
-				U.Add(u1.DisplayName, u1)
+				If Not u1 Is Nothing AndAlso Not Won.ContainsKey(u1.DisplayName) Then
+					Won.Add(u1.DisplayName, 0)
+					Lost.Add(u1.DisplayName, 0)
+					R.Add(u1.DisplayName, 0)
+					U.Add(u1.DisplayName, u1)
+				End If
 			End If
 		Next
 
@@ -537,8 +539,10 @@ Public Class OpportunityQueryInfo
 			If Not R.ContainsKey(User) Then
 				Dim user1 As Act.Framework.Users.User = Globals.ACTApp.Users.GetUser(User)
 				R.Add(User, 0)
-				Opportunities.Add(user1.DisplayName, New ArrayList)
-				U.Add(user1.DisplayName, user1)
+				If Not user1 Is Nothing Then
+					Opportunities.Add(user1.DisplayName, New ArrayList)
+					U.Add(user1.DisplayName, user1)
+				End If
 			End If
 		Next
 
