@@ -221,6 +221,7 @@ Public Class ProductInfo
                             End If
                         Next
                     Next
+                    onRetrieveDataComplete(Me, New EventArgs)
                     Return alProducts
                 End If
             Else
@@ -235,6 +236,7 @@ Public Class ProductInfo
                         Next
                     Next
 
+                    onRetrieveDataComplete(Me, New EventArgs)
                     Return alComponents
                 End If
             End If
