@@ -69,7 +69,7 @@ Partial Class ProductsListPreferences
         'cboProcess
         '
         Me.cboProcess.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cboProcess.Location = New System.Drawing.Point(8, 176)
+        Me.cboProcess.Location = New System.Drawing.Point(8, 162)
         Me.cboProcess.Name = "cboProcess"
         Me.cboProcess.Size = New System.Drawing.Size(226, 21)
         Me.cboProcess.TabIndex = 34
