@@ -44,8 +44,9 @@ Public Class Query
         ' The first three characters are skipped before parsing, so input of three characters
         ' or fewer returns Nothing.
         If XML.Length > 3 Then
-            ' ASCII encoding turns each non-ASCII character into '?'.
-            Dim ByteStream As New System.IO.MemoryStream(System.Text.Encoding.ASCII.GetBytes(XML.Substring(3)))
+            ' The saved text holds the lookup's UTF-8 bytes one character each (Latin-1), so
+            ' Latin-1 gives those bytes back and non-ASCII characters stay intact.
+            Dim ByteStream As New System.IO.MemoryStream(System.Text.Encoding.GetEncoding(28591).GetBytes(XML.Substring(3)))
             Dim CriteriaArray As New ArrayList
             Dim Criteria As Act.Framework.Lookups.Criteria() = ParseXMLLookupCriteria(New System.Xml.XmlTextReader(ByteStream))
             If Criteria Is Nothing Then
