@@ -229,6 +229,7 @@ Public Class UltraACTAQKPI
         MyBase.InnerDeserialize(reader)
 
         _Columns = New List(Of ListColumn)
+        GroupByFields = New List(Of OLEDBField)
 
 
         ' Reads only when the reader is positioned on this class's element.
@@ -485,7 +486,9 @@ Public Class UltraACTAQKPI
         For Each dr As DataRow In DataTable.Rows
             Dim strField1 As String = GetValue(dr, 0)
             If Field1.DataType = Norreren.IField.DataTypes.Date OrElse Field1.DataType = Norreren.IField.DataTypes.DateTime Then
-                If Not strField1 = "Blank" Then
+                If dr.Item(0) Is DBNull.Value OrElse dr.Item(0).ToString = "" Then
+                    strField1 = "Blank"
+                ElseIf Not strField1 = "Blank" Then
                     ' Parsed as UTC and shifted to local time, then stored back as text. Grouping
                     ' and ordering therefore use that textual form, not the date.
                     strField1 = DateTime.Parse(strField1, Nothing, System.Globalization.DateTimeStyles.AssumeUniversal)
