@@ -90,7 +90,7 @@ Partial Public Class UpdateDBDates
         lNum = 0
 
         For Each aHistory In hsHistories
-            ' A history that fails to update is skipped without any message, and the loop goes on.
+            ' A history that fails to update is reported, and the loop goes on.
             Try
                 ' The value is set before the work, so the bar tops out at Count - 1 and is reset
                 ' to 0 when everything finishes.
@@ -98,8 +98,8 @@ Partial Public Class UpdateDBDates
                 aHistory.StartTime = aHistory.StartTime.AddDays(deltaDays)
                 aHistory.EndTime = aHistory.EndTime.AddDays(deltaDays)
                 aHistory.Update()
-            Catch
-
+            Catch objE As Exception
+                ErrorController.HandleError(objE)
             End Try
             lNum += 1
         Next
@@ -123,13 +123,13 @@ Partial Public Class UpdateDBDates
         lNum = 0
 
         For Each aNote In nsNotes
-            ' A note that fails to update is skipped without any message, and the loop goes on.
+            ' A note that fails to update is reported, and the loop goes on.
             Try
                 pbStatus.Value = lNum
                 aNote.DisplayDate = aNote.DisplayDate.AddDays(deltaDays)
                 aNote.Update()
-            Catch
-
+            Catch objE As Exception
+                ErrorController.HandleError(objE)
             End Try
             lNum += 1
         Next
