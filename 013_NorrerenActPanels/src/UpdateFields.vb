@@ -271,7 +271,9 @@ Public Class UpdateFields
 					If GetObjectType() = Globals.ComponentTypes.Opportunity AndAlso GetSelectedField.DisplayName = "Status" Then
 						' The selected index is cast straight to OpportunityStatus, so the order
 						' of the items added for Status must line up with that enum's values.
-						CType(Obj, Act.Framework.Opportunities.Opportunity).Status = CType(txtCharText.SelectedIndex, Act.Framework.Opportunities.OpportunityStatus)
+						If txtCharText.SelectedIndex >= 0 Then
+							CType(Obj, Act.Framework.Opportunities.Opportunity).Status = CType(txtCharText.SelectedIndex, Act.Framework.Opportunities.OpportunityStatus)
+						End If
 					ElseIf GetObjectType() = Globals.ComponentTypes.Opportunity AndAlso (GetSelectedField.Name = "Stage" OrElse GetSelectedField.Name = "VWT_OPPORTUNITY_STAGE_PROCESS.STAGE") Then
 						With CType(Obj, Act.Framework.Opportunities.Opportunity)
 							If txtCharText.SelectedItem IsNot Nothing Then
@@ -291,7 +293,7 @@ Public Class UpdateFields
 							GetSelectedField.SetValue(Obj, GetSelectedField.GetValue(Obj) & txtCharText.Text)
 						ElseIf optCharRemove.Checked Then
 							'remove
-							Dim val As String = CType(GetSelectedField.GetValue(Obj), String).Replace(txtCharText.Text, "")
+							Dim val As String = Convert.ToString(GetSelectedField.GetValue(Obj)).Replace(txtCharText.Text, "")
 							GetSelectedField.SetValue(Obj, val)
 						End If
 					End If
@@ -360,8 +362,10 @@ Public Class UpdateFields
 								Case "Record Manager"
 									' History takes the manager's ID, while opportunities take the
 									' User object through SetRecordManager.
-									CType(Obj, Act.Framework.Histories.History).ManageUserID = CType(lstUsers.SelectedItem, Act.Framework.Users.User).ID
-									CType(Obj, Act.Framework.Histories.History).Update()
+									If lstUsers.SelectedItem IsNot Nothing Then
+										CType(Obj, Act.Framework.Histories.History).ManageUserID = CType(lstUsers.SelectedItem, Act.Framework.Users.User).ID
+										CType(Obj, Act.Framework.Histories.History).Update()
+									End If
 							End Select
 					End Select
 				End If
@@ -370,7 +374,7 @@ Public Class UpdateFields
 					'now update the database with the changed value
 					Select Case GetObjectType()
 						Case Globals.ComponentTypes.Activity
-							If GetSelectedField.Name <> "OccurEndDate" Then
+							If grpDate.Visible AndAlso GetSelectedField.Name <> "OccurEndDate" Then
 								With CType(Obj, Act.Framework.Activities.Activity)
 									'if the start time has been changed, then change the end time also
 									.EndTime = .StartTime.Add(timetoadd)
