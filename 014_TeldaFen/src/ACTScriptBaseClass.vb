@@ -275,6 +275,7 @@ Public Class ACTScriptBaseClass
     End Sub
     Public Overridable Sub SetValue(ByVal Component As Object, ByVal CustomTable As String, ByVal Field As String, ByVal Value As Object, Optional ByVal UpdateComponent As Boolean = False)
         Dim EntityType As MetaDataManager.EntityTypes
+        If Component Is Nothing Then Exit Sub
         ' Type matching uses Is on the exact runtime type, so a subclass of these entity types
         ' matches none of the branches.
         If Component.GetType Is GetType(Act.Framework.Contacts.Contact) Then
@@ -373,6 +374,7 @@ Public Class ACTScriptBaseClass
     End Function
     Public Overridable Function GetValue(ByVal Component As Object, ByVal CustomTable As String, ByVal Field As String) As Object
         Dim EntityType As MetaDataManager.EntityTypes
+        If Component Is Nothing Then Return Nothing
         If Component.GetType Is GetType(Act.Framework.Contacts.Contact) Then
             EntityType = MetaDataManager.EntityTypes.Contact
         ElseIf Component.GetType Is GetType(Act.Framework.Companies.Company) Then
