@@ -124,7 +124,7 @@ Public Class ACTTableManager
                 Field.Attributes(FieldProperty.PickList) = New PickListAttribute(lp, isLimitToList, isMultiSelect, isTypeAhead, ShowDescription)
                 If SaveChanges Then MetadataManager.ActFwk.Fields.Save(Field)
             End If
-        Else
+        ElseIf Field IsNot Nothing Then
             Field.Attributes(FieldProperty.PickList) = PickListAttribute.None
         End If
 
@@ -183,7 +183,7 @@ Public Class ACTTableManager
 
     Public Sub SetGenerateHistory(ByVal Field As Act.Framework.Database.FieldDescriptor, ByVal Enabled As Boolean, ByVal SaveChanges As Boolean)
         If Field IsNot Nothing Then
-            Field.IsTracked = True
+            Field.IsTracked = Enabled
             If SaveChanges Then MetadataManager.ActFwk.Fields.Save(Field)
         End If
 
