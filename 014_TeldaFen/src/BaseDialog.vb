@@ -108,6 +108,7 @@ Public Class BaseDialog
     Public Sub SetTableImage(Image As Image)
         If Image IsNot Nothing Then
             Me.picTableImage.Image = Image
+            If Me.PictureBox1.Image IsNot Nothing Then Me.PictureBox1.Image.Dispose()
             Me.PictureBox1.Image = Nothing
         End If
     End Sub
