@@ -1070,13 +1070,13 @@ Partial Public Class CSEDataGrid
     Private Sub ResetSearchString()
         Dim bReset As Boolean = False
         Do
+            System.Threading.Thread.Sleep(1000)
             If SearchStringResetTime > 0 Then
                 SearchStringResetTime -= 1
             Else
                 SearchString = ""
                 bReset = True
             End If
-            System.Threading.Thread.Sleep(1000)
         Loop Until bReset
     End Sub
 
@@ -1245,8 +1245,10 @@ Partial Public Class CSEDataGrid
                     Next
                     ' Keeps Columns in on-screen order so the saved layout reloads in the same
                     ' order.
-                    Columns.Remove(NewGridColumn)
-                    Columns.Insert(e.ColumnHeaders(0).VisiblePosition, NewGridColumn)
+                    If NewGridColumn IsNot Nothing Then
+                        Columns.Remove(NewGridColumn)
+                        Columns.Insert(System.Math.Min(e.ColumnHeaders(0).VisiblePosition, Columns.Count), NewGridColumn)
+                    End If
                 End If
         End Select
     End Sub
@@ -1363,6 +1365,7 @@ Partial Public Class CSEDataGrid
             Next
         End If
 
+        If Columns Is Nothing Then Exit Sub
         For Each gc In Columns
             '    Set the Summary Type on the fly
             If gc.Field Is e.Column.PropertyDescriptor Then
@@ -1376,7 +1379,7 @@ Partial Public Class CSEDataGrid
                                 Dim se As System.Collections.IEnumerator = Datagrid.DisplayLayout.Bands(0).Summaries.GetEnumerator
                                 Do While se.MoveNext
                                     Dim s As SummarySettings = se.Current
-                                    If s.SourceColumn.Key = e.Column.Key Then
+                                    If s.SourceColumn.Key = e.Column.Key AndAlso s.SummaryType.ToString = SummaryType Then
                                         ss = s
                                     End If
                                 Loop
@@ -1418,7 +1421,7 @@ Partial Public Class CSEDataGrid
     Private Sub DataGrid_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles _DataGrid.KeyDown
         ' The Delete key goes through the same confirm-and-delete path as the toolbar button.
         If e.KeyCode = Keys.Delete Then
-            btnDelete_Click(Nothing, Nothing)
+            If MetadataManager.UserCanDelete Then btnDelete_Click(Nothing, Nothing)
         ElseIf e.KeyCode = Keys.Back Then
             ' Backspace shortens the search by one character and searches again. With an empty
             ' search it does nothing.
@@ -1527,6 +1530,7 @@ Partial Public Class CSEDataGrid
             Next
             UpdateGrid()
         End If
+        cgc.Dispose()
     End Sub
 
     Private Sub btnExportToExcel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExportToExcel.Click
@@ -1825,6 +1829,7 @@ Partial Public Class CSEDataGrid
     End Sub
 
     Private Sub mnuPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPaste.Click
+        If Not MetadataManager.ActFwk.CurrentUser.Role.CanI(Act.Framework.Features.FeatureManager.Contact_CreateEdit) Then Exit Sub
         Dim DataCopied As String = Clipboard.GetText
         Dim Values() As String
         Dim TableName As String
@@ -1879,6 +1884,7 @@ Partial Public Class CSEDataGrid
                                     End If
                                 End If
                             Catch ex As Exception
+                                Log.WriteToLog("There was an error pasting a new record.", ex, Log.DiagnosticLevel.ErrorLog, 1, False)
                             End Try
                         Next
                         ' Nothing is saved until Update runs, after all fields are set.
