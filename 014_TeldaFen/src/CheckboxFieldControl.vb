@@ -68,6 +68,10 @@ Public Class CheckboxFieldControl
     ''' detached.
     ''' </summary>
     Public Overrides Sub CleanUp()
+        Dim Entity As MutableEntity = TryCast(Me.CustomEntity, MutableEntity)
+        If Entity IsNot Nothing Then
+            RemoveHandler Entity.Fields.FieldChanged, AddressOf Fields_FieldChanged
+        End If
         MyBase.CleanUp()
         RemoveHandler Me.CtrlActivator.Click, AddressOf CtrlActivator_Clicked
         RemoveHandler Me.CtrlActivator.MouseMove, AddressOf CtrlActivator_MouseMoved
