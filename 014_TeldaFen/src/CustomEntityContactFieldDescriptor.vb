@@ -75,9 +75,8 @@ Public Class CustomEntityContactFieldDescriptor : Inherits PropertyDescriptor
     ''' </summary>
     Public Overrides ReadOnly Property IsReadOnly() As Boolean
         Get
-            ' Unlike the company descriptor, this reports editable, so the grid sends edits to
-            ' SetValue.
-            Return False
+            ' Reports read-only, so the grid shows the value without allowing edits.
+            Return True
         End Get
     End Property
     ''' <summary>
