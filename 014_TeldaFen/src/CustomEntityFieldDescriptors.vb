@@ -288,7 +288,7 @@ Public Class CustomEntityOpportunityFieldDescriptor
 
         If Not value Is Nothing Then
             Dim type As System.Type = value.GetType
-            If type.IsAssignableFrom(GetType(OpportunityList)) Then
+            If GetType(OpportunityList).IsAssignableFrom(type) Then
                 Dim oOpportunityList As OpportunityList = CType(value, OpportunityList)
                 oCustomEntity.SetOpportunities(oOpportunityList)
             End If
