@@ -254,10 +254,11 @@ Public Class CustomEntityScriptBaseClass
 
     Public Overridable Sub SetContactFieldValue(ByVal FieldDisplayName As String, ByVal Value As Object)
         Try
-            ' Fails silently when the record has no linked contact or the value cannot be
+            ' Raises the error when the record has no linked contact or the value cannot be
             ' converted.
             SetContactFieldValue(GetParentContacts()(0), FieldDisplayName, Value)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -306,6 +307,7 @@ Public Class CustomEntityScriptBaseClass
         Try
             SetCompanyFieldValue(GetParentCompanies()(0), FieldDisplayName, Value)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -349,6 +351,7 @@ Public Class CustomEntityScriptBaseClass
         Try
             SetGroupFieldValue(GetParentGroups()(0), FieldDisplayName, Value)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -434,10 +437,10 @@ Public Class CustomEntityScriptBaseClass
     End Sub
 
     Public Overridable Sub AddPickListItem(ByVal DisplayName As String, ByVal Value As String)
-        ' Every control in Table.Controls is cast to ACTFieldControl by the loop. A control of any
-        ' other type throws InvalidCastException.
-        For Each fieldControl As ACTFieldControl In Me.SubEntityForm.Table.Controls
-            If fieldControl.FieldDescriptor IsNot Nothing AndAlso fieldControl.FieldDescriptor.DisplayName = DisplayName Then
+        ' Controls in Table.Controls that are not ACTFieldControl are skipped.
+        For Each ctl As Control In Me.SubEntityForm.Table.Controls
+            Dim fieldControl As ACTFieldControl = TryCast(ctl, ACTFieldControl)
+            If fieldControl IsNot Nothing AndAlso fieldControl.FieldDescriptor IsNot Nothing AndAlso fieldControl.FieldDescriptor.DisplayName = DisplayName Then
                 fieldControl.AddPickListItem(Value)
                 Exit For
             End If
@@ -445,8 +448,9 @@ Public Class CustomEntityScriptBaseClass
     End Sub
 
     Public Overridable Sub RemovePickListItem(ByVal DisplayName As String, ByVal Value As String)
-        For Each fieldControl As ACTFieldControl In Me.SubEntityForm.Table.Controls
-            If fieldControl.FieldDescriptor IsNot Nothing AndAlso fieldControl.FieldDescriptor.DisplayName = DisplayName Then
+        For Each ctl As Control In Me.SubEntityForm.Table.Controls
+            Dim fieldControl As ACTFieldControl = TryCast(ctl, ACTFieldControl)
+            If fieldControl IsNot Nothing AndAlso fieldControl.FieldDescriptor IsNot Nothing AndAlso fieldControl.FieldDescriptor.DisplayName = DisplayName Then
                 fieldControl.RemovePickListItem(Value)
                 Exit For
             End If
@@ -454,8 +458,9 @@ Public Class CustomEntityScriptBaseClass
     End Sub
 
     Public Overridable Sub ClearPickListItems(ByVal DisplayName As String)
-        For Each fieldControl As ACTFieldControl In Me.SubEntityForm.Table.Controls
-            If fieldControl.FieldDescriptor IsNot Nothing AndAlso fieldControl.FieldDescriptor.DisplayName = DisplayName Then
+        For Each ctl As Control In Me.SubEntityForm.Table.Controls
+            Dim fieldControl As ACTFieldControl = TryCast(ctl, ACTFieldControl)
+            If fieldControl IsNot Nothing AndAlso fieldControl.FieldDescriptor IsNot Nothing AndAlso fieldControl.FieldDescriptor.DisplayName = DisplayName Then
                 fieldControl.ClearPickListItems()
                 Exit For
             End If
@@ -464,8 +469,9 @@ Public Class CustomEntityScriptBaseClass
 
     Public Overridable ReadOnly Property GetFullPickList(ByVal DisplayName As String) As String()
         Get
-            For Each fieldControl As ACTFieldControl In Me.SubEntityForm.Table.Controls
-                If fieldControl.FieldDescriptor IsNot Nothing AndAlso fieldControl.FieldDescriptor.DisplayName = DisplayName Then Return fieldControl.GetFullPickList
+            For Each ctl As Control In Me.SubEntityForm.Table.Controls
+                Dim fieldControl As ACTFieldControl = TryCast(ctl, ACTFieldControl)
+                If fieldControl IsNot Nothing AndAlso fieldControl.FieldDescriptor IsNot Nothing AndAlso fieldControl.FieldDescriptor.DisplayName = DisplayName Then Return fieldControl.GetFullPickList
             Next
             ' An unknown field gives an empty array, not Nothing.
             Return New String() {}
