@@ -42,6 +42,8 @@ Public Class CustomTable
 
 	Public Sub New(ByVal CustomTableManager As CustomTableManager, ByVal reader As Xml.XmlReader)
 		MyBase.New(CustomTableManager, MetaDataManager.EntityTypes.CustomEntity)
+		_CustomTableManager = CustomTableManager
+		_Name = reader("Name")
 		Me.Deserialize(reader)
 
 	End Sub
@@ -550,8 +552,8 @@ Public Class CustomTable
 	End Property
 
 	''' <summary>
-	''' Returns Nothing when the schema cannot be loaded. The message box appears only for
-	''' timeout failures.
+	''' Returns Nothing after a message box when the schema load times out. Other schema load
+	''' failures are logged and rethrown.
 	''' </summary>
 	Public Function GetFields() As FieldDescriptorCollection
 		Try
@@ -560,6 +562,9 @@ Public Class CustomTable
 			If ex.Message.Contains("Timeout Expired") Then
 				MsgBox("Act! took too long to perform a query.  This could indicate that your database is not fully optimised or you have insufficient hardware.  Please try again later.", MsgBoxStyle.Information)
 				Log.WriteToLog("Act! took too long to perform a query.  Please try again later.", Log.DiagnosticLevel.ErrorLog, False)
+			Else
+				Log.WriteToLog("Unable to load the table schema.", ex, Log.DiagnosticLevel.ErrorLog, 0, False)
+				Throw
 			End If
 			Return Nothing
 		End Try
@@ -902,11 +907,14 @@ Public Class CustomTable
 
 			Return FieldDescriptor
 		Catch ae As ArgumentException
-			' Only the invalid-characters message is shown to the user. Other argument errors
-			' return Nothing silently, and other exception types propagate to the caller.
+			' The invalid-characters case has its own message. Other argument errors are logged
+			' and shown, then return Nothing, and other exception types propagate to the caller.
 			If ae.Message.Contains("invalid characters") Then
 				MsgBox("The field name contains invalid characters.  Field not created", MsgBoxStyle.Information)
 				Return Nothing
+			Else
+				Log.WriteToLog("There was an error creating the field", ae, Log.DiagnosticLevel.ErrorLog, 0, False)
+				MsgBox("The field could not be created.  " & ae.Message, MsgBoxStyle.Information)
 			End If
 		End Try
 		Return Nothing
@@ -1682,7 +1690,7 @@ Public Class CustomTable
 				End If
 			End If
 		Catch ex As Exception
-
+			Log.WriteToLog("Unable to verify main entity relationships for table " & Me.Name, ex, Log.DiagnosticLevel.ErrorLog, 0, False)
 		End Try
 	End Sub
 
