@@ -98,7 +98,7 @@ Public Class DefineScreens
             lnkDeleteScreen.Enabled = False
             lnkSetDefault.Enabled = False
         End If
-        If CType(cboTable.SelectedItem, CustomTable).IsLocked Then
+        If CustomTable IsNot Nothing AndAlso CustomTable.IsLocked Then
             lblInfo.Text = "This table cannot be modified because it is locked by it's author."
         Else
             lblInfo.Text = "Create a new field or double click on a screen from the list to edit. "
