@@ -37,6 +37,7 @@ Public Class EntityManager
         If MetadataManager.ActFwk.ActDatabase.IsSubscriber AndAlso Control.ModifierKeys <> Keys.Shift Then 'let them enter this window browse mode (Shift+click on menu).
             MsgBox("You cannot perform this action within a remote database.", MsgBoxStyle.Exclamation)
             Me.Close()
+            Return
         End If
 
         If (MetadataManager.IsUserAdministrator OrElse MetadataManager.IsUserManager) OrElse Control.ModifierKeys = Keys.Shift Then 'only access to administrators OR users who are a manager for at least 1 entity OR Browse mode.
@@ -176,7 +177,7 @@ Public Class EntityManager
         Dim ct As CustomTable = treeNav.SelectedNodes(0).Tag
         If ct IsNot Nothing Then
 
-            If MsgBox("WARNING: Deleting this table (" & ct.DisplayName & ") will also erase all data stored in this table and cannot be undone.  Are you sure that you want to delete this table?", MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+            If MsgBox("WARNING: Deleting this table (" & ct.DisplayName & ") will also erase all data stored in this table and cannot be undone.  Are you sure that you want to delete this table?", MsgBoxStyle.Critical + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 If MsgBox("This action cannot be undone.  Are you sure you want to continue?", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     Globals.ShowUpdatingForm = True
                     Me.Enabled = False
@@ -235,7 +236,10 @@ Public Class EntityManager
 
         For Each ct As CustomTable In MetadataManager.CTM.CustomTables
             CType(workSheet.Cells(row, col), Microsoft.Office.Interop.Excel.Range).Value = ct.DisplayName
+            row += 1
         Next
+
+        excelApp.Visible = True
 
     End Sub
 End Class
