@@ -319,7 +319,7 @@ Public Class Field
                 Dim dbDescriptor As Act.Framework.ComponentModel.DBFieldDescriptor = Nothing
                 ' IsSubclassOf is False for DBFieldDescriptor itself, so only derived descriptor
                 ' types yield a column name.
-                If FieldDescriptor.GetType.IsSubclassOf(GetType(Act.Framework.ComponentModel.DBFieldDescriptor)) Then
+                If FieldDescriptor IsNot Nothing AndAlso FieldDescriptor.GetType.IsSubclassOf(GetType(Act.Framework.ComponentModel.DBFieldDescriptor)) Then
                     dbDescriptor = CType(FieldDescriptor, Act.Framework.ComponentModel.DBFieldDescriptor)
                     Return dbDescriptor.ColumnName
                 Else
@@ -649,7 +649,7 @@ Public Class Field
 
                 Dim length As Act.Framework.MutableEntities.StringSizeAttribute = CType(entityFieldDescriptor.FieldDescriptor.Attributes(GetType(Act.Framework.MutableEntities.StringSizeAttribute)), Act.Framework.MutableEntities.StringSizeAttribute)
                 If length IsNot Nothing Then Return length.Size
-            Else
+            ElseIf FieldDescriptor IsNot Nothing Then
                 Dim length As Act.Framework.MutableEntities.StringSizeAttribute = CType(FieldDescriptor.Attributes(GetType(Act.Framework.MutableEntities.StringSizeAttribute)), Act.Framework.MutableEntities.StringSizeAttribute)
                 If length IsNot Nothing Then Return length.Size
             End If
@@ -673,7 +673,7 @@ Public Class Field
 
                 Dim defaultAttribute As Act.Framework.MutableEntities.DefaultFieldValueAttribute = CType(entityFieldDescriptor.FieldDescriptor.Attributes(GetType(Act.Framework.MutableEntities.DefaultFieldValueAttribute)), Act.Framework.MutableEntities.DefaultFieldValueAttribute)
                 If defaultAttribute IsNot Nothing Then Return defaultAttribute.DefaultValue
-            Else
+            ElseIf FieldDescriptor IsNot Nothing Then
                 Dim defaultAttribute As Act.Framework.MutableEntities.DefaultFieldValueAttribute = CType(FieldDescriptor.Attributes(GetType(Act.Framework.MutableEntities.DefaultFieldValueAttribute)), Act.Framework.MutableEntities.DefaultFieldValueAttribute)
                 If defaultAttribute IsNot Nothing Then Return defaultAttribute.DefaultValue
             End If
@@ -690,7 +690,7 @@ Public Class Field
 
                 Dim presicionvalue As Act.Framework.MutableEntities.DecimalPrecisionAttribute = CType(entityFieldDescriptor.FieldDescriptor.Attributes(GetType(Act.Framework.MutableEntities.DecimalPrecisionAttribute)), Act.Framework.MutableEntities.DecimalPrecisionAttribute)
                 If presicionvalue IsNot Nothing Then Return presicionvalue.Left
-            Else
+            ElseIf FieldDescriptor IsNot Nothing Then
                 Dim defaultAttribute As Act.Framework.MutableEntities.DecimalPrecisionAttribute = CType(FieldDescriptor.Attributes(GetType(Act.Framework.MutableEntities.DecimalPrecisionAttribute)), Act.Framework.MutableEntities.DecimalPrecisionAttribute)
                 If defaultAttribute IsNot Nothing Then Return defaultAttribute.Left
             End If
@@ -708,7 +708,7 @@ Public Class Field
 
                 Dim presicionvalue As Act.Framework.MutableEntities.DecimalPrecisionAttribute = CType(entityFieldDescriptor.FieldDescriptor.Attributes(GetType(Act.Framework.MutableEntities.DecimalPrecisionAttribute)), Act.Framework.MutableEntities.DecimalPrecisionAttribute)
                 If presicionvalue IsNot Nothing Then Return presicionvalue.Right
-            Else
+            ElseIf FieldDescriptor IsNot Nothing Then
                 Dim defaultAttribute As Act.Framework.MutableEntities.DecimalPrecisionAttribute = CType(FieldDescriptor.Attributes(GetType(Act.Framework.MutableEntities.DecimalPrecisionAttribute)), Act.Framework.MutableEntities.DecimalPrecisionAttribute)
                 If defaultAttribute IsNot Nothing Then Return defaultAttribute.Right
             End If
@@ -961,8 +961,13 @@ Public Class Field
         'Cache data for performance reasons
         Try
             ' Stores the value as passed in, before the conversion above, and replaces any cached
-            ' entry. Any failure, such as a component without an ID, is ignored.
-            UpdateCachedValue(CType(component.id, Guid), value)
+            ' entry; a lookup field's entry is dropped so GetValue resolves the display text again.
+            ' Any failure, such as a component without an ID, is ignored.
+            If IsLookupField Then
+                _CachedValues.Remove(CType(component.id, Guid))
+            Else
+                UpdateCachedValue(CType(component.id, Guid), value)
+            End If
         Catch
         End Try
 
