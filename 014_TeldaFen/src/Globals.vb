@@ -255,6 +255,8 @@ Public Class Globals
             Thread.Sleep(100) 'we need a little sleep so we dont eat up the thread
             Application.DoEvents() 'need this so that the form keeps drawn on the screen
         Loop While ShowUpdatingForm = True
+        u.Close()
+        u.Dispose()
     End Sub
 
 #End Region
@@ -288,6 +290,7 @@ Public Class Globals
 
             Dim cr As RegistryKey = Registry.ClassesRoot
             Dim v As RegistryKey = cr.OpenSubKey(progID)
+            If Not (v Is Nothing) Then v.Close()
             Return Not (v Is Nothing)
         Catch ex As System.Security.SecurityException
             Log.WriteToLog("Could not access the ClassesRoot registry key for " & App.ToString, ex, Log.DiagnosticLevel.ErrorLog)
@@ -344,9 +347,10 @@ Public Class Globals
     Public Shared Function DeserializeObject(ByVal data As String) As Object
         Dim bf As New BinaryFormatter()
 
-        Dim ms As New MemoryStream(System.Convert.FromBase64String(data))
+        Dim ms As MemoryStream = Nothing
         Try
             If data <> "" Then
+                ms = New MemoryStream(System.Convert.FromBase64String(data))
                 Return bf.Deserialize(ms)
             End If
         Finally
@@ -366,7 +370,8 @@ Public Class Globals
         Try
             formatter.Serialize(ms, obj)
             Return Convert.ToBase64String(ms.ToArray())
-        Catch
+        Catch ex As Exception
+            Log.WriteToLog("Could not serialize object.", ex, Log.DiagnosticLevel.ErrorLog)
             Return String.Empty
         Finally
             ms.Close()
