@@ -143,10 +143,11 @@ Partial Public Class ImportData
 
                     Catch argumentException As ArgumentException
                         MsgBox(argumentException.Message)
+                        NextTab = tabMain.SelectedTab
                     Catch Exception As System.Exception
                         ' The OleDbConnection constructor throws ArgumentException for a malformed
-                        ' connection string before any DataSet is assigned. In that case only the
-                        ' Nothing check below holds the wizard on this step.
+                        ' connection string before any DataSet is assigned. In that case the
+                        ' handler above pins NextTab to hold the wizard on this step.
                         MsgBox("Invalid data source or select statement.  " + Exception.Message)
                     End Try
                 End If
