@@ -363,6 +363,7 @@ Partial Public Class ImportData
             ' Each run overwrites ACTDesignerImport.txt on the user's desktop.
             swLog = New StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\ACTDesignerImport.txt", False)
 
+            Try
             IH.Import(lRowsToSkip, Me.optSkip.Checked)
 
 
@@ -371,6 +372,7 @@ Partial Public Class ImportData
             swLog.WriteLine("No fields changed: " & NoFieldChanges)
             swLog.WriteLine("No main entity found: " & NoMainEntityFound)
 
+            Finally
             swLog.Close()
             Me.UltraExplorerBar5.Enabled = True
             Me.Panel1.Enabled = True
@@ -378,6 +380,7 @@ Partial Public Class ImportData
             Me.frmImportLog.ProgressBar.Visible = False
             RemoveHandler IH.RecordImporting, AddressOf IH_RecordImporting
             RemoveHandler IH.LogRecorded, AddressOf IH_LogRecorded
+            End Try
 
             ' The log window was shown with this form as owner, so it closes along with it.
             Me.Close()
