@@ -30,13 +30,10 @@ Partial Public Class ImportData
         NewRecords += 1
       Case ImportHelper.RecordImportedEventArgs.ResultsList.Updated
         UpdatedRecords += 1
-        Me.frmImportLog.lblNewRecords.Text = "Updated: " & UpdatedRecords
       Case ImportHelper.RecordImportedEventArgs.ResultsList.NoFieldsChanged
         NoFieldChanges += 1
-        Me.frmImportLog.lblNewRecords.Text = "No Field Changed: " & NoFieldChanges
       Case ImportHelper.RecordImportedEventArgs.ResultsList.NoMainEntityFound
         NoMainEntityFound += 1
-        Me.frmImportLog.lblNewRecords.Text = "No Main Entity Found: " & NoMainEntityFound
     End Select
 
     If Me.NewRecords > 0 Then Me.frmImportLog.lblNewRecords.Text &= " | New: " & NewRecords & "  "
