@@ -117,15 +117,10 @@ Partial Public Class ImportDataFromACT
 
             'loop through the ACT Fields
             For Each actField As DBFieldDescriptor In ActDbfields
-              ' Because AndAlso binds tighter than OrElse, this reads: the custom type is not
-              ' Character, Number, Decimal or Currency; or the two types are not both in the
-              ' text/number groups, not both Memo and not both date/time; or the types are equal.
-              ' The last test compares the numeric values of two different enums.
-              If (custField.ACTFieldType <> MetaDataManager.FieldDataTypes.Character _
-              AndAlso custField.ACTFieldType <> MetaDataManager.FieldDataTypes.Number _
-              AndAlso custField.ACTFieldType <> MetaDataManager.FieldDataTypes.Decimal _
-              AndAlso custField.ACTFieldType <> MetaDataManager.FieldDataTypes.Currency) OrElse _
-              ((actField.ACTFieldType <> Act.Framework.Database.FieldDataType.Character _
+              ' The Act! field is offered when both types are in the text/number groups, both
+              ' are Memo or both are date/time, or when the types are equal (a custom field's
+              ' type is the number of its Act! type, as Field.ACTFieldType gives it).
+              If Not (((actField.ACTFieldType <> Act.Framework.Database.FieldDataType.Character _
               AndAlso actField.ACTFieldType <> Act.Framework.Database.FieldDataType.Number _
               AndAlso actField.ACTFieldType <> Act.Framework.Database.FieldDataType.Double) OrElse _
               (custField.ACTFieldType <> MetaDataManager.FieldDataTypes.Character _
@@ -139,7 +134,7 @@ Partial Public Class ImportDataFromACT
               AndAlso custField.ACTFieldType <> MetaDataManager.FieldDataTypes.Time) OrElse _
               (actField.ACTFieldType <> Act.Framework.Database.FieldDataType.DateTime _
               AndAlso actField.ACTFieldType <> Act.Framework.Database.FieldDataType.Date _
-              AndAlso actField.ACTFieldType <> Act.Framework.Database.FieldDataType.Time)) OrElse _
+              AndAlso actField.ACTFieldType <> Act.Framework.Database.FieldDataType.Time))) OrElse _
               custField.ACTFieldType = CType(actField.ACTFieldType, MetaDataManager.FieldDataTypes) Then
 
                 'add the act field
@@ -152,10 +147,12 @@ Partial Public Class ImportDataFromACT
 
             'pre select the name if a direct match
             For Each actField As DBFieldDescriptor In ActDbfields
-              ' Contains is case-sensitive and the loop does not stop, so the last Act! field
-              ' whose name contains the custom name wins; e.g. custom "Phone" picks "Mobile Phone"
-              ' if it comes after "Phone".
-              If actField.DisplayName.Contains(custField.DisplayName) Then
+              ' An exact name match wins and ends the loop; otherwise the last Act! field whose
+              ' name contains the custom name (case-sensitive) is chosen.
+              If actField.DisplayName = custField.DisplayName Then
+                cboACT.SelectedItem = actField
+                Exit For
+              ElseIf actField.DisplayName.Contains(custField.DisplayName) Then
                 cboACT.SelectedItem = actField
               End If
             Next
@@ -220,7 +217,9 @@ Partial Public Class ImportDataFromACT
       ' Same order as LoadFields, contact before company before group, so the lookup matches the
       ' fields offered. An opportunity-only table has no field rows, so links is empty and no row
       ' is saved.
-      If CustomTable.AllowedLinkToContact Then
+      If CustomTable Is Nothing Then
+        Lookup = Nothing
+      ElseIf CustomTable.AllowedLinkToContact Then
         Lookup = Me.MetadataManager.ActUI.ApplicationState.CurrentContactList
         DefaultLookup = "Contact"
       ElseIf CustomTable.AllowedLinkToCompany Then
@@ -232,6 +231,13 @@ Partial Public Class ImportDataFromACT
       ElseIf CustomTable.AllowedLinkToOpportunity Then
         Lookup = Me.MetadataManager.ActUI.ApplicationState.CurrentOpportunities
         DefaultLookup = "Opportunity"
+      End If
+
+      If Lookup Is Nothing Then
+        Me.DialogResult = System.Windows.Forms.DialogResult.None
+        Me.btnOK.Enabled = True
+        Me.btnCancel.Enabled = True
+        Exit Sub
       End If
 
       'set progress bar
