@@ -143,6 +143,8 @@ Public Class ImportSchema
             lstTables.Items.Clear()
             lstLayouts.Items.Clear()
             lstTemplates.Items.Clear()
+            lstScripts.Items.Clear()
+            btnImport.Enabled = False
         End If
     End Sub
 
@@ -227,6 +229,8 @@ Public Class ImportSchema
             lstTables.Items.Clear()
             lstLayouts.Items.Clear()
             lstTemplates.Items.Clear()
+            lstScripts.Items.Clear()
+            btnImport.Enabled = False
         End If
     End Sub
 
