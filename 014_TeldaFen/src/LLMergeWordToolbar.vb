@@ -159,10 +159,10 @@ Public Class LLMergeWordToolbar
             Next
         End If
         If cboFields.Items.Count > 0 Then
-            ' Selecting the first field in code would otherwise insert it into Word immediately.
-            ' When the list is empty, nothing stays selected.
+            ' Changing the selection in code would otherwise insert into Word immediately.
+            ' No field stays selected, so choosing any field, the first included, inserts it.
             DoNotInsert = True
-            cboFields.SelectedIndex = 0
+            cboFields.SelectedIndex = -1
             DoNotInsert = False
         End If
     End Sub
@@ -171,6 +171,7 @@ Public Class LLMergeWordToolbar
         Dim Help As New MergeToWordHelp()
         ' Owned by this form so it shows above the always-on-top window.
         Help.ShowDialog(Me)
+        Help.Dispose()
     End Sub
 
     Private Sub cboFields_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFields.SelectedIndexChanged
