@@ -44,6 +44,7 @@ Public Class LockItem
                 If MsgBox("You have chosen to lock this table but not password protect it.  Are you sure you want to do this?", MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                     ' Answering No returns before SetLockInfoForItem, so the item is left
                     ' unchanged.
+                    Me.DialogResult = Windows.Forms.DialogResult.None
                     Exit Sub
                 End If
             End If
@@ -88,9 +89,8 @@ Public Class LockItem
 
     Private Sub txtPassword_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtPassword.KeyDown
         If e.KeyCode = Keys.Enter Then
-            ' Writes the current fields back to the item before the password check, whether or not
-            ' the check passes.
-            SetLockInfoForItem()
+            ' Checks the typed text against the item's stored LockInfo; the fields are not written
+            ' back until OK.
             If Me.Item.LockInfo IsNot Nothing Then
                 ' A stored Password of "" unlocks without checking the typed text.
                 If Me.Item.LockInfo.Password = "" OrElse _
