@@ -353,7 +353,7 @@ Public Class LookupFieldControl
             Dim ActivityID As String = Me.Field.FieldDescriptor.GetValue(CustomEntity)
             ' An empty ID means no activity is linked, and nothing opens. After an OK edit, the
             ' text and strikeout are recomputed.
-            If ActivityID.Length > 0 Then
+            If ActivityID IsNot Nothing AndAlso ActivityID.Length > 0 Then
                 Dim Result = MetadataManager.ActUI.UIActivityManager.EditActivity(Me.Field.LookupRecord(ActivityID))
                 If Result = Windows.Forms.DialogResult.OK Then
                     Me.SetLookupFieldValues()
@@ -404,7 +404,7 @@ Public Class LookupFieldControl
                     OpenRecord(SEL, SEL(0))
 
                 Catch ex As Exception
-                    Log.WriteToLog("", Log.DiagnosticLevel.ErrorLog)
+                    Log.WriteToLog(ex.ToString, Log.DiagnosticLevel.ErrorLog)
                 End Try
 
 
@@ -432,7 +432,7 @@ Public Class LookupFieldControl
         Dim LookupCSE As Act.Framework.CustomEntities.CustomSubEntity = CSE
 
         'Then build the screen 
-        If Screen.ScreenType = TeldaFen.Layout.Screen.ScreenTypes.Original Then
+        If Screen Is Nothing OrElse Screen.ScreenType = TeldaFen.Layout.Screen.ScreenTypes.Original Then
 
             'Get the form
             Dim form As SubEntityForm
@@ -640,6 +640,8 @@ Public Class LookupFieldControl
 
                 End If
 
+                ContactDialog.Dispose()
+
             Else
 
                 'Get the ID
@@ -690,6 +692,7 @@ Public Class LookupFieldControl
                     OnExitField(txtText, e)
                 End If
 
+                ContactDialog.Dispose()
             End If
 
         ElseIf FieldType = FieldTypes.Company Then
@@ -982,6 +985,7 @@ Public Class LookupFieldControl
 
                 End If
             End If
+            LV.Dispose()
 
         End If
 
