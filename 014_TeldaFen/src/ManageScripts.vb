@@ -33,6 +33,7 @@ Public Class ManageScripts
                     Dim frm As New ScriptEditor(MetadataManager)
                     frm.Script = CType(grdScripts.Selected.Rows(0).ListObject, Scripting.Script)
                     frm.ShowDialog(Me)
+                    frm.Dispose()
                 End If
             End If
         Else
@@ -52,6 +53,7 @@ Public Class ManageScripts
             Dim frm As New ScriptEditor(MetadataManager)
             frm.Script = MetadataManager.ScriptManager.Script(Scripting.ScriptManager.Events.ACT)
             frm.ShowDialog(Me)
+            frm.Dispose()
         Else
             Globals.FeatureNotAvailable()
         End If
@@ -71,6 +73,7 @@ Public Class ManageScripts
             Dim frm As New ScriptEditor(MetadataManager)
             frm.Script = script
             frm.ShowDialog(Me)
+            frm.Dispose()
         End If
     End Sub
 
@@ -99,6 +102,7 @@ Public Class ManageScripts
             ' Only the first selected row is passed to the lock dialog.
             frm.Item = CType(grdScripts.Selected.Rows(0).ListObject, ILockableItem)
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
 
