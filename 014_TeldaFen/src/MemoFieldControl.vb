@@ -41,7 +41,9 @@ Public Class MemoFieldControl
         Me.txtText.FieldDescriptor = CType(Field.FieldDescriptor, ACTFieldDescriptor).FieldDescriptor
 
         ' Loads the text before the access check, so read-only fields still show their value.
+        RemoveHandler txtTextBox.TextChanged, AddressOf txtTextBox_TextChanged
         SetLookupFieldValues()
+        AddHandler txtTextBox.TextChanged, AddressOf txtTextBox_TextChanged
 
         'Disable the input if the value cannot be edited
         If Field IsNot Nothing AndAlso Field.ColumnRestriction IsNot Nothing AndAlso _
