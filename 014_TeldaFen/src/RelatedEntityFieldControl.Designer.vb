@@ -4,7 +4,9 @@ Partial Class RelatedEntityFieldControl
 
     'UserControl overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        RemoveHandler Me.CtrlActivator.Click, AddressOf Me.CtrlActivator_Clicked
+        If Me.CtrlActivator IsNot Nothing Then
+            RemoveHandler Me.CtrlActivator.Click, AddressOf Me.CtrlActivator_Clicked
+        End If
 
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
