@@ -133,9 +133,8 @@ Public Class Relationship
     Public ReadOnly Property ChildGridColumns As List(Of GridColumn)
         Get
             ' Child columns are rebuilt from the table's defaults when the list is Nothing or
-            ' empty. Parent columns below are rebuilt only when Nothing. So after
-            ' ClearAllPersonalSettings the child grid reverts to defaults on the next read, while
-            ' the parent grid stays empty.
+            ' empty. Parent columns below are rebuilt the same way. So after
+            ' ClearAllPersonalSettings both grids revert to defaults on the next read.
             If _ChildGridColumns Is Nothing OrElse _ChildGridColumns.Count = 0 Then
                 _ChildGridColumns = New List(Of GridColumn)
                 If Me.ChildTable IsNot Nothing Then
@@ -151,7 +150,7 @@ Public Class Relationship
     End Property
     Public ReadOnly Property ParentGridColumns As List(Of GridColumn)
         Get
-            If _ParentGridColumns Is Nothing Then
+            If _ParentGridColumns Is Nothing OrElse _ParentGridColumns.Count = 0 Then
                 _ParentGridColumns = New List(Of GridColumn)
                 If Me.ParentTable IsNot Nothing Then
                     For Each f As Field In Me.ParentTable.GetDefaultFieldList
@@ -222,10 +221,9 @@ Public Class Relationship
     End Property
     Public ReadOnly Property ParentTable As ACTEntity
         Get
-            ' History is not in this list, so a "History" parent goes to the custom table lookup,
-            ' unlike GetEntityManager. Enum.Parse is case-sensitive, so the other names must match
-            ' EntityTypes members exactly.
-            If Me.ParentTableName <> "Contact" AndAlso Me.ParentTableName <> "Company" AndAlso Me.ParentTableName <> "Group" AndAlso Me.ParentTableName <> "Activity" AndAlso Me.ParentTableName <> "Opportunity" Then
+            ' The built-in names match those handled by GetEntityManager. Enum.Parse is
+            ' case-sensitive, so the names must match EntityTypes members exactly.
+            If Me.ParentTableName <> "Contact" AndAlso Me.ParentTableName <> "Company" AndAlso Me.ParentTableName <> "Group" AndAlso Me.ParentTableName <> "Activity" AndAlso Me.ParentTableName <> "Opportunity" AndAlso Me.ParentTableName <> "History" Then
 
                 Return MetadataManager.CTM.CustomTable(Me.ParentTableName)
             Else
