@@ -58,10 +58,14 @@ Public Class RelationshipCreationWizard
     Private ForeignKey As String
     Private PrimaryFieldExisting As Field
     Private PrimaryFieldNew As String
+    Private ForeignKeyLabelTemplate As String
+    Private DisplayNameLabelTemplate As String
 
     Private Sub BeforeTabChange(ByVal TabName As String, ByRef Cancel As Boolean)
         Select Case TabName
             Case "First Page"
+                cboParentTable.Items.Clear()
+                cboChildTable.Items.Clear()
                 cboParentTable.Items.Add(MetadataManager.ATM(MetaDataManager.EntityTypes.Activity))
                 cboParentTable.Items.Add(MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity))
                 cboParentTable.Items.Add(MetadataManager.ATM(MetaDataManager.EntityTypes.Contact))
@@ -126,12 +130,16 @@ Public Class RelationshipCreationWizard
                 ' name below.
                 ForeignKey = txtForeignKey.Text
 
-                ' Once the placeholders are replaced they no longer exist in the text. Later
-                ' passes leave the text as it was first filled.
-                lblForeignKey.Text = lblForeignKey.Text.Replace("{PARENTTABLE}", ParentTable.DisplayName)
+                ' The original label text with its placeholders is kept, so later passes fill it
+                ' again with the current tables.
+                If ForeignKeyLabelTemplate Is Nothing Then
+                    ForeignKeyLabelTemplate = lblForeignKey.Text
+                    DisplayNameLabelTemplate = lblDisplayName.Text
+                End If
+                lblForeignKey.Text = ForeignKeyLabelTemplate.Replace("{PARENTTABLE}", ParentTable.DisplayName)
                 lblForeignKey.Text = lblForeignKey.Text.Replace("{CHILDTABLE}", ChildTable.DisplayName)
 
-                lblDisplayName.Text = lblDisplayName.Text.Replace("{PARENTTABLE}", ParentTable.DisplayName)
+                lblDisplayName.Text = DisplayNameLabelTemplate.Replace("{PARENTTABLE}", ParentTable.DisplayName)
                 lblDisplayName.Text = lblDisplayName.Text.Replace("{CHILDTABLE}", ChildTable.DisplayName)
 
                 txtForeignKey.Text = ParentTable.DisplayName
@@ -157,6 +165,7 @@ Public Class RelationshipCreationWizard
                         ParentTable.EntityType <> MetaDataManager.EntityTypes.CustomEntity Then
                     cboScreen.Enabled = False
                 Else
+                    cboScreen.Enabled = True
                     cboScreen.DisplayMember = "Name"
 
                     For Each screen As Layout.Screen In ChildTable.Screens
