@@ -31,8 +31,9 @@ Public Class Screens
     ''' </summary>
     Private Sub lnkDesignScreens_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkDesignScreens.LinkClicked
         'Show the design screens dialog
-        Dim dlgDefineScreens As New DefineScreens(Me.MetadataManager)
-        dlgDefineScreens.ShowDialog()
+        Using dlgDefineScreens As New DefineScreens(Me.MetadataManager)
+            dlgDefineScreens.ShowDialog()
+        End Using
     End Sub
 
 #End Region
