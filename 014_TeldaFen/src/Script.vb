@@ -159,6 +159,7 @@ Public Class UIHelper
         Dim ImportForm As New ImportSchema(MetadataManager)
         ImportForm.ImportFile = ImportFile
         ImportForm.ShowDialog()
+        ImportForm.Dispose()
     End Sub
 
     Public Sub mnuCSELookup(ByVal CommandID As String)
@@ -169,6 +170,7 @@ Public Class UIHelper
         Lookup.CustomTable = MetadataManager.CTM.CustomTable(TableName)
         ' The lookup is modal and owned by the host window.
         Lookup.ShowDialog(MetadataManager.ActUI)
+        Lookup.Dispose()
     End Sub
 
     Public Sub mnuCSEList(ByVal CommandID As String)
