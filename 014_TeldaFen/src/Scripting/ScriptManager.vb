@@ -262,8 +262,8 @@ Namespace Scripting
                         Try
                             ' The constructor taking the Script is tried first. A class without it
                             ' raises MissingMethodException and is retried with three arguments.
-                            ' Any other failure leaves IScript as Nothing, nothing is cached, and
-                            ' the next event tries again.
+                            ' Any other failure is logged and Nothing is cached, so construction
+                            ' is not tried again until ResetACTScript is called.
                             IScript = DirectCast(Activator.CreateInstance(Constructor, MetadataManager.ActFwk, MetadataManager.ActUI, MetadataManager, Script), IACTScript)
                             ACTScript.Add(FullName, IScript)
                         Catch ex As System.MissingMethodException
@@ -272,9 +272,12 @@ Namespace Scripting
                                 IScript = DirectCast(Activator.CreateInstance(Constructor, MetadataManager.ActFwk, MetadataManager.ActUI, MetadataManager), IACTScript)
                                 ACTScript.Add(FullName, IScript)
                             Catch exInner As Exception
+                                Log.WriteToLog("There was an error creating a script.", exInner, Log.DiagnosticLevel.ErrorLog)
+                                ACTScript(FullName) = IScript
                             End Try
                         Catch ex As Exception
-                            'Do Nothing.
+                            Log.WriteToLog("There was an error creating a script.", ex, Log.DiagnosticLevel.ErrorLog)
+                            ACTScript(FullName) = IScript
                         End Try
                         Return IScript
                     End If
