@@ -38,7 +38,11 @@ Public Class ScriptingHelper
             .IncludeDebugInformation = True
             .OutputAssembly = ScriptsFolder + "\" + OutputFile
             Dim NewSubKeyName As String = "Software\WOW6432Node\Norreren\Designer"
-            .CompilerOptions = "/libpath:""" + Path.GetDirectoryName(GetType(ScriptManager).Assembly.Location) + """ /target:library /rootnamespace:TeldaFen /debug+ /debug:Full /imports:System,System.Windows.Forms,Microsoft.VisualBasic,System.Diagnostics.Debugger /langversion:9"
+            If TypeOf Provider Is VBCodeProvider Then
+                .CompilerOptions = "/libpath:""" + Path.GetDirectoryName(GetType(ScriptManager).Assembly.Location) + """ /target:library /rootnamespace:TeldaFen /debug+ /debug:Full /imports:System,System.Windows.Forms,Microsoft.VisualBasic,System.Diagnostics.Debugger /langversion:9"
+            Else
+                .CompilerOptions = "/lib:""" + Path.GetDirectoryName(GetType(ScriptManager).Assembly.Location) + """ /target:library /debug+ /debug:full"
+            End If
             If Reference IsNot Nothing AndAlso Reference.Length > 0 Then
                 .ReferencedAssemblies.Add(Reference)
             End If
@@ -60,6 +64,7 @@ Public Class ScriptingHelper
                 .ReferencedAssemblies.Add(InstallPath + "Act.Shared.Collections.dll")
                 .ReferencedAssemblies.Add(InstallPath + "Act.UI.dll")
                 .ReferencedAssemblies.Add(InstallPath + "Act.UI.Core.dll")
+                sk.Close()
             Else
                 .ReferencedAssemblies.Add(ProgramFilesFolder + "\Act.Framework.dll")
                 .ReferencedAssemblies.Add(ProgramFilesFolder + "\Act.Shared.Collections.dll")
