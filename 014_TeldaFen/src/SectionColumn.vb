@@ -164,10 +164,10 @@ Public Class SectionColumn
             Dim Item As DesignerControl = CType(e.Data.GetData(GetType(DesignerControl)), DesignerControl)
             Dim OldColumn As SectionColumn = CType(Item.Parent, SectionColumn)
 
-            ' Removing first means a drop on the same column still counts one fewer control, so
+            ' Removing first means a drop on the same column still counts one fewer field, so
             ' the field moves to the end.
             OldColumn.RemoveField(Item)
-            InsertField(Item, Controls.Count)
+            InsertField(Item, Fields.Count)
 
             ' Columns can differ in width, so the moved field is refitted to this column.
             Item.Width = Width
