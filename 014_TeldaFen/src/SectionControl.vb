@@ -239,6 +239,7 @@ Public Class SectionControl
         ' Applied last, so the confirmation for fewer columns comes after the other settings have
         ' already been taken.
         NumColumns = frm.NumColumns
+        frm.Dispose()
     End Sub
 
     Private Sub lblHeader_DragDrop(sender As Object, e As DragEventArgs) Handles lblHeader.DragDrop
