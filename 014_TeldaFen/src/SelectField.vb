@@ -13,6 +13,7 @@ Public Class SelectField
     Private Sub SelectField_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Items show each Field's DisplayName; the list bound is the one passed to the
         ' constructor.
+        cboFields.Sorted = False
         cboFields.DataSource = Fields
         cboFields.DisplayMember = "DisplayName"
     End Sub
