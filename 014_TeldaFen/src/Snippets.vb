@@ -115,7 +115,12 @@ Public Class Snippets
 
         ' Each Insert adds three controls in order (label, input, description), filling one row of
         ' the three-column table.
+        Dim oldControls(tblControls.Controls.Count - 1) As Control
+        tblControls.Controls.CopyTo(oldControls, 0)
         tblControls.Controls.Clear()
+        For Each oldCtl As Control In oldControls
+            oldCtl.Dispose()
+        Next
 
         If lstSnippets.SelectedItems.Count > 0 Then
             Dim Snippet As Snippet = lstSnippets.SelectedItems(0).Tag
