@@ -292,6 +292,7 @@ Public Class TabControl
         frmTab.ShowDialog()
 
         Me.TabName = frmTab.TabLabel
+        frmTab.Dispose()
 
     End Sub
     Private Sub pnlDelete_MouseUp(sender As Object, e As MouseEventArgs) Handles pnlDelete.MouseUp
