@@ -46,8 +46,10 @@ Public Class UltraFieldProperties
         chkLabelVisible.Checked = Me.DesignerControl.LabelVisible
 
         ' Rows are 22 px each, so 66 px shows 3. The box only takes 1 to 20, so heights outside 22
-        ' to 440 px throw here.
-        txtHeight.Value = Me.DesignerControl.ControlHeight / 22
+        ' to 440 px show the nearest end of that range, and loading it does not resize the field.
+        RemoveHandler txtHeight.ValueChanged, AddressOf txtHeight_ValueChanged
+        txtHeight.Value = Math.Min(txtHeight.Maximum, Math.Max(txtHeight.Minimum, CDec(Me.DesignerControl.ControlHeight / 22)))
+        AddHandler txtHeight.ValueChanged, AddressOf txtHeight_ValueChanged
 
     End Sub
 
