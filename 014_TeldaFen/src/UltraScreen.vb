@@ -783,6 +783,7 @@ Public Class UltraScreen
             ScriptEditor.TopMost = True
             ' Modal and owned by this control, so the screen waits until the editor closes.
             ScriptEditor.ShowDialog(Me)
+            ScriptEditor.Dispose()
         Else
             Globals.FeatureNotAvailable()
         End If
@@ -795,6 +796,7 @@ Public Class UltraScreen
         ' Modal without an owner; the properties dialog edits this screen directly through
         ' F.UltraScreen.
         F.ShowDialog()
+        F.Dispose()
 
 
     End Sub
