@@ -1312,8 +1312,8 @@ Public Sub LaunchDebugger()
 
         Dim ParentRecord As CustomSubEntity = Me.GetParentRecord(ParentTableName, ForeignKeyFieldName)
 
-        ' With no parent, ParentRecord is Nothing. Reading its Fields throws, and
-        ' GetSubEntityRecordValue then falls back to searching the screen's own table.
+        ' With no parent, ParentRecord is Nothing, and Nothing is returned.
+        If ParentRecord Is Nothing Then Return Nothing
         Return Me.GetSubEntityRecordValue(ParentRecord, DisplayName)
 
     End Function
@@ -1461,6 +1461,7 @@ Public Sub LaunchDebugger()
 
         Dim g As System.Drawing.Graphics = Me.UltraScreen.Form.CreateGraphics()
         Dim textSize As System.Drawing.SizeF = g.MeasureString(Name, NewButton.Font)
+        g.Dispose()
         ' This only widens the button. It keeps its current width unless the measured text plus 18
         ' pixels is larger. Example: text measuring 90.4 pixels gives a width of 108, while text
         ' of 40 pixels leaves the standard 75.
