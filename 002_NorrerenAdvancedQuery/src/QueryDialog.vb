@@ -162,7 +162,7 @@ Public Class QueryDialog
     ''' Shows the rows of a lookup saved by SaveToXML.
     ''' </summary>
     Public Sub LoadFromXML(ByVal XML As String)
-        Dim Criteria As Criteria() = _ActFwk.Lookups.LoadLookupCriteria(New MemoryStream(Encoding.ASCII.GetBytes(XML.Substring(3))))
+        Dim Criteria As Criteria() = _ActFwk.Lookups.LoadLookupCriteria(New MemoryStream(Encoding.GetEncoding(28591).GetBytes(XML.Substring(3))))
         Me.grdCriteria.Rows.Clear()
         _Lookup.Clear()
         For Each c As Criteria In Criteria
