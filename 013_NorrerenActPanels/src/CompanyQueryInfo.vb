@@ -312,7 +312,7 @@ Public Class CompanyQueryInfo
                 If ids.Count > 1 Then
                     ACTUI.ApplicationState.CurrentCompanyList = cl
                     ACTUI.UICompanyManager.ShowListView()
-                Else
+                ElseIf cl IsNot Nothing AndAlso cl.Count > 0 Then
                     ACTUI.UICompanyManager.ShowCompany(cl(0))
                     ACTUI.UICompanyManager.ShowDetailView()
                 End If
