@@ -236,7 +236,7 @@ Public Class CompanyInfo
                 If IDList.Count > 1 Then
                     Globals.ACTUI.ApplicationState.CurrentCompanyList = TempCompanies
                     Globals.ACTUI.UICompanyManager.ShowListView()
-                Else
+                ElseIf TempCompanies IsNot Nothing AndAlso TempCompanies.Count > 0 Then
                     Globals.ACTUI.UICompanyManager.ShowCompany(TempCompanies(0))
                     Globals.ACTUI.UICompanyManager.ShowDetailView()
                 End If
