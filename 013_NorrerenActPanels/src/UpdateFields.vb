@@ -282,7 +282,9 @@ Public Class UpdateFields
 							End If
 						End With
 					ElseIf GetObjectType() = Globals.ComponentTypes.Activity AndAlso GetSelectedField.Name = "Priority" Then
-						CType(Obj, Act.Framework.Activities.Activity).Priority = CType(txtCharText.SelectedItem, Act.Framework.Activities.ActivityPriority)
+						If txtCharText.SelectedItem IsNot Nothing Then
+							CType(Obj, Act.Framework.Activities.Activity).Priority = CType(txtCharText.SelectedItem, Act.Framework.Activities.ActivityPriority)
+						End If
 					Else
 						'set the property
 						If optCharReplace.Checked Then
@@ -355,7 +357,9 @@ Public Class UpdateFields
 						Case Globals.ComponentTypes.Opportunity
 							Select Case GetSelectedField.Name
 								Case "Manager"
-									CType(Obj, Act.Framework.Opportunities.Opportunity).SetRecordManager(CType(lstUsers.SelectedItem, Act.Framework.Users.User))
+									If lstUsers.SelectedItem IsNot Nothing Then
+										CType(Obj, Act.Framework.Opportunities.Opportunity).SetRecordManager(CType(lstUsers.SelectedItem, Act.Framework.Users.User))
+									End If
 							End Select
 						Case Globals.ComponentTypes.History
 							Select Case GetSelectedField.DisplayName
