@@ -382,6 +382,35 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
+    Public Sub RightClick_UpdateFieldsOnAnActivitysText_KeepsItsLength()
+        ActSetup.EnsureInstalled()
+        Dim Activities = ActSetup.Framework.Activities
+        Dim Made = Activities.CreateActivity(Activities.GetActivityType("Call"), #1/20/2027 9:00#, #1/20/2027 9:30#, ActSetup.Framework.CurrentUser.ID)
+        Made.Update()
+        ' The activity as the list holds it.
+        Dim a = Activities.GetActivities(Nothing, Nothing).Cast(Of Act.Framework.Activities.Activity).First(Function(x) x.ID = Made.ID)
+        Try
+            ActSetup.RunOnUIThread(Sub()
+                                       Dim Update = New ActivityInfo().RightClickActions(Nothing).First(Function(x) x.Name = "Update Fields")
+                                       Update.Handler.Invoke(Me, New RightClickAction.RightClickActionEventArgs(Update.Name, New ArrayList From {New ListViewItem With {.Tag = a}}))
+                                   End Sub, 60,
+                                   Function(f)
+                                       ' The user picks Regarding, types the new text and clicks OK.
+                                       If Not TypeOf f Is UpdateFields Then Return False
+                                       Dim Fields = CType(f.Controls.Find("lstFields", True)(0), ListBox)
+                                       Fields.SelectedItem = Fields.Items.Cast(Of Act.Framework.ComponentModel.DBFieldDescriptor).First(Function(d) d.DisplayName = "Regarding")
+                                       f.Controls.Find("txtCharText", True)(0).Text = "Call back"
+                                       CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                       Return True
+                                   End Function)
+            Assert.Equal("Call back", a.Regarding)
+            Assert.Equal(TimeSpan.FromMinutes(30), a.EndTime - a.StartTime)
+        Finally
+            a.Delete()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Components_FindTheirDateListAndManagerFields_ByTheirActNames()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
