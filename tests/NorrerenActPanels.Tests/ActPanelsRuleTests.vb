@@ -95,6 +95,39 @@ Public Class ActPanelsRuleTests
     End Sub
 
     <Fact>
+    Public Sub OpportunityProperties_WithAProcessAndNoStage_SavedAndLoaded()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim o As New OpportunityInfo With {.Process = ActSetup.Framework.StageManager.Processes(0).Name}
+                                   Dim Loading = Task.Run(Function() o.Clone())
+                                   Assert.True(Loading.Wait(30000), "Loading the saved opportunity item did not end.")
+                                   Assert.Equal(o.Process, CType(Loading.Result, OpportunityInfo).Process)
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ContactQuery_SavedAndLoaded_KeepsAValueWithAnAccent()
+        ActSetup.EnsureInstalled()
+        Dim Query As New ContactQueryInfo
+        ActSetup.RunOnUIThread(Sub() Query.PropertiesForm.ShowDialog(),
+                               120,
+                               Function(f)
+                                   ' The user adds a row, City equal to Zürich, and clicks OK.
+                                   If Not TypeOf f Is Norreren.AdvancedQuery.QueryDialog Then Return False
+                                   f.Controls.OfType(Of DataGridView).First().Rows.Add(Nothing, "", "City", "EqualTo", "Zürich", "")
+                                   CType(f.AcceptButton, Button).PerformClick()
+                                   Return True
+                               End Function)
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Copy = CType(Query.Clone(), ContactQueryInfo)
+                                   Assert.Equal("Zürich", Copy.Criteria.Single().Value)
+                                   Using Dialog = CType(Copy.PropertiesForm, Norreren.AdvancedQuery.QueryDialog)
+                                       Assert.Equal("Zürich", CType(Dialog.Lookup(0), Act.Framework.Lookups.Criteria).Value)
+                                   End Using
+                               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub HistoryProperties_WithNoTypeChosen_SavedAndLoaded()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
