@@ -22,6 +22,7 @@ Public Class ACTFieldControl
         End Get
         Set(ByVal value As Field)
             _Field = value
+            ReleaseFieldControl()
             ' The branches are tested in order and the first match wins. A boolean field always
             ' gets a checkbox, even if it also qualifies as a lookup.
             If Me.Field.IsBooleanField Then
@@ -62,6 +63,7 @@ Public Class ACTFieldControl
         End Get
         Set(ByVal value As Relationship)
             _Relationship = value
+            ReleaseFieldControl()
             ' A relationship always shows as a grid, with no checks on the field type.
             _FieldControl = New GridFieldControl(value, ControlItem, Entity, EntityList)
             FieldControl.Dock = System.Windows.Forms.DockStyle.Fill
@@ -93,6 +95,7 @@ Public Class ACTFieldControl
             ' Assigning Nothing leaves the current control in place. Otherwise the control takes
             ' the image's pixel size, for example 120 x 80.
             If Not value Is Nothing Then
+                ReleaseFieldControl()
                 _FieldControl = New StaticPictureFieldControl(value)
                 FieldControl.Dock = System.Windows.Forms.DockStyle.Fill
                 FieldControl.BorderStyle = System.Windows.Forms.BorderStyle.None
@@ -412,10 +415,10 @@ Public Class ACTFieldControl
         ' The input must be a NuPicklistControl whose editor is a PickListEditor. Otherwise the
         ' cast throws, and the same applies in the other picklist members.
         Dim PickListEditor As Act.UI.PickList.PickListEditor = CType(CType(InputControl, NuPicklistControl).Editor, Act.UI.PickList.PickListEditor)
-        ' The duplicate check runs on the full text. Only the stored value is cut to 64
-        ' characters.
+        ' The text is cut to 64 characters before the duplicate check, so the check uses the
+        ' stored value.
+        Text = Text.Substring(0, Math.Min(Text.Length, 64))
         If Not IsValueInPicklist(Text) Then
-            Text = Text.Substring(0, Math.Min(Text.Length, 64))
             PickListEditor.PickList.Items.Add(New Act.Framework.PickLists.PickListItem(Text))
             'Had to use reflection because GetPickList is private in the Act picklist editor
             Dim GetPickList As System.Reflection.MethodInfo = GetType(Act.UI.PickList.PickListEditor).GetMethod("GetPickList", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.IgnoreCase)
