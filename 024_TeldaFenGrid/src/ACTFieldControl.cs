@@ -129,6 +129,7 @@ namespace TeldaFen.Grid
             set
             {
                 _field = value;
+                ReleaseFieldControl();
                 // The order of these tests decides the editor when a field matches several kinds.
                 // For example, a boolean field always gets a checkbox, and a Url field whose
                 // lowercased display name contains Constants.DESC_DOT falls through to the later
@@ -186,6 +187,7 @@ namespace TeldaFen.Grid
             set
             {
                 _relationship = value;
+                ReleaseFieldControl();
                 _fieldControl = new GridFieldControl(value, ControlItem, Entity, EntityList);
                 _fieldControl.Dock = DockStyle.Fill;
                 base.Padding = new Padding(4);
@@ -216,6 +218,7 @@ namespace TeldaFen.Grid
                 // padding and no minimum size applied.
                 if (value != null)
                 {
+                    ReleaseFieldControl();
                     _fieldControl = new StaticPictureFieldControl(value);
                     _fieldControl.BorderStyle = BorderStyle.None;
                     _fieldControl.Dock = DockStyle.Fill;
@@ -582,18 +585,18 @@ namespace TeldaFen.Grid
             // The input control must be a NuPicklistControl whose Editor is a PickListEditor;
             // anything else throws InvalidCastException before the duplicate check runs.
             PickListEditor editor = (PickListEditor)((NuPicklistControl)InputControl).Editor;
+            // Values longer than 64 characters are cut to their first 64 before the duplicate
+            // check; the loop body runs at most once. A 70-character value is stored as its first
+            // 64 characters, and a 10-character value is stored unchanged.
+            while (picklistvalue.Length > Math.Min(picklistvalue.Length, 64))
+            {
+                picklistvalue = picklistvalue.Substring(0, Math.Min(picklistvalue.Length, 64));
+            }
             // A value that DoesPicklistContainValue reports as present throws, and the list is
             // left unchanged.
             if (DoesPicklistContainValue(picklistvalue))
             {
                 throw new Exception("The picklist value [" + picklistvalue + "] already exists.");
-            }
-            // Values longer than 64 characters are cut to their first 64; the loop body runs at
-            // most once. A 70-character value is stored as its first 64 characters, and a
-            // 10-character value is stored unchanged.
-            while (picklistvalue.Length > Math.Min(picklistvalue.Length, 64))
-            {
-                picklistvalue = picklistvalue.Substring(0, Math.Min(picklistvalue.Length, 64));
             }
             editor.PickList.Items.Add(new PickListItem(picklistvalue));
             // After the item list changes, the editor's non-public LoadPickListEditor is called
