@@ -55,6 +55,10 @@ namespace TeldaFen.Grid
         /// </summary>
         public override void CleanUp()
         {
+            if (this.CustomEntity != null)
+            {
+                this.CustomEntity.Fields.FieldChanged -= new MutableEntity.FieldCollection.FieldChangedHandler(f_FieldChanged);
+            }
             // Removing with a new delegate works because delegates compare equal by target and
             // method; without this the activator keeps calling into this control.
             base.CleanUp();
