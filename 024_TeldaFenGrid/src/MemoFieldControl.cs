@@ -34,8 +34,11 @@ namespace TeldaFen.Grid
             this.DBFieldEditor.MutableEntity = customEntity;
             this.DBFieldEditor.FieldDescriptor = ((TeldaFen.Grid.ACTFieldDescriptor)field.FieldDescriptor).FieldDescriptor;
 
-            // Loads the stored value before the FieldChanged handler is attached below.
+            // Loads the stored value before the FieldChanged handler is attached below, without
+            // writing it back through TextChanged.
+            this.DescriptionMemoTextBox.TextChanged -= new System.EventHandler(this.txtValue_TextChanged);
             this.SetLookupFieldValues();
+            this.DescriptionMemoTextBox.TextChanged += new System.EventHandler(this.txtValue_TextChanged);
 
             if (field != null && field.Field != null)
             {
