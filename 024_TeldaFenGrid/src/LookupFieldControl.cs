@@ -355,9 +355,9 @@ namespace TeldaFen.Grid
 							CustomEntityList<CustomSubEntity> records = ((CustomEntityManager<CustomSubEntity>)customTable.Manager).GetCustomEntitiesByID((SortCriteria[])null, new Guid[] { recordId });
 							this.ShowLookupRecord(records, records[0]);
 						}
-						catch (Exception)
+						catch (Exception ex)
 						{
-							Log.WriteToLog("", Log.DiagnosticLevel.ErrorLog);
+							Log.WriteToLog(ex.ToString(), Log.DiagnosticLevel.ErrorLog);
 						}
 					}
 					break;
