@@ -111,7 +111,11 @@ namespace TeldaFen.Grid
             picControlTextColor.BackColor = designerControl.ControlTextColor;
             picTextColor.BackColor = designerControl.LabelTextColor;
             chkLabelVisible.Checked = designerControl.LabelVisible;
-            txtHeight.Value = (decimal)(designerControl.ControlHeight / 22d);
+            // Heights outside the box's 1 to 20 rows show the nearest end, and loading does not
+            // resize the field.
+            txtHeight.ValueChanged -= txtHeight_ValueChanged;
+            txtHeight.Value = Math.Min(txtHeight.Maximum, Math.Max(txtHeight.Minimum, (decimal)(designerControl.ControlHeight / 22d)));
+            txtHeight.ValueChanged += txtHeight_ValueChanged;
         }
 
         private void btnClose_Click(object sender, EventArgs e)
