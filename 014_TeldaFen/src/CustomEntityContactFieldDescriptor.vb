@@ -99,9 +99,9 @@ Public Class CustomEntityContactFieldDescriptor : Inherits PropertyDescriptor
     Public Overrides Sub SetValue(ByVal component As Object, ByVal value As Object)
 		Dim CSE As Framework.CustomEntities.CustomSubEntity = CType(component, Framework.CustomEntities.CustomSubEntity)
         If value IsNot Nothing Then
-			' Only a value whose type is assignable from ContactList reaches SetContacts. Anything
-			' else, including String (the PropertyType), is ignored.
-			If value.GetType.IsAssignableFrom(GetType(Framework.Contacts.ContactList)) Then
+			' Only a ContactList, or a list derived from it, reaches SetContacts. Anything else,
+			' including String (the PropertyType), is ignored.
+			If GetType(Framework.Contacts.ContactList).IsAssignableFrom(value.GetType) Then
 				CSE.SetContacts(CType(value, Framework.Contacts.ContactList))
 			End If
 		End If
