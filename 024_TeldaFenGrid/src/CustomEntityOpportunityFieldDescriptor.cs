@@ -83,7 +83,7 @@ namespace TeldaFen.Grid
             // Null, and strings typed into the cell, fail this check and are ignored, leaving the
             // links untouched.
             if (        (value != null)
-                    &&  (value.GetType().IsAssignableFrom(typeof(OpportunityList))) )
+                    &&  (typeof(OpportunityList).IsAssignableFrom(value.GetType())) )
             {
                 entity.SetOpportunities((OpportunityList)value);
             }
