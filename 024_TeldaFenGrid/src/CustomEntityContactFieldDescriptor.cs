@@ -17,8 +17,8 @@ namespace TeldaFen.Grid
 	#region CustomEntityContactFieldDescriptor
 
 	/// <summary>
-	/// Lists the contacts linked to a CustomSubEntity as one line of text. Unlike the company
-	/// column, it is writable through SetValue.
+	/// Lists the contacts linked to a CustomSubEntity as one line of text. Like the company
+	/// column, it reports read-only, so the grid does not take edits.
 	/// </summary>
 	public class CustomEntityContactFieldDescriptor : PropertyDescriptor
 	{
@@ -93,7 +93,7 @@ namespace TeldaFen.Grid
 
 		#region IsReadOnly
 
-		public override Boolean IsReadOnly => false;
+		public override Boolean IsReadOnly => true;
 
 		#endregion
 
