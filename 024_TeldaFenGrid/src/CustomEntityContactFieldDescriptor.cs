@@ -121,7 +121,7 @@ namespace TeldaFen.Grid
 			{
 				// Null values and text typed into the cell fail this check and are silently
 				// ignored.
-				if ( value.GetType().IsAssignableFrom( typeof( ContactList ) ) )
+				if ( typeof( ContactList ).IsAssignableFrom( value.GetType() ) )
 				{
 					selectedEntity.SetContacts( (ContactList)value );
 				}
