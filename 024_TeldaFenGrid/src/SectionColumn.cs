@@ -161,7 +161,7 @@ namespace TeldaFen.Grid
                 // Its width is reset because the two columns may differ in width.
                 DesignerControl ctrl = ((DesignerControl)e.Data.GetData(typeof(DesignerControl)));
                 ((SectionColumn)ctrl.Parent).RemoveField(ctrl);
-                InsertField(ctrl, this.Controls.Count);
+                InsertField(ctrl, this.Fields.Count);
                 ctrl.Width = this.Width;
                 ctrl.ResizeField();
             }
