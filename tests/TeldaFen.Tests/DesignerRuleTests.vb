@@ -105,6 +105,23 @@ Public Class DesignerRuleTests
         End Using
     End Sub
 
+    ''' <summary>A lookup set to a customer's key, as the lookup field's picker sets it, reads back as that customer's shown field.</summary>
+    <Fact>
+    Public Sub LookupField_SetToARecordKey_ReadsBackTheRecordsShownValue()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            DesignerJobTests.CreateCustomerOrders(m)
+            Dim customers As CustomTable = m.CTM.CustomTable("Customers")
+            Dim orders As CustomTable = m.CTM.CustomTable("Orders")
+            Dim customer As CustomSubEntity = customers.CreateRow()
+            customers.GetField("Total").SetValue(customer, 42D)
+            customer.Update()
+            Dim order As CustomSubEntity = orders.CreateRow()
+            orders.GetField("CustomerID").SetValue(order, customer.ID.ToString())
+            Assert.Equal(42D, CDec(orders.GetField("CustomerID").GetValue(order)))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FieldSecurity_MakesAFieldReadOnly()
         Using s As New DesignerSetup
