@@ -70,9 +70,9 @@ Public Class ScriptEditor
 
             'Add the local fields to the dictionary
             For Each field As Field In CT.FieldDescriptors
-                ' Unlike the entity loop below, there is no duplicate check here, so two local
-                ' fields with the same display name would throw.
-                If Not field.IsRelatedEntityField Then FieldDic.Add(field.DisplayName, field)
+                ' As in the entity loop below, the first field with a given display name wins
+                ' and later duplicates are skipped.
+                If Not field.IsRelatedEntityField AndAlso Not FieldDic.ContainsKey(field.DisplayName) Then FieldDic.Add(field.DisplayName, field)
             Next
 
             'finally, add the dictionary values to the tree
@@ -244,6 +244,7 @@ Public Class ScriptEditor
             End If
         End If
         h.ShowDialog()
+        h.Dispose()
     End Sub
 
     Private Sub btnSnippets_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSnippets.Click
