@@ -66,8 +66,9 @@ namespace TeldaFen.Grid
 
                 foreach (FieldClass f in tbl.FieldDescriptors)
                 {
-                    // Related entity fields are left out of the tree.
-                    if (f.IsRelatedEntityField)
+                    // Related entity fields are left out of the tree. As in the entity loop below,
+                    // the first field with a given display name wins.
+                    if (f.IsRelatedEntityField || sortedFields.ContainsKey(f.DisplayName))
                         continue;
 
                     sortedFields.Add(f.DisplayName, f);
