@@ -753,8 +753,10 @@ Public Class CustomEntityScriptBaseClass
     End Sub
 
     Public Overridable Function GetParentRecordValue(ByVal ParentTableName As String, ByVal ForeignKeyFieldName As String, ByVal DisplayName As String) As Object
-        ' GetParentRecord may return Nothing, and the value lookup then works on a missing record.
-        Return GetSubEntityRecordValue(GetParentRecord(ParentTableName, ForeignKeyFieldName), DisplayName)
+        ' With no parent, GetParentRecord returns Nothing, and Nothing is returned.
+        Dim ParentRecord As CustomSubEntity = GetParentRecord(ParentTableName, ForeignKeyFieldName)
+        If ParentRecord Is Nothing Then Return Nothing
+        Return GetSubEntityRecordValue(ParentRecord, DisplayName)
     End Function
 
     ''' <summary>
