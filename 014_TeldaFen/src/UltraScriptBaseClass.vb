@@ -372,13 +372,12 @@ Public Sub LaunchDebugger()
     ''' </example>
     Public Overridable Sub SetContactFieldValue(ByVal FieldDisplayName As String, ByVal Value As Object)
         Try
-            ' All errors are swallowed, so a missing contact or a failed conversion leaves the
-            ' data unchanged and the caller gets no signal. Only the first linked contact is
-            ' written.
+            ' A missing contact or a failed conversion raises the error to the caller. Only the
+            ' first linked contact is written.
             Me.SetContactFieldValue(Me.GetParentContacts(0), FieldDisplayName, Value)
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -480,9 +479,10 @@ Public Sub LaunchDebugger()
     ''' </example>
     Public Overridable Sub SetCompanyFieldValue(ByVal FieldDisplayName As String, ByVal Value As Object)
         Try
-            ' Errors are swallowed. Only the first linked company is written.
+            ' Errors reach the caller. Only the first linked company is written.
             Me.SetCompanyFieldValue(Me.GetParentCompanies(0), FieldDisplayName, Value)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -577,11 +577,11 @@ Public Sub LaunchDebugger()
     ''' </example>
     Public Overridable Sub SetGroupFieldValue(ByVal FieldDisplayName As String, ByVal Value As Object)
         Try
-            ' Errors are swallowed. Only the first linked group is written.
+            ' Errors reach the caller. Only the first linked group is written.
             Me.SetGroupFieldValue(Me.GetParentGroups(0), FieldDisplayName, Value)
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -676,11 +676,11 @@ Public Sub LaunchDebugger()
     ''' </example>
     Public Overridable Sub SetOpportunityFieldValue(ByVal FieldDisplayName As String, ByVal Value As Object)
         Try
-            ' Errors are swallowed. Only the first linked opportunity is written.
+            ' Errors reach the caller. Only the first linked opportunity is written.
             Me.SetOpportunityFieldValue(Me.GetParentOpportunities(0), FieldDisplayName, Value)
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
