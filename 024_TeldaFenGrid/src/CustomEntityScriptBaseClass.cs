@@ -520,15 +520,15 @@ namespace TeldaFen.Grid
         {
             try
             {
-                // Every exception is swallowed, so a record without contacts or a failed
-                // conversion leaves nothing changed and reports nothing.
+                // A record without contacts or a failed conversion raises the error to the
+                // caller.
                 Contact c = GetParentContacts()[0];
 
                 SetContactFieldValue(c, fieldName, fieldValue);
             }
             catch (Exception)
             {
-
+                throw;
             }            
         }
 
@@ -631,7 +631,7 @@ namespace TeldaFen.Grid
         /// <param name="fieldValue">The field value</param>
         public virtual void SetCompanyFieldValue(String fieldName, Object fieldValue)
         {
-            // All exceptions are swallowed, including the case of no parent company.
+            // All exceptions reach the caller, including the case of no parent company.
             try
             {
                 Act.Framework.Companies.Company c = GetParentCompanies()[0];
@@ -640,7 +640,7 @@ namespace TeldaFen.Grid
             }
             catch (Exception)
             {
-
+                throw;
             } 
         }
 
@@ -747,7 +747,7 @@ namespace TeldaFen.Grid
         /// <param name="fieldValue">The field value</param>
         public virtual void SetGroupFieldValue(String fieldName, Object fieldValue)
         {
-            // All exceptions are swallowed, including the case of no parent group.
+            // All exceptions reach the caller, including the case of no parent group.
             try
             {
                 Act.Framework.Groups.Group g = GetParentGroups()[0];
@@ -755,7 +755,7 @@ namespace TeldaFen.Grid
             }
             catch (Exception)
             {
-
+                throw;
             }
 
         }
@@ -941,8 +941,8 @@ namespace TeldaFen.Grid
         /// <param name="pickListValue">Pick List Value</param>
         public virtual void AddPickListItem(String pickListFieldName, String pickListValue)
         {
-            // Controls of other types in the table are skipped. The other pick list methods assume
-            // the table holds only field controls. Only the first matching field is changed.
+            // Controls of other types in the table are skipped, as in the other pick list methods.
+            // Only the first matching field is changed.
             foreach (Control c in SubEntityForm.Table.Controls)
             {
                 ACTFieldControl h = c as ACTFieldControl;
@@ -964,9 +964,10 @@ namespace TeldaFen.Grid
         /// <param name="pickListValue">Pick List Value</param>
         public virtual void RemovePickListItem(String pickListFieldName, String pickListValue)
         {
-            foreach (ACTFieldControl h in SubEntityForm.Table.Controls)
+            foreach (Control c in SubEntityForm.Table.Controls)
             {
-                if (h.FieldDescriptor == null)
+                ACTFieldControl h = c as ACTFieldControl;
+                if (h == null || h.FieldDescriptor == null)
                     continue;
 
                 if ((h.FieldDescriptor.DisplayName ?? string.Empty) == (pickListFieldName ?? string.Empty))
@@ -983,9 +984,10 @@ namespace TeldaFen.Grid
         /// <param name="pickListFieldName">Pick List Field Name</param>        
         public virtual void ClearPickListItems(String pickListFieldName)
         {
-            foreach (ACTFieldControl h in SubEntityForm.Table.Controls)
+            foreach (Control c in SubEntityForm.Table.Controls)
             {
-                if (h.FieldDescriptor == null)
+                ACTFieldControl h = c as ACTFieldControl;
+                if (h == null || h.FieldDescriptor == null)
                     continue;
 
                 if ((h.FieldDescriptor.DisplayName ?? string.Empty) == (pickListFieldName ?? string.Empty))
@@ -1003,9 +1005,10 @@ namespace TeldaFen.Grid
         /// <returns>String array</returns>
         public virtual String[] GetFullPickList(String pickListFieldname)
         {
-            foreach (ACTFieldControl h in SubEntityForm.Table.Controls)
+            foreach (Control c in SubEntityForm.Table.Controls)
             {
-                if (h.FieldDescriptor == null)
+                ACTFieldControl h = c as ACTFieldControl;
+                if (h == null || h.FieldDescriptor == null)
                     continue;
 
                 if ((h.FieldDescriptor.DisplayName ?? string.Empty) == (pickListFieldname ?? string.Empty))
