@@ -1494,8 +1494,11 @@ namespace TeldaFen.Grid
         public virtual Object GetParentRecordValue(String tabName, String parentFieldName, String entityFieldName)
         {
             // The parent's field is read through GetSubEntityRecordValue. Its fallback scans the
-            // current form's table, not the parent's.
-            return GetSubEntityRecordValue(GetParentRecord(tabName, parentFieldName), entityFieldName);
+            // current form's table, not the parent's. With no parent, null is returned.
+            CustomSubEntity parent = GetParentRecord(tabName, parentFieldName);
+            if (parent == null)
+                return null;
+            return GetSubEntityRecordValue(parent, entityFieldName);
         }
 
         /// <summary>
