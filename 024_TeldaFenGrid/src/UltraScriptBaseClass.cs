@@ -1362,7 +1362,11 @@ namespace TeldaFen.Grid
 
         public virtual object GetParentRecordValue(string ParentTableName, string ParentTableLinkField, string FieldToReturn)
         {
-            return GetSubEntityRecordValue(GetParentRecord(ParentTableName, ParentTableLinkField), FieldToReturn);
+            // With no parent, null is returned.
+            CustomSubEntity parent = GetParentRecord(ParentTableName, ParentTableLinkField);
+            if (parent == null)
+                return null;
+            return GetSubEntityRecordValue(parent, FieldToReturn);
         }
 
         /// <summary>
@@ -1497,6 +1501,7 @@ namespace TeldaFen.Grid
             var G = UltraScreen.Form.CreateGraphics();
             var F = btn.Font;
             var Size = G.MeasureString(ButtonText, F);
+            G.Dispose();
             // The width is at least the measured text width plus 18 pixels of padding, so the
             // whole caption fits. The default width is kept when it is already wider.
             btn.Width = (int)Math.Round(Math.Max(btn.Width, Size.Width + 18f));
