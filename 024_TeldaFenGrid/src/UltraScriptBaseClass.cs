@@ -432,8 +432,8 @@ namespace TeldaFen.Grid
         }
 
         /// <summary>
-        /// Errors are swallowed, so a record with no linked contact, or a failed write, ends
-        /// silently.
+        /// Errors reach the caller, so a record with no linked contact, or a failed write, is
+        /// reported.
         /// </summary>
         public virtual void SetContactFieldValue(string FieldName, Object value)
         {
@@ -443,7 +443,7 @@ namespace TeldaFen.Grid
             }
             catch (Exception ex)
             {
-
+                throw;
             }
         }
 
@@ -552,7 +552,7 @@ namespace TeldaFen.Grid
         }
 
         /// <summary>
-        /// Writes to the first linked company. Any exception is swallowed.
+        /// Writes to the first linked company. Any exception reaches the caller.
         /// </summary>
         public virtual void SetCompanyFieldValue(string FieldName, Object value)
         {
@@ -562,6 +562,7 @@ namespace TeldaFen.Grid
             }
             catch (Exception ex)
             {
+                throw;
             }
         }
 
@@ -654,7 +655,7 @@ namespace TeldaFen.Grid
         }
 
         /// <summary>
-        /// Writes to the first linked group. Any exception is swallowed.
+        /// Writes to the first linked group. Any exception reaches the caller.
         /// </summary>
         public virtual void SetGroupFieldValue(string FieldName, Object value)
         {
@@ -664,7 +665,7 @@ namespace TeldaFen.Grid
             }
             catch (Exception ex)
             {
-
+                throw;
             }
         }
 
@@ -758,7 +759,7 @@ namespace TeldaFen.Grid
         }
 
         /// <summary>
-        /// Writes to the first linked opportunity. Any exception is swallowed.
+        /// Writes to the first linked opportunity. Any exception reaches the caller.
         /// </summary>
         public virtual void SetOpportunityFieldValue(string FieldName, Object value)
         {
@@ -768,6 +769,7 @@ namespace TeldaFen.Grid
             }
             catch (Exception ex)
             {
+                throw;
             }
         }
 
