@@ -395,16 +395,20 @@ namespace TeldaFen.Grid.Scripting
 								scriptObj = (IACTScript)Activator.CreateInstance(type, new object[] { this.MetadataManager.ActFwk, this.MetadataManager.ActUI, this.MetadataManager });
 								this.scriptObjs.Add(typeName, scriptObj);
 							}
-							catch (System.Exception)
+							catch (System.Exception ex)
 							{
+								Log.WriteToLog("There was an error creating a script.", ex, Log.DiagnosticLevel.ErrorLog);
+								this.scriptObjs[typeName] = scriptObj;
 							}
 						}
-						catch (System.Exception)
+						catch (System.Exception ex)
 						{
+							Log.WriteToLog("There was an error creating a script.", ex, Log.DiagnosticLevel.ErrorLog);
+							this.scriptObjs[typeName] = scriptObj;
 						}
 
-						// If both constructors fail, null is returned and nothing is cached, so
-						// the next event tries to create the object again.
+						// If both constructors fail, the error is logged and null is cached, so
+						// the object is not created again until ResetACTScript.
 						return scriptObj;
 					}
 				}
