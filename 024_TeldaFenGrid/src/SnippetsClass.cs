@@ -506,7 +506,11 @@ namespace TeldaFen.Grid
         {
             // Inputs are rebuilt from scratch on every selection change; btnOK_Click finds them by
             // name, so names from an earlier snippet must not remain.
+            Control[] oldControls = new Control[this.pnlInserts.Controls.Count];
+            this.pnlInserts.Controls.CopyTo(oldControls, 0);
             this.pnlInserts.Controls.Clear();
+            foreach (Control oldCtl in oldControls)
+                oldCtl.Dispose();
             if (lstSnippets.SelectedItems.Count > 0)
             {
                 foreach (Snippet.Insert Insert in ((Snippet)lstSnippets.SelectedItems[0].Tag).Inserts)
