@@ -864,6 +864,29 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>Two fields of a table sharing a display name: the script editor still opens, listing the name once.</summary>
+    <Fact>
+    Public Sub ScriptEditor_OpensWhenTwoFieldsShareADisplayName()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim fd As FieldDescriptor = orders.AddField("Amount2", "Amount2", "Amount", FieldDataType.Decimal, False)
+            m.ActFwk.Fields.Save(fd)
+            orders.AddFieldToList(fd)
+            Dim fields As String() = Nothing
+            s.OnDialog = Sub(d)
+                             If d.GetType() Is GetType(Form) Then d.Controls.OfType(Of TextBox)().First().Text = "Greeter"
+                             If TypeOf d Is ScriptEditor Then
+                                 fields = Part(Of TreeView)(d, "treeFields").Nodes("Orders").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+                                 Part(Of Button)(d, "btnCancel").PerformClick()
+                             End If
+                         End Sub
+            AddGlobalScript(m)
+            Assert.Equal({"Form", "ScriptEditor"}, s.Dialogs.Select(Function(d) d.Split(":"c)(0)).ToArray())
+            Assert.Equal(1, fields.Count(Function(f) f = "Amount"))
+        End Using
+    End Sub
+
     ''' <summary>A script added on the open scripts panel is listed in its grid at once.</summary>
     <Fact>
     Public Sub ManageScripts_AddedScriptShowsInTheOpenPanelsGrid()
