@@ -93,10 +93,12 @@ Public Class DefineFields
 		Try
 			'Allow Act! to refresh its table list now that we're done
 			'with design time tasks.
-			MetadataManager.ActFwk.Fields.ResumeSchemaChangeNotification()
-
-			'Unlock the database
-			MetadataManager.ActFwk.Database.UnlockDatabase()
+			Try
+				MetadataManager.ActFwk.Fields.ResumeSchemaChangeNotification()
+			Finally
+				'Unlock the database
+				MetadataManager.ActFwk.Database.UnlockDatabase()
+			End Try
 
 			'Refresh the schema
 			MetadataManager.ActFwk.Fields.RefreshSchema(True)
@@ -400,6 +402,8 @@ Public Class DefineFields
 	Private Sub cboTable_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboTable.SelectedIndexChanged
 		UpdateFields()
 
+		If cboTable.SelectedItem Is Nothing Then Exit Sub
+
 		' The OnChange script link is offered only for these four entity display names.
 		Select Case CType(cboTable.SelectedItem, ACTEntity).DisplayName
 			Case "Contact", "Company", "Group", "Opportunity"
@@ -478,7 +482,7 @@ Public Class DefineFields
 		End Get
 		Set(ByVal value As CustomTable)
 			For Each lEntity As ACTEntity In cboTable.Items
-				If cboTable.SelectedItem.GetType.Name <> "ACTTable" Then
+				If lEntity.GetType.Name <> "ACTTable" Then
 					If value.DisplayName = lEntity.DisplayName Then
 						cboTable.SelectedItem = lEntity
 						Exit For
@@ -606,7 +610,7 @@ Public Class DefineFields
 	End Sub
 
 	Private Sub lnkDeleteTable_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkDeleteTable.LinkClicked
-		Dim lTable As CustomTable = DirectCast(ACTEntity, CustomTable)
+		Dim lTable As CustomTable = TryCast(ACTEntity, CustomTable)
 		If lTable IsNot Nothing Then
 			' Two confirmations are required. The form stays disabled during the delete so no
 			' other link can act on the table being removed.
