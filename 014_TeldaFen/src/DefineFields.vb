@@ -628,6 +628,7 @@ Public Class DefineFields
 	End Sub
 
 	Private Sub lnkEditTable_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkEditTable.LinkClicked
+		If Not TypeOf ACTEntity Is CustomTable Then Return
 		Dim lEditTable As New TableWizard(MetadataManager)
 		lEditTable.CustomTable = DirectCast(ACTEntity, CustomTable)
 		If lEditTable.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
