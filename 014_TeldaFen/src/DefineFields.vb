@@ -614,7 +614,7 @@ Public Class DefineFields
 		If lTable IsNot Nothing Then
 			' Two confirmations are required. The form stays disabled during the delete so no
 			' other link can act on the table being removed.
-			If MsgBox("WARNING: Deleting this table (" & lTable.DisplayName & ") will also erase all data stored in this table along with all calculations, relationships and screens associated with this table.  This process cannot be undone.  Are you sure that you want to delete this table?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical) = MsgBoxResult.Yes Then
+			If MsgBox("WARNING: Deleting this table (" & lTable.DisplayName & ") will also erase all data stored in this table along with all calculations, relationships and screens associated with this table.  This process cannot be undone.  Are you sure that you want to delete this table?", MsgBoxStyle.YesNo + MsgBoxStyle.Critical) = MsgBoxResult.Yes Then
 				If MsgBox("This action cannot be undone.  Are you sure you want to continue?", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 					ShowUpdatingForm = True
 					Me.Enabled = False
