@@ -143,9 +143,10 @@ Public Class DefineRelationships
 
     Private Sub grdRelationships_DoubleClickRow(ByVal sender As Object, ByVal e As DoubleClickRowEventArgs) Handles grdRelationships.DoubleClickRow
         If Relationship IsNot Nothing AndAlso CustomTable IsNot Nothing AndAlso CustomTable.CanI(MetaDataManager.EntityPermissions.EditRelationship) Then
-            Dim RelationshipWizard As RelationshipCreationWizard = New RelationshipCreationWizard(MetadataManager)
-            RelationshipWizard.Relationship = Relationship
-            RelationshipWizard.ShowDialog(Me)
+            Using RelationshipWizard As RelationshipCreationWizard = New RelationshipCreationWizard(MetadataManager)
+                RelationshipWizard.Relationship = Relationship
+                RelationshipWizard.ShowDialog(Me)
+            End Using
             UpdateRelationships()
         End If
     End Sub
@@ -154,8 +155,9 @@ Public Class DefineRelationships
 
     Private Sub lnkAddScreen_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkAddRelationship.LinkClicked
 
-        Dim RelationshipWizard As RelationshipCreationWizard = New RelationshipCreationWizard(MetadataManager)
-        RelationshipWizard.ShowDialog(Me)
+        Using RelationshipWizard As RelationshipCreationWizard = New RelationshipCreationWizard(MetadataManager)
+            RelationshipWizard.ShowDialog(Me)
+        End Using
         UpdateRelationships()
 
     End Sub
