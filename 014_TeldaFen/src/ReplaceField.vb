@@ -149,7 +149,7 @@ Public Class ReplaceField
                                 entity.SetRecordManager(selectedUser)
                                 entity.Update()
                             Catch ex As Exception
-                                ErrorOccured(ex, SkipErrors)
+                                If ErrorOccured(ex, SkipErrors) Then Exit For
                             End Try
                         Next
                     End If
@@ -207,7 +207,7 @@ Public Class ReplaceField
                                 End If
                                 entity.Update()
                             Catch ex As Exception
-                                ErrorOccured(ex, SkipErrors)
+                                If ErrorOccured(ex, SkipErrors) Then Exit For
                             End Try
                         Next
                     End If
@@ -219,9 +219,10 @@ Public Class ReplaceField
     End Sub
 
     ''' <summary>
-    ''' Logs and prompts only while SkipErrors is False. Only a Yes result changes it.
+    ''' Logs and prompts only while SkipErrors is False. Only a Yes result changes it. Returns True
+    ''' when the user clicks Cancel, to stop the update.
     ''' </summary>
-    Private Sub ErrorOccured(ByVal ex As Exception, ByRef SkipErrors As Boolean)
+    Private Function ErrorOccured(ByVal ex As Exception, ByRef SkipErrors As Boolean) As Boolean
         If (SkipErrors = False) Then
             Log.WriteToLog("Error doing a field value replace.", ex, Log.DiagnosticLevel.ErrorLog, 1, False)
             Dim msg As MsgBoxResult = MsgBox("There was a problem updating the field.  Do you want to suppress further errors?  Click cancel to cancel the update" & vbCrLf & "The Error is: " & ex.Message, MsgBoxStyle.Question Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical)
@@ -229,12 +230,13 @@ Public Class ReplaceField
                 SkipErrors = True
             Else
                 If (msg = MsgBoxResult.Cancel) Then
-                    Return
+                    Return True
 
                 End If
             End If
         End If
-    End Sub
+        Return False
+    End Function
 
     Private Sub cboField_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboField.SelectedIndexChanged
         ' In Copy mode the value list holds source fields, so it is left alone here.
