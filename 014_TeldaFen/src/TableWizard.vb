@@ -173,7 +173,7 @@ Public Class TableWizard
 
                 End If
 
-                TableName = txtTableName.Text
+                TableName = Trim(txtTableName.Text)
                 LinkContact = chkContact.Checked
                 LinkCompany = chkCompany.Checked
                 LinkGroup = chkGroup.Checked
@@ -345,7 +345,7 @@ Public Class TableWizard
 
         If fileOpener.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Dim oImage As System.Drawing.Image
-            oImage = System.Drawing.Image.FromFile(fileOpener.FileName)
+            oImage = System.Drawing.Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(fileOpener.FileName)))
 
             ' A non-32x32 image only triggers a warning; it is still used.
             If oImage.Width <> 32 OrElse oImage.Height <> 32 Then
@@ -353,8 +353,11 @@ Public Class TableWizard
             End If
 
 
+            Dim oldImage As System.Drawing.Image = picImage.Image
             picImage.Image = oImage
+            If Not oldImage Is Nothing AndAlso (CustomTable Is Nothing OrElse Not oldImage Is CustomTable.Image) Then oldImage.Dispose()
         End If
+        fileOpener.Dispose()
     End Sub
 
 
