@@ -269,14 +269,11 @@ namespace TeldaFen.Grid
             }
         }
 
-        /// <summary>
-        /// Only ever turns tracking on; SetIsTracked can also turn it off.
-        /// </summary>
         public void SetGenerateHistory(FieldDescriptor field, bool Generate, bool Force)
         {
             if (field != null)
             {
-                field.IsTracked = true;
+                field.IsTracked = Generate;
 
                 if (Force)
                     MetadataManager.ActFwk.Fields.Save(field);
