@@ -686,8 +686,9 @@ namespace TeldaFen.Grid
         {
             try
             {
-                // Returns null after a SchemaLoadException, with a message box only when the text
-                // contains NoFieldFoundInDB. Other exceptions propagate.
+                // Returns null after a message box when the SchemaLoadException text contains
+                // NoFieldFoundInDB. Other schema load failures are logged and rethrown, and other
+                // exceptions propagate.
                 return ((MetaDataManager) ATM.MetadataManager).ActFwk.Fields.GetFields(Descriptor);
             }
             catch (Act.Framework.MetaData.SchemaLoadException ex)
@@ -697,6 +698,11 @@ namespace TeldaFen.Grid
                     MessageBox.Show(Res.ReloadingSchema, AppInfo.AppName, MessageBoxButtons.OK,
                                     MessageBoxIcon.Asterisk);
                     Log.WriteToLog(Res.ReloadingSchemaDetail, Log.DiagnosticLevel.ErrorLog, false);
+                }
+                else
+                {
+                    Log.WriteToLog("Unable to load the table schema.", ex, Log.DiagnosticLevel.ErrorLog, 0, false);
+                    throw;
                 }
 
                 return null;
@@ -1142,13 +1148,15 @@ namespace TeldaFen.Grid
             }
             catch (ArgumentException argumentException)
             {
-                // An ArgumentException returns null, with a message only when it says the field
-                // already exists. Other exceptions propagate.
+                // An ArgumentException returns null. The already-exists case has its own message;
+                // other argument errors are logged and shown. Other exceptions propagate.
                 if (argumentException.Message.Contains(Res.BecauseItExists))
                 {
                     MessageBox.Show(Res.RenamingField, AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                     return null;
                 }
+                Log.WriteToLog("There was an error creating the field", argumentException, Log.DiagnosticLevel.ErrorLog, 0, false);
+                MessageBox.Show("The field could not be created.  " + argumentException.Message, AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 return null;
             }            
         }
@@ -1978,7 +1986,7 @@ namespace TeldaFen.Grid
         /// Makes sure a table-level relationship exists for each parent type this table may link
         /// to. Table-level means it has no child field. Any missing one is created with its tab
         /// hidden. Each new relationship uses Screens[0], so the table must already have at least
-        /// one screen. Any exception ends the method without logging, and the later parent types
+        /// one screen. Any exception is logged and ends the method, and the later parent types
         /// are then not checked.
         /// </summary>
         private void AfterTableDeserialized()
@@ -2104,8 +2112,9 @@ namespace TeldaFen.Grid
                     }
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                Log.WriteToLog("Unable to verify main entity relationships for table " + Name, ex, Log.DiagnosticLevel.ErrorLog, 0, false);
             }
         }
         #endregion
