@@ -166,9 +166,9 @@ namespace TeldaFen.Grid {
 
         public List<GridColumn> ParentGridColumns{
             get{ 
-                    // Unlike ChildGridColumns, defaults are built only while the list is null, so
-                    // a list that has been cleared stays empty.
-                    if(this.parentGridColumns == null){
+                    // As in ChildGridColumns, defaults are rebuilt whenever the list is null or
+                    // empty, so after ClearAllPersonalSettings they are read again.
+                    if(this.parentGridColumns == null || this.parentGridColumns.Count == 0){
                         this.parentGridColumns = new List<GridColumn>(); 
                         if(this.ParentTable != null){
                             foreach(FieldClass field in ((ACTEntity)ParentTable).GetDefaultFieldList())
@@ -210,7 +210,6 @@ namespace TeldaFen.Grid {
             if (s == "Opportunity") 
                 return (ACTEntity)(((ACTTableManager)(MetadataManager.ATM)).get_ACTTable(EntityTypes.Opportunity));
 
-            // History is resolved here but not by ParentTable.
             if (s == "History") 
                 return (ACTEntity)(((ACTTableManager)(MetadataManager.ATM)).get_ACTTable(EntityTypes.History));
 
@@ -255,7 +254,10 @@ namespace TeldaFen.Grid {
                     if (s == "Opportunity") 
                         return (ACTEntity)(((ACTTableManager)(MetadataManager.ATM)).get_ACTTable(EntityTypes.Opportunity));
 
-                    // Names other than the five built-in entities are looked up as custom tables,
+                    if (s == "History") 
+                        return (ACTEntity)(((ACTTableManager)(MetadataManager.ATM)).get_ACTTable(EntityTypes.History));
+
+                    // Names other than the six built-in entities are looked up as custom tables,
                     // and exceptions here are not caught.
                     return (ACTEntity)(((CustomTableManager)(MetadataManager.CTM)).get_CustomTable(ParentTableName)); 
                 }
