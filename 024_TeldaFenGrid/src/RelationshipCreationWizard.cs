@@ -38,6 +38,8 @@ namespace TeldaFen.Grid
         private CustomTable childTable;
         private string childTableFieldName;
         private string newParentTableFieldName;
+        private string childTableFieldLabelTemplate;
+        private string parentTableFieldLabelTemplate;
         private FieldClass parentTableField;
         private System.ComponentModel.IContainer components;
         internal System.Windows.Forms.Panel pnlButtons;
@@ -216,6 +218,8 @@ namespace TeldaFen.Grid
                 // first, then every custom table.
                 case "General":
                     // Populate the parent table combobox:
+                    cboParentTable.Items.Clear();
+                    cboChildTable.Items.Clear();
                     cboParentTable.Items.Add(MetadataManager.ATM.get_ACTTable(EntityTypes.Activity));
                     cboParentTable.Items.Add(MetadataManager.ATM.get_ACTTable(EntityTypes.Opportunity));
                     cboParentTable.Items.Add(MetadataManager.ATM.get_ACTTable(EntityTypes.Contact));
@@ -284,10 +288,16 @@ namespace TeldaFen.Grid
                     // below, so it holds what was typed before this tab was left.
                     childTableFieldName = txtChildTableField.Text;
                     // The field labels hold %ParentTable% and %ChildTable% placeholders, which are
-                    // replaced here with the chosen tables' display names.
-                    lblChildTableField.Text = lblChildTableField.Text.Replace("%ParentTable%", parentTable.DisplayName);
+                    // replaced here with the chosen tables' display names. The original texts are
+                    // kept, so a later pass fills them again with the current tables.
+                    if (childTableFieldLabelTemplate == null)
+                    {
+                        childTableFieldLabelTemplate = lblChildTableField.Text;
+                        parentTableFieldLabelTemplate = lblParentTableField.Text;
+                    }
+                    lblChildTableField.Text = childTableFieldLabelTemplate.Replace("%ParentTable%", parentTable.DisplayName);
                     lblChildTableField.Text = lblChildTableField.Text.Replace("%ChildTable%", childTable.DisplayName);
-                    lblParentTableField.Text = lblParentTableField.Text.Replace("%ParentTable%", parentTable.DisplayName);
+                    lblParentTableField.Text = parentTableFieldLabelTemplate.Replace("%ParentTable%", parentTable.DisplayName);
                     lblParentTableField.Text = lblParentTableField.Text.Replace("%ChildTable%", childTable.DisplayName);
                     txtChildTableField.Text = parentTable.DisplayName;
                     // Fields of the parent table:
@@ -312,6 +322,7 @@ namespace TeldaFen.Grid
                         || parentTable.EntityType == EntityTypes.Group
                         || parentTable.EntityType == EntityTypes.CustomEntity)
                     {
+                        cboScreen.Enabled = true;
                         cboScreen.DisplayMember = "Name";
                         foreach (TeldaFen.Grid.Layout.Screen screen in childTable.Screens)
                         {
