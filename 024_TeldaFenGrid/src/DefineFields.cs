@@ -73,7 +73,7 @@ namespace TeldaFen.Grid
             {
                 foreach (object table in this.cboTable.Items)
                 {
-                    if (this.cboTable.SelectedItem.GetType().Name == "ACTTable")
+                    if (table.GetType().Name == "ACTTable")
                         continue;
 
                     if ((((ACTEntity)table).DisplayName ?? "") == (value.DisplayName ?? ""))
@@ -194,8 +194,14 @@ namespace TeldaFen.Grid
             // the schema and the custom tables' field lists as they are.
             if (this.isCancel)
             {
-                MetadataManager.ActFwk.Fields.ResumeSchemaChangeNotification();
-                MetadataManager.ActFwk.Database.UnlockDatabase();
+                try
+                {
+                    MetadataManager.ActFwk.Fields.ResumeSchemaChangeNotification();
+                }
+                finally
+                {
+                    MetadataManager.ActFwk.Database.UnlockDatabase();
+                }
                 return;
             }
 
@@ -204,8 +210,14 @@ namespace TeldaFen.Grid
             Globals.ShowUpdatingForm = true;
             try
             {
-                MetadataManager.ActFwk.Fields.ResumeSchemaChangeNotification();
-                MetadataManager.ActFwk.Database.UnlockDatabase();
+                try
+                {
+                    MetadataManager.ActFwk.Fields.ResumeSchemaChangeNotification();
+                }
+                finally
+                {
+                    MetadataManager.ActFwk.Database.UnlockDatabase();
+                }
                 // Runs after notifications resume and the database is unlocked. Each custom table
                 // then rebuilds its field lists and related fields from the refreshed schema.
                 MetadataManager.ActFwk.Fields.RefreshSchema(true);
@@ -549,6 +561,8 @@ namespace TeldaFen.Grid
 
         private void lnkEditTable_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
         {
+            if (!(this.ACTEntity is CustomTable))
+                return;
             var frm = new TableWizard(MetadataManager);
             frm.CustomTable = (CustomTable)this.ACTEntity;
             if (frm.ShowDialog(this) == DialogResult.OK)
