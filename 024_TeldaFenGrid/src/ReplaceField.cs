@@ -166,9 +166,10 @@ namespace TeldaFen.Grid
 					}
 					catch (Exception ex)
 					{
-						// One record's failure does not stop the loop; the next record is still
-						// processed.
-						handleReplacementException(ex, ref ignoreErrors);
+						// Unless the user cancels, one record's failure does not stop the loop; the
+						// next record is still processed.
+						if (handleReplacementException(ex, ref ignoreErrors))
+							break;
 					}
 				}
 				return;
@@ -249,26 +250,29 @@ namespace TeldaFen.Grid
 				}
 				catch (Exception ex)
 				{
-					handleReplacementException(ex, ref ignoreErrors);
+					if (handleReplacementException(ex, ref ignoreErrors))
+						break;
 				}
 			}
 		}
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-		private void handleReplacementException(Exception error, ref bool ignoreErrors)
+		private bool handleReplacementException(Exception error, ref bool ignoreErrors)
 		{
 			// Once the user has chosen to ignore errors, later failures are neither logged nor
 			// shown.
 			if (ignoreErrors)
 			{
-				return;
+				return false;
 			}
 			Log.WriteToLog(ContentText.TCON_UNABLE_TO_SAVE_REPLACEMENT_DATA_TO_ACT, error, Log.DiagnosticLevel.ErrorLog, 1, false);
 			DialogResult dr = MessageBox.Show(ContentText.TCON_ASK_TO_CONTINUE_SETTING_FIELD_ERROR + error.Message, AppInfo.AppName, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question);
 			// Any answer other than Yes leaves the flag unset, so the next failure asks again.
+			// Cancel returns true, and the caller stops the update.
 			if (dr == DialogResult.Yes)
 			{
 				ignoreErrors = true;
 			}
+			return dr == DialogResult.Cancel;
 		}
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void cboField_SelectedIndexChanged(object sender, System.EventArgs e)
