@@ -170,8 +170,7 @@ namespace TeldaFen.Grid
                         return;
                     }
 
-                    // The duplicate lookup uses the trimmed name, while tableName below keeps the
-                    // text as typed.
+                    // The duplicate lookup uses the trimmed name, as tableName below does.
                     if (MetadataManager.CTM.get_CustomTable(txtName.Text.Trim()) != null)
                     {
                         MessageBox.Show("A custom table with this name already exists.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
@@ -203,7 +202,7 @@ namespace TeldaFen.Grid
                     }
                 }
 
-                tableName = txtName.Text;
+                tableName = txtName.Text.Trim();
                 linkToContact = chkLinkToContact.Checked;
                 linkToCompany = chkLinkToCompany.Checked;
                 linkToGroup = chkLinkToGroup.Checked;
@@ -409,13 +408,16 @@ namespace TeldaFen.Grid
 
             if (dialog.ShowDialog() == DialogResult.OK)
             {
-                Image image = Image.FromFile(dialog.FileName);
+                Image image = Image.FromStream(new System.IO.MemoryStream(System.IO.File.ReadAllBytes(dialog.FileName)));
                 // The size message is a warning only. The chosen image is kept either way.
                 if (image.Width != 32 && image.Height != 32)
                 {
                     MessageBox.Show("The icon should be 32 x 32 pixels.");
                 }
+                Image oldImage = picIcon.Image;
                 picIcon.Image = image;
+                if (oldImage != null && (this.CustomTable == null || oldImage != this.CustomTable.Image))
+                    oldImage.Dispose();
             }
 
             dialog.Dispose();
