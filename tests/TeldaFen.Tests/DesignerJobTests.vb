@@ -188,6 +188,34 @@ Public Class DesignerJobTests
             End Using
         End Using
     End Sub
+    ''' <summary>Replace on records whose update fails: Cancel on the error message stops the update.</summary>
+    <Fact>
+    Public Sub ReplaceField_CancelOnAnUpdateError_StopsTheUpdate()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            For i As Integer = 1 To 2
+                Dim order As CustomSubEntity = orders.CreateRow()
+                order.SetContacts(m.ActFwk.Contacts.GetContacts(Nothing))
+                order.Update()
+            Next
+            ' Letters as the amount and OK; Yes to go on, then Cancel on the error.
+            s.OnDialog = Sub(d)
+                             If TypeOf d Is ReplaceField Then
+                                 Part(Of ComboBox)(d, "cboField").SelectedItem = orders.GetField("Amount")
+                                 Part(Of ComboBox)(d, "cboValue").Text = "abc"
+                                 Part(Of Button)(d, "btnOK").PerformClick()
+                             End If
+                             s.Answer = If(s.Dialogs.Count = 2, DialogResult.Yes, DialogResult.Cancel)
+                         End Sub
+            Using rfv As New ReplaceField(m)
+                rfv.CustomTable = orders
+                rfv.Entities = orders.GetRows(Nothing)
+                rfv.ShowDialog()
+            End Using
+            Assert.Equal({"ReplaceField", "MessageBoxForm", "MessageBoxForm"}, s.Dialogs.Select(Function(d) d.Split(":"c)(0)).ToArray())
+        End Using
+    End Sub
 
     <Fact>
     Public Sub MergeToWord_FillsTheTemplateWithTheRecord()
