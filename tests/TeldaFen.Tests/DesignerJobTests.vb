@@ -626,6 +626,26 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>A table name typed with a space after it: the Table Wizard creates the table under the name without it.</summary>
+    <Fact>
+    Public Sub TableWizard_CreatesTheTableUnderTheTrimmedName()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            s.OnDialog = Sub(d)
+                             Part(Of TextBox)(d, "txtTableName").Text = "Invoices "
+                             ' Welcome, name, tabs and menus, then Finish.
+                             For i As Integer = 1 To 4
+                                 Part(Of Button)(d, "btnNext").PerformClick()
+                             Next
+                         End Sub
+            Using w As New TableWizard(m)
+                w.ShowDialog()
+            End Using
+            Assert.True(s.Dialogs.Count = 1, String.Join(vbLf, s.Dialogs))
+            Assert.Equal("Invoices", m.CTM.CustomTable("Invoices")?.Name)
+        End Using
+    End Sub
+
     ''' <summary>A default value longer than the field is refused: the Field Wizard stays open and adds no field.</summary>
     <Fact>
     Public Sub FieldWizard_StaysOpenWhenTheDefaultValueIsTooLong()
