@@ -147,15 +147,16 @@ namespace TeldaFen.Grid
                     //Preselect the field with the same name
                     foreach (DBFieldDescriptor desc in allFields)
                     {
-                        // Searches every descriptor, not only the ones added above. The first
-                        // descriptor whose name contains the field name wins, using a
-                        // case-sensitive substring test, so "Phone" also picks "Home Phone" if
-                        // that comes first.
-                        if (desc.DisplayName.Contains(cl.DisplayName))
+                        // Searches every descriptor, not only the ones added above. A descriptor
+                        // with the same name wins; otherwise the first whose name contains the
+                        // field name, using a case-sensitive substring test.
+                        if (desc.DisplayName == cl.DisplayName)
                         {
                             cboField.SelectedItem = desc;
                             break;
                         }
+                        if (cboField.SelectedItem == null && desc.DisplayName.Contains(cl.DisplayName))
+                            cboField.SelectedItem = desc;
                     }
                     //Make sure the size is the same for all
                     cboField.Width = cboField.Width * 2;
@@ -213,7 +214,11 @@ namespace TeldaFen.Grid
             string _import = "";
             EntityList _list = null;
             // Uses the same link precedence as RefreshPanel, with opportunities checked last.
-            if (CustomTable.AllowedLinkToContact)
+            if (CustomTable == null)
+            {
+                _list = null;
+            }
+            else if (CustomTable.AllowedLinkToContact)
             {
                 _list = MetadataManager.ActUI.ApplicationState.CurrentContactList;
                 _import = "Contact";
@@ -232,6 +237,13 @@ namespace TeldaFen.Grid
             {
                 _list = MetadataManager.ActUI.ApplicationState.CurrentOpportunities;
                 _import = "Opportunity";
+            }
+            if (_list == null)
+            {
+                this.DialogResult = DialogResult.None;
+                btnOK.Enabled = true;
+                btnCancel.Enabled = true;
+                return;
             }
             pbProgress.Maximum = _list.Count;
             long _count = 0;
