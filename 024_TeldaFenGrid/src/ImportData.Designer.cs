@@ -231,6 +231,8 @@ namespace TeldaFen.Grid
                   catch (ArgumentException ex)
                   {
                      MessageBox.Show(ex.Message);
+
+                     NextTab = tabWizard.SelectedTab;
                   }
                   catch (Exception ex)
                   {
