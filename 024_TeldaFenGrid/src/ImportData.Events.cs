@@ -47,6 +47,8 @@ namespace TeldaFen.Grid
 			// The summary file on the desktop is overwritten on each run. It must be open before
 			// Import starts because helper_LogRecorded writes every log message into it.
 			hlc = new StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + hsc(67058), false);
+			try
+			{
 			hlb.Import(recordLimit, hnn.Checked);
 
 			// The totals are written after Import returns. They are added, updated, no fields
@@ -56,6 +58,9 @@ namespace TeldaFen.Grid
 			hlc.WriteLine(hsc(67174) + hlf.ToString());
 			hlc.WriteLine(hsc(67216) + hlg.ToString());
 			hlc.Flush();
+			}
+			finally
+			{
 			hlc.Close();
 
 			hnh.Enabled = true;
@@ -63,6 +68,7 @@ namespace TeldaFen.Grid
 			hla.iht.Visible = false;
 			hlb.RecordImporting -= new ImportHelper.RecordImportingEventHandler(helper_RecordImporting);
 			hlb.LogRecorded -= new ImportHelper.LogRecordedEventHandler(helper_LogRecorded);
+			}
 			Close();
 		}
 
