@@ -152,6 +152,8 @@ namespace TeldaFen.Grid
                 chkListBoxObjects.Items.Clear();
                 chkListBoxLayout.Items.Clear();
                 chkListBoxTableDef.Items.Clear();
+                chkListBoxScripts.Items.Clear();
+                this.btnImport.Enabled = false;
                 return;
             }
             string sPath = (string)treeTemplates.SelectedNodes[0].Key;
@@ -181,13 +183,14 @@ namespace TeldaFen.Grid
         private void LoadImportedMetaData()
         {
             bool bHasLockedTables;
-            // When the file is missing, the lists are emptied but the button states are left as
-            // they were.
+            // When the file is missing, the lists are emptied and Import is disabled.
             if (!File.Exists(ImportFile))
             {
                 chkListBoxObjects.Items.Clear();
                 chkListBoxLayout.Items.Clear();
                 chkListBoxTableDef.Items.Clear();
+                chkListBoxScripts.Items.Clear();
+                this.btnImport.Enabled = false;
                 return;
             }
             bHasLockedTables = false;
