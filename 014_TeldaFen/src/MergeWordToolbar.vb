@@ -157,11 +157,11 @@ Public Class MergeWordToolbar
         End If
 
         If Me.cboFields.Items.Count > 0 Then
-            ' Selecting the first field fires cboFields_SelectedIndexChanged, which inserts a
-            ' field into the document. The flag stops a table change from inserting that first
-            ' field without the user picking it.
+            ' Changing the selection fires cboFields_SelectedIndexChanged, which inserts a field
+            ' into the document. No field stays selected, so choosing any field, the first
+            ' included, inserts it.
             Me.DoNotInsert = True
-            Me.cboFields.SelectedIndex = 0
+            Me.cboFields.SelectedIndex = -1
             Me.DoNotInsert = False
         End If
     End Sub
@@ -169,6 +169,7 @@ Public Class MergeWordToolbar
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Dim HelpBox As New MergeToWordHelp
         HelpBox.ShowDialog(Me)
+        HelpBox.Dispose()
     End Sub
 
     ''' <summary>
