@@ -354,9 +354,10 @@ namespace TeldaFen.Grid
 			if (cboFields.Items.Count > 0)
 			{
 				// This flag stops cboFields_SelectedIndexChanged from inserting a field just
-				// because the list was refilled.
+				// because the list was refilled. No field stays selected, so choosing any field,
+				// the first included, inserts it.
 				_selectingField = true;
-				cboFields.SelectedIndex = 0;
+				cboFields.SelectedIndex = -1;
 				_selectingField = false;
 			}
 		}
