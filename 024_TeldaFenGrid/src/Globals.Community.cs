@@ -289,6 +289,7 @@ namespace TeldaFen.Grid
         {
             // Create a new instance of the update form
             m_UpdatingForm = new Updating ();
+            Updating form = m_UpdatingForm;
 
             m_UpdatingForm.FormClosed += (new FormClosedEventHandler ((object sending, FormClosedEventArgs args) => { }));
             // Set the display text
@@ -305,6 +306,8 @@ namespace TeldaFen.Grid
                 // Allow processing of messages for form
                 System.Windows.Forms.Application.DoEvents ();
             } while ( ShowUpdatingForm );
+            form.Close ();
+            form.Dispose ();
         }
 
         public static void FeatureNotAvailable () {
@@ -376,7 +379,8 @@ namespace TeldaFen.Grid
                 }
 
                 var rKey = Registry.ClassesRoot;
-                return rKey.OpenSubKey(keyName) != null;
+                using (var key = rKey.OpenSubKey(keyName))
+                    return key != null;
             }
             catch (System.Security.SecurityException secEx)
             {
@@ -481,7 +485,8 @@ namespace TeldaFen.Grid
 				bf.Serialize (ms, o);
 				return Convert.ToBase64String(ms.ToArray ());
 			}
-			catch {
+			catch (System.Exception ex) {
+				Log.WriteToLog("Could not serialize object.", ex, Log.DiagnosticLevel.ErrorLog);
 				return string.Empty;
 			}
 			finally
