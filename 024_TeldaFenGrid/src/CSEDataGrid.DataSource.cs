@@ -395,11 +395,14 @@ namespace TeldaFen.Grid
                         break;
                     }
 
+                if (movedColumn == null)
+                    return;
+
                 // Remove column
                 aei.Remove(movedColumn);
 
                 // Put column on where moved
-                aei.Insert(e.ColumnHeaders[0].VisiblePosition, movedColumn);
+                aei.Insert(Math.Min(e.ColumnHeaders[0].VisiblePosition, aei.Count), movedColumn);
             }
             else if (FirstElementPosChanged == PosChanged.Sized)
             {
