@@ -117,8 +117,9 @@ namespace TeldaFen.Grid
 										}
 									}
 								}
-								catch (Exception)
+								catch (Exception ex)
 								{
+									Log.WriteException("Unable to copy field value.", ex, Log.DiagnosticLevel.ErrorLog, 1, false);
 								}
 							}
 							// Nothing is stored until Update, and it runs once per source record.
