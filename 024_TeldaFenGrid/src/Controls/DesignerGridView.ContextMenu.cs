@@ -267,8 +267,9 @@ namespace TeldaFen.Grid.Controls
                                         field.SetValue(customSubEntity, field.GetValue(customEntity));
                                     }
                                 }
-                                catch (Exception)
+                                catch (Exception ex)
                                 {
+                                    HelperInstanceFunctions.LogError("A field could not be copied.", ex, Log.DiagnosticLevel.ErrorLog, 1, false);
                                 }
                             }
                             // Each record is saved as soon as it is built. A failing save stops
