@@ -179,6 +179,7 @@ Public Class ImportHelper
         dlg.Filter = "(*.xml)|*.xml"
         If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Dim fs As New System.Xml.XmlTextWriter(dlg.FileName, System.Text.Encoding.UTF8)
+            Try
             fs.WriteStartDocument()
             fs.WriteStartElement("DataMap")
             ' CustomTable must be set before saving. Its DisplayName is how LoadDataMap finds the
@@ -199,7 +200,9 @@ Public Class ImportHelper
             fs.WriteEndElement()
             fs.WriteEndDocument()
             fs.Flush()
-            fs.Close()
+            Finally
+                fs.Close()
+            End Try
         End If
     End Sub
 
@@ -277,9 +280,9 @@ Public Class ImportHelper
                             ElseIf reader.LocalName.Contains("Match") Then
                                 ' Any element name containing "Match" that is not one of the named
                                 ' lists is taken as a parent table. MatchItem children never reach
-                                ' here because LoadDataMapItem consumes them. Replace removes
-                                ' every "Match" in the name, not only the suffix.
-                                Dim ParentTable As String = reader.LocalName.Replace("Match", "")
+                                ' here because LoadDataMapItem consumes them. Only the last
+                                ' "Match" in the name is removed.
+                                Dim ParentTable As String = reader.LocalName.Substring(0, reader.LocalName.LastIndexOf("Match", StringComparison.Ordinal))
                                 ' Hashtable.Add throws on a key already present, so a file may
                                 ' hold each parent element only once. Save writes each key once.
                                 ParentMatch.Add(ParentTable.Replace("__", " "), New List(Of DataMapItem))
@@ -812,7 +815,7 @@ Public Class ImportHelper
         Dim val As Object = dr.Item(Column)
         ' An empty string also counts as 0. CDbl parses other text in the current culture and
         ' throws on non-numeric text.
-        If val Is DBNull.Value OrElse val = "" Then Return 0
+        If val Is DBNull.Value OrElse val.ToString = "" Then Return 0
         Return CDbl(val)
     End Function
 
