@@ -246,6 +246,7 @@ namespace TeldaFen.Grid
             diag.Filter = Resources.Text(334);
             if ( ( diag.ShowDialog() == DialogResult.OK ) ) {
                 w = new XmlTextWriter(diag.FileName, System.Text.Encoding.UTF8);
+                try {
                 w.WriteStartDocument();
                 w.WriteStartElement(Resources.Text(329));
                 w.WriteAttributeString(Resources.Text(335), CustomTable.DisplayName);
@@ -264,7 +265,9 @@ namespace TeldaFen.Grid
                 w.WriteEndElement();
                 w.WriteEndDocument();
                 w.Flush();
-                w.Close();
+                } finally {
+                    w.Close();
+                }
             }
             diag.Dispose();
 		}
