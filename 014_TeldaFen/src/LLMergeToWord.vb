@@ -99,7 +99,9 @@ Public Class LLMergeToWord
                 End Try
 
                 'Create a temporary file to use as the data source
-                TempFile = IO.Path.GetTempFileName & ".xls"
+                TempFile = IO.Path.GetTempFileName
+                IO.File.Delete(TempFile)
+                TempFile &= ".xls"
                 Log.WriteToLog("Creating temporary data file: " & TempFile, Log.DiagnosticLevel.InfoLog)
                 Try
                     CreateMailMergeDataFile(TempFile, LicenseCSEs, BuyerCSEs, LicenseTable, BuyerTable, app, doc)
@@ -117,6 +119,7 @@ Public Class LLMergeToWord
                 Catch ex As Exception
                     Log.WriteToLog("There was a problem loading the temporary data file: " & TempFile, ex, Log.DiagnosticLevel.ErrorLog, 0, True)
                     HandleMergeError(app, doc)
+                    DeleteTempFile(TempFile)
                     Exit Sub
                 End Try
 
@@ -142,6 +145,7 @@ Public Class LLMergeToWord
                         FinishMerge(app, doc, TempFile, True)
                     Else
                         doc.Close(SaveChanges:=False)
+                        DeleteTempFile(TempFile)
                         ' Marking Normal as saved stops Word from asking to save it when it
                         ' quits.
                         app.NormalTemplate.Saved = True
@@ -199,6 +203,14 @@ Public Class LLMergeToWord
 
     Private Sub HandleMergeError(ByVal exc As word.Application, ByVal doc As word.Document)
         If exc IsNot Nothing Then exc.Visible = True
+    End Sub
+
+    Private Sub DeleteTempFile(ByVal TempFile As String)
+        Try
+            System.IO.File.Delete(TempFile)
+        Catch ex As Exception
+            Log.WriteToLog("Could not delete the temporary data file: " & TempFile, Log.DiagnosticLevel.WarningLog, False)
+        End Try
     End Sub
 
     Private Function ShouldCreateSubTables(ByVal doc As Microsoft.Office.Interop.Word.Document) As Boolean
@@ -342,7 +354,10 @@ Public Class LLMergeToWord
 
     Private Function FormatCurrency(ByVal Field As Field, ByVal Value As String) As String
         Dim Nfi As System.Globalization.NumberFormatInfo = System.Globalization.NumberFormatInfo.CurrentInfo
-        ' CDec raises an exception when Value is empty or not numeric.
+        ' An empty Value is returned as it is. CDec raises an exception when Value is not numeric.
+        If String.IsNullOrEmpty(Value) Then
+            Return Value
+        End If
         If Nfi.CurrencyPositivePattern = 0 Then
             ' "#,##0." is 6 characters long and is padded with zeros to 6 + PrecisionRight.
             ' With PrecisionRight 2 this gives "#,##0.00". The positive patterns 0 to 3 place
@@ -352,7 +367,7 @@ Public Class LLMergeToWord
         ElseIf Nfi.CurrencyPositivePattern = 1 Then
             Return Format(CDec(Value), "#,##0.".PadRight(6 + Field.PrecisionRight, "0"c) & Nfi.CurrencySymbol)
         ElseIf Nfi.CurrencyPositivePattern = 2 Then
-            Return Format(CDec(Value), Nfi.CurrencySymbol & " #,##0.".PadRight(6 + Field.PrecisionRight, "0"c))
+            Return Format(CDec(Value), Nfi.CurrencySymbol & " #,##0.".PadRight(7 + Field.PrecisionRight, "0"c))
         ElseIf Nfi.CurrencyPositivePattern = 3 Then
             Return Format(CDec(Value), "#,##0.".PadRight(6 + Field.PrecisionRight, "0"c) & " " & Nfi.CurrencySymbol)
         Else
@@ -369,6 +384,7 @@ Public Class LLMergeToWord
 
         'Setup excel
         Dim exc As New excel.Application
+        Try
         Dim wb As excel.Workbook = exc.Workbooks.Add
         Dim ws As excel.Worksheet = wb.Worksheets.Add()
 
@@ -527,6 +543,11 @@ Public Class LLMergeToWord
         'Save the file and exit
         wb.SaveAs(FileName)
         wb.Close(False)
+        Catch
+            exc.DisplayAlerts = False
+            exc.Quit()
+            Throw
+        End Try
         exc.Quit()
         'A little extra guarantee for terminating the excel process that we created.
         PostMessage(exc.Hwnd, WM_QUIT, 0, 0)
@@ -537,6 +558,7 @@ Public Class LLMergeToWord
     ''' and advances Count by one for each field written.
     ''' </summary>
     Private Sub FillData(ByVal FieldNames As ArrayList, ByVal Prefix As String, ByVal ws As excel.Worksheet, ByVal CSE As CustomSubEntity, ByRef RowCount As Integer, ByRef Count As Integer, ByVal Entities As EntityList, ByVal FDs As List(Of Field))
+        Dim StartCount As Integer = Count
         Try
             ' Only the first linked entity is merged. When the list is empty or Nothing, each
             ' matched field still gets a blank cell so the following columns stay under their
@@ -546,6 +568,7 @@ Public Class LLMergeToWord
                 For Each field As Field In FDs
                     Dim Name As String = Prefix & field.DisplayName.Replace(" ", "_").Replace("-", "")
                     If FieldNames.Contains(Name) Then
+                        ws.Cells(RowCount, Count).NumberFormat = "@"
                         Dim Value As Object = GetWordFormattedValue(field, Entity)
                         If Value Is Nothing Then
                             Value = ""
@@ -565,6 +588,12 @@ Public Class LLMergeToWord
             End If
         Catch ex As Exception
             Log.WriteToLog("Error merging data", ex, Log.DiagnosticLevel.ErrorLog)
+            Count = StartCount
+            For Each field As Field In FDs
+                If FieldNames.Contains(Prefix & field.DisplayName.Replace(" ", "_").Replace("-", "")) Then
+                    Count += 1
+                End If
+            Next
         End Try
     End Sub
 
