@@ -26,6 +26,8 @@ Partial Public Class MergeToWord
 
     Dim CSEs As ArrayList
 
+    Private SubTablesCancelled As Boolean
+
 #Region " Properites "
 
     Private ReadOnly Property MetadataManager() As MetaDataManager
@@ -107,10 +109,18 @@ Partial Public Class MergeToWord
 
             ''''''FIRST CREATE THE SUBTABLES
             CreateSubTables(doc, Entity, Record)
+            If SubTablesCancelled Then
+                doc.Close(False)
+                exc.NormalTemplate.Saved = True
+                exc.Quit()
+                Exit Sub
+            End If
 
             ' The workbook path is the temp file name with ".xls" appended, so Excel writes a new
             ' file next to the one GetTempFileName creates.
-            Dim xlName As String = System.IO.Path.GetTempFileName & ".xls"
+            Dim tmpName As String = System.IO.Path.GetTempFileName
+            Dim xlName As String = tmpName & ".xls"
+            IO.File.Delete(tmpName)
             Log.WriteToLog("Creating temporary data file: " & xlName, Log.DiagnosticLevel.InfoLog)
             Try
                 Dim _a As New ArrayList
@@ -236,17 +246,26 @@ Partial Public Class MergeToWord
 
 
             ''''''FIRST CREATE THE SUBTABLES
+            SubTablesCancelled = False
             If CSE.Count = 1 Then
                 CreateSubTables(doc, PrimaryTable, CSE(0))
             Else
                 If ShouldCreateSubTables(doc) Then
                     MsgBox("This document contains a child table.  You cannot merge more than one record when a document template contains a child table.", MsgBoxStyle.Information)
-
+                    SubTablesCancelled = True
                 End If
 
             End If
+            If SubTablesCancelled Then
+                doc.Close(False)
+                exc.NormalTemplate.Saved = True
+                exc.Quit()
+                Exit Sub
+            End If
 
-            Dim xlName As String = System.IO.Path.GetTempFileName & ".xls"
+            Dim tmpName As String = System.IO.Path.GetTempFileName
+            Dim xlName As String = tmpName & ".xls"
+            IO.File.Delete(tmpName)
             Log.WriteToLog("Creating temporary data file: " & xlName, Log.DiagnosticLevel.InfoLog)
             Try
                 CreateMailMergeDataFile(xlName, CSE, PrimaryTable, exc, doc)
@@ -377,7 +396,7 @@ Partial Public Class MergeToWord
                         ' _f. The first match found is the one attached.
                         Doc.SaveAs(fn)
                     Catch ex As Exception
-                        ' This exception is swallowed by the outer Catch, and Cancel is never set,
+                        ' This exception is logged by the outer Catch, and Cancel is never set,
                         ' so the print or save still proceeds.
                         Throw New Exception("Document could not be saved.", ex)
                     End Try
@@ -463,7 +482,8 @@ Partial Public Class MergeToWord
 
             End If
         Catch ex As Exception
-
+            Globals.ShowUpdatingForm("Recording History") = False
+            Log.WriteToLog("There was a problem recording the merge history", ex, Log.DiagnosticLevel.ErrorLog)
         End Try
     End Sub
 
@@ -502,6 +522,7 @@ Partial Public Class MergeToWord
     Private Sub CreateSubTables(ByVal doc As Microsoft.Office.Interop.Word.Document, ByVal PrimaryTable As ACTEntity, ByVal Entity As Act.Framework.MutableEntities.MutableEntity)
 
         Dim Cell As Microsoft.Office.Interop.Word.Cell
+        SubTablesCancelled = False
 
         For Each t As Microsoft.Office.Interop.Word.Table In doc.Tables
             Cell = Nothing
@@ -600,8 +621,9 @@ Partial Public Class MergeToWord
                                     Next
                                 Else
                                     MsgBox("We were unable to find a table with the name " & ChildTable & " which was referenced in the merge document.  The merge will now cancel.", MsgBoxStyle.Exclamation)
-                                    ' This leaves the remaining tables unprocessed, but the caller
-                                    ' still goes on to build the data file and merge.
+                                    ' This leaves the remaining tables unprocessed, and the caller
+                                    ' then cancels the merge.
+                                    SubTablesCancelled = True
                                     Exit Sub
                                 End If
                             End If
@@ -761,7 +783,7 @@ Partial Public Class MergeToWord
             ElseIf nfi.CurrencyPositivePattern = 1 Then
                 Return Format(CDec(Value), "#,##0.".PadRight(6 + Field.PrecisionRight, "0") & nfi.CurrencySymbol)
             ElseIf nfi.CurrencyPositivePattern = 2 Then
-                Return Format(CDec(Value), nfi.CurrencySymbol & " #,##0.".PadRight(6 + Field.PrecisionRight, "0"))
+                Return Format(CDec(Value), nfi.CurrencySymbol & " #,##0.".PadRight(7 + Field.PrecisionRight, "0"))
             ElseIf nfi.CurrencyPositivePattern = 3 Then
                 Return Format(CDec(Value), "#,##0.".PadRight(6 + Field.PrecisionRight, "0") & " " & nfi.CurrencySymbol)
             Else
@@ -812,6 +834,7 @@ Partial Public Class MergeToWord
         Dim _MergeFields As New ArrayList
         Dim HasAnyRecords As Boolean
 
+        Try
         WBK = EXCL.Workbooks.Add
         WS = DirectCast(WBK.Worksheets.Add(), Microsoft.Office.Interop.Excel.Worksheet)
 
@@ -948,13 +971,13 @@ Partial Public Class MergeToWord
                 FillData(_MergeFields, "Group__", WS, CSE, topCount, LeftMostRow, CSE.GetGroups(Nothing), MetadataManager.ATM(MetaDataManager.EntityTypes.Group).FieldDescriptors)
                 FillData(_MergeFields, "Opportunity__", WS, CSE, topCount, LeftMostRow, CSE.GetOpportunities(Nothing), MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity).FieldDescriptors)
             ElseIf Table.EntityType = MetaDataManager.EntityTypes.Contact Then
-                FillData2(_MergeFields, "Contact__", WS, CSE, topCount, LeftMostRow, Records, MetadataManager.ATM(MetaDataManager.EntityTypes.Contact).FieldDescriptors)
+                FillData2(_MergeFields, "Contact__", WS, CSE, topCount, LeftMostRow, New ArrayList(New Object() {CSE}), MetadataManager.ATM(MetaDataManager.EntityTypes.Contact).FieldDescriptors)
             ElseIf Table.EntityType = MetaDataManager.EntityTypes.Company Then
-                FillData2(_MergeFields, "Company__", WS, CSE, topCount, LeftMostRow, Records, MetadataManager.ATM(MetaDataManager.EntityTypes.Company).FieldDescriptors)
+                FillData2(_MergeFields, "Company__", WS, CSE, topCount, LeftMostRow, New ArrayList(New Object() {CSE}), MetadataManager.ATM(MetaDataManager.EntityTypes.Company).FieldDescriptors)
             ElseIf Table.EntityType = MetaDataManager.EntityTypes.Group Then
-                FillData2(_MergeFields, "Group__", WS, CSE, topCount, LeftMostRow, Records, MetadataManager.ATM(MetaDataManager.EntityTypes.Group).FieldDescriptors)
+                FillData2(_MergeFields, "Group__", WS, CSE, topCount, LeftMostRow, New ArrayList(New Object() {CSE}), MetadataManager.ATM(MetaDataManager.EntityTypes.Group).FieldDescriptors)
             ElseIf Table.EntityType = MetaDataManager.EntityTypes.Opportunity Then
-                FillData2(_MergeFields, "Opportunity__", WS, CSE, topCount, LeftMostRow, Records, MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity).FieldDescriptors)
+                FillData2(_MergeFields, "Opportunity__", WS, CSE, topCount, LeftMostRow, New ArrayList(New Object() {CSE}), MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity).FieldDescriptors)
             End If
 
             topCount += 1
@@ -982,6 +1005,16 @@ Partial Public Class MergeToWord
         PostMessage(EXCL.Hwnd, WM_QUIT, 0, 0)
         System.Threading.Thread.CurrentThread.CurrentCulture = sculture
         Return HasAnyRecords
+        Catch
+            System.Threading.Thread.CurrentThread.CurrentCulture = sculture
+            Try
+                EXCL.DisplayAlerts = False
+                EXCL.Quit()
+                PostMessage(EXCL.Hwnd, WM_QUIT, 0, 0)
+            Catch
+            End Try
+            Throw
+        End Try
 
     End Function
 
@@ -1036,6 +1069,7 @@ Partial Public Class MergeToWord
                         Dim _val As Object = GetWordFormattedValue(fd, ContactRecord, True)
                         If _val Is Nothing Then _val = ""
 
+                        ws.Cells(RowCount, Count).NumberFormat = "@"
                         ws.Cells(RowCount, Count).Value = _val
                         Count += 1
                     End If
