@@ -144,10 +144,12 @@ namespace TeldaFen.Grid
                     // Related rows are written into the main document itself before the data
                     // source is attached.
                     FillRepeatingTables(oDoc, entity, sender);
-                    // GetTempFileName creates an empty .tmp file, and this path is a different
-                    // name built from it. The .xlsx exists only once BuildMergeDataSource has
-                    // written it.
-                    string dataSourceFile = System.IO.Path.GetTempFileName() + ".xlsx";
+                    // GetTempFileName creates an empty .tmp file, which is deleted, and this path
+                    // is a different name built from it. The .xlsx exists only once
+                    // BuildMergeDataSource has written it.
+                    string tempFile = System.IO.Path.GetTempFileName();
+                    System.IO.File.Delete(tempFile);
+                    string dataSourceFile = tempFile + ".xlsx";
                     Log.WriteToLog("Merging to " + dataSourceFile, Log.DiagnosticLevel.InfoLog);
                     try
                     {
@@ -308,7 +310,9 @@ namespace TeldaFen.Grid
                     {
                         MessageBox.Show("No records to merge.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                     }
-                    String dataSourceFile = System.IO.Path.GetTempFileName() + ".xlsx";
+                    String tempFile = System.IO.Path.GetTempFileName();
+                    System.IO.File.Delete(tempFile);
+                    String dataSourceFile = tempFile + ".xlsx";
                     Log.WriteToLog("Merging to " + dataSourceFile, Log.DiagnosticLevel.InfoLog);
                     try
                     {
@@ -549,7 +553,11 @@ namespace TeldaFen.Grid
                     historyMailForm.Dispose();
                 }
             }
-            catch (Exception) { }
+            catch (Exception ex)
+            {
+                Globals.set_ShowUpdatingForm("Please wait while the history is being recorded", false);
+                Log.WriteToLog("There was a problem recording the merge history", ex, Log.DiagnosticLevel.ErrorLog);
+            }
         }
 
         private void ShowWord(Word.Application c, Word.Document e)
