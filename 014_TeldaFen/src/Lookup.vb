@@ -310,7 +310,7 @@ Public Class Lookup
                         If oFilterValue Is Nothing = False Then
                             ' CDbl raises an exception when the bound is not numeric text, which
                             ' ends the search.
-                            If CType(oFilterValue, Single) > CDbl(txtGreaterThan.Text) Then AddToList(cse)
+                            If CDbl(oFilterValue) > CDbl(txtGreaterThan.Text) Then AddToList(cse)
                         End If
 
                     Case MetadataManager.FieldDataTypes.Date,
@@ -337,7 +337,7 @@ Public Class Lookup
                         MetaDataManager.FieldDataTypes.Decimal,
                         MetaDataManager.FieldDataTypes.Currency
                         If oFilterValue Is Nothing = False Then
-                            If CType(fdFilter.GetValue(cse), Single) < CDbl(Me.txtLessThan.Text) Then AddToList(cse)
+                            If CDbl(fdFilter.GetValue(cse)) < CDbl(Me.txtLessThan.Text) Then AddToList(cse)
                         End If
                     Case MetadataManager.FieldDataTypes.Date,
                         MetadataManager.FieldDataTypes.DateTime,
