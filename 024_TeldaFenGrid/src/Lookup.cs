@@ -398,7 +398,7 @@ namespace TeldaFen.Grid
 				int fieldType = (int)fldDesc.ACTFieldType;
 				if (fieldType >= FirstNumericFieldType && fieldType <= LastNumericFieldType)
 				{
-					if (Parser.GetFloatValue(o) > Parser.GetDouble(txtGreaterThan.Text))
+					if (Parser.GetDouble(o) > Parser.GetDouble(txtGreaterThan.Text))
 					{
 						AddToArray(subEntity);
 					}
@@ -427,7 +427,7 @@ namespace TeldaFen.Grid
 				int fieldType = (int)fldDesc.ACTFieldType;
 				if (fieldType >= FirstNumericFieldType && fieldType <= LastNumericFieldType)
 				{
-					if (Parser.GetFloatValue(fldDesc.GetValue(subEntity)) < Parser.GetDouble(txtLessThan.Text))
+					if (Parser.GetDouble(fldDesc.GetValue(subEntity)) < Parser.GetDouble(txtLessThan.Text))
 					{
 						AddToArray(subEntity);
 					}
