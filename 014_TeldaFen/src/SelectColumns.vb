@@ -213,9 +213,9 @@ Public Class SelectColumns
 
             For Each ae As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem In g.Items
                 ' Jumps to the first item in the checked item's group whose lower-cased text
-                ' starts with the typed character; with nothing checked the exception is swallowed
+                ' starts with the lower-cased typed character; with nothing checked the exception is swallowed
                 ' and the key does nothing.
-                If LCase(ae.Text).StartsWith(e.KeyChar) Then
+                If LCase(ae.Text).StartsWith(LCase(e.KeyChar)) Then
                     lstColumns.CheckedItem.Checked = False
                     ae.Checked = True
                     ae.Active = True
