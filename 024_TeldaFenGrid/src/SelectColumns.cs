@@ -399,7 +399,7 @@ namespace TeldaFen.Grid
                 foreach (UltraExplorerBarItem item in this.lstColumns.CheckedItem.Group.Items)
                 {
                     // Check the first matching item
-                    if (item.Text.ToLower().StartsWith(Parser.GetString(e.KeyChar)))
+                    if (item.Text.ToLower().StartsWith(Parser.GetString(e.KeyChar).ToLower()))
                     {
                         // The first match in group order wins, even the item already checked, so
                         // repeated presses of one letter do not move on. Only the item text is
