@@ -83,6 +83,30 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>A query's data set (LoadDataFromQuery) types a numeric column as numbers, not text; its amount is imported.</summary>
+    <Fact>
+    Public Sub Import_FromAQueryWithANumberColumn_StoresTheNumber()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim data As New DataTable
+            data.Columns.Add("Email", GetType(String))
+            data.Columns.Add("Amount", GetType(Double))
+            data.Rows.Add("anna@example.com", 42.5)
+
+            Dim ih As New ImportHelper(m)
+            ih.CustomTable = orders
+            ih.DataSet = New DataSet
+            ih.DataSet.Tables.Add(data)
+            ih.ContactMatch.Add(New ImportHelper.DataMapItem With {.SourceField = "Email", .ACTField = m.ActFwk.Contacts.GetContactFieldDescriptor("Email", True)})
+            ih.DataMap.Add(New ImportHelper.DataMapItem With {.SourceField = "Amount", .ACTField = orders.GetField("Amount")})
+            ih.Import(0, True)
+
+            Dim row = Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity))
+            Assert.Equal(42.5D, CDec(orders.GetField("Amount").GetValue(row)))
+        End Using
+    End Sub
+
     ''' <summary>
     ''' The Act! script, written in the script editor and compiled on OK as Visual Basic (under Mono
     ''' through stubs/vbnc), runs once on each change of the current contact.
