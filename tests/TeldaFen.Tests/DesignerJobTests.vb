@@ -853,6 +853,23 @@ Public Class DesignerJobTests
             Assert.Equal("Anna Berg", row.GetContacts().Item(0).FullName)
         End Using
     End Sub
+    ''' <summary>Migrate into a table linked to no kind of record (so no list to copy from): OK, answered Yes, leaves the dialog open with its buttons on.</summary>
+    <Fact>
+    Public Sub Migrate_IntoATableLinkedToNothing_KeepsTheDialogOpen()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim notes As CustomTable = m.CTM.CreateNewTable("Notes", "Notes", ParentEntity.None)
+            s.Answer = DialogResult.Yes
+            Using f As New ImportDataFromACT(m)
+                f.Show()
+                Application.DoEvents()
+                Part(Of ComboBox)(f, "cboTable").SelectedItem = notes
+                Part(Of Button)(f, "btnOK").PerformClick()
+                Assert.Equal(DialogResult.None, f.DialogResult)
+                Assert.True(Part(Of Button)(f, "btnOK").Enabled AndAlso Part(Of Button)(f, "btnCancel").Enabled)
+            End Using
+        End Using
+    End Sub
     <Fact>
     Public Sub ScreenDesigner_PlacesAFieldFromTheChooserAndKeepsIt()
         Using s As New DesignerSetup
