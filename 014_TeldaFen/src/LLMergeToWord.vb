@@ -181,13 +181,10 @@ Public Class LLMergeToWord
         ' before that file is deleted.
         doc.Close(SaveChanges:=False)
 
-        Try
-            System.IO.File.Delete(TempFile)
-        Catch ex As Exception
-            Log.WriteToLog("Could not delete the temporary data file: " & TempFile, Log.DiagnosticLevel.WarningLog, False)
+        If Not DeleteTempFile(TempFile) Then
             HandleMergeError(exc, doc)
             Exit Sub
-        End Try
+        End If
         ' In e-mail mode the messages have already been sent, so Word is closed. In Word mode
         ' the new merged document is left open and brought to the front.
         If CloseWord = True Then
@@ -205,13 +202,15 @@ Public Class LLMergeToWord
         If exc IsNot Nothing Then exc.Visible = True
     End Sub
 
-    Private Sub DeleteTempFile(ByVal TempFile As String)
+    Private Function DeleteTempFile(ByVal TempFile As String) As Boolean
         Try
             System.IO.File.Delete(TempFile)
+            Return True
         Catch ex As Exception
             Log.WriteToLog("Could not delete the temporary data file: " & TempFile, Log.DiagnosticLevel.WarningLog, False)
+            Return False
         End Try
-    End Sub
+    End Function
 
     Private Function ShouldCreateSubTables(ByVal doc As Microsoft.Office.Interop.Word.Document) As Boolean
         For Each tbl As Microsoft.Office.Interop.Word.Table In doc.Tables
