@@ -383,10 +383,7 @@ namespace Norreren.SalesCloser.ConfigurationManager
 
         public static ConfigurationMgr Create(string pluginVersion)
         {
-            ConfigurationMgr returnObj = null;
-            returnObj = new ConfigurationMgr(pluginVersion);
-
-            return returnObj;
+            return new ConfigurationMgr(pluginVersion);
         }
 
         /// <summary>
@@ -395,10 +392,7 @@ namespace Norreren.SalesCloser.ConfigurationManager
         /// <returns></returns>
         public static ConfigurationMgr loadConfigurationFromXML()
         {
-            string fullFileName = "";
-
-            fullFileName = SettingsFileName;
-            return loadConfigurationFromXML(fullFileName);
+            return loadConfigurationFromXML(SettingsFileName);
         }
 
         public static ConfigurationMgr loadConfigurationFromXML(string fullFileName)

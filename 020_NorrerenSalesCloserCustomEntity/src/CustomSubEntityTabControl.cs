@@ -504,11 +504,10 @@ namespace Norreren.SalesCloser.CustomEntity {
         private HistorySortCriteria[] GetHistorySortCriteriaByEditTime() {
             HistoryFieldDescriptor editTimeFieldDescriptor = this.actApplication.ActFramework.Histories.GetFieldDescriptor("EDITDATE") as HistoryFieldDescriptor;
 
-            HistorySortCriteria[] historySC =
+            return
 				new HistorySortCriteria[] {
 					new HistorySortCriteria(editTimeFieldDescriptor,ListSortDirection.Descending)
 				};
-            return historySC;
 		}
 
         /// <summary>
@@ -728,8 +727,7 @@ namespace Norreren.SalesCloser.CustomEntity {
             CustomEntityFieldDescriptor stepOrderFieldDescriptor = manager.GetCustomEntityFieldDescriptor("STEP_ORDER_NUMBER");
             SortCriteria[] soltCriteria = new SortCriteria[] { new SortCriteria(stepOrderFieldDescriptor, ListSortDirection.Ascending) };
 
-            CustomEntityList<SalesCloserSubEntity> stagesList = manager.GetCustomSubEntities(currentOpportunity, soltCriteria, filterCriteria);
-            return stagesList;
+            return manager.GetCustomSubEntities(currentOpportunity, soltCriteria, filterCriteria);
         }
 
         /// <summary>

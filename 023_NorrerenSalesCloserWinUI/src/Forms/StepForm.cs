@@ -302,14 +302,11 @@ namespace Norreren.SalesCloser.WinUI.Forms
         {			
             FormValidator.ControlValidator hasValue   = new FormValidator.ControlValidator(FormValidator.HasTextValidator);
             FormValidator.ControlValidator isDataValid = new FormValidator.ControlValidator(FormValidator.IsDataValid);
-            bool IsValid = true;
 
             // tbTitleDescription can be empty
             
             // Step Title
-            IsValid = FormValidator.FieldIsValid(epDialogErrorProvider, tbTitle,   GlobalUtils.getResourceString("warn.steptitle.empty"), hasValue);
-
-            return IsValid;
+            return FormValidator.FieldIsValid(epDialogErrorProvider, tbTitle,   GlobalUtils.getResourceString("warn.steptitle.empty"), hasValue);
         }
         /// <summary>
         /// This writes the step into the stage, then copies the stage's step array into the
