@@ -80,8 +80,8 @@ namespace Norreren.SalesCloser.CustomEntity
                 }
 
                 lblControl.Click += new EventHandler(lblTip_Click);
-                lblControl.MouseHover += new EventHandler(lblAsset_MouseHover);
-                lblControl.MouseLeave += new EventHandler(lblAsset_MouseLeave);
+                lblControl.MouseHover += new EventHandler(lblTip_MouseHover);
+                lblControl.MouseLeave += new EventHandler(lblTip_MouseLeave);
                 this.flpTips.Controls.Add(lblControl);
             }
             log.Info("/initTipForm");
@@ -159,10 +159,10 @@ namespace Norreren.SalesCloser.CustomEntity
             return false;
         }
 
-        /// <summary>Handles the MouseHover event of the lblAsset control.</summary>
+        /// <summary>Handles the MouseHover event of the lblTip control.</summary>
         /// <param name="sender">The source of the event.</param>
         /// <param name="e">The <see cref="EventArgs" /> instance containing the event data.</param>
-        private void lblAsset_MouseHover(object sender, EventArgs e)
+        private void lblTip_MouseHover(object sender, EventArgs e)
         {
             // Only link tips switch to the hand cursor, which shows which tips can be clicked.
             SMTip tip = (SMTip)((Label)sender).Tag;
@@ -170,10 +170,10 @@ namespace Norreren.SalesCloser.CustomEntity
                 this.Cursor = Cursors.Hand;
         }
 
-        /// <summary>Handles the MouseLeave event of the lblAsset control.</summary>
+        /// <summary>Handles the MouseLeave event of the lblTip control.</summary>
         /// <param name="sender">The source of the event.</param>
         /// <param name="e">The <see cref="EventArgs" /> instance containing the event data.</param>
-        protected void lblAsset_MouseLeave(object sender, EventArgs e)
+        protected void lblTip_MouseLeave(object sender, EventArgs e)
         {
             SMTip tip = (SMTip)((Label)sender).Tag;
             // Plain tips never set the hand cursor, so leaving them does not touch the cursor.
