@@ -195,11 +195,11 @@ namespace Norreren.SalesCloser
 			manager.ConfigureLogging(GlobalUtils.GetLoggerConfigFilePath());
 
 			string logPath = GlobalUtils.getInstallDir();
-			bool additive = true;
+			bool enableExtensiveLogFiles = true;
 			// logPath is concatenated without a separator, so getInstallDir must end with one, as
 			// the installer's InstallDir value does.
 			RollingFileAppender logFileAppender = new RollingFileAppender("SalesCloserFileAppender", logPath + "salesCloser.log",ConfigManager.AppSettings.LogFileSize);
-			LoggerConfig config = new LoggerConfig("SalesCloser", new RollingFileAppender[] { logFileAppender },additive);
+			LoggerConfig config = new LoggerConfig("SalesCloser", new RollingFileAppender[] { logFileAppender },enableExtensiveLogFiles);
 			LogManager.CreateLoggers(new LoggerConfig[] { config });
 
 			//clean old log files
