@@ -101,10 +101,10 @@ namespace TeldaFen.Grid.Controls
                                     logger.Log("Mutable Field - " + _field);
                                     _field.SetValue(_newCustomEntity, _field.GetValue(_ce));
                                 }
-                                ContactList _contact = (ContactList)_ce.GetContacts(new SortCriteria[] { });
-                                CompanyList _company = (CompanyList)_ce.GetCompanies(new SortCriteria[] { });
-                                GroupList _group = (GroupList)_ce.GetGroups(new SortCriteria[] { });
-                                OpportunityList _opportunity = (OpportunityList)_ce.GetOpportunities(new SortCriteria[] { });
+                                ContactList _contact = _ce.GetContacts(new SortCriteria[] { });
+                                CompanyList _company = _ce.GetCompanies(new SortCriteria[] { });
+                                GroupList _group = _ce.GetGroups(new SortCriteria[] { });
+                                OpportunityList _opportunity = _ce.GetOpportunities(new SortCriteria[] { });
 
                                 // A null list is skipped, so the new record keeps its default link
                                 // for that kind.

@@ -193,11 +193,11 @@ namespace TeldaFen.Grid.Forms
                 // lookup matches are loaded, with the same sort.
                 if (string.IsNullOrEmpty(filter))
                 {
-                    list = (GroupList)_actFwk.Groups.GetGroups(new SortCriteria[] { new SortCriteria(_actFwk.Groups.GetGroupFieldDescriptor("Name", true), ListSortDirection.Ascending) });
+                    list = _actFwk.Groups.GetGroups(new SortCriteria[] { new SortCriteria(_actFwk.Groups.GetGroupFieldDescriptor("Name", true), ListSortDirection.Ascending) });
                 }
                 else
                 {
-                    list = (GroupList)((GroupLookup)GetEntityLookup(filter, criteria, RecordType.Group)).GetGroups(new SortCriteria[] { new SortCriteria(_actFwk.Groups.GetGroupFieldDescriptor("Name", true), ListSortDirection.Ascending) });
+                    list = ((GroupLookup)GetEntityLookup(filter, criteria, RecordType.Group)).GetGroups(new SortCriteria[] { new SortCriteria(_actFwk.Groups.GetGroupFieldDescriptor("Name", true), ListSortDirection.Ascending) });
                 }
                 if (list != null)
                 {
@@ -234,12 +234,12 @@ namespace TeldaFen.Grid.Forms
 
                 if (string.IsNullOrEmpty(filter))
                 {
-                    list = (CompanyList)_actFwk.Companies.GetCompanies(new SortCriteria[] { new SortCriteria(_actFwk.Companies.GetCompanyFieldDescriptor("Name", true), ListSortDirection.Ascending) });
+                    list = _actFwk.Companies.GetCompanies(new SortCriteria[] { new SortCriteria(_actFwk.Companies.GetCompanyFieldDescriptor("Name", true), ListSortDirection.Ascending) });
 
                 }
                 else
                 {
-                    list = (CompanyList)((CompanyLookup)GetEntityLookup(filter, criteria, RecordType.Company)).GetCompanies(new SortCriteria[] { new SortCriteria(_actFwk.Companies.GetCompanyFieldDescriptor("Name", true), ListSortDirection.Ascending) });
+                    list = ((CompanyLookup)GetEntityLookup(filter, criteria, RecordType.Company)).GetCompanies(new SortCriteria[] { new SortCriteria(_actFwk.Companies.GetCompanyFieldDescriptor("Name", true), ListSortDirection.Ascending) });
 
                 }
 
@@ -269,11 +269,11 @@ namespace TeldaFen.Grid.Forms
                 OpportunityList list = null;
                 if (string.IsNullOrEmpty(filter))
                 {
-                    list = (OpportunityList)_actFwk.Opportunities.GetOpportunities(new SortCriteria[] { new SortCriteria(_actFwk.Opportunities.GetMutableEntityFieldDescriptor("Name", true), ListSortDirection.Ascending) });
+                    list = _actFwk.Opportunities.GetOpportunities(new SortCriteria[] { new SortCriteria(_actFwk.Opportunities.GetMutableEntityFieldDescriptor("Name", true), ListSortDirection.Ascending) });
                 }
                 else
                 {
-                    list = (OpportunityList)((OpportunityLookup)GetEntityLookup(filter, criteria, RecordType.Opportunity)).GetOpportunities(new SortCriteria[] { new SortCriteria(_actFwk.Opportunities.GetMutableEntityFieldDescriptor("Name", true), ListSortDirection.Ascending) });
+                    list = ((OpportunityLookup)GetEntityLookup(filter, criteria, RecordType.Opportunity)).GetOpportunities(new SortCriteria[] { new SortCriteria(_actFwk.Opportunities.GetMutableEntityFieldDescriptor("Name", true), ListSortDirection.Ascending) });
                 }
                 if (list != null)
                 {
@@ -310,11 +310,11 @@ namespace TeldaFen.Grid.Forms
                 {
                     // Contacts are sorted by first name, for both the full list and filtered
                     // results.
-                    list = (ContactList)_actFwk.Contacts.GetContacts(new SortCriteria[] { new SortCriteria(_actFwk.Contacts.GetContactFieldDescriptor("First Name", true), ListSortDirection.Ascending) });
+                    list = _actFwk.Contacts.GetContacts(new SortCriteria[] { new SortCriteria(_actFwk.Contacts.GetContactFieldDescriptor("First Name", true), ListSortDirection.Ascending) });
                 }
                 else
                 {
-                    list = (ContactList)((ContactLookup)GetEntityLookup(filter, criteria, RecordType.Contact)).GetContacts(new SortCriteria[] { new SortCriteria(_actFwk.Contacts.GetContactFieldDescriptor("First Name", true), ListSortDirection.Ascending) });
+                    list = ((ContactLookup)GetEntityLookup(filter, criteria, RecordType.Contact)).GetContacts(new SortCriteria[] { new SortCriteria(_actFwk.Contacts.GetContactFieldDescriptor("First Name", true), ListSortDirection.Ascending) });
 
                 }
 
@@ -416,7 +416,7 @@ namespace TeldaFen.Grid.Forms
                 {
                     // An empty sort array means the rows come in the order the fetch returns them,
                     // not the order of selectedRecords.
-                    var list = (ContactList)_actFwk.Contacts.GetContactsByID(new SortCriteria[0], idList.ToArray());
+                    var list = _actFwk.Contacts.GetContactsByID(new SortCriteria[0], idList.ToArray());
                     if (list != null)
                     {
                         // Keep these field sets the same as in the matching Get*List method, so
@@ -430,7 +430,7 @@ namespace TeldaFen.Grid.Forms
                 }
                 else if (type == RecordType.Company)
                 {
-                    var list = (CompanyList)_actFwk.Companies.GetCompaniesByID(new SortCriteria[0], idList.ToArray());
+                    var list = _actFwk.Companies.GetCompaniesByID(new SortCriteria[0], idList.ToArray());
                     if (list != null)
                     {
                         list.FieldDescriptors.Add(_actFwk.Companies.GetCompanyFieldDescriptor("Name", true));
@@ -440,7 +440,7 @@ namespace TeldaFen.Grid.Forms
                 }
                 else if (type == RecordType.Group)
                 {
-                    var list = (GroupList)_actFwk.Groups.GetGroupsByID(new SortCriteria[0], idList.ToArray());
+                    var list = _actFwk.Groups.GetGroupsByID(new SortCriteria[0], idList.ToArray());
                     if (list != null)
                     {
                         list.FieldDescriptors.Add(_actFwk.Groups.GetGroupFieldDescriptor("Name", true));
@@ -450,7 +450,7 @@ namespace TeldaFen.Grid.Forms
                 }
                 else if (type == RecordType.Opportunity)
                 {
-                    var list = (OpportunityList)_actFwk.Opportunities.GetOpportunitiesByID(new SortCriteria[0], idList.ToArray());
+                    var list = _actFwk.Opportunities.GetOpportunitiesByID(new SortCriteria[0], idList.ToArray());
                     if (list != null)
                     {
                         list.FieldDescriptors.Add(_actFwk.Opportunities.GetMutableEntityFieldDescriptor("Name", true));
