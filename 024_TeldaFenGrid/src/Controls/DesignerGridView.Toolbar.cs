@@ -67,7 +67,7 @@ public partial class DesignerGridView : UserControl
         CustomEntityList<CustomSubEntity> customEntityList;
         // The hit test uses the current mouse position, converted to grid client coordinates,
         // because DoubleClick's EventArgs carries no location.
-        gridHitInfo = (DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo)this.gridView.CalcHitInfo(this.gridView.GridControl.PointToClient(Control.MousePosition));
+        gridHitInfo = this.gridView.CalcHitInfo(this.gridView.GridControl.PointToClient(Control.MousePosition));
         // Double-clicks anywhere but a data cell are ignored, such as on headers, group rows or
         // empty space.
         if (!gridHitInfo.InRow || !gridHitInfo.InRowCell)
@@ -236,12 +236,11 @@ public partial class DesignerGridView : UserControl
             InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop),
             Filter = StringTable.defaultInstance.Get<string>(14524)
         };
-        SaveFileDialog saveFileDialog1 = saveFileDialog;
-        using (saveFileDialog1)
+        using (saveFileDialog)
         {
-            if (saveFileDialog1.ShowDialog() == DialogResult.OK)
+            if (saveFileDialog.ShowDialog() == DialogResult.OK)
             {
-                string fileName = saveFileDialog1.FileName;
+                string fileName = saveFileDialog.FileName;
                 try
                 {
                     // The extension is compared without its dot and in lower case, so "A.XLS" and
@@ -266,9 +265,8 @@ public partial class DesignerGridView : UserControl
                 {
                     Log.WriteToLog(StringTable.defaultInstance.Get<string>(14898), oException2, Log.DiagnosticLevel.ErrorLog);
                 }
-                catch (Exception exception1)
+                catch (Exception exception)
                 {
-                    Exception exception = exception1;
                     Log.WriteToLog(StringTable.defaultInstance.Get<string>(15024), exception, Log.DiagnosticLevel.ErrorLog);
                 }
             }
