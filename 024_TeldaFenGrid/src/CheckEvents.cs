@@ -13,8 +13,7 @@ namespace TeldaFen.Grid
         {
             if (c == null)
                 return false;
-            var prospectiveHandler = e;
-            return c.GetInvocationList().Any(existingHandler => existingHandler == prospectiveHandler);
+            return c.GetInvocationList().Any(existingHandler => existingHandler == e);
         }
     }
 }
