@@ -377,16 +377,16 @@ namespace TeldaFen.Grid
 
             if (FirstElementPosChanged == PosChanged.Moved)
             {
-                // The moved column is looked up in aei by the Infragistics column key. Only the
+                // The moved column is looked up in columns by the Infragistics column key. Only the
                 // first changed header is mirrored.
-                if (aei == null)
+                if (columns == null)
                     return;
 
                 // Var used to load colls when removing wrong placed column
                 GridColumn movedColumn = null;
 
                 // Find position of column and remove it
-                foreach (GridColumn col in aei)
+                foreach (GridColumn col in columns)
                     if (col.FieldName == e.ColumnHeaders[0].Column.Key)
                     {
                         movedColumn = col;
@@ -399,19 +399,19 @@ namespace TeldaFen.Grid
                     return;
 
                 // Remove column
-                aei.Remove(movedColumn);
+                columns.Remove(movedColumn);
 
                 // Put column on where moved
-                aei.Insert(Math.Min(e.ColumnHeaders[0].VisiblePosition, aei.Count), movedColumn);
+                columns.Insert(Math.Min(e.ColumnHeaders[0].VisiblePosition, columns.Count), movedColumn);
             }
             else if (FirstElementPosChanged == PosChanged.Sized)
             {
-                if (aei == null)
+                if (columns == null)
                     return;
 
-                // A resized UltraGrid column copies its width to every aei column with the same
+                // A resized UltraGrid column copies its width to every column in columns with the same
                 // field name.
-                foreach (GridColumn col in aei)
+                foreach (GridColumn col in columns)
                     if (col.FieldName == e.ColumnHeaders[0].Column.Key)
                         col.Width = e.ColumnHeaders[0].Column.Width;
             }

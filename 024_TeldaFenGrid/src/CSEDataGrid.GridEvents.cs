@@ -185,10 +185,10 @@ namespace TeldaFen.Grid
 
         protected override void Dispose(bool disposing)
         {
-            // aff is released only on the disposing path, while base.Dispose runs in both cases.
-            if (disposing && aff != null)
+            // components is released only on the disposing path, while base.Dispose runs in both cases.
+            if (disposing && components != null)
             {
-                aff.Dispose();
+                components.Dispose();
             }
             base.Dispose(disposing);
         }

@@ -23,7 +23,7 @@ namespace TeldaFen.Grid
 
 			(sender as GridView).FocusedRowHandle = e.HitInfo.RowHandle;
 
-			DXMenuItem[] menuItems = this.aet;
+			DXMenuItem[] menuItems = this.contextMenuItems;
 			for (int i = 0; i < menuItems.Length; i++)
 			{
 				DXMenuItem mi = menuItems[i];

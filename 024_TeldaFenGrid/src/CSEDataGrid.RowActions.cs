@@ -314,7 +314,7 @@ namespace TeldaFen.Grid
 			// refresh makes the replaced values visible.
 			replaceField.ShowDialog();
 			replaceField.Dispose();
-			aec.ActApp.RefreshCurrentView();
+			metadataManager.ActApp.RefreshCurrentView();
 		}
 
 		private void RecordActionMenuItem_Click(object sender, EventArgs e)

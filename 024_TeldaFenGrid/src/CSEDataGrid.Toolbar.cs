@@ -41,11 +41,11 @@ namespace TeldaFen.Grid
         public bool ShowDeleteButton
         {
             [MethodImpl(MethodImplOptions.NoInlining)]
-            get { return aeo; }
+            get { return showDeleteButton; }
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
-                aeo = value;
+                showDeleteButton = value;
                 afj.Visible = value;
                 // Visibility always follows the value. When a metadata manager exists and is not
                 // primary, the button is also disabled, and this setter never enables it again.
@@ -348,21 +348,21 @@ namespace TeldaFen.Grid
             CustomTable ct = null;
             if (ShowType == ShowTypes.ChildRecords)
             {
-                aei = Relationship.ChildGridColumns;
+                columns = Relationship.ChildGridColumns;
                 ct = Relationship.ChildTable;
-                aej = Relationship.ChildGridGroups;
+                groups = Relationship.ChildGridGroups;
             }
             else if (ShowType == ShowTypes.ParentRecords)
             {
-                aei = Relationship.ParentGridColumns;
+                columns = Relationship.ParentGridColumns;
                 ct = (CustomTable)Relationship.ParentTable;
-                aej = Relationship.ParentGridGroups;
+                groups = Relationship.ParentGridGroups;
             }
             else if (ShowType == ShowTypes.ResultSet)
             {
                 if (CustomTable.GridColumns == null || CustomTable.GridColumns.Count == 0)
                 {
-                    aei = new List<GridColumn>();
+                    columns = new List<GridColumn>();
                     var numberColumns = 0;
                     for (var i = 0; i <= CustomTable.FieldDescriptors.Count - 1; i++)
                     {
@@ -372,7 +372,7 @@ namespace TeldaFen.Grid
                         var dateRegex = new Regex(@"\d{4}[/-]\d{1,2}[/-]\d{1,2}");
                         if (dateRegex.IsMatch(CustomTable.FieldDescriptors[i].Name)) continue;
                         var fc = new GridColumn(CustomTable.FieldDescriptors[i]);
-                        aei.Add(fc);
+                        columns.Add(fc);
                         numberColumns++;
                         // Stops after Constants.DEFAULTNUMBERCOLUMNSINGRID kept columns, so a wide
                         // table gets only that many default columns.
@@ -381,47 +381,47 @@ namespace TeldaFen.Grid
 
                     // Stores the default set on the table, so later loads and the column picker
                     // reuse it instead of rebuilding it.
-                    CustomTable.GridColumns = aei;
+                    CustomTable.GridColumns = columns;
                 }
                 else
                 {
-                    aei = CustomTable.GridColumns;
+                    columns = CustomTable.GridColumns;
                 }
 
-                aej = CustomTable.GridGroups;
+                groups = CustomTable.GridGroups;
             }
             else if (ShowType == ShowTypes.CustomTable)
             {
                 ct = CustomTable;
                 if (CustomTable.GridColumns == null || CustomTable.GridColumns.Count == 0)
                 {
-                    aei = new List<GridColumn>();
+                    columns = new List<GridColumn>();
                     foreach (var fd in CustomTable.GetDefaultFieldList())
                     {
                         var fc = new GridColumn(fd);
-                        aei.Add(fc);
+                        columns.Add(fc);
                     }
 
-                    CustomTable.GridColumns = aei;
+                    CustomTable.GridColumns = columns;
                 }
                 else
                 {
-                    aei = CustomTable.GridColumns;
+                    columns = CustomTable.GridColumns;
                 }
 
-                aej = CustomTable.GridGroups;
+                groups = CustomTable.GridGroups;
             }
 
             // Applies to every show type when no column list was found or it was empty.
-            if (aei == null || aei.Count == 0)
+            if (columns == null || columns.Count == 0)
             {
-                aei = new List<GridColumn>();
+                columns = new List<GridColumn>();
                 // The bound is inclusive, so at most six columns are taken. A table with 3 fields
                 // gives indexes 0 to 2, and one with no fields adds nothing.
                 for (var i = 0; i <= Math.Min(5, ct.FieldDescriptors.Count - 1); i++)
                 {
                     var fc = new GridColumn(ct.FieldDescriptors[i]);
-                    aei.Add(fc);
+                    columns.Add(fc);
                 }
             }
 
@@ -431,7 +431,7 @@ namespace TeldaFen.Grid
             // Only columns with a Field are loaded. The flags record whether a contact, company or
             // group link field is already among them, compared by exact type, so derived
             // descriptor types do not count.
-            foreach (GridColumn fc in aei)
+            foreach (GridColumn fc in columns)
             {
                 if (fc.Field != null)
                 {

@@ -22,12 +22,12 @@ namespace TeldaFen.Grid
         private CustomEntityList<CustomSubEntity> customEntityList;
         private string gridState;
         private List<GridColumn> columns;
-        private List<GridColumn> selectedColumns;
+        private List<GridColumn> groups;
         private ShowTypes showType;
         private UltraScreenForm screenForm;
         private List<int> rowIds;
         private bool showAddButton;
-        private bool showEditButton;
+        private bool showDeleteButton;
         private string filter;
         private int currentRow;
         private System.Threading.Thread loadThread;
@@ -95,7 +95,7 @@ namespace TeldaFen.Grid
             // Both buttons start enabled, which matches the add button being visible after
             // InitializeComponent.
             this.showAddButton = true;
-            this.showEditButton = true;
+            this.showDeleteButton = true;
             // The filter starts empty rather than null.
             this.filter = "";
             this.ApplyStyles(this);
