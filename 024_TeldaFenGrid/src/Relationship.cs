@@ -47,12 +47,12 @@ namespace TeldaFen.Grid {
             this.relationshipName = relationName;
             this.parentTableName = parentTableName;
             this.childTableName = childTableName;
-            this.obn = tableField;
-            this.obo = parentDisplayField;
+            this.childTableField = tableField;
+            this.parentTableDisplayField = parentDisplayField;
             this.screenName = screenName;
             // The child table field gets a back-reference to this relationship, so tableField must
             // not be null.
-            this.obn.Relationship = this;
+            this.childTableField.Relationship = this;
         }
 
         /// <summary>
@@ -66,7 +66,7 @@ namespace TeldaFen.Grid {
             this.relationshipName = relationName;
             this.parentTableName = parentTableName;
             this.childTableName = childTableName;
-            this.obo = parentDisplayField;
+            this.parentTableDisplayField = parentDisplayField;
             this.screenName = screenName;
         }
 
@@ -274,8 +274,8 @@ namespace TeldaFen.Grid {
         }
 
         public FieldClass ChildTableField{
-            get{ return obn; }
-            set { obn = value; }
+            get{ return childTableField; }
+            set { childTableField = value; }
         }
 
         public string ChildTableFieldName{
@@ -312,12 +312,12 @@ namespace TeldaFen.Grid {
         }
 
         public FieldClass ParentTableDisplayField{
-            get{ return obo; }
+            get{ return parentTableDisplayField; }
         }
 
         public void SetParentTableDisplayField(FieldClass field)
         {
-            obo = field;
+            parentTableDisplayField = field;
         }
 
         public string DisplayField{
@@ -567,10 +567,10 @@ namespace TeldaFen.Grid {
 
             if (!String.IsNullOrEmpty(reader["ChildTableField"]))
             {
-                obn = (FieldClass)ChildTable.GetField(reader["ChildTableField"]);
+                childTableField = (FieldClass)ChildTable.GetField(reader["ChildTableField"]);
 
-                if (obn != null)
-                    obn.Relationship = this;
+                if (childTableField != null)
+                    childTableField.Relationship = this;
             }
 
             // The display field is taken first from the entity manager's field descriptor and only
@@ -580,15 +580,15 @@ namespace TeldaFen.Grid {
                 try
                 {
                     // Get the field from the EntityManager so we get the correct instance
-                    obo = (FieldClass)GetEntityManager(ParentTableName).get_FieldDescriptor(reader["ParentTableDisplayField"]);
+                    parentTableDisplayField = (FieldClass)GetEntityManager(ParentTableName).get_FieldDescriptor(reader["ParentTableDisplayField"]);
                 }
                 catch { }
 
-                if (obo == null)
+                if (parentTableDisplayField == null)
                 {
                     try
                     {
-                        obo = (FieldClass)ParentTable.GetField(reader["ParentTableDisplayField"]);
+                        parentTableDisplayField = (FieldClass)ParentTable.GetField(reader["ParentTableDisplayField"]);
                     }
                     catch { }
                 }
