@@ -13,13 +13,13 @@ namespace TeldaFen.Grid {
 	public partial class QuickView : BaseDialog {
 
 		/// <summary>
-		/// The backing field is jqe. Every grid swap must go through this setter so the event
+		/// The backing field is _grdData. Every grid swap must go through this setter so the event
 		/// wiring moves with the grid.
 		/// </summary>
 		internal UltraGrid grdData {
 			[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
 			get {
-				return jqe;
+				return _grdData;
 			}
 			// An instance accessor marked Synchronized locks on this QuickView. The getter and
 			// setter therefore block each other and any other code that locks on the dialog.
@@ -28,22 +28,22 @@ namespace TeldaFen.Grid {
 				// Detach the three handlers from the outgoing grid before replacing it. Otherwise
 				// the old grid keeps raising jqj, jqk and jql into this dialog and keeps the
 				// dialog reachable.
-				if (jqe != null) {
+				if (_grdData != null) {
 					// A new delegate instance removes the earlier one because delegates compare
 					// equal by target and method.
-					jwd(jqe, new DoubleClickCellEventHandler(jqj));
-					jwe(jqe, new DoubleClickHeaderEventHandler(jqk));
-					jwf(jqe, new CancelEventHandler(jql));
+					jwd(_grdData, new DoubleClickCellEventHandler(jqj));
+					jwe(_grdData, new DoubleClickHeaderEventHandler(jqk));
+					jwf(_grdData, new CancelEventHandler(jql));
 				}
 				// Assigning null only unhooks the old grid; the block below is skipped, so no grid
 				// is wired.
-				jqe = value;
-				if (jqe != null) {
+				_grdData = value;
+				if (_grdData != null) {
 					// Assigning the grid that is already set removes and then re-adds each
 					// handler, so each one stays attached exactly once.
-					jvl(jqe, new DoubleClickCellEventHandler(jqj));
-					jvm(jqe, new DoubleClickHeaderEventHandler(jqk));
-					jvk(jqe, new CancelEventHandler(jql));
+					jvl(_grdData, new DoubleClickCellEventHandler(jqj));
+					jvm(_grdData, new DoubleClickHeaderEventHandler(jqk));
+					jvk(_grdData, new CancelEventHandler(jql));
 				}
 			}
 		}
