@@ -11,20 +11,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kvu;
+                return _btnFieldDown;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = btnFieldDown_Click;
-                if (kvu != null)
+                if (_btnFieldDown != null)
                 {
-                    kvu.Click -= handler;
+                    _btnFieldDown.Click -= handler;
                 }
-                kvu = value;
-                if (kvu != null)
+                _btnFieldDown = value;
+                if (_btnFieldDown != null)
                 {
-                    kvu.Click += handler;
+                    _btnFieldDown.Click += handler;
                 }
             }
         }
@@ -34,20 +34,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kvv;
+                return _btnFieldUp;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = btnFieldUp_Click;
-                if (kvv != null)
+                if (_btnFieldUp != null)
                 {
-                    kvv.Click -= handler;
+                    _btnFieldUp.Click -= handler;
                 }
-                kvv = value;
-                if (kvv != null)
+                _btnFieldUp = value;
+                if (_btnFieldUp != null)
                 {
-                    kvv.Click += handler;
+                    _btnFieldUp.Click += handler;
                 }
             }
         }
@@ -57,20 +57,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kvw;
+                return _btnFieldRight;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = btnFieldRight_Click;
-                if (kvw != null)
+                if (_btnFieldRight != null)
                 {
-                    kvw.Click -= handler;
+                    _btnFieldRight.Click -= handler;
                 }
-                kvw = value;
-                if (kvw != null)
+                _btnFieldRight = value;
+                if (_btnFieldRight != null)
                 {
-                    kvw.Click += handler;
+                    _btnFieldRight.Click += handler;
                 }
             }
         }
@@ -80,20 +80,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kvx;
+                return _btnFieldLeft;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = btnFieldLeft_Click;
-                if (kvx != null)
+                if (_btnFieldLeft != null)
                 {
-                    kvx.Click -= handler;
+                    _btnFieldLeft.Click -= handler;
                 }
-                kvx = value;
-                if (kvx != null)
+                _btnFieldLeft = value;
+                if (_btnFieldLeft != null)
                 {
-                    kvx.Click += handler;
+                    _btnFieldLeft.Click += handler;
                 }
             }
         }
@@ -103,20 +103,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kvy;
+                return _btnRemoveField;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = btnRemoveField_Click;
-                if (kvy != null)
+                if (_btnRemoveField != null)
                 {
-                    kvy.Click -= handler;
+                    _btnRemoveField.Click -= handler;
                 }
-                kvy = value;
-                if (kvy != null)
+                _btnRemoveField = value;
+                if (_btnRemoveField != null)
                 {
-                    kvy.Click += handler;
+                    _btnRemoveField.Click += handler;
                 }
             }
         }
@@ -126,20 +126,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kvz;
+                return _btnAddField;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = btnAddField_Click;
-                if (kvz != null)
+                if (_btnAddField != null)
                 {
-                    kvz.Click -= handler;
+                    _btnAddField.Click -= handler;
                 }
-                kvz = value;
-                if (kvz != null)
+                _btnAddField = value;
+                if (_btnAddField != null)
                 {
-                    kvz.Click += handler;
+                    _btnAddField.Click += handler;
                 }
             }
         }
@@ -149,20 +149,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kwa;
+                return _btnDesignMode;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = btnDesignMode_Click;
-                if (kwa != null)
+                if (_btnDesignMode != null)
                 {
-                    kwa.Click -= handler;
+                    _btnDesignMode.Click -= handler;
                 }
-                kwa = value;
-                if (kwa != null)
+                _btnDesignMode = value;
+                if (_btnDesignMode != null)
                 {
-                    kwa.Click += handler;
+                    _btnDesignMode.Click += handler;
                 }
             }
         }
@@ -172,20 +172,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kwb;
+                return _btnFieldProperties;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = btnFieldProperties_Click;
-                if (kwb != null)
+                if (_btnFieldProperties != null)
                 {
-                    kwb.Click -= handler;
+                    _btnFieldProperties.Click -= handler;
                 }
-                kwb = value;
-                if (kwb != null)
+                _btnFieldProperties = value;
+                if (_btnFieldProperties != null)
                 {
-                    kwb.Click += handler;
+                    _btnFieldProperties.Click += handler;
                 }
             }
         }
@@ -195,20 +195,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kwc;
+                return _picBackgroundColor;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = picBackgroundColor_Click;
-                if (kwc != null)
+                if (_picBackgroundColor != null)
                 {
-                    kwc.Click -= handler;
+                    _picBackgroundColor.Click -= handler;
                 }
-                kwc = value;
-                if (kwc != null)
+                _picBackgroundColor = value;
+                if (_picBackgroundColor != null)
                 {
-                    kwc.Click += handler;
+                    _picBackgroundColor.Click += handler;
                 }
             }
         }
@@ -218,20 +218,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kwd;
+                return _gbBackgroundColor;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = picBackgroundColor_Click;
-                if (kwd != null)
+                if (_gbBackgroundColor != null)
                 {
-                    kwd.Click -= handler;
+                    _gbBackgroundColor.Click -= handler;
                 }
-                kwd = value;
-                if (kwd != null)
+                _gbBackgroundColor = value;
+                if (_gbBackgroundColor != null)
                 {
-                    kwd.Click += handler;
+                    _gbBackgroundColor.Click += handler;
                 }
             }
         }
@@ -241,20 +241,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kwf;
+                return _btnAddImage;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = btnAddImage_Click;
-                if (kwf != null)
+                if (_btnAddImage != null)
                 {
-                    kwf.Click -= handler;
+                    _btnAddImage.Click -= handler;
                 }
-                kwf = value;
-                if (kwf != null)
+                _btnAddImage = value;
+                if (_btnAddImage != null)
                 {
-                    kwf.Click += handler;
+                    _btnAddImage.Click += handler;
                 }
             }
         }
@@ -264,23 +264,23 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kwg;
+                return _Table;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 DragEventHandler enterHandler = Table_DragEnter;
                 DragEventHandler dropHandler = Table_DragDrop;
-                if (kwg != null)
+                if (_Table != null)
                 {
-                    kwg.DragEnter -= enterHandler;
-                    kwg.DragDrop -= dropHandler;
+                    _Table.DragEnter -= enterHandler;
+                    _Table.DragDrop -= dropHandler;
                 }
-                kwg = value;
-                if (kwg != null)
+                _Table = value;
+                if (_Table != null)
                 {
-                    kwg.DragEnter += enterHandler;
-                    kwg.DragDrop += dropHandler;
+                    _Table.DragEnter += enterHandler;
+                    _Table.DragDrop += dropHandler;
                 }
             }
         }
@@ -290,20 +290,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kwh;
+                return _lnkSaveMetadata;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 LinkLabelLinkClickedEventHandler handler = lnkSaveMetadata_LinkClicked;
-                if (kwh != null)
+                if (_lnkSaveMetadata != null)
                 {
-                    kwh.LinkClicked -= handler;
+                    _lnkSaveMetadata.LinkClicked -= handler;
                 }
-                kwh = value;
-                if (kwh != null)
+                _lnkSaveMetadata = value;
+                if (_lnkSaveMetadata != null)
                 {
-                    kwh.LinkClicked += handler;
+                    _lnkSaveMetadata.LinkClicked += handler;
                 }
             }
         }
@@ -313,20 +313,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kwi;
+                return _btnEditScript;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = btnEditScript_Click;
-                if (kwi != null)
+                if (_btnEditScript != null)
                 {
-                    kwi.Click -= handler;
+                    _btnEditScript.Click -= handler;
                 }
-                kwi = value;
-                if (kwi != null)
+                _btnEditScript = value;
+                if (_btnEditScript != null)
                 {
-                    kwi.Click += handler;
+                    _btnEditScript.Click += handler;
                 }
             }
         }
@@ -336,20 +336,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kwj;
+                return _chkGridlines;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = chkGridlines_CheckedChanged;
-                if (kwj != null)
+                if (_chkGridlines != null)
                 {
-                    kwj.CheckedChanged -= handler;
+                    _chkGridlines.CheckedChanged -= handler;
                 }
-                kwj = value;
-                if (kwj != null)
+                _chkGridlines = value;
+                if (_chkGridlines != null)
                 {
-                    kwj.CheckedChanged += handler;
+                    _chkGridlines.CheckedChanged += handler;
                 }
             }
         }
@@ -359,20 +359,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kwk;
+                return _btnHelp;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = btnHelp_Click;
-                if (kwk != null)
+                if (_btnHelp != null)
                 {
-                    kwk.Click -= handler;
+                    _btnHelp.Click -= handler;
                 }
-                kwk = value;
-                if (kwk != null)
+                _btnHelp = value;
+                if (_btnHelp != null)
                 {
-                    kwk.Click += handler;
+                    _btnHelp.Click += handler;
                 }
             }
         }
@@ -382,20 +382,20 @@ namespace TeldaFen.Grid
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             get
             {
-                return kwl;
+                return _btnAddText;
             }
             [MethodImpl(MethodImplOptions.Synchronized | MethodImplOptions.NoInlining)]
             set
             {
                 EventHandler handler = btnAddText_Click;
-                if (kwl != null)
+                if (_btnAddText != null)
                 {
-                    kwl.Click -= handler;
+                    _btnAddText.Click -= handler;
                 }
-                kwl = value;
-                if (kwl != null)
+                _btnAddText = value;
+                if (_btnAddText != null)
                 {
-                    kwl.Click += handler;
+                    _btnAddText.Click += handler;
                 }
             }
         }
