@@ -8,20 +8,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hlm;
+                return _btnClose;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hlm != null)
+                if (_btnClose != null)
                 {
-                    hlm.Click -= btnClose_Click;
+                    _btnClose.Click -= btnClose_Click;
                 }
 
-                hlm = value;
-                if (hlm != null)
+                _btnClose = value;
+                if (_btnClose != null)
                 {
-                    hlm.Click += btnClose_Click;
+                    _btnClose.Click += btnClose_Click;
                 }
             }
         }
@@ -31,20 +31,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hln;
+                return _btnPrevious;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hln != null)
+                if (_btnPrevious != null)
                 {
-                    hln.Click -= btnPrevious_Click;
+                    _btnPrevious.Click -= btnPrevious_Click;
                 }
 
-                hln = value;
-                if (hln != null)
+                _btnPrevious = value;
+                if (_btnPrevious != null)
                 {
-                    hln.Click += btnPrevious_Click;
+                    _btnPrevious.Click += btnPrevious_Click;
                 }
             }
         }
@@ -54,20 +54,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hlo;
+                return _btnNext;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hlo != null)
+                if (_btnNext != null)
                 {
-                    hlo.Click -= btnNext_Click;
+                    _btnNext.Click -= btnNext_Click;
                 }
 
-                hlo = value;
-                if (hlo != null)
+                _btnNext = value;
+                if (_btnNext != null)
                 {
-                    hlo.Click += btnNext_Click;
+                    _btnNext.Click += btnNext_Click;
                 }
             }
         }
@@ -77,20 +77,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hlu;
+                return _btnBrowse;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hlu != null)
+                if (_btnBrowse != null)
                 {
-                    hlu.Click -= BrowseForDataFile;
+                    _btnBrowse.Click -= BrowseForDataFile;
                 }
 
-                hlu = value;
-                if (hlu != null)
+                _btnBrowse = value;
+                if (_btnBrowse != null)
                 {
-                    hlu.Click += BrowseForDataFile;
+                    _btnBrowse.Click += BrowseForDataFile;
                 }
             }
         }
@@ -100,20 +100,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hlx;
+                return _cboEntities;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hlx != null)
+                if (_cboEntities != null)
                 {
-                    hlx.SelectedIndexChanged -= cboEntities_SelectedIndexChanged;
+                    _cboEntities.SelectedIndexChanged -= cboEntities_SelectedIndexChanged;
                 }
 
-                hlx = value;
-                if (hlx != null)
+                _cboEntities = value;
+                if (_cboEntities != null)
                 {
-                    hlx.SelectedIndexChanged += cboEntities_SelectedIndexChanged;
+                    _cboEntities.SelectedIndexChanged += cboEntities_SelectedIndexChanged;
                 }
             }
         }
@@ -123,20 +123,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hma;
+                return _gridMap;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hma != null)
+                if (_gridMap != null)
                 {
-                    hma.CellDataError -= gridMap_CellDataError;
+                    _gridMap.CellDataError -= gridMap_CellDataError;
                 }
 
-                hma = value;
-                if (hma != null)
+                _gridMap = value;
+                if (_gridMap != null)
                 {
-                    hma.CellDataError += gridMap_CellDataError;
+                    _gridMap.CellDataError += gridMap_CellDataError;
                 }
             }
         }
@@ -146,20 +146,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hmt;
+                return _GridContactMatch;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hmt != null)
+                if (_GridContactMatch != null)
                 {
-                    hmt.CellDataError -= GridContactMatch_CellDataError;
+                    _GridContactMatch.CellDataError -= GridContactMatch_CellDataError;
                 }
 
-                hmt = value;
-                if (hmt != null)
+                _GridContactMatch = value;
+                if (_GridContactMatch != null)
                 {
-                    hmt.CellDataError += GridContactMatch_CellDataError;
+                    _GridContactMatch.CellDataError += GridContactMatch_CellDataError;
                 }
             }
         }
@@ -169,20 +169,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hmu;
+                return _btnAddContactMatch;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hmu != null)
+                if (_btnAddContactMatch != null)
                 {
-                    hmu.Click -= btnAddContactMatch_Click;
+                    _btnAddContactMatch.Click -= btnAddContactMatch_Click;
                 }
 
-                hmu = value;
-                if (hmu != null)
+                _btnAddContactMatch = value;
+                if (_btnAddContactMatch != null)
                 {
-                    hmu.Click += btnAddContactMatch_Click;
+                    _btnAddContactMatch.Click += btnAddContactMatch_Click;
                 }
             }
         }
@@ -192,20 +192,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hmw;
+                return _btnAddCompanyMatch;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hmw != null)
+                if (_btnAddCompanyMatch != null)
                 {
-                    hmw.Click -= btnAddCompanyMatch_Click;
+                    _btnAddCompanyMatch.Click -= btnAddCompanyMatch_Click;
                 }
 
-                hmw = value;
-                if (hmw != null)
+                _btnAddCompanyMatch = value;
+                if (_btnAddCompanyMatch != null)
                 {
-                    hmw.Click += btnAddCompanyMatch_Click;
+                    _btnAddCompanyMatch.Click += btnAddCompanyMatch_Click;
                 }
             }
         }
@@ -215,20 +215,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hmx;
+                return _gridCompanyMatch;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hmx != null)
+                if (_gridCompanyMatch != null)
                 {
-                    hmx.CellDataError -= gridCompanyMatch_CellDataError;
+                    _gridCompanyMatch.CellDataError -= gridCompanyMatch_CellDataError;
                 }
 
-                hmx = value;
-                if (hmx != null)
+                _gridCompanyMatch = value;
+                if (_gridCompanyMatch != null)
                 {
-                    hmx.CellDataError += gridCompanyMatch_CellDataError;
+                    _gridCompanyMatch.CellDataError += gridCompanyMatch_CellDataError;
                 }
             }
         }
@@ -238,20 +238,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hmz;
+                return _btnAddGroupMatch;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hmz != null)
+                if (_btnAddGroupMatch != null)
                 {
-                    hmz.Click -= btnAddGroupMatch_Click;
+                    _btnAddGroupMatch.Click -= btnAddGroupMatch_Click;
                 }
 
-                hmz = value;
-                if (hmz != null)
+                _btnAddGroupMatch = value;
+                if (_btnAddGroupMatch != null)
                 {
-                    hmz.Click += btnAddGroupMatch_Click;
+                    _btnAddGroupMatch.Click += btnAddGroupMatch_Click;
                 }
             }
         }
@@ -261,20 +261,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hna;
+                return _gridGroupMatch;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hna != null)
+                if (_gridGroupMatch != null)
                 {
-                    hna.CellDataError -= gridGroupMatch_CellDataError;
+                    _gridGroupMatch.CellDataError -= gridGroupMatch_CellDataError;
                 }
 
-                hna = value;
-                if (hna != null)
+                _gridGroupMatch = value;
+                if (_gridGroupMatch != null)
                 {
-                    hna.CellDataError += gridGroupMatch_CellDataError;
+                    _gridGroupMatch.CellDataError += gridGroupMatch_CellDataError;
                 }
             }
         }
@@ -284,20 +284,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hnk;
+                return _optImportFirstXXRecords;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hnk != null)
+                if (_optImportFirstXXRecords != null)
                 {
-                    hnk.CheckedChanged -= optImportFirstXXRecords_CheckedChanged;
+                    _optImportFirstXXRecords.CheckedChanged -= optImportFirstXXRecords_CheckedChanged;
                 }
 
-                hnk = value;
-                if (hnk != null)
+                _optImportFirstXXRecords = value;
+                if (_optImportFirstXXRecords != null)
                 {
-                    hnk.CheckedChanged += optImportFirstXXRecords_CheckedChanged;
+                    _optImportFirstXXRecords.CheckedChanged += optImportFirstXXRecords_CheckedChanged;
                 }
             }
         }
@@ -307,20 +307,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hnl;
+                return _optImportAll;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hnl != null)
+                if (_optImportAll != null)
                 {
-                    hnl.CheckedChanged -= optImportAll_CheckedChanged;
+                    _optImportAll.CheckedChanged -= optImportAll_CheckedChanged;
                 }
 
-                hnl = value;
-                if (hnl != null)
+                _optImportAll = value;
+                if (_optImportAll != null)
                 {
-                    hnl.CheckedChanged += optImportAll_CheckedChanged;
+                    _optImportAll.CheckedChanged += optImportAll_CheckedChanged;
                 }
             }
         }
@@ -330,20 +330,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hnt;
+                return _btnChooseDataSource;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hnt != null)
+                if (_btnChooseDataSource != null)
                 {
-                    hnt.Click -= btnChooseDataSource_Click;
+                    _btnChooseDataSource.Click -= btnChooseDataSource_Click;
                 }
 
-                hnt = value;
-                if (hnt != null)
+                _btnChooseDataSource = value;
+                if (_btnChooseDataSource != null)
                 {
-                    hnt.Click += btnChooseDataSource_Click;
+                    _btnChooseDataSource.Click += btnChooseDataSource_Click;
                 }
             }
         }
@@ -353,20 +353,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hnu;
+                return _optCSV;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hnu != null)
+                if (_optCSV != null)
                 {
-                    hnu.CheckedChanged -= optCSV_CheckedChanged;
+                    _optCSV.CheckedChanged -= optCSV_CheckedChanged;
                 }
 
-                hnu = value;
-                if (hnu != null)
+                _optCSV = value;
+                if (_optCSV != null)
                 {
-                    hnu.CheckedChanged += optCSV_CheckedChanged;
+                    _optCSV.CheckedChanged += optCSV_CheckedChanged;
                 }
             }
         }
@@ -376,20 +376,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hnv;
+                return _optOtherDataSource;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hnv != null)
+                if (_optOtherDataSource != null)
                 {
-                    hnv.CheckedChanged -= optOtherDataSource_CheckedChanged;
+                    _optOtherDataSource.CheckedChanged -= optOtherDataSource_CheckedChanged;
                 }
 
-                hnv = value;
-                if (hnv != null)
+                _optOtherDataSource = value;
+                if (_optOtherDataSource != null)
                 {
-                    hnv.CheckedChanged += optOtherDataSource_CheckedChanged;
+                    _optOtherDataSource.CheckedChanged += optOtherDataSource_CheckedChanged;
                 }
             }
         }
@@ -399,20 +399,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hod;
+                return _btnBrowseDataMap;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hod != null)
+                if (_btnBrowseDataMap != null)
                 {
-                    hod.Click -= btnBrowseDataMap_Click;
+                    _btnBrowseDataMap.Click -= btnBrowseDataMap_Click;
                 }
 
-                hod = value;
-                if (hod != null)
+                _btnBrowseDataMap = value;
+                if (_btnBrowseDataMap != null)
                 {
-                    hod.Click += btnBrowseDataMap_Click;
+                    _btnBrowseDataMap.Click += btnBrowseDataMap_Click;
                 }
             }
         }
@@ -422,20 +422,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hof;
+                return _optCreateNewDataMap;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hof != null)
+                if (_optCreateNewDataMap != null)
                 {
-                    hof.CheckedChanged -= optCreateNewDataMap_CheckedChanged;
+                    _optCreateNewDataMap.CheckedChanged -= optCreateNewDataMap_CheckedChanged;
                 }
 
-                hof = value;
-                if (hof != null)
+                _optCreateNewDataMap = value;
+                if (_optCreateNewDataMap != null)
                 {
-                    hof.CheckedChanged += optCreateNewDataMap_CheckedChanged;
+                    _optCreateNewDataMap.CheckedChanged += optCreateNewDataMap_CheckedChanged;
                 }
             }
         }
@@ -445,20 +445,20 @@ namespace TeldaFen.Grid
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             get
             {
-                return hog;
+                return _optLoadDataMap;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                if (hog != null)
+                if (_optLoadDataMap != null)
                 {
-                    hog.CheckedChanged -= optLoadDataMap_CheckedChanged;
+                    _optLoadDataMap.CheckedChanged -= optLoadDataMap_CheckedChanged;
                 }
 
-                hog = value;
-                if (hog != null)
+                _optLoadDataMap = value;
+                if (_optLoadDataMap != null)
                 {
-                    hog.CheckedChanged += optLoadDataMap_CheckedChanged;
+                    _optLoadDataMap.CheckedChanged += optLoadDataMap_CheckedChanged;
                 }
             }
         }

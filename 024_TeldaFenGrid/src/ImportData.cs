@@ -25,11 +25,11 @@ namespace TeldaFen.Grid
 		{
 			get
 			{
-				return hkz;
+				return _ParentMatchDropdown;
 			}
 			set
 			{
-				hkz = value;
+				_ParentMatchDropdown = value;
 			}
 		}
 
