@@ -28,8 +28,8 @@ namespace TeldaFen.Grid
       private StreamWriter logWriter;
       private long addedCount;
       private long updatedCount;
-      private long skippedCount;
-      private long errorCount;
+      private long noFieldsChangedCount;
+      private long noMainEntityFoundCount;
       private IContainer components;
       internal UltraTabControl tabWizard;
       internal UltraTabSharedControlsPage tabSharedControlsPage;

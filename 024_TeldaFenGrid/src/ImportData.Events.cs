@@ -19,25 +19,25 @@ namespace TeldaFen.Grid
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void ImportRecords()
 		{
-			hlb.RecordImporting += new ImportHelper.RecordImportingEventHandler(helper_RecordImporting);
-			hlb.LogRecorded += new ImportHelper.LogRecordedEventHandler(helper_LogRecorded);
-			hlb.RecordImported += new ImportHelper.RecordImportedEventHandler(helper_RecordImported);
+			importHelper.RecordImporting += new ImportHelper.RecordImportingEventHandler(helper_RecordImporting);
+			importHelper.LogRecorded += new ImportHelper.LogRecordedEventHandler(helper_LogRecorded);
+			importHelper.RecordImported += new ImportHelper.RecordImportedEventHandler(helper_RecordImported);
 			// Reset the cancel flag so a cancel from an earlier run does not stop this one.
-			hlb.Cancelled = false;
+			importHelper.Cancelled = false;
 			// These stay disabled for the whole import and are re-enabled once Import returns.
 			hnh.Enabled = false;
 			hll.Enabled = false;
-			hla = new ImportLog();
-			hla.iht.Visible = true;
-			hla.FormClosed += new FormClosedEventHandler(Log_FormClosed);
+			importLog = new ImportLog();
+			importLog.ProgressBar.Visible = true;
+			importLog.FormClosed += new FormClosedEventHandler(Log_FormClosed);
 			// When only the first records are wanted, the bar's maximum is the smaller of the
 			// requested count and the source row count, so asking for 500 from 120 rows gives 120.
 			// RecordImporting later sets the bar's value from the record number.
 			if (optImportFirstXXRecords.Checked)
-				hla.iht.Maximum = Convert.ToInt32(Math.Round(Math.Min(hnj.Value, (decimal)((DataSet)hlb.SourceEntity).Tables[0].Rows.Count)));
+				importLog.ProgressBar.Maximum = Convert.ToInt32(Math.Round(Math.Min(hnj.Value, (decimal)((DataSet)importHelper.SourceEntity).Tables[0].Rows.Count)));
 			else
-				hla.iht.Maximum = ((DataSet)hlb.SourceEntity).Tables[0].Rows.Count;
-			hla.Show(this);
+				importLog.ProgressBar.Maximum = ((DataSet)importHelper.SourceEntity).Tables[0].Rows.Count;
+			importLog.Show(this);
 
 			// recordLimit stays 0 when all records are chosen, and that 0 is the limit passed to Import.
 			long recordLimit = 0L;
@@ -46,28 +46,28 @@ namespace TeldaFen.Grid
 
 			// The summary file on the desktop is overwritten on each run. It must be open before
 			// Import starts because helper_LogRecorded writes every log message into it.
-			hlc = new StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + hsc(67058), false);
+			logWriter = new StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + hsc(67058), false);
 			try
 			{
-			hlb.Import(recordLimit, hnn.Checked);
+			importHelper.Import(recordLimit, hnn.Checked);
 
 			// The totals are written after Import returns. They are added, updated, no fields
 			// changed and no main entity found, as counted by helper_RecordImported.
-			hlc.WriteLine(hsc(67106) + hld.ToString());
-			hlc.WriteLine(hsc(67136) + hle.ToString());
-			hlc.WriteLine(hsc(67174) + hlf.ToString());
-			hlc.WriteLine(hsc(67216) + hlg.ToString());
-			hlc.Flush();
+			logWriter.WriteLine(hsc(67106) + addedCount.ToString());
+			logWriter.WriteLine(hsc(67136) + updatedCount.ToString());
+			logWriter.WriteLine(hsc(67174) + noFieldsChangedCount.ToString());
+			logWriter.WriteLine(hsc(67216) + noMainEntityFoundCount.ToString());
+			logWriter.Flush();
 			}
 			finally
 			{
-			hlc.Close();
+			logWriter.Close();
 
 			hnh.Enabled = true;
 			hll.Enabled = true;
-			hla.iht.Visible = false;
-			hlb.RecordImporting -= new ImportHelper.RecordImportingEventHandler(helper_RecordImporting);
-			hlb.LogRecorded -= new ImportHelper.LogRecordedEventHandler(helper_LogRecorded);
+			importLog.ProgressBar.Visible = false;
+			importHelper.RecordImporting -= new ImportHelper.RecordImportingEventHandler(helper_RecordImporting);
+			importHelper.LogRecorded -= new ImportHelper.LogRecordedEventHandler(helper_LogRecorded);
 			}
 			Close();
 		}
@@ -92,7 +92,7 @@ namespace TeldaFen.Grid
 			UltraGrid grid = (UltraGrid)((Button)sender).Tag;
 			// The button's Tag holds its grid, and the grid's Tag holds the Relationship whose ID
 			// selects the match list to extend.
-			List<ImportHelper.DataMapItem> matches = (List<ImportHelper.DataMapItem>)hlb.RelationshipMatches[((Relationship)grid.Tag).ID];
+			List<ImportHelper.DataMapItem> matches = (List<ImportHelper.DataMapItem>)importHelper.RelationshipMatches[((Relationship)grid.Tag).ID];
 			ImportHelper.DataMapItem item = new ImportHelper.DataMapItem();
 			item.RelationshipName = ((Relationship)grid.Tag).Name;
 			matches.Add(item);
@@ -103,35 +103,35 @@ namespace TeldaFen.Grid
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void btnAddContactMatch_Click(object sender, EventArgs e)
 		{
-			hlb.ContactMatch.Add(new ImportHelper.DataMapItem());
+			importHelper.ContactMatch.Add(new ImportHelper.DataMapItem());
 			GridContactMatch.DataBind();
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void btnAddCompanyMatch_Click(object sender, EventArgs e)
 		{
-			hlb.CompanyMatch.Add(new ImportHelper.DataMapItem());
+			importHelper.CompanyMatch.Add(new ImportHelper.DataMapItem());
 			gridCompanyMatch.DataBind();
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void btnAddGroupMatch_Click(object sender, EventArgs e)
 		{
-			hlb.GroupMatch.Add(new ImportHelper.DataMapItem());
+			importHelper.GroupMatch.Add(new ImportHelper.DataMapItem());
 			gridGroupMatch.DataBind();
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void btnAddOpportunityMatch_Click(object sender, EventArgs e)
 		{
-			hlb.OpportunityMatch.Add(new ImportHelper.DataMapItem());
+			importHelper.OpportunityMatch.Add(new ImportHelper.DataMapItem());
 			gridOpportunityMatch.DataBind();
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void btnCancel_Click(object sender, EventArgs e)
 		{
-			hlb.Cancel();
+			importHelper.Cancel();
 		}
 
 		// pick from desktop for the csv file to process
@@ -237,7 +237,7 @@ namespace TeldaFen.Grid
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void cboEntities_SelectedIndexChanged(object sender, EventArgs e)
 		{
-			hlb.CurrentTable = (CustomTable)cboEntities.SelectedItem;
+			importHelper.CurrentTable = (CustomTable)cboEntities.SelectedItem;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -287,7 +287,7 @@ namespace TeldaFen.Grid
 						MessageBox.Show((string)hsc(66222));
 					else
 					{
-						hlb.SourceEntity = hlb.GetDataFromFile(hlv.Text);
+						importHelper.SourceEntity = importHelper.GetDataFromFile(hlv.Text);
 						this.Text = hsc(66282) + Path.GetFileName(hlv.Text);
 					}
 				}
@@ -301,8 +301,8 @@ namespace TeldaFen.Grid
 						myCommand = new OleDbDataAdapter(hnx.Text, myConn);
 						try
 						{
-							hlb.SourceEntity = new DataSet();
-							myCommand.Fill((DataSet)hlb.SourceEntity);
+							importHelper.SourceEntity = new DataSet();
+							myCommand.Fill((DataSet)importHelper.SourceEntity);
 						}
 						catch (Exception except)
 						{
@@ -326,8 +326,8 @@ namespace TeldaFen.Grid
 				hol.EditMode = DataGridViewEditMode.EditProgrammatically;
 				hol.ShowCellErrors = true;
 				// Only the first table of the source data set is previewed and imported.
-				hol.DataSource = ((DataSet)hlb.SourceEntity).Tables[0];
-				btnPreview.Text = hsc(8588) + ((DataSet)hlb.SourceEntity).Tables[0].Rows.Count.ToString() + hsc(130);
+				hol.DataSource = ((DataSet)importHelper.SourceEntity).Tables[0];
+				btnPreview.Text = hsc(8588) + ((DataSet)importHelper.SourceEntity).Tables[0].Rows.Count.ToString() + hsc(130);
 			}
 			catch (Exception ex)
 			{
@@ -346,21 +346,21 @@ namespace TeldaFen.Grid
 		{
 			// Drop the oldest line before adding a new one, so the list holds at most 10001
 			// entries during a long import.
-			if (hla.ihs.Items.Count > 10000)
-				hla.ihs.Items.RemoveAt(0);
-			hla.ihs.Items.Add(e.Message);
-			hla.ihs.TopIndex = hla.ihs.Items.Count - 1;
-			hlc.WriteLine(e.Message);
-			hlc.Flush();
+			if (importLog.lstLog.Items.Count > 10000)
+				importLog.lstLog.Items.RemoveAt(0);
+			importLog.lstLog.Items.Add(e.Message);
+			importLog.lstLog.TopIndex = importLog.lstLog.Items.Count - 1;
+			logWriter.WriteLine(e.Message);
+			logWriter.Flush();
 			// Import runs on this thread, so DoEvents lets the log window repaint and lets a
-			// Cancel click reach hlb.Cancel while records are being processed.
+			// Cancel click reach importHelper.Cancel while records are being processed.
 			Application.DoEvents();
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void helper_RecordImporting(object sender, ImportHelper.RecordImportingEventArgs e)
 		{
-			hla.iht.Value = (int)e.RecordNumber;
+			importLog.ProgressBar.Value = (int)e.RecordNumber;
 		}
 
 		//  called with the record results of the import
@@ -370,35 +370,35 @@ namespace TeldaFen.Grid
 		{
 			// The text is rebuilt on every record: the result just counted comes first, then every
 			// total above zero.
-			hla.ihv.Text = "";
+			importLog.lblNewRecords.Text = "";
 			ImportHelper.RecordImportedEventArgs.ResultsList temp = e.Results;
 			switch (temp)
 			{
 				case ImportHelper.RecordImportedEventArgs.ResultsList.Added:
-					hld++;
+					addedCount++;
 					break;
 				case ImportHelper.RecordImportedEventArgs.ResultsList.Updated:
-					hle++;
-					hla.ihv.Text = hsc(67576) + hle.ToString();
+					updatedCount++;
+					importLog.lblNewRecords.Text = hsc(67576) + updatedCount.ToString();
 					break;
 				case ImportHelper.RecordImportedEventArgs.ResultsList.NoFieldsChanged:
-					hlf++;
-					hla.ihv.Text = hsc(67598) + hlf.ToString();
+					noFieldsChangedCount++;
+					importLog.lblNewRecords.Text = hsc(67598) + noFieldsChangedCount.ToString();
 					break;
 				case ImportHelper.RecordImportedEventArgs.ResultsList.NoMainEntityFound:
-					hlg++;
-					hla.ihv.Text = hsc(67638) + hlg.ToString();
+					noMainEntityFoundCount++;
+					importLog.lblNewRecords.Text = hsc(67638) + noMainEntityFoundCount.ToString();
 					break;
 			}
 
-			if (hld > 0L)
-				hla.ihv.Text = hla.ihv.Text + hsc(67686) + hld.ToString() + hsc(67706);
-			if (hle > 0L)
-				hla.ihv.Text = hla.ihv.Text + hsc(67714) + hle.ToString() + hsc(67706);
-			if (hlf > 0L)
-				hla.ihv.Text = hla.ihv.Text + hsc(67742) + hlf.ToString() + hsc(67706);
-			if (hlg > 0L)
-				hla.ihv.Text = hla.ihv.Text + hsc(67788) + hlg.ToString();
+			if (addedCount > 0L)
+				importLog.lblNewRecords.Text = importLog.lblNewRecords.Text + hsc(67686) + addedCount.ToString() + hsc(67706);
+			if (updatedCount > 0L)
+				importLog.lblNewRecords.Text = importLog.lblNewRecords.Text + hsc(67714) + updatedCount.ToString() + hsc(67706);
+			if (noFieldsChangedCount > 0L)
+				importLog.lblNewRecords.Text = importLog.lblNewRecords.Text + hsc(67742) + noFieldsChangedCount.ToString() + hsc(67706);
+			if (noMainEntityFoundCount > 0L)
+				importLog.lblNewRecords.Text = importLog.lblNewRecords.Text + hsc(67788) + noMainEntityFoundCount.ToString();
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]

@@ -80,7 +80,7 @@ namespace TeldaFen.Grid
 				this.hmb.Items.Clear();
 				// The source-column list is refilled on every visit. SourceData must hold at least
 				// one table.
-				foreach (DataColumn column in hlb.SourceData.Tables[0].Columns)
+				foreach (DataColumn column in importHelper.SourceData.Tables[0].Columns)
 				{
 					this.hmb.Items.Add(column.ColumnName);
 				}
@@ -102,7 +102,7 @@ namespace TeldaFen.Grid
 					}
 				}
 
-				this.GridContactMatch.DataSource = hlb.ContactMatch;
+				this.GridContactMatch.DataSource = importHelper.ContactMatch;
 				this.GridContactMatch.DataBind();
 
 				this.hme.Items.Clear();
@@ -118,7 +118,7 @@ namespace TeldaFen.Grid
 					}
 				}
 
-				this.gridCompanyMatch.DataSource = hlb.CompanyMatch;
+				this.gridCompanyMatch.DataSource = importHelper.CompanyMatch;
 				this.gridCompanyMatch.DataBind();
 
 				this.hmf.Items.Clear();
@@ -134,7 +134,7 @@ namespace TeldaFen.Grid
 					}
 				}
 
-				this.gridGroupMatch.DataSource = hlb.GroupMatch;
+				this.gridGroupMatch.DataSource = importHelper.GroupMatch;
 				this.gridGroupMatch.DataBind();
 
 				this.hot.Items.Clear();
@@ -150,10 +150,10 @@ namespace TeldaFen.Grid
 					}
 				}
 
-				this.gridOpportunityMatch.DataSource = hlb.OpportunityMatch;
+				this.gridOpportunityMatch.DataSource = importHelper.OpportunityMatch;
 				this.gridOpportunityMatch.DataBind();
 
-				foreach (Relationship relationship in hlb.SourceEntity.Relationships)
+				foreach (Relationship relationship in importHelper.SourceEntity.Relationships)
 				{
 					if (relationship.RelatedTable != null)
 					{
@@ -253,14 +253,14 @@ namespace TeldaFen.Grid
 
 						// One list per relationship name is created once and kept, so its rows
 						// survive each rebuild of the section.
-						if (hlb.MatchesMap.Contains(relationship.Name) == false)
+						if (importHelper.MatchesMap.Contains(relationship.Name) == false)
 						{
-							hlb.MatchesMap.Add(relationship.Name, new List<ImportHelper.DataMapItem>());
+							importHelper.MatchesMap.Add(relationship.Name, new List<ImportHelper.DataMapItem>());
 						}
 
 						// This replaces the hmh source set above, so the grid shows the
 						// relationship's own list.
-						importGrid.DataSource = hlb.MatchesMap[relationship.Name];
+						importGrid.DataSource = importHelper.MatchesMap[relationship.Name];
 
 						sectionHeader.Expanded = false;
 					}
@@ -275,13 +275,13 @@ namespace TeldaFen.Grid
 				// A count mismatch triggers the pass that adds source columns with no DataMap item
 				// of the same name, each with a null target. With 5 source columns and 3 mapped, 2
 				// items are added and the count becomes 5. Equal counts skip the pass.
-				if (hlb.DataMap.Count != hlb.SourceData.Tables[0].Columns.Count)
+				if (importHelper.DataMap.Count != importHelper.SourceData.Tables[0].Columns.Count)
 				{
-					foreach (System.Data.DataColumn col in hlb.SourceData.Tables[0].Columns)
+					foreach (System.Data.DataColumn col in importHelper.SourceData.Tables[0].Columns)
 					{
 						bool colfound = false;
 
-						foreach (ImportHelper.DataMapItem item in hlb.DataMap)
+						foreach (ImportHelper.DataMapItem item in importHelper.DataMap)
 						{
 							// The ?? "" makes a null MapFrom compare equal to an empty column
 							// name.
@@ -296,7 +296,7 @@ namespace TeldaFen.Grid
 							ImportHelper.DataMapItem item = new ImportHelper.DataMapItem();
 							item.MapFrom = col.ColumnName;
 							item.TargetDataDescriptor = null;
-							hlb.DataMap.Add(item);
+							importHelper.DataMap.Add(item);
 						}
 					}
 				}
@@ -306,7 +306,7 @@ namespace TeldaFen.Grid
 				this.hlz.Items.Add(new BlankItem());
 				this.hlz.DisplayMember = "Name";
 
-				foreach (FieldClass column in hlb.SourceEntity.FieldDescriptors)
+				foreach (FieldClass column in importHelper.SourceEntity.FieldDescriptors)
 				{
 					// Key and hidden fields are never offered as import targets.
 					if (!column.IsPrimaryKey
@@ -317,7 +317,7 @@ namespace TeldaFen.Grid
 					}
 				}
 
-				this.gridMap.DataSource = hlb.DataMap;
+				this.gridMap.DataSource = importHelper.DataMap;
 				this.gridMap.DataBind();
 				// The map grid is sorted ascending on its first column; false means not
 				// descending.
@@ -364,7 +364,7 @@ namespace TeldaFen.Grid
 				else
 				{
 					// Cancelled is set only after the user confirms.
-					this.hlb.Cancelled = true;
+					this.importHelper.Cancelled = true;
 				}
 			}
 		}
