@@ -81,9 +81,9 @@ namespace TeldaFen.Grid
 		private void ImportData_Load(object sender, EventArgs e)
 		{
 			hoz((string)hsc(66152));
-			hmp.Groups[(string)hsc(60)].Visible = false;
-			hmp.Groups[(string)hsc(46)].Visible = false;
-			hmp.Groups[(string)hsc(78)].Visible = false;
+			explorerBarMatch.Groups[(string)hsc(60)].Visible = false;
+			explorerBarMatch.Groups[(string)hsc(46)].Visible = false;
+			explorerBarMatch.Groups[(string)hsc(78)].Visible = false;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -143,7 +143,7 @@ namespace TeldaFen.Grid
 			temp.Filter = (string)hsc(67264);
 			if (temp.ShowDialog() == DialogResult.OK)
 			{
-				hlv.Text = (temp.FileName);
+				txtFileName.Text = (temp.FileName);
 			}
 			temp.Dispose();
 		}
@@ -156,7 +156,7 @@ namespace TeldaFen.Grid
 			DataSource.AddStandardDataSources(dcd);
 			if (DataConnectionDialog.Show(dcd) == DialogResult.OK)
 			{
-				hns.Text = (dcd.ConnectionString);
+				txtConnectionString.Text = (dcd.ConnectionString);
 			}
 			dcd.Dispose();
 		}
@@ -180,9 +180,9 @@ namespace TeldaFen.Grid
 			// For a CSV source only the file controls are active, and the connection and query
 			// controls are disabled.
 			btnBrowse.Enabled = true;
-			hlv.Enabled = true;
-			hns.Enabled = false;
-			hnx.Enabled = false;
+			txtFileName.Enabled = true;
+			txtConnectionString.Enabled = false;
+			txtQuery.Enabled = false;
 			btnChooseDataSource.Enabled = false;
 		}
 
@@ -190,9 +190,9 @@ namespace TeldaFen.Grid
 		private void ODBC_Checked(object sender, EventArgs e)
 		{
 			btnBrowse.Enabled = false;
-			hlv.Enabled = false;
-			hns.Enabled = true;
-			hnx.Enabled = true;
+			txtFileName.Enabled = false;
+			txtConnectionString.Enabled = true;
+			txtQuery.Enabled = true;
 			btnChooseDataSource.Enabled = true;
 		}
 
@@ -205,7 +205,7 @@ namespace TeldaFen.Grid
 			temp2.Filter = (string)hsc(67294);
 			if (temp2.ShowDialog() == DialogResult.OK)
 			{
-				hoe.Text = temp2.FileName;
+				txtDataMapFile.Text = temp2.FileName;
 			}
 			temp2.Dispose();
 		}
@@ -213,7 +213,7 @@ namespace TeldaFen.Grid
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void NoMapFile_CheckedChanged(object sender, EventArgs e)
 		{
-			hoe.Enabled = false;
+			txtDataMapFile.Enabled = false;
 			btnBrowseDataMap.Enabled = false;
 			hou.Visible = false;
 			// If the group lookup fails, the error is ignored and the rest of the state change
@@ -228,7 +228,7 @@ namespace TeldaFen.Grid
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void UseMapFile_CheckedChanged(object sender, EventArgs e)
 		{
-			hoe.Enabled = true;
+			txtDataMapFile.Enabled = true;
 			btnBrowseDataMap.Enabled = true;
 			hmn.Groups[(string)hsc(67324)].Enabled = false;
 			hou.Visible = true;
@@ -283,12 +283,12 @@ namespace TeldaFen.Grid
 			{
 				if (optCSV.Checked)
 				{
-					if (string.IsNullOrEmpty(hlv.Text.Trim()))
+					if (string.IsNullOrEmpty(txtFileName.Text.Trim()))
 						MessageBox.Show((string)hsc(66222));
 					else
 					{
-						importHelper.SourceEntity = importHelper.GetDataFromFile(hlv.Text);
-						this.Text = hsc(66282) + Path.GetFileName(hlv.Text);
+						importHelper.SourceEntity = importHelper.GetDataFromFile(txtFileName.Text);
+						this.Text = hsc(66282) + Path.GetFileName(txtFileName.Text);
 					}
 				}
 				else
@@ -297,8 +297,8 @@ namespace TeldaFen.Grid
 					OleDbDataAdapter myCommand;
 					try
 					{
-						myConn = new OleDbConnection(hns.Text);
-						myCommand = new OleDbDataAdapter(hnx.Text, myConn);
+						myConn = new OleDbConnection(txtConnectionString.Text);
+						myCommand = new OleDbDataAdapter(txtQuery.Text, myConn);
 						try
 						{
 							importHelper.SourceEntity = new DataSet();
@@ -309,7 +309,7 @@ namespace TeldaFen.Grid
 							MessageBox.Show(hsc(66302) + except.Message);
 							// Point NextTab at the tab already shown when the query cannot fill
 							// the data set.
-							NextTab = hli.SelectedTab;
+							NextTab = tabWizard.SelectedTab;
 						}
 					}
 					catch (ArgumentException ae)
@@ -323,10 +323,10 @@ namespace TeldaFen.Grid
 				}
 
 				// The preview cannot be edited by the user, only from code.
-				hol.EditMode = DataGridViewEditMode.EditProgrammatically;
-				hol.ShowCellErrors = true;
+				dgvPreview.EditMode = DataGridViewEditMode.EditProgrammatically;
+				dgvPreview.ShowCellErrors = true;
 				// Only the first table of the source data set is previewed and imported.
-				hol.DataSource = ((DataSet)importHelper.SourceEntity).Tables[0];
+				dgvPreview.DataSource = ((DataSet)importHelper.SourceEntity).Tables[0];
 				btnPreview.Text = hsc(8588) + ((DataSet)importHelper.SourceEntity).Tables[0].Rows.Count.ToString() + hsc(130);
 			}
 			catch (Exception ex)
@@ -405,10 +405,10 @@ namespace TeldaFen.Grid
 		[DebuggerNonUserCode]
 		protected override void Dispose(bool disposing)
 		{
-			// hlh is disposed along with the form.
-			if (disposing && hlh != null)
+			// components is disposed along with the form.
+			if (disposing && components != null)
 			{
-				hlh.Dispose();
+				components.Dispose();
 			}
 			base.Dispose(disposing);
 		}

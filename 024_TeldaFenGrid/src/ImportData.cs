@@ -44,19 +44,19 @@ namespace TeldaFen.Grid
 			{
 				PreviousTab = null;
 
-				NextTab = this.hli.Tabs["tabMap"];
+				NextTab = this.tabWizard.Tabs["tabMap"];
 			}
 			else if (tabName == "tabMap")
 			{
-				PreviousTab = this.hli.Tabs["tabSource"];
+				PreviousTab = this.tabWizard.Tabs["tabSource"];
 
-				NextTab = this.hli.Tabs["tabCompanyMatch"];
+				NextTab = this.tabWizard.Tabs["tabCompanyMatch"];
 			}
 			else if (tabName == "tabCompanyMatch")
 			{
-				PreviousTab = this.hli.Tabs["tabMap"];
+				PreviousTab = this.tabWizard.Tabs["tabMap"];
 
-				NextTab = this.hli.Tabs["tabContactMatch"];
+				NextTab = this.tabWizard.Tabs["tabContactMatch"];
 
 				// This list is filled only while empty, so later visits keep its items and
 				// selection.
@@ -73,9 +73,9 @@ namespace TeldaFen.Grid
 			}
 			else if (tabName == "tabContactMatch")
 			{
-				PreviousTab = this.hli.Tabs["tabCompanyMatch"];
+				PreviousTab = this.tabWizard.Tabs["tabCompanyMatch"];
 
-				NextTab = this.hli.Tabs["tabGroupMatch"];
+				NextTab = this.tabWizard.Tabs["tabGroupMatch"];
 
 				this.hmb.Items.Clear();
 				// The source-column list is refilled on every visit. SourceData must hold at least
@@ -161,17 +161,17 @@ namespace TeldaFen.Grid
 
 						// An existing group with this name is removed and rebuilt, so revisiting
 						// the page keeps one section per relationship.
-						if (this.hmp.Groups.Exists(relationship.Name))
+						if (this.explorerBarMatch.Groups.Exists(relationship.Name))
 						{
-							sectionHeader = this.hmp.Groups[relationship.Name];
-							this.hmp.Groups.Remove(sectionHeader);
+							sectionHeader = this.explorerBarMatch.Groups[relationship.Name];
+							this.explorerBarMatch.Groups.Remove(sectionHeader);
 						}
 
-						sectionHeader = this.hmp.Groups.Add(relationship.Name, relationship.Name);
+						sectionHeader = this.explorerBarMatch.Groups.Add(relationship.Name, relationship.Name);
 
 						UltraExplorerBarContainerControl barControl = new UltraExplorerBarContainerControl();
 						sectionHeader.Container = barControl;
-						this.hmp.Controls.Add(barControl);
+						this.explorerBarMatch.Controls.Add(barControl);
 						Button btn = new Button();
 						btn.Text = "addEdit";
 						barControl.Controls.Add(btn);
@@ -268,9 +268,9 @@ namespace TeldaFen.Grid
 			}
 			else if (tabName == "tabGroupMatch")
 			{
-				PreviousTab = this.hli.Tabs["tabContactMatch"];
+				PreviousTab = this.tabWizard.Tabs["tabContactMatch"];
 
-				NextTab = this.hli.Tabs["tabOpportunityMatch"];
+				NextTab = this.tabWizard.Tabs["tabOpportunityMatch"];
 
 				// A count mismatch triggers the pass that adds source columns with no DataMap item
 				// of the same name, each with a null target. With 5 source columns and 3 mapped, 2
@@ -325,7 +325,7 @@ namespace TeldaFen.Grid
 			}
 			else if (tabName == "tabOpportunityMatch")
 			{
-				PreviousTab = this.hli.Tabs["tabGroupMatch"];
+				PreviousTab = this.tabWizard.Tabs["tabGroupMatch"];
 
 				NextTab = null;
 			}
