@@ -65,9 +65,9 @@ namespace TeldaFen.Grid
 		/// </summary>
 		public static StreamWriter sw;
 
-        private static bool mds = true;
+        private static bool _ShowWelcomeScreen = true;
 
-        private static bool mdt = true;
+        private static bool _AllowSolutionPlace = true;
 
 		public static bool DoNotSavePersonalSettings = false;
 
@@ -339,13 +339,13 @@ namespace TeldaFen.Grid
         }
 
         public static bool ShowWelcomeScreen {
-            get { return mds; }
-            set { mds = value; }
+            get { return _ShowWelcomeScreen; }
+            set { _ShowWelcomeScreen = value; }
         }
 
         public static bool AllowSolutionPlace {
-            get { return mdt; }
-            set { mdt = value; }
+            get { return _AllowSolutionPlace; }
+            set { _AllowSolutionPlace = value; }
         }
 
         public enum MSApplications
