@@ -200,12 +200,12 @@ namespace TeldaFen.Grid
     {
       try
       {
-        if (disposing && kvs != null)
-          kvs.Dispose();
+        if (disposing && components != null)
+          components.Dispose();
       }
       finally
       {
-        // Runs in finally so base disposal happens even if kvs.Dispose throws.
+        // Runs in finally so base disposal happens even if components.Dispose throws.
         base.Dispose(disposing);
       }
     }
