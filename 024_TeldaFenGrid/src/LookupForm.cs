@@ -11,7 +11,7 @@ namespace TeldaFen.Grid
 {
     public partial class LookupForm : Form
     {
-        private MetaDataManager mom;
+        private MetaDataManager metadataManager;
 
         /// <summary>
         /// This stays null until OK or a double-click picks a row.
@@ -34,7 +34,7 @@ namespace TeldaFen.Grid
         //Props
         private MetaDataManager MetadataManager
         {
-            get { return this.mom; }
+            get { return this.metadataManager; }
         }
         /// <summary>
         /// This property allows you to set the filter for the lookup form
@@ -132,20 +132,20 @@ namespace TeldaFen.Grid
         /// This constructor should be used in instances where you need the relationship and parent record information. In instances where you open up a lookup
         /// form from another lookup form this is needed to get the column index in which to start retrieving the childRecord from
         /// </summary>
-        /// <param name="mom">Meta data manager used on the form where the lookup form is being opened from</param>
+        /// <param name="metadataManager">Meta data manager used on the form where the lookup form is being opened from</param>
         /// <param name="relationship">The relationship used for the child table on the form you're opening... need it for 2 scenarios
         /// 1. to know where to look once you navigate into another grid and you need to know the parent information on that one
         /// 2. You need to know what relationship was used to get the child information in the grid you're currently in to display the info 
         /// in the first column of the generic lookup forms</param>
         /// <param name="parentRecord">The record you're trying to get the child information of</param>
         /// <param name="showType">Either CustomTable or Parent Records</param>
-        public LookupForm(MetaDataManager mom, Relationship relationship, object parentRecord, CSEDataGrid.ShowTypes showType)
+        public LookupForm(MetaDataManager metadataManager, Relationship relationship, object parentRecord, CSEDataGrid.ShowTypes showType)
         {
             this.InitializeComponent();
 
-            this.mom = mom;
+            this.metadataManager = metadataManager;
             // The grid needs the manager before the load handler calls UpdateGrid.
-            this.grdLookup.MetadataManager = mom;
+            this.grdLookup.MetadataManager = metadataManager;
             this.btnOK.Name = "btnOK";
             this.grdLookup.Name = "grdLookup";
             this.chkShowAllRecords.Name = "chkShowAllRecords";
@@ -161,14 +161,14 @@ namespace TeldaFen.Grid
         /// This constructor only affects the show type. If ShowType is Parent Records then this is what you'll use
         /// so when the grid on the form automatically loads it will load Parent Records rather than custom table
         /// </summary>
-        /// <param name="mom">Meta data manager used on the form where the lookup form is being opened from</param>
+        /// <param name="metadataManager">Meta data manager used on the form where the lookup form is being opened from</param>
         /// <param name="showType">This can either be CustomTable or ParentRecords (dictates what grid loads first)</param>
-        public LookupForm(MetaDataManager mom, CSEDataGrid.ShowTypes showType)
+        public LookupForm(MetaDataManager metadataManager, CSEDataGrid.ShowTypes showType)
         {
             this.InitializeComponent();
 
-            this.mom = mom;
-            this.grdLookup.MetadataManager = mom;
+            this.metadataManager = metadataManager;
+            this.grdLookup.MetadataManager = metadataManager;
             this.btnOK.Name = "btnOK";
             this.grdLookup.Name = "grdLookup";
             this.chkShowAllRecords.Name = "chkShowAllRecords";
