@@ -26,14 +26,14 @@ namespace TeldaFen.Grid {
 			[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
 			set {
 				// Detach the three handlers from the outgoing grid before replacing it. Otherwise
-				// the old grid keeps raising jqj, jqk and jql into this dialog and keeps the
+				// the old grid keeps raising the three handlers into this dialog and keeps the
 				// dialog reachable.
 				if (_grdData != null) {
 					// A new delegate instance removes the earlier one because delegates compare
 					// equal by target and method.
-					jwd(_grdData, new DoubleClickCellEventHandler(jqj));
-					jwe(_grdData, new DoubleClickHeaderEventHandler(jqk));
-					jwf(_grdData, new CancelEventHandler(jql));
+					RemoveDoubleClickCellHandler(_grdData, new DoubleClickCellEventHandler(grdData_DoubleClickCell));
+					RemoveDoubleClickHeaderHandler(_grdData, new DoubleClickHeaderEventHandler(grdData_DoubleClickHeader));
+					RemoveSelectionDragHandler(_grdData, new CancelEventHandler(grdData_SelectionDrag));
 				}
 				// Assigning null only unhooks the old grid; the block below is skipped, so no grid
 				// is wired.
@@ -41,9 +41,9 @@ namespace TeldaFen.Grid {
 				if (_grdData != null) {
 					// Assigning the grid that is already set removes and then re-adds each
 					// handler, so each one stays attached exactly once.
-					jvl(_grdData, new DoubleClickCellEventHandler(jqj));
-					jvm(_grdData, new DoubleClickHeaderEventHandler(jqk));
-					jvk(_grdData, new CancelEventHandler(jql));
+					AddDoubleClickCellHandler(_grdData, new DoubleClickCellEventHandler(grdData_DoubleClickCell));
+					AddDoubleClickHeaderHandler(_grdData, new DoubleClickHeaderEventHandler(grdData_DoubleClickHeader));
+					AddSelectionDragHandler(_grdData, new CancelEventHandler(grdData_SelectionDrag));
 				}
 			}
 		}
