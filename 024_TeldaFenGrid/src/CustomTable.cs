@@ -731,14 +731,12 @@ namespace TeldaFen.Grid
                 // whose column name matches.
                 if (fields[i].ColumnName == dbFieldName) // We have a definete match
                 {
-                    var fieldDescriptor = fields[i];
-                    return fieldDescriptor;
+                    return fields[i];
                 }
 
                 if (fields[i].Alias == dbFieldName)
                 {
-                    var fieldDescriptor = fields[i];
-                    return fieldDescriptor;
+                    return fields[i];
                 }
             }
             return null;
