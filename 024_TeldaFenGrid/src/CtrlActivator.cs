@@ -12,8 +12,8 @@ namespace TeldaFen.Grid
 	/// </summary>
 	public partial class CtrlActivator : IDisposable
 	{
-		private Control _ctrlToActivate;
-		private Control _ctrlParent;
+		private Control _ctrlActivator;
+		private Control _ctrlTarget;
 		private Point _cursorLoc;
 		private bool _bDisposed = false;
 		private ClickEventHandler _clickEvent;
@@ -30,15 +30,15 @@ namespace TeldaFen.Grid
 			if ( ctrlActivator == null )
 				throw new NullReferenceException();
 
-			_ctrlToActivate = ctrlActivator;
+			_ctrlActivator = ctrlActivator;
 			
 			// A null target is allowed; clicks are then ignored and MouseMove forwards a null
 			// sender.
 			if ( ctrlTarget != null )
-				_ctrlParent = ctrlTarget;
+				_ctrlTarget = ctrlTarget;
 
-			_ctrlToActivate.Click += new EventHandler(ActivateControl);
-			_ctrlToActivate.MouseMove +=new MouseEventHandler(ctrlActivator_MouseMove);
+			_ctrlActivator.Click += new EventHandler(ActivateControl);
+			_ctrlActivator.MouseMove +=new MouseEventHandler(ctrlActivator_MouseMove);
 
 			// Until the first mouse move the point is (-1,-1), outside any bounds starting at zero
 			// or above, so an early click raises nothing.
@@ -70,12 +70,12 @@ namespace TeldaFen.Grid
 
 			if ( bDisposing )
 			{
-				_ctrlParent = null;
+				_ctrlTarget = null;
 				// A new delegate with the same target and method removes the one added in the
 				// constructor.
-				_ctrlToActivate.Click -= new EventHandler(ActivateControl);
-				_ctrlToActivate.MouseMove -= new MouseEventHandler(ctrlActivator_MouseMove);
-				_ctrlToActivate	= null;
+				_ctrlActivator.Click -= new EventHandler(ActivateControl);
+				_ctrlActivator.MouseMove -= new MouseEventHandler(ctrlActivator_MouseMove);
+				_ctrlActivator	= null;
 			}
 
 			_bDisposed = true;
@@ -89,19 +89,19 @@ namespace TeldaFen.Grid
 		/// </summary>
 		private void ActivateControl(object sender, EventArgs ev)
 		{
-			if ( _ctrlParent == null ) 
+			if ( _ctrlTarget == null ) 
 				return;
 
 			if ( _clickEvent != null )
 			{
-				Rectangle rect = _ctrlParent.Bounds;
+				Rectangle rect = _ctrlTarget.Bounds;
 
 				// The point comes from the activator's MouseMove and is relative to the activator,
 				// while Bounds is relative to the target's parent.
 				if ( rect.Contains(_cursorLoc) )
 				{
 					// Handlers receive the target, not the activator, as sender.
-					_clickEvent(_ctrlParent, ev);
+					_clickEvent(_ctrlTarget, ev);
                 }
 			}
 		}
@@ -118,7 +118,7 @@ namespace TeldaFen.Grid
 			_cursorLoc.Y = e.Y;
 
 			if ( _mouseMoveEvent != null )
-				_mouseMoveEvent(_ctrlParent, e);
+				_mouseMoveEvent(_ctrlTarget, e);
 		}
 		#endregion
 		#endregion
