@@ -137,9 +137,9 @@ namespace TeldaFen.Grid
         /// 1. to know where to look once you navigate into another grid and you need to know the parent information on that one
         /// 2. You need to know what relationship was used to get the child information in the grid you're currently in to display the info 
         /// in the first column of the generic lookup forms</param>
-        /// <param name="parentRecord">The record you're trying to get the child information of</param>
+        /// <param name="childRecord">The record you're trying to get the child information of</param>
         /// <param name="showType">Either CustomTable or Parent Records</param>
-        public LookupForm(MetaDataManager metadataManager, Relationship relationship, object parentRecord, CSEDataGrid.ShowTypes showType)
+        public LookupForm(MetaDataManager metadataManager, Relationship relationship, object childRecord, CSEDataGrid.ShowTypes showType)
         {
             this.InitializeComponent();
 
@@ -150,8 +150,7 @@ namespace TeldaFen.Grid
             this.grdLookup.Name = "grdLookup";
             this.chkShowAllRecords.Name = "chkShowAllRecords";
             this.relationship = relationship;
-            // The grid's ChildRecord is taken from the parentRecord argument here.
-            this.childRecord = parentRecord;
+            this.childRecord = childRecord;
 
             this.showType = showType;
             this.startingShowType = showType;
