@@ -72,25 +72,25 @@ Public Class HistoryAdvancedQuery
         ' Template for the linked base queries: {0} is the base table and {1} the linked
         ' entity. The text ends with an open "IN (", and each ReturnSQL appends " {0})" after
         ' String.Format has run, so that {0} survives as a placeholder for the id subquery.
-        ' For example, String.Format(ev, "HISTORY", "CONTACT") & " {0})" gives "... WHERE
+        ' For example, String.Format(sqlTemplate, "HISTORY", "CONTACT") & " {0})" gives "... WHERE
         ' "HISTORY".HISTORYID IN ( {0})".
-        Dim ev =
+        Dim sqlTemplate =
             "SELECT ""{0}"".{0}ID, ""{0}"".*, ""{1}"".* FROM ""{0}"" LEFT OUTER JOIN ""{1}_HISTORY"" ON HISTORY.HISTORYID = ""{1}_HISTORY"".HISTORYID" &
             " INNER JOIN ""{1}"" ON ""{1}"".""{1}ID"" = ""{1}_HISTORY"".""{1}ID"" WHERE ""{0}"".{0}ID IN ("
-        Dim ehj =
+        Dim sqlTemplate2 =
             "SELECT HISTORY.HISTORYID FROM HISTORY"
 
         Globals.QueryEngine.BaseQueries.Add(New BaseQuery With {.Name = "Histories",
             .Description = "",
             .ReturnEntity = BaseTable,
             .ReturnSQL = String.Format("SELECT ""{0}"".{0}ID, ""{0}"".* FROM ""{0}"" WHERE ""{0}"".{0}ID IN (", BaseTable) & " {0})",
-            .QuerySQL = ehj})
+            .QuerySQL = sqlTemplate2})
 
         ' Template reused with {0} as the linked entity. It walks entity, entity_HISTORY,
         ' HISTORY, so it returns only histories with at least one link of that type. A history
         ' linked to two contacts yields its ID twice. The quoted "{0}" lets GROUP, an SQL
         ' keyword, be used as a table name.
-        ehj =
+        sqlTemplate2 =
             "SELECT HISTORY.HISTORYID FROM ""{0}"" INNER JOIN {0}_HISTORY" &
             " ON ""{0}"".{0}ID = {0}_HISTORY.{0}ID" &
             " INNER JOIN HISTORY ON {0}_HISTORY.HISTORYID = HISTORY.HISTORYID"
@@ -99,33 +99,33 @@ Public Class HistoryAdvancedQuery
         DefaultQuery = New BaseQuery With {.Name = "Histories Linked To Contacts",
             .Description = "",
             .ReturnEntity = BaseTable,
-            .ReturnSQL = String.Format(ev, BaseTable, "CONTACT") & " {0})",
-            .QuerySQL = String.Format(ehj, "CONTACT")}
+            .ReturnSQL = String.Format(sqlTemplate, BaseTable, "CONTACT") & " {0})",
+            .QuerySQL = String.Format(sqlTemplate2, "CONTACT")}
         Globals.QueryEngine.BaseQueries.Add(DefaultQuery)
 
         Globals.QueryEngine.BaseQueries.Add(New BaseQuery With {.Name = "Histories Linked To Companies",
             .Description = "",
             .ReturnEntity = BaseTable,
-            .ReturnSQL = String.Format(ev, BaseTable, "COMPANY") & " {0})",
-            .QuerySQL = String.Format(ehj, "COMPANY")})
+            .ReturnSQL = String.Format(sqlTemplate, BaseTable, "COMPANY") & " {0})",
+            .QuerySQL = String.Format(sqlTemplate2, "COMPANY")})
 
         Globals.QueryEngine.BaseQueries.Add(New BaseQuery With {.Name = "Histories Linked To Groups",
             .Description = "",
             .ReturnEntity = BaseTable,
-            .ReturnSQL = String.Format(ev, BaseTable, "GROUP") & " {0})",
-            .QuerySQL = String.Format(ehj, "GROUP")})
+            .ReturnSQL = String.Format(sqlTemplate, BaseTable, "GROUP") & " {0})",
+            .QuerySQL = String.Format(sqlTemplate2, "GROUP")})
 
         Globals.QueryEngine.BaseQueries.Add(New BaseQuery With {.Name = "Histories Linked To Opportunities",
             .Description = "",
             .ReturnEntity = BaseTable,
-            .ReturnSQL = String.Format(ev, BaseTable, "OPPORTUNITY") & " {0})",
-            .QuerySQL = String.Format(ehj, "OPPORTUNITY")})
+            .ReturnSQL = String.Format(sqlTemplate, BaseTable, "OPPORTUNITY") & " {0})",
+            .QuerySQL = String.Format(sqlTemplate2, "OPPORTUNITY")})
 
         ' Added only for this edition or the "evrivan" option. Each company history is joined
         ' to every opportunity of that company, so a history with three company opportunities
         ' appears three times. HISTORYID stays first so dr(0) still holds the ID.
         If Norreren.Globals.IsNorrerenEdition = True OrElse Norreren.Globals.CheckCustomOption("evrivan") Then
-            ehj =
+            sqlTemplate2 =
                 "SELECT HISTORY.HISTORYID, HISTORY.*, COMPANY.*, OPPORTUNITY.* FROM COMPANY" &
                 " INNER JOIN COMPANY_HISTORY ON COMPANY.COMPANYID = COMPANY_HISTORY.COMPANYID" &
                 " INNER JOIN HISTORY ON COMPANY_HISTORY.HISTORYID = HISTORY.HISTORYID" &
@@ -136,7 +136,7 @@ Public Class HistoryAdvancedQuery
                 .Description = "",
                 .ReturnEntity = BaseTable,
                 .ReturnSQL = ReturnSQL,
-                .QuerySQL = ehj})
+                .QuerySQL = sqlTemplate2})
         End If
     End Sub
 
@@ -234,9 +234,9 @@ Public Class HistoryAdvancedQuery
             ' order.
             Dim cmdlProp As System.Reflection.PropertyInfo = GetType(Act.Framework.Security.SessionManager).GetProperty("CommandLoader", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.GetProperty)
             Dim getproxymeth As System.Reflection.MethodInfo = GetType(Act.Framework.SupplementalFiles.SupplementalFileManager).GetMethod("GetAttachmentProxy", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-            Dim hnm As Object = Activator.CreateInstance(history, New Object() {Globals.ACTApp, cmdlProp.GetValue(Globals.ACTApp.SessionManager, Nothing), Globals.ACTApp.CurrentUser.ID, getproxymeth.Invoke(Globals.ACTApp.SupplementalFileManager, New Object() {})})
+            Dim historyManager As Object = Activator.CreateInstance(history, New Object() {Globals.ACTApp, cmdlProp.GetValue(Globals.ACTApp.SessionManager, Nothing), Globals.ACTApp.CurrentUser.ID, getproxymeth.Invoke(Globals.ACTApp.SupplementalFileManager, New Object() {})})
             ' getdata is a late-bound call on Object.
-            Return hnm.getdata(ID)
+            Return historyManager.getdata(ID)
         Catch ex As Exception
             MsgBox("The history could not be retrieved.", MsgBoxStyle.Information)
             Return Nothing
@@ -252,8 +252,8 @@ Public Class HistoryAdvancedQuery
         Try
             Dim cmdlProp As System.Reflection.PropertyInfo = GetType(Act.Framework.Security.SessionManager).GetProperty("CommandLoader", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.GetProperty)
             Dim getproxymeth As System.Reflection.MethodInfo = GetType(Act.Framework.SupplementalFiles.SupplementalFileManager).GetMethod("GetAttachmentProxy", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-            Dim hnm As Object = Activator.CreateInstance(history, New Object() {Globals.ACTApp, cmdlProp.GetValue(Globals.ACTApp.SessionManager, Nothing), Globals.ACTApp.CurrentUser.ID, getproxymeth.Invoke(Globals.ACTApp.SupplementalFileManager, New Object() {})})
-            Return hnm.getdatarange(ID)
+            Dim historyManager As Object = Activator.CreateInstance(history, New Object() {Globals.ACTApp, cmdlProp.GetValue(Globals.ACTApp.SessionManager, Nothing), Globals.ACTApp.CurrentUser.ID, getproxymeth.Invoke(Globals.ACTApp.SupplementalFileManager, New Object() {})})
+            Return historyManager.getdatarange(ID)
         Catch ex As Exception
             MsgBox("The history could not be retrieved.", MsgBoxStyle.Information)
             Return Nothing
