@@ -611,11 +611,11 @@ Public Class ACTComponentController
 
     End Function
     Private Shared Function dfActivityStartTime(ByVal Name As String, ByVal Obj As Object) As Object
-        Dim routputain As Date
+        Dim occurDate As Date
         ' Returns a short time string on success but a fixed noon DateTime on failure, so
         ' callers get either type.
-        If Date.TryParse(CType(Globals.ACTApp.Activities.GetFieldDescriptor("OccurDate").GetValue(Obj), String), routputain) Then
-            Return routputain.ToShortTimeString
+        If Date.TryParse(CType(Globals.ACTApp.Activities.GetFieldDescriptor("OccurDate").GetValue(Obj), String), occurDate) Then
+            Return occurDate.ToShortTimeString
         Else
             Return New DateTime(2000, 1, 1, 12, 0, 0)
         End If
