@@ -189,16 +189,16 @@ Public Class UltraACTAQKPI
                 ' Column order here must match the order expected on reload, because the leading
                 ' columns are read back as the group-by fields. Columns with no Field are not
                 ' written and are not counted on reload.
-                For Each gfleColumn As ListColumn In MyBase.Columns
-                    If Not gfleColumn.Field Is Nothing Then
+                For Each lstColumn As ListColumn In MyBase.Columns
+                    If Not lstColumn.Field Is Nothing Then
                         xw.WriteStartElement("Column")
-                        xw.WriteAttributeString("Width", gfleColumn.Width)
+                        xw.WriteAttributeString("Width", lstColumn.Width)
                         Dim strColumnSummaryType As String = ""
                         strColumnSummaryType = "None"
                         xw.WriteAttributeString("SummaryType", strColumnSummaryType)
                         'add:field
                         xw.WriteStartElement("Field")
-                        gfleColumn.Field.Serialize(xw)
+                        lstColumn.Field.Serialize(xw)
                         xw.WriteEndElement()
                         xw.WriteEndElement()
                     End If
@@ -206,14 +206,14 @@ Public Class UltraACTAQKPI
             End If
 
             'write out which columns are grouped by
-            For Each cleColumn As Infragistics.Win.UltraWinGrid.UltraGridColumn In grdData.DisplayLayout.Bands(0).SortedColumns
-                If cleColumn.IsGroupByColumn Then
+            For Each ultColumn As Infragistics.Win.UltraWinGrid.UltraGridColumn In grdData.DisplayLayout.Bands(0).SortedColumns
+                If ultColumn.IsGroupByColumn Then
                     xw.WriteStartElement("GroupBy")
-                    xw.WriteAttributeString("Sort", cleColumn.SortIndicator)
+                    xw.WriteAttributeString("Sort", ultColumn.SortIndicator)
                     xw.WriteStartElement("Field")
                     ' Requires the grid to be bound with Field property descriptors, as
                     ' RefreshDisplay does.
-                    DirectCast(cleColumn.PropertyDescriptor, Field).MyField.Serialize(xw)
+                    DirectCast(ultColumn.PropertyDescriptor, Field).MyField.Serialize(xw)
                     xw.WriteEndElement()
                     xw.WriteEndElement()
                 End If
@@ -430,11 +430,11 @@ Public Class UltraACTAQKPI
                 grdData.DataBind()
                 For Each ultColumn As Infragistics.Win.UltraWinGrid.UltraGridColumn In grdData.DisplayLayout.Bands(0).Columns
 
-                    For Each glcColumn As ListColumn In MyBase.Columns
+                    For Each lstColumn As ListColumn In MyBase.Columns
                         ' Is compares references, so a saved width carries over only to a grid
                         ' column built on the same field object.
-                        If glcColumn.Field Is DirectCast(ultColumn.PropertyDescriptor, Field).MyField Then
-                            ultColumn.Width = glcColumn.Width
+                        If lstColumn.Field Is DirectCast(ultColumn.PropertyDescriptor, Field).MyField Then
+                            ultColumn.Width = lstColumn.Width
                         End If
                     Next
 
