@@ -231,11 +231,11 @@ Public Class ContactAdvancedQuery
     ''' </summary>
     Private Sub GoToContact(ByVal sender As Object, ByVal e As RightClickAction.RightClickActionEventArgs)
         Dim ids As New ArrayList
-        Dim lNsl As List(Of Guid) = GetSelectedRecordIDs(e.SelectedObjects)
+        Dim contactIDs As List(Of Guid) = GetSelectedRecordIDs(e.SelectedObjects)
 
-        For Each po As Contact In ACTApp.Contacts.GetContactsByID(Nothing, lNsl.ToArray)
-            If Not ids.Contains(po.ID) Then
-                ids.Add(po.ID)
+        For Each C As Contact In ACTApp.Contacts.GetContactsByID(Nothing, contactIDs.ToArray)
+            If Not ids.Contains(C.ID) Then
+                ids.Add(C.ID)
             End If
         Next
 
@@ -259,8 +259,8 @@ Public Class ContactAdvancedQuery
     ''' </summary>
     Private Sub GoToOpportunity(ByVal sender As Object, ByVal e As RightClickAction.RightClickActionEventArgs)
         Dim ids As New ArrayList
-        Dim lNsl As List(Of Guid) = GetSelectedRecordIDs(e.SelectedObjects)
-        For Each C As Contact In ACTApp.Contacts.GetContactsByID(Nothing, lNsl.ToArray)
+        Dim contactIDs As List(Of Guid) = GetSelectedRecordIDs(e.SelectedObjects)
+        For Each C As Contact In ACTApp.Contacts.GetContactsByID(Nothing, contactIDs.ToArray)
             For Each o As Opportunity In C.GetOpportunities(Nothing, Nothing)
                 If Not ids.Contains(o.ID) Then
                     ids.Add(o.ID)
@@ -287,9 +287,9 @@ Public Class ContactAdvancedQuery
     Private Sub GoToCompany(ByVal sender As Object, ByVal e As RightClickAction.RightClickActionEventArgs)
         Try
             Dim ids As New ArrayList
-            Dim lNsl As List(Of Guid) = GetSelectedRecordIDs(e.SelectedObjects)
+            Dim contactIDs As List(Of Guid) = GetSelectedRecordIDs(e.SelectedObjects)
 
-            For Each C As Contact In ACTApp.Contacts.GetContactsByID(Nothing, lNsl.ToArray)
+            For Each C As Contact In ACTApp.Contacts.GetContactsByID(Nothing, contactIDs.ToArray)
                 For Each c2 As Company In ACTApp.Companies.GetCompaniesByID(Nothing, {C.CompanyID})
                     If Not ids.Contains(c2.ID) Then
                         ids.Add(c2.ID)
@@ -320,9 +320,9 @@ Public Class ContactAdvancedQuery
     Private Sub GoToGroup(ByVal sender As Object, ByVal e As RightClickAction.RightClickActionEventArgs)
         Try
             Dim ids As New ArrayList
-            Dim lNsl As List(Of Guid) = GetSelectedRecordIDs(e.SelectedObjects)
+            Dim contactIDs As List(Of Guid) = GetSelectedRecordIDs(e.SelectedObjects)
 
-            For Each C As Contact In ACTApp.Contacts.GetContactsByID(Nothing, lNsl.ToArray)
+            For Each C As Contact In ACTApp.Contacts.GetContactsByID(Nothing, contactIDs.ToArray)
                 For Each g As Group In ACTApp.Groups.GetContactDynamicGroupMembership(C, Nothing)
                     If Not ids.Contains(g.ID) Then
                         ids.Add(g.ID)
