@@ -344,9 +344,9 @@ Public Class CompanyQueryInfo
         settings.Indent = True
         settings.IndentChars = ControlChars.Tab
 
-        Dim oss As New System.Text.StringBuilder()
+        Dim sb As New System.Text.StringBuilder()
         Dim xw As System.Xml.XmlWriter
-        xw = System.Xml.XmlWriter.Create(oss, settings)
+        xw = System.Xml.XmlWriter.Create(sb, settings)
         Serialize(xw)
         ' Flush is needed before reading the StringBuilder; otherwise buffered output would be
         ' missing from the copy.
@@ -354,7 +354,7 @@ Public Class CompanyQueryInfo
 
         Dim dc As IDataComponent = Activator.CreateInstance(Me.GetType)
         Dim oSettings As New System.Xml.XmlReaderSettings
-        Dim str As String = oss.ToString
+        Dim str As String = sb.ToString
         Dim xr As System.Xml.XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(str), oSettings)
         dc.Deserialize(xr)
 

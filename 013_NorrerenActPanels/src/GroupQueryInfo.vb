@@ -296,14 +296,14 @@ Public Class GroupQueryInfo
         Serialize(xw)
         xw.Flush()
 
-        Dim ep As IDataComponent = CType(Activator.CreateInstance(Me.GetType), IDataComponent)
+        Dim dc As IDataComponent = CType(Activator.CreateInstance(Me.GetType), IDataComponent)
 
         Dim xrs As New XmlReaderSettings
 
         Dim xr As XmlReader = XmlReader.Create(New System.IO.StringReader(sb.ToString), xrs)
-        ep.Deserialize(xr)
+        dc.Deserialize(xr)
 
-        Return ep
+        Return dc
     End Function
 
     Public Overrides ReadOnly Property IsDepricated() As Boolean
