@@ -70,11 +70,11 @@ Public Class UpdateFields
 
 			'If there is a DefaultFieldName property specified then try and select that field
 			If DefaultFieldName <> "" Then
-				For Each fw As Act.Framework.ComponentModel.DBFieldDescriptor In lstFields.Items
-					If fw.Name = DefaultFieldName Then
+				For Each fd As Act.Framework.ComponentModel.DBFieldDescriptor In lstFields.Items
+					If fd.Name = DefaultFieldName Then
 						' Selecting the item raises SelectedIndexChanged, which shows the matching
 						' group. The first match wins.
-						lstFields.SelectedItem = fw
+						lstFields.SelectedItem = fd
 						Return
 					End If
 				Next
