@@ -45,18 +45,18 @@ Public Class ACTUltraListControl
         ' row.
         If e.Type.Name = "UltraGridRow" AndAlso Me.grdData.Selected.Rows.Count > 0 Then
             ' This is Nothing when the dashboard has no "Contact Details" panel.
-            Dim CDp As ContactDetails = TryCast(MyBase.ParentPanel.HostDashboard.CellPanel("Contact Details")?.DisplayStyle, ContactDetails)
-            If CDp IsNot Nothing Then
+            Dim contactDetailsStyle As ContactDetails = TryCast(MyBase.ParentPanel.HostDashboard.CellPanel("Contact Details")?.DisplayStyle, ContactDetails)
+            If contactDetailsStyle IsNot Nothing Then
                 ' Only direct subclasses of AdvancedQueryInfo take this path. Their rows are
                 ' DataRows whose first column holds the contact Guid.
                 If CType(Component, BaseACTComponent).GetType.BaseType Is GetType(AdvancedQueryInfo) Then
                     Dim row As System.Data.DataRow = CType(Me.grdData.Selected.Rows(0).ListObject, System.Data.DataRow)
                     Dim contactObj As Object = CType(Component, AdvancedQueryInfo).GetComponent(CType(row(0), Guid))
                     If contactObj IsNot Nothing Then
-                        CDp.SetContact(ACTComponentController.GetSubComponent(Nothing, contactObj, Globals.ComponentTypes.Contact, "Contact", Nothing))
+                        contactDetailsStyle.SetContact(ACTComponentController.GetSubComponent(Nothing, contactObj, Globals.ComponentTypes.Contact, "Contact", Nothing))
                     End If
                 Else
-                    CDp.SetContact(ACTComponentController.GetSubComponent(Nothing, Me.grdData.Selected.Rows(0).ListObject, Globals.ComponentTypes.Contact, "Contact", Nothing))
+                    contactDetailsStyle.SetContact(ACTComponentController.GetSubComponent(Nothing, Me.grdData.Selected.Rows(0).ListObject, Globals.ComponentTypes.Contact, "Contact", Nothing))
                 End If
             End If
         End If
