@@ -86,11 +86,11 @@ Public Class HistoryInfo
 			Dim lcStart As New ListColumn(ACTComponentController.GetField(ComponentTypes.History, ACTComponentController.FieldNameType.Name, "StartDate"), 100)
 			Dim lcType As New ListColumn(ACTComponentController.GetField(ComponentTypes.History, ACTComponentController.FieldNameType.Name, "HistoryType"), 100)
 			Dim lcContact As New ListColumn(ACTComponentController.GetField(ComponentTypes.History, ACTComponentController.FieldNameType.Name, "ContactSummary"), 100)
-			Dim lcObjectID As New ListColumn(ACTComponentController.GetField(ComponentTypes.History, ACTComponentController.FieldNameType.Name, "Regarding"), 100)
+			Dim lcRegarding As New ListColumn(ACTComponentController.GetField(ComponentTypes.History, ACTComponentController.FieldNameType.Name, "Regarding"), 100)
 			Dim lcUserName As New ListColumn(ACTComponentController.GetField(ComponentTypes.History, ACTComponentController.FieldNameType.Name, "ManageUserName"), 100)
 
 			' The order here sets the default column order of the list.
-			Return New ArrayList() From {lcStart, lcType, lcContact, lcObjectID, lcUserName}
+			Return New ArrayList() From {lcStart, lcType, lcContact, lcRegarding, lcUserName}
 		End Get
 	End Property
 	Public Overrides ReadOnly Property DefaultGraphCategoryField() As IField
@@ -247,13 +247,13 @@ Public Class HistoryInfo
 			End If
 
 			onRetrieveDataBegin(Me, New EventArgs)
-			Dim hlActivities As Histories.HistoryList = Nothing
+			Dim hlHistories As Histories.HistoryList = Nothing
 			' Results are sorted newest first on the active date field, so choosing a
 			' different date field also changes the sort.
 			Dim hstSort As Histories.HistorySortCriteria() = {New Histories.HistorySortCriteria(CType(DateField.FieldDescriptor, Histories.HistoryFieldDescriptor), System.ComponentModel.ListSortDirection.Descending)}
 
 			Try
-				hlActivities = ACTApp.Histories.GetHistories(hstSort, Group, AggregationType.None, FilterCriteria, False)
+				hlHistories = ACTApp.Histories.GetHistories(hstSort, Group, AggregationType.None, FilterCriteria, False)
 			Catch ex As SqlClient.SqlException
 				If IsErrorATimeoutMessage(ex) Then
 					ShowTimeoutError(ex, "HistoryInfo")
@@ -267,7 +267,7 @@ Public Class HistoryInfo
 			' Raised after the call finishes, including after a caught exception, in which
 			' case Nothing is returned.
 			onRetrieveDataComplete(Me, New EventArgs)
-			Return hlActivities
+			Return hlHistories
 		End Get
            Set(value As System.Collections.ICollection)
                MyBase.Components = value
@@ -578,13 +578,13 @@ Public Class NoteInfo
 			End If
 
 			onRetrieveDataBegin(Me, New EventArgs)
-			Dim hlActivities As Notes.NoteList = Nothing
+			Dim nlNotes As Notes.NoteList = Nothing
 			' Notes are always sorted by ManageDate, newest first, regardless of the date
 			' field used for filtering.
 			Dim hstSort As Notes.NoteSortCriteria() = {New Notes.NoteSortCriteria(New Notes.NoteFieldDescriptor(Act.Framework.Notes.NoteField.ManageDate), System.ComponentModel.ListSortDirection.Descending)}
 
 			Try
-				hlActivities = ACTApp.Notes.GetNotes(hstSort, Group, AggregationType.None, FilterCriteria, False)
+				nlNotes = ACTApp.Notes.GetNotes(hstSort, Group, AggregationType.None, FilterCriteria, False)
 			Catch ex As SqlClient.SqlException
 				' On a timeout the error is shown, completion is raised and Nothing is
 				' returned.
@@ -601,7 +601,7 @@ Public Class NoteInfo
 				Logging.WriteToLog("There was too much data for Act! to return.  Please refine your filters to show less data", Logging.DiagnosticLevel.ErrorLog, ex)
 			End Try
 			onRetrieveDataComplete(Me, New EventArgs)
-			Return hlActivities
+			Return nlNotes
 		End Get
            Set(value As System.Collections.ICollection)
                MyBase.Components = value
