@@ -56,7 +56,7 @@ Public Class UltraAQKPIPropertiesControl
             End If
         Next
 
-        Dim Function_Enabler As IField
+        Dim functionField As IField
         If ParentControl.FunctionType = "Count" Then
             optCount.Checked = True
             ' cboFunctions is sorted (Avg, Max, Min, Sum), so index 3 is "Sum".
@@ -70,9 +70,9 @@ Public Class UltraAQKPIPropertiesControl
             ' Relies on the save order: the function field is stored directly after the
             ' NumKPIFields grouping columns.
             If cboFunctions.SelectedItem IsNot Nothing AndAlso ParentControl.Columns(ParentControl.NumKPIFields).Field IsNot Nothing Then
-                For Each Function_Enabler In cboFunctionField.Items
-                    If Function_Enabler.Name = ParentControl.Columns(ParentControl.NumKPIFields).Field.Name Then
-                        cboFunctionField.SelectedItem = Function_Enabler
+                For Each functionField In cboFunctionField.Items
+                    If functionField.Name = ParentControl.Columns(ParentControl.NumKPIFields).Field.Name Then
+                        cboFunctionField.SelectedItem = functionField
                     End If
                 Next
             Else
