@@ -130,7 +130,7 @@ Public Class ContactQueryInfo
     ''' </summary>
     Public Overrides Sub Serialize(ByRef xw As System.Xml.XmlWriter)
         xw.WriteStartElement("ACTComponent")
-        xw.WriteAttributeString("Type", CStr(7))
+        xw.WriteAttributeString("Type", CStr(Globals.ComponentTypes.ContactQuery))
 
         xw.WriteStartElement("ContactQuery")
         xw.WriteAttributeString("Data", XML)

@@ -117,7 +117,7 @@ Public Class OpportunityQueryInfo
 	Public Overrides Sub Serialize(ByRef xw As System.Xml.XmlWriter)
 		xw.WriteStartElement("ACTComponent")
 		' The component type code is written as stored, and Deserialize does not check it.
-		xw.WriteAttributeString("Type", CStr(8))
+		xw.WriteAttributeString("Type", CStr(Globals.ComponentTypes.OpportunityQuery))
 		xw.WriteStartElement("OpportunityQuery")
 		xw.WriteAttributeString("Data", XML)
 		xw.WriteEndElement()
