@@ -1623,7 +1623,7 @@ Public Class ACTComponentController
 
                     ' Raw descriptors are typed by the entity kind. Other kinds leave ACTField
                     ' as Nothing and are dropped.
-                    Select Case CType(Entity, TeldaFen.ACTEntity).EntityType
+                    Select Case Entity.EntityType
                         Case TeldaFen.MetaDataManager.EntityTypes.Activity
                             ACTField = New ACTField(f.FieldDescriptor, Globals.ComponentTypes.Activity, Entity.DisplayName)
                         Case TeldaFen.MetaDataManager.EntityTypes.Contact
