@@ -86,7 +86,7 @@ Public Class OpportunityInfo
         Get
             ' Default grid columns, each 100 wide. Some are looked up by internal name and others
             ' by display name, so each string must match that lookup kind.
-            Dim df As ICollection = New ArrayList( _
+            Return New ArrayList( _
                 {New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.Name, "EstimatedCloseDate"), 100), _
                    New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Company"), 100), _
                    New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Contact"), 100), _
@@ -94,7 +94,6 @@ Public Class OpportunityInfo
                    New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Total"), 100), _
                    New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CATEGORY"), 100), _
                    New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.DisplayName, "Record Manager"), 100)})
-            Return df
         End Get
     End Property
     Public Overrides ReadOnly Property GraphShortFieldList() As System.Collections.ICollection
