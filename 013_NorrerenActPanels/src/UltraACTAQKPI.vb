@@ -193,9 +193,7 @@ Public Class UltraACTAQKPI
                     If Not lstColumn.Field Is Nothing Then
                         xw.WriteStartElement("Column")
                         xw.WriteAttributeString("Width", lstColumn.Width)
-                        Dim strColumnSummaryType As String = ""
-                        strColumnSummaryType = "None"
-                        xw.WriteAttributeString("SummaryType", strColumnSummaryType)
+                        xw.WriteAttributeString("SummaryType", "None")
                         'add:field
                         xw.WriteStartElement("Field")
                         lstColumn.Field.Serialize(xw)
