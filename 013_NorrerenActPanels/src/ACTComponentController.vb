@@ -514,7 +514,7 @@ Public Class ACTComponentController
 
         If Not (Relationship Is Nothing) Then
             ' The child field's value is the target entity's id as a string.
-            Dim EntityID As String = CType(CType(Relationship.ChildTableField.FieldDescriptor, ACTFieldDescriptor).FieldDescriptor, Act.Framework.ComponentModel.DBFieldDescriptor).GetValue(Component)
+            Dim EntityID As String = CType(Relationship.ChildTableField.FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.GetValue(Component)
             If Not EntityID Is Nothing Then
                 Try
                     ' TableName must name a table registered in Designer.CTM.CustomTables. The

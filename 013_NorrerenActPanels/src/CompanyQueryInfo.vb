@@ -207,7 +207,7 @@ Public Class CompanyQueryInfo
     Public Overrides Property Components() As System.Collections.ICollection
         Get
             If Not _Components Is Nothing Then
-                Return DirectCast(_Components, System.Collections.ICollection)
+                Return _Components
             End If
             onRetrieveDataBegin(Me, New EventArgs)
 

@@ -134,7 +134,7 @@ Public Class ContactAdvancedQuery
     Private Sub aq_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         RemoveHandler DirectCast(sender, Form).Closing, AddressOf aq_Closing
         Dim aq As Norreren.AdvancedQuery.AdvancedQuery = DirectCast(sender, Norreren.AdvancedQuery.AdvancedQuery)
-        If DirectCast(aq, Form).DialogResult = DialogResult.OK Then
+        If aq.DialogResult = DialogResult.OK Then
             QueryItems = aq.QueryItems
         End If
     End Sub
