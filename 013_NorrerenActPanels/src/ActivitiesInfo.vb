@@ -581,10 +581,10 @@ Public Class NoteInfo
 			Dim nlNotes As Notes.NoteList = Nothing
 			' Notes are always sorted by ManageDate, newest first, regardless of the date
 			' field used for filtering.
-			Dim hstSort As Notes.NoteSortCriteria() = {New Notes.NoteSortCriteria(New Notes.NoteFieldDescriptor(Act.Framework.Notes.NoteField.ManageDate), System.ComponentModel.ListSortDirection.Descending)}
+			Dim noteSort As Notes.NoteSortCriteria() = {New Notes.NoteSortCriteria(New Notes.NoteFieldDescriptor(Act.Framework.Notes.NoteField.ManageDate), System.ComponentModel.ListSortDirection.Descending)}
 
 			Try
-				nlNotes = ACTApp.Notes.GetNotes(hstSort, Group, AggregationType.None, FilterCriteria, False)
+				nlNotes = ACTApp.Notes.GetNotes(noteSort, Group, AggregationType.None, FilterCriteria, False)
 			Catch ex As SqlClient.SqlException
 				' On a timeout the error is shown, completion is raised and Nothing is
 				' returned.
