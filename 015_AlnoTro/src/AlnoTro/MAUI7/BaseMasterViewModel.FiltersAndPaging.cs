@@ -56,9 +56,9 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
     {
         // The old filter on this variable is removed first, so each variable keeps at most one
         // entry in the map and in SelectedFilters.
-        if (GetFilterMap().TryGetValue(filter.Variable, out ItemFilter<T> _filter))
+        if (GetFilterMap().TryGetValue(filter.Variable, out ItemFilter<T> existing))
         {
-            await RemoveFilter(_filter).ConfigureAwait(true);
+            await RemoveFilter(existing).ConfigureAwait(true);
         }
 
         GetFilterMap()[filter.Variable] = filter;
@@ -91,7 +91,7 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
     {
         // The copy is edited and reassigned as a new collection, so bindings see one change rather
         // than one per removed item.
-        List<TShort> _shorts = SelectedItems.Select(a => a as TShort).ToList();
+        List<TShort> remaining = SelectedItems.Select(a => a as TShort).ToList();
         var changed = false;
         foreach (var i in shorts.ToArray())
         {
@@ -99,11 +99,11 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
             // never stays selected.
             i.__IsSelected = false;
 
-            if (SelectedMap().TryRemove(i.Id(), out TShort _item))
+            if (SelectedMap().TryRemove(i.Id(), out TShort removed))
             {
                 // Only items found in the lookup are removed from the list; if none were found,
                 // SelectedItems is left untouched and no change event fires.
-                _shorts.Remove(_item);
+                remaining.Remove(removed);
 
                 changed = true;
             }
@@ -111,7 +111,7 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
 
         if (changed)
         {
-            SelectedItems = new(_shorts);
+            SelectedItems = new(remaining);
             await OnSelectedItemsChanged().ConfigureAwait(true);
         }
     }
@@ -122,20 +122,20 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
     /// <returns>An array of <typeparamref name="T"/></returns>
     private async Task<T[]> GetItems(IEnumerable<TShort> filters)
     {
-        var _items = new List<T>();
+        var items = new List<T>();
 
         foreach (var filter in filters.ToArray())
         {
-            AsyncResult<T> _item = await Master.Get(filter.Id()).ConfigureAwait(true);
+            AsyncResult<T> result = await Master.Get(filter.Id()).ConfigureAwait(true);
 
             // Records whose lookup fails are skipped, so the result can be shorter than the input.
-            if (_item)
+            if (result)
             {
-                _items.Add(_item.Data);
+                items.Add(result.Data);
             }
         }
 
-        return _items.ToArray();
+        return items.ToArray();
     }
     /// <summary>
     /// <para>
@@ -154,8 +154,8 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
         await ResetFilters().ConfigureAwait(true);
         SetFilterMap(new());
         SelectedFilters?.Clear();
-        ExhaustiveSearchFilter<T> _filter = new(Master, text);
-        await SetFilter(_filter).ConfigureAwait(true);
+        ExhaustiveSearchFilter<T> filter = new(Master, text);
+        await SetFilter(filter).ConfigureAwait(true);
     }
     /// <summary>
     /// Sets new filters and kicks off filtered search
@@ -168,9 +168,9 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
         // map.
         foreach (ItemFilter<T> item in filters.Where(a => a is not SearchFilter<T>))
         {
-            if (GetFilterMap().TryGetValue(item.Variable, out ItemFilter<T> _filter))
+            if (GetFilterMap().TryGetValue(item.Variable, out ItemFilter<T> existing))
             {
-                await RemoveFilter(_filter).ConfigureAwait(true);
+                await RemoveFilter(existing).ConfigureAwait(true);
             }
 
             GetFilterMap()[item.Variable] = item;
@@ -205,9 +205,9 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
             // at most once even if calls overlap.
             IsInitialized = true;
 
-            var _items = await GetIntrinsicToolbarItems().ConfigureAwait(true);
+            var items = await GetIntrinsicToolbarItems().ConfigureAwait(true);
 
-            ToolbarItems = new(_items);
+            ToolbarItems = new(items);
         }
     }
     /// <summary>
@@ -216,10 +216,10 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
     /// <returns></returns>
     private async Task CheckSavedFilters()
     {
-        var search = (await SavedFilters.INSTANCE.Value.AllFor<T>().ConfigureAwait(true));
-        if (search)
+        var savedFilters = (await SavedFilters.INSTANCE.Value.AllFor<T>().ConfigureAwait(true));
+        if (savedFilters)
         {
-            ContainsSavedFilters = search.Data.Count > 0;
+            ContainsSavedFilters = savedFilters.Data.Count > 0;
         }
         else
         {

@@ -15,9 +15,9 @@ public abstract partial class BaseMasterViewModel<T, TShort> :
 where T : Item, IShortable<TShort>
 where TShort : ShortItem
 {
-    protected async Task SearchDelayed(string xtext)
+    protected async Task SearchDelayed(string text)
     {
-        SearchBar().SetText(xtext);
+        SearchBar().SetText(text);
         CancelSearch();
         // Storing the new source in a local lets this call tell whether a later call (via
         // CancelSearch) replaced and cancelled it after the delay.
@@ -30,20 +30,20 @@ where TShort : ShortItem
         // Filters are applied before OnSearch so the search works on the filtered set, then
         // Refresh redraws the rows.
         await ApplyFilters();
-        await OnSearch(xtext);
+        await OnSearch(text);
         await Refresh();
     }
 
-    protected async Task SetItemSelected(int xid, bool xis_selected)
+    protected async Task SetItemSelected(int id, bool isSelected)
     {
-        if (!CurrentItems.TryGetValue(xid, out T xitem))
+        if (!CurrentItems.TryGetValue(id, out T item))
             return;
-        TShort short_item = await xitem.ToShort();
-        if (xis_selected)
+        TShort short_item = await item.ToShort();
+        if (isSelected)
         {
-            if (!SelectedMap().ContainsKey(xitem.Id))
+            if (!SelectedMap().ContainsKey(item.Id))
             {
-                SelectedMap().TryAdd(xitem.Id, short_item);
+                SelectedMap().TryAdd(item.Id, short_item);
                 // The shown list is capped at 500 entries; the map still records every selection,
                 // so the map count can exceed the list count.
                 if (SelectedItems.Count < 500)
@@ -52,43 +52,43 @@ where TShort : ShortItem
         }
         else
         {
-            if (SelectedMap().TryGetValue(xitem.Id, out TShort existing))
+            if (SelectedMap().TryGetValue(item.Id, out TShort existing))
             {
                 // The instance taken from the map is the one removed from SelectedItems, since a
                 // fresh ToShort result may not match it.
-                SelectedMap().TryRemove(xitem.Id, out existing);
+                SelectedMap().TryRemove(item.Id, out existing);
                 SelectedItems.Remove(existing);
             }
         }
     }
 
-    protected async Task SelectItem(T xitem, bool xis_selected = false)
+    protected async Task SelectItem(T item, bool isSelected = false)
     {
-        PrepareSelection(xitem);
-        TShort short_item = await xitem.ToShort();
+        PrepareSelection(item);
+        TShort short_item = await item.ToShort();
         // TryAdd makes selection idempotent: an id already in the map adds nothing and raises no
         // change.
-        if (SelectedMap().TryAdd(xitem.Id, short_item))
+        if (SelectedMap().TryAdd(item.Id, short_item))
         {
             SelectedItems.Add(short_item);
-            if (xis_selected)
+            if (isSelected)
             {
-                if (DisplayedMap().TryGetValue(xitem.Id, out TShort shown))
+                if (DisplayedMap().TryGetValue(item.Id, out TShort shown))
                     shown.__IsSelected = true;
                 else
-                    this.Log($"{aa.aop.족젘()}{xitem.Id}{aa.aop.족졧()}");
+                    this.Log($"{aa.aop.족젘()}{item.Id}{aa.aop.족졧()}");
             }
             await OnSelectedItemsChanged();
         }
     }
 
-    protected async Task SelectItems(IEnumerable<T> xitems)
+    protected async Task SelectItems(IEnumerable<T> items)
     {
         // A copy is built and assigned once at the end, so listeners see a single collection
         // replacement instead of one event per item.
         List<TShort> list = SelectedItems.Select(x => (TShort)x).ToList();
         bool anyAdded = false;
-        foreach (T x in xitems.ToArray())
+        foreach (T x in items.ToArray())
         {
             TShort shortItem = await x.ToShort();
             if (SelectedMap().TryAdd(x.Id, shortItem))
@@ -104,11 +104,11 @@ where TShort : ShortItem
         }
     }
 
-    protected async Task SelectShortItems(IEnumerable<TShort> xitems)
+    protected async Task SelectShortItems(IEnumerable<TShort> items)
     {
         List<TShort> list = SelectedItems.Select(x => (TShort)x).ToList();
         bool anyAdded = false;
-        foreach (TShort x in xitems.ToArray())
+        foreach (TShort x in items.ToArray())
         {
             if (SelectedMap().TryAdd(x.Id(), x))
             {
@@ -138,9 +138,9 @@ where TShort : ShortItem
             }
             // A saved filter for the same variable replaces the default one, keyed by the saved
             // label; a duplicate default label is logged and skipped.
-            if (SavedFilterMap().TryGetValue(value.Variable, out var value2))
+            if (SavedFilterMap().TryGetValue(value.Variable, out var savedFilter))
             {
-                map[value2.Label] = value2;
+                map[savedFilter.Label] = savedFilter;
             }
             else
             {
@@ -149,14 +149,14 @@ where TShort : ShortItem
         }
         List<string> list = map.Select(x => x.Key).ToList();
         list.Add(aa.aop.젡젟());
-        string text = await Application.Current.MainPage.DisplayActionSheet(aa.aop.족쟶(), aa.aop.졏졞(), null, list.ToArray());
+        string choice = await Application.Current.MainPage.DisplayActionSheet(aa.aop.족쟶(), aa.aop.졏졞(), null, list.ToArray());
         // An empty choice (sheet dismissed) is returned as a result built from a message, not a
         // filter.
-        if (text.IsEmpty())
+        if (choice.IsEmpty())
         {
             return new AsyncResult<ItemFilter<T>>(aa.aop.족졇());
         }
-        if (text == aa.aop.젡젟())
+        if (choice == aa.aop.젡젟())
         {
             await SetFilters(await Master.Views.GetDefaultFilters(FiltersKey()));
             await ClearFilters();
@@ -166,11 +166,11 @@ where TShort : ShortItem
             }
             return new AsyncResult<ItemFilter<T>>(string.Empty);
         }
-        if (!map.TryGetValue(text, out var value3))
+        if (!map.TryGetValue(choice, out var filter))
         {
-            return new AsyncResult<ItemFilter<T>>(aa.aop.족졂() + text);
+            return new AsyncResult<ItemFilter<T>>(aa.aop.족졂() + choice);
         }
-        return new AsyncResult<ItemFilter<T>>(value3);
+        return new AsyncResult<ItemFilter<T>>(filter);
     }
 
     protected async Task LoadInitialSelection()

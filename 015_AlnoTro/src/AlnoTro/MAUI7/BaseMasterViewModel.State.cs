@@ -39,9 +39,9 @@ public abstract partial class BaseMasterViewModel<T, TShort>
     private bool _isSyncRequiredButtonVisible;
 
     /// <summary>The model behind the page.</summary>
-    protected BaseMasterPageModel<T, TShort> Current => _mod;
+    protected BaseMasterPageModel<T, TShort> Current => pageModel;
 
-    public IItems<T> Master => _mod.Master;
+    public IItems<T> Master => pageModel.Master;
 
     public LoaderViewModel Loader { get; } = new();
 

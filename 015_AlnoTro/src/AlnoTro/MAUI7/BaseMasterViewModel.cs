@@ -9,7 +9,7 @@ using System.Threading.Tasks;
 
 namespace AlnoTro.MAUI7
 {
-    public abstract partial class BaseMasterViewModel<T, TShort>(BaseMasterPageModel<T, TShort> _mod) : ContentViewModel, IMasterViewModel, ISyncStatusGrid, IHeaderGrid
+    public abstract partial class BaseMasterViewModel<T, TShort>(BaseMasterPageModel<T, TShort> pageModel) : ContentViewModel, IMasterViewModel, ISyncStatusGrid, IHeaderGrid
         where T : Item, IShortable<TShort> where TShort : ShortItem
     {
         private CancellationTokenSource? _cancellationTokenSource;
@@ -77,9 +77,9 @@ namespace AlnoTro.MAUI7
             {
                 _cancellationTokenSource?.Cancel();
             }
-            catch (Exception I)
+            catch (Exception ex)
             {
-                HandleExceptionAsync(I, "JustNowStop");
+                HandleExceptionAsync(ex, "JustNowStop");
             }
             finally
             {
