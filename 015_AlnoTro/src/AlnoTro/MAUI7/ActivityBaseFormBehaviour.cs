@@ -69,16 +69,16 @@ public class ActivityBaseFormBehaviour<T>(ItemForm<T> form) : ItemFormBehaviour<
 
     protected async Task<bool> IsTimelessEnabled()
     {
-        var recurrence =  await GetIsTimelessField();
-        if (!recurrence) return false;
+        var isTimelessField =  await GetIsTimelessField();
+        if (!isTimelessField) return false;
 
-        return recurrence.Data.Value;
+        return isTimelessField.Data.Value;
     }
 
     [FieldBehaviour($"{nameof(Item.activityTypeId)}")]
-    protected async Task OnActivityTypeChanged(Field field, string _typeId)
+    protected async Task OnActivityTypeChanged(Field field, string typeId)
     {
-        var taskType =  await TaskTypes.Get().Value.GetByActId(_typeId);
+        var taskType =  await TaskTypes.Get().Value.GetByActId(typeId);
         if (!taskType)
         {
             this.Log("No task type with Id " + taskType.ErrorMessage);
@@ -211,9 +211,9 @@ public class ActivityBaseFormBehaviour<T>(ItemForm<T> form) : ItemFormBehaviour<
     }
 
     [FieldBehaviour($"isAlarmed")]
-    protected async Task OnIsAlarmedChanged(Field field, string v)
+    protected async Task OnIsAlarmedChanged(Field field, string isAlarmed)
     {
-        await OnIsAlarmedChanged(v.ToBool());
+        await OnIsAlarmedChanged(isAlarmed.ToBool());
     }
 
     private async Task OnIsAlarmedChanged(bool isAlarmed)

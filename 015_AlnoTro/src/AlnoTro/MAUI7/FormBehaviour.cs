@@ -372,7 +372,7 @@ public class FormBehaviour<T> : FormBehaviour
 	{
 		var messages = new List<string>();
 		// Stays true only if every validator group passes; with no validators the form is valid.
-		var ignore = true;
+		var isValid = true;
 
 		var fields = await Fields();
 
@@ -391,11 +391,11 @@ public class FormBehaviour<T> : FormBehaviour
 					messages.Add(
 						$"{validator.Key}: {response.ErrorMessage}");
 
-				ignore = false;
+				isValid = false;
 			}
 		}
 
-		if (!ignore)
+		if (!isValid)
 			return new AsyncResult(messages.Join(Environment.NewLine));
 
 		return new AsyncResult(true);

@@ -52,9 +52,9 @@ public class OpportunityProductFormBehaviour : ItemFormBehaviour<OpportunityProd
             return;
         }
 
-        var quantity = await discountFieldR.Data.GetValue();
+        var discount = await discountFieldR.Data.GetValue();
         // The net price is the new price minus the current discount, e.g. 100 - 15 = 85.
-        double result = value.ToDouble() - quantity.ToDouble();
+        double result = value.ToDouble() - discount.ToDouble();
 
         await priceFieldR.Data.SetValue(result.ToMoneyFormat());
 
@@ -89,7 +89,7 @@ public class OpportunityProductFormBehaviour : ItemFormBehaviour<OpportunityProd
     }
 
     [FieldBehaviour("quantity")]
-    protected async Task OnQuantityChanged(Field discountField, string value)
+    protected async Task OnQuantityChanged(Field quantityField, string value)
     {
         await UpdateTotal();
     }
