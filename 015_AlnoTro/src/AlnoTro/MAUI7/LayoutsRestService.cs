@@ -12,8 +12,8 @@ public class LayoutsRestService(NorrerenRestService norrerenRestService)
     {
         this.Log("Creating Layout");
 
-        var _layout = await layout.ToObjectModel();
-        var result = await new CreateLayout(_layout).Send();
+        var objectModel = await layout.ToObjectModel();
+        var result = await new CreateLayout(objectModel).Send();
 
         // A failed send is returned unchanged before Data is read.
         if (!result) return result;
@@ -30,8 +30,8 @@ public class LayoutsRestService(NorrerenRestService norrerenRestService)
     {
         this.Log("Updating Layout");
 
-        var _layout = await layout.ToObjectModel();
-        var result = await new UpdateLayout(_layout).Send();
+        var objectModel = await layout.ToObjectModel();
+        var result = await new UpdateLayout(objectModel).Send();
 
         if (!result) return result;
 
@@ -45,9 +45,9 @@ public class LayoutsRestService(NorrerenRestService norrerenRestService)
     {
         this.Log("Deleting Layout");
 
-        var _layout = await layout.ToObjectModel();
+        var objectModel = await layout.ToObjectModel();
         // Delete gets no record back to validate, so the send result is returned directly.
-        var result = await new DeleteLayout(_layout).Send();
+        var result = await new DeleteLayout(objectModel).Send();
 
         return result;
     }

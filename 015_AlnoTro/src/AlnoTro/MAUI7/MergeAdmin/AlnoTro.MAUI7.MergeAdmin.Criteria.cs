@@ -168,40 +168,40 @@ public class Criteria
 			return new CriteriaResult(isSuccessful: false, "The query generation failed; property '" + PropertyName + "' could not be accessed with a " + error);
 		}
 		// An empty query means the operator was None or unmapped.
-		string text = BuildQuery(value);
-		if (text.IsEmpty())
+		string query = BuildQuery(value);
+		if (query.IsEmpty())
 		{
 			return new CriteriaResult(isSuccessful: false, $"The query generation failed; property '{PropertyName}' on '{LogicalOperator}' filtering failed");
 		}
-		return new CriteriaResult(isSuccessful: true, text);
+		return new CriteriaResult(isSuccessful: true, query);
 	}
 
 	private string BuildQuery(string value)
 	{
 		// Single quotes are doubled, so O'Neil becomes O''Neil inside the literal.
-		string a = value?.Replace("'", "''");
+		string escaped = value?.Replace("'", "''");
 		switch (LogicalOperator)
 		{
 		case OperatorEnum.Contains:
-			return $"Instr({PropertyName},'{a}') > 0";
+			return $"Instr({PropertyName},'{escaped}') > 0";
 		case OperatorEnum.StartsWith:
 			// Matches only when the text is found at the first position.
-			return $"Instr(1, {PropertyName},'{a}') = 1";
+			return $"Instr(1, {PropertyName},'{escaped}') = 1";
 		case OperatorEnum.EndsWith:
-			return $"Right({PropertyName}, Len('{a}')) = '{a}'";
+			return $"Right({PropertyName}, Len('{escaped}')) = '{escaped}'";
 		case OperatorEnum.EqualTo:
-			return PropertyName + "='" + a + "'";
+			return PropertyName + "='" + escaped + "'";
 		case OperatorEnum.NotEqualTo:
-			return PropertyName + "<>'" + a + "'";
+			return PropertyName + "<>'" + escaped + "'";
 		case OperatorEnum.GreaterThan:
 			// All comparisons quote the value as text, so numbers and dates compare as strings.
-			return PropertyName + ">'" + a + "'";
+			return PropertyName + ">'" + escaped + "'";
 		case OperatorEnum.GreaterThanEqualTo:
-			return PropertyName + ">='" + a + "'";
+			return PropertyName + ">='" + escaped + "'";
 		case OperatorEnum.LessThan:
-			return PropertyName + "<'" + a + "'";
+			return PropertyName + "<'" + escaped + "'";
 		case OperatorEnum.LessThanEqualTo:
-			return PropertyName + "<='" + a + "'";
+			return PropertyName + "<='" + escaped + "'";
 		case OperatorEnum.None:
 			break;
 		}

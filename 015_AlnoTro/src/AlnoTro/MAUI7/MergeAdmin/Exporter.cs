@@ -52,10 +52,10 @@ namespace AlnoTro.MAUI7.MergeAdmin
                 using var stream = File.Create(fileSave.FullName);
                 using var exporter = SpreadExporter.CreateWorkbookExporter(SpreadDocumentFormat.Xlsx, stream);
 
-                using var worksheetExporter1 = exporter.CreateWorksheetExporter(SAM.AdminPanel.Resources.Strings.AppResources_Exporter_Excel_WorksheetName);
+                using var worksheetExporter = exporter.CreateWorksheetExporter(SAM.AdminPanel.Resources.Strings.AppResources_Exporter_Excel_WorksheetName);
                 // The header row is closed at the end of this block, before any data row is
                 // opened.
-                using (var rowExporter = worksheetExporter1.CreateRowExporter())
+                using (var rowExporter = worksheetExporter.CreateRowExporter())
                 {
                     foreach (var property in properties)
                     {
@@ -64,15 +64,15 @@ namespace AlnoTro.MAUI7.MergeAdmin
                     }
                 }
 
-                foreach (var aint in data)
+                foreach (var record in data)
                 {
-                    using var rowExporter = worksheetExporter1.CreateRowExporter();
+                    using var rowExporter = worksheetExporter.CreateRowExporter();
 
                     foreach (var property in properties)
                     {
                         using var cellExporter = rowExporter.CreateCellExporter();
                         // A null property value skips ToString instead of throwing.
-                        cellExporter.SetValue(property.GetValue(aint)?.ToString().OrDefault(string.Empty));
+                        cellExporter.SetValue(property.GetValue(record)?.ToString().OrDefault(string.Empty));
                     }
                 }
 
