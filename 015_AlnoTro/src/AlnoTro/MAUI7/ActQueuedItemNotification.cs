@@ -126,7 +126,7 @@ namespace AlnoTro.MAUI7
 
             if (Item.IsNew())
             {
-                var result = await Queue.Master.Delete(Item);
+                await Queue.Master.Delete(Item);
             }
             IsWorking = false;
 

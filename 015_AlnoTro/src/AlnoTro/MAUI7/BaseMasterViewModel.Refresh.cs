@@ -172,8 +172,8 @@ public abstract partial class BaseMasterViewModel<T, TShort> : ContentViewModel,
             
             if ((bool)saveResult)
             {
-                await ((IAlert)Toast.Make($"Filter '{savedFilter.Name}' saved.",
-                    CommunityToolkit.Maui.Core.ToastDuration.Short)).Show();
+                await Toast.Make($"Filter '{savedFilter.Name}' saved.",
+                    CommunityToolkit.Maui.Core.ToastDuration.Short).Show();
             }
             else
                 await Microsoft.Maui.Controls.Application.Current.MainPage.DisplayAlert("Save Failed","We were unable to save your filter. The reason we got was: "+saveResult.ErrorMessage,"Okay");

@@ -47,9 +47,7 @@ public class LayoutsRestService(NorrerenRestService norrerenRestService)
 
         var objectModel = await layout.ToObjectModel();
         // Delete gets no record back to validate, so the send result is returned directly.
-        var result = await new DeleteLayout(objectModel).Send();
-
-        return result;
+        return await new DeleteLayout(objectModel).Send();
     }
 
     public async Task<AsyncResult<LayoutInfos>> GetAll(UserInfo userInfo)

@@ -133,7 +133,7 @@ namespace AlnoTro.MAUI7
         }
         public async Task SetSelectedColumns<T>(System.Collections.Generic.IEnumerable<IItemColumn<T>> columns) where T : Item
         {
-            ModelSettings model = await this.GetModelSettings<T>();
+            await this.GetModelSettings<T>();
             // Each column is turned into its stored ItemColumn form before saving, so the stored
             // list holds the same kind of data that SetSelectedColumnsData accepts directly.
             await this.SetSelectedColumnsData<T>(columns.Select(e => e.ToItemColumn()).ToArray());
