@@ -151,9 +151,9 @@ public partial class CalendarPage : ContentPage, INavigationListener
                         // Middle truncation keeps both the start and the end of a long subject
                         // visible within the small 10-point line.
                         label.LineBreakMode = LineBreakMode.MiddleTruncation;
-                        Grid border = new Grid();
-                        border.Padding = 4;
-                        border.Children.Add(label);
+                        Grid grid = new Grid();
+                        grid.Padding = 4;
+                        grid.Children.Add(label);
 
                         RadBorder radBorder = new RadBorder();
                         radBorder.BackgroundColor = (Color)Application.Current.Resources["White"];
@@ -163,7 +163,7 @@ public partial class CalendarPage : ContentPage, INavigationListener
                         // Clipping keeps the inner grid from drawing past the rounded 4-unit
                         // corners.
                         radBorder.IsClippedToBounds = true;
-                        radBorder.Content = border;
+                        radBorder.Content = grid;
 
                         return radBorder;
                     })
@@ -177,7 +177,7 @@ public partial class CalendarPage : ContentPage, INavigationListener
             // template is left unset.
             if (e.Source.Occurrence is Occurrence occurrence)
             {
-                var resource = new DataTemplate(() =>
+                var occurrenceTemplate = new DataTemplate(() =>
                 {
                     // Create a grid that defines two columns: one for the icon and one for the text.
                     Grid grid = new Grid
@@ -217,7 +217,7 @@ public partial class CalendarPage : ContentPage, INavigationListener
                     // Return the grid as the content for the tooltip.
                     return grid;
                 });
-                e.ContentTemplate = resource;
+                e.ContentTemplate = occurrenceTemplate;
             }
         }
 
