@@ -13,8 +13,7 @@ namespace AlnoTro.MAUI7 {
         static global::System.Func<global::AlnoTro.MAUI7.Views.ItemViewViewModel2, global::System.ValueTuple<global::AlnoTro.MAUI7.Controls.LoaderViewModel, bool>> LoaderGetter = 
         a => 
         {
-            var viewModel = a as global::AlnoTro.MAUI7.Views.ItemViewViewModel2;
-            return viewModel is not null ? new global::System.ValueTuple<global::AlnoTro.MAUI7.Controls.LoaderViewModel, bool>(viewModel.Loader, true) : default;
+            return a is not null ? new global::System.ValueTuple<global::AlnoTro.MAUI7.Controls.LoaderViewModel, bool>(a.Loader, true) : default;
         };
         /// <summary>
         /// Watches Loader on the page view model, so that replacing it rebinds the overlay.
