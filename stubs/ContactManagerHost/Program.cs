@@ -11,7 +11,7 @@ DispatcherProvider.SetCurrent(new HostDispatcherProvider());
 if (args.Length > 0) DatabaseAbstract.Folder = args[0];
 
 var mauiApp = MauiProgram.CreateMauiApp();
-var app = (IApplication)mauiApp.Services.GetRequiredService<IApplication>();
+var app = mauiApp.Services.GetRequiredService<IApplication>();
 if (args.Length > 4)
 {
     var act = mauiApp.Services.GetRequiredService<ActServerSettingsAll>();
