@@ -293,18 +293,18 @@ Public Class ACTScriptBaseClass
             If CustomTable = "" Then Exit Sub
         End If
         If Not Component Is Nothing Then
-            Dim Field0 As Field
+            Dim FieldObj As Field
             If EntityType = MetaDataManager.EntityTypes.CustomEntity Then
-                Field0 = MetadataManager.CTM.CustomTable(CustomTable).GetField(Field)
+                FieldObj = MetadataManager.CTM.CustomTable(CustomTable).GetField(Field)
             Else
-                Field0 = MetadataManager.ATM(EntityType).GetField(Field)
+                FieldObj = MetadataManager.ATM(EntityType).GetField(Field)
             End If
 
 
-            If Not Field0 Is Nothing Then
+            If Not FieldObj Is Nothing Then
                 ' If the stored value already equals Value, the method leaves before writing, so
                 ' UpdateComponent has no effect and Update is not called.
-                Dim FieldValue = Field0.GetValue(Component)
+                Dim FieldValue = FieldObj.GetValue(Component)
                 ' When the comparison throws, the error is dropped and the write goes ahead.
                 Try
                     If FieldValue = Value Then Exit Sub
@@ -314,26 +314,26 @@ Public Class ACTScriptBaseClass
 
                 ' Nothing clears the field without any type conversion.
                 If Value Is Nothing Then
-                    Field0.SetValue(Component, Nothing)
+                    FieldObj.SetValue(Component, Nothing)
                 Else
-                    Select Case Field0.ACTFieldType
+                    Select Case FieldObj.ACTFieldType
                         Case MetaDataManager.FieldDataTypes.Currency, MetaDataManager.FieldDataTypes.Decimal
-                            Field0.SetValue(Component, CDec(Value))
+                            FieldObj.SetValue(Component, CDec(Value))
                         Case MetaDataManager.FieldDataTypes.Date, MetaDataManager.FieldDataTypes.Time, MetaDataManager.FieldDataTypes.DateTime
                             Dim Result As Date
                             ' The value is parsed through its string form. Text that does not
                             ' parse leaves the field unchanged, with no error.
                             If Date.TryParse(Value, Result) = True Then
-                                Field0.SetValue(Component, Result)
+                                FieldObj.SetValue(Component, Result)
                             End If
                         Case MetaDataManager.FieldDataTypes.Number
                             ' CInt rounds to the nearest even integer, so 3.7 becomes 4 and 2.5
                             ' becomes 2. A value outside the Integer range throws.
-                            Field0.SetValue(Component, CInt(Value))
+                            FieldObj.SetValue(Component, CInt(Value))
                         Case MetaDataManager.FieldDataTypes.YesNo
-                            Field0.SetValue(Component, CBool(Value))
+                            FieldObj.SetValue(Component, CBool(Value))
                         Case Else
-                            Field0.SetValue(Component, CStr(Value))
+                            FieldObj.SetValue(Component, CStr(Value))
                     End Select
                 End If
 
@@ -391,14 +391,14 @@ Public Class ACTScriptBaseClass
         End If
 
         If Not Component Is Nothing Then
-            Dim Field0 As Field
+            Dim FieldObj As Field
             If EntityType = MetaDataManager.EntityTypes.CustomEntity Then
-                Field0 = MetadataManager.CTM.CustomTable(CustomTable).GetField(Field)
+                FieldObj = MetadataManager.CTM.CustomTable(CustomTable).GetField(Field)
             Else
-                Field0 = MetadataManager.ATM(EntityType).GetField(Field)
+                FieldObj = MetadataManager.ATM(EntityType).GetField(Field)
             End If
-            If Not Field0 Is Nothing Then
-                Return Field0.GetValue(Component)
+            If Not FieldObj Is Nothing Then
+                Return FieldObj.GetValue(Component)
             End If
         End If
         Return Nothing
