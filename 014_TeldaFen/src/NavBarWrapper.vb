@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 ''' <summary>Represents an item in the Nav Bar that Norreren will be responsible for generating.</summary>
 Public Class NavBarWrapper
 #Region "Private fields and construction"
-    Private Delegate Sub t()
+    Private Delegate Sub PauseDelegate()
 
     Private _MetadataManager As MetaDataManager
 
@@ -149,20 +149,20 @@ Public Class NavBarWrapper
         Dim tmpKey As String = CStr(exploreBarGroups.GetType.GetProperty("Key").GetValue(exploreBarGroups, Nothing))
 
         If tmpKey <> Me.TableName Then
-            ' BeginInvoke runs th on a thread pool thread, and done is its completion callback
+            ' BeginInvoke runs Pause on a thread pool thread, and done is its completion callback
             ' on that thread.
-            thr.BeginInvoke(AddressOf done, Nothing)
+            pauseCall.BeginInvoke(AddressOf done, Nothing)
         End If
     End Sub
 
-    Private thr As New t(AddressOf th)
-    Private Sub th()
+    Private pauseCall As New PauseDelegate(AddressOf Pause)
+    Private Sub Pause()
         System.Threading.Thread.Sleep(100)
     End Sub
 
     Private Sub done(i As IAsyncResult)
         ' EndInvoke completes the call started by BeginInvoke.
-        thr.EndInvoke(i)
+        pauseCall.EndInvoke(i)
         Dim exploreBar As Control = MetadataManager.ActUI.Controls.Find("ultraExplorerBar1", True)(0)
         Dim exploreBarGroups = exploreBar.GetType.GetProperty("SelectedGroup").GetValue(exploreBar, Nothing)
         Dim tmpKey As String = CStr(exploreBarGroups.GetType.GetProperty("Key").GetValue(exploreBarGroups, Nothing))
