@@ -277,7 +277,7 @@ Partial Public Class ImportDataFromACT
                        MetaDataManager.FieldDataTypes.Lowercase, MetaDataManager.FieldDataTypes.Uppercase, MetaDataManager.FieldDataTypes.Url
                     ' Math.Min keeps Substring in range: 120 characters into a 50-character field
                     ' keep the first 50; 10 characters stay whole.
-                    link.CustomField.FieldDescriptor.SetValue(subEntity, CType(TestValue.ToString.Substring(0, Math.Min(link.CustomField.MaxLength, TestValue.ToString.Length)), String))
+                    link.CustomField.FieldDescriptor.SetValue(subEntity, TestValue.ToString.Substring(0, Math.Min(link.CustomField.MaxLength, TestValue.ToString.Length)))
                   Case Else
                     link.CustomField.FieldDescriptor.SetValue(subEntity, TestValue)
                 End Select

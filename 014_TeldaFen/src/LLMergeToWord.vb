@@ -463,7 +463,7 @@ Public Class LLMergeToWord
             End If
         Next
         For Each field As DBFieldDescriptor In MetadataManager.ActFwk.Opportunities.GetFieldDescriptors
-            Dim Name As String = "Opportunity__" & CType(field, DBFieldDescriptor).DisplayName.Replace(" ", "_").Replace("-", "")
+            Dim Name As String = "Opportunity__" & field.DisplayName.Replace(" ", "_").Replace("-", "")
             If FieldNames.Contains(Name) Then
                 ws.Cells(1, column).Value = Name
                 column += 1

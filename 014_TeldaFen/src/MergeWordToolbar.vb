@@ -103,7 +103,7 @@ Public Class MergeWordToolbar
                     If r.ChildTableFieldName = RelatedTableName Then
                         ' Here the whole name is cleaned, table part included. For example,
                         ' "Parent Order" with "Ship Date" gives "Parent_Order__Ship_Date".
-                        Me.Doc.MailMerge.Fields.Add(Me.Doc.ActiveWindow.Selection.Range, CStr(r.ChildTableFieldName & "__" & DirectCast(Me.cboFields.SelectedItem, System.ComponentModel.PropertyDescriptor).DisplayName).Replace(" ", "_").Replace("-", "").Replace("&", "_").Replace("/", ""))
+                        Me.Doc.MailMerge.Fields.Add(Me.Doc.ActiveWindow.Selection.Range, (r.ChildTableFieldName & "__" & DirectCast(Me.cboFields.SelectedItem, System.ComponentModel.PropertyDescriptor).DisplayName).Replace(" ", "_").Replace("-", "").Replace("&", "_").Replace("/", ""))
                     End If
                 End If
             Next
