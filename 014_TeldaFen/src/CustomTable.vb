@@ -646,9 +646,7 @@ Public Class CustomTable
 		If Me.IsDisabled Then
 			Return Nothing
 		End If
-		Dim CustomSubEntity As CustomSubEntity = Manager.CreateCustomEntity
-
-		Return CustomSubEntity
+		Return Manager.CreateCustomEntity
 	End Function
 
 

@@ -1687,8 +1687,7 @@ Public Class SubEntityForm
         Next
 
         ' The point holds (column, row), not (x, y) in pixels.
-        Dim act As New Point(intCol, intRow)
-        Return act
+        Return New Point(intCol, intRow)
 
     End Function
 

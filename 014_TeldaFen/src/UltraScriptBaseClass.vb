@@ -1280,9 +1280,7 @@ Public Sub LaunchDebugger()
         ' number 57 gives "NY-57". The default "{1}" leaves the prefix out.
         If String.IsNullOrEmpty(Format) Then Format = "{1}"
 
-        Dim ID_Format As String = String.Format(Format, Prefix, Id)
-
-        Return ID_Format
+        Return String.Format(Format, Prefix, Id)
     End Function
 
     Public Overridable Sub SetError(ByVal FieldName As String, ByVal Message As String)
