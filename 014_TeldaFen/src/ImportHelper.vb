@@ -492,11 +492,11 @@ Public Class ImportHelper
                                                 ' tables are searched with ComparisonFilterCriteria,
                                                 ' other entities with Lookups.Criteria.
                                                 If ImportItem.ACTField.GetType Is GetType(Field) Then
-                                                    If CType(CType(ImportItem.ACTField, Field).FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> 10 And _
-                                                        CType(CType(ImportItem.ACTField, Field).FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> 12 And _
-                                                        CType(CType(ImportItem.ACTField, Field).FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> 11 And _
-                                                        CType(CType(ImportItem.ACTField, Field).FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> 10 And _
-                                                        CType(CType(ImportItem.ACTField, Field).FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> 5 Then
+                                                    If CType(CType(ImportItem.ACTField, Field).FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> MetaDataManager.FieldDataTypes.Date And _
+                                                        CType(CType(ImportItem.ACTField, Field).FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> MetaDataManager.FieldDataTypes.DateTime And _
+                                                        CType(CType(ImportItem.ACTField, Field).FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> MetaDataManager.FieldDataTypes.Time And _
+                                                        CType(CType(ImportItem.ACTField, Field).FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> MetaDataManager.FieldDataTypes.Date And _
+                                                        CType(CType(ImportItem.ACTField, Field).FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> MetaDataManager.FieldDataTypes.Memo Then
                                                         If TypeOf Fields Is CustomTable Then
                                                             Dim fd As Act.Framework.ComponentModel.DBFieldDescriptor = CType(CType(ImportItem.ACTField, Field).FieldDescriptor, ACTFieldDescriptor).FieldDescriptor
                                                             Dim Crit As Act.Framework.ComparisonFilterCriteria = New Act.Framework.ComparisonFilterCriteria(fd, CType(0, Act.Framework.ComparisonFilterCriteria.Operation), GetString(dr, ImportItem.SourceField))
@@ -509,11 +509,11 @@ Public Class ImportHelper
                                                         ImportTablesWriteToLog(RowLog, "Looking for a record in " & Table & " table - " & ImportItem.ACTField.DisplayName & " = " & GetString(dr, ImportItem.SourceField), 0)
                                                     End If
                                                 ElseIf ImportItem.ACTField.GetType Is GetType(ACTFieldDescriptor) Then
-                                                    If CType(ImportItem.ACTField, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> 10 And _
-                                                        CType(ImportItem.ACTField, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> 12 And _
-                                                        CType(ImportItem.ACTField, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> 11 And _
-                                                        CType(ImportItem.ACTField, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> 10 And _
-                                                        CType(ImportItem.ACTField, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> 5 Then
+                                                    If CType(ImportItem.ACTField, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> MetaDataManager.FieldDataTypes.Date And _
+                                                        CType(ImportItem.ACTField, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> MetaDataManager.FieldDataTypes.DateTime And _
+                                                        CType(ImportItem.ACTField, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> MetaDataManager.FieldDataTypes.Time And _
+                                                        CType(ImportItem.ACTField, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> MetaDataManager.FieldDataTypes.Date And _
+                                                        CType(ImportItem.ACTField, ACTFieldDescriptor).FieldDescriptor.ACTFieldType <> MetaDataManager.FieldDataTypes.Memo Then
                                                         If TypeOf Fields Is CustomTable Then
                                                             Dim fd As Act.Framework.ComponentModel.DBFieldDescriptor = CType(ImportItem.ACTField, ACTFieldDescriptor).FieldDescriptor
                                                             Dim Crit As Act.Framework.ComparisonFilterCriteria = New Act.Framework.ComparisonFilterCriteria(fd, CType(0, Act.Framework.ComparisonFilterCriteria.Operation), GetString(dr, ImportItem.SourceField))
@@ -526,11 +526,11 @@ Public Class ImportHelper
                                                         ImportTablesWriteToLog(RowLog, "Looking for a record in " & Table & " table - " & ImportItem.ACTField.DisplayName & " = " & GetString(dr, ImportItem.SourceField), 0)
                                                     End If
                                                 ElseIf ImportItem.ACTField.GetType.IsSubclassOf(GetType(Act.Framework.ComponentModel.DBFieldDescriptor)) Then
-                                                    If CType(ImportItem.ACTField, Act.Framework.ComponentModel.DBFieldDescriptor).ACTFieldType <> 10 And _
-                                                        CType(ImportItem.ACTField, Act.Framework.ComponentModel.DBFieldDescriptor).ACTFieldType <> 12 And _
-                                                        CType(ImportItem.ACTField, Act.Framework.ComponentModel.DBFieldDescriptor).ACTFieldType <> 11 And _
-                                                        CType(ImportItem.ACTField, Act.Framework.ComponentModel.DBFieldDescriptor).ACTFieldType <> 10 And _
-                                                        CType(ImportItem.ACTField, Act.Framework.ComponentModel.DBFieldDescriptor).ACTFieldType <> 5 Then
+                                                    If CType(ImportItem.ACTField, Act.Framework.ComponentModel.DBFieldDescriptor).ACTFieldType <> MetaDataManager.FieldDataTypes.Date And _
+                                                        CType(ImportItem.ACTField, Act.Framework.ComponentModel.DBFieldDescriptor).ACTFieldType <> MetaDataManager.FieldDataTypes.DateTime And _
+                                                        CType(ImportItem.ACTField, Act.Framework.ComponentModel.DBFieldDescriptor).ACTFieldType <> MetaDataManager.FieldDataTypes.Time And _
+                                                        CType(ImportItem.ACTField, Act.Framework.ComponentModel.DBFieldDescriptor).ACTFieldType <> MetaDataManager.FieldDataTypes.Date And _
+                                                        CType(ImportItem.ACTField, Act.Framework.ComponentModel.DBFieldDescriptor).ACTFieldType <> MetaDataManager.FieldDataTypes.Memo Then
                                                         If TypeOf Fields Is CustomTable Then
                                                             Dim fd As Act.Framework.ComponentModel.DBFieldDescriptor = CType(ImportItem.ACTField, Act.Framework.ComponentModel.DBFieldDescriptor)
                                                             Dim Crit As Act.Framework.ComparisonFilterCriteria = New Act.Framework.ComparisonFilterCriteria(fd, CType(0, Act.Framework.ComparisonFilterCriteria.Operation), GetString(dr, ImportItem.SourceField))
