@@ -678,7 +678,7 @@ Namespace Scripting
             For Each line As String In SourceCode.Split(vbCrLf)
                 ' Removes the line feed left over from the split, so a trimmed line can still be
                 ' compared exactly against the header text below.
-                line = Trim(line).Replace(Chr(10), "")
+                line = Trim(line).Replace(vbLf, "")
                 ' Drops the old template header lines so the header written below is not repeated.
                 ' Every other line, blank ones included, is indented by one tab to sit inside the
                 ' generated class.
