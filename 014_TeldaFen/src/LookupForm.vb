@@ -24,10 +24,10 @@ Public Class LookupForm
     Public Property Filter As String
     Public Property ParentRecord As Object
 
-    Public Sub New(ByVal MetadataManager As MetaDataManager, ByVal Relationship As Relationship, ByVal ParentRecord As Object, ByVal ShowType As CSEDataGrid.ShowTypes)
+    Public Sub New(ByVal MetadataManager As MetaDataManager, ByVal Relationship As Relationship, ByVal ChildRecord As Object, ByVal ShowType As CSEDataGrid.ShowTypes)
         Me.New(MetadataManager, ShowType)
         _Relationship = Relationship
-        _ChildRecord = ParentRecord
+        _ChildRecord = ChildRecord
     End Sub
 
     Public Sub New(ByVal MetadataManager As MetaDataManager, ByVal ShowType As CSEDataGrid.ShowTypes)
