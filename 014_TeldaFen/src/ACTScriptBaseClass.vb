@@ -211,7 +211,6 @@ Public Class ACTScriptBaseClass
     ''' start and end times. An unknown type name returns Nothing.
     ''' </summary>
     Public Overridable Function CreateHistory(ByVal Contact As Act.Framework.Contacts.Contact, ByVal sHistoryType As String, ByVal HistoryDate As Date, ByVal Regarding As String, ByVal Details As String) As Act.Framework.Histories.History
-        Dim Activity As Act.Framework.Histories.History
         Dim ActivityType As Act.Framework.Histories.HistoryType = Nothing
 
 
@@ -223,8 +222,7 @@ Public Class ACTScriptBaseClass
         Next
 
         If Not ActivityType Is Nothing Then
-            Activity = MetadataManager.ActFwk.Histories.CreateHistory(Contact, Guid.Empty, ActivityType, False, HistoryDate, HistoryDate, Regarding, Details)
-            Return Activity
+            Return MetadataManager.ActFwk.Histories.CreateHistory(Contact, Guid.Empty, ActivityType, False, HistoryDate, HistoryDate, Regarding, Details)
         End If
         Return Nothing
     End Function

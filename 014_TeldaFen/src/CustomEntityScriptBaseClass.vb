@@ -710,7 +710,6 @@ Public Class CustomEntityScriptBaseClass
         If Not String.IsNullOrEmpty(UserPrefixFieldName) Then prefix = CStr(GetContactFieldValue(ACTFwk.CurrentUser.Contact, UserPrefixFieldName))
         Dim nextId As String = ""
         Dim idUser As User = Nothing
-        Dim result As String
         If String.IsNullOrEmpty(NextIdUserName) Then
             idUser = ACTFwk.CurrentUser
         Else
@@ -737,8 +736,7 @@ Public Class CustomEntityScriptBaseClass
             MsgBox("You must specify a Format for the AutoId.  If you are unsure what to type, use ""{0}-{1}"".  {0} is translated into the prefix and {1} is translated into the next number.", MsgBoxStyle.Information)
             Return ""
         Else
-            result = String.Format(Format, prefix, nextId)
-            Return result
+            Return String.Format(Format, prefix, nextId)
         End If
     End Function
 
