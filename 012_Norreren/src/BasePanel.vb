@@ -912,10 +912,10 @@ Public Class BasePanel
         Dim db As DashboardGrid = Me.HostDashboard
         ' Indexes are read before any panel is removed. StripIndex and CellIndex are derived from
         ' the current parent chain and cannot be read once a panel leaves its cell.
-        Dim bp1strip As Integer = bp.StripIndex
-        Dim bp1cell As Integer = bp.CellIndex
-        Dim bpstrip As Integer = Me.StripIndex
-        Dim bpcell As Integer = Me.CellIndex
+        Dim draggedStrip As Integer = bp.StripIndex
+        Dim draggedCell As Integer = bp.CellIndex
+        Dim targetStrip As Integer = Me.StripIndex
+        Dim targetCell As Integer = Me.CellIndex
         ' Bit 8 of KeyState is the Ctrl key. With Ctrl held, the dragged panel is copied into this
         ' cell with a cloned component and display style, replacing this panel. Otherwise the two
         ' panels swap cells.
@@ -926,13 +926,13 @@ Public Class BasePanel
             copy.Component = CType(bp.Component.Clone, IDataComponent)
             copy.DisplayStyle = CType(bp.DisplayStyle.Clone, BaseDisplayStyle)
             copy.DisplayStyle.Component = copy.Component
-            db.CellPanel(bpstrip, bpcell) = copy
+            db.CellPanel(targetStrip, targetCell) = copy
             copy.BeginRefreshData(True)
         Else
-            db.RemovePanel(bpstrip, bpcell)
-            db.RemovePanel(bp1strip, bp1cell)
-            db.CellPanel(bpstrip, bpcell) = bp
-            db.CellPanel(bp1strip, bp1cell) = Me
+            db.RemovePanel(targetStrip, targetCell)
+            db.RemovePanel(draggedStrip, draggedCell)
+            db.CellPanel(targetStrip, targetCell) = bp
+            db.CellPanel(draggedStrip, draggedCell) = Me
         End If
     End Sub
 
