@@ -923,7 +923,7 @@ Public Class BasePanel
             'CTRL KEY PRESSED!!!!!!!!!!!!!!
             Dim copy As BasePanel = CType(Activator.CreateInstance(bp.GetType), BasePanel)
             ' The dragged panel must have both a component and a display style here.
-            copy.Component = CType(bp.Component.Clone, IDataComponent)
+            copy.Component = bp.Component.Clone
             copy.DisplayStyle = CType(bp.DisplayStyle.Clone, BaseDisplayStyle)
             copy.DisplayStyle.Component = copy.Component
             db.CellPanel(targetStrip, targetCell) = copy

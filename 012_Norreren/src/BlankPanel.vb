@@ -30,9 +30,9 @@ Public Class BlankPanel
                 Dim p As BasePanel = .Begin(Me, SelectedType)
                 If p.Component IsNot Nothing Then
                     p.Dock = DockStyle.Fill
-                    With DirectCast(Me.HostCell, Panel)
+                    With Me.HostCell
 
-                        DirectCast(Me.HostCell, Panel).Controls.Clear()
+                        Me.HostCell.Controls.Clear()
                         .Controls.Add(p)
                     End With
                     p.BeginRefreshData(True)
