@@ -43,8 +43,7 @@ Public Class GraphControl
     Public Overrides ReadOnly Property PropertiesControl() As System.Windows.Forms.Control
         Get
             If Not ParentPanel Is Nothing Then
-                Dim gpc As New GraphPreferencesControl(Me, ParentPanel.Component)
-                Return gpc
+                Return New GraphPreferencesControl(Me, ParentPanel.Component)
             Else
                 Return Nothing
             End If
