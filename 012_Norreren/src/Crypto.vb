@@ -178,16 +178,16 @@ Public Class Crypto
 
         Dim rawLength() As Byte = New Byte(3) {}
 
-        Dim temp As Integer
-        temp = s.Read(rawLength, 0, rawLength.Length)
-        If temp <> rawLength.Length Then
+        Dim bytesRead As Integer
+        bytesRead = s.Read(rawLength, 0, rawLength.Length)
+        If bytesRead <> rawLength.Length Then
             Throw New System.SystemException("Stream did not contain properly formatted byte array")
         End If
 
         Dim buffer() As Byte = New Byte(BitConverter.ToInt32(rawLength, 0) - 1) {}
 
-        temp = s.Read(buffer, 0, buffer.Length)
-        If temp <> buffer.Length Then
+        bytesRead = s.Read(buffer, 0, buffer.Length)
+        If bytesRead <> buffer.Length Then
             Throw New System.SystemException("Did not read byte array properly")
         End If
 

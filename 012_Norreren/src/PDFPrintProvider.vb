@@ -35,21 +35,21 @@ Public Class PDFPrintProvider
     End Sub
     Protected Overrides Function BeginPrint() As Boolean
 
-        Dim pm1 As Rectangle
-        Dim pm2 As Rectangle
+        Dim marginBounds As Rectangle
+        Dim pageBounds As Rectangle
         ' Sizes are in hundredths of an inch. 1100 x 850 is an 11 x 8.5 inch page with a 100 (1
         ' inch) margin on each side, which leaves 900 x 650 for content.
         If PrintOptions.IsLandscape Then
-            pm1 = New Rectangle(100, 100, 900, 650)
-            pm2 = New Rectangle(0, 0, 1100, 850)
+            marginBounds = New Rectangle(100, 100, 900, 650)
+            pageBounds = New Rectangle(0, 0, 1100, 850)
         Else
-            pm1 = New Rectangle(100, 100, 650, 900)
-            pm2 = New Rectangle(0, 0, 850, 1100)
+            marginBounds = New Rectangle(100, 100, 650, 900)
+            pageBounds = New Rectangle(0, 0, 850, 1100)
         End If
 
         ' No printer Graphics exists here, so Nothing is passed in. The page loop replaces it with
         ' a bitmap's Graphics for each page.
-        Dim printEventArgs As PrintPageEventArgs = New PrintPageEventArgs(Nothing, pm1, pm2, New PageSettings())
+        Dim printEventArgs As PrintPageEventArgs = New PrintPageEventArgs(Nothing, marginBounds, pageBounds, New PageSettings())
 
 
         Try
