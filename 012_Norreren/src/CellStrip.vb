@@ -360,9 +360,9 @@ Public Class CellStrip
 
         Get
             Dim p As BasePanel
-            Dim z As Control = GetCell(Index)
-            If z.Controls.Count > 0 Then
-                p = z.Controls(0)
+            Dim cell As Control = GetCell(Index)
+            If cell.Controls.Count > 0 Then
+                p = cell.Controls(0)
             Else
                 p = New BlankPanel
             End If
@@ -373,13 +373,13 @@ Public Class CellStrip
             ' Prevent a null panel.
             If value Is Nothing Then value = New BlankPanel
 
-            Dim z As Panel = GetCell(Index)
-            If z.Controls.Count > 0 Then
+            Dim cell As Panel = GetCell(Index)
+            If cell.Controls.Count > 0 Then
                 RemovePanel(Index, True)
             End If
 
             InitPanel(value)
-            z.Controls.Add(value)
+            cell.Controls.Add(value)
 
         End Set
 
@@ -392,16 +392,16 @@ Public Class CellStrip
     Friend Function RemovePanel(ByVal Index As Integer, ByVal ClosePanel As Boolean) As BasePanel
 
         Dim Panel As BasePanel = Nothing
-        Dim z As Control = GetCell(Index)
-        If z.Controls.Count > 0 Then
-            Panel = z.Controls(0)
+        Dim cell As Control = GetCell(Index)
+        If cell.Controls.Count > 0 Then
+            Panel = cell.Controls(0)
             If ClosePanel Then
                 If Panel.DisplayStyle IsNot Nothing Then Panel.DisplayStyle.Close()
                 Panel.Close()
                 Panel.Dispose()
                 Panel = Nothing
             End If
-            z.Controls.Clear()
+            cell.Controls.Clear()
         End If
 
         Return Panel

@@ -240,8 +240,8 @@ Public Class HTMLPrintProvider
 
     Private Function CreateDocument(ByVal Id As String, ByVal OutputTo As OutputTo) As HTMLOutput
 
-        Dim Temp As New HTMLOutput()
-        Temp.Id = Id
+        Dim Output As New HTMLOutput()
+        Output.Id = Id
 
         Dim sbHTML As New StringBuilder()
         Dim sbStyle As New StringBuilder()
@@ -288,7 +288,7 @@ Public Class HTMLPrintProvider
                     ' The counter counts only charts, so list panels do not use up numbers:
                     ' Chart1, Chart2 and so on.
                     c += 1
-                    Temp.Images.Add(ChartImage)
+                    Output.Images.Add(ChartImage)
                     If OutputTo = OutputTo.File Then
                         ' In file mode each chart is saved as a PNG beside the HTML file and
                         ' referenced by a relative name. This requires Filename to include a
@@ -296,7 +296,7 @@ Public Class HTMLPrintProvider
                         ChartImage.Save(FileFolder & "\Chart" & c & ".png", System.Drawing.Imaging.ImageFormat.Png)
                         sbHTML.AppendLine("<IMG src=""Chart" & c & ".png"">")
                     Else
-                        ' PictureID is the chart's 1-based position in Temp.Images, which is also
+                        ' PictureID is the chart's 1-based position in Output.Images, which is also
                         ' its position in the uploaded Images array. Charts must therefore be
                         ' added in the same order they are numbered.
                         sbHTML.AppendLine(String.Format("<img src='ShowPicture.aspx?WebPageId={0}&amp;PictureID={1}' alt=""Chart"" />", Id.ToString(), c))
@@ -317,10 +317,10 @@ Public Class HTMLPrintProvider
 
         ' Styles are kept separate from the body HTML. Only the upload carries them, in
         ' WebPage.styles.
-        Temp.Styles = sbStyle.ToString()
-        Temp.HTML = sbHTML.ToString()
+        Output.Styles = sbStyle.ToString()
+        Output.HTML = sbHTML.ToString()
 
-        Return Temp
+        Return Output
 
     End Function
 

@@ -42,13 +42,13 @@ Public Class Logging
     ' Errors show a popup unless the caller passes ShowPopup as False.
     Public Shared Sub WriteToLog(ByVal Message As String, Optional ByVal Level As DiagnosticLevel = DiagnosticLevel.ErrorLog, Optional ByVal ex As Exception = Nothing, Optional ByVal ShowPopup As Boolean = True)
         ' One line per entry: the quoted time, enum name and message, separated by commas.
-        Dim ANew As String = """" & Now.ToString & """,""" & Level.ToString & """,""" & Message & """"
+        Dim LogLine As String = """" & Now.ToString & """,""" & Level.ToString & """,""" & Message & """"
 
         If Level = DiagnosticLevel.ErrorLog Then
             ' The dialog is modal, so the log line is written only after it is closed.
             If ShowPopup AndAlso Now > SuppressErrorsUntilTime Then
                 Try
-                    Dim E As New ErrorWindow("There was an unexpected problem.", ANew, ex)
+                    Dim E As New ErrorWindow("There was an unexpected problem.", LogLine, ex)
                     E.StartPosition = FormStartPosition.CenterScreen
                     E.TopMost = True
                     E.ShowDialog()
@@ -59,11 +59,11 @@ Public Class Logging
 
         Select Case Level
             Case ErrorLog
-                Trace.WriteLine(ANew)
+                Trace.WriteLine(LogLine)
             Case WarningLog
-                Trace.WriteLine(ANew)
+                Trace.WriteLine(LogLine)
             Case InfoLog
-                Trace.WriteLine(ANew)
+                Trace.WriteLine(LogLine)
         End Select
     End Sub
 

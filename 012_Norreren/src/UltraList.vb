@@ -649,16 +649,16 @@ Partial Public Class UltraList
         End Try
 
 
-        Dim ITL As Boolean
+        Dim IsTypedList As Boolean
         ' An ITypedList source gets the Field descriptors added to its own properties and is bound
         ' directly. Any other collection is copied into a BindingListView with those descriptors.
         If components.GetType.GetInterface("ITypedList") IsNot Nothing Then
-            ITL = True
+            IsTypedList = True
         End If
 
         Dim blv As New BindingListView(Of Object)
 
-        If Not ITL Then
+        If Not IsTypedList Then
             ParentPanel.StatusText = "Setting Columns"
             If Columns IsNot Nothing Then
                 For Each Column As ListColumn In Columns
@@ -677,7 +677,7 @@ Partial Public Class UltraList
         End If
 
         Try
-            If Not ITL Then
+            If Not IsTypedList Then
                 Dim i As Long = 0
                 ParentPanel.ShowProgressBar(True)
                 ParentPanel.SetProgressBarMax(components.Count)
@@ -692,7 +692,7 @@ Partial Public Class UltraList
             End If
 
             ParentPanel.StatusText = "Preparing View"
-            If Not ITL Then
+            If Not IsTypedList Then
                 grdData.DataSource = blv
             Else
                 grdData.DataSource = components
