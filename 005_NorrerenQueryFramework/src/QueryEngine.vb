@@ -611,12 +611,12 @@ Public Class QueryEngine
                 sb.Append(" where the ")
             End If
 
-            Dim PO As String = ""
+            Dim PreviousOperation As String = ""
 
             For Each QI As QueryItem In QueryItems
                 If Count > 0 Then
                     sb.Append(" ")
-                    sb.Append(PO)
+                    sb.Append(PreviousOperation)
                     sb.Append(" the ")
                 End If
                 sb.Append(QI.LParenthesis)
@@ -629,7 +629,7 @@ Public Class QueryEngine
                 End If
                 sb.Append(String.Format(QI.Operator.TextConversion, QI.Value))
                 sb.Append(QI.RParenthesis)
-                PO = QI.NextOperation.ToLower
+                PreviousOperation = QI.NextOperation.ToLower
                 Count += 1
             Next
         End If
