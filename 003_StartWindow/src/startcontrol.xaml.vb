@@ -88,8 +88,8 @@ Public Class StartControl
 
         ' Chart items are matched on Table and DisplayName, KPI items on field Name and
         ' DisplayName. The first match wins.
-        Dim ddl = CType(Component, BaseACTComponent).DefaultGraphCategoryField
-        If CType(Component, BaseACTComponent).DefaultGraphCategoryField IsNot Nothing Then
+        Dim ddl = Component.DefaultGraphCategoryField
+        If Component.DefaultGraphCategoryField IsNot Nothing Then
             'Set Chart field
             For Each field As IField In Me.SelectChartControl.Items
                 If field.Table = ddl.Table AndAlso field.DisplayName = ddl.DisplayName Then
