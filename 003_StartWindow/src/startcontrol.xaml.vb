@@ -88,18 +88,18 @@ Public Class StartControl
 
         ' Chart items are matched on Table and DisplayName, KPI items on field Name and
         ' DisplayName. The first match wins.
-        Dim ddl = Component.DefaultGraphCategoryField
+        Dim DefaultCategory = Component.DefaultGraphCategoryField
         If Component.DefaultGraphCategoryField IsNot Nothing Then
             'Set Chart field
             For Each field As IField In Me.SelectChartControl.Items
-                If field.Table = ddl.Table AndAlso field.DisplayName = ddl.DisplayName Then
+                If field.Table = DefaultCategory.Table AndAlso field.DisplayName = DefaultCategory.DisplayName Then
                     SelectChartControl.SelectedItem = field
                     Exit For
                 End If
             Next
 
             For Each field As StartField In SelectKPIControl.Items
-                If field.OLEDBField.Name = ddl.Name AndAlso field.DisplayName = ddl.DisplayName Then
+                If field.OLEDBField.Name = DefaultCategory.Name AndAlso field.DisplayName = DefaultCategory.DisplayName Then
                     SelectKPIControl.SelectedItem = field
                     Exit For
                 End If
