@@ -58,14 +58,14 @@ Public Class ListViewSorter
             Return 0
         ElseIf CType(x, ListViewItem).SubItems.Count <= col Then
             'prefer ones with actual data over those without (to avoid changes for field changer)
-            If Ascending = 1 Then
+            If Ascending = Windows.Forms.SortOrder.Ascending Then
                 Return -1
             Else
                 Return 1
             End If
         ElseIf CType(y, ListViewItem).SubItems.Count <= col Then
             'prefer ones with actual data over those without (to avoid changes for field changer)
-            If Ascending = 1 Then
+            If Ascending = Windows.Forms.SortOrder.Ascending Then
                 Return 1
             Else
                 Return -1
@@ -88,7 +88,7 @@ Public Class ListViewSorter
             fx = fx.Replace("%", "")
             If IsNumeric(ss) And IsNumeric(fx) Then
                 Comp = CompareNum(Double.Parse(ss), Double.Parse(fx))
-                If Ascending = 1 Then
+                If Ascending = Windows.Forms.SortOrder.Ascending Then
                     Return Comp
                 Else
                     Return Flip(Comp)
@@ -100,7 +100,7 @@ Public Class ListViewSorter
                     ' falls back to text comparison.
                     If sx.IndexOf("/") = -1 OrElse sy.IndexOf("/") = -1 Then GoTo Sort
                     Comp = Date.Compare(Date.Parse(sx), Date.Parse(sy))
-                    If Ascending = 1 Then
+                    If Ascending = Windows.Forms.SortOrder.Ascending Then
                         Return Comp
                     Else
                         Return Flip(Comp)
@@ -112,7 +112,7 @@ Public Class ListViewSorter
 Sort:
             ' If it can't be parsed, do a string comparison.
             Comp = [String].Compare(sx, sy)
-            If Ascending = 1 Then
+            If Ascending = Windows.Forms.SortOrder.Ascending Then
                 Return Comp
             Else
                 Return Flip(Comp)
@@ -144,7 +144,7 @@ Sort:
             Else
                 Comp = 0
             End If
-            If Ascending = 1 Then
+            If Ascending = Windows.Forms.SortOrder.Ascending Then
                 Return Comp
             Else
                 Return Flip(Comp)
@@ -165,7 +165,7 @@ Sort:
                 dy = New Date(1900, 1, 1)
             End If
             Comp = Date.Compare(dx, dy)
-            If Ascending = 1 Then
+            If Ascending = Windows.Forms.SortOrder.Ascending Then
                 Return Comp
             Else
                 Return Flip(Comp)
