@@ -404,8 +404,7 @@ Public Class GraphPreferencesControl
             dg(i) = ColorPallets(i)
         Next
 
-        Dim result As DialogResult = dg.ShowDialog
-        If result = DialogResult.OK Then
+        If dg.ShowDialog = DialogResult.OK Then
             If dg.IsDirty OrElse Not ParentGraphControl.ColorPalletIndex = dg.SelectedIndex Then
                 For i As Integer = 0 To 3
                     ColorPallets(i) = dg(i)
