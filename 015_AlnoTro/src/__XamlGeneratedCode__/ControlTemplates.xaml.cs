@@ -8,7 +8,7 @@ namespace __XamlGeneratedCode__
 {
     public partial class __TypeF0CBCE1B5A3FF770
     {
-        private sealed partial class br
+        private sealed partial class AboutTemplate
         {
             private const string IconFontFamily = "FARegular";
             private const string IconColorKey = "PrimaryDark";
