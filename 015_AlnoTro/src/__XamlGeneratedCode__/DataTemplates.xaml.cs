@@ -1,6 +1,6 @@
 namespace __XamlGeneratedCode__ {
     public partial class __Type7AE0F22F89C7085F : global::Microsoft.Maui.Controls.ResourceDictionary {
-        private sealed partial class bu {
+        private sealed partial class ActivityShortTemplate {
             /// <summary>
             /// Builds one row for an ActivityShort item and returns its outer grid; every binding
             /// is typed to ActivityShort, so the row expects that type as its binding context.
@@ -142,7 +142,7 @@ namespace __XamlGeneratedCode__ {
                 namespaceResolver.Add(aa.aop.젫(), aa.aop.졀());
                 namespaceResolver.Add(aa.aop.젡적(), aa.aop.젡졔());
                 namespaceResolver.Add(aa.aop.젩쟼(), aa.aop.젩젆());
-                typeServices.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver), new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver(namespaceResolver, typeof(__Type7AE0F22F89C7085F.bu).Assembly));
+                typeServices.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver), new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver(namespaceResolver, typeof(__Type7AE0F22F89C7085F.ActivityShortTemplate).Assembly));
                 // The reported line and column only feed error messages when the resource key
                 // cannot be found.
                 serviceProvider.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXmlLineInfoProvider), new global::Microsoft.Maui.Controls.Xaml.Internals.XmlLineInfoProvider(new global::Microsoft.Maui.Controls.Xaml.XmlLineInfo(23, 113)));
