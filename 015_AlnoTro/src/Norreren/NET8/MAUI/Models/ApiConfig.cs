@@ -44,8 +44,7 @@ namespace Norreren.NET8.MAUI.Models
                     };
                     if (returnContent)
                     {
-                        var item = Newtonsoft.Json.JsonConvert.DeserializeObject<T>(result);
-                        responseObject.ResponseContent = item;
+                        responseObject.ResponseContent = Newtonsoft.Json.JsonConvert.DeserializeObject<T>(result);
                     }
                 }
                 else
@@ -118,10 +117,8 @@ namespace Norreren.NET8.MAUI.Models
                     if (returnContentWhenFalse || typeof(T) != typeof(object)) // Check if T is not the default object type
                     {
                         // Deserialize the response content into the generic type T
-                        var returnItem = Newtonsoft.Json.JsonConvert.DeserializeObject<T>(content);
-
-                        // Assign the deserialized object to the response
-                        responseObject.ResponseContent = returnItem; // Directly assign without extra check
+                        // and assign it to the response
+                        responseObject.ResponseContent = Newtonsoft.Json.JsonConvert.DeserializeObject<T>(content); // Directly assign without extra check
                     }
                 }
                 else
@@ -184,8 +181,7 @@ namespace Norreren.NET8.MAUI.Models
                 // ParsedMessage holds ResponseContent re-serialized as a JSON string for display.
                 if (responseObject.ResponseContent is not null && responseObject.ResponseContent != typeof(object))
                 {
-                    string parsedError = Newtonsoft.Json.JsonConvert.SerializeObject(responseObject.ResponseContent);
-                    responseObject.ParsedMessage = parsedError;
+                    responseObject.ParsedMessage = Newtonsoft.Json.JsonConvert.SerializeObject(responseObject.ResponseContent);
                 }
             }
             catch (Exception ex)
