@@ -109,10 +109,7 @@ namespace __XamlGeneratedCode__ {
     // The converter comes from a static resource looked up by key at this point. A missing key
     // fails while the template is being built, not when the page is first shown.
     r157.Key = aa.aop.젻();
-    global::Microsoft.Maui.Controls.Xaml.StaticResourceExtension r191 = r157;
     global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider r192 = new global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider();
-    global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider r193 = r192;
-    global::System.Type r194 = typeof(global::Microsoft.Maui.Controls.Xaml.IProvideValueTarget);
     int r195;
     // The ancestor list for the lookup starts with the binding extension itself, then the target
     // switch, then each container outwards to the root. After those it holds the enclosing parents
@@ -128,11 +125,8 @@ namespace __XamlGeneratedCode__ {
     // Each of the six innermost levels resolves names through the root grid's own scope. The outer
     // scopes r22 and r0 follow.
     global::Microsoft.Maui.Controls.Xaml.Internals.SimpleValueTargetProvider r197 = new global::Microsoft.Maui.Controls.Xaml.Internals.SimpleValueTargetProvider(r196, (object)global::System.Reflection.RuntimeReflectionExtensions.GetRuntimeProperty(typeof(global::Microsoft.Maui.Controls.Xaml.BindingExtension), aa.aop.제졪()), (global::Microsoft.Maui.Controls.Internals.INameScope[])new global::Microsoft.Maui.Controls.Internals.NameScope[] { r187, r187, r187, r187, r187, r187, r22, r0 }, false);
-    object r198 = r197;
-    r193.Add(r194, r197);
-    r192.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IReferenceProvider), r198);
-    global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider r199 = r192;
-    global::System.Type r200 = typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver);
+    r192.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IProvideValueTarget), r197);
+    r192.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IReferenceProvider), r197);
     global::Microsoft.Maui.Controls.Xaml.Internals.XmlNamespaceResolver r201 = new global::Microsoft.Maui.Controls.Xaml.Internals.XmlNamespaceResolver();
     r201.Add(aa.aop.젃(), aa.aop.젥());
     r201.Add(aa.aop.젗(), aa.aop.졡());
@@ -146,10 +140,10 @@ namespace __XamlGeneratedCode__ {
     r201.Add(aa.aop.졜졢(), aa.aop.졜젦());
     r201.Add(aa.aop.젡젾(), aa.aop.젡졞());
     r201.Add(aa.aop.젡젞(), aa.aop.젡젫());
-    r199.Add(r200, new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver((global::System.Xml.IXmlNamespaceResolver)r201, typeof(__TypeF0CBCE1B5A3FF770.졄).Assembly));
+    r192.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver), new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver((global::System.Xml.IXmlNamespaceResolver)r201, typeof(__TypeF0CBCE1B5A3FF770.졄).Assembly));
     // The line and column position is used only to locate errors reported by the resource lookup.
     r192.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXmlLineInfoProvider), (object)new global::Microsoft.Maui.Controls.Xaml.Internals.XmlLineInfoProvider ((global::System.Xml.IXmlLineInfo)new global::Microsoft.Maui.Controls.Xaml.XmlLineInfo(358, 98)));
-    object r202 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)r191).ProvideValue((global::System.IServiceProvider)r192);
+    object r202 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)r157).ProvideValue((global::System.IServiceProvider)r192);
     // The converter must be set before ProvideValue on line 271, which is where the binding is
     // created from the extension's current settings.
     r158.Converter = (global::Microsoft.Maui.Controls.IValueConverter)r202;
@@ -263,10 +257,7 @@ namespace __XamlGeneratedCode__ {
     global::Microsoft.Maui.Controls.BindingBase r212 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r181).ProvideValue((global::System.IServiceProvider)null);
     r183.SetBinding(global::Microsoft.Maui.Controls.Button.CommandProperty, r212);
     r182.Key = aa.aop.젩젅();
-    global::Microsoft.Maui.Controls.Xaml.StaticResourceExtension r213 = r182;
     global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider r214 = new global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider();
-    global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider r215 = r214;
-    global::System.Type r216 = typeof(global::Microsoft.Maui.Controls.Xaml.IProvideValueTarget);
     int r217;
     // Same ancestor layout as before, but with four leading slots: the button, then its containers
     // outwards to the root.
@@ -278,11 +269,8 @@ namespace __XamlGeneratedCode__ {
     r218[3] = r186;
     // Five levels use the root grid's scope, followed by the outer scopes r22 and r0.
     global::Microsoft.Maui.Controls.Xaml.Internals.SimpleValueTargetProvider r219 = new global::Microsoft.Maui.Controls.Xaml.Internals.SimpleValueTargetProvider(r218, (object)global::Microsoft.Maui.Controls.VisualElement.StyleProperty, (global::Microsoft.Maui.Controls.Internals.INameScope[])new global::Microsoft.Maui.Controls.Internals.NameScope[] { r187, r187, r187, r187, r187, r22, r0 }, false);
-    object r220 = r219;
-    r215.Add(r216, r219);
-    r214.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IReferenceProvider), r220);
-    global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider r221 = r214;
-    global::System.Type r222 = typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver);
+    r214.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IProvideValueTarget), r219);
+    r214.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IReferenceProvider), r219);
     global::Microsoft.Maui.Controls.Xaml.Internals.XmlNamespaceResolver r223 = new global::Microsoft.Maui.Controls.Xaml.Internals.XmlNamespaceResolver();
     r223.Add(aa.aop.젃(), aa.aop.젥());
     r223.Add(aa.aop.젗(), aa.aop.졡());
@@ -296,9 +284,9 @@ namespace __XamlGeneratedCode__ {
     r223.Add(aa.aop.졜졢(), aa.aop.졜젦());
     r223.Add(aa.aop.젡젾(), aa.aop.젡졞());
     r223.Add(aa.aop.젡젞(), aa.aop.젡젫());
-    r221.Add(r222, new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver((global::System.Xml.IXmlNamespaceResolver)r223, typeof(__TypeF0CBCE1B5A3FF770.졄).Assembly));
+    r214.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver), new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver((global::System.Xml.IXmlNamespaceResolver)r223, typeof(__TypeF0CBCE1B5A3FF770.졄).Assembly));
     r214.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXmlLineInfoProvider), (object)new global::Microsoft.Maui.Controls.Xaml.Internals.XmlLineInfoProvider ((global::System.Xml.IXmlLineInfo)new global::Microsoft.Maui.Controls.Xaml.XmlLineInfo(379, 136)));
-    object r224 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)r213).ProvideValue((global::System.IServiceProvider)r214);
+    object r224 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)r182).ProvideValue((global::System.IServiceProvider)r214);
     // The style is looked up by key. If the key is missing, building the template fails.
     r183.Style = (global::Microsoft.Maui.Controls.Style)r224;
     r184.Children.Add(r183);
