@@ -26,12 +26,7 @@ namespace __XamlGeneratedCode__
                 __mcn5.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 0);
                 __mcn5.SetValue(global::Telerik.Maui.Controls.RadBorder.BorderThicknessProperty, new global::Microsoft.Maui.Thickness(1));
                 __nsursr.Key = "lifecycle_info_color_deletehiddenonsave";
-                var __mcn8 =
-                    __nsursr
-                ;
                 var __sp = new global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider();
-                var __svpis = __sp;
-                var __ns = typeof(global::Microsoft.Maui.Controls.Xaml.IProvideValueTarget);
                 // The target chain starts with this border and then the enclosing objects, paired
                 // with their name scopes, so the static resource lookup searches outward from the
                 // card towards the application resources.
@@ -40,11 +35,8 @@ namespace __XamlGeneratedCode__
                     , global::Telerik.Maui.Controls.RadBorder.BorderColorProperty
                     , new global::Microsoft.Maui.Controls.Internals.NameScope[] {__mcn7, __mcn7, 져젻, 져젂}
                     , false);
-                var __rsvpis = __obj1;
-                __svpis.Add(__ns, __obj1);
-                __sp.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IReferenceProvider), __rsvpis);
-                var __svptr = __sp;
-                var __ns2 = typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver);
+                __sp.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IProvideValueTarget), __obj1);
+                __sp.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IReferenceProvider), __obj1);
                 var __nsmgr = new global::Microsoft.Maui.Controls.Xaml.Internals.XmlNamespaceResolver();
                 __nsmgr.Add("", "http://schemas.microsoft.com/dotnet/2021/maui");
                 __nsmgr.Add("telerikPrimitives", "clr-namespace:Telerik.Maui.Controls.Primitives;assembly=Telerik.Maui.Controls");
@@ -57,11 +49,11 @@ namespace __XamlGeneratedCode__
                 __nsmgr.Add("local", "clr-namespace:AlnoTro.MAUI7");
                 __nsmgr.Add("toolkit", "http://schemas.microsoft.com/dotnet/2022/maui/toolkit");
                 __nsmgr.Add("telerikGraphicsAndLayout", "clr-namespace:Telerik.Maui;assembly=Telerik.Maui.Controls");
-                __svptr.Add(__ns2, new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver(__nsmgr
+                __sp.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver), new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver(__nsmgr
                         , typeof(global::__XamlGeneratedCode__.__TypeF0CBCE1B5A3FF770.졛).Assembly));
-                __svpis.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXmlLineInfoProvider)
+                __sp.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXmlLineInfoProvider)
                     , (new global::Microsoft.Maui.Controls.Xaml.Internals.XmlLineInfoProvider((global::System.Xml.IXmlLineInfo)new global::Microsoft.Maui.Controls.Xaml.XmlLineInfo(946, 61))));
-                var __valueProvider = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)__mcn8).ProvideValue(__svpis);
+                var __valueProvider = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)__nsursr).ProvideValue(__sp);
                 // The cast throws if the resource under this key is not a Color, and the lookup
                 // itself fails if no resource with that key is reachable from this border or its
                 // parents.

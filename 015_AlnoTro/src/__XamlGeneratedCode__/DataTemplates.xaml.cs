@@ -95,9 +95,7 @@ namespace __XamlGeneratedCode__ {
 );
                 iconSource.SetBinding(global::Microsoft.Maui.Controls.FontImageSource.GlyphProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)iconGlyphBinding).ProvideValue(null));
                 iconColorResource.Key = aa.aop.졑();
-                global::Microsoft.Maui.Controls.Xaml.StaticResourceExtension colorExtension = iconColorResource;
                 global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider serviceProvider = new global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider();
-                global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider targetServices = serviceProvider;
                 // The icon colour is resolved once through a StaticResource lookup, so it needs a
                 // full service provider; the parent array lists the new objects innermost first
                 // (source, image, inner grid, outer grid) and then the enclosing template's
@@ -122,12 +120,10 @@ namespace __XamlGeneratedCode__ {
                         rootScope
                     }
 , false);
-                object referenceProvider = valueTargetProvider;
                 // The same provider serves both as the value target and as the reference provider,
                 // so a lookup sees the same parent chain whichever service it asks for.
-                targetServices.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IProvideValueTarget), valueTargetProvider);
-                serviceProvider.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IReferenceProvider), referenceProvider);
-                global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider typeServices = serviceProvider;
+                serviceProvider.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IProvideValueTarget), valueTargetProvider);
+                serviceProvider.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IReferenceProvider), valueTargetProvider);
                 global::Microsoft.Maui.Controls.Xaml.Internals.XmlNamespaceResolver namespaceResolver = new global::Microsoft.Maui.Controls.Xaml.Internals.XmlNamespaceResolver();
                 // These prefix-to-namespace pairs let the type resolver map the prefixes used in
                 // the markup; dropping one breaks any resource lookup that names a type under that
@@ -142,7 +138,7 @@ namespace __XamlGeneratedCode__ {
                 namespaceResolver.Add(aa.aop.젫(), aa.aop.졀());
                 namespaceResolver.Add(aa.aop.젡적(), aa.aop.젡졔());
                 namespaceResolver.Add(aa.aop.젩쟼(), aa.aop.젩젆());
-                typeServices.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver), new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver(namespaceResolver, typeof(__Type7AE0F22F89C7085F.ActivityShortTemplate).Assembly));
+                serviceProvider.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver), new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver(namespaceResolver, typeof(__Type7AE0F22F89C7085F.ActivityShortTemplate).Assembly));
                 // The reported line and column only feed error messages when the resource key
                 // cannot be found.
                 serviceProvider.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXmlLineInfoProvider), new global::Microsoft.Maui.Controls.Xaml.Internals.XmlLineInfoProvider(new global::Microsoft.Maui.Controls.Xaml.XmlLineInfo(23, 113)));
@@ -150,7 +146,7 @@ namespace __XamlGeneratedCode__ {
                 // resource changes later; unlike the side bar and title, it does not follow the
                 // entry's colour binding. The cast below throws if the key names something other
                 // than a Color.
-                object iconColor = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)colorExtension).ProvideValue(serviceProvider);
+                object iconColor = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)iconColorResource).ProvideValue(serviceProvider);
                 iconSource.Color = (global::Microsoft.Maui.Graphics.Color)iconColor;
                 // The glyph is drawn at 40 in a 30-wide column, so it is scaled or clipped to the
                 // column width.
