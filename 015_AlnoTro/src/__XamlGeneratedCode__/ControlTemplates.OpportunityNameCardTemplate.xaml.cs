@@ -94,12 +94,12 @@ namespace __XamlGeneratedCode__
             /// Returns (null, false) when the view model or its Item is null, which tells the
             /// binding the path did not resolve instead of handing the label a real value.
             /// </summary>
-            private static global::System.ValueTuple<string, bool> GetItemName(global::AlnoTro.MAUI7.Views.OpportunityDetailsViewModel _)
+            private static global::System.ValueTuple<string, bool> GetItemName(global::AlnoTro.MAUI7.Views.OpportunityDetailsViewModel viewModel)
             {
-                if (_ is not null)
+                if (viewModel is not null)
                 {
-                    if (_.Item is not null)
-                        return new System.ValueTuple<string, bool>(_.Item.name, true);
+                    if (viewModel.Item is not null)
+                        return new System.ValueTuple<string, bool>(viewModel.Item.name, true);
                 }
 
                 return default;
@@ -108,13 +108,13 @@ namespace __XamlGeneratedCode__
             /// Writes back from the label are dropped without error while there is no view model or
             /// Item, so an edit made before Item is set is lost.
             /// </summary>
-            private static void SetItemName(global::AlnoTro.MAUI7.Views.OpportunityDetailsViewModel _, string value)
+            private static void SetItemName(global::AlnoTro.MAUI7.Views.OpportunityDetailsViewModel viewModel, string value)
             {
-                if (_ is not null)
+                if (viewModel is not null)
                 {
-                    if (_.Item is not null)
+                    if (viewModel.Item is not null)
                     {
-                        _.Item.name = value;
+                        viewModel.Item.name = value;
                         return;
                     }
                 }
