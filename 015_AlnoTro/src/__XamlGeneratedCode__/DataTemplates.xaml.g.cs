@@ -2,13 +2,13 @@ namespace __XamlGeneratedCode__ {
     public partial class __Type7AE0F22F89C7085F : global::Microsoft.Maui.Controls.ResourceDictionary {
         private sealed partial class TemplateContentFactory {
             internal global::System.Object CreateContent() {
-                global::Microsoft.Maui.Controls.Internals.NameScope __nameScope_0 = new global::Microsoft.Maui.Controls.Internals.NameScope();
-                global::Microsoft.Maui.Controls.ContentView __sh_obj_0 = new global::Microsoft.Maui.Controls.ContentView();
-                global::Microsoft.Maui.Controls.Internals.NameScope.SetNameScope(__sh_obj_0, __nameScope_0);
+                global::Microsoft.Maui.Controls.Internals.NameScope nameScope = new global::Microsoft.Maui.Controls.Internals.NameScope();
+                global::Microsoft.Maui.Controls.ContentView contentView = new global::Microsoft.Maui.Controls.ContentView();
+                global::Microsoft.Maui.Controls.Internals.NameScope.SetNameScope(contentView, nameScope);
                 {
-                    __sh_obj_0.SetValue(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, new global::Microsoft.Maui.Controls.VisualElement.VisibilityConverter().ConvertFromInvariantString("false"));
+                    contentView.SetValue(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, new global::Microsoft.Maui.Controls.VisualElement.VisibilityConverter().ConvertFromInvariantString("false"));
                 }
-                return __sh_obj_0;
+                return contentView;
             }
         }
     }
