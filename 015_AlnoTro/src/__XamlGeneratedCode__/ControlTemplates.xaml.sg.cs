@@ -30,13 +30,9 @@ namespace __XamlGeneratedCode__ {
     global::Microsoft.Maui.Controls.Label r164 = new global::Microsoft.Maui.Controls.Label();
     global::Microsoft.Maui.Controls.Xaml.BindingExtension r165 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
     global::Microsoft.Maui.Controls.Xaml.BindingExtension r166 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
-    // Keeps the string type next to the picker items. The three strings below become the picker's
-    // only choices, so selected indexes 0 to 2 are valid.
-    global::System.Type r167 = typeof(string);
-    string r168 = aa.aop.졜졞();
-    string r169 = aa.aop.졜젞();
-    string r170 = aa.aop.졜젫();
-    string[] r171 = new string[] { r168, r169, r170 };
+    // The three strings below become the picker's only choices, so selected indexes 0 to 2 are
+    // valid.
+    string[] r171 = new string[] { aa.aop.졜졞(), aa.aop.졜젞(), aa.aop.졜젫() };
     global::Microsoft.Maui.Controls.Picker r172 = new global::Microsoft.Maui.Controls.Picker();
     global::Microsoft.Maui.Controls.Xaml.BindingExtension r173 = new global::Microsoft.Maui.Controls.Xaml.BindingExtension();
     global::Microsoft.Maui.Controls.Switch r174 = new global::Microsoft.Maui.Controls.Switch();
@@ -67,8 +63,7 @@ namespace __XamlGeneratedCode__ {
     // model. Any other context type leaves the bindings unresolved.
     r152.Path = aa.aop.젡젠();
     // The template binding needs no service provider here, so null is passed.
-    global::Microsoft.Maui.Controls.BindingBase r188 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r152).ProvideValue((global::System.IServiceProvider)null);
-    r186.SetBinding(global::Microsoft.Maui.Controls.BindableObject.BindingContextProperty, r188);
+    r186.SetBinding(global::Microsoft.Maui.Controls.BindableObject.BindingContextProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r152).ProvideValue((global::System.IServiceProvider)null));
     // The card is fixed at 600 units wide. With the fixed columns of 40 + 40 + 100, that leaves
     // 420 for the star label column.
     r185.SetValue(global::Microsoft.Maui.Controls.VisualElement.WidthRequestProperty, 600d);
@@ -89,8 +84,7 @@ namespace __XamlGeneratedCode__ {
     // The getter returns the value together with a success flag. When the flag is false, the
     // binding falls back instead of using the value.
     r153.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(__TypeF0CBCE1B5A3FF770.졄.졣), new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (__TypeF0CBCE1B5A3FF770.졄.졣), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (젏), aa.aop.졜젳()) });
-    global::Microsoft.Maui.Controls.BindingBase r189 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r153).ProvideValue((global::System.IServiceProvider)null);
-    r154.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, r189);
+    r154.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r153).ProvideValue((global::System.IServiceProvider)null));
     r154.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
     r184.Children.Add(r154);
     r155.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 1);
@@ -104,8 +98,7 @@ namespace __XamlGeneratedCode__ {
     // the first one is on.
     r156.Path = aa.aop.졜젳();
     r156.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(젿), new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (젏), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (젂), aa.aop.졜젳()) });
-    global::Microsoft.Maui.Controls.BindingBase r190 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r156).ProvideValue((global::System.IServiceProvider)null);
-    r159.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, r190);
+    r159.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r156).ProvideValue((global::System.IServiceProvider)null));
     // The converter comes from a static resource looked up by key at this point. A missing key
     // fails while the template is being built, not when the page is first shown.
     r157.Key = aa.aop.젻();
@@ -143,17 +136,15 @@ namespace __XamlGeneratedCode__ {
     r192.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver), new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver((global::System.Xml.IXmlNamespaceResolver)r201, typeof(__TypeF0CBCE1B5A3FF770.졄).Assembly));
     // The line and column position is used only to locate errors reported by the resource lookup.
     r192.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXmlLineInfoProvider), (object)new global::Microsoft.Maui.Controls.Xaml.Internals.XmlLineInfoProvider ((global::System.Xml.IXmlLineInfo)new global::Microsoft.Maui.Controls.Xaml.XmlLineInfo(358, 98)));
-    object r202 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)r157).ProvideValue((global::System.IServiceProvider)r192);
     // The converter must be set before ProvideValue on line 271, which is where the binding is
     // created from the extension's current settings.
-    r158.Converter = (global::Microsoft.Maui.Controls.IValueConverter)r202;
+    r158.Converter = (global::Microsoft.Maui.Controls.IValueConverter)((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)r157).ProvideValue((global::System.IServiceProvider)r192);
     // This two-way binding goes through the converter in both directions. The converter must
     // therefore convert back as well as forward.
     r158.Mode = global::Microsoft.Maui.Controls.BindingMode.TwoWay;
     r158.Path = aa.aop.졜젹();
     r158.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(쟿), new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (젿), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (졪), aa.aop.졜젹()) });
-    global::Microsoft.Maui.Controls.BindingBase r203 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r158).ProvideValue((global::System.IServiceProvider)null);
-    r159.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, r203);
+    r159.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r158).ProvideValue((global::System.IServiceProvider)null));
     r159.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
     r184.Children.Add(r159);
     r161.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 3);
@@ -163,8 +154,7 @@ namespace __XamlGeneratedCode__ {
     r161.SetValue(global::Microsoft.Maui.Controls.Label.TextProperty, aa.aop.젡졣());
     r160.Path = aa.aop.졜젳();
     r160.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(졉), new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (젂), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (ape), aa.aop.졜젳()) });
-    global::Microsoft.Maui.Controls.BindingBase r204 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r160).ProvideValue((global::System.IServiceProvider)null);
-    r161.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, r204);
+    r161.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r160).ProvideValue((global::System.IServiceProvider)null));
     r161.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
     r184.Children.Add(r161);
     r163.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 0);
@@ -173,8 +163,7 @@ namespace __XamlGeneratedCode__ {
     r162.Mode = global::Microsoft.Maui.Controls.BindingMode.TwoWay;
     r162.Path = aa.aop.젡젏();
     r162.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(젍), new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (쟿), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (졎), aa.aop.젡젏()) });
-    global::Microsoft.Maui.Controls.BindingBase r205 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r162).ProvideValue((global::System.IServiceProvider)null);
-    r163.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, r205);
+    r163.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r162).ProvideValue((global::System.IServiceProvider)null));
     r163.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
     r184.Children.Add(r163);
     r164.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 1);
@@ -188,17 +177,15 @@ namespace __XamlGeneratedCode__ {
     r172.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnSpanProperty, 2);
     r165.Path = aa.aop.젡젏();
     r165.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(쟼), new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (졪), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (젆), aa.aop.젡젏()) });
-    global::Microsoft.Maui.Controls.BindingBase r206 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r165).ProvideValue((global::System.IServiceProvider)null);
-    r172.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, r206);
+    r172.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r165).ProvideValue((global::System.IServiceProvider)null));
     r172.SetValue(global::Microsoft.Maui.Controls.View.HorizontalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Fill);
     // The selected index is bound two-way as an int. It is expected to stay within the three
     // items; -1 means no selection.
     r166.Mode = global::Microsoft.Maui.Controls.BindingMode.TwoWay;
     r166.Path = aa.aop.젡젂();
     r166.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,int> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<int,bool>>(쟶), new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, int> (__TypeF0CBCE1B5A3FF770.졄.졣), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (졇), aa.aop.젡젂()) });
-    global::Microsoft.Maui.Controls.BindingBase r207 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r166).ProvideValue((global::System.IServiceProvider)null);
     // The selected index is bound before the items are set.
-    r172.SetBinding(global::Microsoft.Maui.Controls.Picker.SelectedIndexProperty, r207);
+    r172.SetBinding(global::Microsoft.Maui.Controls.Picker.SelectedIndexProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r166).ProvideValue((global::System.IServiceProvider)null));
     // The same three-string array is always used. Changing it changes which index means which
     // choice for the bound int.
     r172.SetValue(global::Microsoft.Maui.Controls.Picker.ItemsSourceProperty, r171);
@@ -208,8 +195,7 @@ namespace __XamlGeneratedCode__ {
     r173.Mode = global::Microsoft.Maui.Controls.BindingMode.TwoWay;
     r173.Path = aa.aop.젡쟿();
     r173.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(졂), new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (졉), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (졤), aa.aop.젡쟿()) });
-    global::Microsoft.Maui.Controls.BindingBase r208 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r173).ProvideValue((global::System.IServiceProvider)null);
-    r174.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, r208);
+    r174.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r173).ProvideValue((global::System.IServiceProvider)null));
     r174.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
     r184.Children.Add(r174);
     r175.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 1);
@@ -224,15 +210,13 @@ namespace __XamlGeneratedCode__ {
     r176.Mode = global::Microsoft.Maui.Controls.BindingMode.TwoWay;
     r176.Path = aa.aop.졫졓();
     r176.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(쟻), new global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, bool> (ape), new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (젘), aa.aop.졫졓()) });
-    global::Microsoft.Maui.Controls.BindingBase r209 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r176).ProvideValue((global::System.IServiceProvider)null);
-    r178.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, r209);
+    r178.SetBinding(global::Microsoft.Maui.Controls.Switch.IsToggledProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r176).ProvideValue((global::System.IServiceProvider)null));
     r178.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
     r177.Path = aa.aop.졠졙();
     // A null setter makes this visibility binding read-only. Only the view model decides whether
     // this row applies.
     r177.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(졧), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool>)null, new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (졍), aa.aop.졠졙()) });
-    global::Microsoft.Maui.Controls.BindingBase r210 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r177).ProvideValue((global::System.IServiceProvider)null);
-    r178.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, r210);
+    r178.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r177).ProvideValue((global::System.IServiceProvider)null));
     r184.Children.Add(r178);
     r180.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 1);
     r180.SetValue(global::Microsoft.Maui.Controls.Grid.RowProperty, 3);
@@ -242,8 +226,7 @@ namespace __XamlGeneratedCode__ {
     // The label uses the same read-only path as the switch, so both controls in row 3 hide
     // together. Row 3 keeps its 70 units even while hidden.
     r179.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<bool,bool>>(졑), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,bool>)null, new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (젼), aa.aop.졠졙()) });
-    global::Microsoft.Maui.Controls.BindingBase r211 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r179).ProvideValue((global::System.IServiceProvider)null);
-    r180.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, r211);
+    r180.SetBinding(global::Microsoft.Maui.Controls.VisualElement.IsVisibleProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r179).ProvideValue((global::System.IServiceProvider)null));
     r184.Children.Add(r180);
     r183.SetValue(global::Microsoft.Maui.Controls.Button.TextProperty, aa.aop.졜졔());
     r183.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnProperty, 0);
@@ -254,8 +237,7 @@ namespace __XamlGeneratedCode__ {
     // The command is read only; no setter is passed. The button's enabled state follows the
     // command's CanExecute.
     r181.TypedBinding = (global::Microsoft.Maui.Controls.Internals.TypedBindingBase)new global::Microsoft.Maui.Controls.Internals.TypedBinding<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.Windows.Input.ICommand> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel, global::System.ValueTuple<global::System.Windows.Input.ICommand,bool>>(젽), (global::System.Action<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,global::System.Windows.Input.ICommand>)null, new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string>[] { new global::System.Tuple<global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object>,string> (new global::System.Func<global::AlnoTro.MAUI7.Views.SetupWizardPreferencesPageViewModel,object> (점), aa.aop.젡졉()) });
-    global::Microsoft.Maui.Controls.BindingBase r212 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r181).ProvideValue((global::System.IServiceProvider)null);
-    r183.SetBinding(global::Microsoft.Maui.Controls.Button.CommandProperty, r212);
+    r183.SetBinding(global::Microsoft.Maui.Controls.Button.CommandProperty, ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension<global::Microsoft.Maui.Controls.BindingBase>)r181).ProvideValue((global::System.IServiceProvider)null));
     r182.Key = aa.aop.젩젅();
     global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider r214 = new global::Microsoft.Maui.Controls.Xaml.Internals.XamlServiceProvider();
     int r217;
@@ -286,9 +268,8 @@ namespace __XamlGeneratedCode__ {
     r223.Add(aa.aop.젡젞(), aa.aop.젡젫());
     r214.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver), new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver((global::System.Xml.IXmlNamespaceResolver)r223, typeof(__TypeF0CBCE1B5A3FF770.졄).Assembly));
     r214.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXmlLineInfoProvider), (object)new global::Microsoft.Maui.Controls.Xaml.Internals.XmlLineInfoProvider ((global::System.Xml.IXmlLineInfo)new global::Microsoft.Maui.Controls.Xaml.XmlLineInfo(379, 136)));
-    object r224 = ((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)r182).ProvideValue((global::System.IServiceProvider)r214);
     // The style is looked up by key. If the key is missing, building the template fails.
-    r183.Style = (global::Microsoft.Maui.Controls.Style)r224;
+    r183.Style = (global::Microsoft.Maui.Controls.Style)((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)r182).ProvideValue((global::System.IServiceProvider)r214);
     r184.Children.Add(r183);
     // The grid is placed in the card only after all its children are added. The card then goes
     // into the root grid, which is returned to the caller.
