@@ -53,7 +53,7 @@ namespace __XamlGeneratedCode__ {
     global::Microsoft.Maui.Controls.Internals.NameScope nameScope = new global::Microsoft.Maui.Controls.Internals.NameScope();
     global::Microsoft.Maui.Controls.Internals.NameScope.SetNameScope(root, nameScope);
     // A single star cell makes the root grid hold just the card and fill the width it is given.
-    // The card itself is centred on line 208.
+    // The card itself is centred below.
     root.SetValue(global::Microsoft.Maui.Controls.Grid.ColumnDefinitionsProperty, new global::Microsoft.Maui.Controls.ColumnDefinitionCollection (new global::Microsoft.Maui.Controls.ColumnDefinition (global::Microsoft.Maui.GridLength.Star)));
     root.SetValue(global::Microsoft.Maui.Controls.Grid.RowDefinitionsProperty, new global::Microsoft.Maui.Controls.RowDefinitionCollection (new global::Microsoft.Maui.Controls.RowDefinition (global::Microsoft.Maui.GridLength.Star)));
     root.SetValue(global::Microsoft.Maui.Controls.View.VerticalOptionsProperty, global::Microsoft.Maui.Controls.LayoutOptions.Center);
@@ -136,8 +136,8 @@ namespace __XamlGeneratedCode__ {
     converterServiceProvider.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXamlTypeResolver), new global::Microsoft.Maui.Controls.Xaml.Internals.XamlTypeResolver((global::System.Xml.IXmlNamespaceResolver)converterNamespaces, typeof(__TypeF0CBCE1B5A3FF770.졄).Assembly));
     // The line and column position is used only to locate errors reported by the resource lookup.
     converterServiceProvider.Add(typeof(global::Microsoft.Maui.Controls.Xaml.IXmlLineInfoProvider), (object)new global::Microsoft.Maui.Controls.Xaml.Internals.XmlLineInfoProvider ((global::System.Xml.IXmlLineInfo)new global::Microsoft.Maui.Controls.Xaml.XmlLineInfo(358, 98)));
-    // The converter must be set before ProvideValue on line 271, which is where the binding is
-    // created from the extension's current settings.
+    // The converter must be set before the binding's ProvideValue below, which is where the
+    // binding is created from the extension's current settings.
     row0SecondSwitchToggledBinding.Converter = (global::Microsoft.Maui.Controls.IValueConverter)((global::Microsoft.Maui.Controls.Xaml.IMarkupExtension)converterResource).ProvideValue((global::System.IServiceProvider)converterServiceProvider);
     // This two-way binding goes through the converter in both directions. The converter must
     // therefore convert back as well as forward.
