@@ -55,18 +55,18 @@ private sealed partial class 젽
 			VerticalOptions = global::Microsoft.Maui.Controls.LayoutOptions.Center
 		};
 		global::Microsoft.Maui.Controls.Grid.SetColumn(verticalStackLayout, 1);
-		var label_2 = new global::Microsoft.Maui.Controls.Label()
+		var titleLabel = new global::Microsoft.Maui.Controls.Label()
 		{
 			FontSize = 12D
 		};
-		var label_3 = new global::Microsoft.Maui.Controls.Label()
+		var detailLabel = new global::Microsoft.Maui.Controls.Label()
 		{
 			FontSize = 9D
 		};
-		label_2.SetBinding(global::Microsoft.Maui.Controls.Label.TextProperty, new global::Microsoft.Maui.Controls.Binding(aa.aop.젌젍()));
-		label_3.SetBinding(global::Microsoft.Maui.Controls.Label.TextProperty, new global::Microsoft.Maui.Controls.Binding(aa.aop.젌젭()));
-		verticalStackLayout.Children.Add(label_2);
-		verticalStackLayout.Children.Add(label_3);
+		titleLabel.SetBinding(global::Microsoft.Maui.Controls.Label.TextProperty, new global::Microsoft.Maui.Controls.Binding(aa.aop.젌젍()));
+		detailLabel.SetBinding(global::Microsoft.Maui.Controls.Label.TextProperty, new global::Microsoft.Maui.Controls.Binding(aa.aop.젌젭()));
+		verticalStackLayout.Children.Add(titleLabel);
+		verticalStackLayout.Children.Add(detailLabel);
 		grid.Children.Add(verticalStackLayout);
 		border.Content = grid;
 		return border;
