@@ -114,11 +114,11 @@ namespace __XamlGeneratedCode__
                 holder.Children.Add(databaseLabel);
 
                 // Download updates
-                var batDownloadUpdate = new Button { Text = "Download Updates", HorizontalOptions = LayoutOptions.Start };
-                batDownloadUpdate.SetBinding(Button.CommandProperty, "BtnDownloadUpdateCommand");
-                batDownloadUpdate.Style = (Style)FindResource(ButtonStyleKey);
-                batDownloadUpdate.ImageSource = CreateIcon("fa-download");
-                holder.Children.Add(batDownloadUpdate);
+                var btnDownloadUpdate = new Button { Text = "Download Updates", HorizontalOptions = LayoutOptions.Start };
+                btnDownloadUpdate.SetBinding(Button.CommandProperty, "BtnDownloadUpdateCommand");
+                btnDownloadUpdate.Style = (Style)FindResource(ButtonStyleKey);
+                btnDownloadUpdate.ImageSource = CreateIcon("fa-download");
+                holder.Children.Add(btnDownloadUpdate);
 
                 // Only the automatic-update switch row follows IsDownloadUpdateVisible; the
                 // Download Updates button above stays visible whatever that flag is.
