@@ -1,4 +1,7 @@
+using System;
+using System.Collections.Generic;
 using System.Linq;
+using System.Reflection;
 using TeldaFen.Core.Lookups;
 using Xunit;
 
@@ -28,6 +31,22 @@ namespace TeldaFenGrid.Tests
             var city = new CustomizeColumnsObject(CRecordType.Contact, "City");
             Assert.Equal(city, new CustomizeColumnsObject(CRecordType.Contact, "city"));
             Assert.NotEqual(city, new CustomizeColumnsObject(CRecordType.Company, "City"));
+        }
+
+        [Fact]
+        public void AFilterOnAFieldTheTableLacksFailsTheLookupRatherThanBeingDropped()
+        {
+            using (var designer = new Designer("Orders"))
+            {
+                // The engine as Initialize leaves it, without the spillover tables it reads from SQL Server.
+                var engine = new LookupEngine { _actFwk = designer.App.ActFramework };
+                typeof(LookupEngine).GetField("_cTM", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(engine, designer.Metadata.CTM);
+                var filter = new QueryLineItem { FieldName = "Gone", OperatorObject = new QueryOperator(QueryOperatorEnum.ContainsData) };
+
+                // The lookup fails where the filter is built; no query without the filter is sent.
+                var error = Record.Exception(() => engine.LookupRecordsWithFilter("Orders", new List<QueryLineItem> { filter }, new List<CustomizeColumnsObject>()));
+                Assert.Contains("CreateSqlQueryFromQueryProperties", Assert.IsAssignableFrom<Exception>(error).StackTrace);
+            }
         }
     }
 }

@@ -996,6 +996,7 @@ namespace TeldaFen.Core.Lookups
             }
             catch (Exception)
             {
+                throw;
             }
             return sqlQuery;
         }
