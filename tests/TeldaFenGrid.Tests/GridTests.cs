@@ -144,6 +144,32 @@ namespace TeldaFenGrid.Tests
         }
 
         [Fact]
+        public void ATabGridReloadedWhileNoDocumentIsOpenStillShowsTheRowsItIsGivenLater()
+        {
+            using (var designer = OrdersDesigner())
+            // Act!'s window before it shows any view: no document is open, so there is no current record.
+            using (var window = new Act.UI.ActApplication { ActFramework = designer.App.ActFramework })
+            using (var form = new Form())
+            {
+                designer.Metadata._isLicenseUnlocked = true;
+                // The lookup engine as the first reload leaves it (its database connection needs OLE DB, which Mono lacks).
+                var engine = typeof(TeldaFen.Helpers.ActHelper).GetProperty("LookupEngine");
+                engine.SetValue(TeldaFen.Helpers.ActHelper.Instance, new LookupEngine());
+                try
+                {
+                    var grid = ShownGrid(designer, form, GridLinkType.Tab);
+                    grid.ReloadGridView();
+
+                    Assert.Equal(1, ShowRecords(grid, Guid.NewGuid()).RowCount);
+                }
+                finally
+                {
+                    engine.SetValue(TeldaFen.Helpers.ActHelper.Instance, null);
+                }
+            }
+        }
+
+        [Fact]
         public void FooterSumsAndGroupingFollowTheViewButtons()
         {
             using (var designer = OrdersDesigner())

@@ -212,9 +212,13 @@ namespace TeldaFen.Grid.Controls
                 if (GridType == GridLinkType.Tab || GridType == default(GridLinkType))
                 {
                     // With no open document outside the list view there is no current record to
-                    // filter by.
+                    // filter by: the grid keeps its rows and leaves update mode.
                     if (_act != null && _act.ActiveDocument == null && _act.CurrentScreen.ToString() != "ListView")
+                    {
+                        gridControl.EndUpdate();
+                        _columnsChosen = false;
                         return;
+                    }
                 }
                 _columnPreferences = GetColumnPreferences(TableName);
                 LoadGridColumns(_columnPreferences, gridView, TableName);
