@@ -242,6 +242,24 @@ namespace TeldaFenGrid.Tests
             }
         }
 
+        [Fact]
+        public void TheStateLineCountsTheSelectedRows()
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            {
+                var grid = ShownGrid(designer, form, GridLinkType.List);
+                var view = ShowRecords(grid, Guid.NewGuid(), Guid.NewGuid(), Guid.NewGuid());
+                // No row is current, so only the selection handler writes the state line.
+                LayoutGridTests.Descendants(grid).OfType<DataGridView>().Single().CurrentCell = null;
+                view.SelectRows(0, 2);
+
+                var state = LayoutGridTests.Descendants(grid).OfType<ToolStrip>().SelectMany(s => s.Items.OfType<ToolStripLabel>())
+                    .Single(l => l.Text.EndsWith(" selected"));
+                Assert.Equal("2 selected", state.Text);
+            }
+        }
+
         /// <summary>Behind the designer's licence check, a table made in the designer:
         /// its contact tab and default screen.</summary>
         private static void DesignedOrders(Designer designer)

@@ -392,7 +392,7 @@ namespace TeldaFen.Grid.Controls
 
         private void GridView_SelectionChanged(object sender, EventArgs e)
         {
-            stateLineStaticItem.Caption = string.Concat(gridView.RowCount.ToString(), Constants._selected);
+            stateLineStaticItem.Caption = string.Concat(gridView.SelectedRowsCount.ToString(), Constants._selected);
         }
 
         private void AddContactRelationship_ItemClick(object sender, DevExpress.XtraBars.ItemClickEventArgs e)
