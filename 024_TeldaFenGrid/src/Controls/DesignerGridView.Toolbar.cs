@@ -74,7 +74,8 @@ public partial class DesignerGridView : UserControl
         {
             return;
         }
-        dataRow = (DataRow)this.gridView.GetFocusedRow();
+        // The focused row of a grid bound to a table is a DataRowView; the cell's row handle gives its DataRow.
+        dataRow = this.gridView.GetDataRow(gridHitInfo.RowHandle);
         // Column 0 of each data row is taken as the record's Guid. The lookup returns at most the
         // records matching that single ID.
         customEntityList = ((CustomEntityManager<CustomSubEntity>)this._table.Manager).GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { (Guid)dataRow[0] });
