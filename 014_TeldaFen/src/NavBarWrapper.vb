@@ -163,17 +163,17 @@ Public Class NavBarWrapper
     Private Sub done(i As IAsyncResult)
         ' EndInvoke completes the call started by BeginInvoke.
         pauseCall.EndInvoke(i)
-        Dim exploreBar As Control = MetadataManager.ActUI.Controls.Find("ultraExplorerBar1", True)(0)
-        Dim exploreBarGroups = exploreBar.GetType.GetProperty("SelectedGroup").GetValue(exploreBar, Nothing)
-        Dim tmpKey As String = CStr(exploreBarGroups.GetType.GetProperty("Key").GetValue(exploreBarGroups, Nothing))
+        ' The selection is read and the event raised on the host UI thread, which owns the bar.
+        ' For TableName "Orders" the CommandId is "Nav/Orders".
+        MetadataManager.ActUI.BeginInvoke(Sub()
+                                              Dim exploreBar As Control = MetadataManager.ActUI.Controls.Find("ultraExplorerBar1", True)(0)
+                                              Dim exploreBarGroups = exploreBar.GetType.GetProperty("SelectedGroup").GetValue(exploreBar, Nothing)
+                                              Dim tmpKey As String = CStr(exploreBarGroups.GetType.GetProperty("Key").GetValue(exploreBarGroups, Nothing))
 
-        If tmpKey = Me.TableName Then
-            ' The event is marshalled to the host UI thread. For TableName "Orders" the
-            ' CommandId is "Nav/Orders".
-            MetadataManager.ActUI.BeginInvoke(Sub()
+                                              If tmpKey = Me.TableName Then
                                                   RaiseEvent Clicked("Nav/" & Me.TableName)
-                                              End Sub)
-        End If
+                                              End If
+                                          End Sub)
     End Sub
 
 #End Region

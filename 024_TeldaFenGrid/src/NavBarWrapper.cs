@@ -213,19 +213,22 @@ namespace TeldaFen.Grid
         {
             getObject.EndInvoke(result);
 
-            Control ctrl = (Control)((Control[])MetadataManager.ActUI.Controls.Find("mainPanel", true))[0];
-            object tag = ctrl.GetType().GetProperty("this[]").GetValue(ctrl, null);
-
-            string strTag = tag.GetType().GetProperty("this[]").GetValue(tag, null).ToString() ?? "";
-
-            // The selection is checked again after the wait, so listeners are notified only if
-            // this group is still selected.
-            if (strTag == (TableName ?? ""))
+            // The callback runs off the interface thread, so the selection is read and the event
+            // raised back on it with BeginInvoke.
+            MetadataManager.ActUI.BeginInvoke(new Action(delegate
             {
-                // The callback runs off the interface thread, so the event is marshalled back with
-                // BeginInvoke.
-                MetadataManager.ActUI.BeginInvoke(new Action(RaiseClicked));
-            }
+                Control ctrl = (Control)((Control[])MetadataManager.ActUI.Controls.Find("mainPanel", true))[0];
+                object tag = ctrl.GetType().GetProperty("this[]").GetValue(ctrl, null);
+
+                string strTag = tag.GetType().GetProperty("this[]").GetValue(tag, null).ToString() ?? "";
+
+                // The selection is checked again after the wait, so listeners are notified only if
+                // this group is still selected.
+                if (strTag == (TableName ?? ""))
+                {
+                    RaiseClicked();
+                }
+            }));
         }
 
         private void RaiseClicked()
