@@ -191,9 +191,9 @@ namespace TeldaFen.Grid
         void navBarItem_Click(object sender, EventArgs e)
         {
             Control ctrl = (Control)((Control[])MetadataManager.ActUI.Controls.Find("mainPanel", true))[0];
-            object tag = ctrl.GetType().GetProperty("this[]").GetValue(ctrl, null);
+            object tag = ctrl.GetType().GetProperty("SelectedGroup").GetValue(ctrl, null);
 
-            string strTag = tag.GetType().GetProperty("this[]").GetValue(tag, null).ToString() ?? "";
+            string strTag = tag.GetType().GetProperty("Key").GetValue(tag, null).ToString() ?? "";
 
             // The wait starts only when the selection is not already this group.
             if (strTag != (TableName ?? ""))
@@ -218,9 +218,9 @@ namespace TeldaFen.Grid
             MetadataManager.ActUI.BeginInvoke(new Action(delegate
             {
                 Control ctrl = (Control)((Control[])MetadataManager.ActUI.Controls.Find("mainPanel", true))[0];
-                object tag = ctrl.GetType().GetProperty("this[]").GetValue(ctrl, null);
+                object tag = ctrl.GetType().GetProperty("SelectedGroup").GetValue(ctrl, null);
 
-                string strTag = tag.GetType().GetProperty("this[]").GetValue(tag, null).ToString() ?? "";
+                string strTag = tag.GetType().GetProperty("Key").GetValue(tag, null).ToString() ?? "";
 
                 // The selection is checked again after the wait, so listeners are notified only if
                 // this group is still selected.
