@@ -199,9 +199,10 @@ namespace TeldaFen.Grid
         /// <summary>
         /// Constructor for the form.
         /// </summary>
-        public RelationshipCreationWizard()
+        public RelationshipCreationWizard(MetaDataManager metadataManager)
         {
             InitializeComponent();
+            _MetadataManager = metadataManager;
         }
 
         /// <summary>
