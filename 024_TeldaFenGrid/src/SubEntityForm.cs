@@ -182,12 +182,12 @@ namespace TeldaFen.Grid {
 		/// <param name="e"></param>
 		private void ScreenForm_Load(object c, EventArgs e) {
 
-			// hook up screen events
-			this.Screen.ControlAdded += new TeldaFen.Grid.Layout.Screen.ControlAddedEventHandler(this.Screen_ControlAdded);
-			this.Screen.ControlRemoved += new TeldaFen.Grid.Layout.Screen.ControlRemovedEventHandler(this.Screen_ControlRemoved);
-
 			// hook up controls already on the screen
 			if (this.Screen != null) {
+
+				// hook up screen events
+				this.Screen.ControlAdded += new TeldaFen.Grid.Layout.Screen.ControlAddedEventHandler(this.Screen_ControlAdded);
+				this.Screen.ControlRemoved += new TeldaFen.Grid.Layout.Screen.ControlRemovedEventHandler(this.Screen_ControlRemoved);
 
 				// Existing controls are replayed through Screen_ControlAdded so they get the same
 				// wiring as controls added later. Layout is suspended so the table does not
