@@ -74,6 +74,8 @@ Public Class SchemaImportHelper
                             Try
                                 Dim table As MetaTable = CreateMetaTable(reader)
                                 Me.MetaTables.Add(table)
+                                ' An empty Table element has no end element to read up to.
+                                If reader.IsEmptyElement Then Exit Select
 
                                 Do
                                     reader.Read()
@@ -122,6 +124,7 @@ Public Class SchemaImportHelper
                                 Dim table As MetaTable = CreateMetaTable(reader)
 
                                 Me.MetaTables.Add(table)
+                                If reader.IsEmptyElement Then Exit Select
                                 Do
                                     reader.Read()
                                     If reader.NodeType = Xml.XmlNodeType.Element Then
@@ -449,6 +452,7 @@ Public Class SchemaImportHelper
                     Select Case (reader.LocalName)
                         Case "Table"
                             Try
+                                If reader.IsEmptyElement Then Exit Select
                                 Do
                                     reader.Read()
                                     If reader.NodeType = Xml.XmlNodeType.Element Then

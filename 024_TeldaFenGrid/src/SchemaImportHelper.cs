@@ -139,6 +139,9 @@ namespace TeldaFen.Grid
 									metaTable1 = GetMetaTable(reader);
 									MetaTables.Add(metaTable1);
 								     
+									// An empty table element has no end element to read up to.
+									if (reader.IsEmptyElement) break;
+
 									do
 									{
 										reader.Read();
@@ -211,6 +214,7 @@ namespace TeldaFen.Grid
 
 									metaTable1 = GetMetaTable(reader);
 									MetaTables.Add(metaTable1);
+									if (reader.IsEmptyElement) break;
 
 									do
 									{
@@ -1079,6 +1083,7 @@ namespace TeldaFen.Grid
 								{
 									try
 									{
+										if (reader.IsEmptyElement) break;
 										do
 										{
 											reader.Read();

@@ -190,6 +190,26 @@ Public Class DesignerJobTests
         End Try
     End Sub
 
+    ''' <summary>A schema whose last table is an empty element, with no fields or picture, is read and applied to its end.</summary>
+    <Fact>
+    Public Sub Schema_WithAnEmptyTableElement_IsReadToItsEnd()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim xml As String = "<?xml version=""1.0"" encoding=""utf-8""?><TeldaFen><Table Name=""Orders"" DisplayName=""Orders"" Contact=""True"">" &
+                                "<Field IsCustom=""True"" ACTFieldType=""1"" Alias=""Amount"" DisplayName=""Amount"" /></Table>" &
+                                "<Table Name=""Notes"" DisplayName=""Notes"" Contact=""True"" /></TeldaFen>"
+            Dim sih As New SchemaImportHelper(m)
+            ' On a thread of its own, so a read that never ends fails the test instead of hanging it.
+            Dim read = Threading.Tasks.Task.Run(Sub() sih.GetMetaDataFromXML(xml))
+            Assert.True(read.Wait(TimeSpan.FromSeconds(30)), "the schema was still being read")
+            Assert.Equal({"Orders", "Notes"}, sih.MetaTables.Select(Function(t) t.TableName).ToArray())
+            Assert.Empty(sih.MetaTables(1).MetaFields)
+            Dim apply = Threading.Tasks.Task.Run(Sub() sih.CreateDesignerMetadataFromXML(xml))
+            Assert.True(apply.Wait(TimeSpan.FromSeconds(30)), "the schema's screens were still being read")
+            Assert.Empty(s.Dialogs)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub TableList_ShowsTheRecordsOfTheTable()
         Using s As New DesignerSetup
