@@ -649,9 +649,7 @@ Public Class UltraScreen
         ' The screen closes with OK at the end, unless the script or a field check keeps it open.
         Dim Result As DialogResult = DialogResult.OK
         If EditMode = False Then
-            ' The record is written before the script and validation run, so a close that is
-            ' cancelled afterwards keeps this update.
-            If CSE(Index) IsNot Nothing Then CSE(Index).Update()
+            Dim blnHasErrors As Boolean = False
 
             If SuppressScripting = False Then
                 'Run script prior to closing
@@ -674,9 +672,14 @@ Public Class UltraScreen
                 ' failing control.
                 If designerControl1.ValidateMe() Then
                     Result = DialogResult.None
+                    blnHasErrors = True
                     MsgBox("You cannot save this record until you fix all errors.  Look for the red circle next to fields.", MsgBoxStyle.Information, "Data Validation")
                 End If
             Next
+
+            ' The record is written after the script and only when every field check passes; a
+            ' close that the script cancels still keeps this update.
+            If Not blnHasErrors AndAlso CSE(Index) IsNot Nothing Then CSE(Index).Update()
         End If
 
         ' In edit mode nothing above runs, so the form closes unsaved.

@@ -835,8 +835,41 @@ namespace TeldaFen.Grid
 		{
 			if (!EditMode)
 			{
-				// copy the pictures into the record and save it
-				if (get_CSE(Index) != null)
+				bool invalid = false;
+
+				if (!bDesignMode && ScreenScript != null)
+				{
+					try
+					{
+						Boolean cancel = false;
+						ScriptUltraOnBeforeCloseEventArgs args = new ScriptUltraOnBeforeCloseEventArgs("Close", ref cancel);
+
+						// Runs before the record is saved; a script that cancels keeps the form
+						// open but does not stop the save.
+						ScreenScript.OnBeforeClose(args);
+						if (args.Cancel)  //  need to cancel the close event
+							this.Form.DialogResult = DialogResult.None;
+					}
+					catch (Exception err)
+					{
+						Log.WriteToLog(Constants.SCRIPTINGERRORMESSAGE, err, Log.DiagnosticLevel.ErrorLog);
+					}
+				}
+
+				foreach (DesignerControl ctlDbf in DesignerControlsOnScreen)
+				{
+					// Every control whose ValidateMe returns true holds the form open and shows
+					// its own message. Two such controls give two message boxes.
+					if (ctlDbf.ValidateMe())
+					{
+						this.Form.DialogResult = DialogResult.None;
+						invalid = true;
+						MessageBox.Show("One or more fields contain invalid values.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+					}
+				}
+
+				// copy the pictures into the record and save it, once every field check has passed
+				if (!invalid && get_CSE(Index) != null)
 				{
 					CustomSubEntity cse = get_CSE(Index);
 
@@ -864,36 +897,6 @@ namespace TeldaFen.Grid
 						Log.WriteToLog("Error saving the record.", err, Log.DiagnosticLevel.ErrorLog);
 						this.Form.DialogResult = DialogResult.None;
 						MessageBox.Show("The record could not be saved.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-					}
-				}
-
-				if (!bDesignMode && ScreenScript != null)
-				{
-					try
-					{
-						Boolean cancel = false;
-						ScriptUltraOnBeforeCloseEventArgs args = new ScriptUltraOnBeforeCloseEventArgs("Close", ref cancel);
-
-						// Runs after the record has been saved, so a script that cancels keeps the
-						// form open but cannot undo the save.
-						ScreenScript.OnBeforeClose(args);
-						if (args.Cancel)  //  need to cancel the close event
-							this.Form.DialogResult = DialogResult.None;
-					}
-					catch (Exception err)
-					{
-						Log.WriteToLog(Constants.SCRIPTINGERRORMESSAGE, err, Log.DiagnosticLevel.ErrorLog);
-					}
-				}
-
-				foreach (DesignerControl ctlDbf in DesignerControlsOnScreen)
-				{
-					// Every control whose ValidateMe returns true holds the form open and shows
-					// its own message. Two such controls give two message boxes.
-					if (ctlDbf.ValidateMe())
-					{
-						this.Form.DialogResult = DialogResult.None;
-						MessageBox.Show("One or more fields contain invalid values.", AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 					}
 				}
 			}

@@ -377,6 +377,42 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>A required field left blank: OK keeps the record screen open and writes nothing of it; once filled, OK saves both fields.</summary>
+    <Fact>
+    Public Sub TabGrid_RecordFailingItsFieldChecksIsNotSavedOnOK()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            AddReferenceInTheFieldWizard(m, orders, Sub(f) Part(Of CheckBox)(f, "chkAllowEmpty").Checked = False)
+            Dim section = Part(Of UltraScreen)(orders.DefaultScreen.UltraScreen, "UltraScreen1").Tabs(0).Sections(0)(0)
+            section.AddField(orders.GetField("Amount"))
+            section.AddField(orders.GetField("Reference"))
+            s.App.ShowView("Contacts")
+            Dim storedOnFailedOK As Object = "not read"
+            s.OnDialog = Sub(d)
+                             If Not TypeOf d Is UltraScreenForm Then Return
+                             Dim ok = Part(Of Button)(Part(Of UltraScreen)(d, "UltraScreen1"), "btnOK")
+                             Dim boxes = AllOf(Of TextBox)(d).ToList()
+                             For Each typed In {({"42", ""}), ({"42", "R-7"})}
+                                 For i As Integer = 0 To 1
+                                     boxes(i).Focus()
+                                     boxes(i).Text = typed(i)
+                                 Next
+                                 ok.Focus()
+                                 ok.PerformClick()
+                                 ' The record as stored, read afresh: the screen's own copy holds the typed values.
+                                 If typed(1) = "" Then storedOnFailedOK = orders.GetField("Amount").GetValue(orders.GetRows(Nothing).Cast(Of CustomSubEntity).Single())
+                             Next
+                         End Sub
+            Part(Of ToolStripButton)(ContactTabGrid(s), "btnAdd").PerformClick()
+            Assert.Equal({"UltraScreenForm", "MessageBoxForm"}, s.Dialogs.Select(Function(d) d.Split(":"c)(0)).ToArray())
+            Assert.NotEqual(42D, storedOnFailedOK)
+            Dim order = Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity))
+            Assert.Equal(42D, CDec(orders.GetField("Amount").GetValue(order)))
+            Assert.Equal("R-7", orders.GetField("Reference").GetValue(order))
+        End Using
+    End Sub
+
     ''' <summary>A record screen whose script cancels the first OK: the screen stays open, and the next OK saves the value typed.</summary>
     <Fact>
     Public Sub TabGrid_RecordScreenStaysOpenWhenItsScriptCancelsTheClose()
