@@ -1474,8 +1474,9 @@ Public Class SubEntityForm
         RemoveHandler Screen.ControlAdded, AddressOf Screen_ControlAdded
         RemoveHandler Screen.ControlRemoved, AddressOf Screen_ControlRemoved
 
-        'Take each control out of the table control and remove the control
-        For Each ctrl In Table.Controls
+        'Take each control out of the table control and remove the control; work on a copy, as
+        'disposing a control removes it from the table
+        For Each ctrl In New ArrayList(Table.Controls)
             Try
                 If ctrl.GetType Is GetType(ACTFieldControl) Then
 

@@ -1118,4 +1118,28 @@ Public Class DesignerJobTests
             Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
         End Using
     End Sub
+
+    ''' <summary>Closing a classic record screen disposes each of its field controls.</summary>
+    <Fact>
+    Public Sub ClassicScreen_ClosedDisposesEachFieldControl()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim screen As Layout.Screen = m.LayoutManager.AddScreen("Classic")
+            screen.Table = orders
+            Dim row As Integer = 0
+            For Each field As Field In orders.GetDefaultFieldList().Take(3)
+                screen.AddControl(New Layout.ControlItem(field, New Layout.TableLayoutPosition(row, 0, 1, 1), screen))
+                row += 1
+            Next
+            Dim f As SubEntityForm = screen.EntityForm
+            f.Show()
+            Application.DoEvents()
+            Dim placed = Part(Of TableLayoutPanel)(f, "Table").Controls.OfType(Of ACTFieldControl)().ToList()
+            Assert.Equal(3, placed.Count)
+            f.Close()
+            Assert.All(placed, Sub(c) Assert.True(c.IsDisposed))
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+        End Using
+    End Sub
 End Class
