@@ -412,6 +412,8 @@ namespace TeldaFen.Grid {
                 FieldClass sortBy1 = childTable.GetField(sortField1);
                 FieldClass sortBy2 = childTable.GetField(sortField2);
 
+                if (sortBy1 == null || sortBy2 == null) return GetChildRecords(id);
+
                 try
                 {
                     return childTable.Manager.GetCustomSubEntities((MutableEntity)ParentTable.get_GetRecordByID(id), new SortCriteria[] { 
