@@ -277,6 +277,27 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
+    Public Sub ProductQuery_LinkedToGroups_ListsTheProductsOfTheGroupsOpportunities()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   ' The sample's opportunity with a product line, linked to the group Key Accounts in the data file.
+                                   Dim Opportunity = ActSetup.Framework.Opportunities.GetOpportunities(Nothing).Cast(Of Act.Framework.Opportunities.Opportunity).Single(Function(o) o.GetProducts(Nothing).Length > 0)
+                                   Dim Group = ActSetup.Framework.Groups.GetGroups(Nothing).Cast(Of Act.Framework.Groups.Group).Single(Function(g) g.Name = "Key Accounts")
+                                   Dim Store As Object = GetType(Act.Framework.ActFramework).GetField("Store", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ActSetup.Framework)
+                                   Store.Link("GroupOpportunity", Group.ID, Opportunity.ID)
+                                   Store.Save()
+                                   Try
+                                       Dim Query As AdvancedQueryInfo = OneRowQuery(New ProductAdvancedQuery, "PRODUCT_SERVICE", "Name", "Desk Lamp")
+                                       Query.QueryItems.BaseQuery = Norreren.ActPanels.Globals.QueryEngine.BaseQueries.First(Function(b) b.Name = "Products linked to Groups")
+                                       Assert.Equal({Opportunity.ID}, Panel(Query, New ACTUltraListControl).Data.Cast(Of DataRow).Select(Function(r) CType(r(0), Guid)))
+                                   Finally
+                                       Store.Unlink("GroupOpportunity", Group.ID, Opportunity.ID)
+                                       Store.Save()
+                                   End Try
+                               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AdvancedQueryComponents_FindTheirDefaultColumnsAndChartFields()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
