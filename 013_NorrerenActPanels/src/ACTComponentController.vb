@@ -1372,7 +1372,7 @@ Public Class ACTComponentController
                                             Dim RecvAttemptDateString As String
                                             Try
                                                 Dim sPosition As Integer = line.IndexOf("RECV ATTEMPT DATE")
-                                                RecvAttemptDateString = ""
+                                                RecvAttemptDateString = Trim(line.Substring(sPosition + 19, 20))
                                                 _SyncRemoteInfoCache.Add(Key, RecvAttemptDateString)
                                             Catch
                                             End Try

@@ -138,4 +138,25 @@ Public Class ActPanelsRuleTests
                                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub SyncFields_ReceiveDates_AreReadFromTheSyncReport()
+        ' A remote database, and the stored procedure's report on it as GetSyncPreviewReport keeps it
+        ' (the SQL Server that runs the procedure isn't here): its rows joined with CRLF.
+        Dim Rows As New DataTable
+        Rows.Columns.Add("NAME")
+        Dim Remote As New Act.Framework.Synchronization.SyncDB
+        GetType(Act.Framework.Synchronization.SyncDB).GetField("Row", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Remote, Rows.Rows.Add("Branch" & Guid.NewGuid().ToString("N")))
+        Dim Report As String = String.Join(vbCrLf, {"SYNCDBID: 00001", "  DATABASE: " & Remote.DBName,
+                                                    "  RECV SUCCESS DATE: 2026-12-01 10:00:00 ", "  RECV ATTEMPT DATE: 2026-12-02 11:30:00 ", "TABLEDOMAIN"}) & vbCrLf
+        Dim Kept = GetType(ACTComponentController).GetField("SyncPreviewReport", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim Field = GetType(ACTComponentController).GetMethod("dfSyncRemoteInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Kept.SetValue(Nothing, Report)
+        Try
+            Assert.Equal("2026-12-01 10:00:00", Field.Invoke(Nothing, {"RecvSuccessDate", Remote}))
+            Assert.Equal("2026-12-02 11:30:00", Field.Invoke(Nothing, {"RecvAttemptDate", Remote}))
+        Finally
+            Kept.SetValue(Nothing, Nothing)
+        End Try
+    End Sub
+
 End Class
