@@ -44,7 +44,7 @@ Public Class StartField
                 Dim Fields As List(Of QueryField) = Norreren.QueryFramework.QueryTools.GetFieldsFromQuery(Globals.QueryEngine, QueryTools.ConvertSelectStarFieldsToNormalFields(Globals.QueryEngine, QuerySQL))
                 ' The first query field with the same FunctionColumn is used.
                 Dim F = Fields.Find(Function(Candidate) Candidate.Field.FunctionColumn = QueryField.FunctionColumn)
-                _OLEDBField = New OLEDBField(F.FieldAlias, TableAlias, QueryField.DisplayName, QueryField.ActDataType, F)
+                _OLEDBField = New OLEDBField(F.FieldAlias, F.QueryTable.TableAlias, QueryField.DisplayName, QueryField.ActDataType, F)
             End If
 
             Return _OLEDBField

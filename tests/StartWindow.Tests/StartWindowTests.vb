@@ -215,4 +215,19 @@ Public Class StartWindowTests
         Assert.Equal(Counts(0), Counts(1))
     End Sub
 
+    <Fact>
+    Public Sub AFieldOutsideThePresetList_TakesItsTableFromTheQuery_WhenFirstRead()
+        LogOn()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Component As New ContactAdvancedQuery
+                                   Component.LoadQueries()
+                                   Component.QueryItems.BaseQuery = Component.DefaultQuery
+                                   Dim City = Component.Fields.Cast(Of OLEDBField).First(Function(f) f.DisplayName = "City")
+                                   ' City as the start window makes it, the query field built from the query when first read.
+                                   Dim Field As New StartField(City.QueryField.Field, StartField.ControlDisplayType.None, Nothing) With {.QuerySQL = Component.DefaultQuery.ReturnSQL}
+                                   Assert.Equal(City.Table & " - City", Field.ToString)
+                                   Assert.Equal(City.Name, Field.OLEDBField.Name)
+                               End Sub)
+    End Sub
+
 End Class
