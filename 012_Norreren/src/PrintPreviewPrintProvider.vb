@@ -10,6 +10,7 @@ Public Class PrintPreviewPrintProvider
     Inherits PrintProvider
 
     Private WithEvents PrintDoc As PrintDocument
+    Private PrintList As ArrayList
 
     Sub New(ByVal DashboardGrid As DashboardGrid)
         MyBase.New(DashboardGrid)
@@ -22,6 +23,7 @@ Public Class PrintPreviewPrintProvider
             ' page.
             PrintDoc = New PrintDocument
             CurrentPage = 0
+            PrintList = New ArrayList(CurrentPrintList)
             Dim preview As New PrintPreviewDialog
             PrintDoc.DefaultPageSettings.Landscape = PrintOptions.IsLandscape
             preview.Document = PrintDoc
@@ -43,6 +45,18 @@ Public Class PrintPreviewPrintProvider
 
         End If
     End Function
+
+    ''' <summary>
+    ''' The preview renders its pages by printing the document, and printing from the preview prints
+    ''' it again; each pass starts from the first page with the whole print list.
+    ''' </summary>
+    Private Sub PrintDoc_BeginPrint(sender As Object, e As System.Drawing.Printing.PrintEventArgs) Handles PrintDoc.BeginPrint
+        CurrentPage = 0
+        CurrentPrintList.Clear()
+        For Each Item As Object In PrintList
+            CurrentPrintList.Add(Item)
+        Next
+    End Sub
 
     ''' <summary>
     ''' The preview renders its pages by printing the document, which also raises EndPrint.
