@@ -57,6 +57,7 @@ namespace AlnoTro.MAUI7
         public const string Wingdings3Alias = "Wingdings3";
         public const string WindowsCommands = "WindowsCommands.ttf";
         public const string WindowsCommandsAlias = "WindowsCommands";
+        public const string FontAwesomeRegular = "fa-regular-400.ttf";
         public const string FontAwesome = FontNames.FARegular;
     }
 

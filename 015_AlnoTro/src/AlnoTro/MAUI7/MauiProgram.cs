@@ -45,7 +45,7 @@ namespace AlnoTro.MAUI7
 					fonts.AddFont(AppFonts.Wingdings, AppFonts.WingdingsAlias);
 					fonts.AddFont(AppFonts.Wingdings3, AppFonts.Wingdings3Alias);
 					fonts.AddFont(AppFonts.WindowsCommands, AppFonts.WindowsCommandsAlias);
-					fonts.AddFont(AppFonts.Wingdings, AppFonts.FontAwesome);
+					fonts.AddFont(AppFonts.FontAwesomeRegular, AppFonts.FontAwesome);
 
 				})
 				.RegisterDatabases()
