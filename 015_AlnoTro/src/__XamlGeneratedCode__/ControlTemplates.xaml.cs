@@ -13,7 +13,6 @@ namespace __XamlGeneratedCode__
             private const string IconFontFamily = "FARegular";
             private const string IconColorKey = "PrimaryDark";
             private const string ButtonStyleKey = "btnCloseApp.Style";
-            private const string ConverterKey = "BooleanToColorConverter";
 
             internal object LoadTemplate()
             {
@@ -71,9 +70,7 @@ namespace __XamlGeneratedCode__
                 btnCloseApp.HorizontalOptions = LayoutOptions.Start;
                 btnCloseApp.SetBinding(VisualElement.IsVisibleProperty, "IsCloseVisible");
                 btnCloseApp.SetBinding(Button.CommandProperty, "CloseAppCommand");
-                // The enabled state passes through the converter keyed "BooleanToColorConverter";
-                // whatever it returns must be usable as a boolean for IsEnabled.
-                btnCloseApp.SetBinding(VisualElement.IsEnabledProperty, new Binding("IsAboutEnabled", converter: (IValueConverter)FindResource(ConverterKey)));
+                btnCloseApp.SetBinding(VisualElement.IsEnabledProperty, "IsAboutEnabled");
                 btnCloseApp.Style = (Style)FindResource(ButtonStyleKey);
                 // Each button gets its own FontImageSource, because CreateIcon returns a new
                 // instance on every call.
