@@ -106,7 +106,7 @@ namespace __XamlGeneratedCode__ {
                 global::Microsoft.Maui.Controls.Label valueLabel = new global::Microsoft.Maui.Controls.Label();
                 valueLabel.FontSize = 12d;
                 valueLabel.TextColor = Resource<global::Microsoft.Maui.Graphics.Color>("White");
-                valueLabel.SetBinding(global::Microsoft.Maui.Controls.Label.TextProperty, new global::Microsoft.Maui.Controls.Binding("Container.IsVisible"));
+                valueLabel.SetBinding(global::Microsoft.Maui.Controls.Label.TextProperty, new global::Microsoft.Maui.Controls.Binding("Container.SelectedValueLabel"));
                 valueLabel.Margin = new global::Microsoft.Maui.Thickness(0);
                 valueLabel.Padding = new global::Microsoft.Maui.Thickness(0);
                 textStack.Children.Add(valueLabel);
