@@ -340,10 +340,10 @@ namespace Norreren.SalesCloser.CustomEntity {
         }
 
         /// <summary>
-        /// A tab page shows or hides, repopulate the data grid view
+        /// A tab page shows or hides, repopulate the data grid view (while an opportunity is current)
         /// </summary>
         private void SalesCloserTabControl_VisibleChanged(object sender, EventArgs e) {
-            if (Visible) {
+            if (Visible && actApplication.ApplicationState.CurrentOpportunity != null) {
                 log.Debug("SalesCloserTabControl_VisibleChanged - loadGridData");
                 LoadGridData();
                 initTabControl();
@@ -361,11 +361,12 @@ namespace Norreren.SalesCloser.CustomEntity {
         /// Actions to perform when the Current Opportunity has changed
         /// </summary>
         private void actApplication_CurrentOpportunityChanged(object sender, EventArgs e) {
+            if (actApplication.ApplicationState.CurrentOpportunity == null) return;
             actApplication.ApplicationState.CurrentOpportunity.Fields.FieldChanged += new MutableEntity.FieldCollection.FieldChangedHandler(Fields_FieldChanged);
-            log.Debug("actApplication_CurrentOpportunityChanged: " + currentOpportunity.Name);
+            log.Debug("actApplication_CurrentOpportunityChanged: " + (currentOpportunity == null ? "" : currentOpportunity.Name));
             log.Debug("actApplication_CurrentOpportunityChanged");
             try {
-                if (currentOpportunity != null && currentOpportunity.ID != actApplication.ApplicationState.CurrentOpportunity.ID) {
+                if (currentOpportunity == null || currentOpportunity.ID != actApplication.ApplicationState.CurrentOpportunity.ID) {
                     log.Debug("actApplication_CurrentChanged - opp");
                     currentOpportunity = actApplication.ApplicationState.CurrentOpportunity;
                     if (currentOpportunity != null) {
@@ -535,6 +536,7 @@ namespace Norreren.SalesCloser.CustomEntity {
         /// </summary>
         private void LoadGridData() {
             log.Debug("\tLoadGridData");
+            if (actApplication.ApplicationState.CurrentOpportunity == null) return;
             try {
                 this.subEntityDataGridView.DataSource = null;
                 this.subEntityDataGridView.Refresh();
@@ -1039,6 +1041,7 @@ namespace Norreren.SalesCloser.CustomEntity {
         /// Refresh on click button
         /// </summary>
         private void OnBtnRefreshClick(object sender, EventArgs e) {
+            if (actApplication.ApplicationState.CurrentOpportunity == null) return;
             currentStage = currentOpportunity.Stage;
             currentProcess = currentStage.Process;
             if (Visible) {

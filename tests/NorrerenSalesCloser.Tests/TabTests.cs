@@ -201,6 +201,63 @@ namespace Norreren.SalesCloser.Tests
             Assert.Equal(true, grid.Rows[0].Cells[0].Value);
         }
 
+        /// <summary>A lookup of opportunities that finds none: no opportunity is current.</summary>
+        OpportunityList LookUpNoOpportunity()
+        {
+            OpportunityList all = App.ApplicationState.CurrentOpportunities;
+            App.ApplicationState.SetCurrentOpportunityList(App.ActFramework.Opportunities.GetOpportunitiesByID(null, new Guid[0]));
+            return all;
+        }
+
+        [Fact]
+        public void ALookupThatFindsNoOpportunityThenAllOfThemKeepsTheTabListingTheSteps()
+        {
+            ShowTab();
+            OpportunityList all = LookUpNoOpportunity();
+            Assert.Null(App.ApplicationState.CurrentOpportunity);
+            App.ApplicationState.SetCurrentOpportunityList(all);
+            Assert.Equal(new[] { "Send the quote", "Show the demo" }, ShownTitles());
+        }
+
+        /// <summary>The SalesCloser button clicked, then the tab's Refresh and its filter's second view; returns the windows shown.</summary>
+        string ShowRefreshAndFilterTheTab()
+        {
+            using (DialogCloser closer = new DialogCloser(App))
+            {
+                Ui.Field<FlowLayoutPanel>(App, "_toolbars").Controls.OfType<ToolStrip>().SelectMany(t => t.Items.Cast<ToolStripItem>())
+                    .First(i => i.Text == "SalesCloser").PerformClick();
+                Ui.Pump();
+                tab = Ui.Field<CustomSubEntityTabControl>(Plugin, "tabControl");
+                Ui.Field<ToolStripButton>(tab, "toolStripBtnRefresh").PerformClick();
+                Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter").SelectedIndex = 1;
+                Ui.Pump();
+                return string.Join("|", closer.Closed);
+            }
+        }
+
+        [Fact]
+        public void AfterALookupThatFindsNoOpportunityTheTabShowsRefreshesAndFiltersWithoutAnErrorBox()
+        {
+            ShowTab(false);
+            LookUpNoOpportunity();
+            Assert.Equal("", ShowRefreshAndFilterTheTab());
+            TabPage page = Ui.Field<TabPage>(Plugin, "page");
+            Assert.Same(page, ((TabControl)page.Parent).SelectedTab);
+        }
+
+        [Fact]
+        public void ATabMadeWhileNoOpportunityIsCurrentShowsTheOpportunityLookedUpNext()
+        {
+            using (LogOn(DialogResult.Yes)) { }
+            OpportunityList all = LookUpNoOpportunity();
+            App.Show();
+            App.ShowView("Opportunities");
+            Ui.Pump();
+            Assert.Equal("", ShowRefreshAndFilterTheTab());
+            App.ApplicationState.SetCurrentOpportunityList(all);
+            Assert.Equal(App.ApplicationState.CurrentOpportunity.Stage.Name, Ui.Field<ToolStripLabel>(tab, "toolStripLblStage").Text);
+        }
+
         string MoveToNextStage(bool completeRequiredStep)
         {
             if (completeRequiredStep) TickFirstStep();
