@@ -4,6 +4,7 @@ using System.Windows.Forms;
 using Norreren.SalesCloser.ConfigurationManager;
 using Norreren.SalesCloser.DomainModel;
 using Norreren.SalesCloser.Shared;
+using Norreren.SalesCloser.WinUI.BaseControls;
 using Norreren.SalesCloser.WinUI.Forms;
 using Xunit;
 
@@ -102,6 +103,45 @@ namespace Norreren.SalesCloser.Tests
 
             Assert.Null(dropFailure);
             Assert.Equal("Call the buyer", SavedFirstStage().StageStepsList.Single().StepTitle);
+        }
+
+        [Fact]
+        public void ATipWhoseTextIsClearedIsSavedEmptyNotAsItsHint()
+        {
+            using (DialogCloser closer = LogOn(DialogResult.Yes))
+            {
+                var actProcess = App.ActFramework.StageManager.Processes[0];
+                Addon.ConfigManager.DataSettings.ProcessList = new[]
+                {
+                    new SMProcess { ID = actProcess.ID.ToString(), ProcessName = actProcess.Name,
+                        ProcessStages = actProcess.Stages.OrderBy(s => s.Number).Select(s => new SMStage { ID = s.ID.ToString(), StageName = s.Name, StageNumber = s.Number }).ToArray() }
+                };
+                Addon.ConfigManager.DataSettings.ProcessList[0].ProcessStages[0].StageStepsList = new[]
+                {
+                    new SMStep { ID = "s1", StepTitle = "Send the quote", StepOrderNumber = 0,
+                        TipList = new[] { new SMTip { ID = "t1", TipDetails = "Ask for the budget first" } } }
+                };
+                Addon.ConfigManager.SaveConfiguration();
+                Func<Form, bool> console = Console(f =>
+                {
+                    Control shownStep = Ui.Field<TableLayoutPanel>(f, "tlpStageSteps").Controls[0];
+                    Ui.Field<Button>(shownStep, "btnEditStep").PerformClick();
+                });
+                bool cleared = false;
+                closer.Handle = f =>
+                {
+                    if (f is StepForm && !cleared)
+                    {
+                        cleared = true;
+                        Ui.Field<FlowLayoutPanel>(f, "flpTips").Controls.OfType<SMTipControl>().Single().tbTip.Text = "";
+                    }
+                    return console(f);
+                };
+                ToolsMenuItem("SalesCloser").PerformClick();
+                Assert.True(cleared, string.Join("|", closer.Closed));
+            }
+
+            Assert.Equal("", SavedFirstStage().StageStepsList.Single().TipList.Single().TipDetails);
         }
     }
 }

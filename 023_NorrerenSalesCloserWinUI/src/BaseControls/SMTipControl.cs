@@ -116,8 +116,8 @@ namespace Norreren.SalesCloser.WinUI.BaseControls
 		/// </summary>
 		private void OnTip_TextChanged(object sender, System.EventArgs e)
 		{
-			// Update the tip description
-			((SMTip)Tag).TipDetails = tbTip.Text;
+			// Update the tip description; the hint that an emptied box shows is no description
+			((SMTip)Tag).TipDetails = tbTip.Text == GlobalUtils.getResourceString("msg.tip.description") ? "" : tbTip.Text;
 		} //OnTip_TextChanged
 
 		/// <summary>
