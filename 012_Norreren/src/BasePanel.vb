@@ -498,10 +498,11 @@ Public Class BasePanel
     ''' <summary>
     ''' Runs on a pool thread. Any exception whose message, or the message of one of its inner
     ''' exceptions, contains "KEY" in any case is retried after a random 500 to 2500 ms pause. The
-    ''' retry is a nested call with no limit. Other errors clear Refreshing and are reported, and
-    ''' RefreshDataComplete still runs afterwards in both cases.
+    ''' retry is a nested call, made up to 3 attempts in all; once they are spent the error is handled
+    ''' as any other. Other errors clear Refreshing and are reported, and RefreshDataComplete still
+    ''' runs afterwards in both cases.
     ''' </summary>
-    Private Sub StartRefreshData()
+    Private Sub StartRefreshData(Optional ByVal Attempt As Integer = 1)
         Try
             Logging.WriteToLog("Refreshing Data on " & Me.Title, Logging.DiagnosticLevel.InfoLog)
             Logging.IncreaseLogIndent()
@@ -509,15 +510,17 @@ Public Class BasePanel
             RefreshData()
             PostRefreshData()
         Catch ex As Exception
-            If UCase(ex.Message).IndexOf("KEY") <> -1 Then
+            If UCase(ex.Message).IndexOf("KEY") <> -1 AndAlso Attempt < 3 Then
                 System.Threading.Thread.Sleep(Rnd() * 2000 + 500)
-                StartRefreshData()
+                Logging.DecreaseLogIndent()
+                StartRefreshData(Attempt + 1)
             Else
                 While Not ex.InnerException Is Nothing
                     ex = ex.InnerException
-                    If UCase(ex.Message).IndexOf("KEY") <> -1 Then
+                    If UCase(ex.Message).IndexOf("KEY") <> -1 AndAlso Attempt < 3 Then
                         System.Threading.Thread.Sleep(Rnd() * 2000 + 500)
-                        StartRefreshData()
+                        Logging.DecreaseLogIndent()
+                        StartRefreshData(Attempt + 1)
                         Exit Sub
                     End If
                 End While

@@ -105,4 +105,32 @@ Public Class DashRuleTests
         Assert.Equal(60, Parser.GetIntValue(DBNull.Value, 60))
     End Sub
 
+    ''' <summary>A refresh whose error names a key is tried again, a few times, and then reported as other errors are.</summary>
+    <Fact>
+    Public Sub Refresh_FailingOnAKeyEveryTime_Ends()
+        Dim p As KeyFailingPanel = Nothing
+        ActSetup.RunOnUIThread(Sub()
+                                   DashSetup.EnsureInstalled()
+                                   p = New KeyFailingPanel
+                               End Sub)
+        Globals.SuppressErrorsUntilTime = Now.AddMinutes(2)
+        Try
+            ' The refresh as BeginRefreshData starts it, past the licence check, on a pool thread.
+            Dim Refresh As [Delegate] = CType(GetType(BasePanel).GetField("RefreshDataThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(p), [Delegate])
+            Assert.True(Threading.Tasks.Task.Run(Sub() Refresh.DynamicInvoke()).Wait(TimeSpan.FromSeconds(30)), "The refresh does not end.")
+            Assert.Equal(3, p.Tries)
+        Finally
+            Globals.SuppressErrorsUntilTime = Date.MinValue
+        End Try
+    End Sub
+
+    Private Class KeyFailingPanel
+        Inherits BasePanel
+        Public Tries As Integer
+        Protected Overrides Sub RefreshData()
+            Tries += 1
+            Throw New KeyNotFoundException("The given key was not present in the dictionary.")
+        End Sub
+    End Class
+
 End Class
