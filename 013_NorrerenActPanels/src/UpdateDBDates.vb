@@ -145,9 +145,8 @@ Partial Public Class UpdateDBDates
         strStatus = "Updating Activities"
         lblStatus.Text = strStatus
         Application.DoEvents()
-        ' Only activities starting between 1 Jan 2009 and 31 Dec 2020 are fetched, so activities
-        ' outside that window are never shifted.
-        asActivities = ACTApp.Activities.GetActivityList(New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.StartTime), ListSortDirection.Ascending), {}, New Date(2009, 1, 1), New Date(2020, 12, 31))
+        ' Activities of any start date SQL Server stores are fetched: histories, notes and opportunities have no date limit either.
+        asActivities = ACTApp.Activities.GetActivityList(New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.StartTime), ListSortDirection.Ascending), {}, New Date(1753, 1, 1), New Date(9999, 12, 31))
 
         pbStatus.Maximum = asActivities.Count
         lNum = 0

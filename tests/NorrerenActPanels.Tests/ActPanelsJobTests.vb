@@ -432,6 +432,32 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
+    Public Sub UpdateDBDates_ShiftsAnActivityDatedAfter2020()
+        ActSetup.EnsureInstalled()
+        Dim Activities = ActSetup.Framework.Activities
+        Dim Made = Activities.CreateActivity(Activities.GetActivityType("Call"), #1/20/2027 9:00#, #1/20/2027 9:30#, ActSetup.Framework.CurrentUser.ID)
+        Made.Update()
+        Try
+            ActSetup.RunOnUIThread(Sub()
+                                       ' Activities alone checked, one day typed, Update clicked; then one day back.
+                                       Using Style As New UpdateDBDates
+                                           For Each Name As String In {"optOpportunities", "optHistories", "optNotes"}
+                                               CType(Style.Controls.Find(Name, True)(0), CheckBox).Checked = False
+                                           Next
+                                           CType(Style.Controls.Find("optActivities", True)(0), CheckBox).Checked = True
+                                           Style.Controls.Find("txtDays", True)(0).Text = "1"
+                                           Click(Style.Controls.Find("btnUpdate", True)(0))
+                                           Assert.Equal(#1/21/2027 9:00#, Activities.GetActivities(Nothing, Nothing).Cast(Of Act.Framework.Activities.Activity).Single(Function(x) x.ID = Made.ID).StartTime)
+                                           Style.Controls.Find("txtDays", True)(0).Text = "-1"
+                                           Click(Style.Controls.Find("btnUpdate", True)(0))
+                                       End Using
+                                   End Sub)
+        Finally
+            Made.Delete()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Components_FindTheirDateListAndManagerFields_ByTheirActNames()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
