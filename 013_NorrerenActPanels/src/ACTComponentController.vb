@@ -1661,6 +1661,7 @@ Public Class ACTComponentController
                         result.Add(oc)
                     Else
                         oc = New OLEDBField(f.FieldAlias, tableAlias, String.Format("{0}", f.FieldAlias, tableAlias), "nvarchar", f)
+                        result.Add(oc)
                     End If
                 Catch ex As Exception
                     ' Any failure aborts the whole list and rethrows with a prefixed message.

@@ -310,6 +310,16 @@ Public Class ActPanelsJobTests
                                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub AdvancedQuery_AComputedColumn_IsAmongItsFields()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Query As New ContactAdvancedQuery
+                                   Query.QueryItems.BaseQuery = New Norreren.QueryFramework.BaseQuery With {.Name = "Towns", .QuerySQL = "SELECT CONTACT.CONTACTID, CONTACT.CITY, UPPER(CONTACT.CITY) AS TOWN FROM CONTACT"}
+                                   Assert.Equal("TOWN", Query.Fields.Cast(Of OLEDBField).Single(Function(f) f.Name = "TOWN").DisplayName)
+                               End Sub)
+    End Sub
+
     Private Shared Function FirstGroup() As Act.Framework.Groups.Group
         Return ActSetup.Framework.Groups.GetGroups(Nothing)(0)
     End Function
