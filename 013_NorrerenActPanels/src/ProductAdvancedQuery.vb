@@ -160,7 +160,8 @@ Public Class ProductAdvancedQuery
                 For Each stage As Act.Framework.Opportunities.Stage In process.Stages
                     If stage.Name.ToUpper = First.ToString.ToUpper Then
                         firstStage = stage.Number
-                    ElseIf stage.Name.ToUpper = Second.ToString.ToUpper Then
+                    End If
+                    If stage.Name.ToUpper = Second.ToString.ToUpper Then
                         secondStage = stage.Number
                     End If
 

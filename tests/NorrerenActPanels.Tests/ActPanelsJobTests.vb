@@ -298,6 +298,19 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
+    Public Sub ProductQuery_StageColumn_SortsTwoRowsOfOneStageAsEqual()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim Query As New ProductAdvancedQuery
+                                   Query.QueryItems.BaseQuery = New Norreren.QueryFramework.BaseQuery With {.Name = "Stages", .QuerySQL = "SELECT OPPORTUNITY.OPPORTUNITYID, OPPORTUNITY.STAGE AS OPPORTUNITY__STAGE FROM OPPORTUNITY"}
+                                   Dim Stage As OLEDBField = Query.Fields.Cast(Of OLEDBField).Single(Function(f) f.Name = "OPPORTUNITY__STAGE")
+                                   Dim Stages = ActSetup.Framework.StageManager.Processes(0).Stages
+                                   Assert.Equal(0, Stage.Compare(Query, Stages(1).Name, Stages(1).Name))
+                                   Assert.Equal(-1, Stage.Compare(Query, Stages(0).Name, Stages(1).Name))
+                               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AdvancedQueryComponents_FindTheirDefaultColumnsAndChartFields()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
