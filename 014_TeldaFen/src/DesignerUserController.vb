@@ -285,12 +285,6 @@ Done:
 
         Try
             Dim h As Act.Framework.Histories.History = GetDesignerUserHistoryRecord("Metadata")
-            'Delete the existing record if one exists
-            If h IsNot Nothing Then
-                ' The old record is deleted before the history type is looked up. If no type
-                ' matches, nothing replaces it.
-                ActFwk.Histories.DeleteHistory(h)
-            End If
 
             'Create the new record
             Dim hType As Act.Framework.Histories.HistoryType = Nothing
@@ -302,6 +296,10 @@ Done:
             If hType IsNot Nothing Then
                 Dim History As Act.Framework.Histories.History = Manager.ActFwk.Histories.CreateHistory(Manager.DesignerContact, Nothing, hType, False, Now(), Now(), "Metadata", BLANKRTF1 & Encryption.EncryptUnicode(Metadata, "ENCRYPTION_KEY_PLACEHOLDER"))
                 History.Update()
+                'Delete the existing record, once the new one is written
+                If h IsNot Nothing Then
+                    ActFwk.Histories.DeleteHistory(h)
+                End If
             End If
 
         Catch ex As Exception

@@ -190,6 +190,18 @@ Public Class DesignerJobTests
         End Try
     End Sub
 
+    ''' <summary>Saving the designer metadata on a database with no history type for it keeps the record stored before.</summary>
+    <Fact>
+    Public Sub DesignerMetadata_SavedWithoutItsHistoryType_KeepsTheStoredRecord()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            m.ActFwk.Histories.CreateHistory(m.DesignerContact, Nothing, m.ActFwk.Histories.GetHistoryType("Data Moved"), False, Now, Now, "Metadata", "stored").Update()
+            Dim duc As New DesignerUserController(m)
+            duc.SaveDesignerMetadata("<MetadataManager />")
+            Assert.Equal("stored", duc.GetDesignerMetadata())
+        End Using
+    End Sub
+
     ''' <summary>A schema whose last table is an empty element, with no fields or picture, is read and applied to its end.</summary>
     <Fact>
     Public Sub Schema_WithAnEmptyTableElement_IsReadToItsEnd()
