@@ -17,8 +17,9 @@ Public Class StaticTextFieldControl : Inherits BaseFieldControl
     ''' </summary>
     ''' <param name="Text">The static text to display in the layout.</param>
     Public Sub New(ByVal Text As String, ByVal ControlItem As Layout.ControlItem)
-        MyBase.New(CType(Nothing, Field), Nothing, Nothing)
+        MyBase.New(CType(Nothing, Field), ControlItem, Nothing)
         InitializeComponent()
+        Me.lblLabel.Text = Text
 
         ' A minimum of 10 by 18 pixels keeps the label visible and clickable when the layout
         ' shrinks it.
@@ -87,6 +88,8 @@ Public Class StaticTextFieldControl : Inherits BaseFieldControl
         End Get
         Set(ByVal value As Integer)
             If Me.Label IsNot Nothing Then
+                ' The label is the static text itself, so it keeps the item's field width and not
+                ' the width of the column's labels.
                 Me.Label.Width = Me.ControlItem.FieldControlWidth
             End If
         End Set

@@ -202,6 +202,19 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>Text put on a screen item as a static text takes the text, and the column's label width leaves it at the item's field width.</summary>
+    <Fact>
+    Public Sub StaticText_GivenALabelWidth_KeepsItsTextAndFieldWidth()
+        Dim item As New Layout.ControlItem("Notes", Nothing, Nothing)
+        Using c As New ACTFieldControl
+            c.ControlItem = item
+            c.LabelText = "Notes"
+            c.LabelWidth = 60
+            Assert.Equal("Notes", c.LabelText)
+            Assert.Equal(item.FieldControlWidth, c.FieldControl.Label.Width)
+        End Using
+    End Sub
+
     ''' <summary>A schema whose last table is an empty element, with no fields or picture, is read and applied to its end.</summary>
     <Fact>
     Public Sub Schema_WithAnEmptyTableElement_IsReadToItsEnd()
