@@ -59,4 +59,12 @@ public class FormTests
         Assert.Equal(45, stored.total);
         Assert.Equal("W-1", stored.itemNumber);
     }
+
+    [Fact]
+    public async Task ARangeQuestionShowsItsCurrentAnswer()
+    {
+        var field = new NumberRangeInputField<Contact>("How many?", "count", 7, 0, 10).ToMauiField();
+
+        Assert.Equal("7", await field.GetValue());
+    }
 }

@@ -19,7 +19,8 @@ public class NumberRangeField<T> : Field<RadRangeSlider> where T : Item
     private RadRangeSlider _input;
 
     /// <summary>
-    /// The first call builds the slider bounded by the question's Minimum and Maximum; Range drag mode
+    /// The first call builds the slider bounded by the question's Minimum and Maximum, its start on the
+    /// question's current value (else 0, the slider's own default); Range drag mode
     /// lets the user move the whole selected range at once.
     /// </summary>
     public override Task<RadRangeSlider> GetInput()
@@ -27,6 +28,7 @@ public class NumberRangeField<T> : Field<RadRangeSlider> where T : Item
         {
             Minimum = this.Data().Minimum,
             Maximum = this.Data().Maximum,
+            RangeStart = this.Data().CurrentValue ?? 0,
             DragMode = RangeSliderDragMode.Range
         });
 
