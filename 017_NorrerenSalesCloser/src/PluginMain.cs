@@ -180,6 +180,8 @@ namespace Norreren.SalesCloser
 			{
 				Debug.WriteLine("SalesCloser: Error SalesCloser InitializeLogging failed: " + ex.Message);
 				MessageBox.Show("SalesCloser: Error SalesCloser InitializeLogging failed: " + ex.Message);
+				// Where the logger was not created this one discards every message, so later log calls still work.
+				log = LogManager.GetLogger("SalesCloser");
 			}
 
 			log.Info("SalesCloser started");

@@ -75,5 +75,24 @@ namespace Norreren.SalesCloser.Tests
             Assert.True(File.Exists(other));
             Assert.Contains("started in test", File.ReadAllText(logDir + "salesCloser.log"));
         }
+
+        [Fact]
+        public void StartingWithoutTheLogConfigurationSaysSoAndGoesOn()
+        {
+            string config = Path.Combine(Path.GetDirectoryName(new Uri(typeof(ACTAddon).Assembly.CodeBase).LocalPath), "SalesCloser.log4net.config");
+            File.Move(config, config + ".away");
+            try
+            {
+                ACTAddon.log = null;
+                ACTAddon addon = AddonPastLicenceCheck(ConfigurationMgr.Create("1.0"));
+                using (DialogCloser closer = new DialogCloser())
+                {
+                    addon.initSalesCloser();
+                    Assert.Contains(closer.Closed, c => c.Contains("InitializeLogging failed"));
+                }
+                ACTAddon.log.Info("started without a log configuration");
+            }
+            finally { File.Move(config + ".away", config); }
+        }
     }
 }
