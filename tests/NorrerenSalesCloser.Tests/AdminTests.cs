@@ -143,5 +143,25 @@ namespace Norreren.SalesCloser.Tests
 
             Assert.Equal("", SavedFirstStage().StageStepsList.Single().TipList.Single().TipDetails);
         }
+
+        [Fact]
+        public void AStepThatFailsToSaveSaysSoAndItsDialogDoesNotReturnOK()
+        {
+            // The settings copy of the process lists fewer stages than the process shown.
+            SMStage stage = new SMStage { ID = "s2" };
+            SMProcess process = new SMProcess { ID = "p", ProcessStages = new[] { new SMStage { ID = "s1" }, stage } };
+            DataSettings settings = new DataSettings { ProcessList = new[] { new SMProcess { ID = "p", ProcessStages = new[] { new SMStage { ID = "s2" } } } } };
+            StepForm form = new StepForm(stage, settings, false, null, process);
+            using (DialogCloser closer = new DialogCloser(form))
+            {
+                closer.Handle = f => { f.DialogResult = DialogResult.OK; return true; };
+                form.Show();
+                Ui.Field<TextBox>(form, "tbTitle").Text = "Call the buyer";
+                Ui.Field<Button>(form, "btnOKNext").PerformClick();
+                Assert.NotEqual(DialogResult.OK, form.DialogResult);
+                Assert.Contains(closer.Closed, c => c.StartsWith("MessageBoxForm"));
+                form.Close();
+            }
+        }
     }
 }

@@ -127,7 +127,16 @@ namespace Norreren.SalesCloser.WinUI.BaseForms
         {
             if (!ValidateFormData())
                 return;
-            SaveFormData();
+            try
+            {
+                SaveFormData();
+            }
+            catch (Exception ex)
+            {
+                // A failed save is shown and the dialog stays open, as after a failed check.
+                GlobalUtils.Message(ex.Message, MessageBoxIcon.Stop);
+                return;
+            }
             IsFormDirty = false;
             this.DialogResult = DialogResult.OK;
         }

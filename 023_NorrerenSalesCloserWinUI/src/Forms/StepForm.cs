@@ -393,9 +393,10 @@ namespace Norreren.SalesCloser.WinUI.Forms
             }
             catch (Exception x)
             {
-                // Failures are only logged and nothing is rethrown, so a partly written step can
-                // remain on the stage or process.
+                // Failures are logged and rethrown, so OK shows them and keeps the dialog open; a
+                // partly written step can remain on the stage or process.
                 log.Error("Error saving step: " + x.Message, x);
+                throw;
             }
         }
         #endregion
