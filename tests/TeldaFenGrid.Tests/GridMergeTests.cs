@@ -131,6 +131,31 @@ namespace TeldaFenGrid.Tests
         }
 
         [Fact]
+        public void MergeToWordLeavesOutASelectedRecordDeletedElsewhere()
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            {
+                var grid = OrdersGrid(designer, form, "Blue car", "ann@example.com", "Red bike", "bo@example.com");
+                string template = Template(designer, "Order: ", "Primary__Notes");
+                var table = designer.Metadata.CTM.get_CustomTable("Orders");
+                // Another user deletes the first record while the grid still shows it.
+                table.Manager.GetCustomEntities(null).Cast<Act.Framework.CustomEntities.CustomSubEntity>().Single(r => (string)r.Fields["Notes"] == "Blue car").Delete();
+                try
+                {
+                    using (AnsweringWithTemplate(form, template, d => d.DialogResult = DialogResult.OK))
+                        Button(grid, "Merge to Word").PerformClick();
+
+                    var word = Application.OpenForms.Cast<Form>().Single(f => f.Text.EndsWith(" - Word"));
+                    string merged = word.Controls.OfType<TextBox>().Single().Text;
+                    Assert.DoesNotContain("Blue car", merged);
+                    Assert.Contains("Order: Red bike", merged);
+                }
+                finally { CloseOthers(form); }
+            }
+        }
+
+        [Fact]
         public void MergeAllToExcelListsEveryRecordUnderTheFieldNames()
         {
             using (var designer = OrdersDesigner())

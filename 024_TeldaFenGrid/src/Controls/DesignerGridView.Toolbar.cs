@@ -373,7 +373,7 @@ public partial class DesignerGridView : UserControl
         int[] selectedRows;
         int i;
         Guid guid;
-        CustomSubEntity customSubEntity;
+        CustomEntityList<CustomSubEntity> customEntityList;
         // Each selected row's Guid is looked up and added in selection order, then merged as Word.
         // With no selection a message is shown instead.
         if (this.gridView.SelectedRowsCount > 0)
@@ -385,8 +385,12 @@ public partial class DesignerGridView : UserControl
             while (i < selectedRows.Length)
             {
                 guid = new Guid(this.gridView.GetDataRow(selectedRows[i])[0].ToString());
-                customSubEntity = ((CustomEntityManager<CustomSubEntity>)this._table.Manager).GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guid })[0];
-                records.Add(customSubEntity);
+                customEntityList = ((CustomEntityManager<CustomSubEntity>)this._table.Manager).GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guid });
+                // A row whose record was deleted elsewhere since the grid loaded is left out.
+                if (customEntityList.Count > 0)
+                {
+                    records.Add(customEntityList[0]);
+                }
                 i++;
             }
             mergeToWordClass.BeginMerge(records, this._table, null, MergeToWord.MergeTypes.Word);
