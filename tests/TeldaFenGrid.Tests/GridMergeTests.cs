@@ -156,6 +156,43 @@ namespace TeldaFenGrid.Tests
         }
 
         [Fact]
+        public void MergeToEmailLeavesOutASelectedRecordDeletedElsewhere()
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            {
+                var grid = OrdersGrid(designer, form, "Blue car", "ann@example.com", "Red bike", "bo@example.com");
+                string template = Template(designer, "Your order: ", "Primary__Notes", "Primary__Email");
+                var table = designer.Metadata.CTM.get_CustomTable("Orders");
+                // Another user deletes the first record while the grid still shows it.
+                table.Manager.GetCustomEntities(null).Cast<Act.Framework.CustomEntities.CustomSubEntity>().Single(r => (string)r.Fields["Notes"] == "Blue car").Delete();
+                string outbox = Microsoft.Office.Interop.Outlook.MailItem.OutboxFolder;
+                Directory.CreateDirectory(outbox);
+                var before = Directory.GetFiles(outbox);
+                try
+                {
+                    using (AnsweringWithTemplate(form, template, d =>
+                    {
+                        if (d.GetType().Name != "WordEmailPopup") { d.DialogResult = DialogResult.OK; return; }
+                        ((ComboBox)d.Controls.Find("cboEmailField", true)[0]).SelectedItem = "Primary__Email";
+                        d.Controls.Find("txtSubject", true)[0].Text = "Your order";
+                        var next = (Button)d.Controls.Find("btnNext", true)[0];
+                        while (!d.IsDisposed && d.Visible) next.PerformClick();
+                    }))
+                        Button(grid, "Merge to e-mail").PerformClick();
+
+                    var sent = Directory.GetFiles(outbox).Except(before).Select(File.ReadAllText).ToList();
+                    Assert.Contains("To: bo@example.com", Assert.Single(sent));
+                }
+                finally
+                {
+                    CloseOthers(form);
+                    foreach (string message in Directory.GetFiles(outbox).Except(before)) File.Delete(message);
+                }
+            }
+        }
+
+        [Fact]
         public void MergeAllToExcelListsEveryRecordUnderTheFieldNames()
         {
             using (var designer = OrdersDesigner())

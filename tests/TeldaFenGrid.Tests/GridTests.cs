@@ -243,6 +243,28 @@ namespace TeldaFenGrid.Tests
         }
 
         [Fact]
+        public void CopyRecordsLeavesOutASelectedRecordDeletedElsewhere()
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            {
+                var grid = OrdersGrid(designer, form, "Blue car", "ann@example.com", "Red bike", "bo@example.com");
+                var records = designer.Metadata.CTM.get_CustomTable("Orders").Manager.GetCustomEntities(null).Cast<Act.Framework.CustomEntities.CustomSubEntity>();
+                var deleted = records.Single(r => (string)r.Fields["Notes"] == "Blue car");
+                var kept = records.Single(r => (string)r.Fields["Notes"] == "Red bike").ID.ToString();
+                // Another user deletes the first record while the grid still shows it.
+                string gone = deleted.ID.ToString();
+                deleted.Delete();
+
+                typeof(DesignerGridView).GetMethod("CopyRecordsMenuItem_ItemClick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, new object[] { grid, null });
+
+                string copied = Clipboard.GetText();
+                Assert.Contains(kept, copied);
+                Assert.DoesNotContain(gone, copied);
+            }
+        }
+
+        [Fact]
         public void TheStateLineCountsTheSelectedRows()
         {
             using (var designer = OrdersDesigner())

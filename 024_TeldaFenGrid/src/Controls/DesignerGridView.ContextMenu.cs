@@ -302,7 +302,11 @@ namespace TeldaFen.Grid.Controls
                 // The ID is read through the text form of column 0, so either a Guid or its string
                 // form is accepted. The paste handler reads these IDs back.
                 Guid guidSelectedRecord = new Guid(((System.Data.DataRow)gridView.GetRow(selectedRows[i]))[0].ToString());
-                CustomSubEntity customEntity = _table.Manager.GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guidSelectedRecord })[0];
+                CustomEntityList<CustomSubEntity> customEntities = _table.Manager.GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guidSelectedRecord });
+                // A row whose record was deleted elsewhere since the grid loaded is left out.
+                if (customEntities.Count == 0)
+                    continue;
+                CustomSubEntity customEntity = customEntities[0];
                 // Each record is fetched again and its ID appended after the table header, in
                 // selection order.
                 msg = string.Concat(msg, Constants.CustomerId, customEntity.ID.ToString());

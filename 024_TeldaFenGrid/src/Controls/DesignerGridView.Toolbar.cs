@@ -407,7 +407,7 @@ public partial class DesignerGridView : UserControl
         int[] selectedRows;
         int i;
         Guid guid;
-        CustomSubEntity customSubEntity;
+        CustomEntityList<CustomSubEntity> customEntityList;
         // This matches the Word merge except that MergeTypes.Email is passed.
         if (this.gridView.SelectedRowsCount > 0)
         {
@@ -418,8 +418,12 @@ public partial class DesignerGridView : UserControl
             while (i < selectedRows.Length)
             {
                 guid = new Guid(this.gridView.GetDataRow(selectedRows[i])[0].ToString());
-                customSubEntity = ((CustomEntityManager<CustomSubEntity>)this._table.Manager).GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guid })[0];
-                records.Add(customSubEntity);
+                customEntityList = ((CustomEntityManager<CustomSubEntity>)this._table.Manager).GetCustomEntitiesByID(new SortCriteria[0], new Guid[] { guid });
+                // A row whose record was deleted elsewhere since the grid loaded is left out.
+                if (customEntityList.Count > 0)
+                {
+                    records.Add(customEntityList[0]);
+                }
                 i++;
             }
             mergeToWordClass.BeginMerge(records, this._table, null, MergeToWord.MergeTypes.Email);
