@@ -170,6 +170,35 @@ namespace TeldaFenGrid.Tests
         }
 
         [Fact]
+        public void AFirstReloadLeavesTheNewLayoutFileFreeForTheLayoutSave()
+        {
+            using (var designer = OrdersDesigner())
+            using (var window = new Act.UI.ActApplication { ActFramework = designer.App.ActFramework })
+            using (var form = new Form())
+            {
+                designer.Metadata._isLicenseUnlocked = true;
+                var engine = typeof(TeldaFen.Helpers.ActHelper).GetProperty("LookupEngine");
+                engine.SetValue(TeldaFen.Helpers.ActHelper.Instance, new LookupEngine());
+                try
+                {
+                    var grid = ShownGrid(designer, form, GridLinkType.Tab);
+                    // No layout file yet: the first reload makes it.
+                    string layout = Path.Combine(designer.Folder, "layout.xml");
+                    typeof(DesignerGridView).GetField("configFilepath", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(grid, layout);
+                    grid.ReloadGridView();
+
+                    typeof(DesignerGridView).GetMethod("SaveLayout", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, null);
+
+                    Assert.Contains("<Layout", File.ReadAllText(layout));
+                }
+                finally
+                {
+                    engine.SetValue(TeldaFen.Helpers.ActHelper.Instance, null);
+                }
+            }
+        }
+
+        [Fact]
         public void FooterSumsAndGroupingFollowTheViewButtons()
         {
             using (var designer = OrdersDesigner())

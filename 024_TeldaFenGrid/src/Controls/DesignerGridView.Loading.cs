@@ -329,7 +329,7 @@ namespace TeldaFen.Grid.Controls
                 _options.StoreAllOptions = true;
                 // A failed or empty restore is only logged and leaves the current layout in place.
                 if (!File.Exists(configFilepath))
-                    File.Create(configFilepath);
+                    File.Create(configFilepath).Dispose();
                 gridView.RestoreLayoutFromXml(configFilepath, _options);
             }
             catch (Exception ex) { logger.Log(ex.Message, KQC.Logging.LogLevel.Error); }
