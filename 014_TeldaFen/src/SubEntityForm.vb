@@ -882,26 +882,6 @@ Public Class SubEntityForm
 
                 If Not SubEntity Is Nothing Then
 
-                    Try
-                        ' This first Update happens before the close script and before validation,
-                        ' so a script cancel or a validation error keeps the dialog open with the
-                        ' record already saved once.
-                        SubEntity.Update()
-                    Catch ex As Exception
-                        Log.WriteToLog("There was an error saving the record.", ex, Log.DiagnosticLevel.ErrorLog)
-                    End Try
-
-                    Dim calcs As List(Of Calculation) = MetadataManager.GetCalculations(Me.CustomTable)
-
-                    For Each c In calcs
-                        If c.Relationship.ChildTable Is Me.CustomTable Then
-                            c.Calculate(Me.SubEntity)
-                            ' The current view is refreshed once per matching calculation, not
-                            ' once at the end.
-                            MetadataManager.ActUI.CurrentView.RefreshView()
-                        End If
-                    Next
-
                     If Not SuppressScripting Then
                         If ScreenScript IsNot Nothing Then
 
@@ -941,6 +921,8 @@ Public Class SubEntityForm
                         blnHasErrors = False
                     End Try
 
+                    ' The record is written after the script and only when every field check passes,
+                    ' and the calculations then read it as stored.
                     If Not blnHasErrors Then
                         Try
                             SubEntity.Update()
@@ -949,6 +931,17 @@ Public Class SubEntityForm
                             blnHasErrors = True
                             Me.DialogResult = System.Windows.Forms.DialogResult.None
                         End Try
+
+                        Dim calcs As List(Of Calculation) = MetadataManager.GetCalculations(Me.CustomTable)
+
+                        For Each c In calcs
+                            If c.Relationship.ChildTable Is Me.CustomTable Then
+                                c.Calculate(Me.SubEntity)
+                                ' The current view is refreshed once per matching calculation, not
+                                ' once at the end.
+                                MetadataManager.ActUI.CurrentView.RefreshView()
+                            End If
+                        Next
 
                     Else
                         Me.DialogResult = System.Windows.Forms.DialogResult.None

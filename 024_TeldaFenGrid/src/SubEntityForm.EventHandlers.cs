@@ -107,28 +107,7 @@ namespace TeldaFen.Grid
 
                 if (SubEntity != null)
                 {
-                    try
-                    {
-                        SubEntity.Save();
-                    }
-                    catch (Exception ex)
-                    {
-                        Log.Write(Globals.TABLELAYOUTERROR, ex, Log.DiagnosticLevel.ErrorLog);
-                    }
-
-                    var calcs = MetadataManager.GetCalculations(CustomTable);
-                    foreach (Calculation calc in calcs)
-                    {
-                        // Only calculations whose sub-entity is this CustomTable are saved, and
-                        // the pivot is refreshed after each one.
-                        if (calc.ToCustomSubEntity() != CustomTable)
-                            continue;
-                        calc.SaveCalcs(SubEntity);
-                        MetadataManager.Calculations.Pivot.Refresh();
-                    }
-
-                    // SubEntity.Save has already run once by now. A cancel from the script keeps
-                    // the dialog open but does not undo that save.
+                    // A cancel from the script keeps the dialog open before anything is saved.
                     if (!SuppressScripting && ScreenScript != null)
                         {
                             try
@@ -183,6 +162,8 @@ namespace TeldaFen.Grid
                         isBreak = false;
                     }
 
+                    // The entity is saved after the script and only when every control passes
+                    // validation, and the calculations then read it as saved.
                     if (!isBreak)
                     {
                         try
@@ -195,6 +176,17 @@ namespace TeldaFen.Grid
                             isBreak = true;
                             DialogResult = DialogResult.None;
                             MessageBox.Show(ex.Message, AppInfo.AppName, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                        }
+
+                        var calcs = MetadataManager.GetCalculations(CustomTable);
+                        foreach (Calculation calc in calcs)
+                        {
+                            // Only calculations whose sub-entity is this CustomTable are saved, and
+                            // the pivot is refreshed after each one.
+                            if (calc.ToCustomSubEntity() != CustomTable)
+                                continue;
+                            calc.SaveCalcs(SubEntity);
+                            MetadataManager.Calculations.Pivot.Refresh();
                         }
                     }
                     else

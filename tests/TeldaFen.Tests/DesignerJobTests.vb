@@ -1167,4 +1167,40 @@ Public Class DesignerJobTests
             Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
         End Using
     End Sub
+
+    ''' <summary>A classic record screen with a required field left blank: OK keeps it open and writes nothing of the record; once filled, OK saves both fields.</summary>
+    <Fact>
+    Public Sub ClassicScreen_RecordFailingItsFieldChecksIsNotSavedOnOK()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            AddReferenceInTheFieldWizard(m, orders, Sub(w) Part(Of CheckBox)(w, "chkAllowEmpty").Checked = False)
+            Dim screen As Layout.Screen = m.LayoutManager.AddScreen("Classic")
+            screen.Table = orders
+            screen.AddControl(New Layout.ControlItem(orders.GetField("Amount"), New Layout.TableLayoutPosition(0, 0, 1, 1), screen))
+            screen.AddControl(New Layout.ControlItem(orders.GetField("Reference"), New Layout.TableLayoutPosition(1, 0, 1, 1), screen))
+            Dim f As SubEntityForm = screen.EntityForm
+            f.SubEntity = orders.CreateRow()
+            f.Show()
+            Application.DoEvents()
+            Dim boxes = AllOf(Of TextBox)(f).ToList()
+            Dim ok = Part(Of Button)(f, "btnOK")
+            For Each typed In {({"42", ""}), ({"42", "R-7"})}
+                For i As Integer = 0 To 1
+                    boxes(i).Focus()
+                    boxes(i).Text = typed(i)
+                Next
+                ok.Focus()
+                ok.PerformClick()
+                If typed(1) = "" Then
+                    Assert.False(f.IsDisposed)
+                    Assert.Empty(orders.GetRows(Nothing))
+                End If
+            Next
+            Assert.Equal({"MessageBoxForm"}, s.Dialogs.Select(Function(d) d.Split(":"c)(0)).ToArray())
+            Dim order = Assert.Single(orders.GetRows(Nothing).Cast(Of CustomSubEntity))
+            Assert.Equal(42D, CDec(orders.GetField("Amount").GetValue(order)))
+            Assert.Equal("R-7", orders.GetField("Reference").GetValue(order))
+        End Using
+    End Sub
 End Class
