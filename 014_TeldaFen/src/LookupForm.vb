@@ -101,7 +101,9 @@ Public Class LookupForm
         If StartingShowType = CSEDataGrid.ShowTypes.CustomTable Then
             pnlTop.Visible = True
             _ShowType = CSEDataGrid.ShowTypes.ParentRecords
-            If chkShowAllRecords.Checked Then
+            ' The whole table is the relationship's parent table, so without a relationship the
+            ' parent records stay.
+            If chkShowAllRecords.Checked AndAlso Me.Relationship IsNot Nothing Then
                 _ShowType = CSEDataGrid.ShowTypes.CustomTable
                 grdLookup.CustomTable = CType(Me.Relationship.ParentTable, CustomTable)
             End If

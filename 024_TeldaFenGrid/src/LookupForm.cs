@@ -76,7 +76,8 @@ namespace TeldaFen.Grid
         /// </summary>
         public CSEDataGrid.ShowTypes ShowType
         {
-            // After load this is ParentRecords unless a CustomTable start has the box ticked.
+            // After load this is ParentRecords unless a CustomTable start with a relationship has
+            // the box ticked.
             get { return this.showType; }
         }
 
@@ -194,12 +195,12 @@ namespace TeldaFen.Grid
                 this.pnlTop.Visible = true;
                 //default is to show parent records
                 this.showType = CSEDataGrid.ShowTypes.ParentRecords;
-                if (this.chkShowAllRecords.Checked)
+                // The whole table is the relationship's parent table, so with the two-argument
+                // constructor (no relationship) ticking the box keeps the parent records.
+                if (this.chkShowAllRecords.Checked && this.Relationship != null)
                 {
                     this.showType = CSEDataGrid.ShowTypes.CustomTable;
-                    // This needs Relationship to be set and its ParentTable to be a CustomTable.
-                    // With the two-argument constructor Relationship stays null, so ticking the
-                    // box there fails here.
+                    // This needs the ParentTable to be a CustomTable.
                     this.grdLookup.CustomTable = (CustomTable)this.Relationship.ParentTable;
                 }
             }
