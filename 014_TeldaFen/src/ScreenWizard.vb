@@ -262,12 +262,22 @@ Public Class ScreenWizard
 
                     If Not ScreenExists Then
                         ' Finishing while holding only Ctrl creates a plain screen with AddScreen
-                        ' instead of CreateNewUltraScreen.
+                        ' instead of CreateNewUltraScreen. Either takes the rows, columns and tab
+                        ' order chosen on the wizard's pages.
+                        Dim NewScreen As Layout.Screen
                         If Windows.Forms.Control.ModifierKeys = Windows.Forms.Keys.Control Then
-                            Dim NewScreen As Layout.Screen = Me.MetadataManager.LayoutManager.AddScreen(txtScreenName.Text)
+                            NewScreen = Me.MetadataManager.LayoutManager.AddScreen(txtScreenName.Text)
                             NewScreen.Table = Me.CustomTable
                         Else
-                            Me.MetadataManager.LayoutManager.CreateNewUltraScreen(txtScreenName.Text, Me.CustomTable)
+                            NewScreen = Me.MetadataManager.LayoutManager.CreateNewUltraScreen(txtScreenName.Text, Me.CustomTable)
+                        End If
+                        NewScreen.NumRows = txtRows.Value
+                        NewScreen.NumCols = txtColumns.Value
+                        If Me.optHorizontal.Checked Then
+                            NewScreen.TabOrder = TeldaFen.Layout.Screen.TabOrderType.Horizontal
+                        End If
+                        If Me.optVertical.Checked Then
+                            NewScreen.TabOrder = TeldaFen.Layout.Screen.TabOrderType.Vertical
                         End If
                     End If
 

@@ -262,16 +262,24 @@ namespace TeldaFen.Grid
 					return;
 
 				// Holding Ctrl when Finish is clicked takes the plain AddScreen path instead of
-				// CreateNewUltraScreen.
+				// CreateNewUltraScreen. Either takes the rows, columns and tab order chosen on the
+				// wizard's pages.
+				Screen newScreen;
 				if (Control.ModifierKeys == Keys.Control)
 				{
-					Screen newScreen = MetadataManager.LayoutManager.AddScreen(txtScreenName.Text);
+					newScreen = MetadataManager.LayoutManager.AddScreen(txtScreenName.Text);
 					newScreen.Table = CustomTable;
 				}
 				else
 				{
-					MetadataManager.LayoutManager.CreateNewUltraScreen(txtScreenName.Text, CustomTable);
+					newScreen = MetadataManager.LayoutManager.CreateNewUltraScreen(txtScreenName.Text, CustomTable);
 				}
+				newScreen.NumRows = Convert.ToInt32(Math.Round(numRows.Value));
+				newScreen.NumCols = Convert.ToInt32(Math.Round(numCols.Value));
+				if (radHorizontal.Checked)
+					newScreen.TabOrder = Screen.TabOrderType.Horizontal;
+				if (radVertical.Checked)
+					newScreen.TabOrder = Screen.TabOrderType.Vertical;
 			}
 		}
 		#endregion
