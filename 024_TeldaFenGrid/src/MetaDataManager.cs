@@ -362,9 +362,8 @@ namespace TeldaFen.Grid
 
         /// <summary>
         /// Order of steps: copy the current file if it is non-empty, pick the format, write, copy
-        /// to MetadataBackupFile, copy again. An exception in the write or the backup copy restores
-        /// the earlier copy over fileName. All exceptions are swallowed, so callers get no failure
-        /// signal.
+        /// to MetadataBackupFile, copy again. An exception in the write or the backup copy is shown
+        /// to the user and restores the earlier copy over fileName; callers get no exception.
         /// </summary>
         public void Save(string fileName, string description, bool saveCustomEntities, bool saveMainEntities, bool saveGlobalScripts, ArrayList customEntities, ArrayList binaryFiles, ArrayList textFiles, ArrayList scripts)
         {
@@ -466,8 +465,9 @@ namespace TeldaFen.Grid
             }
             catch (Exception)
             {
-                // A failed restore is ignored as well, so fileName may be left as the write left
-                // it.
+                // The user is told that the save failed. A failed restore is ignored, so fileName
+                // may be left as the write left it.
+                MessageBox.Show("There was an error saving the changes that you made to the layouts folder.  Please make sure that your database is shared correctly and try again.", "Problem Saving", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 try
                 {
                     File.Copy(fileName + "", fileName, true);
