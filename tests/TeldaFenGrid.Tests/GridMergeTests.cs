@@ -70,6 +70,53 @@ namespace TeldaFenGrid.Tests
                 if (open != main) open.Close();
         }
 
+        /// <summary>Merge to Word with the template: the text of the merged document.</summary>
+        private static string MergedToWord(DesignerGridView grid, Form form, string template)
+        {
+            try
+            {
+                using (AnsweringWithTemplate(form, template, d => d.DialogResult = DialogResult.OK))
+                    Button(grid, "Merge to Word").PerformClick();
+
+                var word = Application.OpenForms.Cast<Form>().Single(f => f.Text.EndsWith(" - Word"));
+                return word.Controls.OfType<TextBox>().Single().Text;
+            }
+            finally { CloseOthers(form); }
+        }
+
+        /// <summary>Merge to e-mail with the template: the messages it sent.</summary>
+        private static string[] SentByEmail(DesignerGridView grid, Form form, string template)
+        {
+            string outbox = Microsoft.Office.Interop.Outlook.MailItem.OutboxFolder;
+            Directory.CreateDirectory(outbox);
+            var before = Directory.GetFiles(outbox);
+            try
+            {
+                // The e-mail wizard: the address field and the subject, then Next to the end.
+                using (AnsweringWithTemplate(form, template, d =>
+                {
+                    if (d.GetType().Name != "WordEmailPopup") { d.DialogResult = DialogResult.OK; return; }
+                    ((ComboBox)d.Controls.Find("cboEmailField", true)[0]).SelectedItem = "Primary__Email";
+                    d.Controls.Find("txtSubject", true)[0].Text = "Your order";
+                    var next = (Button)d.Controls.Find("btnNext", true)[0];
+                    while (!d.IsDisposed && d.Visible) next.PerformClick();
+                }))
+                    Button(grid, "Merge to e-mail").PerformClick();
+
+                return Directory.GetFiles(outbox).Except(before).Select(File.ReadAllText).ToArray();
+            }
+            finally
+            {
+                CloseOthers(form);
+                foreach (string message in Directory.GetFiles(outbox).Except(before)) File.Delete(message);
+            }
+        }
+
+        /// <summary>Another user deletes the Orders record with these notes while the grid still shows it.</summary>
+        private static void DeleteElsewhere(Designer designer, string notes) =>
+            designer.Metadata.CTM.get_CustomTable("Orders").Manager.GetCustomEntities(null)
+                .Cast<Act.Framework.CustomEntities.CustomSubEntity>().Single(r => (string)r.Fields["Notes"] == notes).Delete();
+
         [Fact]
         public void MergeToWordFillsTheTemplateOncePerSelectedRecord()
         {
@@ -77,18 +124,9 @@ namespace TeldaFenGrid.Tests
             using (var form = new Form())
             {
                 var grid = OrdersGrid(designer, form, "Blue car", "ann@example.com", "Red bike", "bo@example.com");
-                string template = Template(designer, "Order: ", "Primary__Notes");
-                try
-                {
-                    using (AnsweringWithTemplate(form, template, d => d.DialogResult = DialogResult.OK))
-                        Button(grid, "Merge to Word").PerformClick();
-
-                    var word = Application.OpenForms.Cast<Form>().Single(f => f.Text.EndsWith(" - Word"));
-                    string merged = word.Controls.OfType<TextBox>().Single().Text;
-                    Assert.Contains("Order: Blue car", merged);
-                    Assert.Contains("Order: Red bike", merged);
-                }
-                finally { CloseOthers(form); }
+                string merged = MergedToWord(grid, form, Template(designer, "Order: ", "Primary__Notes"));
+                Assert.Contains("Order: Blue car", merged);
+                Assert.Contains("Order: Red bike", merged);
             }
         }
 
@@ -99,34 +137,11 @@ namespace TeldaFenGrid.Tests
             using (var form = new Form())
             {
                 var grid = OrdersGrid(designer, form, "Blue car", "ann@example.com", "Red bike", "bo@example.com");
-                string template = Template(designer, "Your order: ", "Primary__Notes", "Primary__Email");
-                string outbox = Microsoft.Office.Interop.Outlook.MailItem.OutboxFolder;
-                Directory.CreateDirectory(outbox);
-                var before = Directory.GetFiles(outbox);
-                try
-                {
-                    // The e-mail wizard: the address field and the subject, then Next to the end.
-                    using (AnsweringWithTemplate(form, template, d =>
-                    {
-                        if (d.GetType().Name != "WordEmailPopup") { d.DialogResult = DialogResult.OK; return; }
-                        ((ComboBox)d.Controls.Find("cboEmailField", true)[0]).SelectedItem = "Primary__Email";
-                        d.Controls.Find("txtSubject", true)[0].Text = "Your order";
-                        var next = (Button)d.Controls.Find("btnNext", true)[0];
-                        while (!d.IsDisposed && d.Visible) next.PerformClick();
-                    }))
-                        Button(grid, "Merge to e-mail").PerformClick();
-
-                    var sent = Directory.GetFiles(outbox).Except(before).Select(File.ReadAllText).ToList();
-                    Assert.Equal(2, sent.Count);
-                    Assert.Contains(sent, m => m.Contains("To: ann@example.com"));
-                    Assert.Contains(sent, m => m.Contains("To: bo@example.com"));
-                    Assert.All(sent, m => Assert.Contains(Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes("Your order")), m));
-                }
-                finally
-                {
-                    CloseOthers(form);
-                    foreach (string message in Directory.GetFiles(outbox).Except(before)) File.Delete(message);
-                }
+                var sent = SentByEmail(grid, form, Template(designer, "Your order: ", "Primary__Notes", "Primary__Email"));
+                Assert.Equal(2, sent.Length);
+                Assert.Contains(sent, m => m.Contains("To: ann@example.com"));
+                Assert.Contains(sent, m => m.Contains("To: bo@example.com"));
+                Assert.All(sent, m => Assert.Contains(Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes("Your order")), m));
             }
         }
 
@@ -138,20 +153,10 @@ namespace TeldaFenGrid.Tests
             {
                 var grid = OrdersGrid(designer, form, "Blue car", "ann@example.com", "Red bike", "bo@example.com");
                 string template = Template(designer, "Order: ", "Primary__Notes");
-                var table = designer.Metadata.CTM.get_CustomTable("Orders");
-                // Another user deletes the first record while the grid still shows it.
-                table.Manager.GetCustomEntities(null).Cast<Act.Framework.CustomEntities.CustomSubEntity>().Single(r => (string)r.Fields["Notes"] == "Blue car").Delete();
-                try
-                {
-                    using (AnsweringWithTemplate(form, template, d => d.DialogResult = DialogResult.OK))
-                        Button(grid, "Merge to Word").PerformClick();
-
-                    var word = Application.OpenForms.Cast<Form>().Single(f => f.Text.EndsWith(" - Word"));
-                    string merged = word.Controls.OfType<TextBox>().Single().Text;
-                    Assert.DoesNotContain("Blue car", merged);
-                    Assert.Contains("Order: Red bike", merged);
-                }
-                finally { CloseOthers(form); }
+                DeleteElsewhere(designer, "Blue car");
+                string merged = MergedToWord(grid, form, template);
+                Assert.DoesNotContain("Blue car", merged);
+                Assert.Contains("Order: Red bike", merged);
             }
         }
 
@@ -163,32 +168,8 @@ namespace TeldaFenGrid.Tests
             {
                 var grid = OrdersGrid(designer, form, "Blue car", "ann@example.com", "Red bike", "bo@example.com");
                 string template = Template(designer, "Your order: ", "Primary__Notes", "Primary__Email");
-                var table = designer.Metadata.CTM.get_CustomTable("Orders");
-                // Another user deletes the first record while the grid still shows it.
-                table.Manager.GetCustomEntities(null).Cast<Act.Framework.CustomEntities.CustomSubEntity>().Single(r => (string)r.Fields["Notes"] == "Blue car").Delete();
-                string outbox = Microsoft.Office.Interop.Outlook.MailItem.OutboxFolder;
-                Directory.CreateDirectory(outbox);
-                var before = Directory.GetFiles(outbox);
-                try
-                {
-                    using (AnsweringWithTemplate(form, template, d =>
-                    {
-                        if (d.GetType().Name != "WordEmailPopup") { d.DialogResult = DialogResult.OK; return; }
-                        ((ComboBox)d.Controls.Find("cboEmailField", true)[0]).SelectedItem = "Primary__Email";
-                        d.Controls.Find("txtSubject", true)[0].Text = "Your order";
-                        var next = (Button)d.Controls.Find("btnNext", true)[0];
-                        while (!d.IsDisposed && d.Visible) next.PerformClick();
-                    }))
-                        Button(grid, "Merge to e-mail").PerformClick();
-
-                    var sent = Directory.GetFiles(outbox).Except(before).Select(File.ReadAllText).ToList();
-                    Assert.Contains("To: bo@example.com", Assert.Single(sent));
-                }
-                finally
-                {
-                    CloseOthers(form);
-                    foreach (string message in Directory.GetFiles(outbox).Except(before)) File.Delete(message);
-                }
+                DeleteElsewhere(designer, "Blue car");
+                Assert.Contains("To: bo@example.com", Assert.Single(SentByEmail(grid, form, template)));
             }
         }
 

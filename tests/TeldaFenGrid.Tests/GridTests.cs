@@ -150,23 +150,24 @@ namespace TeldaFenGrid.Tests
             // Act!'s window before it shows any view: no document is open, so there is no current record.
             using (var window = new Act.UI.ActApplication { ActFramework = designer.App.ActFramework })
             using (var form = new Form())
-            {
-                designer.Metadata._isLicenseUnlocked = true;
-                // The lookup engine as the first reload leaves it (its database connection needs OLE DB, which Mono lacks).
-                var engine = typeof(TeldaFen.Helpers.ActHelper).GetProperty("LookupEngine");
-                engine.SetValue(TeldaFen.Helpers.ActHelper.Instance, new LookupEngine());
-                try
+                WithLookupEngine(designer, () =>
                 {
                     var grid = ShownGrid(designer, form, GridLinkType.Tab);
                     grid.ReloadGridView();
 
                     Assert.Equal(1, ShowRecords(grid, Guid.NewGuid()).RowCount);
-                }
-                finally
-                {
-                    engine.SetValue(TeldaFen.Helpers.ActHelper.Instance, null);
-                }
-            }
+                });
+        }
+
+        /// <summary>Behind the licence check, with the lookup engine as the first reload leaves it (its database
+        /// connection needs OLE DB, which Mono lacks).</summary>
+        private static void WithLookupEngine(Designer designer, Action run)
+        {
+            designer.Metadata._isLicenseUnlocked = true;
+            var engine = typeof(TeldaFen.Helpers.ActHelper).GetProperty("LookupEngine");
+            engine.SetValue(TeldaFen.Helpers.ActHelper.Instance, new LookupEngine());
+            try { run(); }
+            finally { engine.SetValue(TeldaFen.Helpers.ActHelper.Instance, null); }
         }
 
         [Fact]
@@ -175,11 +176,7 @@ namespace TeldaFenGrid.Tests
             using (var designer = OrdersDesigner())
             using (var window = new Act.UI.ActApplication { ActFramework = designer.App.ActFramework })
             using (var form = new Form())
-            {
-                designer.Metadata._isLicenseUnlocked = true;
-                var engine = typeof(TeldaFen.Helpers.ActHelper).GetProperty("LookupEngine");
-                engine.SetValue(TeldaFen.Helpers.ActHelper.Instance, new LookupEngine());
-                try
+                WithLookupEngine(designer, () =>
                 {
                     var grid = ShownGrid(designer, form, GridLinkType.Tab);
                     // No layout file yet: the first reload makes it.
@@ -190,12 +187,7 @@ namespace TeldaFenGrid.Tests
                     typeof(DesignerGridView).GetMethod("SaveLayout", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(grid, null);
 
                     Assert.Contains("<Layout", File.ReadAllText(layout));
-                }
-                finally
-                {
-                    engine.SetValue(TeldaFen.Helpers.ActHelper.Instance, null);
-                }
-            }
+                });
         }
 
         [Fact]
