@@ -1696,9 +1696,10 @@ Public Class ACTComponentController
             End If
         Next
         ' Margin = (price − cost) / price × 100, rounded to 2 places with banker's rounding.
-        ' Example: price 200, cost 150 gives "25%". With no matching items the price is 0, and
-        ' Decimal division throws DivideByZeroException to the caller. CStr uses the current
-        ' culture's decimal separator.
+        ' Example: price 200, cost 150 gives "25%". With no matching items, or only items priced
+        ' 0, the price is 0 and the margin is "". CStr uses the current culture's decimal
+        ' separator.
+        If totalPrice = 0 Then Return ""
         Return CStr(Math.Round(((totalPrice - totalCost) / totalPrice) * 100, 2)) & "%"
 
     End Function
@@ -1729,6 +1730,7 @@ Public Class ACTComponentController
                 totalCost += p.Cost
             End If
         Next
+        If totalPrice = 0 Then Return ""
         Return CStr(Math.Round(((totalPrice - totalCost) / totalPrice) * 100, 2)) & "%"
 
     End Function

@@ -544,6 +544,23 @@ Public Class ActPanelsJobTests
     End Sub
 
     <Fact>
+    Public Sub MarginFields_OfAnOpportunityWithoutProductLines_AreEmpty()
+        ActSetup.EnsureInstalled()
+        ActSetup.RunOnUIThread(Sub()
+                                   Dim o = ActSetup.Framework.Opportunities.CreateOpportunity()
+                                   o.Fields("NAME") = "No lines yet"
+                                   o.Update()
+                                   Try
+                                       For Each f As DynamicACTField In ACTComponentController.GetBraraLorMarginFields()
+                                           If f.Name <> "ServiceMargin" Then Assert.Equal("", f(o))
+                                       Next
+                                   Finally
+                                       o.Delete()
+                                   End Try
+                               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ActivityProperties_EveryTypeAndPriority_ListTheActivities()
         ActSetup.EnsureInstalled()
         ActSetup.RunOnUIThread(Sub()
