@@ -1715,6 +1715,7 @@ Public Class ACTComponentController
                 totalCost += p.Cost
             End If
         Next
+        If totalPrice = 0 Then Return ""
         Return CStr(Math.Round(((totalPrice - totalCost) / totalPrice) * 100, 2)) & "%"
 
     End Function

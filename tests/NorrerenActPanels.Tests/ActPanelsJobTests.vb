@@ -552,7 +552,7 @@ Public Class ActPanelsJobTests
                                    o.Update()
                                    Try
                                        For Each f As DynamicACTField In ACTComponentController.GetBraraLorMarginFields()
-                                           If f.Name <> "ServiceMargin" Then Assert.Equal("", f(o))
+                                           Assert.Equal("", f(o))
                                        Next
                                    Finally
                                        o.Delete()
