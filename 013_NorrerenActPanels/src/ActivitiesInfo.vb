@@ -296,7 +296,7 @@ Public Class HistoryInfo
 		Next
 
 		' Reading Components here may trigger a full history query.
-		For Each ahist As Histories.History In Components
+		For Each ahist As Histories.History In If(Components, New ArrayList)
 			' For example, "# Call Completed".Substring(2) gives "Call Completed".
 			If ahist.HistoryType.Name = e.KPIName.Substring(2) Then
 				If Not rtnset.ContainsKey(ahist.ManageUserName) Then

@@ -546,7 +546,7 @@ Public Class OpportunityInfo
             bBoth = True
         End If
 
-        For Each oppty As Opportunity In Components
+        For Each oppty As Opportunity In If(Components, New ArrayList)
             If bBoth OrElse (bWon AndAlso oppty.Status = OpportunityStatus.Won) OrElse (bLost AndAlso oppty.Status = OpportunityStatus.Lost) OrElse (bOpen AndAlso oppty.Status = OpportunityStatus.Open) Then
                 If alUsers.ContainsKey(oppty.Manager) Then
                     If Not alKPI.ContainsKey(oppty.Manager) Then
@@ -577,7 +577,7 @@ Public Class OpportunityInfo
             alRatio.Add(usr.DisplayName, 0)
             alUsers.Add(usr.DisplayName, usr)
         Next
-        For Each opp As Opportunity In Components
+        For Each opp As Opportunity In If(Components, New ArrayList)
             Dim sUser As String = opp.Manager
             If alUsers.ContainsKey(sUser) Then
                 If opp.Status = OpportunityStatus.Won Then
@@ -635,7 +635,7 @@ Public Class OpportunityInfo
             bWeighted = False
         End If
 
-        For Each oppty As Opportunity In Components
+        For Each oppty As Opportunity In If(Components, New ArrayList)
             If bBoth OrElse (bWon AndAlso oppty.Status = OpportunityStatus.Won) OrElse (bLost AndAlso oppty.Status = OpportunityStatus.Lost) OrElse (bOpen AndAlso oppty.Status = OpportunityStatus.Open) Then
                 Dim sUser As String = oppty.Manager
                 Dim total As Decimal = oppty.ProductTotal
@@ -674,7 +674,7 @@ Public Class OpportunityInfo
             alUsers.Add(usr.DisplayName, usr)
         Next
 
-        For Each oppty As Opportunity In Components
+        For Each oppty As Opportunity In If(Components, New ArrayList)
             If oppty.Status = OpportunityStatus.Won Then
                 Dim sUser As String = oppty.Manager
                 If alUsers.ContainsKey(sUser) Then
