@@ -340,7 +340,7 @@ Public Class SchemaImportHelper
 
     Private Sub CreateLayout(ByVal Entity As String, ByVal Layout64 As String, ByVal FileName As String)
         'Convert the Layout Data. 
-        Dim Layout As String = System.Text.Encoding.ASCII.GetString(Convert.FromBase64String(Layout64))
+        Dim Layout As String = System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(Layout64))
         Me.ImportTablesWriteToLog("Creating New Layout File: " & FileName)
 
         Dim layoutPath As String = Me.GetPathInFolder(System.IO.Path.GetDirectoryName(Me.Manager.MetadataFile), FileName)

@@ -554,7 +554,7 @@ namespace TeldaFen.Grid
             string layoutContent;
             StreamWriter layoutWriter;
 
-            layoutContent = Encoding.ASCII.GetString(Convert.FromBase64String(LayoutContent64));
+            layoutContent = Encoding.UTF8.GetString(Convert.FromBase64String(LayoutContent64));
 
             ImportProcessHandle("Saving layout " + sFileName, 0);
 

@@ -190,6 +190,30 @@ Public Class DesignerJobTests
         End Try
     End Sub
 
+    ''' <summary>A layout exported with a schema is written back by the import with its accented labels as they were.</summary>
+    <Fact>
+    Public Sub Schema_LayoutWithAccentedLabels_IsWrittenBackAsExported()
+        Dim schema As String = IO.Path.Combine(IO.Path.GetTempPath(), "schema-" & Guid.NewGuid().ToString("N") & ".adtd")
+        Dim text As String = "<Layout><Label Text=""Société Née"" /></Layout>"
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim layout As String = IO.Path.Combine(s.Dir, "Accents.cly")
+            IO.File.WriteAllText(layout, text)
+            m.Save(schema, "exported", False, False, False, New ArrayList, New ArrayList, New ArrayList From {layout}, New ArrayList)
+        End Using
+        Try
+            Using s As New DesignerSetup
+                Dim m As MetaDataManager = s.Start()
+                Dim sih As New SchemaImportHelper(m)
+                sih.GetMetaDataFromFile(schema)
+                sih.CreateSchema(New ArrayList, New ArrayList(sih.MetaLayouts), New ArrayList)
+                Assert.Equal(text, IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetDirectoryName(m.MetadataFile), "Accents.cly")))
+            End Using
+        Finally
+            IO.File.Delete(schema)
+        End Try
+    End Sub
+
     ''' <summary>Saving the designer metadata on a database with no history type for it keeps the record stored before.</summary>
     <Fact>
     Public Sub DesignerMetadata_SavedWithoutItsHistoryType_KeepsTheStoredRecord()
