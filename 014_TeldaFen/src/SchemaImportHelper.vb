@@ -740,7 +740,7 @@ Public Class SchemaImportHelper
                 MetaField.FieldType = MetaDataManager.FieldDataTypes.Character
         End Select
 
-        If MetaField.FieldType = MetaDataManager.FieldDataTypes.Phone Then
+        If MetaField.FieldType = MetaDataManager.FieldDataTypes.Phone AndAlso (MetaField.EntityType = MetaDataManager.EntityTypes.Contact OrElse MetaField.EntityType = MetaDataManager.EntityTypes.Company OrElse MetaField.EntityType = MetaDataManager.EntityTypes.Group) Then
             'Save as a phone field. 
             Dim phoneFieldName As String = MetaField.FieldDisplayName
             If MetaField.FieldDisplayName.Length > 6 AndAlso MetaField.FieldDisplayName.Substring(MetaField.FieldDisplayName.Length - 6) = " Phone" Then

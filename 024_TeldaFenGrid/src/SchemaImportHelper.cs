@@ -694,7 +694,7 @@ namespace TeldaFen.Grid
 				}
 			}
 
-			if(metaField.FieldType == FieldDataTypes.Phone)
+			if(metaField.FieldType == FieldDataTypes.Phone && (metaField.EntityType == EntityTypes.Contact || metaField.EntityType == EntityTypes.Company || metaField.EntityType == EntityTypes.Group))
 			{
 				string strPhoneName;
 				Act.Framework.RecordType recordType;

@@ -190,6 +190,19 @@ Public Class DesignerJobTests
         End Try
     End Sub
 
+    ''' <summary>A phone field of a custom table in a schema is created on that table.</summary>
+    <Fact>
+    Public Sub Schema_PhoneFieldOfACustomTable_IsCreatedOnTheTable()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim sih As New SchemaImportHelper(m)
+            sih.GetMetaDataFromXML("<?xml version=""1.0"" encoding=""utf-8""?><TeldaFen><Table Name=""Orders"" DisplayName=""Orders"" Contact=""True"">" &
+                                   "<Field IsCustom=""True"" ACTFieldType=""17"" Alias=""Fax"" DisplayName=""Fax"" /></Table></TeldaFen>")
+            sih.CreateSchema(New ArrayList(sih.MetaTables), New ArrayList, New ArrayList)
+            Assert.Equal(MetaDataManager.FieldDataTypes.Phone, m.CTM.CustomTable("Orders").GetField("Fax").ACTFieldType)
+        End Using
+    End Sub
+
     ''' <summary>A layout exported with a schema is written back by the import with its accented labels as they were.</summary>
     <Fact>
     Public Sub Schema_LayoutWithAccentedLabels_IsWrittenBackAsExported()
