@@ -132,8 +132,8 @@ Partial Public Class ACTPlugin
     End Sub
 
     Public Sub OnUnLoad() Implements IPlugin.OnUnLoad
-        RemoveHandler MetadataManager.ActUI.AfterLogon, AddressOf ACTApp_Logon
-        RemoveHandler MetadataManager.ActUI.BeforeLogoff, AddressOf ACTApp_BeforeLogOff
+        RemoveHandler ActApp.AfterLogon, AddressOf ACTApp_Logon
+        RemoveHandler ActApp.BeforeLogoff, AddressOf ACTApp_BeforeLogOff
     End Sub
 
     Public Sub ACTApp_Logon(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -18,6 +18,19 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>Unloaded after a logoff, as the host unloads it when its window closes, the plug-in no longer answers a logon.</summary>
+    <Fact>
+    Public Sub Unload_AfterALogoff_LeavesTheNextLogonAlone()
+        Using s As New DesignerSetup
+            s.Start()
+            s.App.LogOff()
+            s.Plugin.OnUnLoad()
+            s.App.LogOn(Path.Combine(s.Dir, "Sample.pad"), "Admin", "")
+            Assert.Null(s.Manager)
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+        End Using
+    End Sub
+
     ''' <summary>Creates the table Orders on contacts with a field Amount, as TableWizard and FieldWizard do.</summary>
     Friend Shared Function CreateOrders(ByVal m As MetaDataManager, Optional ByVal Parents As ParentEntity = ParentEntity.Contact) As CustomTable
         Dim t As CustomTable = m.CTM.CreateNewTable("Orders", "Orders", Parents)
