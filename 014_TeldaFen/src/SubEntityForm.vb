@@ -1082,7 +1082,7 @@ Public Class SubEntityForm
 
                 Dim pt As Point = GetRowColFromScreenCoords(e.X, e.Y)
 
-                Dim SC As ACTFieldControl = Table.GetControlFromPosition(pt.X, pt.Y)
+                Dim SC As ACTFieldControl = If(pt.X >= 0 AndAlso pt.Y >= 0, Table.GetControlFromPosition(pt.X, pt.Y), Nothing)
                 Dim ctrl As Control = Nothing
                 For Each c As Control In Table.Controls
 

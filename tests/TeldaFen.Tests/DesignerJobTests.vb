@@ -1194,6 +1194,28 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>A field dragged over a classic screen past its last row and column may still be dropped.</summary>
+    <Fact>
+    Public Sub ClassicScreenDesigner_FieldDraggedPastTheLastCell_MayBeDropped()
+        Using s As New DesignerSetup
+            Dim m As MetaDataManager = s.Start()
+            Dim orders As CustomTable = CreateOrders(m)
+            Dim screen As Layout.Screen = m.LayoutManager.AddScreen("Classic")
+            screen.Table = orders
+            Dim f As SubEntityForm = screen.EntityForm
+            f.DesignMode = True
+            f.Show()
+            Application.DoEvents()
+            Dim table = Part(Of TableLayoutPanel)(f, "Table")
+            Dim corner As Point = table.PointToScreen(New Point(table.Width, table.Height))
+            Dim e As New DragEventArgs(New DataObject(orders.GetField("Amount")), 0, corner.X + 50, corner.Y + 50, DragDropEffects.Copy, DragDropEffects.None)
+            GetType(Control).GetMethod("OnDragOver", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(table, {e})
+            Assert.Equal(DragDropEffects.Copy, e.Effect)
+            f.Close()
+            Assert.True(s.Dialogs.Count = 0, String.Join(vbLf, s.Dialogs))
+        End Using
+    End Sub
+
     ''' <summary>Closing a classic record screen disposes each of its field controls.</summary>
     <Fact>
     Public Sub ClassicScreen_ClosedDisposesEachFieldControl()
