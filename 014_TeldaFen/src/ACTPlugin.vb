@@ -1260,10 +1260,9 @@ Partial Public Class ACTPlugin
 
                     Dim d As Act.UI.PickList.BasePickListControl = CType(tb, Act.UI.PickList.BasePickListControl)
                     If Not CType(d, Act.UI.PickList.MutableEntityFieldEditor).MutableEntityFieldDescriptor Is Nothing AndAlso _
-                        (Not (CType(d, Act.UI.PickList.MutableEntityFieldEditor).MutableEntityFieldDescriptor.ACTFieldType <> Act.Framework.Database.FieldDataType.Date AndAlso _
+                        Not (CType(d, Act.UI.PickList.MutableEntityFieldEditor).MutableEntityFieldDescriptor.ACTFieldType <> Act.Framework.Database.FieldDataType.Date AndAlso _
                         CType(d, Act.UI.PickList.MutableEntityFieldEditor).MutableEntityFieldDescriptor.ACTFieldType <> Act.Framework.Database.FieldDataType.DateTime AndAlso _
-                        CType(d, Act.UI.PickList.MutableEntityFieldEditor).MutableEntityFieldDescriptor.ACTFieldType <> Act.Framework.Database.FieldDataType.Time) OrElse _
-                        CType(d, Act.UI.PickList.MutableEntityFieldEditor).MutableEntityFieldDescriptor.ACTFieldType = Act.Framework.Database.FieldDataType.String) Then
+                        CType(d, Act.UI.PickList.MutableEntityFieldEditor).MutableEntityFieldDescriptor.ACTFieldType <> Act.Framework.Database.FieldDataType.Time) Then
                         fd = GetRootControl(d, "DatePicker")
                     Else
                         fd = GetRootControl(d, GetType(Act.Shared.Windows.Forms.GenericComboBox))
