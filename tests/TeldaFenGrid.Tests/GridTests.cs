@@ -103,6 +103,26 @@ namespace TeldaFenGrid.Tests
         }
 
         [Fact]
+        public void AContactColumnNamedLikeTheCompanyLinkLoadsBesideIt()
+        {
+            using (var designer = OrdersDesigner())
+            using (var form = new Form())
+            {
+                // Orders linked to companies by a field COMPANY; contacts have a Company field of the same column name.
+                designer.Metadata.CreateNewRelationship("Company - Orders", TeldaFen.MetaDataManager.EntityTypes.Company, "Company", "Orders", "COMPANY", "Company", "");
+                var grid = ShownGrid(designer, form, GridLinkType.List);
+                var prefs = new GridColumnPreferences();
+                prefs.Columns.Add(new CustomizeColumnsObject(CRecordType.CustomTable, "COMPANY"));
+                prefs.Columns.Add(new CustomizeColumnsObject(CRecordType.Contact, "TBL_CONTACT.COMPANYNAME"));
+                var view = new GridView();
+
+                grid.LoadGridColumns(prefs, view, "Orders");
+
+                Assert.Equal(new[] { "COMPANY", "COMPANY" }, view.Columns.Select(c => c.FieldName).ToArray());
+            }
+        }
+
+        [Fact]
         public void WithoutTheDesignerLicenceTheGridLoadsNothing()
         {
             using (var designer = OrdersDesigner())

@@ -121,10 +121,10 @@ namespace TeldaFen.Grid.Controls
 
                 // Columns whose field name is a relationship's reference name are kept so the
                 // related record can be found by field name. A second such column with the same
-                // field name makes the Add below throw.
+                // field name maps to the same relationship.
                 Relationship r = _table.Relationships.Where((q) => q.ReferenceName == sFieldName).FirstOrDefault();
                 if (r != null)
-                    this.RelationshipsDictionary.Add(sFieldName.Trim(), r);
+                    this.RelationshipsDictionary[sFieldName.Trim()] = r;
 
                 if (col.DataType == FieldDataType.Memo)
                 {
