@@ -242,21 +242,23 @@ namespace TeldaFen.Grid.Controls
                     }
                     else if (_recordType == RecordType.Company)
                     {
-                        if (_act.ApplicationState.CurrentCompany != null)
+                        // Without an application window there is no current company, group or
+                        // opportunity, so those grids load no rows.
+                        if (_act != null && _act.ApplicationState.CurrentCompany != null)
                             ds = _lookupEngine.LookupRecordsForEntity(TableName, _columnPreferences.Columns, _act.ApplicationState.CurrentCompany);
                         else
                             ds = null;
                     }
                     else if (_recordType == RecordType.Group)
                     {
-                        if (_act.ApplicationState.CurrentGroup != null)
+                        if (_act != null && _act.ApplicationState.CurrentGroup != null)
                             ds = _lookupEngine.LookupRecordsForEntity(TableName, _columnPreferences.Columns, _act.ApplicationState.CurrentGroup);
                         else
                             ds = null;
                     }
                     else if (_recordType == RecordType.Opportunity)
                     {
-                        if (_act.ApplicationState.CurrentOpportunity != null)
+                        if (_act != null && _act.ApplicationState.CurrentOpportunity != null)
                             ds = _lookupEngine.LookupRecordsForEntity(TableName, _columnPreferences.Columns, _act.ApplicationState.CurrentOpportunity);
                         else
                             ds = null;
