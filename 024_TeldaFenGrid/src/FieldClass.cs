@@ -737,9 +737,20 @@ namespace TeldaFen.Grid
 			}
 		}
 
-		// Set the maximum length the field type is allowed to be.
+		// Gets or sets the maximum length the field type is allowed to be.
 		public int MaxLength
 		{
+			get
+			{
+				StringSizeAttribute length = null;
+				if(FieldDescriptor != null && FieldDescriptor.GetType().IsAssignableFrom(typeof(ACTFieldDescriptor)))
+					length = (StringSizeAttribute)((ACTFieldDescriptor)FieldDescriptor).FieldDescriptor.Attributes[typeof(StringSizeAttribute)];
+				else if(FieldDescriptor != null)
+					length = (StringSizeAttribute)FieldDescriptor.Attributes[typeof(StringSizeAttribute)];
+
+				// 0 means no StringSizeAttribute was found, not a zero-length limit.
+				return length != null ? length.Size : 0;
+			}
 			set
 			{
 				Field.Attributes[FieldProperty.Size] = new LengthAttribute(value);
