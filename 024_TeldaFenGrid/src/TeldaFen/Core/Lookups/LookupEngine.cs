@@ -762,7 +762,7 @@ namespace TeldaFen.Core.Lookups
                                 date = DateTime.Now - TimeSpan.FromDays(1.0);
                                 isRelativeDate = true;
                             }
-                            else if (queryLineItem.OperatorObject.Operator == QueryOperatorEnum.GreaterThan || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.GreaterThanOrEqualTo || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.LessThan || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.LessThanOrEqualTo || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.NotEqualTo || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.OlderThan || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.OnOrBefore)
+                            else if (queryLineItem.OperatorObject.Operator == QueryOperatorEnum.EqualTo || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.GreaterThan || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.GreaterThanOrEqualTo || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.LessThan || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.LessThanOrEqualTo || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.NotEqualTo || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.OlderThan || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.OnOrAfter || queryLineItem.OperatorObject.Operator == QueryOperatorEnum.OnOrBefore)
                             {
                                 try
                                 {
