@@ -646,7 +646,7 @@ namespace TeldaFen.Core.Lookups
         private static List<string> SortSubTables(HashSet<string> subTables, CRecordType type)
         {
             List<string> list = subTables.ToList<string>();
-            int index = list.FindIndex(x => x.ToString() == type.ToString().ToUpper());
+            int index = list.FindIndex(x => x.ToString().ToUpper() == "SRC_COMMON_" + type.ToString().ToUpper());
             if (index == -1)
             {
                 return list;
