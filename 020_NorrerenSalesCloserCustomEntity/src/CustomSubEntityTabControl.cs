@@ -714,7 +714,7 @@ namespace Norreren.SalesCloser.CustomEntity {
 
             InFilterCriteria stageIdFilterCriteria = new InFilterCriteria(stepIdFieldDescriptor, stageIds);
             arrFilter.Add(stageIdFilterCriteria);
-            if (filterIndex != 0) {
+            if (filterIndex == 1 || filterIndex == 2) {
                 CustomEntityFieldDescriptor stepCompletedFieldDescriptor = manager.GetCustomEntityFieldDescriptor("IS_STEP_COMPLETED");
                 bool[] isStepCompleted = new bool[1];
                 if (filterIndex == 1)

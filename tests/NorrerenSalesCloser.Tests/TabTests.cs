@@ -159,6 +159,15 @@ namespace Norreren.SalesCloser.Tests
         }
 
         [Fact]
+        public void TheAssetsViewListsACompletedStepWithFiles()
+        {
+            ShowTab();
+            TickStep(1);
+            Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter").SelectedIndex = 3;
+            Assert.Equal(new[] { "Show the demo" }, ShownTitles());
+        }
+
+        [Fact]
         public void TheFilterLeavesTheStepRecordsAsTheyAre()
         {
             ShowTab(new SMStep { ID = "s3", StepTitle = "Call back", StepOrderNumber = 2 });
@@ -181,10 +190,12 @@ namespace Norreren.SalesCloser.Tests
             Assert.StartsWith("OpenAssetForm", ClickCell(0, "ASSETS"));
         }
 
-        /// <summary>The first row's step ticked as done in the grid: its check box clicked, as the grid's window gets the click.</summary>
-        void TickFirstStep()
+        void TickFirstStep() { TickStep(0); }
+
+        /// <summary>The row's step ticked as done in the grid: its check box clicked, as the grid's window gets the click.</summary>
+        void TickStep(int row)
         {
-            System.Drawing.Rectangle r = grid.GetCellDisplayRectangle(0, 0, false);
+            System.Drawing.Rectangle r = grid.GetCellDisplayRectangle(0, row, false);
             IntPtr at = (IntPtr)(((r.Y + r.Height / 2) << 16) | (r.X + r.Width / 2));
             var wndProc = typeof(DataGridView).GetMethod("WndProc", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
             wndProc.Invoke(grid, new object[] { Message.Create(grid.Handle, 0x201, (IntPtr)1, at) });
