@@ -221,6 +221,7 @@ Public MustInherit Class PrintProvider
         End Using
 
       Catch ex As Exception
+        ErrorController.HandleError(ex)
       End Try
 
     End With
