@@ -34,7 +34,8 @@ namespace AlnoTro.MAUI7.PlatformServices.Google
             var configBuilder = new ConfigurationBuilder();
             var secrets = new ConfigurationBuilder().AddJsonFile(secretsFile, optional: false, reloadOnChange: false).Build();
 
-            configBuilder.AddJsonFile($"/gsConfig.json");
+            using Stream configStream = FileSystem.Current.OpenAppPackageFileAsync("gsConfig.json").Result;
+            configBuilder.AddJsonStream(configStream);
             // Added after gsConfig.json, so a key present in both files takes its value from the
             // secrets file; optional false makes Build throw if the file is missing.
             configBuilder.AddJsonFile(secretsFile, optional: false, reloadOnChange: false);
