@@ -5,11 +5,6 @@ namespace AlnoTro.MAUI8
 {
     public partial class DataTemplates : ResourceDictionary
     {
-        public DataTemplates()
-        {
-            InitializeComponent();
-        }
-
         /// <summary>
         /// Each read builds a new DataTemplate, and the template calls CreateNoteShortView once per
         /// item, so every note gets its own view tree.
