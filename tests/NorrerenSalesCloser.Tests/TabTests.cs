@@ -79,7 +79,7 @@ namespace Norreren.SalesCloser.Tests
             Assert.Equal(new[] { "Send the quote", "Show the demo" }, ShownTitles());
             Assert.Equal(2, SavedSteps().Count);
 
-            TickFirstStep();
+            TickStep(0);
 
             SalesCloserSubEntity saved = SavedSteps().Cast<SalesCloserSubEntity>().Single(s => (string)s.Fields["STEP_TITLE"] == "Send the quote");
             Assert.Equal(true, saved.Fields["IS_STEP_COMPLETED"]);
@@ -131,7 +131,7 @@ namespace Norreren.SalesCloser.Tests
         public void TheFilterShowsCompletedIncompleteOrStepsWithFiles()
         {
             ShowTab();
-            TickFirstStep();
+            TickStep(0);
             ToolStripComboBox filter = Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter");
 
             filter.SelectedIndex = 1;
@@ -171,7 +171,7 @@ namespace Norreren.SalesCloser.Tests
         public void TheFilterLeavesTheStepRecordsAsTheyAre()
         {
             ShowTab(new SMStep { ID = "s3", StepTitle = "Call back", StepOrderNumber = 2 });
-            TickFirstStep();
+            TickStep(0);
             ToolStripComboBox filter = Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter");
             grid.CurrentCell = grid.Rows[1].Cells[2];
             filter.SelectedIndex = 2;
@@ -185,12 +185,10 @@ namespace Norreren.SalesCloser.Tests
         public void InAFilteredViewARowsFilesAreItsOwnStepsFiles()
         {
             ShowTab();
-            TickFirstStep();
+            TickStep(0);
             Ui.Field<ToolStripComboBox>(tab, "toolStripCbFilter").SelectedIndex = 2;
             Assert.StartsWith("OpenAssetForm", ClickCell(0, "ASSETS"));
         }
-
-        void TickFirstStep() { TickStep(0); }
 
         /// <summary>The row's step ticked as done in the grid: its check box clicked, as the grid's window gets the click.</summary>
         void TickStep(int row)
@@ -207,7 +205,7 @@ namespace Norreren.SalesCloser.Tests
         public void RefreshRightAfterATickKeepsIt()
         {
             ShowTab();
-            TickFirstStep();
+            TickStep(0);
             Ui.Field<ToolStripButton>(tab, "toolStripBtnRefresh").PerformClick();
             Assert.Equal(true, grid.Rows[0].Cells[0].Value);
         }
@@ -271,7 +269,7 @@ namespace Norreren.SalesCloser.Tests
 
         string MoveToNextStage(bool completeRequiredStep)
         {
-            if (completeRequiredStep) TickFirstStep();
+            if (completeRequiredStep) TickStep(0);
             Stage next = opportunity.Stage.Process.Stages.OrderBy(s => s.Number).First(s => s.Number > opportunity.Stage.Number);
             return SaveStage(cell => cell.Value = next.Name);
         }

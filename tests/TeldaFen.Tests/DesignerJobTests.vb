@@ -173,30 +173,38 @@ Public Class DesignerJobTests
 
     <Fact>
     Public Sub Schema_ExportedAndAppliedToAnotherDatabase_CreatesItsTablesAndFields()
-        Dim schema As String
-        Using s As New DesignerSetup
-            Dim m As MetaDataManager = s.Start()
-            DesignerJobTests.CreateOrders(m)
-            schema = IO.Path.Combine(IO.Path.GetTempPath(), "schema-" & Guid.NewGuid().ToString("N") & ".adtd")
-            ' As ExportSchema saves it: the custom tables, no Act! tables.
-            m.Save(schema, "exported", True, False, False, New ArrayList, New ArrayList, New ArrayList, New ArrayList)
-        End Using
+        ExportThenImport(Sub(s, m, schema)
+                             DesignerJobTests.CreateOrders(m)
+                             ' As ExportSchema saves it: the custom tables, no Act! tables.
+                             m.Save(schema, "exported", True, False, False, New ArrayList, New ArrayList, New ArrayList, New ArrayList)
+                         End Sub,
+                         Sub(s, m, sih, schema)
+                             Assert.Null(m.CTM.CustomTable("Orders"))
+                             ' As ImportSchema applies it: create the chosen tables.
+                             Dim orders = sih.MetaTables.Find(Function(t) t.TableName = "Orders")
+                             Assert.NotNull(orders)
+                             sih.CreateSchema(New ArrayList From {orders}, New ArrayList, New ArrayList)
+                             sih.CreateDesignerMetadataFromFile(schema)
+                             Assert.Empty(s.Dialogs)
+                             Dim created As CustomTable = m.CTM.CustomTable("Orders")
+                             Assert.NotNull(created)
+                             Assert.True(created.AllowedLinkToContact)
+                             Assert.Equal(MetaDataManager.FieldDataTypes.Decimal, created.GetField("Amount").ACTFieldType)
+                         End Sub)
+    End Sub
+
+    ''' <summary>Saves a schema file on one database, then reads it on a second, as ImportSchema reads it, for the import to apply.</summary>
+    Private Shared Sub ExportThenImport(ByVal export As Action(Of DesignerSetup, MetaDataManager, String), ByVal import As Action(Of DesignerSetup, MetaDataManager, SchemaImportHelper, String))
+        Dim schema As String = IO.Path.Combine(IO.Path.GetTempPath(), "schema-" & Guid.NewGuid().ToString("N") & ".adtd")
         Try
             Using s As New DesignerSetup
+                export(s, s.Start(), schema)
+            End Using
+            Using s As New DesignerSetup
                 Dim m As MetaDataManager = s.Start()
-                Assert.Null(m.CTM.CustomTable("Orders"))
-                ' As ImportSchema applies it: read the file, create the chosen tables.
                 Dim sih As New SchemaImportHelper(m)
                 sih.GetMetaDataFromFile(schema)
-                Dim orders = sih.MetaTables.Find(Function(t) t.TableName = "Orders")
-                Assert.NotNull(orders)
-                sih.CreateSchema(New ArrayList From {orders}, New ArrayList, New ArrayList)
-                sih.CreateDesignerMetadataFromFile(schema)
-                Assert.Empty(s.Dialogs)
-                Dim created As CustomTable = m.CTM.CustomTable("Orders")
-                Assert.NotNull(created)
-                Assert.True(created.AllowedLinkToContact)
-                Assert.Equal(MetaDataManager.FieldDataTypes.Decimal, created.GetField("Amount").ACTFieldType)
+                import(s, m, sih, schema)
             End Using
         Finally
             IO.File.Delete(schema)
@@ -219,25 +227,16 @@ Public Class DesignerJobTests
     ''' <summary>A layout exported with a schema is written back by the import with its accented labels as they were.</summary>
     <Fact>
     Public Sub Schema_LayoutWithAccentedLabels_IsWrittenBackAsExported()
-        Dim schema As String = IO.Path.Combine(IO.Path.GetTempPath(), "schema-" & Guid.NewGuid().ToString("N") & ".adtd")
         Dim text As String = "<Layout><Label Text=""Société Née"" /></Layout>"
-        Using s As New DesignerSetup
-            Dim m As MetaDataManager = s.Start()
-            Dim layout As String = IO.Path.Combine(s.Dir, "Accents.cly")
-            IO.File.WriteAllText(layout, text)
-            m.Save(schema, "exported", False, False, False, New ArrayList, New ArrayList, New ArrayList From {layout}, New ArrayList)
-        End Using
-        Try
-            Using s As New DesignerSetup
-                Dim m As MetaDataManager = s.Start()
-                Dim sih As New SchemaImportHelper(m)
-                sih.GetMetaDataFromFile(schema)
-                sih.CreateSchema(New ArrayList, New ArrayList(sih.MetaLayouts), New ArrayList)
-                Assert.Equal(text, IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetDirectoryName(m.MetadataFile), "Accents.cly")))
-            End Using
-        Finally
-            IO.File.Delete(schema)
-        End Try
+        ExportThenImport(Sub(s, m, schema)
+                             Dim layout As String = IO.Path.Combine(s.Dir, "Accents.cly")
+                             IO.File.WriteAllText(layout, text)
+                             m.Save(schema, "exported", False, False, False, New ArrayList, New ArrayList, New ArrayList From {layout}, New ArrayList)
+                         End Sub,
+                         Sub(s, m, sih, schema)
+                             sih.CreateSchema(New ArrayList, New ArrayList(sih.MetaLayouts), New ArrayList)
+                             Assert.Equal(text, IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetDirectoryName(m.MetadataFile), "Accents.cly")))
+                         End Sub)
     End Sub
 
     ''' <summary>Saving the designer metadata on a database with no history type for it keeps the record stored before.</summary>
